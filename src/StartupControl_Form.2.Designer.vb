@@ -1,0 +1,59 @@
+Partial Class StartupControl_Form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBL_QSVideo As System.Windows.Forms.Label
+    Friend WithEvents LBL_QuickStartGuide As System.Windows.Forms.Label
+    Friend WithEvents LBL_OpenHelpFile As System.Windows.Forms.Label
+    Friend WithEvents LLBL_AppHelpFileEng As System.Windows.Forms.LinkLabel
+    Friend WithEvents LBL_ExampleHelpSI As System.Windows.Forms.LinkLabel
+    Friend WithEvents LLBL_ExampleHelpEnglish As System.Windows.Forms.LinkLabel
+    Friend WithEvents LBL_OpenExampleHelpFile As System.Windows.Forms.Label
+    Friend WithEvents LLBL_Subscriptions As System.Windows.Forms.LinkLabel
+
+    Public WithEvents LBL_ANS As System.Windows.Forms.Label
+    Friend WithEvents CHK_ANS As System.Windows.Forms.CheckBox
+    Public WithEvents LBL_APS As System.Windows.Forms.Label
+    Friend WithEvents CHK_APS As System.Windows.Forms.CheckBox
+    Friend WithEvents LBL_StudentVersion As System.Windows.Forms.Label
+    Friend WithEvents CHK_PFA As System.Windows.Forms.CheckBox
+    Public WithEvents LBL_PFA As System.Windows.Forms.Label
+    Friend WithEvents PNL_ModelingPrefContainer As System.Windows.Forms.Panel
+    Friend WithEvents PNL_ModelingPrefPanelBanner As CodeBase.AFTPanel
+    Friend WithEvents PNL_ModelingPref As System.Windows.Forms.Panel
+    Public WithEvents BTN_Discard As System.Windows.Forms.Button
+    Friend WithEvents NavBarControl1 As DevExpress.XtraNavBar.NavBarControl
+    Friend WithEvents NavBarUnits As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents NavBarGroupUnits As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents NavBarLanguage As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents FRM_UnitSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents OPT_UnitSystem_BothMetric As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_UnitSystem_BothUS As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_UnitSystem_Metric As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_UnitSystem_US As System.Windows.Forms.RadioButton
+    Friend WithEvents FRM_UnitFilter As System.Windows.Forms.GroupBox
+    Friend WithEvents OPT_UnitsCommon As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_UnitsAll As System.Windows.Forms.RadioButton
+    Friend WithEvents FRM_UnitIndustry As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_UnitsDucting As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UnitsPipeline As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UnitsCivil As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UnitsPetroleum As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UnitsSlurry As System.Windows.Forms.CheckBox
+    Public WithEvents BTN_ShowSampleUnit As System.Windows.Forms.CheckBox
+    Friend WithEvents NavBarGroupLanguage As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents NavBarGroupWorkspace As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents NavBarGroupNFPA As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents NavBarWorkspace As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents NavBarNFPA As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents CHK_ShowGrid As System.Windows.Forms.CheckBox
+    Friend WithEvents OPT_DrawModeIsometric As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_DrawMode2D As System.Windows.Forms.RadioButton
+    Public WithEvents FRM_InitialValues As System.Windows.Forms.GroupBox
+    Public WithEvents CMB_AmbientPressureUnits As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_AmbientPressure As System.Windows.Forms.TextBox
+    Public WithEvents LBL_AbmientPressure As System.Windows.Forms.Label
+    Public WithEvents TXT_HWValue As System.Windows.Forms.TextBox
+    Public WithEvents LBL_HWValue As System.Windows.Forms.Label
+    Public WithEvents FRM_Configuration As System.Windows.Forms.GroupBox
+    Friend WithEvents OPT_Exhaustive As System.Windows.Forms.RadioButton
+End Class

@@ -1,0 +1,737 @@
+Partial Class Valve_Form
+    Inherits System.Windows.Forms.Form
+
+#Region "Windows Form Designer generated code "
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponentPart3()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Valve_Form))
+        CMB_BackPressureUnits.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_BackPressureUnits.Enabled = False
+        CMB_BackPressureUnits.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_BackPressureUnits.IntegralHeight = False
+        CMB_BackPressureUnits.Location = New System.Drawing.Point(256, 17)
+        CMB_BackPressureUnits.Name = "CMB_BackPressureUnits"
+        CMB_BackPressureUnits.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_BackPressureUnits.Size = New System.Drawing.Size(96, 21)
+        CMB_BackPressureUnits.TabIndex = 5
+        TXT_BackPressure.AcceptsReturn = True
+        TXT_BackPressure.BackColor = System.Drawing.SystemColors.Window
+        TXT_BackPressure.Cursor = System.Windows.Forms.Cursors.IBeam
+        TXT_BackPressure.Enabled = False
+        TXT_BackPressure.ForeColor = System.Drawing.SystemColors.WindowText
+        TXT_BackPressure.Location = New System.Drawing.Point(195, 17)
+        TXT_BackPressure.MaxLength = 0
+        TXT_BackPressure.Name = "TXT_BackPressure"
+        TXT_BackPressure.RightToLeft = System.Windows.Forms.RightToLeft.No
+        TXT_BackPressure.Size = New System.Drawing.Size(55, 20)
+        TXT_BackPressure.TabIndex = 4
+        OPT_BackPressureType_Pressure.BackColor = System.Drawing.SystemColors.Control
+        OPT_BackPressureType_Pressure.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_BackPressureType_Pressure.Enabled = False
+        OPT_BackPressureType_Pressure.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_BackPressureType_Pressure.Location = New System.Drawing.Point(12, 40)
+        OPT_BackPressureType_Pressure.Name = "OPT_BackPressureType_Pressure"
+        OPT_BackPressureType_Pressure.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_BackPressureType_Pressure.Size = New System.Drawing.Size(86, 19)
+        OPT_BackPressureType_Pressure.TabIndex = 1
+        OPT_BackPressureType_Pressure.TabStop = True
+        OPT_BackPressureType_Pressure.Tag = "1"
+        OPT_BackPressureType_Pressure.Text = "Pre&ssu&re"
+        OPT_BackPressureType_Pressure.UseVisualStyleBackColor = False
+        OPT_BackPressureType_Head.BackColor = System.Drawing.SystemColors.Control
+        OPT_BackPressureType_Head.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_BackPressureType_Head.Enabled = False
+        OPT_BackPressureType_Head.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_BackPressureType_Head.Location = New System.Drawing.Point(12, 20)
+        OPT_BackPressureType_Head.Name = "OPT_BackPressureType_Head"
+        OPT_BackPressureType_Head.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_BackPressureType_Head.Size = New System.Drawing.Size(82, 18)
+        OPT_BackPressureType_Head.TabIndex = 0
+        OPT_BackPressureType_Head.TabStop = True
+        OPT_BackPressureType_Head.Tag = "0"
+        OPT_BackPressureType_Head.Text = "H&ead (HGL)"
+        OPT_BackPressureType_Head.UseVisualStyleBackColor = False
+        LBL_BackTemperature.BackColor = System.Drawing.Color.Transparent
+        LBL_BackTemperature.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_BackTemperature.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_BackTemperature.Location = New System.Drawing.Point(104, 44)
+        LBL_BackTemperature.Name = "LBL_BackTemperature"
+        LBL_BackTemperature.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_BackTemperature.Size = New System.Drawing.Size(101, 16)
+        LBL_BackTemperature.TabIndex = 3
+        LBL_BackTemperature.Text = "Ex&it Temperature:"
+        LBL_BackPressure.BackColor = System.Drawing.Color.Transparent
+        LBL_BackPressure.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_BackPressure.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_BackPressure.Location = New System.Drawing.Point(104, 20)
+        LBL_BackPressure.Name = "LBL_BackPressure"
+        LBL_BackPressure.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_BackPressure.Size = New System.Drawing.Size(98, 14)
+        LBL_BackPressure.TabIndex = 2
+        LBL_BackPressure.Text = "Ex&it Pressure:"
+        LBL_Image.AutoSize = True
+        LBL_Image.BackColor = System.Drawing.Color.Transparent
+        LBL_Image.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_Image.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_Image.Location = New System.Drawing.Point(380, 21)
+        LBL_Image.Name = "LBL_Image"
+        LBL_Image.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_Image.Size = New System.Drawing.Size(99, 13)
+        LBL_Image.TabIndex = 23
+        LBL_Image.Text = "Darby 3-K Equation"
+        IMG_3KEquation.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        IMG_3KEquation.Image = My.Resources.Resources.Darby_3K_Equation
+        IMG_3KEquation.Location = New System.Drawing.Point(376, 20)
+        IMG_3KEquation.Name = "IMG_3KEquation"
+        IMG_3KEquation.Size = New System.Drawing.Size(212, 61)
+        IMG_3KEquation.TabIndex = 223
+        IMG_3KEquation.TabStop = False
+        LBL_Loss3.BackColor = System.Drawing.SystemColors.Control
+        LBL_Loss3.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_Loss3.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_Loss3.Location = New System.Drawing.Point(589, 424)
+        LBL_Loss3.Name = "LBL_Loss3"
+        LBL_Loss3.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_Loss3.Size = New System.Drawing.Size(31, 15)
+        LBL_Loss3.TabIndex = 37
+        LBL_Loss3.Text = "Kd:"
+        LBL_Loss2.BackColor = System.Drawing.SystemColors.Control
+        LBL_Loss2.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_Loss2.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_Loss2.Location = New System.Drawing.Point(589, 401)
+        LBL_Loss2.Name = "LBL_Loss2"
+        LBL_Loss2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_Loss2.Size = New System.Drawing.Size(30, 15)
+        LBL_Loss2.TabIndex = 34
+        LBL_Loss2.Text = "Ki:"
+        LBL_EquivLength_Note.BackColor = System.Drawing.Color.Transparent
+        LBL_EquivLength_Note.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EquivLength_Note.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer))
+        LBL_EquivLength_Note.Location = New System.Drawing.Point(554, 373)
+        LBL_EquivLength_Note.Name = "LBL_EquivLength_Note"
+        LBL_EquivLength_Note.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EquivLength_Note.Size = New System.Drawing.Size(213, 96)
+        LBL_EquivLength_Note.TabIndex = 33
+        LBL_EquivLength_Note.Text = resources.GetString("LBL_EquivLength_Note.Text")
+        LBL_EquivLength_Note.Visible = False
+        PNL_ReducedPortLarge.Location = New System.Drawing.Point(468, 102)
+        PNL_ReducedPortLarge.Name = "PNL_ReducedPortLarge"
+        PNL_ReducedPortLarge.Size = New System.Drawing.Size(262, 212)
+        PNL_ReducedPortLarge.TabIndex = 224
+        TAB_Transient.Appearance.PageClient.BackColor = System.Drawing.SystemColors.Control
+        TAB_Transient.Appearance.PageClient.Options.UseBackColor = True
+        TAB_Transient.Controls.Add(_FRM_TabFolder_1)
+        TAB_Transient.Name = "TAB_Transient"
+        TAB_Transient.Size = New System.Drawing.Size(781, 500)
+        TAB_Transient.TabVisible = True
+        TAB_Transient.Text = "&Transient"
+        _FRM_TabFolder_1.BackColor = System.Drawing.SystemColors.Control
+        _FRM_TabFolder_1.Controls.Add(FRM_XtSource)
+        _FRM_TabFolder_1.Controls.Add(FRM_ApplyTransient)
+        _FRM_TabFolder_1.Controls.Add(FRM_Event)
+        _FRM_TabFolder_1.Controls.Add(FRM_TransientData)
+        _FRM_TabFolder_1.Cursor = System.Windows.Forms.Cursors.Default
+        _FRM_TabFolder_1.Dock = System.Windows.Forms.DockStyle.Fill
+        _FRM_TabFolder_1.ForeColor = System.Drawing.SystemColors.ControlText
+        _FRM_TabFolder_1.Location = New System.Drawing.Point(0, 0)
+        _FRM_TabFolder_1.Name = "_FRM_TabFolder_1"
+        _FRM_TabFolder_1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        _FRM_TabFolder_1.Size = New System.Drawing.Size(781, 500)
+        _FRM_TabFolder_1.TabIndex = 0
+        _FRM_TabFolder_1.Text = "Frame1"
+        FRM_XtSource.Controls.Add(BTN_FillXtFromOpenPctTable)
+        FRM_XtSource.Controls.Add(OPT_XtSource_User)
+        FRM_XtSource.Controls.Add(OPT_XtSource_OpenPct)
+        FRM_XtSource.Location = New System.Drawing.Point(647, 16)
+        FRM_XtSource.Name = "FRM_XtSource"
+        FRM_XtSource.Size = New System.Drawing.Size(119, 90)
+        FRM_XtSource.TabIndex = 3
+        FRM_XtSource.TabStop = False
+        FRM_XtSource.Text = "Xt Source"
+        FRM_XtSource.Visible = False
+        OPT_XtSource_User.BackColor = System.Drawing.SystemColors.Control
+        OPT_XtSource_User.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_XtSource_User.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_XtSource_User.Location = New System.Drawing.Point(6, 17)
+        OPT_XtSource_User.Name = "OPT_XtSource_User"
+        OPT_XtSource_User.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_XtSource_User.Size = New System.Drawing.Size(107, 19)
+        OPT_XtSource_User.TabIndex = 2
+        OPT_XtSource_User.TabStop = True
+        OPT_XtSource_User.Tag = "0"
+        OPT_XtSource_User.Text = "User"
+        OPT_XtSource_User.UseVisualStyleBackColor = False
+        FRM_ApplyTransient.BackColor = System.Drawing.SystemColors.Control
+        FRM_ApplyTransient.Controls.Add(OPT_ApplyTransient_None)
+        FRM_ApplyTransient.Controls.Add(OPT_ApplyTransient_Ignore)
+        FRM_ApplyTransient.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_ApplyTransient.Location = New System.Drawing.Point(11, 16)
+        FRM_ApplyTransient.Name = "FRM_ApplyTransient"
+        FRM_ApplyTransient.Padding = New System.Windows.Forms.Padding(0)
+        FRM_ApplyTransient.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_ApplyTransient.Size = New System.Drawing.Size(330, 63)
+        FRM_ApplyTransient.TabIndex = 0
+        FRM_ApplyTransient.TabStop = False
+        FRM_ApplyTransient.Text = "Transient Special Condition"
+        OPT_ApplyTransient_None.BackColor = System.Drawing.SystemColors.Control
+        OPT_ApplyTransient_None.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_ApplyTransient_None.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_ApplyTransient_None.Location = New System.Drawing.Point(11, 17)
+        OPT_ApplyTransient_None.Name = "OPT_ApplyTransient_None"
+        OPT_ApplyTransient_None.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_ApplyTransient_None.Size = New System.Drawing.Size(121, 19)
+        OPT_ApplyTransient_None.TabIndex = 0
+        OPT_ApplyTransient_None.TabStop = True
+        OPT_ApplyTransient_None.Tag = "0"
+        OPT_ApplyTransient_None.Text = "&None"
+        OPT_ApplyTransient_None.UseVisualStyleBackColor = False
+        OPT_ApplyTransient_Ignore.BackColor = System.Drawing.SystemColors.Control
+        OPT_ApplyTransient_Ignore.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_ApplyTransient_Ignore.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_ApplyTransient_Ignore.Location = New System.Drawing.Point(11, 36)
+        OPT_ApplyTransient_Ignore.Name = "OPT_ApplyTransient_Ignore"
+        OPT_ApplyTransient_Ignore.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_ApplyTransient_Ignore.Size = New System.Drawing.Size(129, 19)
+        OPT_ApplyTransient_Ignore.TabIndex = 1
+        OPT_ApplyTransient_Ignore.TabStop = True
+        OPT_ApplyTransient_Ignore.Tag = "1"
+        OPT_ApplyTransient_Ignore.Text = "I&gnore Transient Data"
+        OPT_ApplyTransient_Ignore.UseVisualStyleBackColor = False
+        FRM_Event.BackColor = System.Drawing.SystemColors.Control
+        FRM_Event.Controls.Add(OPT_StartTransient_DualCyclic)
+        FRM_Event.Controls.Add(OPT_StartTransient_Time)
+        FRM_Event.Controls.Add(OPT_StartTransient_Single)
+        FRM_Event.Controls.Add(OPT_StartTransient_DualSequential)
+        FRM_Event.Controls.Add(TAB_Event)
+        FRM_Event.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_Event.Location = New System.Drawing.Point(11, 83)
+        FRM_Event.Name = "FRM_Event"
+        FRM_Event.Padding = New System.Windows.Forms.Padding(0)
+        FRM_Event.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_Event.Size = New System.Drawing.Size(330, 395)
+        FRM_Event.TabIndex = 1
+        FRM_Event.TabStop = False
+        FRM_Event.Text = "Initiation of Transient"
+        OPT_StartTransient_DualCyclic.BackColor = System.Drawing.SystemColors.Control
+        OPT_StartTransient_DualCyclic.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_StartTransient_DualCyclic.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_StartTransient_DualCyclic.Location = New System.Drawing.Point(118, 18)
+        OPT_StartTransient_DualCyclic.Name = "OPT_StartTransient_DualCyclic"
+        OPT_StartTransient_DualCyclic.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_StartTransient_DualCyclic.Size = New System.Drawing.Size(153, 19)
+        OPT_StartTransient_DualCyclic.TabIndex = 1
+        OPT_StartTransient_DualCyclic.TabStop = True
+        OPT_StartTransient_DualCyclic.Tag = "2"
+        OPT_StartTransient_DualCyclic.Text = "Dual Event C&yclic"
+        OPT_StartTransient_DualCyclic.UseVisualStyleBackColor = False
+        OPT_StartTransient_Time.BackColor = System.Drawing.SystemColors.Control
+        OPT_StartTransient_Time.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_StartTransient_Time.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_StartTransient_Time.Location = New System.Drawing.Point(22, 18)
+        OPT_StartTransient_Time.Name = "OPT_StartTransient_Time"
+        OPT_StartTransient_Time.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_StartTransient_Time.Size = New System.Drawing.Size(49, 19)
+        OPT_StartTransient_Time.TabIndex = 0
+        OPT_StartTransient_Time.TabStop = True
+        OPT_StartTransient_Time.Tag = "0"
+        OPT_StartTransient_Time.Text = "T&ime"
+        OPT_StartTransient_Time.UseVisualStyleBackColor = False
+        OPT_StartTransient_Single.BackColor = System.Drawing.SystemColors.Control
+        OPT_StartTransient_Single.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_StartTransient_Single.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_StartTransient_Single.Location = New System.Drawing.Point(22, 36)
+        OPT_StartTransient_Single.Name = "OPT_StartTransient_Single"
+        OPT_StartTransient_Single.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_StartTransient_Single.Size = New System.Drawing.Size(88, 19)
+        OPT_StartTransient_Single.TabIndex = 2
+        OPT_StartTransient_Single.TabStop = True
+        OPT_StartTransient_Single.Tag = "1"
+        OPT_StartTransient_Single.Text = "&Single Event"
+        OPT_StartTransient_Single.UseVisualStyleBackColor = False
+        OPT_StartTransient_DualSequential.BackColor = System.Drawing.SystemColors.Control
+        OPT_StartTransient_DualSequential.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_StartTransient_DualSequential.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_StartTransient_DualSequential.Location = New System.Drawing.Point(118, 36)
+        OPT_StartTransient_DualSequential.Name = "OPT_StartTransient_DualSequential"
+        OPT_StartTransient_DualSequential.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_StartTransient_DualSequential.Size = New System.Drawing.Size(137, 19)
+        OPT_StartTransient_DualSequential.TabIndex = 3
+        OPT_StartTransient_DualSequential.TabStop = True
+        OPT_StartTransient_DualSequential.Tag = "3"
+        OPT_StartTransient_DualSequential.Text = "Dual Event Se&quential"
+        OPT_StartTransient_DualSequential.UseVisualStyleBackColor = False
+        TAB_Event.Alignment = System.Windows.Forms.TabAlignment.Bottom
+        TAB_Event.Controls.Add(TAB_Event_FirstEvent)
+        TAB_Event.Controls.Add(TAB_Event_SecondEvent)
+        TAB_Event.HeaderLocation = DevExpress.XtraTab.TabHeaderLocation.Bottom
+        TAB_Event.ImageList = Nothing
+        TAB_Event.Location = New System.Drawing.Point(16, 60)
+        TAB_Event.Name = "TAB_Event"
+        TAB_Event.SelectedIndex = 0
+        TAB_Event.SelectedTab = TAB_Event_FirstEvent
+        TAB_Event.SelectedTabPage = TAB_Event_FirstEvent
+        TAB_Event.ShowTabHeader = DevExpress.Utils.DefaultBoolean.[True]
+        TAB_Event.ShowTabs = True
+        TAB_Event.Size = New System.Drawing.Size(298, 328)
+        TAB_Event.TabIndex = 4
+        TAB_Event.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {TAB_Event_FirstEvent, TAB_Event_SecondEvent})
+        TAB_Event.TabsSpacing = 0
+        TAB_Event_FirstEvent.Appearance.PageClient.BackColor = System.Drawing.SystemColors.Control
+        TAB_Event_FirstEvent.Appearance.PageClient.Options.UseBackColor = True
+        TAB_Event_FirstEvent.Controls.Add(FRM_EventTab_FirstEvent)
+        TAB_Event_FirstEvent.Name = "TAB_Event_FirstEvent"
+        TAB_Event_FirstEvent.Size = New System.Drawing.Size(296, 303)
+        TAB_Event_FirstEvent.TabVisible = True
+        TAB_Event_FirstEvent.Text = "First Event"
+        FRM_EventTab_FirstEvent.BackColor = System.Drawing.SystemColors.Control
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventParameter_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventValueUnits_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(TXT_EventValue_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventFirstLocation_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventFirstObject_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventSecondLocation_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventSecondObject_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(CMB_EventOperator_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(LBL_EventParameter_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(LBL_EventValue_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(LBL_EventFirstObject_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(LBL_EventSecondObject_FirstEvent)
+        FRM_EventTab_FirstEvent.Controls.Add(LBL_Operator_FirstEvent)
+        FRM_EventTab_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        FRM_EventTab_FirstEvent.Dock = System.Windows.Forms.DockStyle.Fill
+        FRM_EventTab_FirstEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_EventTab_FirstEvent.Location = New System.Drawing.Point(0, 0)
+        FRM_EventTab_FirstEvent.Name = "FRM_EventTab_FirstEvent"
+        FRM_EventTab_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_EventTab_FirstEvent.Size = New System.Drawing.Size(296, 303)
+        FRM_EventTab_FirstEvent.TabIndex = 0
+        CMB_EventParameter_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventParameter_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventParameter_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventParameter_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventParameter_FirstEvent.Location = New System.Drawing.Point(86, 13)
+        CMB_EventParameter_FirstEvent.Name = "CMB_EventParameter_FirstEvent"
+        CMB_EventParameter_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventParameter_FirstEvent.Size = New System.Drawing.Size(201, 21)
+        CMB_EventParameter_FirstEvent.Sorted = True
+        CMB_EventParameter_FirstEvent.TabIndex = 1
+        CMB_EventValueUnits_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventValueUnits_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventValueUnits_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventValueUnits_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventValueUnits_FirstEvent.Location = New System.Drawing.Point(140, 61)
+        CMB_EventValueUnits_FirstEvent.Name = "CMB_EventValueUnits_FirstEvent"
+        CMB_EventValueUnits_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventValueUnits_FirstEvent.Size = New System.Drawing.Size(112, 21)
+        CMB_EventValueUnits_FirstEvent.TabIndex = 6
+        TXT_EventValue_FirstEvent.AcceptsReturn = True
+        TXT_EventValue_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        TXT_EventValue_FirstEvent.Cursor = System.Windows.Forms.Cursors.IBeam
+        TXT_EventValue_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        TXT_EventValue_FirstEvent.Location = New System.Drawing.Point(86, 61)
+        TXT_EventValue_FirstEvent.MaxLength = 0
+        TXT_EventValue_FirstEvent.Name = "TXT_EventValue_FirstEvent"
+        TXT_EventValue_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        TXT_EventValue_FirstEvent.Size = New System.Drawing.Size(51, 20)
+        TXT_EventValue_FirstEvent.TabIndex = 5
+        CMB_EventFirstLocation_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventFirstLocation_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventFirstLocation_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventFirstLocation_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventFirstLocation_FirstEvent.Location = New System.Drawing.Point(204, 86)
+        CMB_EventFirstLocation_FirstEvent.Name = "CMB_EventFirstLocation_FirstEvent"
+        CMB_EventFirstLocation_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventFirstLocation_FirstEvent.Size = New System.Drawing.Size(83, 21)
+        CMB_EventFirstLocation_FirstEvent.TabIndex = 9
+        CMB_EventFirstObject_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventFirstObject_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventFirstObject_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventFirstObject_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventFirstObject_FirstEvent.Location = New System.Drawing.Point(86, 86)
+        CMB_EventFirstObject_FirstEvent.Name = "CMB_EventFirstObject_FirstEvent"
+        CMB_EventFirstObject_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventFirstObject_FirstEvent.Size = New System.Drawing.Size(115, 21)
+        CMB_EventFirstObject_FirstEvent.TabIndex = 8
+        CMB_EventSecondLocation_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventSecondLocation_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventSecondLocation_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventSecondLocation_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventSecondLocation_FirstEvent.Location = New System.Drawing.Point(204, 111)
+        CMB_EventSecondLocation_FirstEvent.Name = "CMB_EventSecondLocation_FirstEvent"
+        CMB_EventSecondLocation_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventSecondLocation_FirstEvent.Size = New System.Drawing.Size(83, 21)
+        CMB_EventSecondLocation_FirstEvent.TabIndex = 12
+        CMB_EventSecondObject_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventSecondObject_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventSecondObject_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventSecondObject_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventSecondObject_FirstEvent.Location = New System.Drawing.Point(86, 111)
+        CMB_EventSecondObject_FirstEvent.Name = "CMB_EventSecondObject_FirstEvent"
+        CMB_EventSecondObject_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventSecondObject_FirstEvent.Size = New System.Drawing.Size(115, 21)
+        CMB_EventSecondObject_FirstEvent.TabIndex = 11
+        CMB_EventOperator_FirstEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventOperator_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventOperator_FirstEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventOperator_FirstEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventOperator_FirstEvent.Location = New System.Drawing.Point(86, 37)
+        CMB_EventOperator_FirstEvent.Name = "CMB_EventOperator_FirstEvent"
+        CMB_EventOperator_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventOperator_FirstEvent.Size = New System.Drawing.Size(166, 21)
+        CMB_EventOperator_FirstEvent.TabIndex = 3
+        LBL_EventParameter_FirstEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventParameter_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventParameter_FirstEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventParameter_FirstEvent.Location = New System.Drawing.Point(9, 17)
+        LBL_EventParameter_FirstEvent.Name = "LBL_EventParameter_FirstEvent"
+        LBL_EventParameter_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventParameter_FirstEvent.Size = New System.Drawing.Size(89, 16)
+        LBL_EventParameter_FirstEvent.TabIndex = 0
+        LBL_EventParameter_FirstEvent.Text = "Event Type:"
+        LBL_EventValue_FirstEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventValue_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventValue_FirstEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventValue_FirstEvent.Location = New System.Drawing.Point(9, 65)
+        LBL_EventValue_FirstEvent.Name = "LBL_EventValue_FirstEvent"
+        LBL_EventValue_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventValue_FirstEvent.Size = New System.Drawing.Size(65, 16)
+        LBL_EventValue_FirstEvent.TabIndex = 4
+        LBL_EventValue_FirstEvent.Text = "Value:"
+        LBL_EventFirstObject_FirstEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventFirstObject_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventFirstObject_FirstEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventFirstObject_FirstEvent.Location = New System.Drawing.Point(9, 90)
+        LBL_EventFirstObject_FirstEvent.Name = "LBL_EventFirstObject_FirstEvent"
+        LBL_EventFirstObject_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventFirstObject_FirstEvent.Size = New System.Drawing.Size(79, 16)
+        LBL_EventFirstObject_FirstEvent.TabIndex = 7
+        LBL_EventFirstObject_FirstEvent.Text = "Junction:"
+        LBL_EventSecondObject_FirstEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventSecondObject_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventSecondObject_FirstEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventSecondObject_FirstEvent.Location = New System.Drawing.Point(9, 115)
+        LBL_EventSecondObject_FirstEvent.Name = "LBL_EventSecondObject_FirstEvent"
+        LBL_EventSecondObject_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventSecondObject_FirstEvent.Size = New System.Drawing.Size(77, 16)
+        LBL_EventSecondObject_FirstEvent.TabIndex = 10
+        LBL_EventSecondObject_FirstEvent.Text = "Second Pipe:"
+        LBL_Operator_FirstEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_Operator_FirstEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_Operator_FirstEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_Operator_FirstEvent.Location = New System.Drawing.Point(9, 41)
+        LBL_Operator_FirstEvent.Name = "LBL_Operator_FirstEvent"
+        LBL_Operator_FirstEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_Operator_FirstEvent.Size = New System.Drawing.Size(59, 16)
+        LBL_Operator_FirstEvent.TabIndex = 2
+        LBL_Operator_FirstEvent.Text = "Condition:"
+        TAB_Event_SecondEvent.Appearance.PageClient.BackColor = System.Drawing.SystemColors.Control
+        TAB_Event_SecondEvent.Appearance.PageClient.Options.UseBackColor = True
+        TAB_Event_SecondEvent.Controls.Add(FRM_EventTab_SecondEvent)
+        TAB_Event_SecondEvent.Name = "TAB_Event_SecondEvent"
+        TAB_Event_SecondEvent.Size = New System.Drawing.Size(296, 303)
+        TAB_Event_SecondEvent.TabVisible = True
+        TAB_Event_SecondEvent.Text = "S&econd Event"
+        FRM_EventTab_SecondEvent.BackColor = System.Drawing.SystemColors.Control
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventOperator_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventSecondObject_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventSecondLocation_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventFirstObject_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventFirstLocation_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(TXT_EventValue_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventValueUnits_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(CMB_EventParameter_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(LBL_Operator_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(LBL_EventSecondObject_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(LBL_EventFirstObject_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(LBL_EventValue_SecondEvent)
+        FRM_EventTab_SecondEvent.Controls.Add(LBL_EventParameter_SecondEvent)
+        FRM_EventTab_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        FRM_EventTab_SecondEvent.Dock = System.Windows.Forms.DockStyle.Fill
+        FRM_EventTab_SecondEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_EventTab_SecondEvent.Location = New System.Drawing.Point(0, 0)
+        FRM_EventTab_SecondEvent.Name = "FRM_EventTab_SecondEvent"
+        FRM_EventTab_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_EventTab_SecondEvent.Size = New System.Drawing.Size(296, 303)
+        FRM_EventTab_SecondEvent.TabIndex = 0
+        CMB_EventOperator_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventOperator_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventOperator_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventOperator_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventOperator_SecondEvent.Location = New System.Drawing.Point(86, 37)
+        CMB_EventOperator_SecondEvent.Name = "CMB_EventOperator_SecondEvent"
+        CMB_EventOperator_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventOperator_SecondEvent.Size = New System.Drawing.Size(166, 21)
+        CMB_EventOperator_SecondEvent.TabIndex = 3
+        CMB_EventSecondObject_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventSecondObject_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventSecondObject_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventSecondObject_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventSecondObject_SecondEvent.Location = New System.Drawing.Point(86, 111)
+        CMB_EventSecondObject_SecondEvent.Name = "CMB_EventSecondObject_SecondEvent"
+        CMB_EventSecondObject_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventSecondObject_SecondEvent.Size = New System.Drawing.Size(115, 21)
+        CMB_EventSecondObject_SecondEvent.TabIndex = 11
+        CMB_EventSecondLocation_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventSecondLocation_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventSecondLocation_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventSecondLocation_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventSecondLocation_SecondEvent.Location = New System.Drawing.Point(204, 111)
+        CMB_EventSecondLocation_SecondEvent.Name = "CMB_EventSecondLocation_SecondEvent"
+        CMB_EventSecondLocation_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventSecondLocation_SecondEvent.Size = New System.Drawing.Size(83, 21)
+        CMB_EventSecondLocation_SecondEvent.TabIndex = 12
+        CMB_EventFirstObject_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventFirstObject_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventFirstObject_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventFirstObject_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventFirstObject_SecondEvent.Location = New System.Drawing.Point(86, 86)
+        CMB_EventFirstObject_SecondEvent.Name = "CMB_EventFirstObject_SecondEvent"
+        CMB_EventFirstObject_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventFirstObject_SecondEvent.Size = New System.Drawing.Size(115, 21)
+        CMB_EventFirstObject_SecondEvent.TabIndex = 8
+        CMB_EventFirstLocation_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventFirstLocation_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventFirstLocation_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventFirstLocation_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventFirstLocation_SecondEvent.Location = New System.Drawing.Point(204, 86)
+        CMB_EventFirstLocation_SecondEvent.Name = "CMB_EventFirstLocation_SecondEvent"
+        CMB_EventFirstLocation_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventFirstLocation_SecondEvent.Size = New System.Drawing.Size(83, 21)
+        CMB_EventFirstLocation_SecondEvent.TabIndex = 9
+        TXT_EventValue_SecondEvent.AcceptsReturn = True
+        TXT_EventValue_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        TXT_EventValue_SecondEvent.Cursor = System.Windows.Forms.Cursors.IBeam
+        TXT_EventValue_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        TXT_EventValue_SecondEvent.Location = New System.Drawing.Point(86, 61)
+        TXT_EventValue_SecondEvent.MaxLength = 0
+        TXT_EventValue_SecondEvent.Name = "TXT_EventValue_SecondEvent"
+        TXT_EventValue_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        TXT_EventValue_SecondEvent.Size = New System.Drawing.Size(51, 20)
+        TXT_EventValue_SecondEvent.TabIndex = 5
+        CMB_EventValueUnits_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventValueUnits_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventValueUnits_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventValueUnits_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventValueUnits_SecondEvent.Location = New System.Drawing.Point(140, 61)
+        CMB_EventValueUnits_SecondEvent.Name = "CMB_EventValueUnits_SecondEvent"
+        CMB_EventValueUnits_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventValueUnits_SecondEvent.Size = New System.Drawing.Size(112, 21)
+        CMB_EventValueUnits_SecondEvent.TabIndex = 6
+        CMB_EventParameter_SecondEvent.BackColor = System.Drawing.SystemColors.Window
+        CMB_EventParameter_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        CMB_EventParameter_SecondEvent.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        CMB_EventParameter_SecondEvent.ForeColor = System.Drawing.SystemColors.WindowText
+        CMB_EventParameter_SecondEvent.Location = New System.Drawing.Point(86, 13)
+        CMB_EventParameter_SecondEvent.Name = "CMB_EventParameter_SecondEvent"
+        CMB_EventParameter_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CMB_EventParameter_SecondEvent.Size = New System.Drawing.Size(201, 21)
+        CMB_EventParameter_SecondEvent.Sorted = True
+        CMB_EventParameter_SecondEvent.TabIndex = 1
+        LBL_Operator_SecondEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_Operator_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_Operator_SecondEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_Operator_SecondEvent.Location = New System.Drawing.Point(9, 41)
+        LBL_Operator_SecondEvent.Name = "LBL_Operator_SecondEvent"
+        LBL_Operator_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_Operator_SecondEvent.Size = New System.Drawing.Size(59, 16)
+        LBL_Operator_SecondEvent.TabIndex = 2
+        LBL_Operator_SecondEvent.Text = "Condition:"
+        LBL_EventSecondObject_SecondEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventSecondObject_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventSecondObject_SecondEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventSecondObject_SecondEvent.Location = New System.Drawing.Point(9, 115)
+        LBL_EventSecondObject_SecondEvent.Name = "LBL_EventSecondObject_SecondEvent"
+        LBL_EventSecondObject_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventSecondObject_SecondEvent.Size = New System.Drawing.Size(77, 16)
+        LBL_EventSecondObject_SecondEvent.TabIndex = 10
+        LBL_EventSecondObject_SecondEvent.Text = "Second Pipe:"
+        LBL_EventFirstObject_SecondEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventFirstObject_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventFirstObject_SecondEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventFirstObject_SecondEvent.Location = New System.Drawing.Point(9, 90)
+        LBL_EventFirstObject_SecondEvent.Name = "LBL_EventFirstObject_SecondEvent"
+        LBL_EventFirstObject_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventFirstObject_SecondEvent.Size = New System.Drawing.Size(80, 16)
+        LBL_EventFirstObject_SecondEvent.TabIndex = 7
+        LBL_EventFirstObject_SecondEvent.Text = "Junction:"
+        LBL_EventValue_SecondEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventValue_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventValue_SecondEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventValue_SecondEvent.Location = New System.Drawing.Point(9, 65)
+        LBL_EventValue_SecondEvent.Name = "LBL_EventValue_SecondEvent"
+        LBL_EventValue_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventValue_SecondEvent.Size = New System.Drawing.Size(65, 16)
+        LBL_EventValue_SecondEvent.TabIndex = 4
+        LBL_EventValue_SecondEvent.Text = "Value:"
+        LBL_EventParameter_SecondEvent.BackColor = System.Drawing.Color.Transparent
+        LBL_EventParameter_SecondEvent.Cursor = System.Windows.Forms.Cursors.Default
+        LBL_EventParameter_SecondEvent.ForeColor = System.Drawing.SystemColors.ControlText
+        LBL_EventParameter_SecondEvent.Location = New System.Drawing.Point(9, 17)
+        LBL_EventParameter_SecondEvent.Name = "LBL_EventParameter_SecondEvent"
+        LBL_EventParameter_SecondEvent.RightToLeft = System.Windows.Forms.RightToLeft.No
+        LBL_EventParameter_SecondEvent.Size = New System.Drawing.Size(89, 16)
+        LBL_EventParameter_SecondEvent.TabIndex = 0
+        LBL_EventParameter_SecondEvent.Text = "Event Type:"
+        FRM_TransientData.BackColor = System.Drawing.SystemColors.Control
+        FRM_TransientData.Controls.Add(OPT_AbsoluteTransient_OpenPct)
+        FRM_TransientData.Controls.Add(OPT_AbsoluteTransient_Absolute)
+        FRM_TransientData.Controls.Add(OPT_AbsoluteTransient_Relative)
+        FRM_TransientData.Controls.Add(TAB_TransientData)
+        FRM_TransientData.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_TransientData.Location = New System.Drawing.Point(351, 16)
+        FRM_TransientData.Name = "FRM_TransientData"
+        FRM_TransientData.Padding = New System.Windows.Forms.Padding(0)
+        FRM_TransientData.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_TransientData.Size = New System.Drawing.Size(289, 462)
+        FRM_TransientData.TabIndex = 2
+        FRM_TransientData.TabStop = False
+        FRM_TransientData.Text = "Transient Data"
+        OPT_AbsoluteTransient_OpenPct.BackColor = System.Drawing.SystemColors.Control
+        OPT_AbsoluteTransient_OpenPct.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_AbsoluteTransient_OpenPct.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_AbsoluteTransient_OpenPct.Location = New System.Drawing.Point(16, 55)
+        OPT_AbsoluteTransient_OpenPct.Name = "OPT_AbsoluteTransient_OpenPct"
+        OPT_AbsoluteTransient_OpenPct.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_AbsoluteTransient_OpenPct.Size = New System.Drawing.Size(193, 19)
+        OPT_AbsoluteTransient_OpenPct.TabIndex = 3
+        OPT_AbsoluteTransient_OpenPct.TabStop = True
+        OPT_AbsoluteTransient_OpenPct.Tag = "1"
+        OPT_AbsoluteTransient_OpenPct.Text = "Open Percentage"
+        OPT_AbsoluteTransient_OpenPct.UseVisualStyleBackColor = False
+        OPT_AbsoluteTransient_Absolute.BackColor = System.Drawing.SystemColors.Control
+        OPT_AbsoluteTransient_Absolute.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_AbsoluteTransient_Absolute.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_AbsoluteTransient_Absolute.Location = New System.Drawing.Point(16, 17)
+        OPT_AbsoluteTransient_Absolute.Name = "OPT_AbsoluteTransient_Absolute"
+        OPT_AbsoluteTransient_Absolute.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_AbsoluteTransient_Absolute.Size = New System.Drawing.Size(145, 19)
+        OPT_AbsoluteTransient_Absolute.TabIndex = 0
+        OPT_AbsoluteTransient_Absolute.TabStop = True
+        OPT_AbsoluteTransient_Absolute.Tag = "0"
+        OPT_AbsoluteTransient_Absolute.Text = "Absolute Val&ues"
+        OPT_AbsoluteTransient_Absolute.UseVisualStyleBackColor = False
+        OPT_AbsoluteTransient_Relative.BackColor = System.Drawing.SystemColors.Control
+        OPT_AbsoluteTransient_Relative.Cursor = System.Windows.Forms.Cursors.Default
+        OPT_AbsoluteTransient_Relative.ForeColor = System.Drawing.SystemColors.ControlText
+        OPT_AbsoluteTransient_Relative.Location = New System.Drawing.Point(16, 36)
+        OPT_AbsoluteTransient_Relative.Name = "OPT_AbsoluteTransient_Relative"
+        OPT_AbsoluteTransient_Relative.RightToLeft = System.Windows.Forms.RightToLeft.No
+        OPT_AbsoluteTransient_Relative.Size = New System.Drawing.Size(193, 19)
+        OPT_AbsoluteTransient_Relative.TabIndex = 1
+        OPT_AbsoluteTransient_Relative.TabStop = True
+        OPT_AbsoluteTransient_Relative.Tag = "1"
+        OPT_AbsoluteTransient_Relative.Text = "Relative To Steady-State Val&ue"
+        OPT_AbsoluteTransient_Relative.UseVisualStyleBackColor = False
+        TAB_TransientData.Alignment = System.Windows.Forms.TabAlignment.Bottom
+        TAB_TransientData.Controls.Add(TAB_TransientData_FirstTransient)
+        TAB_TransientData.Controls.Add(TAB_TransientData_SecondTransient)
+        TAB_TransientData.HeaderLocation = DevExpress.XtraTab.TabHeaderLocation.Bottom
+        TAB_TransientData.ImageList = Nothing
+        TAB_TransientData.Location = New System.Drawing.Point(16, 80)
+        TAB_TransientData.Name = "TAB_TransientData"
+        TAB_TransientData.SelectedIndex = 0
+        TAB_TransientData.SelectedTab = TAB_TransientData_FirstTransient
+        TAB_TransientData.SelectedTabPage = TAB_TransientData_FirstTransient
+        TAB_TransientData.ShowTabHeader = DevExpress.Utils.DefaultBoolean.[True]
+        TAB_TransientData.ShowTabs = True
+        TAB_TransientData.Size = New System.Drawing.Size(256, 375)
+        TAB_TransientData.TabIndex = 2
+        TAB_TransientData.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {TAB_TransientData_FirstTransient, TAB_TransientData_SecondTransient})
+        TAB_TransientData.TabsSpacing = 0
+        TAB_TransientData_FirstTransient.Appearance.PageClient.BackColor = System.Drawing.SystemColors.Control
+        TAB_TransientData_FirstTransient.Appearance.PageClient.Options.UseBackColor = True
+        TAB_TransientData_FirstTransient.Controls.Add(FRM_TransientTab_FirstTransient)
+        TAB_TransientData_FirstTransient.Name = "TAB_TransientData_FirstTransient"
+        TAB_TransientData_FirstTransient.Size = New System.Drawing.Size(254, 350)
+        TAB_TransientData_FirstTransient.TabVisible = True
+        TAB_TransientData_FirstTransient.Text = "&First Transient"
+        FRM_TransientTab_FirstTransient.BackColor = System.Drawing.SystemColors.Control
+        FRM_TransientTab_FirstTransient.Controls.Add(BTN_EditTransGrid_FirstTransient)
+        FRM_TransientTab_FirstTransient.Controls.Add(BTN_ShowGraph_FirstTransient)
+        FRM_TransientTab_FirstTransient.Controls.Add(CHK_RepeatTransient_FirstTransient)
+        FRM_TransientTab_FirstTransient.Controls.Add(GRD_TransientData_FirstTransient)
+        FRM_TransientTab_FirstTransient.Cursor = System.Windows.Forms.Cursors.Default
+        FRM_TransientTab_FirstTransient.Dock = System.Windows.Forms.DockStyle.Fill
+        FRM_TransientTab_FirstTransient.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_TransientTab_FirstTransient.Location = New System.Drawing.Point(0, 0)
+        FRM_TransientTab_FirstTransient.Name = "FRM_TransientTab_FirstTransient"
+        FRM_TransientTab_FirstTransient.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_TransientTab_FirstTransient.Size = New System.Drawing.Size(254, 350)
+        FRM_TransientTab_FirstTransient.TabIndex = 0
+        FRM_TransientTab_FirstTransient.Text = "Frame1"
+        BTN_EditTransGrid_FirstTransient.ContextMenuStrip = mEditGrid
+        BTN_EditTransGrid_FirstTransient.Image = My.Resources.Resources.aft16_Table_Draw
+        BTN_EditTransGrid_FirstTransient.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        BTN_EditTransGrid_FirstTransient.Location = New System.Drawing.Point(4, 297)
+        BTN_EditTransGrid_FirstTransient.Name = "BTN_EditTransGrid_FirstTransient"
+        BTN_EditTransGrid_FirstTransient.Size = New System.Drawing.Size(103, 23)
+        BTN_EditTransGrid_FirstTransient.SplitMenu = Nothing
+        BTN_EditTransGrid_FirstTransient.SplitMenuStrip = mEditGrid
+        BTN_EditTransGrid_FirstTransient.TabIndex = 4
+        BTN_EditTransGrid_FirstTransient.TabStop = False
+        BTN_EditTransGrid_FirstTransient.Text = "         Edit Table"
+        BTN_EditTransGrid_FirstTransient.UseVisualStyleBackColor = True
+        BTN_ShowGraph_FirstTransient.BackColor = System.Drawing.SystemColors.Control
+        BTN_ShowGraph_FirstTransient.Cursor = System.Windows.Forms.Cursors.Default
+        BTN_ShowGraph_FirstTransient.ForeColor = System.Drawing.SystemColors.ControlText
+        BTN_ShowGraph_FirstTransient.Location = New System.Drawing.Point(113, 297)
+        BTN_ShowGraph_FirstTransient.Name = "BTN_ShowGraph_FirstTransient"
+        BTN_ShowGraph_FirstTransient.RightToLeft = System.Windows.Forms.RightToLeft.No
+        BTN_ShowGraph_FirstTransient.Size = New System.Drawing.Size(93, 23)
+        BTN_ShowGraph_FirstTransient.TabIndex = 1
+        BTN_ShowGraph_FirstTransient.Text = "Sho&w Graph..."
+        BTN_ShowGraph_FirstTransient.UseVisualStyleBackColor = False
+        CHK_RepeatTransient_FirstTransient.BackColor = System.Drawing.SystemColors.Control
+        CHK_RepeatTransient_FirstTransient.Cursor = System.Windows.Forms.Cursors.Default
+        CHK_RepeatTransient_FirstTransient.ForeColor = System.Drawing.SystemColors.ControlText
+        CHK_RepeatTransient_FirstTransient.Location = New System.Drawing.Point(5, 320)
+        CHK_RepeatTransient_FirstTransient.Name = "CHK_RepeatTransient_FirstTransient"
+        CHK_RepeatTransient_FirstTransient.RightToLeft = System.Windows.Forms.RightToLeft.No
+        CHK_RepeatTransient_FirstTransient.Size = New System.Drawing.Size(114, 23)
+        CHK_RepeatTransient_FirstTransient.TabIndex = 2
+        CHK_RepeatTransient_FirstTransient.Text = "&Repeat Transient"
+        CHK_RepeatTransient_FirstTransient.UseVisualStyleBackColor = False
+        GRD_TransientData_FirstTransient.ColumnInfo = "10,1,0,0,0,100,Columns:"
+        GRD_TransientData_FirstTransient.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
+        GRD_TransientData_FirstTransient.ExplorerBar = C1.Win.C1FlexGrid.Classic.ExplorerBarSettings.flexExNone
+        GRD_TransientData_FirstTransient.ExtendLastCol = True
+        GRD_TransientData_FirstTransient.Font = New System.Drawing.Font("Tahoma", 8.25!)
+        GRD_TransientData_FirstTransient.GridColorFixed = System.Drawing.SystemColors.ControlDark
+        GRD_TransientData_FirstTransient.HighLight = C1.Win.C1FlexGrid.HighLightEnum.Never
+        GRD_TransientData_FirstTransient.Location = New System.Drawing.Point(5, 5)
+        GRD_TransientData_FirstTransient.Name = "GRD_TransientData_FirstTransient"
+        GRD_TransientData_FirstTransient.NodeClosedPicture = Nothing
+        GRD_TransientData_FirstTransient.NodeOpenPicture = Nothing
+        GRD_TransientData_FirstTransient.OutlineCol = -1
+        GRD_TransientData_FirstTransient.ShowSortPosition = C1.Win.C1FlexGrid.ShowSortPositionEnum.None
+        GRD_TransientData_FirstTransient.Size = New System.Drawing.Size(242, 286)
+        GRD_TransientData_FirstTransient.StyleInfo = resources.GetString("GRD_TransientData_FirstTransient.StyleInfo")
+        GRD_TransientData_FirstTransient.TabBehavior = C1.Win.C1FlexGrid.Classic.TabBehaviorSettings.flexTabCells
+        GRD_TransientData_FirstTransient.TabIndex = 3
+        GRD_TransientData_FirstTransient.TreeColor = System.Drawing.Color.DarkGray
+        TAB_TransientData_SecondTransient.Appearance.PageClient.BackColor = System.Drawing.SystemColors.Control
+        TAB_TransientData_SecondTransient.Appearance.PageClient.Options.UseBackColor = True
+        TAB_TransientData_SecondTransient.Controls.Add(FRM_TransientTab_SecondTransient)
+        TAB_TransientData_SecondTransient.Name = "TAB_TransientData_SecondTransient"
+        TAB_TransientData_SecondTransient.Size = New System.Drawing.Size(254, 350)
+        TAB_TransientData_SecondTransient.TabVisible = True
+        TAB_TransientData_SecondTransient.Text = "S&econd Transient"
+        FRM_TransientTab_SecondTransient.BackColor = System.Drawing.SystemColors.Control
+        FRM_TransientTab_SecondTransient.Controls.Add(BTN_EditTransGrid_SecondTransient)
+        FRM_TransientTab_SecondTransient.Controls.Add(CHK_RepeatTransient_SecondTransient)
+        FRM_TransientTab_SecondTransient.Controls.Add(BTN_ShowGraph_SecondTransient)
+        FRM_TransientTab_SecondTransient.Controls.Add(GRD_TransientData_SecondTransient)
+        FRM_TransientTab_SecondTransient.Cursor = System.Windows.Forms.Cursors.Default
+        FRM_TransientTab_SecondTransient.Dock = System.Windows.Forms.DockStyle.Fill
+        FRM_TransientTab_SecondTransient.ForeColor = System.Drawing.SystemColors.ControlText
+        FRM_TransientTab_SecondTransient.Location = New System.Drawing.Point(0, 0)
+        FRM_TransientTab_SecondTransient.Name = "FRM_TransientTab_SecondTransient"
+        FRM_TransientTab_SecondTransient.RightToLeft = System.Windows.Forms.RightToLeft.No
+        FRM_TransientTab_SecondTransient.Size = New System.Drawing.Size(254, 350)
+        FRM_TransientTab_SecondTransient.TabIndex = 0
+        FRM_TransientTab_SecondTransient.Text = "Frame1"
+        BTN_EditTransGrid_SecondTransient.ContextMenuStrip = mEditGrid
+        BTN_EditTransGrid_SecondTransient.Image = My.Resources.Resources.aft16_Table_Draw
+    End Sub
+
+#End Region
+End Class
