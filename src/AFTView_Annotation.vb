@@ -407,7 +407,7 @@
 
     End Sub
 
-    Sub DrawBitmap(ByVal g As Graphics, ByVal imgrect As RectangleF)
+    Sub DrawBitmap(ByVal g As Drawing.Graphics, ByVal imgrect As RectangleF)
         Try
             Try
 
@@ -492,7 +492,7 @@
 
         Return cropped
     End Function
-    Friend Sub DrawRoundedRectangle(objGraphics As Graphics, p As Pen, m_intxAxis As Integer, _
+    Friend Sub DrawRoundedRectangle(objGraphics As Drawing.Graphics, p As Pen, m_intxAxis As Integer, _
   m_intyAxis As Integer, m_intWidth As Integer, m_intHeight As Integer, _
   m_diameter As Integer)
         'Create a rectangle to hold the user top/left points and width/height during drawing
@@ -537,7 +537,7 @@
                   m_intxAxis, (m_intyAxis + m_intHeight) - CInt(m_diameter / 2))
 
     End Sub
-    Friend Sub FillRoundedRectangle(objGraphics As Graphics, b As Brush, m_intxAxis As Integer, _
+    Friend Sub FillRoundedRectangle(objGraphics As Drawing.Graphics, b As Brush, m_intxAxis As Integer, _
  m_intyAxis As Integer, m_intWidth As Integer, m_intHeight As Integer, _
   m_diameter As Integer)
         'Create a rectangle to hold the user top/left points and width/height during drawing

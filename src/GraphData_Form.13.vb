@@ -6,7 +6,6 @@ Partial Friend Class GraphData_Form
     'clear flags when an OK is pressed.
     'Style flags should only be set when one of the Graph style buttons is clicked
 
-    Private Property DirtySet As Boolean
 
     Public WithEvents cmb_SolutionsYUnits As AFTUnitComboBox
     Public WithEvents lbl_XTSObjects As System.Windows.Forms.Label

@@ -9,7 +9,6 @@ Partial Friend Class GraphData_Form
 	Inherits System.Windows.Forms.Form
 	
 	
-	Private Property DirtySet As Boolean
 	
 	' Avoid multiple selection events if selecting multiple items
 	

@@ -20,7 +20,6 @@ Partial Friend Class GraphData_Form
     ''' <summary>
     ''' Set to True by the valve and profile pipe selection handlers. Nothing here clears it.
     ''' </summary>
-    Private Property DirtySet As Boolean
 
     ''' <summary>
     ''' Maps one pipe output parameter to the profile graph type it is charted as. See the default

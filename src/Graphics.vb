@@ -15,7 +15,6 @@ Partial Module Graphics
     'Visual Report Usage
     Friend CurrentDPI As Integer    'Current screen dpi
 
-    Friend VisualOutput As VisualPrefInfo
 
     Friend GraphPreference As GraphStyleType = New GraphStyleType()
 

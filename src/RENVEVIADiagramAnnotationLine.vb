@@ -180,7 +180,7 @@ Friend Class RENVEVIADiagramAnnotationLine
         SetPoint(1, Lockpoint(lockedalign))
 
     End Sub
-    Public Overrides Sub Paint(g As Graphics, view As GoView)
+    Public Overrides Sub Paint(g As Drawing.Graphics, view As GoView)
         MyBase.Paint(g, view)
 
     End Sub

@@ -260,6 +260,7 @@ Partial Module SolveMod
         runsolverArchive
         runsolverGraph
         RunSolverTransient
+        RunBatchFile
     End Enum
 
     ''' <summary>

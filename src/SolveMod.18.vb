@@ -6,16 +6,7 @@ Partial Module SolveMod
 
 #Region "        Variables: Public Scope "
 
-    Friend SolverError As SolverErrorEnum
-    Friend NumSolverLegObjs As Integer
-    Friend SolverLegObj() As SolverLegObject
-    Friend TransientSolverError As SolverErrorEnum
 
-    Private MaxTemperatureLimit As Double
-    Private MinTemperatureLimit As Double
-    Friend MaxPressureLimit As Double
-    Friend MinPressureLimit As Double
-    Friend IgnoreTPLimits As Boolean
 #End Region
 
 #Region "        Methods: Public Scope "
@@ -333,23 +324,12 @@ Partial Module SolveMod
 
 #Region "  Code Scope: Private "
 
-    Private NumToppingJcts As Integer
     ''' <summary>
     ''' ToppingJctIndex and SetToppingJctIndex share NumToppingJcts as their count and are read from
     ''' index 1.
     ''' </summary>
-    Private ToppingJctIndex() As Integer
-    Private SetToppingJctIndex() As Integer
-    Private EventsExist As Boolean
 
-    Private NumFiniteTanks As Integer
-    Private TransientStartTimeSeconds As Single
-    Private TransientStopTimeSeconds As Single
-    Private AllowExtrapolation As Boolean
-    Private DeltaTime As Single
 
-    Private MSPumpSumOutput As MultiScenarioOutput
-    Private MSHexSumOutput As MultiScenarioOutput
 
 #Region "        Methods: Private Scope "
 

@@ -19,7 +19,6 @@ Partial Module SolveMod
     '4th col = Upstream Static System Head Constant
     '5th col = Downstream Static System Head Constant
 
-    Friend Const pCon As Double = 0.0002158399718807119
 
 #End Region
 

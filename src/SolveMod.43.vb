@@ -2,7 +2,6 @@ Option Explicit On
 Imports System.Math
 Partial Module SolveMod
 
-    Friend Const pCon As Double = 0.0002158399718807119
     ''' <summary>
     ''' The same pure-fluid count is returned whether ChemPak or Refprop is in use, and 0 when
     ''' neither is.

@@ -15,59 +15,12 @@ Partial Module SolveMod
 
 #Region " Solver.BAS Variables"
 
-    'Enum
-    Friend Enum SolverErrorEnum
-        NO_ERRORS = 0
-        CANCEL_SOLVER = 1
-        PROJECT_WAS_CREATED_WITH_NEWER_VERSION_OF_FATHOM = 3
-        CAN_NOT_READ_PROJECT_FILE_NAME_DOES_NOT_EXIST = 4
-        JUNCTION_PRESSURE_SOLUTION_MOVED_OUT_OF_RANGE = 5
-        DISTRIBUTION_JUNCTION_PRESSURE_SLIGHTLY_MOVED_OUT_OF_RANGE = 6
-        TEMPERATURE_FROM_ENTHALPY_ERROR = 7
-        INSUFFICIENT_MEMORY = 8
-        TURBOMACHINERY_DATA_ERROR = 9
-        DISTRIBUTION_JUNCTION_PRESSURE_GREATLY_MOVED_OUT_OF_RANGE = 10
-        IN_PIPE_ITERATIONS_DID_NOT_CONVERGE = 11
-        DISTRIBUTION_SOLUTION_TOTAL_ENTHALPY_DID_NOT_CONVERGE = 12
-        DISTRIBUTION_SOLUTION_DID_NOT_CONVERGE = 13
-        DISPLAY_SAVED_GRAPHS = 14
-        NO_ERRORS_WITH_WARNING = 15
-        ONE_ELEMENT_MUST_HAVE_A_SET_NODEPRESSURE = 16
-        ABORT_SAVE_WITH_RECOVERY_SOLUTION_DID_NOT_CONVERGE = 17
-        ABORT_SAVE_WITH_RECOVERY_IN_PIPE_ITERATIONS_DID_NOT_CONVERGE = 18
-        MODEL_CONVERGED_WITHOUT_CHECKING_BASED_ON_INPUT_DATA = 19
-        START_SOLVER_AGAIN = 20
-        FATHOM_WAS_CREATED_WITH_A_NEWER_VERSION_OF_FATHOM = 21
-        PIPE_TO_PIPE = 22   'IMPLEMENTED FOR PIPE TO PIPE JUNCTIONS
-        SOLUTION_INFEASIBLE = 23
-    End Enum
-
-    Friend Enum runsolverEnum
-        RunBatchFile = 1
-        RunProject = 4
-        RunWOAsking = 5
-        RunGenerateInput = 7
-        RunCalOutput = 8
-        RunProjectMinimized = 9
-    End Enum
-
-    Structure HistoryInfo
-
-        Private GlobalDelP As Double
-        Private Delp_f As Double         'Delp to pipe friction pressure drop (TOTAL_SYSTEM_PRESSURE_DROP_DELP * REL_FRICTION_ENERGY_LOSS_POWER_DELP)
-        Private Delp_cvFromControl As Double
-        Private Delp_ctrlvalve As Double
-        Public MdotBranchNet As Double()
-        Public MdotBranchReturn As Double()
-
-    End Structure
 
     '-----------RECOVERY---------------------
 
 
 
 
-    Friend Const pCon As Double = 0.0002158399718807119 '/*One psi = 0.00021583997 head-feet (ft)*/
 
 
 #End Region

@@ -12,10 +12,6 @@ Partial Module SolveMod
     ''' These map a display row to an object index; the checks below walk rows 1 to the maximum, so
     ''' their warnings come out in row order.
     ''' </summary>
-    Friend JctIndexFromRow() As Integer
-    Friend PipeIndexFromRow() As Integer
-    Friend NumSolverLegObjs As Integer
-    Friend SolverLegObj() As SolverLegObject
 
 
 #End Region

@@ -8,7 +8,6 @@ Imports DevExpress.XtraEditors
 
 Partial Module SolveMod
 
-    Friend Const pCon As Double = 0.0002158399718807119
  
 #Region "iteration"
     Friend Sub GetSlurryTextOnlyVars(ByRef NumDataObjs As Integer, ByRef RowPipeIndex() As Integer, ByRef TempStrArray() As String, ByRef OutType As SlurryOutputEnum, ByRef Index As Integer)
