@@ -3293,10 +3293,6 @@ End Namespace
     End Sub
     Public Count As Object
   End Class
-  Public Class AutoT_AutoT_Pipe_Cls_HTResistance_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_PrintFormatProps_ParentForm_Name
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5340,13 +5336,6 @@ End Namespace
     End Sub
     Public BTN_Lock As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
   End Class
-  Public Class AutoT_GlobalDeclarations_HT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Convection As Object
-    Public Convection_HeatFlux As Object
-    Public Convection_HeatTrace As Object
-  End Class
   Public Class AutoT_GlobalDeclarations_JctHeatExch
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6708,73 +6697,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public flexPicAlignCenterCenter As Object
-  End Class
-  Public Class AutoT_Pipe_Cls_GoPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTAnchoredAnnotation As Object
-  End Class
-  Public Class AutoT_Pipe_Cls_HTResistance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Pipe_Cls_HTResistance_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Pipe_Cls_HTResistance_Item)
-      End Set
-    End Property
-    Public Applied As Object
-    Public Conductivity As Object
-    Public ConductivitySourceType As Object
-    Public ConvectionCoeff As Object
-    Public HTAreaRatio As Object
-    Public Thickness As Object
-  End Class
-  Public Class AutoT_Pipe_Cls_JctConstants
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public vbDwnstrm As Object
-    Public vbUpstrm As Object
-  End Class
-  Public Class AutoT_Pipe_Cls_PipeColor
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-  End Class
-  Public Class AutoT_Pipe_Cls_PipeWallHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Double
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Double)
-      End Set
-    End Property
-    Public Function CreateSections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumSections As Object
-    Public Function Temp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Pipe_Cls_PointEnd
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public X As Object
-    Public Y As Object
-  End Class
-  Public Class AutoT_Pipe_Cls_ViscosityData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PulpType As Object
-    Public Function Value(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ViscosityModelIndex As Object
-    Public wa As Object
   End Class
   Public Class AutoT_pipeListLoadType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13484,11 +13406,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Enum CompGeometryEnum
-    CompGeomCircular
-    CompGeomRect
-    CompGeomRectangular
-  End Enum
   Public Enum ComponentClassEnum
     ComponentClassIdJctPump
   End Enum
@@ -14889,7 +14806,6 @@ End Namespace
     Public FORMVisual As Global.CodeBase.AutoT_FORMVisual
     Public FORMWorkspace As Global.CodeBase.AutoT_FORMWorkspace
     Public GSCManager As Global.CodeBase.AutoT_GSCManager
-    Public HT As Global.CodeBase.AutoT_GlobalDeclarations_HT
     Public Function IsAutomatedSizingUsedAny(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -16016,28 +15932,6 @@ End Namespace
     HexSumName
     HexSumThermalLink
   End Enum
-  Public Class HT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Adiabatic As Object
-    Public Shared ANSIASME As Object
-    Public Shared BuriedPipe As Object
-    Public Shared CONDENSER As Object
-    Public Shared Convection As Object
-    Public Shared Convection_HeatFlux As Object
-    Public Shared Convection_HeatTrace As Object
-    Public Shared ENTHALPYRISE As Object
-    Public Shared EVAPORATOR As Object
-    Public Shared FixedHeatRate As Object
-    Public Shared HeatFlux As Object
-    Public Shared HEATRATE As Object
-    Public Shared HEATRATECOLBURN As Object
-    Public Shared HEATRATECURVEFIT As Object
-    Public Shared Isothermal As Object
-    Public Shared noModel As Object
-    Public Shared NTUEFFECT As Object
-    Public Shared TEMPERATUREDIFFERENCE As Object
-  End Class
   Public Class IBaseButton
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -16081,13 +15975,6 @@ End Namespace
     StatusIV
     TypeOptIV
   End Enum
-  Public Class InsulationMaterialThermal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetupObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Partial Class IntelliquipSearch_Form
     Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -17651,354 +17538,6 @@ End Namespace
   Public Enum pfaAccessEnum
     pfaAccessUse
   End Enum
-  Public Class Pipe_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsoluteLabelX As Object
-    Public AbsoluteLabelY As Object
-    Public AddLoss3K As Object
-    Public Function AddLossK(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AddLossObj As Object
-    Public AmbientConvectionCoef As Object
-    Public AmbientFluid As Object
-    Public AmbientFluidDB As Object
-    Public AmbientFluidID As Object
-    Public AmbientFluidName As Object
-    Public AmbientFluidPhase As Object
-    Public AmbientFluidVelocity As Object
-    Public AmbientFluidVelocityUnits As Object
-    Public AmbientTemperatureDegR As Object
-    Public AmbientTemperatureUnits As Object
-    Public Function Area(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BeginElevFeet As Object
-    Public Function ChangePipeParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Coil_D_Ratio As Object
-    Public Colebrook_Trans_Intercept As Object
-    Public Colebrook_Trans_Slope As Object
-    Public ColebrookConstant_A As Object
-    Public ColebrookConstant_B As Object
-    Public ColebrookConstant_C As Object
-    Public ConductivityUnits As Object
-    Public ContinuousDiaFt As Object
-    Public ContinuousHeightFt As Object
-    Public ContinuousWidthFt As Object
-    Public Function CostTypeAmount(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DesignAlertExists_FathomArrow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DesignFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DesignFactorHeatTransfer As Object
-    Public DesignFactorLosses As Object
-    Public DesignVariableNum As Object
-    Public DesignVariableNum2 As Object
-    Public DiaNumDiscreteFromCont As Object
-    Public DownstreamJctIndex As Object
-    Public DownstreamJctLabel As Object
-    Public Function DuctHeightFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DuctWidthFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function eps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindConstraint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FluidGroup As Object
-    Public FluidIndex As Object
-    Public FluidName As Object
-    Public FluidPressure As Object
-    Public FluidSpecificHeat As Object
-    Public FluidTemperature As Object
-    Public FluidTemperatureUnits As Object
-    Public FluidThermalConductivity As Object
-    Public FluidType As Object
-    Public Geometry As Object
-    Public Function get_DesignAlertSetID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCostForType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOptArchiveOutputValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOtherJctIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GoPipe As Global.CodeBase.AutoT_Pipe_Cls_GoPipe
-    Public HaalandConstant_A As Object
-    Public HaalandConstant_B As Object
-    Public HaalandConstant_C As Object
-    Public HeatRateSolver As Object
-    Public HeatTransferModel As Object
-    Public HeightNumDiscreteFromCont As Object
-    Public HToP As Object
-    Public Function HTResistance(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HTResistanceOrder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IDFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IDMeters As Object
-    Public IDUnits As Object
-    Public InitialFlow As Object
-    Public InitialFlowType As Object
-    Public InitialFlowUnits As Object
-    Public InternalConvectionCoefUser As Object
-    Public IsGSCGoal As Object
-    Public IsGSCVariable As Object
-    Public isJctConnector As Object
-    Public IsPipeDiscreteOrDependent As Object
-    Public Shared JctConstants As Global.CodeBase.AutoT_Pipe_Cls_JctConstants
-    Public Function JctIndexAtPipeEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LegPositionIndex As Object
-    Public Function LengthSegmentEndElevFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LengthSegmentLengthFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LengthTotalFeet As Object
-    Public LengthUnits As Object
-    Public LinkData As Object
-    Public Function LoadRecentOutputFromTempVars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Losses As Object
-    Public Material As Object
-    Public MaterialType As Object
-    Public ModelStatus As Object
-    Public Function MST(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public mu As Object
-    Public Name As Object
-    Public NonCylinderDimension1 As Object
-    Public NonCylinderDimension1Units As Object
-    Public NSections As Object
-    Public Number As Object
-    Public Function NumberAndName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumberOfEquivLengthTypes As Object
-    Public NumDesignAlerts As Object
-    Public NumLengthSegments As Object
-    Public NumParallelPipes As Object
-    Public NumThermalPipeSections As Object
-    Public NumTurnsPerLen As Object
-    Public NumTurnsPerLenUnits As Object
-    Public NumVerticies As Object
-    Public OptimizeFlag As Object
-    Public OriginalTotalCost As Object
-    Public Output_hcExtAvg As Object
-    Public OutputFlowAccPipe As Object
-    Public OutputFlowPipe As Object
-    Public OutputGridRow As Object
-    Public Function OutputPipePressureAverage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function OutputPipeTemperature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputPressureStag As Object
-    Public Function OutputPressureStatic(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputRPipe As Object
-    Public OutputSolidMassFlowAcc As Object
-    Public OutputSolidVolFlowAcc As Object
-    Public OutputTemperatureStag As Object
-    Public Function OutputTemperatureStatic(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputTransGridStartRow As Object
-    Public OverallHeatTransferCoefficientSolver As Object
-    Public PartialFullPct As Object
-    Public PipeAngle As Object
-    Public PipeClosedBy As Object
-    Public PipeColor As Global.CodeBase.AutoT_Pipe_Cls_PipeColor
-    Public Function PipeElevationFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PipeEquivLengthTableQuantities As Object
-    Public PipeHeatFlux As Object
-    Public PipeHeatFluxWithConvection As Object
-    Public PipeHeatRate As Object
-    Public PipeIndex As Object
-    Public PipeInWhichLeg As Object
-    Public PipeLossString As Object
-    Public PipeSizeRangeName As Object
-    Public PipeSoilDepthUnits As Object
-    Public PipeTotalEquivLengthFeet As Object
-    Public Function PipeWallHT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PointEnd As Global.CodeBase.AutoT_Pipe_Cls_PointEnd
-    Public PowerPerLen As Object
-    Public PowerPerLenUnits As Object
-    Public Function PressureStagMaxMin(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PreviousFfactor As Object
-    Public PreviousFlow As Object
-    Public PreviousKCorrection As Object
-    Public RectHeightOptimized As Object
-    Public RectWidthOptimized As Object
-    Public ReferencePressure As Object
-    Public ReferencePressureLocation As Object
-    Public ReferencePressureType As Object
-    Public ReferencePressureUnits As Object
-    Public RelativeRoughness As Object
-    Public Function ResetCostTypeAmounts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResetPipeIDandArea(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ResistanceGeometry As Object
-    Public ReynoldsConstant As Object
-    Public rho As Object
-    Public Roughness As Object
-    Public Function RoughnessSelect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RoughnessType As Object
-    Public Function RoughnessTypeSelect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RoughnessUnits As Object
-    Public Function RoughnessUnitsSelect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveRecentOutputToTempVars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ScalingFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selected As Object
-    Public Function SetEndElevationsToJcts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPipeAsJunctionConnector(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPipeOrientation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupInitialSolverData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowInOutput As Object
-    Public ShowOnVR As Object
-    Public ShowOnWorkspace As Object
-    Public Size As Object
-    Public SLROutput_BetaAngle As Object
-    Public SLROutput_Cvd As Object
-    Public SLROutput_d50 As Object
-    Public SLROutput_d85 As Object
-    Public SLROutput_fm As Object
-    Public SLROutput_fw As Object
-    Public SLROutput_if As Object
-    Public SLROutput_im As Object
-    Public SLROutput_imif_SmSf As Object
-    Public SLROutput_ImMin As Object
-    Public SLROutput_jm As Object
-    Public SLROutput_JmStandard As Object
-    Public SLROutput_M As Object
-    Public SLROutput_Rew As Object
-    Public SLROutput_Sf As Object
-    Public SLROutput_Sm As Object
-    Public SLROutput_Ss As Object
-    Public SLROutput_V1 As Object
-    Public SLROutput_V2 As Object
-    Public SLROutput_V50 As Object
-    Public SLROutput_Vsm50 As Object
-    Public SLROutput_Vsm85 As Object
-    Public SLROutput_Vt50 As Object
-    Public SolidsDensityRatioFunction As Object
-    Public SolutionStatus As Object
-    Public SolverCost As Object
-    Public SolverMaterialType As Object
-    Public SolverSize As Object
-    Public SpecialCondition As Object
-    Public SpecialConditionSolver As Object
-    Public SwameeConstant_A As Object
-    Public SwameeConstant_B As Object
-    Public SwameeConstant_C As Object
-    Public TraceType As Object
-    Public TransientOutputType As Object
-    Public TransLaminar_MassFlow As Object
-    Public TransTurbulent_MassFlow As Object
-    Public UniquePipeIndex As Object
-    Public Update_Pipe_EquivLength_Total As Object
-    Public Function UpdateDesignAlertUsage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateOptimizedParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UpstreamJctIndex As Object
-    Public UpstreamJctLabel As Object
-    Public ViscosityData As Global.CodeBase.AutoT_Pipe_Cls_ViscosityData
-    Public vp As Object
-    Public VRIndex As Object
-    Public VRLabelX As Object
-    Public VRLabelY As Object
-    Public Function WallConductivity(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WettedPerimeter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public WidthNumDiscreteFromCont As Object
-    Public WSLabelDefaultLocation As Object
-    Public XCenter As Object
-    Public Function Xwksp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public YCenter As Object
-    Public Function Ywksp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum GeometryTypeEnum
-      Geometry_Pipe_Coiled
-    End Enum
-    Public Enum RoughnessTypeEnum
-      Cameron_eps
-      Colebrook_eps
-      Drazin_eps_tau_w
-      FrictionFactor
-      Haaland
-      Miller_eps
-      MITCrude_RE_PURCtype
-      MITCrudeRE
-    End Enum
-  End Class
   Public Module Pipe_Mod
     Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -18018,9 +17557,6 @@ End Namespace
     Isometric
     Line
     Orthogonal
-  End Enum
-  Public Enum PipeGeometriesEnum
-    geomRectangNonCylinder
   End Enum
   Public Class PipeOutputParameters
     Public Sub New(ParamArray autoArgs() As Object)
@@ -19385,19 +18921,6 @@ End Namespace
   End Class
   Public Enum rootEnum
     AutoStubNone
-  End Enum
-  Public Enum RoughEnum
-    diaColebrookWhiten
-    diaEps
-    diaEpsD
-    diaHW
-    diaManningE
-    diaNone
-    diaPanhandle
-    diaSmooth
-    diaUserF
-    diaUserInput
-    diaWeymouth
   End Enum
   Public Enum roughnessEnum
     roughnessChen
