@@ -584,7 +584,7 @@ Public Class Pipe_Cls
 #End Region
 
 #Region "Heat transfer"
-    Public HeatTransferModel As Integer = HT.Adiabatic
+    Public Property HeatTransferModel As Integer = HT.Adiabatic
     Public AmbientTemperature As Single
     Public AmbientTemperatureUnits As String = "deg. F"
     Public AmbientFluid As Integer

@@ -903,6 +903,7 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public AFTJunction As Global.CodeBase.JunctionCommon
+    Public AFTAnchoredAnnotation As Object
     Public Movable As Object
     Public Printable As Object
     Public Selectable As Object
@@ -912,6 +913,7 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public AFTPipe As Global.CodeBase.Pipe_Cls
+    Public AFTAnchoredAnnotation As Object
     Public ColorMapColor As Object
     Public ColorMapDashStyle As Object
     Public ColorMapLineThickness As Object
@@ -1018,27 +1020,6 @@ End Namespace
     Public Function Write_INI_SystemDataPreferences(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AssignedFlow
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Flow As Object
-    Public FlowSolver As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public LossValue As Object
-    Public Position As Object
-    Public SlurryFlowMultiplier As Object
-    Public SteadyFlow As Object
-    Public Temperature As Object
-    Public TemperatureSolver As Object
-    Public TemperatureUnits As Object
-    Public TransientExists As Object
-    Public UseReferencePressure As Object
-    Public Enum JunctionPositionEnum
-      positionInlet
-      positionOutlet
-    End Enum
   End Class
   Public Enum ATKFMethodEnum
     atkfImproved
@@ -1641,10 +1622,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_AutoT_DetailedTeeCheck_Form_JctTeeWye_JTeeWye_DiagramArrangementMode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2056,12 +2033,6 @@ End Namespace
       Return Nothing
     End Function
     Public NumDesignAlertParams As Object
-  End Class
-  Public Class AutoT_AutoT_DetailedTeeCheck_Form_JctTeeWye_JTeeWye
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DiagramArrangementMode As Global.CodeBase.AutoT_AutoT_AutoT_DetailedTeeCheck_Form_JctTeeWye_JTeeWye_DiagramArrangementMode
-    Public LossType As Object
   End Class
   Public Class AutoT_AutoT_DetailedTeeCheck_Form_TeeWye_arrangementMode
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3065,10 +3036,6 @@ End Namespace
     Public Trim As Object
   End Class
   Public Class AutoT_AutoT_JctObj_JPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_JunctionCommon_JPump_PumpConfig
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
@@ -4209,14 +4176,6 @@ End Namespace
     End Sub
     Public Properties As Global.CodeBase.AutoT_AutoT_BaseButtonEventArgs_Button_Properties
   End Class
-  Public Class AutoT_Bend_Angle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_Bend_R_D
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_C1FlexGridClassic_ColumnCollection
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4273,12 +4232,6 @@ End Namespace
   Public Class AutoT_ChartElement_Tag
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_CheckValve_checkvalveInertiaType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SwingCheck As Object
-    Public TranslatingDisk As Object
   End Class
   Public Class AutoT_CommonFiles
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4670,17 +4623,6 @@ End Namespace
     Public ShowGrid As Object
     Public UseClosedSymbols As Object
   End Class
-  Public Class AutoT_ControlValve_OpenPctInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
-    Public Function YUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_CostSettings
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4788,21 +4730,6 @@ End Namespace
       Return Nothing
     End Function
     Public SetName As Object
-  End Class
-  Public Class AutoT_DetailedTeeCheck_Form_JctTeeWye
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctIndex As Object
-    Public JTeeWye As Global.CodeBase.AutoT_AutoT_DetailedTeeCheck_Form_JctTeeWye_JTeeWye
-    Public Number As Object
-    Public Function PipeNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_DetailedTeeCheck_Form_TeeWye
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public arrangementMode As Global.CodeBase.AutoT_AutoT_DetailedTeeCheck_Form_TeeWye_arrangementMode
   End Class
   Public Class AutoT_DiagramTreeModule_FormSizingSummary
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6040,15 +5967,6 @@ End Namespace
     End Function
     Public VariableObj() As Global.CodeBase.GSCVariable
   End Class
-  Public Class AutoT_HeatExchanger_HeatExchangerType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BasedOnConstantUAndMdot As Object
-    Public BasedOnConstantUSteamQuality As Object
-    Public BasedOnCounterFlow As Object
-    Public BasedOnParallelFlow As Object
-    Public NONE As Object
-  End Class
   Public Class AutoT_HelpSource_AFTHelp
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6101,107 +6019,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_JunctionCommon_CostItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CostDBDesc As Object
-    Public CostDBIndex As Object
-    Public CostFileName As Object
-  End Class
-  Public Class AutoT_JunctionCommon_GoJunction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTAnchoredAnnotation As Object
-  End Class
-  Public Class AutoT_JunctionCommon_jcttypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctTypeSystemCurve As Object
-  End Class
-  Public Class AutoT_JunctionCommon_JTeeWye
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Angle As Object
-    Public DiagramArrangementMode As Object
-    Public DiagramFlipped As Object
-    Public LossType As Object
-    Public Rotation As Object
-    Public TYType As Object
-  End Class
-  Public Class AutoT_JunctionCommon_JunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ControlValve As Object
-    Public Pump As Object
-  End Class
-  Public Class AutoT_JunctionCommon_JWeir
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function HydroPressAtPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsReferencePressure As Object
-    Public LiquidDownElevationFt As Object
-    Public LiquidUpElevationFt As Object
-    Public NotchElevation As Object
-    Public NotchElevationUnits As Object
-    Public Function PipeDepthFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SurfacePressureSolver As Object
-    Public TankDensity As Object
-    Public Function UpdatePipeDepthData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UseDownstreamAreaData As Object
-  End Class
-  Public Class AutoT_JunctionCommon_Number
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_JunctionCommon_ObjectType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Jct As Object
-  End Class
-  Public Class AutoT_JunctionCommon_SpecificJunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BalanceEnergy As Object
-    Public BaseAreaType As Object
-    Public CurveFitType As Object
-    Public Function FindConstraint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctHasPipeValues As Object
-    Public JctHasRestrictedArea As Object
-    Public Function K_In(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_Out(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LossMultiplierValue As Object
-    Public RestrictedArea As Object
-    Public RestrictedAreaUnits As Object
-    Public Function SteadyTransientConsistent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_JunctionCommon_TransientData0
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_JunctionCommon_TransientData1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -7027,35 +6844,6 @@ End Namespace
     Public Function YUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_RawDataSet_HeaderColumnNames
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ReliefValve_RawDataSetCv
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
-    Public Function XValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ReliefValve_reliefValveClosingType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public closingTypePiston As Object
   End Class
   Public Class AutoT_RENVEVIACheckedGroupBox_AFTCheckBox
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8550,13 +8338,6 @@ End Namespace
     End Function
     Public NumDataPoints As Object
     Public Function YValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ThreeWayValve_OpenPctInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function YUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -12544,18 +12325,6 @@ End Namespace
     End Property
     Public Item() As Global.CodeBase.AutoT_AutoTC_DatabaseObj_Item
   End Class
-  Public Class AutoTC_DetailedTeeCheck_Form_JctTeeWye
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_DetailedTeeCheck_Form_JctTeeWye
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_DetailedTeeCheck_Form_JctTeeWye)
-      End Set
-    End Property
-    Public Length As Object
-  End Class
   Public Class AutoTC_Graph_Cls_List1
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12950,29 +12719,6 @@ End Namespace
     ProjectFileList
     SelectedScenarios
   End Enum
-  Public Class Bend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Angle As Global.CodeBase.AutoT_Bend_Angle
-    Public Darby3KLossType As Object
-    Public ElbowType As Object
-    Public EquivLengthLossType As Object
-    Public LossMultiplierValue As Object
-    Public Function LossValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LossValue2(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LossValue3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LossValueUser2 As Object
-    Public R_D As Global.CodeBase.AutoT_Bend_R_D
-    Public Function UpdateLossFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum BEPTypeENUM
     BEP_Undefined
     Default_Formula
@@ -13076,55 +12822,6 @@ End Namespace
     prmPipeOptLevel
     prmPipeSpecialCond
   End Enum
-  Public Class CheckValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared checkvalveInertiaType As Global.CodeBase.AutoT_CheckValve_checkvalveInertiaType
-    Public CloseFlowrateSolver As Object
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public DeltaPressureSolver As Object
-    Public DiskAreaFt2 As Object
-    Public DiskWeightLbf As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public FullCloseLengthFt As Object
-    Public Function GetCvLengthLineConstants(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCvThetaLineConstants(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LastCv As Object
-    Public LastKv As Object
-    Public LengthToCGFt As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public LossValue As Object
-    Public LossValueUser As Object
-    Public OutputMassFlowAcc As Object
-    Public OutputVolFlowAcc As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public RestrictedArea As Object
-    Public RestrictedAreaUnits As Object
-    Public SpringConstant As Object
-    Public SteadyCV As Object
-    Public SteadyKv As Object
-    Public SteadyTheta As Object
-    Public SteadyXPos As Object
-    Public SwingCheckValveClosedOnTorque As Object
-    Public ThetaMax As Object
-    Public ThetaMin As Object
-    Public ThetaS As Object
-    Public TransCheckValveClosedOnForce As Object
-    Public ValveInertiaModel As Object
-    Public ValveOrientationAngle As Object
-    Public ValveState As Object
-    Public ZeroForceLengthFt As Object
-  End Class
   Public Enum CheckValveStateEnum
     Normal
   End Enum
@@ -13782,88 +13479,6 @@ End Namespace
     NoControl
     None
   End Enum
-  Public Class ControlValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public AlwaysControl As Object
-    Public ClosedType As Object
-    Public ControlType As Object
-    Public ControlUnits As Object
-    Public ControlValue As Object
-    Public CvKvFromTable As Object
-    Public FailureActionInlet As Object
-    Public FailureActionInletSolver As Object
-    Public FailureActionOutlet As Object
-    Public FailureActionOutletSolver As Object
-    Public FlowControlSolver As Object
-    Public FlowControlSteady As Object
-    Public FullOpenLoss As Object
-    Public FullOpenXt As Object
-    Public Function FullyOpenK(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetAreaFromCV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetFullOpenDP(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOpenPctFromCV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LastCv As Object
-    Public LastFlow As Object
-    Public LastPressure As Object
-    Public LossType As Object
-    Public OpenPctInfo As Global.CodeBase.AutoT_ControlValve_OpenPctInfo
-    Public OutputMassFlowAcc As Object
-    Public OutputVolFlowAcc As Object
-    Public OverrideAtSteady As Object
-    Public OverrideControlSolver As Object
-    Public OverrideFunction As Object
-    Public OverrideStagnation As Object
-    Public OverrideState As Object
-    Public OverrideType As Object
-    Public PressureControlSolver As Object
-    Public PressureControlSteady As Object
-    Public PrSet As Object
-    Public Function SetupOverrideData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SolverFailureState As Object
-    Public Stagnation As Object
-    Public TransientExists As Object
-    Public TransientParameter_Cv As Object
-    Public TransientState As Object
-    Public UseDefaultFailureAction As Object
-    Public ValveAddedPressure As Object
-    Public ValveFailed As Object
-    Public ValveFailureTime As Object
-    Public ValveState As Object
-    Public ValveType As Object
-    Public Enum ControlValveTypeEnum
-      BackPressure
-      BXControl
-      FlowControl
-      PressureControl
-    End Enum
-    Public Enum PressureControlLocationEnum
-      LocationAfterJct
-    End Enum
-    Public Enum ValveTypeEnum
-      valvetypeFCV
-      valvetypePRV
-      valvetypePSV
-      valvetypeRUPTUREDISK
-    End Enum
-  End Class
   Public Enum ControlValveTypeEnum
     CV_PRV
     RuptureDisk
@@ -13909,16 +13524,6 @@ End Namespace
     End Function
     Public IconFormXpand As Object
     Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
-  End Class
-  Public Class CVFailedCause
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared CVFailedInletAddPressureNeeded As Object
-    Public Shared CVFailedInletBacklowAddPressureNeeded As Object
-    Public Shared CVFailedInletBacklowPressureDrops As Object
-    Public Shared CVFailedOutletAddPressureNeeded As Object
-    Public Shared CVFailedOutletBackflowAddPressureNeeded As Object
-    Public Shared CVFailedOutletBackflowPressureDrops As Object
   End Class
   Public Enum cvoverrideFunctionEnum
     cvoverrideFunctionHighFlow
@@ -14104,11 +13709,10 @@ End Namespace
     Public Function GridSelect(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public JctTeeWye As Global.CodeBase.AutoTC_DetailedTeeCheck_Form_JctTeeWye
+    Public JctTeeWye() As Global.CodeBase.JunctionCommon
     Public Function SelectObjectGraphics(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public TeeWye As Global.CodeBase.AutoT_DetailedTeeCheck_Form_TeeWye
   End Class
   Public Enum DeviceOperateEnum
     DeviceOperateSpray
@@ -14468,21 +14072,6 @@ End Namespace
       TransientMessageList_DT
     End Enum
   End Module
-  Partial Class FittingLossItem
-    Public Function Darby3KLossTypeText_Elbows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Darby3KLossTypeText_Valves(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function f_t(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_Bend_Any_Smooth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MSPipe_CSV As Object
-  End Class
   Public Enum FlowDirOptEnum
     eFlowIn
     eFlowOut
@@ -14745,26 +14334,6 @@ End Namespace
     Public LBL_Header As Global.CodeBase.AutoT_General_Textbox_Form_LBL_Header
     Public TXT_Name As Global.CodeBase.AutoT_General_Textbox_Form_TXT_Name
   End Class
-  Public Class GeneralComponent
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public Function LossValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PressureType As Object
-    Public PressureUnits As Object
-  End Class
   Public Module GenericFunctions
   End Module
   Public Enum GetSpecialOutputFlagsEnum
@@ -14871,10 +14440,6 @@ End Namespace
       curvefittypePolynomial
       curvefittypeXYInterpolation
     End Enum
-    Public Class CVFailedCause
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
     Public Enum datadefstatusEnum
       datadefstatusDefined
       datadefstatusUndefined
@@ -14905,6 +14470,9 @@ End Namespace
     End Enum
     Public Enum jctstatusEnum
       jctstatusOpen
+      jctstatusClosed
+      jctstatusInadequate
+      jctnormal = jctstatusOpen
     End Enum
     Public Enum juncEnum
       juncBACKFLOW_VALVE
@@ -15856,64 +15424,6 @@ End Namespace
     gOrificeArea_ft2
     gOrificeDiameter_ft
   End Enum
-  Public Class HeatExchanger
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AdditionalLossFactor As Object
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public DesignFactorHeatTransfer As Object
-    Public DischargeTemperatureR As Object
-    Public EnthalpyRise As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public Shared HeatExchangerType As Global.CodeBase.AutoT_HeatExchanger_HeatExchangerType
-    Public Function HeatRateCurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HeatRateCurveFitConstantSolver(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HeatRateCurveFitType As Object
-    Public HeatRateCurveUnits As Object
-    Public HeatRateFlowType As Object
-    Public HeatRateFlowUnits As Object
-    Public HeatRateRawDataFileName As Object
-    Public HeatRateSolver As Object
-    Public HexArea As Object
-    Public HexCSecond As Object
-    Public HexHeatRate As Object
-    Public HexInletTemp As Object
-    Public HexTubeObj As Global.CodeBase.Pipe_Cls
-    Public HexType As Object
-    Public HexU As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LinkThermalToHexIndex As Object
-    Public LinkThermalToHexNumber As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public Function LossValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumHeatRateCurveFitConsts As Object
-    Public NumPasses As Object
-    Public NumThermalHexSections As Object
-    Public OutputEnergyAcc As Object
-    Public OutputMassFlowAcc As Object
-    Public OutputVolFlowAcc As Object
-    Public PctBlockedTubes As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public SecondFlowRateSolver As Object
-    Public SecondInletTempSolver As Object
-    Public SecondSpecificHeatSolver As Object
-    Public TemperatureRiseR As Object
-    Public TotalNumTubes As Object
-  End Class
   Public Enum HeatExchSumDataOutputEnum
     HexHeatTransfer
     HexMassflowOverall
@@ -15994,11 +15504,6 @@ End Namespace
   End Interface
   Public Interface iSpecWinOptimization
   End Interface
-  Public Class JctClass
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctType As Object
-  End Class
   Public Enum JctIconStyleEnum
     jcticonstyleClassic
   End Enum
@@ -16105,12 +15610,6 @@ End Namespace
     scjctPrValveCloseNeg
     scjctPrValveClosePos
   End Enum
-  Public Enum jctstatusEnum
-    jctnormal
-    jctstatusClosed
-    jctstatusInadequate
-    jctstatusOpen
-  End Enum
   Public Enum JctTeeWyeLossTypeEnum
     JctTeeWyeLossTypeLocal
   End Enum
@@ -16121,81 +15620,6 @@ End Namespace
     Sprays
     Tank
   End Enum
-  Public Enum jcttypeEnum
-    AssignedFlowJct
-    AssignedPressureJct
-    CheckValveJct
-    CombinationJct
-    ControlValveJct
-    ControlValveJctType
-    DeadEndJct
-    DeSuperheater_General
-    fjCheckValve
-    fjControlValve
-    fjPump
-    fjReliefValve
-    fjTank
-    GASMIXING
-    GASSOURCESINK
-    GASSUPPLY
-    HEATEXCHANGER
-    HeatExchangerJct
-    IncBoundaryJctType
-    jctAlarmValve
-    jctBlank
-    jctChangeDirection
-    jctContraction
-    jctControlValve
-    jctExitReservoir
-    jctExitToAir
-    jctFeedCV
-    jctGeneralBAHR
-    jctNCV
-    jctOneWayValve
-    jctOverspeedTripValve
-    jctPipeNozzle
-    jctPipeToTank
-    jctPSV
-    jctPumpInlet
-    jctPumpModel
-    jctReducingTee
-    jctSJCount
-    jctSpray
-    jctTee
-    jctTeeNozzle
-    jctTeeToTank
-    jcttypeAssignedFlow
-    jcttypeBlackHole
-    jcttypeCheckValve
-    jcttypecontrolValve
-    JctTypeCrossing
-    jcttypeDegenerate
-    jcttypeFlow
-    jcttypeNonDegenerate
-    jcttypeOrifice
-    jcttypePressureDrivenPump
-    jcttypePressureReliefValve
-    jcttypePump
-    jcttypeReferencePressure
-    jcttypeReliefValve
-    jcttypeTank
-    jcttypeValve
-    jctVacReleaseValve
-    jctWye
-    Junction
-    OmniJct
-    PumpJct
-    PumpSS
-    ReliefValveJct
-    SprayDischargeJct
-    StorageJctType
-    Tank
-    TankJct
-    TANKPLATE
-    TankReservoir
-    VarSpdPumpJct
-    VolumeBalanceJct
-  End Enum
   Public Enum Jet_Pump_Enum
     cGaugePressure
     cHead
@@ -16204,14 +15628,6 @@ End Namespace
     Mass
     Volume
   End Enum
-  Public Class JetPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JetPumpSupplyPressure As Object
-    Public MaxFlowRatio As Object
-    Public PRatioMaxFlowRatio As Object
-    Public PRatioZeroFlowRatio As Object
-  End Class
   Public Enum JTypeEnum
     JctTypeInternalBC
     JctTypeJctEqn
@@ -16220,19 +15636,6 @@ End Namespace
     JctTypeTeeWye
     JctTypeWye
   End Enum
-  Public Class Junction_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum JunctionTypeEnum
-      jctPump
-    End Enum
-    Public Enum modelstatusEnum
-      modelstatusClosed
-      modelstatusFixedClosed
-      modelstatusFixedZeroFlow
-      modelstatusOpened
-    End Enum
-  End Class
   Public Module Junction_Mod
     Public Function ConvertExitValueToPressure(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -16265,350 +15668,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class JunctionCommon
-    Inherits Global.CodeBase.JctClass
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public AbsoluteLabelX As Object
-    Public AbsoluteLabelX_VR As Object
-    Public AbsoluteLabelY As Object
-    Public AbsoluteLabelY_VR As Object
-    Public AbsoluteTime As Object
-    Public Function AddLegToJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddStringToErrorArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddTransientMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BaseAreaRatio(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildMDParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CenterX As Object
-    Public CenterY As Object
-    Public Function ChangeJctParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckAndSetIconColors(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearTransientMessages(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CostItem() As Global.CodeBase.AutoT_JunctionCommon_CostItem
-    Public Function CostTypeAmount(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveRefDensitySolver As Object
-    Public Function DesignAlertExists_FathomArrow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DesignAlertIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DesignFactor As Object
-    Public Elevation As Object
-    Public ElevationOut As Object
-    Public ElevationUnits As String
-    Public Function EventFirstLocation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventFirstObjectIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventOperator(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventParameter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventSecondLocation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventSecondObjectIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public EventStartTime As Object
-    Public Function EventValueSolver(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillEditGridJctCommon(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FirstNameLine As Object
-    Public FlowJct As Object
-    Public FluidGroup As Object
-    Public FluidIndex As Object
-    Public FluidPipeIndex As Object
-    Public Function GetCostForType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCustomHeader(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetFirstOpenUpstreamPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetJctState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetMaxCostGroup(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetRawDataConfigIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetUpstreamPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GoJunction As Global.CodeBase.AutoT_JunctionCommon_GoJunction
-    Public GSCDesignVariableDirty As Object
-    Public GSCDesignVariableElevation As Object
-    Public IconIndex As Object
-    Public IconRotation As Object
-    Public InitialCost As Object
-    Public Function InitializeJctType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public InitialPressure As Object
-    Public InitialPressureType As Object
-    Public InitialPressureUnits As Object
-    Public InitialTemperature As Object
-    Public InitialTemperatureUnits As Object
-    Public IsGSCGoal As Object
-    Public IsGSCVariable As Object
-    Public Function IsGSCVariableTypeUsed(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsReferencePressure As Object
-    Public Function JAreaChange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JBranch As Global.Fathom.Branch
-    Public JCheckValve As Global.CodeBase.CheckValve
-    Public JControlValve As Global.CodeBase.ControlValve
-    Public JctClosedBy As String
-    Public JctDoneStatus As Object
-    Public Function JctElevation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctEqnNumber As Object
-    Public JctHasEvents As Object
-    Public JctIndex As Object
-    Public JctInWhichLeg As Object
-    Public JctOptimizationLevel As Object
-    Public JctType As Object
-    Public Shared jcttypes As Global.CodeBase.AutoT_JunctionCommon_jcttypes
-    Public JctUsesGeneralConstraints As Object
-    Public JElbow As Global.CodeBase.Bend
-    Public JFlowKnown As Global.CodeBase.AssignedFlow
-    Public JGenComp As Global.CodeBase.GeneralComponent
-    Public JHeatExch As Global.CodeBase.HeatExchanger
-    Public JJetPump As Object
-    Public JOrifice As Global.CodeBase.Orifice
-    Public JPresKnown As Global.DevExpress.XtraTreeList.Localization.AssignedPressure
-    Friend JPump As Global.CodeBase.Pump
-    Public JReliefValve As Global.CodeBase.ReliefValve
-    Public JScreen As Global.CodeBase.Screen_Cls
-    Public JSpray As Global.CodeBase.Spray
-    Public JTank As Global.DevExpress.XtraTreeList.Localization.Tank
-    Public JTeeWye As Global.CodeBase.AutoT_JunctionCommon_JTeeWye
-    Public JThreeWayValve As Global.CodeBase.ThreeWayValve
-    Public Shared JunctionType As Global.CodeBase.AutoT_JunctionCommon_JunctionType
-    Public JValve As Global.CodeBase.Valve
-    Public JVenturi As Global.CodeBase.Venturi
-    Public JWeir As Global.CodeBase.AutoT_JunctionCommon_JWeir
-    Public KbaseComponentType As Object
-    Public LabelX As Object
-    Public LabelY As Object
-    Public LegPositionIndex As Object
-    Public Function LegsAtJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LegsAtJctSigned(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadRecentOutputFromTempVars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MaxNumPipes As Object
-    Public ModelStatus As Object
-    Public Name As Object
-    Public Number As Object
-    Public Function NumberAndName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumberOfPipes As Object
-    Public NumClosedLegsAtJct As Object
-    Public NumCostItems As Object
-    Public NumDesignAlerts As Object
-    Public NumLegsAtJct As Object
-    Public NumOpenLegsAtJct As Object
-    Public NumTransientMessages As Object
-    Public Shared ObjectType As Global.CodeBase.AutoT_JunctionCommon_ObjectType
-    Public OldOutputPressureStag As Object
-    Public OptLinking As Object
-    Public OriginalTotalCost As Object
-    Public OutputGridRow As Object
-    Public OutputMassFlowAcc As Object
-    Public OutputMassFlowThruAcc As Object
-    Public OutputPressureStag As Object
-    Public OutputSumTransGridStartRow As Object
-    Public OutputTemperatureStag As Object
-    Public OutputTemperatureStatic As Object
-    Public OutputTransGridStartRow As Object
-    Public OutputVolFlowAcc As Object
-    Public OutputVolFlowThruAcc As Object
-    Public PctDependentValues As Object
-    Public PipeAreaForLossSqFt As Object
-    Public Function PipeConnectedAt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeElevationFeet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeIndexSigned(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PutJctState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RawDataFileName As Object
-    Public Function RefDensityRatio(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RepeatTransient(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResetCostTypeAmounts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public rho As Object
-    Public Function SaveRecentOutputToTempVars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SecondElevationUsed As Object
-    Public SecondNameLine As Object
-    Public Selected As Object
-    Public Function SetupInitialSolverData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupTransientData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowInModelData As Object
-    Public ShowInOutput As Object
-    Public ShowOnVR As Object
-    Public SolutionStatus As Object
-    Public SolverCost As Object
-    Public SolverCustomName As Object
-    Public SpecialCondition As Object
-    Public SpecialConditionForTimeStep As Object
-    Public SpecialConditionSolver As Object
-    Public SpecificJunctionType As Global.CodeBase.AutoT_JunctionCommon_SpecificJunctionType
-    Public StartIndex As Object
-    Public SystemCurveIsFixedFlow As Object
-    Public SystemCurveMdot As Object
-    Public SystemCurvePipeIndexWithFlow As Object
-    Public ThisIsATempObj As Object
-    Public TimeLastEvent As Object
-    Public TransEventFlag As Object
-    Public TransientData0 As Global.CodeBase.AutoT_JunctionCommon_TransientData0
-    Public TransientData1 As Global.CodeBase.AutoT_JunctionCommon_TransientData1
-    Public Function TransientDataExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TransientDataExtrapolated As Object
-    Public TransientExists As Object
-    Public Function TransientMessages(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TransientMessageTime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TransientOutput As Object
-    Public TransientSpecialCondition As Object
-    Public Function TransientUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateDesignAlertUsage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateJctLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdatePipeAreaForLoss(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public VRIndex As Object
-    Public VRLabelX As Object
-    Public VRLabelY As Object
-    Public WSLabelDefaultLocation As Object
-    Public Enum CopyEnum
-      CopyBasic_ForGraph
-    End Enum
-    Public Enum JctModelTypeEnum
-      CheckValve
-      CtrlValve
-      HeatExchanger
-      Pump
-      ReliefValve
-      ThreeWayValve
-      Valve
-    End Enum
-    Public Enum jcttypeEnum
-      jctConOrExp
-      jctControl
-      jctElbow
-      jctFlowKnown
-      jctJetPump
-      jctNode
-      jctPRSV
-      jctPSV
-      jctPump
-      jctReducer
-      jctSpray
-      jctTank
-      jctWeir
-    End Enum
-    Public Enum ModelStatusTypeEnum
-      ModelByPass
-      ModelZeroDelta
-    End Enum
-    Public Enum OutputTypeEnum
-      OutputMassflowOverall
-      OutputMassflowThru
-      OutputVolumeFlowOverall
-      OutputVolumeFlowThru
-    End Enum
-    Public Enum specialconditionTypeSolverEnum
-      ETConditionExists
-    End Enum
-  End Class
   Public Enum JunctionElement_JctTypeEnum
     ResAnalysis
   End Enum
@@ -17034,39 +16093,6 @@ End Namespace
     optobjCostTypePipeFluidWeight
     optobjCostTypePipeWeight
   End Enum
-  Public Class Orifice
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackPressure As Object
-    Public BackPressureType As Object
-    Public BackPressureUnits As Object
-    Public BackTemperature As Object
-    Public BackTemperatureUnits As Object
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public ExitType As Object
-    Public FlowAreaSolver As Object
-    Public FlowAreaUnits As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public LossValue As Object
-    Public OrificeType As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public RestrictedArea As Object
-    Public RestrictedAreaUnits As Object
-    Public Enum OrificeLossTypeEnum
-      lossCd
-      lossK
-    End Enum
-    Public Enum OrificeTypeEnum
-      OrificeFixedLoad
-    End Enum
-  End Class
   Public Class Output_Form
     Inherits Global.System.Windows.Forms.Form
     Public Sub New(ParamArray autoArgs() As Object)
@@ -18244,103 +17270,6 @@ End Namespace
   Public Enum QLEnteredInTermsOfEnum
     pressureEntered
   End Enum
-  Public Class RawDataSet
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddXYData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AdjustXYSolver(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildDataSetData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildDataSetReference(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearAllReferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearAllXYData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveType As Object
-    Public Function DeleteAndShiftScenarioReferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetIndependentAtMaxValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetInterpolatedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetInterpolatedXValueFromY(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetMaxXValue As Object
-    Public GetMinXValue As Object
-    Public Function HasDataChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HeaderColumnNames As Global.CodeBase.AutoT_RawDataSet_HeaderColumnNames
-    Public MaxXSolver As Object
-    Public MinXSolver As Object
-    Public NumDataPoints As Object
-    Public NumRefObjects As Object
-    Public Function ParseDataSetData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ParseDataSetReferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PrintRawDataReferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RefKey As Object
-    Public Function RefObjectScenarioNum(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RefObjTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RefObjType As Object
-    Public Function RemoveRefObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResetNumYGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupArraysInSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public XUnits As Object
-    Public Function XValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function XValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YDataExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YDataVaries(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public YUnits As Object
-    Public Function YValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Partial Class RawDataSetMgr
     Public Function NEWReadNumberOfItems(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -18372,79 +17301,6 @@ End Namespace
   Public Enum RelaxationTypeEnum
     AUTORELAX
   End Enum
-  Public Class ReliefValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public API526Designation As Object
-    Public BackPressure As Object
-    Public BackPressureSolver As Object
-    Public BackPressureUnits As Object
-    Public Balanced As Object
-    Public BlowdownPressure As Object
-    Public BlowdownPressureUnits As Object
-    Public CdADataSource As Object
-    Public ClosingType As Object
-    Public CrackPressure As Object
-    Public CrackPressureType As Object
-    Public CrackPressureUnits As Object
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public DPValve As Object
-    Public FlowArea As Object
-    Public FlowAreaSolver As Object
-    Public FlowAreaUnits As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public InternalBalancedRelaxation As Object
-    Public LastCv As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public Function LossValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MaxCv As Object
-    Public MDotSpray As Object
-    Public OpenedOnHighPressure As Object
-    Public OpenedOnLowPressure As Object
-    Public OpeningType As Object
-    Public OutputMassFlowAcc As Object
-    Public OutputVolFlowAcc As Object
-    Public OverPressure As Object
-    Public OverPressureUnits As Object
-    Public PrBlowdown As Object
-    Public PrBlowdownDiff As Object
-    Public PrCrack As Object
-    Public PrCrackDiff As Object
-    Public PrCrackLow As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public PrOverpressure As Object
-    Public PrOverpressureDiff As Object
-    Public RawDataSetCv As Global.CodeBase.AutoT_ReliefValve_RawDataSetCv
-    Public Shared reliefValveClosingType As Global.CodeBase.AutoT_ReliefValve_reliefValveClosingType
-    Public RemoteLocationType As Object
-    Public RemotePipeNumber As Object
-    Public RemoteSetpointHigh As Object
-    Public RemoteSetpointHighUnits As Object
-    Public RemoteSetpointLow As Object
-    Public RemoteSetpointLowUnits As Object
-    Public RestrictedArea As Object
-    Public RestrictedAreaUnits As Object
-    Public RSpray As Object
-    Public UseRemoteSensing As Object
-    Public UseSurgeAnticipation As Object
-    Public ValveState As Object
-    Public ValveType As Object
-    Public VariableDataType As Object
-    Public Enum PRSVTypeEnum
-      PRSV
-    End Enum
-    Public Enum ReliefValveTypeEnum
-      ContinuousVent
-    End Enum
-  End Class
   Public Enum reliefvalvelosstypeofeqnEnum
     reliefvalvelosstypeofeqn_Istvan
     reliefvalvelosstypeofeqn_Manufacturers_KV_FULL_OPEN
@@ -18988,27 +17844,6 @@ End Namespace
   Public Class Scenarios_Cls
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class Screen_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public LossValue As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public RestrictedArea As Object
-    Public RestrictedAreaUnits As Object
-    Public ScreenType As Object
-    Public Enum ScreenTypeEnum
-      Orifice
-    End Enum
   End Class
   Public Enum ScreenLossCalcTypeEnum
     BlockedFraction
@@ -20339,42 +19174,6 @@ End Namespace
     OutputTypeMerge
     OutputTypeSpecificFailed
   End Enum
-  Public Class Spray
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CdASolver As Object
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public ExitFlowrate As Object
-    Public ExitPressure As Object
-    Public ExitPressureSolver As Object
-    Public ExitPressureType As Object
-    Public ExitPressureUnits As Object
-    Public ExitTemperature As Object
-    Public ExitTemperatureUnits As Object
-    Public FlowAreaUnits As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public KFireFactor As Object
-    Public KFireSolver As Object
-    Public LastCdA As Object
-    Public LossType As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public RSpray As Object
-    Public SpargerHolesSolver As Object
-    Public SprayCdA As Object
-    Public SprinklerCdA As Object
-    Public SteadyCdA As Object
-    Public SteadyKFire As Object
-    Public TransientExists As Object
-    Public Enum SprayLossTypeEnum
-      lossCdA
-      Sprinkler
-    End Enum
-  End Class
   Public Enum spvTransientEventParameterEnum
     BurstDiameter
     CheckValveState
@@ -20529,15 +19328,6 @@ End Namespace
     tanktransientSpecifiedLevel
     tanktransientSpecifiedMaxGasPressure
   End Enum
-  Public Enum TankTypeEnum
-    tanktypeFinite
-    tanktypeStorage
-    tanktypeSurge
-    VerticalCylinder
-  End Enum
-  Public Enum TankVolumeDataEnum
-    TANK_USE_FIXED_AREA
-  End Enum
   Public Module TeeWye_Mod
     Public Function A_Tee(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20583,32 +19373,6 @@ End Namespace
     SeaWater
     User
   End Enum
-  Public Class ThreeWayValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Cv1Solver As Object
-    Public Cv2Solver As Object
-    Public Function GetAreaFromCV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOpenPctFromCV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public K1Solver As Object
-    Public K2Solver As Object
-    Public Kv1Solver As Object
-    Public Kv2Solver As Object
-    Public LossType As Object
-    Public OpenPctInfo As Global.CodeBase.AutoT_ThreeWayValve_OpenPctInfo
-    Public OutputMassFlowAcc1 As Object
-    Public OutputMassFlowAcc2 As Object
-    Public OutputVolFlowAcc1 As Object
-    Public OutputVolFlowAcc2 As Object
-    Public Function SetSolverLossValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TransientExists As Object
-  End Class
   Public Enum TimeFormatEnum
     tfHHMM
     tfHHMMNumDays
@@ -20983,62 +19747,6 @@ End Namespace
   Public Enum UseTankVolumeDataEnum
     DontUseTVTable
   End Enum
-  Public Class Valve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AddLossID As Object
-    Public AddLossIndex As Object
-    Public BackPressure As Object
-    Public BackPressureType As Object
-    Public BackPressureUnits As Object
-    Public BackTemperature As Object
-    Public BackTemperatureUnits As Object
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public Darby3KLossType As Object
-    Public EquivLengthLossType As Object
-    Public ExitType As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public Function GetAreaFromCV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOpenPctFromCV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LastCv As Object
-    Public LastKv As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public Function LossValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LossValue2(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LossValue3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LossValueUser2 As Object
-    Public OpenPctInfo As Global.CodeBase.AutoT_Valve_OpenPctInfo
-    Public OutputMassFlowAcc As Object
-    Public OutputVolFlowAcc As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public RestrictedArea As Object
-    Public RestrictedAreaUnits As Object
-    Public SteadyCv As Object
-    Public SteadyK As Object
-    Public SteadyKv As Object
-    Public TransientExists As Object
-    Public Function UpdateLossFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ValveSource As Object
-    Public ValveState As Object
-  End Class
   Partial Class Valve_Form
     Public _FRM_DesignAlerts As Global.CodeBase.AutoT_Valve_Form__FRM_DesignAlerts
     Public _FRM_TabFolder_0 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_0
@@ -21372,23 +20080,6 @@ End Namespace
   Public Enum VariablePropertyEnum
     propertyConstant
   End Enum
-  Public Class Venturi
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CurveFitConstant(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurveFitType As Object
-    Public FlowArea As Object
-    Public FlowAreaUnits As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public LossMultiplierValue As Object
-    Public LossType As Object
-    Public LossValue As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-  End Class
   Public Enum ViscTypeENUM
     VC_HI_99676
     VC_None
@@ -22440,81 +21131,6 @@ Namespace Global.DevExpress.XtraTreeList.Data
   End Class
 End Namespace
 Namespace Global.DevExpress.XtraTreeList.Localization
-  Public Class AssignedPressure
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BalanceEnergy As Object
-    Public LastPressure As Object
-    Public Pressure As Object
-    Public PressureSolver As Object
-    Public PressureSteady As Object
-    Public Stagnation As Object
-    Public Temperature As Object
-    Public TemperatureSolver As Object
-    Public TemperatureUnits As Object
-    Public TransientExists As Object
-  End Class
-  Public Class Tank
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllPipesSameDepth As Object
-    Public BalanceEnergy As Object
-    Public BottomTankElevationFt As Object
-    Public Density As Object
-    Public DensityUnits As Object
-    Public FiniteTankThermodynamics As Object
-    Public Shared FiniteTankThermodynamicType As Global.CodeBase.AutoT_Tank_FiniteTankThermodynamicType
-    Public Function HydroPressAtPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public InitialTankVolumeSolver As Object
-    Public IsReferencePressure As Object
-    Public KnownInitialConditions As Object
-    Public KnownParametersInitially As Object
-    Public LastGasVolumeFt3 As Object
-    Public LastLiquidOverflowed As Object
-    Public LastLiquidVolumeFt3 As Object
-    Public LevelChangeNew As Object
-    Public LevelChangeOld As Object
-    Public LiquidElevationFt As Object
-    Public LiquidElevationNewFt As Object
-    Public LiquidElevationOldFt As Object
-    Public LiquidElevationSteady As Object
-    Public LiquidElevationUnits As Object
-    Public LiquidHeightFt As Object
-    Public Function PipeDepth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeDepthFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeElevFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PolytropicConstant As Object
-    Public PressureMaxSolver As Object
-    Public PressureMinSolver As Object
-    Public SurfacePressure As Object
-    Public SurfacePressureSolver As Object
-    Public SurfacePressureSolverPreviousTime As Object
-    Public SurfacePressureSteady As Object
-    Public TankAreaFt2 As Object
-    Public TankDensity As Object
-    Public TankHeightFt As Object
-    Public TankType As Object
-    Public TankVolumeData As Global.CodeBase.AutoT_Tank_TankVolumeData
-    Public Temperature As Object
-    Public TemperatureSolver As Object
-    Public TemperatureUnits As Object
-    Public TransientModel As Object
-    Public TransientVolume As Object
-    Public UpdateDensityWithTemperature As Object
-    Public Function UpdatePipeDepthData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UsePipeElevation As Object
-    Public UseTankVolumeData As Object
-  End Class
 End Namespace
 Namespace Global.DevExpress.XtraTreeList.Nodes
   Public Class TreeListNode

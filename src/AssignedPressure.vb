@@ -1,0 +1,24 @@
+''' <summary>An assigned pressure junction (type 4): the pressure (static or stagnation) and temperature it holds.</summary>
+Public Class AssignedPressure
+    Inherits JctTypeBase
+
+    Public Sub New()
+        JctTypeName = "Assigned Pressure"
+        mvarMaxNumPipes = 25
+    End Sub
+
+    Public Pressure As Single
+    Public PressureSolver As Double
+    Public PressureSteady As Double
+    Public LastPressure As Double
+    Public Stagnation As Integer
+    Public Temperature As Single
+    Public TemperatureUnits As String = ""
+    Public TemperatureSolver As Double
+
+    Public Overrides Sub InitializeJctType(ByRef JctName As String, ByRef MaxNumPipes As Integer, ByRef SpcCond As Integer)
+        MyBase.InitializeJctType(JctName, MaxNumPipes, SpcCond)
+        BalanceEnergy = True
+        JctHasPipeValues = True
+    End Sub
+End Class
