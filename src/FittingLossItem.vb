@@ -52,10 +52,11 @@ Friend Class FittingLossItem
         addlossCatEntExit = 5
         addlossCatOther = 6
         addlossCatFlange = 7
+        addlossCatUserdefined = 8
         ''' <summary>
         ''' This must equal the highest category value above. Update it when a category is added.
         ''' </summary>
-        addlossCatMax = 7
+        addlossCatMax = 8
     End Enum
     Public Enum addlossGeometryEnum
         addlossGeometryNone = 0

@@ -163,7 +163,6 @@ Public Class Pipe_Cls
     Public VRLabelY As Single = -999999
     Public VRIndex As Integer
     Public WSLabelDefaultLocation As Boolean = True
-    Public PipeLossString As String = ""
     Public IsGSCGoal As Boolean
     Public IsGSCVariable As Boolean
     Public PipeInWhichLeg As Integer
@@ -533,6 +532,20 @@ Public Class Pipe_Cls
         Return K
     End Function
 
+    ''' <summary>The pipe's added fittings as "ID,model,connector,K,eps/f,flag" entries joined by ";" (see AddLossMgr.ParseLossString).</summary>
+    Public ReadOnly Property PipeLossString As String
+        Get
+            Dim Entries As New List(Of String)
+            For i As Integer = 1 To AddLossObj.NumAddLosses
+                Dim Item As FittingLossItem = ComponentData.AddLossMgr.AddLossItem(AddLossObj.LossIndex(i))
+                If Item Is Nothing Then Continue For
+                Dim K As Double = Item.CalcLossForItem(PipeIndex) * AddLossObj.Quantity(i)
+                Entries.Add(Item.ID.ToString & "," & CInt(Item.LossModelType).ToString & ",0," & K.ToString(Globalization.CultureInfo.InvariantCulture) & ",0,0")
+            Next
+            Return String.Join(";", Entries)
+        End Get
+    End Property
+
     ''' <summary>Total equivalent length (feet) of the pipe's equivalent-length fittings.</summary>
     Public ReadOnly Property Update_Pipe_EquivLength_Total As Double
         Get
@@ -767,13 +780,13 @@ Public Class Pipe_Cls
     Private mvarAddLossCost(0) As Double
 
     ''' <summary>Cost of one cost type (0 = total) for the pipe itself or its fittings (objtypeAddLoss).</summary>
-    Public Function GetCostForType(ByVal CostType As Integer, Optional ByVal PipeCostType As objtypesEnum = objtypesEnum.objtypePipe) As Double
+    Public Function GetCostForType(ByVal CostType As Integer, Optional ByVal PipeCostType As Integer = objtypesEnum.objtypePipe) As Double
         Dim Costs() As Double = If(PipeCostType = objtypesEnum.objtypeAddLoss, mvarAddLossCost, mvarPipeCost)
         If CostType < 0 OrElse CostType > Costs.GetUpperBound(0) Then Return 0
         Return Costs(CostType)
     End Function
 
-    Public Sub SetCostForType(ByVal CostType As Integer, ByVal PipeCostType As objtypesEnum, ByVal Amount As Double)
+    Public Sub SetCostForType(ByVal CostType As Integer, ByVal PipeCostType As Integer, ByVal Amount As Double)
         If PipeCostType = objtypesEnum.objtypeAddLoss Then
             If CostType > mvarAddLossCost.GetUpperBound(0) Then ReDim Preserve mvarAddLossCost(CostType)
             mvarAddLossCost(CostType) = Amount
@@ -794,7 +807,7 @@ Public Class Pipe_Cls
         Return GetCostForType(CostType, objtypesEnum.objtypePipe) + GetCostForType(CostType, objtypesEnum.objtypeAddLoss)
     End Function
 
-    Public Sub ResetCostTypeAmounts(ByVal ResetOriginal As Boolean, Optional ByVal PipeCostType As objtypesEnum = objtypesEnum.objtypePipe)
+    Public Sub ResetCostTypeAmounts(ByVal ResetOriginal As Boolean, Optional ByVal PipeCostType As Integer = objtypesEnum.objtypePipe)
         If PipeCostType = objtypesEnum.objtypeAddLoss Then ReDim mvarAddLossCost(0) Else ReDim mvarPipeCost(0)
         If ResetOriginal Then OriginalTotalCost = 0
     End Sub

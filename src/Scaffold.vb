@@ -1021,11 +1021,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Enum ATKFMethodEnum
-    atkfImproved
-    atkfOriginal
-    atkfUndefined
-  End Enum
   Public Module AutoStub_Globals
     Public Function AddCheckBoxGridHeaderSection(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1033,12 +1028,10 @@ End Namespace
     Public Function AddCheckBoxGridRow(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public AddLossMgr As Global.CodeBase.AutoTC_AddLossMgr
     Public AFTAppName As Object
     Public Function AFTtoAsc(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public AnnotationMgr As Global.CodeBase.AutoT_AnnotationMgr
     Public AnsEnabled As Object
     Public AppVersion As Object
     Public APSEnabled As Object
@@ -1114,11 +1107,7 @@ End Namespace
     Public Function Darby3KLossTypeValues_Valves(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function DatabaseObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public DemoType As Object
-    Public DesignAlertMgr As Global.CodeBase.AutoT_DesignAlertMgr
     Public Function DisplaySaveFileDialog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1137,7 +1126,6 @@ End Namespace
     End Function
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
-    Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
     Public Function GetAppVersion(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1161,8 +1149,6 @@ End Namespace
     Public GSCEnabled As Object
     Public Height As Object
     Public HERSCHEL_BULKLEY As Object
-    Public HexSumOutputParams() As Global.CodeBase.OutputParameter
-    Public HexTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1176,13 +1162,7 @@ End Namespace
       Return Nothing
     End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
-    Public JctDeltas() As Global.CodeBase.AutoT_JctDeltas
-    Public JctOutputParams As Global.CodeBase.AutoTC_JctOutputParams
     Public JctTagRegister As Global.CodeBase.AutoT_JctTagRegister
-    Public JctTransOutputParams() As Global.CodeBase.OutputParameter
-    Public Function JunctionTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LaunchApp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1199,20 +1179,11 @@ End Namespace
     Public Function NewLineInput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function NumberOfComponentTypes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputData As Global.CodeBase.AutoT_OutputData
     Public OutputFilePathName As Object
     Public OutputNotesMgr As Global.CodeBase.AutoT_OutputNotesMgr
-    Public ParameterData As Object
     Public PickableBackground As Object
     Public PictureAlignmentSettings As Global.CodeBase.AutoT_PictureAlignmentSettings
-    Public PipeHTOutputParams() As Global.CodeBase.OutputParameter
-    Public PipeOptOutputParams() As Global.CodeBase.OutputParameter
-    Public PipeOutputParams As Global.CodeBase.AutoTC_PipeOutputParams
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public PipeTransOutputParams() As Global.CodeBase.OutputParameter
     Public PrevAppVersion As Object
     Public Function PrintReport(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1221,15 +1192,11 @@ End Namespace
     Public ProjectPathName As Object
     Public PulsePakMode As Object
     Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
-    Public PumpSumOutputParams() As Global.CodeBase.OutputParameter
-    Public PumpTransSumOutputParams() As Global.CodeBase.OutputParameter
-    Public RawDataManager As Global.CodeBase.AutoTC_RawDataManager
     Public Function RemoveNotesCRLF(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public RENVEVIAAppName As Object
     Public Resizable As Object
-    Public ScenarioMgr As Global.CodeBase.AutoT_ScenarioMgr
     Public Selectable As Object
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
@@ -1239,10 +1206,6 @@ End Namespace
     Public Function SizeGridGeneric(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SizingPrefs As Global.CodeBase.AutoT_SizingPrefs
-    Public SlurryOutputParams() As Global.CodeBase.OutputParameter
-    Public SlurryTransOutputParams() As Global.CodeBase.OutputParameter
-    Public SolutionData As Global.CodeBase.AutoT_SolutionData
     Public Solver3 As Global.CodeBase.AutoT_Solver3
     Public Function StripAvg(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1253,12 +1216,8 @@ End Namespace
     Public Function SwapSingle(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SystemData As Global.CodeBase.AutoT_SystemData
-    Public TankSumOutputParams() As Global.CodeBase.OutputParameter
-    Public TankTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public Top As Object
-    Public TransientControl As Global.CodeBase.AutoT_TransientControl
     Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
     Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
     Public UnitFamily() As Global.CodeBase.AutoT_UnitFamily
@@ -1274,12 +1233,8 @@ End Namespace
     Public Function UpdateTimeLabelTooltip(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ValveSumOutputParams() As Global.CodeBase.OutputParameter
-    Public ValveTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ViewerVersion As Object
     Public Width As Object
-    Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
-    Public WorkspacePref As Global.CodeBase.AutoT_WorkspacePref
     Public Function Write_INI_GeneralPref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1291,11 +1246,6 @@ End Namespace
     End Function
     Public XTSEnabled As Object
   End Module
-  Public Class AutoT_AddLossMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BuildFavoriteString As Object
-  End Class
   Public Class AutoT_AFTCheckedListBox_AFTList
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1334,10 +1284,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AFTComboBox_SelectedIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AFTComboBox_SelectedItem
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1364,10 +1310,6 @@ End Namespace
     End Sub
     Public X As Object
     Public Y As Object
-  End Class
-  Public Class AutoT_AFTHelp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AFTListBox_AFTList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1447,21 +1389,6 @@ End Namespace
     Public Printable As Object
     Public Selectable As Object
     Public Visible As Object
-  End Class
-  Public Class AutoT_AnnotationMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Annotation() As Global.CodeBase.AutoT_AutoT_AnnotationMgr_Annotation
-    Public Function HideHandles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumAnnotations As Object
-    Public Function SaveAllAnnotations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SwitchAndDeleteAnnotation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AnnotationMgr_Cls_e_ModelViews
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1543,13 +1470,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AppVersion
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Substring(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_AFTListBox_AFTList_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1557,28 +1477,6 @@ End Namespace
   Public Class AutoT_AutoT_AFTTab_TabPages_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AnnotationMgr_Annotation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnchorObjTag As Object
-    Public AnchorType As Object
-    Public Hidden As Object
-    Public NumScenariosShown As Object
-    Public OwnerForm As Object
-    Public Function RemoveScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selected As Object
-    Public ShowInAllScenarios As Object
-    Public Function ShowInScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowLine As Object
-    Public ShowOnVR As Object
-    Public ShowText As Object
-    Public ShowTextBox As Object
-    Public Text As Object
   End Class
   Public Class AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1664,79 +1562,6 @@ End Namespace
     End Sub
     Public SelectedNode As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_LST_EventMessagesByJct_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_LST_EventMessagesByTime_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_LST_GeneralOutput_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_LST_PFA_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_LST_Standards_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_TAB_JunctionOutput_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_TAB_PipeOutput_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_TREE_DesignAlerts_Columns
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_TREE_Warnings_Columns
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMOutput_ViewResultsQueue_Count
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_AutoT_FORMVisual_DiagramVR_AFTBackgroundImage
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1802,10 +1627,6 @@ End Namespace
     End Sub
     Public GetProperties As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_Graph_UC_GraphGraphset_Format_FormatChildList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1830,10 +1651,6 @@ End Namespace
     End Sub
     Public UseBackColor As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_ParameterData_UnitIndustries_Count
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1843,33 +1660,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidNameAlias
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Trim As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidSolid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public d50Meters As Object
-    Public DensityUnits As Object
-    Public Function GetDensityValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SolidName As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_NSLScaleData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetupArraysInSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_RefPropComposition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Length As Object
   End Class
   Public Class AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1927,118 +1717,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public sortsetAll As Object
-  End Class
-  Public Class AutoT_AutoT_ComponentData_AddLossMgr_AddLossItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetDisplayName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ID As Object
-  End Class
-  Public Class AutoT_AutoT_ComponentData_ParameterData_UnitIndustries
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_ComponentData_ScenarioMgr_ActiveScenario
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ScenarioDataSavedFlag As Object
-    Public Function UnarchiveGSCGoalData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnarchiveGSCVariableData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_ComponentData_ScenarioMgr_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_ComponentData_ScenarioMgr_Scenario
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function FindObjIndexInScenarioList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FullPath As Object
-    Public Function GetJctTagAndNameFromList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPipeTagAndNameFromList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Name As Object
-    Public NumScenarioJctsTotal As Object
-    Public NumScenarioPipesTotal As Object
-    Public Function ResetOutputReference(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_ComponentData_SystemData_AmbientPressureTable
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_ComponentData_SystemData_ViscosityData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public NonNewtonianOption As Object
-    Public wa As Object
-  End Class
-  Public Class AutoT_AutoT_ComponentData_WorkspacePref_ClosedJctSymbol
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_ComponentData_WorkspacePref_GSCGoal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_ComponentData_WorkspacePref_GSCVariable
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_ComponentData_WorkspacePref_PipeFittingSymbol
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_DatabaseObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_DesignAlertMgr_DesignAlertSet
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DASetName As Object
-    Public DASetObjType As Object
-    Public Function DesignAlertParam(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDesignAlertParams As Object
-  End Class
-  Public Class AutoT_AutoT_DetailedTeeCheck_Form_TeeWye_arrangementMode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoArrange As Object
-    Public UserArrange As Object
   End Class
   Public Class AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2190,604 +1868,6 @@ End Namespace
     End Sub
     Public Enabled As Object
   End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TimeStep_BackOne
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TimeStep_ForwardOne
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TimeStep_ToBeginning
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TimeStep_ToEnd
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TransientGrid_BackOne
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TransientGrid_ForwardOne
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TransientGrid_ToBeginning
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_BTN_TransientGrid_ToEnd
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_ClientRectangle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_CostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowDragging As Object
-    Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cell As Object
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Col As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FixedCols As Object
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Row As Object
-    Public Rows As Object
-    Public RowSel As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_ForceSummary
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_GSCGoals
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Clip As Object
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public Dock As Object
-    Public Enabled As Object
-    Public Height As Object
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LeftCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public RowSel As Object
-    Public Function set_TextMatrix(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Text As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_JctComposition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_JunctionDBSource
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Cols As Object
-    Public Dock As Object
-    Public Rows As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_JunctionTransient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cell As Object
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enabled As Object
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public SupressDrawing As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeComposition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeConstraints
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Cols As Object
-    Public Dock As Object
-    Public Rows As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeDBSource
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Cols As Object
-    Public Dock As Object
-    Public Rows As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeHeatTransfer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Editable As Object
-    Public Enabled As Object
-    Public Height As Object
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LeftCol As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public ShowButtons As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeInternal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeOptOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cell As Object
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enabled As Object
-    Public Height As Object
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public RowData As Object
-    Public RowHeight As Object
-    Public Rows As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enabled As Object
-    Public Font As Object
-    Public Height As Object
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cell As Object
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Clip As Object
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public RowSel As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_PipeSlurryTransient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enabled As Object
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_TransientPipeMaxMin
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRD_TransientPipeOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowDragging As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRDLST_JunctionConstraints
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Cols As Object
-    Public Dock As Object
-    Public Rows As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_GRDLST_JunctionOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Col As Object
-    Public ColData As Object
-    Public Cols As Object
-    Public ColWidth As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enabled As Object
-    Public Height As Object
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsSubtotal As Object
-    Public LeftCol As Object
-    Public OutlineBar As Object
-    Public OutlineCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Rows As Object
-    Public Tag As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LBL_Directions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LBL_TimeStep
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LST_EventMessagesByJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Dock As Object
-    Public Items As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_LST_EventMessagesByJct_Items
-    Public Tag As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LST_EventMessagesByTime
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Dock As Object
-    Public Items As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_LST_EventMessagesByTime_Items
-    Public Tag As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LST_GeneralOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Items As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_LST_GeneralOutput_Items
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LST_PFA
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Dock As Object
-    Public Items As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_LST_PFA_Items
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LST_SonicChoking
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_LST_Standards
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Dock As Object
-    Public Items As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_LST_Standards_Items
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_P1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_P2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_P3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_PIC_TimeStep
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_pnlPipeTimeSlider
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_s1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_s2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_SLD_TimeStep
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_SLD_TransientGrid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_TAB_Warnings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_TREE_DesignAlerts
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AppendNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearNodes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Columns As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_TREE_DesignAlerts_Columns
-    Public Dock As Object
-    Public Function ExpandAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_TREE_Warnings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AppendNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearNodes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Columns As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_TREE_Warnings_Columns
-    Public Dock As Object
-    Public Function ExpandAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMOutput_ViewResultsQueue
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Dequeue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_FORMVisual_DiagramVR
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2926,10 +2006,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_Graph_UC_GRA_Data_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_Graph_UC_GraphAxisY2_Title
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2944,10 +2020,6 @@ End Namespace
     Public Function Contains(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphGrTransObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_Graph_UC_pnlMultiGraph_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2972,15 +2044,7 @@ End Namespace
     End Sub
     Public Nodes As Global.CodeBase.AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
   End Class
-  Public Class AutoT_AutoT_GraphDataMultiPump_Form_GetPumps_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_GradelineGroups_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
@@ -2994,10 +2058,6 @@ End Namespace
       Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item)
       End Set
     End Property
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_ProfileGroups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3030,15 +2090,6 @@ End Namespace
     Public SolverFailureState As Object
     Public ValveType As Object
   End Class
-  Public Class AutoT_AutoT_JctDeltas_JctDeltaUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Trim As Object
-  End Class
-  Public Class AutoT_AutoT_JctObj_JPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_LabelControl_Appearance_Options
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3050,10 +2101,6 @@ End Namespace
     Public WordWrap As Object
   End Class
   Public Class AutoT_AutoT_MsgMgrMessage_msgFragments_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_MsgMgrMessage_objID_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
@@ -3120,145 +2167,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public HeadingPipe As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderCostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderForceSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderHexSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderHexTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderJctTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeInternal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeOpt
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPumpSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPumpTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderSlurryTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderTankSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderTankTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderValveSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderValveTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_ParameterData_DefaultElevationUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Trim As Object
-  End Class
-  Public Class AutoT_AutoT_ParameterData_PumpSumParamENUM
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PumpParamPDAccHeadTotal_ft As Object
-  End Class
-  Public Class AutoT_AutoT_ParameterData_UnitIndustries
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_PrintFormatProps_ParentForm_Name
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3436,23 +2344,6 @@ End Namespace
     Public BackColor As Object
     Public Options As Global.CodeBase.AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
   End Class
-  Public Class AutoT_AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_ScenarioMgr_ActiveScenario
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ScenarioOutputFileName As Object
-    Public ScenarioTypeFlag As Object
-    Public TransientOutputFileName As Object
-    Public Function UpdateCurrentScenarioGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateCurrentScenarioSettings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_SizingConfigPanel_Form_FormChecklist_CheckListUC_OnForm
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3585,109 +2476,6 @@ End Namespace
     End Sub
   End Class
   Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_SystemData_AmbientPressSubZeroDensity
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_SystemData_AmbientPressure
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_SystemData_AmbientPressureTable
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public NumDataPoints As Object
-    Public Function SetupArraysInSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public XUnits As Object
-    Public Function XValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_SystemData_ProjectFluid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CPNumFluidsInMixture As Object
-    Public DensityPureFluid As Object
-    Public DensitySolids As Object
-    Public DensityUnits As Object
-    Public FluidName As Object
-    Public FluidNameAlias As Global.CodeBase.AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidNameAlias
-    Public FluidSolid As Global.CodeBase.AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidSolid
-    Public FluidType As Object
-    Public Function GetDensityValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecificHeatValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetThermalConductivityValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetVaporPressureValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetViscosityValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IndependentVariableType As Object
-    Public MaxTemp As Object
-    Public MinTemp As Object
-    Public NewViscosity As Object
-    Public NewViscosityUnits As Object
-    Public NSLScaleData As Global.CodeBase.AutoT_AutoT_AutoT_SystemData_ProjectFluid_NSLScaleData
-    Public NumSolidsAdded As Object
-    Public OverrideViscosity As Object
-    Public RefPropComposition As Global.CodeBase.AutoT_AutoT_AutoT_SystemData_ProjectFluid_RefPropComposition
-    Public SolidConcentration As Object
-    Public SolidConcentrationType As Object
-    Public SolidConcentrationUnits As Object
-    Public SolidMassFraction As Object
-    Public SolidVolFraction As Object
-    Public SpecificHeatUnits As Object
-    Public TemperatureUnits As Object
-    Public ThermalConductivityUnits As Object
-    Public VaporPressureUnits As Object
-    Public ViscosityPureFluid As Object
-    Public ViscosityUnits As Object
-  End Class
-  Public Class AutoT_AutoT_SystemData_ViscosityData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Constants(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetViscText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Model As Object
-    Public PulpType As Object
-    Public Function StockTextBH(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StockTextDuffy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Value(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ViscosityConstantUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ViscosityModelIndex As Object
-    Public wa As Object
-  End Class
-  Public Class AutoT_AutoT_SystemProperties_ProjectFluid_CPMixture
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
@@ -3962,77 +2750,12 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_DesignAlerts_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Event_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Notes_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Notes_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Optional_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Optional_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Sizing_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Sizing_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Status_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Status_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_Transient_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_TransientData_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_TAB_TransientData_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Checked As Object
     Public Image As Object
     Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_WorkspacePref_ClosedJctSymbol
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_WorkspacePref_ClosedPipeSymbol
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_WorkspacePref_WkspFont
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Style As Object
   End Class
   Public Class AutoT_AutoT_XtraTabPage_Appearance_PageClient
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4057,10 +2780,6 @@ End Namespace
     End Sub
     Public Name As Object
   End Class
-  Public Class AutoT_AutoTC_AutoT_FORMOutput_GRDLST_Summary_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoTC_ChartControl_Series_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4069,31 +2788,6 @@ End Namespace
     Public Points As Global.CodeBase.AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
     Public View As Object
     Public Visible As Object
-  End Class
-  Public Class AutoT_AutoTC_ComponentData_RawDataManager_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetMaxXValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
-  End Class
-  Public Class AutoT_AutoTC_ComponentData_RawDataManager_RawDataSet
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddRefObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveRefObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoTC_DatabaseObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetDBSectionHeader(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4107,30 +2801,12 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoTC_JctOutputParams_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputCtrlName As Object
-  End Class
   Public Class AutoT_AutoTC_PipeObj_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function UpdateLabel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoTC_PipeOutputParams_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputCtrlName As Object
-  End Class
-  Public Class AutoT_AutoTC_RawDataManager_RawDataSet
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
   End Class
   Public Class AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4143,13 +2819,6 @@ End Namespace
     End Sub
     Public IsChecked As Object
     Public Properties As Global.CodeBase.AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-  End Class
-  Public Class AutoT_AutoTC_WkspGroups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GroupName As Object
-    Public GroupType As Object
-    Public NumPipes As Object
   End Class
   Public Class AutoT_AutoTC_XtraTabControl_TabPages_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4263,366 +2932,6 @@ End Namespace
     End Function
     Public sortsetEnum As Global.CodeBase.AutoT_AutoT_CommonSort_sortsetEnum
   End Class
-  Public Class AutoT_CommonStrings_RightX
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Trim(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_AddLossMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AddLossItem() As Global.CodeBase.AutoT_AutoT_ComponentData_AddLossMgr_AddLossItem
-    Public Function GetAddLossCatText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSourceLetterFromNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadUsedLosses(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_AnnotationMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ClearImages(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllAnnotations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_Bookmarks
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReadAllBookmarks(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_cFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DimensionlessCv As Object
-    Public Mass As Object
-    Public Velocity As Object
-    Public Volumetric As Object
-  End Class
-  Public Class AutoT_ComponentData_cJunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Check_Valve As Object
-    Public Generic_Comp As Object
-    Public HeatExch As Object
-    Public Orifice As Object
-    Public Relief_Valve As Object
-    Public Screen As Object
-    Public Spray_Nozzle As Object
-    Public Valve As Object
-    Public Venturi As Object
-  End Class
-  Public Class AutoT_ComponentData_cLossType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ResistanceCurveData As Object
-  End Class
-  Public Class AutoT_ComponentData_cRVType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Safety As Object
-  End Class
-  Public Class AutoT_ComponentData_cValueSource
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FortranTableUse As Object
-  End Class
-  Public Class AutoT_ComponentData_DatabaseObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DBCategory As Object
-    Public Function GetDBSectionHeader(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetScaleTableFlag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumUserCostMultipliers As Object
-    Public Function UserCostMultiplier(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_DesignAlertMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ClearAllDAHitStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CreateNewDASet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DeleteDesignAlert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DesignAlertSet() As Global.CodeBase.DesignAlertGroup
-    Public Function FillDesignAlertTreeView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCalcOutputParamIDFromAlertParam(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDAIndexFromName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDAIndexFromSetID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MakeAllDASetsValidForApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MoveDesignAlertSet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllDesignAlerts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReMapAllObjectsAndSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RenameDesignAlertSet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllDesignAlerts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_GeneralPref
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public EnterToCloseForm As Object
-    Public ExtrapolateData As Object
-    Public FilesInUnicode As Object
-    Public NFPAAccessMode As Object
-    Public NFPAAmbientPressure As Object
-    Public NFPAAmbientPressureUnits As Object
-    Public NFPAHWValue As Object
-    Public NumBackups As Object
-    Public PromptWhenOpening As Object
-    Public SaveLastScenario As Object
-  End Class
-  Public Class AutoT_ComponentData_JctDeltas
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DeltaType As Object
-    Public DownJct As Object
-    Public JctDeltaUnits As Object
-    Public UpJct As Object
-  End Class
-  Public Class AutoT_ComponentData_JctTransGraphOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputCtrlName As Object
-    Public UnitType As Object
-  End Class
-  Public Class AutoT_ComponentData_JunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jtFlowRegulating As Object
-    Public jtRELIEF_VALVE As Object
-    Public jtSPRAY As Object
-    Public jtTANK As Object
-  End Class
-  Public Class AutoT_ComponentData_MDPref
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DataChangeColor As Object
-    Public DataChangeType As Object
-    Public FixedColColor As Object
-    Public HeaderColor As Object
-    Public IncludeBillOfMaterials As Object
-    Public MDDisplayType As Object
-    Public NumScenarioColors As Object
-    Public PipeElevStyle As Object
-    Public Function ScenarioColors(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowDesignAlerts As Object
-    Public ShowGridsBW As Object
-    Public ShowJctConnectors As Object
-    Public ShowJctRawData As Object
-  End Class
-  Public Class AutoT_ComponentData_ParameterData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DefaultMaterial As Object
-    Public FlowType As Object
-    Public PowerEffType As Object
-    Public PreferredUnits As Object
-    Public PressureType As Object
-    Public SIDefault As Object
-    Public UnitFilter As Object
-    Public UnitIndustries As Global.CodeBase.AutoT_AutoT_ComponentData_ParameterData_UnitIndustries
-    Public UnitSystem As Object
-  End Class
-  Public Class AutoT_ComponentData_PipeCostDatabase
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetGlobalMultiplierHeader(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_PipeMaterialList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_ComponentData_ReliefValveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public rvtPRESSURE_REGULATING As Object
-  End Class
-  Public Class AutoT_ComponentData_ScenarioMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_ComponentData_ScenarioMgr_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_ComponentData_ScenarioMgr_Item)
-      End Set
-    End Property
-    Public ActiveScenario As Global.CodeBase.AutoT_AutoT_ComponentData_ScenarioMgr_ActiveScenario
-    Public Function AddToSelectedScenarios(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildRawDataScenarioData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearAllButBaseScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearDuplicateOutFiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearSelectedScenarios(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurrentNumber As Object
-    Public CurrentPathName As Object
-    Public Function DeleteAllUnSavedOutFiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DoesCurrentHaveDataAvailable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsScenarioADescendantOf(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MSOutputNameFormat As Object
-    Public NumberOfSelectedScenarios As Object
-    Public NumScenarios As Object
-    Public ProcessingUnarchive As Object
-    Public Function ReadAndConvertAllScenarios(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Scenario() As Global.CodeBase.AutoT_AutoT_ComponentData_ScenarioMgr_Scenario
-    Public Function ScenarioManagerRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetAllJctDataObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetRawDataRefForScenarios(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnarchiveOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ComponentData_SizingPrefs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LoadDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadSizingPrefs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SNPOrientation As Object
-  End Class
-  Public Class AutoT_ComponentData_SystemData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AltLossFactorMethod As Object
-    Public AmbientPressSubZeroDenity_Lbm_p_ft3 As Object
-    Public AmbientPressureTable As Global.CodeBase.AutoT_AutoT_ComponentData_SystemData_AmbientPressureTable
-    Public AmbientPressureVariation As Object
-    Public ATKFMethod As Object
-    Public ChempakPhase As Object
-    Public ConstantDensity As Object
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Density As Object
-    Public DensityUnits As Object
-    Public Gravity As Object
-    Public InterpolationAccuracy As Object
-    Public KCorrectForNonnewtonian As Object
-    Public KCorrectForNonnewtonianJctsUsed As Object
-    Public KCorrectForNonnewtonianMethod As Object
-    Public NumberOfProjectFluids As Object
-    Public PAmbientPSIA As Object
-    Public ProjectFluid() As Global.CodeBase.Fluid
-    Public ReTransLam As Object
-    Public ReTransTurb As Object
-    Public Temperature As Object
-    Public TemperatureUnits As Object
-    Public UseATKFInTurbulent As Object
-    Public VariableProperties As Object
-    Public ViscosityData As Global.CodeBase.AutoT_AutoT_ComponentData_SystemData_ViscosityData
-  End Class
-  Public Class AutoT_ComponentData_TransientControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Frequency As Object
-    Public StartTime As Object
-    Public StartTimeSeconds As Object
-    Public StopTime As Object
-    Public TimeUnits As Object
-    Public TotalTimeSteps As Object
-  End Class
-  Public Class AutoT_ComponentData_WkspGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Apply As Object
-    Public Fluidname As Object
-    Public FluidType As Object
-    Public GroupName As Object
-    Public NumPipes As Object
-    Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Temperature As Object
-    Public TemperatureUnits As Object
-  End Class
-  Public Class AutoT_ComponentData_WorkspacePref
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackgroundPictureScaling As Object
-    Public ClosedJctColor As Object
-    Public ClosedJctSymbol As Global.CodeBase.AutoT_AutoT_ComponentData_WorkspacePref_ClosedJctSymbol
-    Public ClosedPipeStyle As Object
-    Public GSCGoal As Global.CodeBase.AutoT_AutoT_ComponentData_WorkspacePref_GSCGoal
-    Public GSCVariable As Global.CodeBase.AutoT_AutoT_ComponentData_WorkspacePref_GSCVariable
-    Public PipeColor As Object
-    Public PipeDrawMode As Object
-    Public PipeFittingSymbol As Global.CodeBase.AutoT_AutoT_ComponentData_WorkspacePref_PipeFittingSymbol
-    Public ShowGrid As Object
-    Public UseClosedSymbols As Object
-  End Class
   Public Class AutoT_CostSettings
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4651,20 +2960,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_DatabaseObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_DatabaseObj_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_DatabaseObj_Item)
-      End Set
-    End Property
-    Public Function GetDBSectionHeader(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_DesignAlertGroup_DesignAlertParam
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4673,46 +2968,6 @@ End Namespace
     Public Parameter As Object
     Public Units As Object
     Public Value As Object
-  End Class
-  Public Class AutoT_DesignAlertGroup_NumDesignAlertParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_DesignAlertMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddDAHitsToMessageManager(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CreateNewDASet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DesignAlertSet() As Global.CodeBase.AutoT_AutoT_DesignAlertMgr_DesignAlertSet
-    Public Function FillDesignAlertTreeView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCalcOutputParamIDFromAlertParam(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDAIndexFromName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDAIndexFromSetID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDesignAlertSets As Object
-    Public Function ReMapAllObjectsAndSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RestoreObjectsToWhatIsInManager(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllDesignAlerts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_DesignRequirementMgr_ConstraintSet
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4740,14 +2995,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Item() As Global.CodeBase.AutoT_AutoT_Dialog_Mod_AFTFiles_Item
-  End Class
-  Public Class AutoT_Dialog_Mod_AppProtectionID
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Length As Object
-    Public Function Substring(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_Dialog_Mod_AutoSaveObj
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4833,18 +3080,6 @@ End Namespace
     Public Function SaveAllExcelExportData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_Fluid_CPMixture
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Fluid_IR As Object
-    Public Fluidname As Object
-    Public MixtureFraction As Object
-  End Class
-  Public Class AutoT_Fluid_NSLScaleData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public NumDataPoints As Object
   End Class
   Public Class AutoT_FlyoutPanel_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4968,129 +3203,6 @@ End Namespace
     Public tb_Options_CustomizeGraph As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Options_CustomizeGraph
     Public tb_Tools_SizingLockCurrent As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Tools_SizingLockCurrent
     Public tb_View_SelectGraphData As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_View_SelectGraphData
-  End Class
-  Public Class AutoT_FORMOutput
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_FORMOutput_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_FORMOutput_Item)
-      End Set
-    End Property
-    Public ActiveControl As Object
-    Public BTN_TimeStep_BackOne As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TimeStep_BackOne
-    Public BTN_TimeStep_ForwardOne As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TimeStep_ForwardOne
-    Public BTN_TimeStep_ToBeginning As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TimeStep_ToBeginning
-    Public BTN_TimeStep_ToEnd As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TimeStep_ToEnd
-    Public BTN_TransientGrid_BackOne As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TransientGrid_BackOne
-    Public BTN_TransientGrid_ForwardOne As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TransientGrid_ForwardOne
-    Public BTN_TransientGrid_ToBeginning As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TransientGrid_ToBeginning
-    Public BTN_TransientGrid_ToEnd As Global.CodeBase.AutoT_AutoT_FORMOutput_BTN_TransientGrid_ToEnd
-    Public Function ClearFormOutputCtrls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearWarningLevel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ClientRectangle As Global.CodeBase.AutoT_AutoT_FORMOutput_ClientRectangle
-    Public Function CurrentStep(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CurrentTimeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GRD_CostReport As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_CostReport
-    Public GRD_ForceSummary As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_ForceSummary
-    Public GRD_GSCGoals As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_GSCGoals
-    Public GRD_GSCVariables As Global.CodeBase.RENVEVIAGrid
-    Public GRD_JctComposition As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_JctComposition
-    Public GRD_JunctionDBSource As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_JunctionDBSource
-    Public GRD_JunctionLoss As Global.CodeBase.AFTGrid
-    Public GRD_JunctionTransient As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_JunctionTransient
-    Public GRD_PipeComposition As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeComposition
-    Public GRD_PipeConstraints As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeConstraints
-    Public GRD_PipeDBSource As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeDBSource
-    Public GRD_PipeHeatTransfer As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeHeatTransfer
-    Public GRD_PipeInternal As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeInternal
-    Public GRD_PipeOptOutput As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeOptOutput
-    Public GRD_PipeOutput As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeOutput
-    Public GRD_PipeSlurry As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeSlurry
-    Public GRD_PipeSlurryTransient As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_PipeSlurryTransient
-    Public GRD_TransientPipeMaxMin As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_TransientPipeMaxMin
-    Public GRD_TransientPipeOutput As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_TransientPipeOutput
-    Public GRDLST_JunctionConstraints() As Global.CodeBase.AutoT_AutoT_FORMOutput_GRDLST_JunctionConstraints
-    Public GRDLST_JunctionOutput() As Global.CodeBase.AutoT_AutoT_FORMOutput_GRDLST_JunctionOutput
-    Public GRDLST_Summary As Global.CodeBase.AutoTC_AutoT_FORMOutput_GRDLST_Summary
-    Public GridTagJct As Object
-    Public GridTagJctTransient As Object
-    Public GridTagPipe As Object
-    Public GridTagPipeHeatTransfer As Object
-    Public GridTagPipeOptimization As Object
-    Public GridTagPipeSlurry As Object
-    Public GridTagPipeSlurryTransient As Object
-    Public Function GridTagSummary(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GSCWarning As Object
-    Public LBL_Directions As Global.CodeBase.AutoT_AutoT_FORMOutput_LBL_Directions
-    Public LBL_TimeStep As Global.CodeBase.AutoT_AutoT_FORMOutput_LBL_TimeStep
-    Public Function loadDesingAlertMessages(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LoadingResults As Object
-    Public Function loadWarningMessages(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LST_EventMessagesByJct As Global.CodeBase.AutoT_AutoT_FORMOutput_LST_EventMessagesByJct
-    Public LST_EventMessagesByTime As Global.CodeBase.AutoT_AutoT_FORMOutput_LST_EventMessagesByTime
-    Public LST_GeneralOutput As Global.CodeBase.AutoT_AutoT_FORMOutput_LST_GeneralOutput
-    Public LST_PFA As Global.CodeBase.AutoT_AutoT_FORMOutput_LST_PFA
-    Public LST_SonicChoking As Global.CodeBase.AutoT_AutoT_FORMOutput_LST_SonicChoking
-    Public LST_Standards As Global.CodeBase.AutoT_AutoT_FORMOutput_LST_Standards
-    Public Name As Object
-    Public P1 As Global.CodeBase.AutoT_AutoT_FORMOutput_P1
-    Public P2 As Global.CodeBase.AutoT_AutoT_FORMOutput_P2
-    Public P3 As Global.CodeBase.AutoT_AutoT_FORMOutput_P3
-    Public PIC_TimeStep As Global.CodeBase.AutoT_AutoT_FORMOutput_PIC_TimeStep
-    Public pnlPipeTimeSlider As Global.CodeBase.AutoT_AutoT_FORMOutput_pnlPipeTimeSlider
-    Public PrintFormat As Global.CodeBase.PrintFormatProps
-    Public Function Refresh(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public s1 As Global.CodeBase.AutoT_AutoT_FORMOutput_s1
-    Public s2 As Global.CodeBase.AutoT_AutoT_FORMOutput_s2
-    Public Function SetUpDesignAlertsTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupPrintFormatting(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupSlider(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetUpWarningsTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowLabelDirections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SLD_TimeStep As Global.CodeBase.AutoT_AutoT_FORMOutput_SLD_TimeStep
-    Public SLD_TransientGrid As Global.CodeBase.AutoT_AutoT_FORMOutput_SLD_TransientGrid
-    Public TAB_GeneralOutput As Global.CodeBase.RENVEVIATab
-    Public TAB_JunctionOutput As Global.CodeBase.AFTTab
-    Public TAB_PipeOutput As Global.CodeBase.RENVEVIATab
-    Public TAB_Warnings As Global.CodeBase.AutoT_AutoT_FORMOutput_TAB_Warnings
-    Public tb_ZoomGlobalTrack As Object
-    Public Function tb_ZoomGlobalTrack_ValueChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TREE_DesignAlerts As Global.CodeBase.AutoT_AutoT_FORMOutput_TREE_DesignAlerts
-    Public TREE_Warnings As Global.CodeBase.AutoT_AutoT_FORMOutput_TREE_Warnings
-    Public ViewResultsQueue As Object
-    Public WarningLevel As Object
   End Class
   Public Class AutoT_FORMVisual
     Inherits Global.System.Windows.Forms.Form
@@ -5226,26 +3338,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Text As Object
-  End Class
-  Public Class AutoT_GeneralPref
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSaveMinutes As Object
-    Public ConfirmClearOutput As Object
-    Public EnterToCloseForm As Object
-    Public ExtrapolateData As Object
-    Public HighlightColor As Object
-    Public HighlightRequired As Object
-    Public NFPAAccessMode As Object
-    Public NFPAAmbientPressure As Object
-    Public NFPAAmbientPressureUnits As Object
-    Public NFPAHWValue As Object
-    Public NumBackups As Object
-    Public PromptWhenOpening As Object
-    Public SaveLastScenario As Object
-    Public ShowOrthoTips As Object
-    Public ShowStartUpWindow As Object
-    Public ShowTipAtStartup As Object
   End Class
   Public Class AutoT_GlobalDeclarations_eMultiScenDisplay
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5495,41 +3587,6 @@ End Namespace
     Public OriginalFormat As Object
     Public Scenarios As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
     Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_GraphGrTransObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGrTransObj_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGrTransObj_Item)
-      End Set
-    End Property
-    Public Function AddJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GroupName As Object
-    Public Function JctTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumJcts As Object
-    Public NumPipes As Object
-    Public PipeIndexCommon As Object
-    Public PipeIndexFirst As Object
-    Public PipeIndexLast As Object
-    Public PipeTagCommon As Object
-    Public PipeTagFirst As Object
-    Public PipeTagLast As Object
-    Public Function ReverseObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -5788,24 +3845,6 @@ End Namespace
     End Function
     Public Selected As Object
   End Class
-  Public Class AutoT_GraphTransient_GradelineGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineGroups_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineGroups_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoT_GraphTransient_GradelinePlots
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5829,24 +3868,6 @@ End Namespace
     Public Function Remove(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_GraphTransient_ProfileGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_ProfileGroups_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_ProfileGroups_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoT_GraphTransient_ProfilePlots
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5993,14 +4014,6 @@ End Namespace
     Public Number As Object
     Public SpecialCondition As Object
   End Class
-  Public Class AutoT_JctDeltas
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DeltaType As Object
-    Public DownJct As Object
-    Public JctDeltaUnits As Global.CodeBase.AutoT_AutoT_JctDeltas_JctDeltaUnits
-    Public UpJct As Object
-  End Class
   Public Class AutoT_JctPump
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6028,25 +4041,6 @@ End Namespace
     Public Options As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_Options
     Public TextOptions As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_TextOptions
   End Class
-  Public Class AutoT_LanguageObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetLangString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetUserLanguage As Object
-    Public Function GiveUpdateMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputLanguage As Object
-    Public Function SetOutputParameterGroupPhrasesForSingleParameter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateLanguage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UserFileName As Object
-  End Class
   Public Class AutoT_MsgMgrMessage_msgFragments
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6061,20 +4055,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoT_MsgMgrMessage_objID
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_MsgMgrMessage_objID_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_MsgMgrMessage_objID_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_MsgMgrMessage_paramList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6287,186 +4267,6 @@ End Namespace
     Public cOutputSizing As Object
     Public cOutputTemp As Object
   End Class
-  Public Class AutoT_OutputData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BalanceDetail As Object
-    Public DesignAlertBackColor As Object
-    Public DesignAlertReverseColors As Object
-    Public DetailedOptControls As Object
-    Public Digits As Object
-    Public DisplayOrderCostReport() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderCostReport
-    Public DisplayOrderForceSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderForceSum
-    Public DisplayOrderHexSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderHexSum
-    Public DisplayOrderHexTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderHexTrans
-    Public DisplayOrderJct() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderJct
-    Public DisplayOrderJctTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderJctTrans
-    Public DisplayOrderPipe() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipe
-    Public DisplayOrderPipeHT() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeHT
-    Public DisplayOrderPipeInternal() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeInternal
-    Public DisplayOrderPipeOpt() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeOpt
-    Public DisplayOrderPipeTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeTrans
-    Public DisplayOrderPumpSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPumpSum
-    Public DisplayOrderPumpTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPumpTrans
-    Public DisplayOrderSlurry() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderSlurry
-    Public DisplayOrderSlurryTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderSlurryTrans
-    Public DisplayOrderTankSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderTankSum
-    Public DisplayOrderTankTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderTankTrans
-    Public DisplayOrderValveSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderValveSum
-    Public DisplayOrderValveTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderValveTrans
-    Public DontShowZeroCost As Object
-    Public GroupPipeCosts As Object
-    Public HighlightOpt As Object
-    Public IsThereOutput As Object
-    Public ItemsNumDecimal As Object
-    Public JustLoaded As Object
-    Public MultiScenDisplay As Object
-    Public NeedToCheckChildOutput As Object
-    Public NFPAGroupName As Object
-    Public NumCostReportParamsUsed As Object
-    Public NumForceSumParamsUsed As Object
-    Public NumHexSumParamsUsed As Object
-    Public NumHexTransSumParamsUsed As Object
-    Public NumJctParamsUsed As Object
-    Public NumJctTransParamsUsed As Object
-    Public NumPipeHTParamsUsed As Object
-    Public NumPipeOptParamsUsed As Object
-    Public NumPipeParamsUsed As Object
-    Public NumPipeTransParamsUsed As Object
-    Public NumPumpSumParamsUsed As Object
-    Public NumPumpTransSumParamsUsed As Object
-    Public NumSlurryParamsUsed As Object
-    Public NumSlurryTransParamsUsed As Object
-    Public NumTankSumParamsUsed As Object
-    Public NumTankTransSumParamsUsed As Object
-    Public NumValveSumParamsUsed As Object
-    Public NumValveTransSumParamsUsed As Object
-    Public OutputReference As Object
-    Public OutputToFile As Object
-    Public OutputToPrinter As Object
-    Public SaveModel As Object
-    Public ShowOptOnly As Object
-    Public ShowResultsDiagCol As Object
-    Public ShowSubTotalsOnly As Object
-    Public TimeFormat As Object
-    Public TimeFormatIndex As Object
-    Public Title As String
-    Public UnitStyle As Object
-    Public WrapHeaders As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderCostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderHexSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderHexTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderJctTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeOpt
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPumpSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPumpTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderSlurryTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderTankSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderTankTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderValveSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderValveTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
   Public Class AutoT_OutputNotesMgr
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6479,36 +4279,6 @@ End Namespace
     Public Function SaveAllOutputNoteData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_ParameterData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ControlValveDefaultAlwaysControl As Object
-    Public DefaultElevation As Object
-    Public DefaultElevationUnits As Global.CodeBase.AutoT_AutoT_ParameterData_DefaultElevationUnits
-    Public DefaultMaterial As Object
-    Public DesignFactorHeatTransfer As Object
-    Public DesignFactorJct As Object
-    Public DesignFactorPipe As Object
-    Public DesignFactorPipeLosses As Object
-    Public DesignFactorPump As Object
-    Public ElevationSpecified As Object
-    Public FlowType As Object
-    Public LastMaterial As Object
-    Public LastSize As Object
-    Public LastType As Object
-    Public LossType As Object
-    Public MaxDataPointsInTablesThisModel As Object
-    Public PowerEffType As Object
-    Public PreferredUnits() As String
-    Public PressureType As Object
-    Public PumpSumParamENUM As Global.CodeBase.AutoT_AutoT_ParameterData_PumpSumParamENUM
-    Public SIDefault As Object
-    Public TankDefaultUseElevation As Object
-    Public UnitFilter As Object
-    Public UnitIndustries As Object
-    Public UnitSystem As Object
-    Public UseLastPipeAsDefault As Object
   End Class
   Public Class AutoT_PictureAlignmentSettings
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6789,19 +4559,7 @@ End Namespace
     Public MeasuredData As Object
     Public Polynomial As Object
   End Class
-  Public Class AutoT_PumpStationClass_dEGL
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_FlowPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_PumpStationClass_GroupIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_InletJctIndex
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
@@ -6809,41 +4567,9 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_PumpStationClass_OutletJctIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_PipingdH
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_PumpStationClass_PumpdH
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_PumpJctIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_RawDataManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
-    Public Function NumValidYDataPoints(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupArraysInSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function YUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_RENVEVIACheckedGroupBox_AFTCheckBox
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6995,18 +4721,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText_Item)
-      End Set
-    End Property
-    Public Trim As Object
-  End Class
   Public Class AutoT_RENVEVIAUnitComboBox_Items
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7023,82 +4737,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_ScenarioMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ActiveScenario As Global.CodeBase.AutoT_AutoT_ScenarioMgr_ActiveScenario
-    Public Function ArchiveMsgMgrOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ArchiveOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ChangeJctDeltaTags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearBatchFlag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearCurrentArchive(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearDuplicateOutFiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CurrentNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CurrentPathName As Object
-    Public Function GetMSOutputScenarioOrderNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetScenarioIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public InitialScenarioNum As Object
-    Public Function IsScenarioADescendantOf(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadNewScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadScenariosIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MSOutputDispCurrent As Object
-    Public Function MSOutputScenarioColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MSOutputScenarioError As Object
-    Public Function MSOutputScenarioIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumMSOutputScenarios As Object
-    Public NumScenarios As Object
-    Public ProcessingUnarchive As Object
-    Public Function ReadAllScenarios(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveScenarioManager(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Scenario() As Global.CodeBase.Scenario
-    Public Function ScenarioManagerRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnarchiveOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateCurrentScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteScenariosStartingAt(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -7186,17 +4824,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SizingPrefs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function PrintSizingPrefs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SizingColors(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SNPOrientation As Object
-  End Class
   Public Class AutoT_Solid_EnumCurveFitTypes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7227,41 +4854,6 @@ End Namespace
     Public PRES_UNITS As Object
     Public SPHEAT_UNITS As Object
     Public THERM_COND_UNITS As Object
-  End Class
-  Public Class AutoT_SolutionData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsFlow As Object
-    Public AbsFlowType As Object
-    Public AbsPressure As Object
-    Public AbsPressureType As Object
-    Public AbsTemperatureEnthalpy As Object
-    Public EnergyBalance As Object
-    Public FlowBalance As Object
-    Public FlowRelaxation As Object
-    Public FlowType As Object
-    Public FlowUnits As Object
-    Public KeepHistory As Object
-    Public MatrixMethod As Object
-    Public MaxIterations As Object
-    Public MaxIterBetweenFlowChangeLowering As Object
-    Public MaxMinPressureLimitUnits As Object
-    Public MaxMinTemperatureLimitUnits As Object
-    Public MaxPressureLimit As Object
-    Public MaxTemperatureLimit As Object
-    Public MinPressureLimit As Object
-    Public MinTemperatureLimit As Object
-    Public NumHEXThermSections As Object
-    Public PressureRelaxation As Object
-    Public PressureType As Object
-    Public PressureUnits As Object
-    Public RelaxationType As Object
-    Public RelFlow As Object
-    Public RelPressure As Object
-    Public RelTemperatureEnthalpy As Object
-    Public TemperatureEnthalpyType As Object
-    Public TemperatureEnthalpyUnits As Object
-    Public UseAutoRelaxWhenFixed As Object
   End Class
   Public Class AutoT_SolutionProgress_Form_BTN_Pause
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8261,86 +5853,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SystemData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AltLossFactorMethod As Object
-    Public AmbientPressSubZeroDensity As Global.CodeBase.AutoT_AutoT_SystemData_AmbientPressSubZeroDensity
-    Public AmbientPressSubZeroDensityUnits As Object
-    Public AmbientPressure As Global.CodeBase.AutoT_AutoT_SystemData_AmbientPressure
-    Public AmbientPressureTable As Global.CodeBase.AutoT_AutoT_SystemData_AmbientPressureTable
-    Public AmbientPressureUnits As Object
-    Public AmbientPressureVariation As Object
-    Public ATKFMethod As Object
-    Public ChempakPhase As Object
-    Public ConstantDensity As Object
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Density As Object
-    Public DensityUnits As Object
-    Public FractionUnitsType As Object
-    Public Gravity As Object
-    Public InterpolationAccuracy As Object
-    Public KCorrectForNonnewtonian As Object
-    Public KCorrectForNonnewtonianJctsUsed As Object
-    Public KCorrectForNonnewtonianMethod As Object
-    Public NumberOfProjectFluids As Object
-    Public Pressure As Object
-    Public PressureUnits As Object
-    Public ProjectFluid() As Global.CodeBase.AutoT_AutoT_SystemData_ProjectFluid
-    Public ReTransLam As Object
-    Public ReTransTurb As Object
-    Public SlurryCalcMethod As Object
-    Public SlurryType As Object
-    Public Temperature As Object
-    Public TemperatureUnits As Object
-    Public UseATKFInTurbulent As Object
-    Public VaporPressure As Object
-    Public VaporPressureUnits As Object
-    Public VariableProperties As Object
-    Public Viscosity As Object
-    Public ViscosityData As Global.CodeBase.AutoT_AutoT_SystemData_ViscosityData
-    Public ViscosityUnits As Object
-  End Class
-  Public Class AutoT_SystemProperties_AmbientPressureTable
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public XUnits As Object
-    Public Function YUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SystemProperties_ViscosityData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function IsEquivalentTo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Ja As Object
-    Public Ka As Object
-    Public Ma As Object
-    Public wa As Object
-  End Class
-  Public Class AutoT_Tank_FiniteTankThermodynamicType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public KnownHeatAndVolume As Object
-  End Class
-  Public Class AutoT_Tank_TankVolumeData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetInterpolatedXValueFromVolume(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
-    Public Function YValueSolverUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_ToolboxData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8356,32 +5868,6 @@ End Namespace
     Public UserDefaultColor As Object
     Public UserDefaultIcon As Object
     Public UserDefaultRotation As Object
-  End Class
-  Public Class AutoT_ToUpperAFT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Trim As Object
-  End Class
-  Public Class AutoT_TransientControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsoluteTolerance As Object
-    Public AbsoluteToleranceFt As Object
-    Public AbsoluteToleranceUnits As Object
-    Public DifferenceMethod As Object
-    Public Frequency As Object
-    Public MaxIterations As Object
-    Public RelativeTolerance As Object
-    Public Relaxation As Object
-    Public StartTime As Object
-    Public StartTimeSeconds As Object
-    Public StopTime As Object
-    Public StopTimeSeconds As Object
-    Public TimeFormat As Object
-    Public TimeStepSeconds As Object
-    Public TimeStepUnits As Object
-    Public TimeUnits As Object
-    Public TotalTimeSteps As Object
   End Class
   Public Class AutoT_TransientEventMultiConditionList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -11992,17 +9478,6 @@ End Namespace
     Public Size As Object
     Public TabIndex As Object
   End Class
-  Public Class AutoT_Valve_OpenPctInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetInterpolatedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDataPoints As Object
-    Public Function YUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_WindowsUIButtonPanel_Buttons
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12015,20 +9490,6 @@ End Namespace
     Public Function IdealTextColor(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_WorkspacePref
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ClosedJctColor As Object
-    Public ClosedJctSymbol As Global.CodeBase.AutoT_AutoT_WorkspacePref_ClosedJctSymbol
-    Public ClosedPipeSymbol As Global.CodeBase.AutoT_AutoT_WorkspacePref_ClosedPipeSymbol
-    Public JctIconStyle As Object
-    Public JctLabelColor As Object
-    Public PipeColor As Object
-    Public PipeDrawMode As Object
-    Public ShowGrid As Object
-    Public UseClosedSymbols As Object
-    Public WkspFont As Global.CodeBase.AutoT_AutoT_WorkspacePref_WkspFont
   End Class
   Public Class AutoT_XtraTabControl_TabPages
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12062,26 +9523,6 @@ End Namespace
     End Sub
     Public Bottom As Object
     Public Top As Object
-  End Class
-  Public Class AutoTC_AddLossMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AddLossMgr
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AddLossMgr)
-      End Set
-    End Property
-    Public Function GetAddLossCatText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ParseLossString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteUsedLosses(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoTC_AFTCheckedListBox_AFTList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12157,54 +9598,6 @@ End Namespace
     End Function
     Public Count As Object
   End Class
-  Public Class AutoTC_AutoT_AutoT_FORMOutput_TAB_JunctionOutput_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_TAB_JunctionOutput_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_TAB_JunctionOutput_TabPages)
-      End Set
-    End Property
-  End Class
-  Public Class AutoTC_AutoT_AutoT_FORMOutput_TAB_PipeOutput_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_TAB_PipeOutput_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_FORMOutput_TAB_PipeOutput_TabPages)
-      End Set
-    End Property
-  End Class
-  Public Class AutoTC_AutoT_FORMOutput_GRDLST_Summary
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.Output_Form.SummaryGrid
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.Output_Form.SummaryGrid)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoTC_AutoT_FORMOutput_GRDLST_Summary_Item
-  End Class
-  Public Class AutoTC_AutoT_Graph_UC_GRA_Data_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_UC_GRA_Data_Series
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_UC_GRA_Data_Series)
-      End Set
-    End Property
-  End Class
   Public Class AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12262,68 +9655,6 @@ End Namespace
     Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoTC_ComponentData_RawDataManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.RawDataSet
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.RawDataSet)
-      End Set
-    End Property
-    Public Function AddRawDataReference(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDataSetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoTC_ComponentData_RawDataManager_Item
-    Public RawDataSet() As Global.CodeBase.AutoT_AutoTC_ComponentData_RawDataManager_RawDataSet
-    Public Function RawDataSetList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllRawDataSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadRawDataReferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveRawDataReference(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoTC_ComponentData_WkspGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_ComponentData_WkspGroups
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_ComponentData_WkspGroups)
-      End Set
-    End Property
-    Public Changed As Object
-    Public Function GetGroupNameIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumGroups As Object
-    Public Function ReadAllGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoTC_DatabaseObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_DatabaseObj
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_DatabaseObj)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_DatabaseObj_Item
   End Class
   Public Class AutoTC_Graph_Cls_List1
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12424,18 +9755,6 @@ End Namespace
     Public Item() As Global.CodeBase.AutoT_AutoTC_JctObj_Item
     Public Length As Object
   End Class
-  Public Class AutoTC_JctOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.OutputParameter
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.OutputParameter)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_JctOutputParams_Item
-  End Class
   Public Class AutoTC_PipeObj
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12448,48 +9767,6 @@ End Namespace
     End Property
     Public Item() As Global.CodeBase.AutoT_AutoTC_PipeObj_Item
     Public Length As Object
-  End Class
-  Public Class AutoTC_PipeOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.OutputParameter
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.OutputParameter)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_PipeOutputParams_Item
-  End Class
-  Public Class AutoTC_RawDataManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RawDataManager
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RawDataManager)
-      End Set
-    End Property
-    Public Function AddRawDataReference(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DataSet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDataSetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RawDataSet() As Global.CodeBase.AutoT_AutoTC_RawDataManager_RawDataSet
-    Public Function RemoveRawDataReference(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteAllRawDataReferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteAllRawDataSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoTC_RENVEVIACheckedListBox_AFTList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12659,35 +9936,6 @@ End Namespace
     End Property
     Public Count As Object
     Public Item() As Global.CodeBase.AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
-  End Class
-  Public Class AutoTC_WkspGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.Group_Cls
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.Group_Cls)
-      End Set
-    End Property
-    Public Changed As Object
-    Public Function ClearChangeFlag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetGroupNameIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoTC_WkspGroups_Item
-    Public NumGroups As Object
-    Public Function SaveAllGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetObjectIndices(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoTC_XtraTabControl_TabPages
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13106,301 +10354,6 @@ End Namespace
   Public Enum ComponentClassEnum
     ComponentClassIdJctPump
   End Enum
-  Public Class ComponentData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared AddLossMgr As Global.CodeBase.AutoT_ComponentData_AddLossMgr
-    Public Shared AnnotationMgr As Global.CodeBase.AutoT_ComponentData_AnnotationMgr
-    Public Shared Function APIMapAndGetParameterData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function AreAllObjDefined(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function AutoConnectAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Bookmarks As Global.CodeBase.AutoT_ComponentData_Bookmarks
-    Public Shared cFlowType As Global.CodeBase.AutoT_ComponentData_cFlowType
-    Public Shared cJunctionType As Global.CodeBase.AutoT_ComponentData_cJunctionType
-    Public Shared Function Clear_Darby3K_From_Scenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear_EquivLength_From_Scenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear_Traditional_1K_From_Scenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared cLossType As Global.CodeBase.AutoT_ComponentData_cLossType
-    Public Shared CostReportOutputParams As Object
-    Public Shared cRVType As Global.CodeBase.AutoT_ComponentData_cRVType
-    Public Shared cValueSource As Global.CodeBase.AutoT_ComponentData_cValueSource
-    Public Shared DatabaseObj() As Global.CodeBase.AutoT_ComponentData_DatabaseObj
-    Public Shared DesignAlertMgr As Global.CodeBase.AutoT_ComponentData_DesignAlertMgr
-    Public Shared GeneralPref As Global.CodeBase.AutoT_ComponentData_GeneralPref
-    Public Shared Function GetPreferredFlowUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetPreferredPressureUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared HexSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared HexTransSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared JctDeltas() As Global.CodeBase.AutoT_ComponentData_JctDeltas
-    Public Shared JctOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared JctTransGraphOutputParams() As Global.CodeBase.AutoT_ComponentData_JctTransGraphOutputParams
-    Public Shared JctTransOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared JunctionType As Global.CodeBase.AutoT_ComponentData_JunctionType
-    Public Shared Function JunctionTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadMDDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadSysDataDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared MDPref As Global.CodeBase.AutoT_ComponentData_MDPref
-    Public Shared Function NumberOfComponentTypes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared NumberOfPipeMaterials As Object
-    Public Shared NumJctDeltas As Object
-    Public Shared Function ObjectAndParameterCompatible(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared ParameterData As Object
-    Public Shared PipeCostDatabase As Global.CodeBase.AutoT_ComponentData_PipeCostDatabase
-    Public Shared PipeHTOutputParams As Object
-    Public Shared PipeMaterialList() As Global.CodeBase.AutoT_ComponentData_PipeMaterialList
-    Public Shared PipeOptOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared PipeOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared PipeTransOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared PumpSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared PumpTransSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared RawDataManager As Global.CodeBase.AutoTC_ComponentData_RawDataManager
-    Public Shared ReliefValveType As Global.CodeBase.AutoT_ComponentData_ReliefValveType
-    Public Shared ScenarioMgr As Global.CodeBase.AutoT_ComponentData_ScenarioMgr
-    Public Shared ShowTransientFeatures As Object
-    Public Shared SizingPrefs As Global.CodeBase.AutoT_ComponentData_SizingPrefs
-    Public Shared SlurryOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared SlurryTransOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared SystemData As Global.CodeBase.AutoT_ComponentData_SystemData
-    Public Shared TankSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared TankTransSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared TransientControl As Global.CodeBase.AutoT_ComponentData_TransientControl
-    Public Shared ValveSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared ValveTransSumOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared WkspGroups As Global.CodeBase.AutoTC_ComponentData_WkspGroups
-    Public Shared WorkspacePref As Global.CodeBase.AutoT_ComponentData_WorkspacePref
-    Public Enum ATKFMethodEnum
-      atkfImproved
-    End Enum
-    Public Enum checksolutionstatusfunctionEnum
-      ChkTankSumJunction
-      ChkTankSumMultiScenario
-    End Enum
-    Public Enum JctDeltaTypeEnum
-      jctDeltaHn
-      jctDeltaHn_AggrPipes
-      jctDeltaHn_PipesAtJct
-      jctDeltaHn_PipeSpecificDEP
-      jctDeltaHn_PipeSpecificIND
-      jctDeltaHn_Spec
-      jctDeltaHn2
-      jctDeltaHn2_AggrPipes
-      jctDeltaHn2_PipesAtJct
-      jctDeltaHn2_PipeSpecificDEP
-      jctDeltaHn2_PipeSpecificIND
-      jctDeltaHn2_Spec
-      jctDeltaPstat
-      jctDeltaPstat2
-    End Enum
-    Public Enum JctInputEnum
-      JctInputJCTBETPIPES
-      JctInputOptimLevel
-      JctInputOPTLINKING
-      JctInputStatus
-      JctInputTag
-      JctInputType
-    End Enum
-    Public Enum kcorrectTypeEnum
-      kcorrectATKF
-      kcorrectNone
-      kcorrectPipeFriction
-    End Enum
-    Public Enum objtypesEnum
-      objtypeBoth
-      objtypeCVPump
-      objtypeFCValve
-      objtypeFitting
-      objtypeHexSummary
-      objtypeHexTransient
-      objtypeJct
-      objtypeJctTransient
-      objtypePipe
-      objtypePipeOptOutput
-      objtypePipeTransient
-      objtypePRValve
-      objtypePSValve
-      objtypePUMP
-      objtypePumpSummary
-      objtypePumpTransient
-      objtypeTank
-      objtypeTankSummary
-      objtypeTankTransient
-      objtypeValve
-      objtypeValveSummary
-      objtypeValveTransient
-    End Enum
-    Public Class OutputData
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Shared AutoTransfer As Object
-      Public Shared DesignAlertBackColor As Object
-      Public Shared DesignAlertReverseColors As Object
-      Public Shared Digits As Object
-      Public Shared DisplayOrderCostReport() As Global.CodeBase.AutoT_OutputData_DisplayOrderCostReport
-      Public Shared DisplayOrderHexSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderHexSum
-      Public Shared DisplayOrderHexTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderHexTrans
-      Public Shared DisplayOrderJct() As Global.CodeBase.AutoT_OutputData_DisplayOrderJct
-      Public Shared DisplayOrderJctTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderJctTrans
-      Public Shared Function DisplayOrderPipe(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Shared DisplayOrderPipeHT() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeHT
-      Public Shared DisplayOrderPipeOpt() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeOpt
-      Public Shared DisplayOrderPipeTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeTrans
-      Public Shared DisplayOrderPumpSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderPumpSum
-      Public Shared DisplayOrderPumpTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderPumpTrans
-      Public Shared DisplayOrderSlurry() As Global.CodeBase.AutoT_OutputData_DisplayOrderSlurry
-      Public Shared DisplayOrderSlurryTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderSlurryTrans
-      Public Shared DisplayOrderTankSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderTankSum
-      Public Shared DisplayOrderTankTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderTankTrans
-      Public Shared DisplayOrderValveSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderValveSum
-      Public Shared DisplayOrderValveTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderValveTrans
-      Public Shared IsThereOutput As Object
-      Public Shared MultiScenDisplay As Object
-      Public Shared NFPAGroupName As Object
-      Public Shared NumCostReportParamsUsed As Object
-      Public Shared NumHexSumParamsUsed As Object
-      Public Shared NumHexTransSumParamsUsed As Object
-      Public Shared NumJctParamsUsed As Object
-      Public Shared NumJctTransParamsUsed As Object
-      Public Shared NumPipeHTParamsUsed As Object
-      Public Shared NumPipeOptParamsUsed As Object
-      Public Shared NumPipeParamsUsed As Object
-      Public Shared NumPipeTransParamsUsed As Object
-      Public Shared NumPumpSumParamsUsed As Object
-      Public Shared NumPumpTransSumParamsUsed As Object
-      Public Shared NumSlurryParamsUsed As Object
-      Public Shared NumSlurryTransParamsUsed As Object
-      Public Shared NumTankSumParamsUsed As Object
-      Public Shared NumTankTransSumParamsUsed As Object
-      Public Shared NumValveSumParamsUsed As Object
-      Public Shared NumValveTransSumParamsUsed As Object
-      Public Shared OutputReference As Object
-      Public Shared OutputToFile As Object
-      Public Shared OutputToPrinter As Object
-      Public Shared ShowResultsDiagCol As Object
-      Public Shared TimeFormat As Object
-      Public Shared WrapHeaders As Object
-    End Class
-    Public Class OutputDisplayStruct
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public OutputDisplayUnits As Object
-      Public ParamID As Object
-    End Class
-    Public Enum PipeDrawModeEnum
-      Isometric
-    End Enum
-    Public Enum pumptransparamEnum
-      ptransparamDEVHeadcor
-      ptransparamEFFcor
-      ptransparamSPEEDcor
-    End Enum
-    Public Class ScriptData
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Class SolutionData
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Shared EnergyBalance As Object
-      Public Shared FlowBalance As Object
-      Public Shared FlowRelaxation As Object
-      Public Shared FlowType As Object
-      Public Shared KeepHistory As Object
-      Public Shared MatrixMethod As Object
-      Public Shared NumHEXThermSections As Object
-      Public Shared NumPipeThermSections As Object
-      Public Shared PressureType As Object
-      Public Shared TemperatureEnthalpyType As Object
-      Public Shared UseExhaustivePressureTolerance As Object
-      Public Shared VsmMultiplier As Object
-    End Class
-    Public Class SystemProperties
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public ATKFMethod As Object
-      Public CompressibilityFactorUser As Object
-      Public ConstantDensity As Object
-      Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public DatabaseSource As Object
-      Public Density As Object
-      Public DensityUnits As Object
-      Public EnthalpyModel As Object
-      Public FractionUnitsType As Object
-      Public GammaAccuracy As Object
-      Public GammaSource As Object
-      Public GammaUser As Object
-      Public InterpolationAccuracy As Object
-      Public KCorrectForNonnewtonian As Object
-      Public KCorrectForNonnewtonianJctsUsed As Object
-      Public KCorrectForNonnewtonianMethod As Object
-      Public NumberOfProjectFluids As Object
-      Public ProjectFluid() As Global.CodeBase.Fluid
-      Public SlurryCalcMethod As Object
-      Public SlurryType As Object
-      Public SonicSpeedAccuracy As Object
-      Public StateModel As Object
-      Public Temperature As Object
-      Public TemperatureUnits As Object
-      Public UseATKFInTurbulent As Object
-      Public VaporPressure As Object
-      Public VaporPressureUnits As Object
-      Public VariableProperties As Object
-      Public Viscosity As Object
-      Public ViscosityData As Global.CodeBase.AutoT_SystemProperties_ViscosityData
-      Public ViscosityUnits As Object
-    End Class
-    Public Enum UnitsFamilyCodeEnum
-      UNITS_FAMILY_MONETARY_VALUE_CODE
-    End Enum
-    Public Enum unitstyleEnum
-      AutoStubNone
-    End Enum
-    Public Enum UnitTypeEnum
-      DP
-    End Enum
-    Public Class UserLimits
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-  End Class
   Public Enum ComponentDefinitionTypeEnum
     CheckValveType
     ControlValveType
@@ -14117,78 +11070,6 @@ End Namespace
     VOLFLOWTYPE
     Volumetric
   End Enum
-  Public Class Fluid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BedCb As Object
-    Public BedCbUnits As Object
-    Public Cd50 As Object
-    Public Cd85 As Object
-    Public CPFluid_IR As Object
-    Public CPMixture() As Global.CodeBase.AutoT_Fluid_CPMixture
-    Public CPNumFluidsInMixture As Object
-    Public DensityPureFluid As Object
-    Public FluidName As Object
-    Public FluidNameAlias As Object
-    Public FluidSolid As Object
-    Public FluidSolidSource As Object
-    Public FluidType As Object
-    Public Function GetSpecificHeatValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetThermalConductivityValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetViscosityValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IndependentVariableType As Object
-    Public Mu_s As Object
-    Public NewD50Units As Object
-    Public NewD50Value As Object
-    Public NewD85Units As Object
-    Public NewD85Value As Object
-    Public NewSolidBulkModulusUnits As Object
-    Public NewSolidBulkModulusValue As Object
-    Public NewSolidDensityUnits As Object
-    Public NewSolidDensityValue As Object
-    Public NewViscosity As Object
-    Public NewViscosityUnits As Object
-    Public NSLScaleData As Global.CodeBase.AutoT_Fluid_NSLScaleData
-    Public NSLScaleIDFeet As Object
-    Public NSLScaleIDUnits As Object
-    Public NSLScaleMaterial As Object
-    Public NSLScaleMaterialType As Object
-    Public NSLScaleSize As Object
-    Public OverrideD50 As Object
-    Public OverrideD85 As Object
-    Public OverrideSolidBulkModulus As Object
-    Public OverrideSolidDensity As Object
-    Public OverrideViscosity As Object
-    Public RefEnthalpy As Object
-    Public RefEnthalpyUnits As Object
-    Public RefPropComposition As Object
-    Public RefTemp As Object
-    Public SolidConcentration As Object
-    Public SolidConcentrationType As Object
-    Public SolidConcentrationUnits As Object
-    Public SpecificHeatUnits As Object
-    Public TemperatureUnits As Object
-    Public ThermalConductivityUnits As Object
-    Public ViscosityUnits As Object
-    Public VsmUnits As Object
-    Public VsmValue As Object
-    Public Vt50 As Object
-    Public Vt85 As Object
-    Public w50 As Object
-    Public w85 As Object
-    Public Enum conctypeEnum
-      conctypeGramsPerLiter
-      conctypeMassFraction
-      conctypeSolidsRatio
-      conctypeVolFraction
-    End Enum
-  End Class
   Public Module Fluid_Mod
     Public Function FindProjectFluidIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -14232,11 +11113,6 @@ End Namespace
     StanmixMixture
     Steam
   End Enum
-  Public Class FluidTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared PseudoComponentGas As Object
-  End Class
   Public Enum FormEnum
     FormVR
     FormWorkspace
@@ -15711,11 +12587,6 @@ End Namespace
   Public Enum JunctionTypesEnum
     TankType
   End Enum
-  Public Enum kcorrectTypeEnum
-    kcorrectATKF
-    kcorrectNone
-    kcorrectPipeFriction
-  End Enum
   Public Enum KnownParametersEnum
     Pressure
   End Enum
@@ -15948,43 +12819,6 @@ End Namespace
   Public Enum ObjSelectEnum
     ObjSelectAll
     ObjSelectWorkspaceSelected
-  End Enum
-  Public Enum objtypesEnum
-    objtypeAddLoss
-    objtypeBoth
-    objtypeCalcTime
-    objtypeCapacityRegulator
-    objtypeCostReport
-    objtypeForceSet
-    objtypeHexSummary
-    objtypeHexTransient
-    objtypeInvalidID
-    objtypeInvalidName
-    objtypeInvalidOutput
-    objtypeInvalidParam
-    objtypeInvalidRelationshipID
-    objtypeJct
-    objtypeJctTransient
-    objtypeNumModElements
-    objtypePipe
-    objtypePipeHTOutput
-    objtypePipeInternal
-    objtypePipeJctAnnotation
-    objtypePipeOptOutput
-    objtypePipeOutput
-    objtypePipeRangeSet
-    objtypePipeTransient
-    objtypePumpSummary
-    objtypePumpTransient
-    objtypeSlurryOutput
-    objtypeSlurryTransient
-    objtypeSlurryTransientOutput
-    objtypeSolarThermal
-    objtypeSummaryTables
-    objtypeTankSummary
-    objtypeTankTransient
-    objtypeValveSummary
-    objtypeValveTransient
   End Enum
   Public Module Optimization_Mod
     Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
@@ -16579,11 +13413,6 @@ End Namespace
     End Function
     Public pipeListLoadType As Global.CodeBase.AutoT_pipeListLoadType
   End Module
-  Public Enum PipeDrawModeEnum
-    Isometric
-    Line
-    Orthogonal
-  End Enum
   Public Class PipeOutputParameters
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -17803,35 +14632,6 @@ End Namespace
     scaletableCv
     scaletablePower
   End Enum
-  Public Class Scenario
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ConvertCostSettings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DoesOutFileExist As Object
-    Public FullPath As Object
-    Public GetAllMsgMgrArchiveLines As Object
-    Public Function GetArchiveLineForTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IncludeInBatchFile As Object
-    Public Function IsThereOutputDataAvailable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumScenarioPipes As Object
-    Public NumScenarioPipesTotal As Object
-    Public Parent As Object
-    Public Function ResetGroupManagerToScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ScenarioOutputFileName As Object
-    Public Function ScenarioPipeListData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TransientOutputFileName As Object
-    Public TransientOutputFileNameFullPath As Object
-  End Class
   Public Enum ScenarioIndexEnum
     ShowMultiScenarioData
   End Enum
@@ -17840,10 +14640,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public FormUsage As Object
-  End Class
-  Public Class Scenarios_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Enum ScreenLossCalcTypeEnum
     BlockedFraction
@@ -19284,40 +16080,11 @@ End Namespace
     Pressure
     SurfaceConditions
   End Enum
-  Public Class SystemData_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum IndependentVariableTypeEnum
-      TemperaturePropertyType
-    End Enum
-    Public Enum VariablePropertiesLevelEnum
-      ConstantProperty
-      SteadyStateOnly
-      TemperatureVariableProperty
-      ThermodynamicVariableProperty
-    End Enum
-  End Class
   Public Enum systemdataModelTypeEnum
     systemdataModelTypeSteadyGlobalProps
     systemdataModelTypeSteadyVariableProps
     systemdataModelTypeTransient
   End Enum
-  Public Class SystemProperties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AmbientPressSubZeroDensity As Object
-    Public AmbientPressSubZeroDensityUnits As Object
-    Public AmbientPressure As Object
-    Public AmbientPressureTable As Global.CodeBase.AutoT_SystemProperties_AmbientPressureTable
-    Public AmbientPressureUnits As Object
-    Public AmbientPressureVariation As Object
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Gravity As Object
-    Public ReTransLam As Object
-    Public ReTransTurb As Object
-  End Class
   Public Enum TankPressureParamInitiallyEnum
     KNOWN_LIQ_ELEV
     KNOWN_PRESSURE
@@ -19673,9 +16440,6 @@ End Namespace
   Public Enum UnitsEnum
     unitsCost
   End Enum
-  Public Enum unitstyleEnum
-    unitstyleUS
-  End Enum
   Public Enum UnitsTypeEnum
     timeType
   End Enum
@@ -19683,44 +16447,6 @@ End Namespace
     unitsystemBoth
     unitsystemEnglish
     unitsystemSI
-  End Enum
-  Public Enum UnitTypeEnum
-    Density
-    Length
-    Pressure
-    unitsTIME
-    utAngle
-    utArea
-    utConductivity
-    utCost
-    utDensity
-    utDiameter
-    utDistance
-    utEfficiency
-    utEnergy
-    utFlow
-    utFlowAcc
-    utHead
-    utHeadGradient
-    utHeatFlowCoefficient
-    utHeatFlowRate
-    utHeatFlux
-    utMassFlow
-    utMassFlowAcc
-    utPower
-    utPressure
-    utPressureAbsolute
-    utPressureDrop
-    utPressureGradient
-    utPumpEnergyConsumption
-    utResistance
-    utSpecificHeat
-    utSVolume
-    utTemperature
-    utTemperatureDrop
-    utTime
-    utVelocity
-    utViscosity
   End Enum
   Public Enum UnitTypesEnum
     unitsTIME

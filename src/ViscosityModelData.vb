@@ -36,6 +36,13 @@ Public Class ViscosityModelData
         mvarStockNamesBH.Clear() : mvarStockNamesBH.AddRange(BHNames)
     End Sub
 
+    ''' <summary>True when Other describes the same model with the same constants.</summary>
+    Public Function IsEquivalentTo(ByVal Other As ViscosityModelData) As Boolean
+        If Other Is Nothing Then Return False
+        Return ViscosityModelIndex = Other.ViscosityModelIndex AndAlso wa = Other.wa AndAlso NonNewtonianOption = Other.NonNewtonianOption AndAlso
+            PulpType = Other.PulpType AndAlso mvarValue.SequenceEqual(Other.mvarValue)
+    End Function
+
     Public Sub CopyMeFrom(ByVal Source As ViscosityModelData)
         ViscosityModelIndex = Source.ViscosityModelIndex : wa = Source.wa
         NonNewtonianOption = Source.NonNewtonianOption : PulpType = Source.PulpType
