@@ -98,7 +98,7 @@ Partial Module Graphics
 
     End Sub
 
-    Private Sub CompareVRParamGroupToOutput(ByVal NumParamsUsed As Integer, ByRef NumArray() As Integer, ByRef ParameterArray(,) As Integer, ByRef UnitArray(,) As String, ByRef OutputParamArray() As OutputParameter, ByRef DisplayOrderArray As ComponentData.OutputDisplayStruct())
+    Private Sub CompareVRParamGroupToOutput(ByVal NumParamsUsed As Integer, ByRef NumArray() As Integer, ByRef ParameterArray(,) As Integer, ByRef UnitArray(,) As String, ByRef OutputParamArray() As OutputParameter, ByRef DisplayOrderArray As OutputDisplayStruct())
         'Compares the param information in the VRparams to all of the other display information in var_columns, outputparams, outputunits, Name values SAME AS VR
         Dim ID, I, J, paramcount, AssociatedTypeMatchIndex As Integer
         Dim ParamMatch, AllParamsMatchToParamTypeDisplay As Boolean

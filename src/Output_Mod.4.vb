@@ -423,7 +423,7 @@ ExitFor:
 
     End Function
 
-    Friend Function GetVRParameterCheckEnum(ByRef InOutType As Integer, ByRef FilterType As Integer, ByVal GroupEnum As VisualReportControl_Form.OutputParamGroupEnum, ByVal ParamGroup() As OutputParameter, ByRef ParamID As Integer, Optional ByVal DisplayOrderParamIndex As Integer = 0, Optional ByVal DisplayOrderGroup() As ComponentData.OutputDisplayStruct = Nothing) As C1.Win.C1FlexGrid.CheckEnum
+    Friend Function GetVRParameterCheckEnum(ByRef InOutType As Integer, ByRef FilterType As Integer, ByVal GroupEnum As VisualReportControl_Form.OutputParamGroupEnum, ByVal ParamGroup() As OutputParameter, ByRef ParamID As Integer, Optional ByVal DisplayOrderParamIndex As Integer = 0, Optional ByVal DisplayOrderGroup() As OutputDisplayStruct = Nothing) As C1.Win.C1FlexGrid.CheckEnum
         '****************************************************************************************************************************************
         '*   This procedure returns a C1.Win.C1FlexGrid.CheckEnum telling whether a given parameter ID and InOut type and filter type exist in VisualOutput, a VisualPrefInfo structure.
         '*   Added filter types are design requirements, for each of Pipes, Junctions, Pumps, and Valves. Filter type can be 0 for "No Filter", or can be a design requirement type when the type selected is design requirements.

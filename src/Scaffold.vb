@@ -3154,130 +3154,6 @@ End Namespace
     End Sub
     Public HeadingPipe As Object
   End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderCostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderForceSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderHexSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderHexTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderJctTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeInternal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeOpt
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPumpSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPumpTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderSlurryTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderTankSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderTankTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderValveSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderValveTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
   Public Class AutoT_AutoT_ParameterData_DefaultElevationUnits
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6331,123 +6207,6 @@ End Namespace
     Public OptIterIsFunctionCall As Object
     Public PanelLockStatus As Object
   End Class
-  Public Class AutoT_Output_Mod_CompDisplayType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cDisplayDefault As Object
-    Public cDisplayHidden As Object
-  End Class
-  Public Class AutoT_Output_Mod_CompResultType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cArea As Object
-    Public cCpAvg As Object
-    Public cDensityAvg As Object
-    Public cDesignFactor As Object
-    Public cDesignFactorFitting As Object
-    Public cDesignFactorHeatXfer As Object
-    Public cDiamHydraulic As Object
-    Public cEffectiveHW As Object
-    Public cEGLAvg As Object
-    Public cElevInlet As Object
-    Public cElevOutlet As Object
-    Public cEquivLength As Object
-    Public cFf As Object
-    Public cFlowEnergyInlet As Object
-    Public cFlowEnergyOutlet As Object
-    Public cFluid As Object
-    Public cGradeStagInlet As Object
-    Public cGradeStagOutlet As Object
-    Public cGradeStaticInlet As Object
-    Public cGradeStaticOutlet As Object
-    Public cHDynamic As Object
-    Public cHeadGrad As Object
-    Public cHeatArea As Object
-    Public cHeatCoefConv As Object
-    Public cHeatCoefConvExt As Object
-    Public cHeatCoefConvOverall As Object
-    Public cHGLAvg As Object
-    Public cHLossTot As Object
-    Public cHTModel As Object
-    Public cId As Object
-    Public cJunc2Side As Object
-    Public cKAvg As Object
-    Public cKfTotal As Object
-    Public cKtot As Object
-    Public cKtotTot As Object
-    Public cLength As Object
-    Public cMassFluidContained As Object
-    Public cMaterial As Object
-    Public cMaxPressureInstant As Object
-    Public cMFRate As Object
-    Public cMFRateAcc As Object
-    Public cMinPressureInstant As Object
-    Public cModStatus As Object
-    Public cPAmbientInlet As Object
-    Public cPAmbientOutlet As Object
-    Public cPDynamic As Object
-    Public cPGradFrictionWall As Object
-    Public cPGradGrav As Object
-    Public cPGradStagTot As Object
-    Public cPipeSize As Object
-    Public cPipeSizeOriginal As Object
-    Public cPLossComp As Object
-    Public cPLossFric As Object
-    Public cPLossFricTot As Object
-    Public cPLossGrav As Object
-    Public cPLossStagTot As Object
-    Public cPLossTot As Object
-    Public cPrNumber As Object
-    Public cPStagAvg As Object
-    Public cPStagInlet As Object
-    Public cPStagOutlet As Object
-    Public cPStaticAvg As Object
-    Public cPStaticInlet As Object
-    Public cPStaticMax As Object
-    Public cPStaticMin As Object
-    Public cPStaticOutlet As Object
-    Public cPvMarginMin As Object
-    Public cPvMin As Object
-    Public cQHeatFlux As Object
-    Public cQHeatRate As Object
-    Public cReNumber As Object
-    Public cReNumberCritical As Object
-    Public cResidenceTime As Object
-    Public cResistanceTot As Object
-    Public cResistanceWall As Object
-    Public cRoughness As Object
-    Public cScaleFactor As Object
-    Public cSoluCondition As Object
-    Public cSoluStatus As Object
-    Public cStatus As Object
-    Public cSubmergenceInlet As Object
-    Public cSubmergenceInletDistance As Object
-    Public cSubmergenceInletMargin As Object
-    Public cSubmergenceOutlet As Object
-    Public cSubmergenceOutletDistance As Object
-    Public cSubmergenceOutletMargin As Object
-    Public cTAmbient As Object
-    Public cTLoss As Object
-    Public cTStagnationAvg As Object
-    Public cTStagnationInlet As Object
-    Public cTStagnationOutlet As Object
-    Public cTStaticOuterSurfAvg As Object
-    Public cTStaticOuterSurfInlet As Object
-    Public cTStaticOuterSurfOutlet As Object
-    Public cTWallAvg As Object
-    Public cTWallInlet As Object
-    Public cTWallOutlet As Object
-    Public [cType] As Object
-    Public cTypeOriginal As Object
-    Public cVaAvg As Object
-    Public cVelocity As Object
-    Public cVFRate As Object
-    Public cVFRateAcc As Object
-    Public cViscosityAvg As Object
-    Public cVolumeFluidContained As Object
-    Public cXTSCost As Object
-    Public cXTSCostOriginal As Object
-  End Class
   Public Class AutoT_Output_Mod_FathomEnums
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6466,21 +6225,6 @@ End Namespace
     End Sub
     Public OutputParamHeadingEnum As Global.CodeBase.AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
   End Class
-  Public Class AutoT_Output_Mod_OutputGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cInputForId As Object
-    Public cOutputCosts10 As Object
-    Public cOutputCosts11 As Object
-    Public cOutputDimension As Object
-    Public cOutputEnergy As Object
-    Public cOutputFlowRates As Object
-    Public cOutputHeatFlow As Object
-    Public cOutputPressures As Object
-    Public cOutputProperties As Object
-    Public cOutputSizing As Object
-    Public cOutputTemp As Object
-  End Class
   Public Class AutoT_OutputData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6489,25 +6233,25 @@ End Namespace
     Public DesignAlertReverseColors As Object
     Public DetailedOptControls As Object
     Public Digits As Object
-    Public DisplayOrderCostReport() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderCostReport
-    Public DisplayOrderForceSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderForceSum
-    Public DisplayOrderHexSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderHexSum
-    Public DisplayOrderHexTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderHexTrans
-    Public DisplayOrderJct() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderJct
-    Public DisplayOrderJctTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderJctTrans
-    Public DisplayOrderPipe() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipe
-    Public DisplayOrderPipeHT() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeHT
-    Public DisplayOrderPipeInternal() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeInternal
-    Public DisplayOrderPipeOpt() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeOpt
-    Public DisplayOrderPipeTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeTrans
-    Public DisplayOrderPumpSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPumpSum
-    Public DisplayOrderPumpTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPumpTrans
-    Public DisplayOrderSlurry() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderSlurry
-    Public DisplayOrderSlurryTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderSlurryTrans
-    Public DisplayOrderTankSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderTankSum
-    Public DisplayOrderTankTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderTankTrans
-    Public DisplayOrderValveSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderValveSum
-    Public DisplayOrderValveTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderValveTrans
+    Public DisplayOrderCostReport() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderForceSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderHexSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderHexTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderJct() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderJctTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipe() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeHT() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeInternal() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeOpt() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPumpSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPumpTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderSlurry() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderSlurryTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderTankSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderTankTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderValveSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderValveTrans() As Global.CodeBase.OutputDisplayStruct
     Public DontShowZeroCost As Object
     Public GroupPipeCosts As Object
     Public HighlightOpt As Object
@@ -6547,119 +6291,6 @@ End Namespace
     Public Title As String
     Public UnitStyle As Object
     Public WrapHeaders As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderCostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderHexSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderHexTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderJctTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeOpt
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPumpSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPumpTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderSlurryTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderTankSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderTankTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderValveSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderValveTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
   End Class
   Public Class AutoT_OutputNotesMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13656,25 +13287,23 @@ End Namespace
       Public Shared DesignAlertBackColor As Object
       Public Shared DesignAlertReverseColors As Object
       Public Shared Digits As Object
-      Public Shared DisplayOrderCostReport() As Global.CodeBase.AutoT_OutputData_DisplayOrderCostReport
-      Public Shared DisplayOrderHexSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderHexSum
-      Public Shared DisplayOrderHexTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderHexTrans
-      Public Shared DisplayOrderJct() As Global.CodeBase.AutoT_OutputData_DisplayOrderJct
-      Public Shared DisplayOrderJctTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderJctTrans
-      Public Shared Function DisplayOrderPipe(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Shared DisplayOrderPipeHT() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeHT
-      Public Shared DisplayOrderPipeOpt() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeOpt
-      Public Shared DisplayOrderPipeTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeTrans
-      Public Shared DisplayOrderPumpSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderPumpSum
-      Public Shared DisplayOrderPumpTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderPumpTrans
-      Public Shared DisplayOrderSlurry() As Global.CodeBase.AutoT_OutputData_DisplayOrderSlurry
-      Public Shared DisplayOrderSlurryTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderSlurryTrans
-      Public Shared DisplayOrderTankSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderTankSum
-      Public Shared DisplayOrderTankTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderTankTrans
-      Public Shared DisplayOrderValveSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderValveSum
-      Public Shared DisplayOrderValveTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderValveTrans
+      Public Shared DisplayOrderCostReport() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderHexSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderHexTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderJct() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderJctTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipe() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipeHT() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipeOpt() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipeTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPumpSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPumpTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderSlurry() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderSlurryTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderTankSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderTankTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderValveSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderValveTrans() As Global.CodeBase.OutputDisplayStruct
       Public Shared IsThereOutput As Object
       Public Shared MultiScenDisplay As Object
       Public Shared NFPAGroupName As Object
@@ -13701,12 +13330,6 @@ End Namespace
       Public Shared ShowResultsDiagCol As Object
       Public Shared TimeFormat As Object
       Public Shared WrapHeaders As Object
-    End Class
-    Public Class OutputDisplayStruct
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public OutputDisplayUnits As Object
-      Public ParamID As Object
     End Class
     Public Enum PipeDrawModeEnum
       Isometric
@@ -15142,9 +14765,6 @@ End Namespace
       Public PumpStationPipingdP As Global.CodeBase.RawDataSet
       Public SystemdH As Object
     End Class
-    Public Enum pumpsumOutputEnum
-      AutoStubNone
-    End Enum
     Public Class pumptakeoffConfig
       Public Sub New(ParamArray autoArgs() As Object)
       End Sub
@@ -15180,9 +14800,6 @@ End Namespace
     Public Enum slurrymodeEnum
       slurrymodeJalbelia
       slurrymodeSettling
-    End Enum
-    Public Enum SlurryOutputEnum
-      AutoStubNone
     End Enum
     Public Enum solverValueTypeEnum
       solverValueTypeGSC
@@ -17273,58 +16890,7 @@ End Namespace
     Public ccjunctionspecialCOMPONENT As Object
     Public ChempakFluids As Object
     Public ChempakMixtureFluid As Object
-    Public cHtSumIDPipe As Object
-    Public cHtSumKIns1InletPipe As Object
-    Public cHtSumKIns1OutletPipe As Object
-    Public cHtSumKIns2InletPipe As Object
-    Public cHtSumKIns2OutletPipe As Object
-    Public cHtSumKIns3InletPipe As Object
-    Public cHtSumKIns3OutletPipe As Object
-    Public cHtSumQPipe As Object
-    Public cHtSumQPPipe As Object
-    Public cHtSumTAmbientPipe As Object
-    Public cHtSumTFluidInletPipe As Object
-    Public cHtSumTFluidOutletPipe As Object
-    Public cHtSumTIns1InnerInletPipe As Object
-    Public cHtSumTIns1InnerOutletPipe As Object
-    Public cHtSumTIns1OuterInletPipe As Object
-    Public cHtSumTIns1OuterOutletPipe As Object
-    Public cHtSumTIns2InnerInletPipe As Object
-    Public cHtSumTIns2InnerOutletPipe As Object
-    Public cHtSumTIns2OuterInletPipe As Object
-    Public cHtSumTIns2OuterOutletPipe As Object
-    Public cHtSumTIns3InnerInletPipe As Object
-    Public cHtSumTIns3InnerOutletPipe As Object
-    Public cHtSumTIns3OuterInletPipe As Object
-    Public cHtSumTIns3OuterOutletPipe As Object
-    Public cHtSumTStagnationFluidInletPipe As Object
-    Public cHtSumTStagnationFluidOutletPipe As Object
-    Public cHtSumTWallInnerInletPipe As Object
-    Public cHtSumTWallInnerOutletPipe As Object
-    Public cHtSumTWallOuterInletPipe As Object
-    Public cHtSumTWallOuterOutletPipe As Object
-    Public CompDisplayType As Global.CodeBase.AutoT_Output_Mod_CompDisplayType
-    Public CompResultType As Global.CodeBase.AutoT_Output_Mod_CompResultType
     Public ConstantFluidProperty As Object
-    Public cOpSizeArea As Object
-    Public cOpSizeCommonSizeGroup As Object
-    Public cOpSizeContHeight As Object
-    Public cOpSizeContHydDiameter As Object
-    Public cOpSizeContWidth As Object
-    Public cOpSizeCost As Object
-    Public cOpSizeCostOriginal As Object
-    Public cOpSizeDiameter As Object
-    Public cOpSizeHeight As Object
-    Public cOpSizeId As Object
-    Public cOpSizeMaterial As Object
-    Public cOpSizeNomSize As Object
-    Public cOpSizeNomSizeOriginal As Object
-    Public cOpSizeNumDiscreteDiamFromCont As Object
-    Public cOpSizeNumDiscreteHeightFromCont As Object
-    Public cOpSizeNumDiscreteWidthFromCont As Object
-    Public cOpSizeSchedule As Object
-    Public cOpSizeScheduleOriginal As Object
-    Public cOpSizeWidth As Object
     Public Function CostReportOutputParams(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -17360,158 +16926,6 @@ End Namespace
     Public NormalAccuracy As Object
     Public NumDatabases As Object
     Public NumJctDeltas As Object
-    Public OpCostRAreaTot As Object
-    Public OpCostRMassPlusFldTot As Object
-    Public OpCostRMassTot As Object
-    Public OpCostRObjectName As Object
-    Public OpCostRObjectType As Object
-    Public OpCostROp As Object
-    Public OpCostRTotDowntime As Object
-    Public OpCostRTotInstall As Object
-    Public OpCostRTotMaint As Object
-    Public OpCostRTotMat As Object
-    Public OpCostRTotNRecur As Object
-    Public OpCostRTotRecur As Object
-    Public OpCostRTotTot As Object
-    Public OpCostRVolTot As Object
-    Public OpHexSumDH As Object
-    Public OpHexSumDPStag As Object
-    Public OpHexSumDTLoss As Object
-    Public OpHexSumHRateIn As Object
-    Public OpHexSumHRateInAcc As Object
-    Public OpHexSumHXLMTD As Object
-    Public OpHexSumHXThermalLink As Object
-    Public OpHexSumIdJunc As Object
-    Public OpHexSumMFrate As Object
-    Public OpHexSumMFrateAcc As Object
-    Public OpHexSumTStagInlet As Object
-    Public OpHexSumTStagInletSecondary As Object
-    Public OpHexSumTStagOutlet As Object
-    Public OpHexSumTStagOutletSecondary As Object
-    Public OpHexSumTypeModel As Object
-    Public OpHexSumVFrate As Object
-    Public OpHexSumVFrateAcc As Object
-    Public OpPumpSumAccelHeadTot As Object
-    Public OpPumpSumBEP As Object
-    Public OpPumpSumCE As Object
-    Public OpPumpSumCH As Object
-    Public OpPumpSumCQ As Object
-    Public OpPumpSumEfficiencyMotor As Object
-    Public OpPumpSumEfficiencyOverall As Object
-    Public OpPumpSumEfficiencyPump As Object
-    Public OpPumpSumEfficiencyVFD As Object
-    Public OpPumpSumEnergyCost As Object
-    Public OpPumpSumHeadRise As Object
-    Public OpPumpSumIdealPowerAcc As Object
-    Public OpPumpSumIdPump As Object
-    Public OpPumpSumImpellerInfo As Object
-    Public OpPumpSumMassFlowRate As Object
-    Public OpPumpSumMassFlowRateAcc As Object
-    Public OpPumpSumModelType As Object
-    Public OpPumpSumNPSHA As Object
-    Public OpPumpSumNPSHMargin As Object
-    Public OpPumpSumNPSHProportion As Object
-    Public OpPumpSumNPSHR As Object
-    Public OpPumpSumNumPumps As Object
-    Public OpPumpSumOverallPowerAcc As Object
-    Public OpPumpSumPercentBEP As Object
-    Public OpPumpSumPowerIdeal As Object
-    Public OpPumpSumPowerMotor As Object
-    Public OpPumpSumPowerMotorAcc As Object
-    Public OpPumpSumPowerOverall As Object
-    Public OpPumpSumPowerShaft As Object
-    Public OpPumpSumPowerShaftAcc As Object
-    Public OpPumpSumPressureRiseStagnation As Object
-    Public OpPumpSumPStagDischarge As Object
-    Public OpPumpSumPStagSuction As Object
-    Public OpPumpSumPStaticDischarge As Object
-    Public OpPumpSumPStaticSuction As Object
-    Public OpPumpSumRFBEP As Object
-    Public OpPumpSumRFDiameter As Object
-    Public OpPumpSumRFSpeed As Object
-    Public OpPumpSumRFTotal As Object
-    Public OpPumpSumRotSpeedR As Object
-    Public OpPumpSumSpeed As Object
-    Public OpPumpSumVolumetricFlowRate As Object
-    Public OpPumpSumVolumetricFlowRateAcc As Object
-    Public OpSlurryChw As Object
-    Public OpSlurryConcentrationMass As Object
-    Public OpSlurryConcentrationVolumetric As Object
-    Public OpSlurryd50 As Object
-    Public OpSlurryd85 As Object
-    Public OpSlurryDeliveredSolids As Object
-    Public OpSlurryDensityFluid As Object
-    Public OpSlurryDensitySlurry As Object
-    Public OpSlurryDensitySolid As Object
-    Public OpSlurryDPFluid As Object
-    Public OpSlurryDPSlurry As Object
-    Public OpSlurryDPTot As Object
-    Public OpSlurryFFluid As Object
-    Public OpSlurryFSlurry As Object
-    Public OpSlurryIDPipe As Object
-    Public OpSlurryIm As Object
-    Public OpSlurryIm_MinusIw_ As Object
-    Public OpSlurryIm_MinusIw_Sm_MinusSw As Object
-    Public OpSlurryImMin As Object
-    Public OpSlurryIw As Object
-    Public OpSlurryJm As Object
-    Public OpSlurryJoStd As Object
-    Public OpSlurryM As Object
-    Public OpSlurryMFlowMinIm As Object
-    Public OpSlurryMFlowStd As Object
-    Public OpSlurryMFRate As Object
-    Public OpSlurryMFRateLiquid As Object
-    Public OpSlurryMFRateSolid As Object
-    Public OpSlurryPipeAngle As Object
-    Public OpSlurryRe As Object
-    Public OpSlurrySEC As Object
-    Public OpSlurryV50 As Object
-    Public OpSlurryVelocity As Object
-    Public OpSlurryVFRateLiquid As Object
-    Public OpSlurryVFRateMinIm As Object
-    Public OpSlurryVFRateSlurry As Object
-    Public OpSlurryVFRateSolid As Object
-    Public OpSlurryVFRateStd As Object
-    Public OpSlurryViscosityFluid As Object
-    Public OpSlurryViscositySlurry As Object
-    Public OpSlurryVMinIm As Object
-    Public OpSlurryVmOverVs As Object
-    Public OpSlurryVmOverVsSettling As Object
-    Public OpSlurryVoStd As Object
-    Public OpSlurryVs As Object
-    Public OpSlurryVsSettling As Object
-    Public OpSlurryVt As Object
-    Public OpTankSumIdjunc As Object
-    Public OpTankSumLiqElevation As Object
-    Public OpTankSumLiqHeight As Object
-    Public OpTankSumMassLiq As Object
-    Public OpTankSumMFlowAcc As Object
-    Public OpTankSumMFlowNet As Object
-    Public OpTankSumPresSurface As Object
-    Public OpTankSumType As Object
-    Public OpTankSumVFlowAcc As Object
-    Public OpTankSumVFlowNet As Object
-    Public OpTankSumVolumeGas As Object
-    Public OpTankSumVolumeLiq As Object
-    Public OpValveSumCV As Object
-    Public OpValveSumDH As Object
-    Public OpValveSumDPStag As Object
-    Public OpValveSumEquivOriAreaSI As Object
-    Public OpValveSumEquivOriDiamSI As Object
-    Public OpValveSumFlowArea As Object
-    Public OpValveSumIDValv As Object
-    Public OpValveSumKV As Object
-    Public OpValveSumKVV As Object
-    Public OpValveSumMFrate As Object
-    Public OpValveSumMFrateAcc As Object
-    Public OpValveSumOpenPercentage As Object
-    Public OpValveSumPStaticInlet As Object
-    Public OpValveSumPStaticOutlet As Object
-    Public OpValveSumValveState As Object
-    Public OpValveSumValveType As Object
-    Public OpValveSumVFRate As Object
-    Public OpValveSumVFrateAcc As Object
-    Public OutputGroup As Global.CodeBase.AutoT_Output_Mod_OutputGroup
     Public PipeInternalParams As Object
     Public pipeNewtonian As Object
     Public pipestockbh As Object
@@ -17548,18 +16962,7 @@ End Namespace
     Public VariableFluidProperty As Object
     Public VariableTempFluidProperty As Object
     Public Yieldstress As Object
-    Public Enum OutputGroupEnum
-      FixedCosts
-      UserDefinedPerItemCostPerHour
-    End Enum
   End Module
-  Public Class OutputDisplayStruct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans
   End Enum
@@ -17573,39 +16976,6 @@ End Namespace
     optID
     optLength
   End Enum
-  Public Class OutputParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AppDefault As Object
-    Public ArchiveTransient As Object
-    Public CanBeSorted As Object
-    Public Description As Object
-    Public DescriptionTextENGLISH As Object
-    Public DisplayStatus As Object
-    Public HeaderNoUnits As Object
-    Public Function HeaderText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HeaderText3Lines(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HeaderTextENGLISH As Object
-    Public ID As Object
-    Public InputType As Object
-    Public ObjType As Object
-    Public OutputCtrlName As Object
-    Public OutputCtrlNameENGLISH As Object
-    Public OutputGroup As Object
-    Public Selected As Object
-    Public Function SetHeaderText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TextOnlyOutput As Object
-    Public UnitType As Object
-    Public UsesUnits As Object
-    Public VRText As Object
-    Public VRTextENGLISH As Object
-  End Class
   Public Enum OutputReportForm_TypeEnum
     Dlg
   End Enum
@@ -18615,51 +17985,6 @@ End Namespace
     Public OperatingHeadFeet As Object
     Public OperatingNPSHAFeet As Object
   End Class
-  Public Enum pumpsumOutputEnum
-    pumpsumBEP
-    pumpsumCE
-    pumpsumCH
-    pumpsumCQ
-    pumpsumDH
-    pumpsumDP
-    pumpsumEnergyCost
-    pumpsumIdealPower
-    pumpsumIdealPowerAcc
-    pumpsumImpellerInfo
-    pumpsumMassFlow
-    pumpsumMassFlowAcc
-    pumpsumModel
-    pumpsumMotorEff
-    pumpsumMotorPower
-    pumpsumMotorPowerAcc
-    pumpsumName
-    pumpsumNPSHA
-    pumpsumNPSHMarginAbsolute
-    pumpsumNPSHMarginRatio
-    pumpsumNPSHR
-    pumpsumNumPumps
-    pumpsumOverallEff
-    pumpsumOverallPower
-    pumpsumOverallPowerAcc
-    pumpsumPctBEP
-    pumpsumPDAccHead
-    pumpsumPStagIn
-    pumpsumPStagOut
-    pumpsumPStaticIn
-    pumpsumPStaticOut
-    pumpsumPumpEff
-    pumpsumRFd
-    pumpsumRFq
-    pumpsumRFr
-    pumpsumRFt
-    pumpsumShaftPower
-    pumpsumShaftPowerAcc
-    pumpsumSpeed
-    pumpsumSteadyCurveType
-    pumpsumVFDEff
-    pumpsumVolumeFlow
-    pumpsumVolumeFlowAcc
-  End Enum
   Public Enum PumpTransientAbsoluteTimeEnum
     TimeInitiationAbsoluteTime
     TimeInitiationDualCyclic
@@ -19659,62 +18984,6 @@ End Namespace
   Public Enum slurrymodulesAccessEnum
     slurrymodulesDisable
     slurrymodulesSettling
-  End Enum
-  Public Enum SlurryOutputEnum
-    AccumulatedSolidsMass
-    AzimuthOfPipe_Beta
-    BetaAngle
-    CriticalDepositionVelocity
-    CriticalDepositionVelocityAtImEqualsIw
-    CriticalH_F__LD_at_ImEqualsIw
-    CriticalH_L__D
-    CriticalMassFlowRate_at_ImEqualsIw
-    CriticalQ_ft3Sec_at_ImEqualsIw
-    DensityOfSlurryMixture
-    DynamicViscosity_Poise
-    EquivSettlingVelDiamSphere
-    EquivSettlingVelDiamSpheremm
-    FractionSolids
-    FractionSolidsMassBased
-    FrictionCoeffiencet_mu
-    FrictionFactorWallliquid_fw
-    HeadGradientDifference_im_if
-    HeadGradientLiquid_if
-    HeadGradientMixture_im
-    HeadGradientMixture_jm
-    HeadLoss_if_Length
-    HeadLoss_jm_Length
-    HydraulicGradeLine_p2ft
-    LiquidFrictionFactor_fm
-    MassFlowRate_Q
-    MassFlowRateLiquid_Q
-    MassFlowRateSolids_Q
-    MinimumDepositionMassFlowRate
-    MinimumDepositionVelocity_qcft3sec
-    Model_ID
-    Model_LiquidReynoldsNumber
-    particlediam_d50
-    particlediam_d85
-    PressureDrop_dp
-    ReynoldsNumberHorizontal_Rew
-    SettlingVelocity_V50
-    SettlingVelocity_Vsm50
-    slurryoutMdotSolids
-    slurryoutName
-    slurryoutQSolids
-    slurryoutRe
-    SpecificGravitySlurryFlow
-    SpecificGravitySlurryMixture
-    SSLVel_Vss
-    TerminalSettlingVelocity_Vt50
-    Velocity_V
-    Velocity_V1
-    Velocity_V2
-    VelocityRatio_V_Vss
-    ViscosityCarrierPureFluid_Cp
-    VolumetricFlowRate_Q
-    VolumetricFlowRateLiquid_Q
-    VolumetricFlowRateSolids_Q
   End Enum
   Public Enum SlurryPumpDeRatingOptionEnum
     cUserSelectedHeadFlowEfficiency_ConstantFSU
