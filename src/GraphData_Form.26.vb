@@ -186,7 +186,7 @@ Partial Friend Class GraphData_Form
                     With cmb_TransientJunctionsParameter
                         ' The output control name is used as is in the titles. Only "vs." and
                         ' "Time" go through GetLangString.
-                        s = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameter.AFTListSelectedValue).OutputCtrlName
+                        s = JctTransGraphOutputParams(cmb_TransientJunctionsParameter.AFTListSelectedValue).OutputCtrlName
                     End With
                     TempGraphTitle = s & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")  'Pressure head vs. Time
 
@@ -304,14 +304,14 @@ Partial Friend Class GraphData_Form
                     ' first checked parameter names the title.
                     If cmb_SolutionsComponentsFilter.SelectedIndex = 0 Then 'Pipes
                         With chklst_SolutionsParameters
-                            s = PipeOutputParams.Item(chklst_SolutionsParameters.CheckedItems(0).value).OutputCtrlName
+                            s = PipeOutputParams(chklst_SolutionsParameters.CheckedItems(0).value).OutputCtrlName
                         End With
                         TempGraphTitle = s & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Pipe Number")  'Parameter vs. Pipe Number
                         TempBottomTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Pipe Number")
                     Else   'Junctions
 
                         With chklst_SolutionsParameters
-                            s = JctOutputParams.Item(chklst_SolutionsParameters.CheckedItems(0).Value).OutputCtrlName
+                            s = JctOutputParams(chklst_SolutionsParameters.CheckedItems(0).Value).OutputCtrlName
                         End With
                         TempGraphTitle = s & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Junction Number")  'Parameter vs. Junction Number
                         TempBottomTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Junction Number")
@@ -334,17 +334,17 @@ Partial Friend Class GraphData_Form
                         ' different tables.
                         Select Case CType(CInt(cmb_XTSTypes.Items(cmb_XTSTypes.SelectedIndex).Value), ComponentData.objtypesEnum)
                             Case ComponentData.objtypesEnum.objtypePipeTransient
-                                s = PipeTransOutputParams.Item(handle).OutputCtrlName
+                                s = PipeTransOutputParams(handle).OutputCtrlName
                             Case ComponentData.objtypesEnum.objtypeJctTransient
-                                s = JctTransOutputParams.Item(handle).OutputCtrlName
+                                s = JctTransOutputParams(handle).OutputCtrlName
                             Case ComponentData.objtypesEnum.objtypePumpTransient
-                                s = PumpTransSumOutputParams.Item(handle).OutputCtrlName
+                                s = PumpTransSumOutputParams(handle).OutputCtrlName
                             Case ComponentData.objtypesEnum.objtypeValveTransient
-                                s = ValveTransSumOutputParams.Item(handle).OutputCtrlName
+                                s = ValveTransSumOutputParams(handle).OutputCtrlName
                             Case ComponentData.objtypesEnum.objtypeHexTransient
-                                s = HexTransSumOutputParams.Item(handle).OutputCtrlName
+                                s = HexTransSumOutputParams(handle).OutputCtrlName
                             Case ComponentData.objtypesEnum.objtypeTankTransient
-                                s = TankTransSumOutputParams.Item(handle).OutputCtrlName
+                                s = TankTransSumOutputParams(handle).OutputCtrlName
                         End Select
                     End With
 
@@ -374,17 +374,17 @@ Partial Friend Class GraphData_Form
                             handle = CInt(cmb_XTSParameterY2.Items(.SelectedIndex).Value)
                             Select Case CType(CInt(cmb_XTSTypes.Items(cmb_XTSTypes.SelectedIndex).Value), ComponentData.objtypesEnum)
                                 Case ComponentData.objtypesEnum.objtypePipeTransient
-                                    s = PipeTransOutputParams.Item(handle).OutputCtrlName
+                                    s = PipeTransOutputParams(handle).OutputCtrlName
                                 Case ComponentData.objtypesEnum.objtypeJctTransient
-                                    s = JctTransOutputParams.Item(handle).OutputCtrlName
+                                    s = JctTransOutputParams(handle).OutputCtrlName
                                 Case ComponentData.objtypesEnum.objtypePumpTransient
-                                    s = PumpTransSumOutputParams.Item(handle).OutputCtrlName
+                                    s = PumpTransSumOutputParams(handle).OutputCtrlName
                                 Case ComponentData.objtypesEnum.objtypeValveTransient
-                                    s = ValveTransSumOutputParams.Item(handle).OutputCtrlName
+                                    s = ValveTransSumOutputParams(handle).OutputCtrlName
                                 Case ComponentData.objtypesEnum.objtypeHexTransient
-                                    s = HexTransSumOutputParams.Item(handle).OutputCtrlName
+                                    s = HexTransSumOutputParams(handle).OutputCtrlName
                                 Case ComponentData.objtypesEnum.objtypeTankTransient
-                                    s = TankTransSumOutputParams.Item(handle).OutputCtrlName
+                                    s = TankTransSumOutputParams(handle).OutputCtrlName
                             End Select
                         End With
                         Y2Title = s

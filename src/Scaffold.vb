@@ -1180,8 +1180,6 @@ End Namespace
     Public GSCEnabled As Object
     Public Height As Object
     Public HERSCHEL_BULKLEY As Object
-    Public HexSumOutputParams() As Global.CodeBase.OutputParameter
-    Public HexTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1196,9 +1194,7 @@ End Namespace
     End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
     Public JctDeltas() As Global.CodeBase.AutoT_JctDeltas
-    Public JctOutputParams As Global.CodeBase.AutoTC_JctOutputParams
     Public JctTagRegister As Global.CodeBase.AutoT_JctTagRegister
-    Public JctTransOutputParams() As Global.CodeBase.OutputParameter
     Public Function JunctionTypeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1227,11 +1223,7 @@ End Namespace
     Public ParameterData As Object
     Public PickableBackground As Object
     Public PictureAlignmentSettings As Global.CodeBase.AutoT_PictureAlignmentSettings
-    Public PipeHTOutputParams() As Global.CodeBase.OutputParameter
-    Public PipeOptOutputParams() As Global.CodeBase.OutputParameter
-    Public PipeOutputParams As Global.CodeBase.AutoTC_PipeOutputParams
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public PipeTransOutputParams() As Global.CodeBase.OutputParameter
     Public PrevAppVersion As Object
     Public Function PrintReport(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1240,8 +1232,6 @@ End Namespace
     Public ProjectPathName As Object
     Public PulsePakMode As Object
     Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
-    Public PumpSumOutputParams() As Global.CodeBase.OutputParameter
-    Public PumpTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public RawDataManager As Global.CodeBase.AutoTC_RawDataManager
     Public Function RemoveNotesCRLF(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1259,8 +1249,6 @@ End Namespace
       Return Nothing
     End Function
     Public SizingPrefs As Global.CodeBase.AutoT_SizingPrefs
-    Public SlurryOutputParams() As Global.CodeBase.OutputParameter
-    Public SlurryTransOutputParams() As Global.CodeBase.OutputParameter
     Public SolutionData As Global.CodeBase.AutoT_SolutionData
     Public Solver3 As Global.CodeBase.AutoT_Solver3
     Public Function StripAvg(ParamArray autoArgs() As Object) As Object
@@ -1273,8 +1261,6 @@ End Namespace
       Return Nothing
     End Function
     Public SystemData As Global.CodeBase.AutoT_SystemData
-    Public TankSumOutputParams() As Global.CodeBase.OutputParameter
-    Public TankTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public Top As Object
     Public TransientControl As Global.CodeBase.AutoT_TransientControl
@@ -1293,8 +1279,6 @@ End Namespace
     Public Function UpdateTimeLabelTooltip(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ValveSumOutputParams() As Global.CodeBase.OutputParameter
-    Public ValveTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ViewerVersion As Object
     Public Width As Object
     Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
@@ -13150,7 +13134,7 @@ End Namespace
       Return Nothing
     End Function
     Public Shared cLossType As Global.CodeBase.AutoT_ComponentData_cLossType
-    Public Shared CostReportOutputParams As Object
+    Public Shared CostReportOutputParams() As Global.CodeBase.OutputParameter
     Public Shared cRVType As Global.CodeBase.AutoT_ComponentData_cRVType
     Public Shared cValueSource As Global.CodeBase.AutoT_ComponentData_cValueSource
     Public Shared DatabaseObj() As Global.CodeBase.AutoT_ComponentData_DatabaseObj
@@ -13198,7 +13182,7 @@ End Namespace
     End Function
     Public Shared ParameterData As Object
     Public Shared PipeCostDatabase As Global.CodeBase.AutoT_ComponentData_PipeCostDatabase
-    Public Shared PipeHTOutputParams As Object
+    Public Shared PipeHTOutputParams() As Global.CodeBase.OutputParameter
     Public Shared PipeMaterialList() As Global.CodeBase.AutoT_ComponentData_PipeMaterialList
     Public Shared PipeOptOutputParams() As Global.CodeBase.OutputParameter
     Public Shared PipeOutputParams() As Global.CodeBase.OutputParameter
@@ -15751,76 +15735,6 @@ End Namespace
     JctFlowOut
     JctMassFlowOut
   End Enum
-  Public Class JctOutputParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OUT_JCT_CONC_MASS As Object
-    Public Shared OUT_JCT_CONC_MOLE As Object
-    Public Shared OUT_JCT_CONC_VOL As Object
-    Public Shared OUT_JCT_DH As Object
-    Public Shared OUT_JCT_DHO As Object
-    Public Shared OUT_JCT_DP As Object
-    Public Shared OUT_JCT_DPF As Object
-    Public Shared OUT_JCT_DPG As Object
-    Public Shared OUT_JCT_DPO As Object
-    Public Shared OUT_JCT_DSGNFCT As Object
-    Public Shared OUT_JCT_DTO As Object
-    Public Shared OUT_JCT_EGL_IN As Object
-    Public Shared OUT_JCT_EGL_OUT As Object
-    Public Shared OUT_JCT_ELEV_IN As Object
-    Public Shared OUT_JCT_ELEV_OUT As Object
-    Public Shared OUT_JCT_EQIV_LEN As Object
-    Public Shared OUT_JCT_H_IN As Object
-    Public Shared OUT_JCT_H_OUT As Object
-    Public Shared OUT_JCT_H_REST As Object
-    Public Shared OUT_JCT_HEAT_RATE As Object
-    Public Shared OUT_JCT_HGL_IN As Object
-    Public Shared OUT_JCT_HGL_OUT As Object
-    Public Shared OUT_JCT_HO_IN As Object
-    Public Shared OUT_JCT_HO_OUT As Object
-    Public Shared OUT_JCT_K As Object
-    Public Shared OUT_JCT_M_THRU As Object
-    Public Shared OUT_JCT_M_THRU_ACC As Object
-    Public Shared OUT_JCT_MACH_REST As Object
-    Public Shared OUT_JCT_MASS_FLOW As Object
-    Public Shared OUT_JCT_MASS_FLOW_ACC As Object
-    Public Shared OUT_JCT_MODEL_STATUS As Object
-    Public Shared OUT_JCT_NAME As Object
-    Public Shared OUT_JCT_OPT_COST As Object
-    Public Shared OUT_JCT_OPT_CUSTNAME As Object
-    Public Shared OUT_JCT_OPT_LINK As Object
-    Public Shared OUT_JCT_P_IN As Object
-    Public Shared OUT_JCT_P_OUT As Object
-    Public Shared OUT_JCT_P_REST As Object
-    Public Shared OUT_JCT_PAMBIENT_IN As Object
-    Public Shared OUT_JCT_PAMBIENT_OUT As Object
-    Public Shared OUT_JCT_PIPE As Object
-    Public Shared OUT_JCT_PO_IN As Object
-    Public Shared OUT_JCT_PO_OUT As Object
-    Public Shared OUT_JCT_Q_THRU As Object
-    Public Shared OUT_JCT_Q_THRU_ACC As Object
-    Public Shared OUT_JCT_RHO_REST As Object
-    Public Shared OUT_JCT_S_IN As Object
-    Public Shared OUT_JCT_S_OUT As Object
-    Public Shared OUT_JCT_SHO As Object
-    Public Shared OUT_JCT_SO_IN As Object
-    Public Shared OUT_JCT_SO_OUT As Object
-    Public Shared OUT_JCT_SOLUTION_STATUS As Object
-    Public Shared OUT_JCT_SONIC As Object
-    Public Shared OUT_JCT_SPECIAL_COND As Object
-    Public Shared OUT_JCT_STATE As Object
-    Public Shared OUT_JCT_STATUS As Object
-    Public Shared OUT_JCT_SUB_TYPE As Object
-    Public Shared OUT_JCT_T_IN As Object
-    Public Shared OUT_JCT_T_OUT As Object
-    Public Shared OUT_JCT_T_REST As Object
-    Public Shared OUT_JCT_TO_IN As Object
-    Public Shared OUT_JCT_TO_OUT As Object
-    Public Shared OUT_JCT_TYPE As Object
-    Public Shared OUT_JCT_V_REST As Object
-    Public Shared OUT_JCT_VOL_FLOW As Object
-    Public Shared OUT_JCT_VOL_FLOW_ACC As Object
-  End Class
   Public Enum JctOutputTypeEnum
     jtypeJSpecCondStatus
   End Enum
@@ -17392,177 +17306,6 @@ End Namespace
   Public Enum PipeGeometriesEnum
     geomRectangNonCylinder
   End Enum
-  Public Class PipeOutputParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OUT_PIPE_A_AVG As Object
-    Public Shared OUT_PIPE_A_IN As Object
-    Public Shared OUT_PIPE_A_OUT As Object
-    Public Shared OUT_PIPE_ADJ_RESISTANCE As Object
-    Public Shared OUT_PIPE_AREA As Object
-    Public Shared OUT_PIPE_COMMUNICATION_TIME As Object
-    Public Shared OUT_PIPE_CONC_MASS As Object
-    Public Shared OUT_PIPE_CONC_MOLE As Object
-    Public Shared OUT_PIPE_CONC_VOL As Object
-    Public Shared OUT_PIPE_CP_AVG As Object
-    Public Shared OUT_PIPE_CP_IN As Object
-    Public Shared OUT_PIPE_CP_OUT As Object
-    Public Shared OUT_PIPE_D As Object
-    Public Shared OUT_PIPE_DENTHO As Object
-    Public Shared OUT_PIPE_DEPTH_IN As Object
-    Public Shared OUT_PIPE_DEPTH_OUT As Object
-    Public Shared OUT_PIPE_DH As Object
-    Public Shared OUT_PIPE_DHFDX As Object
-    Public Shared OUT_PIPE_DP As Object
-    Public Shared OUT_PIPE_DPA As Object
-    Public Shared OUT_PIPE_DPC As Object
-    Public Shared OUT_PIPE_DPF As Object
-    Public Shared OUT_PIPE_DPFC As Object
-    Public Shared OUT_PIPE_DPFDX As Object
-    Public Shared OUT_PIPE_DPG As Object
-    Public Shared OUT_PIPE_DPGDX As Object
-    Public Shared OUT_PIPE_DPO As Object
-    Public Shared OUT_PIPE_DPODX As Object
-    Public Shared OUT_PIPE_DSGNFCT As Object
-    Public Shared OUT_PIPE_DSGNFCT_HT As Object
-    Public Shared OUT_PIPE_DSGNFCT_LOSS As Object
-    Public Shared OUT_PIPE_DSO As Object
-    Public Shared OUT_PIPE_DT As Object
-    Public Shared OUT_PIPE_DTO As Object
-    Public Shared OUT_PIPE_E_IN As Object
-    Public Shared OUT_PIPE_E_OUT As Object
-    Public Shared OUT_PIPE_EFF_HAZEN_WILLIAMS As Object
-    Public Shared OUT_PIPE_EGL_AVG As Object
-    Public Shared OUT_PIPE_EGL_IN As Object
-    Public Shared OUT_PIPE_EGL_OUT As Object
-    Public Shared OUT_PIPE_ELEV_IN As Object
-    Public Shared OUT_PIPE_ELEV_OUT As Object
-    Public Shared OUT_PIPE_ENTH_AVG As Object
-    Public Shared OUT_PIPE_ENTH_IN As Object
-    Public Shared OUT_PIPE_ENTH_OUT As Object
-    Public Shared OUT_PIPE_ENTHO_AVG As Object
-    Public Shared OUT_PIPE_ENTHO_IN As Object
-    Public Shared OUT_PIPE_ENTHO_OUT As Object
-    Public Shared OUT_PIPE_EPS As Object
-    Public Shared OUT_PIPE_EQIV_LEN As Object
-    Public Shared OUT_PIPE_FF As Object
-    Public Shared OUT_PIPE_FLUID As Object
-    Public Shared OUT_PIPE_FLUID_VOL As Object
-    Public Shared OUT_PIPE_GAMMA_AVG As Object
-    Public Shared OUT_PIPE_GAMMA_IN As Object
-    Public Shared OUT_PIPE_GAMMA_OUT As Object
-    Public Shared OUT_PIPE_HCONV_INT As Object
-    Public Shared OUT_PIPE_HDYN As Object
-    Public Shared OUT_PIPE_HEDSTROM_NUMBER As Object
-    Public Shared OUT_PIPE_HGL_AVG As Object
-    Public Shared OUT_PIPE_HGL_IN As Object
-    Public Shared OUT_PIPE_HGL_OUT As Object
-    Public Shared OUT_PIPE_HTAREA As Object
-    Public Shared OUT_PIPE_HTMODEL As Object
-    Public Shared OUT_PIPE_JCT As Object
-    Public Shared OUT_PIPE_KC As Object
-    Public Shared OUT_PIPE_KF As Object
-    Public Shared OUT_PIPE_KT_AVG As Object
-    Public Shared OUT_PIPE_KT_IN As Object
-    Public Shared OUT_PIPE_KT_OUT As Object
-    Public Shared OUT_PIPE_KTOTAL As Object
-    Public Shared OUT_PIPE_L As Object
-    Public Shared OUT_PIPE_MACH_AVG As Object
-    Public Shared OUT_PIPE_MACH_IN As Object
-    Public Shared OUT_PIPE_MACH_OUT As Object
-    Public Shared OUT_PIPE_MAT As Object
-    Public Shared OUT_PIPE_MDOT As Object
-    Public Shared OUT_PIPE_MDOT_ACC As Object
-    Public Shared OUT_PIPE_MODEL_STATUS As Object
-    Public Shared OUT_PIPE_MU_AVG As Object
-    Public Shared OUT_PIPE_MU_IN As Object
-    Public Shared OUT_PIPE_MU_OUT As Object
-    Public Shared OUT_PIPE_NAME As Object
-    Public Shared OUT_PIPE_OPT_AREA_DEAD As Object
-    Public Shared OUT_PIPE_OPT_COST As Object
-    Public Shared OUT_PIPE_OPT_D_DEAD As Object
-    Public Shared OUT_PIPE_OPT_LINK_DEAD As Object
-    Public Shared OUT_PIPE_OPT_MAT_DEAD As Object
-    Public Shared OUT_PIPE_OPT_SCH_DEAD As Object
-    Public Shared OUT_PIPE_OPT_SIZE_DEAD As Object
-    Public Shared OUT_PIPE_P_AVG As Object
-    Public Shared OUT_PIPE_P_IN As Object
-    Public Shared OUT_PIPE_P_OUT As Object
-    Public Shared OUT_PIPE_PAMBIENT_IN As Object
-    Public Shared OUT_PIPE_PAMBIENT_OUT As Object
-    Public Shared OUT_PIPE_PDYN As Object
-    Public Shared OUT_PIPE_PMAX As Object
-    Public Shared OUT_PIPE_PMAX_GAGE As Object
-    Public Shared OUT_PIPE_PMIN As Object
-    Public Shared OUT_PIPE_PMIN_GAGE As Object
-    Public Shared OUT_PIPE_PO_AVG As Object
-    Public Shared OUT_PIPE_PO_IN As Object
-    Public Shared OUT_PIPE_PO_OUT As Object
-    Public Shared OUT_PIPE_PR_AVG As Object
-    Public Shared OUT_PIPE_PR_IN As Object
-    Public Shared OUT_PIPE_PR_OUT As Object
-    Public Shared OUT_PIPE_Q_ACC As Object
-    Public Shared OUT_PIPE_Q_AVG As Object
-    Public Shared OUT_PIPE_Q_IN As Object
-    Public Shared OUT_PIPE_Q_OUT As Object
-    Public Shared OUT_PIPE_QFLUX As Object
-    Public Shared OUT_PIPE_QRATE As Object
-    Public Shared OUT_PIPE_R_WALL As Object
-    Public Shared OUT_PIPE_RESIDENCE As Object
-    Public Shared OUT_PIPE_RHO_AVG As Object
-    Public Shared OUT_PIPE_RHO_IN As Object
-    Public Shared OUT_PIPE_RHO_O_AVG As Object
-    Public Shared OUT_PIPE_RHO_O_IN As Object
-    Public Shared OUT_PIPE_RHO_O_OUT As Object
-    Public Shared OUT_PIPE_RHO_OUT As Object
-    Public Shared OUT_PIPE_RN_AVG As Object
-    Public Shared OUT_PIPE_RN_IN As Object
-    Public Shared OUT_PIPE_RN_OUT As Object
-    Public Shared OUT_PIPE_S_AVG As Object
-    Public Shared OUT_PIPE_S_IN As Object
-    Public Shared OUT_PIPE_S_OUT As Object
-    Public Shared OUT_PIPE_SCALE_FACTOR As Object
-    Public Shared OUT_PIPE_SCH As Object
-    Public Shared OUT_PIPE_SIZE As Object
-    Public Shared OUT_PIPE_SOLUTION_STATUS As Object
-    Public Shared OUT_PIPE_SPECIAL_COND As Object
-    Public Shared OUT_PIPE_STATUS As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_IN As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_IN_MARGIN As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_OUT As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_OUT_MARGIN As Object
-    Public Shared OUT_PIPE_SV_AVG As Object
-    Public Shared OUT_PIPE_SV_IN As Object
-    Public Shared OUT_PIPE_SV_OUT As Object
-    Public Shared OUT_PIPE_T_AVG As Object
-    Public Shared OUT_PIPE_T_IN As Object
-    Public Shared OUT_PIPE_T_OUT As Object
-    Public Shared OUT_PIPE_TAMB As Object
-    Public Shared OUT_PIPE_TO_AVG As Object
-    Public Shared OUT_PIPE_TO_IN As Object
-    Public Shared OUT_PIPE_TO_OUT As Object
-    Public Shared OUT_PIPE_TOUTERSURF_AVG As Object
-    Public Shared OUT_PIPE_TOUTERSURF_IN As Object
-    Public Shared OUT_PIPE_TOUTERSURF_OUT As Object
-    Public Shared OUT_PIPE_TSAT_IN As Object
-    Public Shared OUT_PIPE_TSAT_OUT As Object
-    Public Shared OUT_PIPE_TSUPHEAT_IN As Object
-    Public Shared OUT_PIPE_TSUPHEAT_OUT As Object
-    Public Shared OUT_PIPE_TWALL_AVG As Object
-    Public Shared OUT_PIPE_TWALL_IN As Object
-    Public Shared OUT_PIPE_TWALL_OUT As Object
-    Public Shared OUT_PIPE_U_TOT As Object
-    Public Shared OUT_PIPE_V_AVG As Object
-    Public Shared OUT_PIPE_V_IN As Object
-    Public Shared OUT_PIPE_V_OUT As Object
-    Public Shared OUT_PIPE_VISC_MODEL As Object
-    Public Shared OUT_PIPE_VP As Object
-    Public Shared OUT_PIPE_VP_MARGIN_MIN As Object
-    Public Shared OUT_PIPE_WAVESPEED As Object
-    Public Shared OUT_PIPE_Z_AVG As Object
-    Public Shared OUT_PIPE_Z_IN As Object
-    Public Shared OUT_PIPE_Z_OUT As Object
-  End Class
   Public Enum PipeOutputTypeEnum
     ptypePSpecCondStatus
   End Enum
