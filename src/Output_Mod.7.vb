@@ -21,10 +21,10 @@ Partial Module Output_Mod
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Pressure/Head Tolerance") & "= " & ToSTR(SolutionData.RelPressure) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
                 Case FathomEnums.Solution_Convergence_Tolerance_Type.AbsoluteAndRelative
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Pressure/Head Tolerance") & "= " & ToSTR(SolutionData.AbsPressure) & " " & GetCustomDisplayUnit(SolutionData.PressureUnits.Trim()))
-                    .Items.Add(ToUpperRENVEVIA(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Or")) & " = " & ToSTR(SolutionData.RelPressure) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
+                    .Items.Add(ToUpperAFT(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Or")) & " = " & ToSTR(SolutionData.RelPressure) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
                 Case FathomEnums.Solution_Convergence_Tolerance_Type.AbsoluteOrRelative
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Pressure/Head Tolerance") & "= " & ToSTR(SolutionData.AbsPressure) & " " & GetCustomDisplayUnit(SolutionData.PressureUnits.Trim()))
-                    .Items.Add(ToUpperRENVEVIA(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "And")) & " = " & ToSTR(SolutionData.RelPressure) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
+                    .Items.Add(ToUpperAFT(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "And")) & " = " & ToSTR(SolutionData.RelPressure) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
             End Select
 
             Select Case SolutionData.FlowType
@@ -34,10 +34,10 @@ Partial Module Output_Mod
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Flow Rate Tolerance") & "= " & ToSTR(SolutionData.RelFlow) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
                 Case FathomEnums.Solution_Convergence_Tolerance_Type.AbsoluteAndRelative
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Flow Rate Tolerance") & "= " & ToSTR(SolutionData.AbsFlow) & " " & GetCustomDisplayUnit(SolutionData.FlowUnits.Trim()))
-                    .Items.Add(ToUpperRENVEVIA(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Or")) & " = " & ToSTR(SolutionData.RelFlow) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
+                    .Items.Add(ToUpperAFT(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Or")) & " = " & ToSTR(SolutionData.RelFlow) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
                 Case FathomEnums.Solution_Convergence_Tolerance_Type.AbsoluteOrRelative
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Flow Rate Tolerance") & "= " & ToSTR(SolutionData.AbsFlow) & " " & GetCustomDisplayUnit(SolutionData.FlowUnits.Trim()))
-                    .Items.Add(ToUpperRENVEVIA(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "And")) & " = " & ToSTR(SolutionData.RelFlow) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
+                    .Items.Add(ToUpperAFT(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "And")) & " = " & ToSTR(SolutionData.RelFlow) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
             End Select
             ' The default of -1 suppresses this line. Only a positive value, passed when
             ' relaxation was reduced, is reported, and it is formatted in scientific notation.
@@ -50,10 +50,10 @@ Partial Module Output_Mod
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Temperature Tolerance") & "= " & ToSTR(SolutionData.RelTemperatureEnthalpy) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
                 Case FathomEnums.Solution_Convergence_Tolerance_Type.AbsoluteAndRelative
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Temperature Tolerance") & "= " & ToSTR(SolutionData.AbsTemperatureEnthalpy) & " " & GetCustomDisplayUnit(SolutionData.TemperatureEnthalpyUnits.Trim()))
-                    .Items.Add(ToUpperRENVEVIA(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Or")) & " = " & ToSTR(SolutionData.RelTemperatureEnthalpy) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
+                    .Items.Add(ToUpperAFT(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Or")) & " = " & ToSTR(SolutionData.RelTemperatureEnthalpy) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
                 Case FathomEnums.Solution_Convergence_Tolerance_Type.AbsoluteOrRelative
                     .Items.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "Temperature Tolerance") & "= " & ToSTR(SolutionData.AbsTemperatureEnthalpy) & " " & GetCustomDisplayUnit(SolutionData.TemperatureEnthalpyUnits.Trim()))
-                    .Items.Add(ToUpperRENVEVIA(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "And")) & " = " & ToSTR(SolutionData.RelTemperatureEnthalpy) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
+                    .Items.Add(ToUpperAFT(LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "And")) & " = " & ToSTR(SolutionData.RelTemperatureEnthalpy) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupSOLUTION_INFO, "relative change"))
             End Select
 
             ' One RelaxationType governs both the flow and the pressure relaxation lines. When it

@@ -359,4 +359,8 @@ Partial Module Output_Mod
     Friend Const OpSlurryVsSettling As Integer = SlurryOutputEnum.SSLVel_Vss
     Friend Const OpSlurryVmOverVsSettling As Integer = SlurryOutputEnum.VelocityRatio_V_Vss
 
+    ''' <summary>Force set and pipe internal parameters: declared for the parameter listings; no table fills them.</summary>
+    Friend ForceSumOutputParams() As OutputParameter
+    Friend PipeInternalParams() As OutputParameter
+
 End Module

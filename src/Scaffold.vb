@@ -3112,27 +3112,6 @@ End Namespace
     End Function
     Public Count As Object
   End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsoluteAndRelative As Object
-    Public AbsoluteOrRelative As Object
-    Public Pressure As Object
-    Public Relative As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_TriState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Automatic As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_VariableProperties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AsLoaded As Object
-    Public FluidCallBackfromRENVEVIAMethods As Object
-    Public FluidCallbackFromRENVEVIAModule As Object
-    Public PowerCallbackFromRENVEVIAPowerLibrary As Object
-  End Class
   Public Class AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6190,19 +6169,6 @@ End Namespace
     Public OptimizeLevel As Object
     Public OptIterIsFunctionCall As Object
     Public PanelLockStatus As Object
-  End Class
-  Public Class AutoT_Output_Mod_FathomEnums
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Solution_Convergence_Tolerance_Type As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
-    Public TriState As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_TriState
-    Public VariableProperties As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_VariableProperties
-  End Class
-  Public Class AutoT_Output_Mod_FormWindow
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ModelData As Object
-    Public Output As Object
   End Class
   Public Class AutoT_Output_Mod_Language
     Public Sub New(ParamArray autoArgs() As Object)
@@ -16789,93 +16755,11 @@ End Namespace
     End Enum
   End Class
   Partial Module Output_Mod
-    Public AFTStandardFluid As Object
-    Public atkfOriginal As Object
-    Public BayerLiquor As Object
-    Public BPm As Object
-    Public BPT0 As Object
-    Public Function CalcSteamCalcTempLimits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Carreau_Yassuda As Object
-    Public ccfittingsCOMPONENT As Object
-    Public ccjunctionkfactor As Object
-    Public ccjunctionpolynomialCOMPONENT As Object
-    Public ccjunctionspecialCOMPONENT As Object
-    Public ChempakFluids As Object
-    Public ChempakMixtureFluid As Object
-    Public ConstantFluidProperty As Object
-    Public Function CostReportOutputParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DEMO_2 As Object
-    Public FathomEnums As Global.CodeBase.AutoT_Output_Mod_FathomEnums
-    Public FluidLibrary As Object
-    Public ForceSumOutputParams() As Global.CodeBase.OutputParameter
-    Public FormWindow As Global.CodeBase.AutoT_Output_Mod_FormWindow
-    Public FractionBasedOnMass As Object
-    Public FractionBasedOnMole As Object
-    Public Function GetDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HBK As Object
-    Public HBn As Object
-    Public HighAccuracy As Object
-    Public Function IsUnitsCurrentlyAvaiable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public kcorrectATKF As Object
-    Public kcorrectNone As Object
-    Public kcorrectPipeFriction As Object
-    Public langgroupGENERAL As Object
-    Public langgroupSYSTEM_PROPERTIES As Object
-    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MultiFluidHeatTransfer As Object
-    Public Function Non_vbCrLf_String(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NormalAccuracy As Object
+    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public NumDatabases As Object
-    Public NumJctDeltas As Object
-    Public PipeInternalParams As Object
-    Public pipeNewtonian As Object
-    Public pipestockbh As Object
-    Public pipestocksmall As Object
-    Public pressuretemp As Object
-    Public Refprop7Mix As Object
-    Public Refprop7NoMix As Object
-    Public Function SetControlBorders(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGeneralToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetJctGridToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPipeGridToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public slurrymodeSettling As Object
-    Public SSCorrSafetyFactor As Object
-    Public SSPulpConsistency As Object
-    Public steam97 As Object
-    Public Substance_1 As Object
-    Public substancial As Object
-    Public temppressure As Object
-    Public temppressurevapor As Object
-    Public Function ToUpperRENVEVIA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public VariableFluidProperty As Object
-    Public VariableTempFluidProperty As Object
-    Public Yieldstress As Object
   End Module
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans

@@ -1,0 +1,27 @@
+''' <summary>The codes of the solution control settings that the solution report names.</summary>
+Partial Module Output_Mod
+
+    Friend Class FathomEnums
+        ''' <summary>SolutionData.PressureType and FlowType: how convergence is judged.</summary>
+        Friend Enum Solution_Convergence_Tolerance_Type As Integer
+            Relative = 0
+            Pressure = 1
+            AbsoluteAndRelative = 2
+            AbsoluteOrRelative = 3
+        End Enum
+
+        ''' <summary>SolutionData.RelaxationType.</summary>
+        Friend Enum TriState As Integer
+            Automatic = 1
+        End Enum
+
+        ''' <summary>Where the fluid properties come from while solving.</summary>
+        Friend Enum VariableProperties As Integer
+            AsLoaded = 0
+            FluidCallBackfromRENVEVIAMethods = 1
+            FluidCallbackFromRENVEVIAModule = 2
+            PowerCallbackFromRENVEVIAPowerLibrary = 3
+        End Enum
+    End Class
+
+End Module
