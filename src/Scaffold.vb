@@ -1141,7 +1141,7 @@ End Namespace
     Public Function DisplaySaveFileDialog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ExcelExportMgr As Global.CodeBase.AutoT_ExcelExportMgr
+    Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
     Public Function FileExists(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1219,7 +1219,7 @@ End Namespace
     End Function
     Public OutputData As Global.CodeBase.AutoT_OutputData
     Public OutputFilePathName As Object
-    Public OutputNotesMgr As Global.CodeBase.AutoT_OutputNotesMgr
+    Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
     Public ParameterData As Object
     Public PickableBackground As Object
     Public PictureAlignmentSettings As Global.CodeBase.AutoT_PictureAlignmentSettings
@@ -4734,22 +4734,6 @@ End Namespace
     End Sub
     Public Control As Global.CodeBase.AutoT_AutoT_DocumentGroup_SelectedDocument_Control
   End Class
-  Public Class AutoT_ExcelExportMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ExecuteExcelExport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExportBatchRun(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllExcelExportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllExcelExportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Fluid_CPMixture
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6241,19 +6225,6 @@ End Namespace
     Public Title As String
     Public UnitStyle As Object
     Public WrapHeaders As Object
-  End Class
-  Public Class AutoT_OutputNotesMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReadAllOutputNoteData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RefreshOutputGridNotes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllOutputNoteData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_ParameterData
     Public Sub New(ParamArray autoArgs() As Object)
@@ -14486,7 +14457,7 @@ End Namespace
     Public SystemCurveValveStateChangesAllowed As Object
     Public TransientDataSpeed As Object
     Public TransientSpecialCondition As Global.CodeBase.AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public TransOutFile As Global.CodeBase.TransientOutputFile
+    Public TransOutFile As New Global.CodeBase.TransientOutputFile
     Public USBNetworkIdleTimeMin As Object
     Public UseNewGraphCopyMethod As Object
     Public wqControlStatus As Global.CodeBase.AutoT_GlobalDeclarations_wqControlStatus
