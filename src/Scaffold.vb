@@ -1804,11 +1804,6 @@ End Namespace
     End Function
     Public CopyArray As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GetProperties As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_Graph_UC_GraphGraphset_Format_FormatChildList
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2920,20 +2915,6 @@ End Namespace
     End Sub
     Public SNPOrientBottom As Object
     Public SNPOrientTop As Object
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_Format_FormatChildList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_List2_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_Parameters_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_Graph_UC_GetGraphs_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5216,128 +5197,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Format
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormatChildList As Global.CodeBase.AutoT_AutoT_Graph_Cls_Format_FormatChildList
-    Public GetProperties As Object
-  End Class
-  Public Class AutoT_Graph_Cls_List1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_Cls_List2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_Cls_List2_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_Cls_List2_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_List3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_Cls_Multiparams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_MultiPumps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Parameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_Cls_Parameters_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_Cls_Parameters_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Scenarios
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_FormGraphCancel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function DisplayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DisplayStatusCancel As Object
-  End Class
-  Public Class AutoT_Graph_GraphIcons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Images(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_Graph_UC_ErrorMessages
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12186,27 +12045,6 @@ End Namespace
     End Property
     Public Length As Object
   End Class
-  Public Class AutoTC_Graph_Cls_List1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Graph_Cls_List1
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Graph_Cls_List1)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_GraphData_Form_JctTransGraphOutputParams
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12642,41 +12480,6 @@ End Namespace
     cccheckUSBKeyChanged
     cccheckWrongVersion
   End Enum
-  Public Class CGraphSetFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ApplyProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoScaleX As Object
-    Public AutoScaleY As Object
-    Public AutoScaleY2 As Object
-    Public FormatChildList As Global.CodeBase.AutoTC_CGraphSetFormat_FormatChildList
-    Public Function GetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphFormatIndex As Object
-    Public KeepHeader As Object
-    Public KeepX As Object
-    Public KeepY As Object
-    Public KeepY2 As Object
-    Public NewXParm As Object
-    Public NewXUnits As Object
-    Public NewY2Parm As Object
-    Public NewY2Units As Object
-    Public NewYParm As Object
-    Public NewYUnits As Object
-    Public PrevGraphType As Object
-    Public PrevXParm As Object
-    Public PrevXUnits As Object
-    Public PrevY2Parm As Object
-    Public PrevY2Units As Object
-    Public PrevYParm As Object
-    Public PrevYUnits As Object
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum ChangeCodeEnum
     chngAddValue
     chngSetEqualTo
@@ -14767,91 +14570,6 @@ End Namespace
     Public Top As Object
     Public Visible As Object
   End Class
-  Public Class Graph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared FormGraphCancel As Global.CodeBase.AutoT_Graph_FormGraphCancel
-    Public Shared GraphIcons As Global.CodeBase.AutoT_Graph_GraphIcons
-    Public Shared GraphIconsloaded As Object
-    Public Shared Function SetGraphForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Class AORPORProcessor
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddPump(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function Clear(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function FinalizePoints(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function FinalizeSeries(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function ProcessPoints(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Enum PumpSpeedEnum
-        FullSpeed
-        MinSpeed
-        None
-      End Enum
-    End Class
-  End Class
-  Public Class Graph_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowValveStateChanges As Object
-    Public AnalysisType As Object
-    Public AutoRun As Object
-    Public ComponentsFilter As Object
-    Public Converted As Object
-    Public CurveType As Object
-    Public DataPointPerCurve As Object
-    Public FlowRateAuto As Object
-    Public FlowRateEnd As Object
-    Public FlowRateStart As Object
-    Public FlowType As Object
-    Public Format As Global.CodeBase.AutoT_Graph_Cls_Format
-    Public GenerationMethod As Object
-    Public Function GetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphType As Object
-    Public List1 As Global.CodeBase.AutoTC_Graph_Cls_List1
-    Public List2 As Global.CodeBase.AutoT_Graph_Cls_List2
-    Public List3 As Global.CodeBase.AutoT_Graph_Cls_List3
-    Public Multiparams As Global.CodeBase.AutoT_Graph_Cls_Multiparams
-    Public MultiPumps As Global.CodeBase.AutoT_Graph_Cls_MultiPumps
-    Public ParameterFilter As Object
-    Public Parameters As Global.CodeBase.AutoT_Graph_Cls_Parameters
-    Public PathType As Object
-    Public PORAOR As Object
-    Public PressureType As Object
-    Public Shared Function ReadAllGraphSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Scenarios As Global.CodeBase.AutoT_Graph_Cls_Scenarios
-    Public SearchMethod As Object
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowAllCompositeCombinations As Object
-    Public ShowAnimationUsing As Object
-    Public ShowDesignAlerts As Object
-    Public ShowEfficiencyCurve As Object
-    Public ShowIndividualPumpCurves As Object
-    Public ShowMaxMin As Object
-    Public ShowSteadyState As Object
-    Public XUnits As Object
-    Public YUnits As Object
-  End Class
   Public Class Graph_UC
     Inherits Global.System.Windows.Forms.UserControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -15210,62 +14928,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class GraphMultiParms
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormatIndex As Object
-    Public Y1 As Object
-    Public Y1DesignAlerts As Object
-    Public Y1Maximum As Object
-    Public Y1Minimum As Object
-    Public Y1Show As Object
-    Public Y1SteadyState As Object
-    Public Y1Units As Object
-    Public Y1UnitsDisplay As Object
-    Public Y2 As Object
-    Public Y2DesignAlerts As Object
-    Public Y2Maximum As Object
-    Public Y2Minimum As Object
-    Public Y2Show As Object
-    Public Y2SteadyState As Object
-    Public Y2Units As Object
-    Public Y2UnitsDisplay As Object
-  End Class
-  Public Class GraphMultiPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public index As Object
-    Public show As Object
-    Public showAOR As Object
-    Public showCatalog As Object
-    Public showCorrected As Object
-    Public showCorrection As Object
-    Public showFull As Object
-    Public ShowMin As Object
-    Public showPOR As Object
-    Public Tag As Object
-  End Class
-  Public Class GraphMultiPumps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.GraphMultiPump
-  End Class
   Public Enum GraphProfileEnum
     GraphProfileEGL
     GraphProfileElevation
