@@ -3117,25 +3117,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_PrintFormatProps_ParentForm_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Substring(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_PrintInfo_TabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AFTListBox
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AFTListBox)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
   Public Class AutoT_AutoT_Pump_clsPump_optControlTypeEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6201,37 +6182,6 @@ End Namespace
     Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_PrintFormatProps_General
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_Junction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_ParentForm
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Global.CodeBase.AutoT_AutoT_PrintFormatProps_ParentForm_Name
-  End Class
-  Public Class AutoT_PrintFormatProps_Pipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_Special
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintInfo_TabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_PrintInfo_TabPage_Controls
-    Public Text As Object
   End Class
   Public Class AutoT_Pump_clsPump
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13812,9 +13762,6 @@ End Namespace
     ExceedAtObj_DS
     ExceedAtObj_US
   End Enum
-  Public Enum ExportEnum
-    pdf
-  End Enum
   Partial Class ExtendedOptions_Form
     Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -16892,31 +16839,6 @@ End Namespace
     Public PrintGrid As Object
     Public PrintHiddenObjects As Object
     Public PrintSelectedObjects As Object
-  End Class
-  Public Module Printer_Mod
-    Public Enum ExportEnum
-      none
-    End Enum
-  End Module
-  Public Class PrintFormatProps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public General As Global.CodeBase.AutoT_PrintFormatProps_General
-    Public Junction As Global.CodeBase.AutoT_PrintFormatProps_Junction
-    Public ParentForm As Global.CodeBase.AutoT_PrintFormatProps_ParentForm
-    Public Pipe As Global.CodeBase.AutoT_PrintFormatProps_Pipe
-    Public PrintModelDataExtra As Object
-    Public PrintSectionNewPage As Object
-    Public Special As Global.CodeBase.AutoT_PrintFormatProps_Special
-  End Class
-  Public Class PrintInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Selected As Object
-    Public Show As Object
-    Public TabPage As Global.CodeBase.AutoT_PrintInfo_TabPage
-    Public Text As Object
   End Class
   Public Enum ProblemTypeFlowEnum
     psigpm
