@@ -142,7 +142,7 @@ Partial Friend Class GraphData_Form
                 If cmb_PvSCurveType.SelectedIndex > 0 And cmb_PvSCurveType.SelectedIndex < 3 Then
                     If (chklst_PvSMultiplePumps.CheckedItems.Count = 0) Then
                         For Each pump In tvw_PVSMultiPump.GetPumps(GraphDataMultiPump_Form.GetPumpsEnum.Checked, False)
-                            chklst_PvSMultiplePumps.RENVEVIAListSetCheckedItem(pump.Tag)
+                            chklst_PvSMultiplePumps.AFTListSetCheckedItem(pump.Tag)
                         Next
                     End If
                     If chklst_PvSMultiplePumps.CheckedItems.Count = 0 Then

@@ -89,8 +89,8 @@ Partial Friend Class GraphData_Form
 
 
         'get units
-        Xunits = cmb_PvSXUnits.RENVEVIAListSelectedNameText()
-        Yunits = cmb_PvSYUnits.RENVEVIAListSelectedNameText()
+        Xunits = cmb_PvSXUnits.AFTListSelectedNameText()
+        Yunits = cmb_PvSYUnits.AFTListSelectedNameText()
         FlowType = cmb_PVSFlowType.SelectedIndex
         PressureType = cmb_PvSPressureType.SelectedIndex
 
@@ -129,16 +129,16 @@ Partial Friend Class GraphData_Form
                     Case 0
                         Select Case FlowType
                             Case 0
-                                runoutFlow = Convert_From_CFS(.FlowUnits) * Convert_To_CFS(cmb_PvSXUnits.RENVEVIAListSelectedNameText())
+                                runoutFlow = Convert_From_CFS(.FlowUnits) * Convert_To_CFS(cmb_PvSXUnits.AFTListSelectedNameText())
                             Case 1
-                                runoutFlow = Convert_From_CFS(.FlowUnits) * (Convert_To_lbm_s(cmb_PvSXUnits.RENVEVIAListSelectedNameText(), -1) / SystemDensity)
+                                runoutFlow = Convert_From_CFS(.FlowUnits) * (Convert_To_lbm_s(cmb_PvSXUnits.AFTListSelectedNameText(), -1) / SystemDensity)
                         End Select
                     Case 1
                         Select Case FlowType
                             Case 0
-                                runoutFlow = Convert_from_lbm_s(.FlowUnits, -1) * (Convert_To_CFS(cmb_PvSXUnits.RENVEVIAListSelectedNameText()) * SystemDensity)
+                                runoutFlow = Convert_from_lbm_s(.FlowUnits, -1) * (Convert_To_CFS(cmb_PvSXUnits.AFTListSelectedNameText()) * SystemDensity)
                             Case 1
-                                runoutFlow = Convert_from_lbm_s(.FlowUnits, -1) * Convert_To_lbm_s(cmb_PvSXUnits.RENVEVIAListSelectedNameText(), -1)
+                                runoutFlow = Convert_from_lbm_s(.FlowUnits, -1) * Convert_To_lbm_s(cmb_PvSXUnits.AFTListSelectedNameText(), -1)
                         End Select
                 End Select
             End If
@@ -149,17 +149,17 @@ Partial Friend Class GraphData_Form
         ' Volumetric units are multiplied by density.
         Select Case FlowType
             Case 0
-                graphFlowAdjust = Convert_To_CFS(cmb_PvSXUnits.RENVEVIAListSelectedNameText()) * SystemDensity
+                graphFlowAdjust = Convert_To_CFS(cmb_PvSXUnits.AFTListSelectedNameText()) * SystemDensity
             Case 1
-                graphFlowAdjust = Convert_To_lbm_s(cmb_PvSXUnits.RENVEVIAListSelectedNameText(), -1)
+                graphFlowAdjust = Convert_To_lbm_s(cmb_PvSXUnits.AFTListSelectedNameText(), -1)
         End Select
 
         ' Converts PumpDP results into graph Y units. For head, the value is divided by
         ' PsiPerFoot.
         Select Case PressureType
             Case 0
-                graphPressureAdjust = Convert_From_Feet(cmb_PvSYUnits.RENVEVIAListSelectedNameText()) / PsiPerFoot
-                TempHead = Convert_From_Feet(cmb_PvSYUnits.RENVEVIAListSelectedNameText())
+                graphPressureAdjust = Convert_From_Feet(cmb_PvSYUnits.AFTListSelectedNameText()) / PsiPerFoot
+                TempHead = Convert_From_Feet(cmb_PvSYUnits.AFTListSelectedNameText())
 
             Case 1
                 graphPressureAdjust = ConvertPressure(1, "", Yunits, -1)
@@ -227,9 +227,9 @@ Partial Friend Class GraphData_Form
             correctedPumpSeries = FORMGraph.GraphSeriesSwiftNew()
 
             ' The pump must be registered with AORPORProc before ProcessPoints is called for it.
-            AORPORProc.AddPump(JctIndex, PumpSpeed, False, cmb_PvSXUnits.RENVEVIAListSelectedNameText(), FlowType, SpeedFactor)
+            AORPORProc.AddPump(JctIndex, PumpSpeed, False, cmb_PvSXUnits.AFTListSelectedNameText(), FlowType, SpeedFactor)
             If ShowCorrectedCurves Then
-                AORPORProc.AddPump(JctIndex, PumpSpeed, True, cmb_PvSXUnits.RENVEVIAListSelectedNameText(), FlowType, SpeedFactor)
+                AORPORProc.AddPump(JctIndex, PumpSpeed, True, cmb_PvSXUnits.AFTListSelectedNameText(), FlowType, SpeedFactor)
             End If
 
             'Step through input Data Points and calculate Sys Flow

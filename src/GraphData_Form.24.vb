@@ -3,9 +3,9 @@ Partial Friend Class GraphData_Form
 
     Public WithEvents txt_SystemFlowStart As System.Windows.Forms.TextBox
     Public WithEvents txt_SystemFlowEnd As System.Windows.Forms.TextBox
-    Public WithEvents cmb_SystemYUnits As RENVEVIAUnitComboBox
+    Public WithEvents cmb_SystemYUnits As AFTUnitComboBox
     Public WithEvents chk_SystemValveStateChanges As System.Windows.Forms.CheckBox
-    Public WithEvents cmb_SystemDataPoints As RENVEVIAComboBox
+    Public WithEvents cmb_SystemDataPoints As AFTComboBox
 
     ''' <summary>
     ''' Finds the boundary pressures at the start and end flows by bracketing and secant iteration,
@@ -121,7 +121,7 @@ Partial Friend Class GraphData_Form
         TempJctObj.ThisIsATempObj = True
         TempJctObj.CopyMeFrom(GlobalDeclarations.JctObj(JctIndex), JunctionCommon.CopyEnum.CopyBasic_ForGraph) 'keep the rest the same
 
-        XUnits = Me.cmb_SystemXUnits.RENVEVIAListSelectedNameText()
+        XUnits = Me.cmb_SystemXUnits.AFTListSelectedNameText()
         YUnits = Me.cmb_SystemYUnits.Text
         FlowType = cmb_SystemFlowType.SelectedIndex
         PressureType = cmb_SystemPressureType.SelectedIndex
@@ -224,20 +224,20 @@ Partial Friend Class GraphData_Form
                             Select Case FlowType
                                 Case FlowType_Enum.Volumetric
                                     FlowSwitch_LowPressure = (Convert_From_CFS(.FlowUnits) * _
-                                       Convert_To_CFS(cmb_SystemXUnits.RENVEVIAListSelectedNameText()))
+                                       Convert_To_CFS(cmb_SystemXUnits.AFTListSelectedNameText()))
                                 Case FlowType_Enum.Mass
                                     FlowSwitch_LowPressure = (Convert_From_CFS(.FlowUnits) * _
-                                       (Convert_To_lbm_s(cmb_SystemXUnits.RENVEVIAListSelectedNameText(), -1) / PCnvrt))
+                                       (Convert_To_lbm_s(cmb_SystemXUnits.AFTListSelectedNameText(), -1) / PCnvrt))
                             End Select
 
                         Case FlowType_Enum.Mass
                             Select Case FlowType
                                 Case FlowType_Enum.Volumetric
                                     FlowSwitch_LowPressure = (Convert_from_lbm_s(.FlowUnits, -1) * _
-                                       (Convert_To_CFS(cmb_SystemXUnits.RENVEVIAListSelectedNameText()) * PCnvrt))
+                                       (Convert_To_CFS(cmb_SystemXUnits.AFTListSelectedNameText()) * PCnvrt))
                                 Case FlowType_Enum.Mass
                                     FlowSwitch_LowPressure = (Convert_from_lbm_s(.FlowUnits, -1) * _
-                                       (Convert_To_lbm_s(cmb_SystemXUnits.RENVEVIAListSelectedNameText(), -1)))
+                                       (Convert_To_lbm_s(cmb_SystemXUnits.AFTListSelectedNameText(), -1)))
                             End Select
 
                     End Select
@@ -764,7 +764,7 @@ Partial Friend Class GraphData_Form
             FormGraphCancel.DisplayStatus(StatusText & " Point " & ToSTR(CurrentNumJcts) & " of " & _
                       ToSTR(NumPts + 1) & _
                       ", Flow = " & ToSTR(CurrentFlow) & " " & _
-                      Me.cmb_SystemXUnits.RENVEVIAListSelectedNameText() & " .", True)
+                      Me.cmb_SystemXUnits.AFTListSelectedNameText() & " .", True)
             System.Windows.Forms.Application.DoEvents()
             If FormGraphCancel.DisplayStatusCancel Then
                 ErrorFlag = True
@@ -855,7 +855,7 @@ Cleanup_and_Exit:
                 Else
                     StTxt = SystemJctData(JctCount).ListString()
                 End If
-                .RENVEVIAListAdd(StTxt, SystemJctData(JctCount).Number)
+                .AFTListAdd(StTxt, SystemJctData(JctCount).Number)
             Next
             .BindEnd()
         End With
@@ -866,7 +866,7 @@ Cleanup_and_Exit:
     ''' With CheckForPAT and a pump base, a row with a different PumpCategory also returns True.
     ''' Rows whose tag resolves to no index are skipped, and an empty list returns False.
     ''' </summary>
-    Private Function ListHasDifferentJctType(ByRef List1 As RENVEVIAListBox, ByRef JctIndex As Integer, ByRef CheckForPAT As Boolean) As Boolean
+    Private Function ListHasDifferentJctType(ByRef List1 As AFTListBox, ByRef JctIndex As Integer, ByRef CheckForPAT As Boolean) As Boolean
         Dim Current_Row As Integer
         Dim baseJctType As Integer
         Dim Result As Boolean

@@ -13,8 +13,8 @@ Partial Class GraphData_Form
 
 #Region "Controls"
 
-    Public WithEvents cmb_GradelineXUnits As RENVEVIAUnitComboBox
-    Public WithEvents cmb_GradelineYUnits As RENVEVIAUnitComboBox
+    Public WithEvents cmb_GradelineXUnits As AFTUnitComboBox
+    Public WithEvents cmb_GradelineYUnits As AFTUnitComboBox
 #End Region
 
 
@@ -188,7 +188,7 @@ Partial Class GraphData_Form
         End If
 
         ProfileType = CType(EGLParam, GlobalDeclarations.GraphProfileEnum)
-        GlobalDeclarations.FORMGraph.GraphGrTransObj.SetupGraph(ProfileType, cmb_GradelineXUnits.RENVEVIAListSelectedNameText, cmb_GradelineYUnits.RENVEVIAListSelectedNameText, False)
+        GlobalDeclarations.FORMGraph.GraphGrTransObj.SetupGraph(ProfileType, cmb_GradelineXUnits.AFTListSelectedNameText, cmb_GradelineYUnits.AFTListSelectedNameText, False)
 
 
         'Setup the graph.
@@ -202,7 +202,7 @@ Partial Class GraphData_Form
                 ' without.
                 NumPlots2 = NumPlots
                 GlobalDeclarations.FORMGraph.GraphGrTransObj.NumStaticPlots = NumPlots
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.NumStaticPlots = GlobalDeclarations.FORMGraph.GraphGrTransObj.NumStaticPlots + 1
                 End If
 
@@ -212,13 +212,13 @@ Partial Class GraphData_Form
                 If chk_GradelineMax.Checked Or chk_GradelineMin.Checked Then
 
                     NumPlots2 = NumPlots
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                         NumPlots2 = NumPlots2 + 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                         NumPlots2 = NumPlots2 + 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.NumGradelinePlots = NumPlots2
@@ -240,30 +240,30 @@ Partial Class GraphData_Form
                     i = 0
                     ' Slots are filled in the order EGL pair, HGL pair, then Elevation, numbered
                     ' from 1; with all three ticked EGL takes 1 and 2, HGL 3 and 4, Elevation 5.
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                         i = i + 2
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i - 1) = EGLParam
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = EGLParam
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                         i = i + 2
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i - 1) = HGLParam
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = HGLParam
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                         i = i + 1
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = ElevationParam
                     End If
 
                 Else
                     NumPlots2 = NumPlots
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.NumGradelinePlots = NumPlots2
@@ -281,15 +281,15 @@ Partial Class GraphData_Form
                     End If
 
                     i = 0
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                         i = i + 1
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = EGLParam
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                         i = i + 1
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = HGLParam
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                         i = i + 1
                         GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = ElevationParam
                     End If
@@ -303,19 +303,19 @@ Partial Class GraphData_Form
                 GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineGroups.Clear()
                 NumPlots2 = 0
                 GlobalDeclarations.FORMGraph.GraphGrTransObj.NumStaticPlots = 0
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                     ' One static elevation plot per selected group.
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.NumStaticPlots = NumberOfSelectedItemsInGrid(GRD_GradelinePipes, 0)
                 End If
 
                 If chk_GradelineMax.Checked And chk_GradelineMin.Checked Then
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                         NumPlots2 = NumPlots2 + 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                         NumPlots2 = NumPlots2 + 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
                     ' Each selected group gets its own copy of the slot set; both boxes with EGL
@@ -332,21 +332,21 @@ Partial Class GraphData_Form
                             ' group.
                             If .Cell(CellPropertySettings.flexcpChecked, j, 0, j, 0) = CellCheckedSettings.flexChecked Then
                                 GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineGroups.Add(j)
-                                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                                     i = i + 2
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i - 1) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i - 1) = EGLParam
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = EGLParam
                                 End If
-                                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                                     i = i + 2
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i - 1) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i - 1) = HGLParam
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = HGLParam
                                 End If
-                                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                                If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                                     i = i + 1
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = ElevationParam
@@ -356,13 +356,13 @@ Partial Class GraphData_Form
                     End With
                 Else
                     NumPlots2 = 0
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                         NumPlots2 = NumPlots2 + 1
                     End If
                     NumPlots2 = NumPlots2 * NumberOfSelectedItemsInGrid(GRD_GradelinePipes, 0)
@@ -374,17 +374,17 @@ Partial Class GraphData_Form
                         For j = 1 To .Rows - 1
                             If .Cell(CellPropertySettings.flexcpChecked, j, 0, j, 0) = CellCheckedSettings.flexChecked Then
                                 GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineGroups.Add(j)
-                                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                                     i = i + 1
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = EGLParam
                                 End If
-                                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                                     i = i + 1
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = HGLParam
                                 End If
-                                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+                                If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                                     i = i + 1
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(i) = j
                                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelineParameterForPlot(i) = ElevationParam
@@ -428,53 +428,53 @@ Partial Class GraphData_Form
             ' None is always the first entry, so a count of 1 later means no series was chosen.
             GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.None)
 
-            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevationParam) Then
+            If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevationParam) Then
                 GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.Elevation)
             End If
 
             If OPT_GradelineAnimateOutput.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLAnimateOutfile)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.HGLAnimateOutfile)
                 End If
             End If
 
             If chk_GradelineMax.Checked And chk_GradelineMin.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLMax)
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLMin)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.HGLMax)
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.HGLMin)
                 End If
             End If
 
             If chk_GradelineMax.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLMax)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.HGLMax)
                 End If
             End If
 
             If chk_GradelineMin.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLMin)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.HGLMin)
                 End If
             End If
 
             If chk_GradelineSteadyState.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLSteadyState)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLParam) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.HGLSteadyState)
                 End If
             End If
@@ -533,29 +533,29 @@ CloseOutputFile:
         'This procedure is similar to GraphDataTypes_Sub, except that it uses transient categories and names.
         cmb_XTSTypes.BindStart()
         With cmb_XTSTypes
-            .RENVEVIAList.Clear()
+            .AFTList.Clear()
 
-            .RENVEVIAListAdd("Pipes", 31)
-            .RENVEVIAListAdd("Junctions (General)", 32)
+            .AFTListAdd("Pipes", 31)
+            .AFTListAdd("Junctions (General)", 32)
             'Do not put in gradeline on a junction list because it is already available on the pipe list.
             If ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compPump) > 0 Then
-                .RENVEVIAListAdd("Pumps", 33)
+                .AFTListAdd("Pumps", 33)
             End If
 
             If (ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compControlValve) + ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compCheckValve) + ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compSystemValve) + ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compPRV) + ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compTCV)) > 0 Then
-                .RENVEVIAListAdd("Valves", 35)
+                .AFTListAdd("Valves", 35)
             End If
             If ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compHeatExchanger) > 0 Then
-                .RENVEVIAListAdd("Heat Exchangers", 34)
+                .AFTListAdd("Heat Exchangers", 34)
             End If
 
             If ComponentData.NumberOfComponentTypes(GlobalDeclarations.CompTypeEnum.compReservoir) > 0 Then
-                .RENVEVIAListAdd("Reservoir", 36)
+                .AFTListAdd("Reservoir", 36)
             End If
 
             ' Selection is by key rather than position, because the list length varies with the
             ' model.
-            .SelectedIndex = cmb_XTSTypes.RENVEVIAListGetIndex(31)
+            .SelectedIndex = cmb_XTSTypes.AFTListGetIndex(31)
         End With
         cmb_XTSTypes.BindEnd()
     End Sub

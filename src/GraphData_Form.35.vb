@@ -5,8 +5,8 @@ Imports C1.Win.C1FlexGrid.Classic
 Partial Class GraphData_Form
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents cmb_TransientJunctionsYUnits As RENVEVIAUnitComboBox
-    Public WithEvents cmb_ProfileYUnits As RENVEVIAUnitComboBox
+    Public WithEvents cmb_TransientJunctionsYUnits As AFTUnitComboBox
+    Public WithEvents cmb_ProfileYUnits As AFTUnitComboBox
     Public WithEvents lbl_SlurryStart As Label
     Public WithEvents lbl_SlurryOperatingPoint As Label
     Public WithEvents lbl_SlurryVsm As Label
@@ -15,17 +15,17 @@ Partial Class GraphData_Form
     Public WithEvents txt_StartTimeForce As TextBox
     Public WithEvents opt_StartStoptimeForce_AllTimes As RadioButton
     Public WithEvents opt_StartStoptimeForce_UserSpecified As RadioButton
-    Public WithEvents cmb_XUnits_Forces As RENVEVIAUnitComboBox
+    Public WithEvents cmb_XUnits_Forces As AFTUnitComboBox
     Public WithEvents opt_DisplayPairs_ShowApplied As RadioButton
     Public WithEvents opt_DisplayPairs_ShowAll As RadioButton
     Public WithEvents LBL_SystemFlowUnits As Label
-    Public WithEvents cmb_TransientPipeParameters As RENVEVIAComboBox
+    Public WithEvents cmb_TransientPipeParameters As AFTComboBox
     Public WithEvents CHK_TransientPipeDesignAlerts As CheckBox
-    Public WithEvents cmb_TransientJunctionsParameter As RENVEVIAComboBox
+    Public WithEvents cmb_TransientJunctionsParameter As AFTComboBox
     Public WithEvents chk_TransientJunctionsDesignAlerts As CheckBox
-    Public WithEvents cmb_TransientPipeYUnitsY2 As RENVEVIAUnitComboBox
-    Public WithEvents cmb_TransientJunctionsY2Units As RENVEVIAUnitComboBox
-    Public WithEvents cmb_ProfileY2Units As RENVEVIAUnitComboBox
+    Public WithEvents cmb_TransientPipeYUnitsY2 As AFTUnitComboBox
+    Public WithEvents cmb_TransientJunctionsY2Units As AFTUnitComboBox
+    Public WithEvents cmb_ProfileY2Units As AFTUnitComboBox
     Public WithEvents lbl_ForcesTimes As Label
 
     Private Sub BTN_SelectListTransientXTS_All_Click(sender As Object, e As EventArgs)
@@ -111,8 +111,8 @@ Partial Class GraphData_Form
         Output_Mod.LoadOutputParametersIntoList(cmb_XTSParameterY2, Type, allowsteadystate, False)
         ' Inserted after loading so that "(none)" sits at index 0. Selecting -1 makes the second
         ' axis start empty.
-        cmb_XTSParameterY2.RENVEVIAList.Insert(0, New RENVEVIAListItem("(none)", -1))
-        cmb_XTSParameterY2.RENVEVIAListSetSelectedItem(-1, True)
+        cmb_XTSParameterY2.AFTList.Insert(0, New AFTListItem("(none)", -1))
+        cmb_XTSParameterY2.AFTListSetSelectedItem(-1, True)
 
         LoadXTSParameters(cmb_XTSParameterY)
         ValidateMe()
@@ -145,10 +145,10 @@ Partial Class GraphData_Form
         lbl_ForcesTimes.Enabled = True
         'set default values for the inital selections.
         If String.IsNullOrEmpty(txt_StartTimeForce.Text) = True Then
-            txt_StartTimeForce.Text = ToSTR(TransientControl.StartTime * GetConversionFactor(24, TransientControl.TimeUnits, cmb_XUnits_Forces.RENVEVIAListSelectedNameText))
+            txt_StartTimeForce.Text = ToSTR(TransientControl.StartTime * GetConversionFactor(24, TransientControl.TimeUnits, cmb_XUnits_Forces.AFTListSelectedNameText))
         End If
         If String.IsNullOrEmpty(txt_Stoptimeforce.Text) = True Then
-            txt_Stoptimeforce.Text = ToSTR(TransientControl.StopTime * GetConversionFactor(24, TransientControl.TimeUnits, cmb_XUnits_Forces.RENVEVIAListSelectedNameText))
+            txt_Stoptimeforce.Text = ToSTR(TransientControl.StopTime * GetConversionFactor(24, TransientControl.TimeUnits, cmb_XUnits_Forces.AFTListSelectedNameText))
         End If
 
         ResizeMe()
@@ -216,7 +216,7 @@ Partial Class GraphData_Form
         ' exits early.
         DirtyBottomTitle = True
 
-        If cmb_PvSXUnits.RENVEVIAList Is Nothing = True Then Exit Sub
+        If cmb_PvSXUnits.AFTList Is Nothing = True Then Exit Sub
         'fix the pump list
         Call UpdatePumpFlowData()
         Call UpdatePumpListBox()
@@ -230,7 +230,7 @@ Partial Class GraphData_Form
         If GetOptionGD(pnl_PvSFlowRange) = 0 Then opt_PvSFlowRangeAutomatic_CheckedChanged(opt_PvSFlowRangeAutomatic, New System.EventArgs)
 
         'change label artwork
-        lbl_PvSFlowStartUnits.Text = cmb_PvSXUnits.RENVEVIAListSelectedNameText
+        lbl_PvSFlowStartUnits.Text = cmb_PvSXUnits.AFTListSelectedNameText
         ValidateMe()
     End Sub
 
@@ -263,36 +263,36 @@ Partial Class GraphData_Form
         DirtyBottomTitle = True
         If cmb_SlurryXUnits.SelectedIndex = -1 Then Exit Sub
         'change label artwork
-        lbl_SlurryStart.Text = cmb_SlurryXUnits.RENVEVIAListSelectedNameDisplayText
+        lbl_SlurryStart.Text = cmb_SlurryXUnits.AFTListSelectedNameDisplayText
         ' Reset so that a scenario not listed below cannot leave a value from an earlier path.
         VSM = 0
 
-        Scenario = cmb_SlurryFlowParameter.RENVEVIAListSelectedNameText
+        Scenario = cmb_SlurryFlowParameter.AFTListSelectedNameText
         Select Case Scenario
             Case "Mass Flowrate"
                 Vel = SlurryMdot
-                Vel *= Convert_from_lbm_s(cmb_SlurryXUnits.RENVEVIAListSelectedNameText, -1)
+                Vel *= Convert_from_lbm_s(cmb_SlurryXUnits.AFTListSelectedNameText, -1)
                 ' For mass flow the VSM point is scaled by the ratio SlurryVsm / SlurryV. SlurryV
                 ' is a Single, so a zero value gives infinity or NaN rather than an exception.
                 VSM = SlurryVsm / SlurryV * SlurryMdot
-                VSM *= Convert_from_lbm_s(cmb_SlurryXUnits.RENVEVIAListSelectedNameText, -1)
+                VSM *= Convert_from_lbm_s(cmb_SlurryXUnits.AFTListSelectedNameText, -1)
             Case "Velocity"
                 Vel = SlurryV
-                Vel *= Convert_From_FPS(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)
+                Vel *= Convert_From_FPS(cmb_SlurryXUnits.AFTListSelectedNameText)
                 VSM = SlurryVsm
-                VSM *= Convert_From_FPS(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)
+                VSM *= Convert_From_FPS(cmb_SlurryXUnits.AFTListSelectedNameText)
             Case "Volumetric Flowrate"
                 Vel = SlurryQ
-                Vel *= Convert_From_CFS(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)
+                Vel *= Convert_From_CFS(cmb_SlurryXUnits.AFTListSelectedNameText)
                 VSM = SlurryVsm / SlurryV * SlurryQ
-                VSM *= Convert_From_CFS(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)
+                VSM *= Convert_From_CFS(cmb_SlurryXUnits.AFTListSelectedNameText)
             Case "8V/D"
                 ' 8V/D has units of inverse time, so it divides by the seconds conversion instead
                 ' of multiplying.
                 Vel = (8! * SlurryV) / SlurryID
-                Vel /= Convert_From_seconds(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)
+                Vel /= Convert_From_seconds(cmb_SlurryXUnits.AFTListSelectedNameText)
                 VSM = (8! * SlurryVsm) / SlurryID
-                VSM /= Convert_From_seconds(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)
+                VSM /= Convert_From_seconds(cmb_SlurryXUnits.AFTListSelectedNameText)
                 ' This appends to the label set just above. It must come after that assignment or
                 ' the suffix is lost.
                 lbl_SlurryStart.Text &= "^-1"
@@ -304,8 +304,8 @@ Partial Class GraphData_Form
         Dim strvel, strvsm As String
         strvel = FormattedNumber(Vel, Vel, Vel, 4)
         strvsm = FormattedNumber(VSM, VSM, VSM, 4)
-        lbl_SlurryOperatingPoint.Text = strvel & " " & cmb_SlurryXUnits.RENVEVIAListSelectedNameDisplayText
-        lbl_SlurryVsm.Text = strvsm & " " & cmb_SlurryXUnits.RENVEVIAListSelectedNameDisplayText
+        lbl_SlurryOperatingPoint.Text = strvel & " " & cmb_SlurryXUnits.AFTListSelectedNameDisplayText
+        lbl_SlurryVsm.Text = strvsm & " " & cmb_SlurryXUnits.AFTListSelectedNameDisplayText
         ' Make the start the smaller of the two speeds. After the swap VSM holds the lower value
         ' and Vel the higher. Example: Vel 4 and VSM 5 swap to VSM 4 and Vel 5. Since 4 is not
         ' below 3.75, the start is 3 and the end is 10.
@@ -340,7 +340,7 @@ Partial Class GraphData_Form
         Call Load_SystemJctsIntoList()
 
         'change label artwork
-        LBL_SystemFlowUnits.Text = cmb_SystemXUnits.RENVEVIAListSelectedNameText
+        LBL_SystemFlowUnits.Text = cmb_SystemXUnits.AFTListSelectedNameText
         ValidateMe()
     End Sub
 
@@ -461,13 +461,13 @@ Partial Class GraphData_Form
         ' Each parameter handler is called directly after its selection. That rebuilds the unit
         ' list before the saved unit is picked by name. Swapping these steps would look the unit
         ' up in the wrong list.
-        cmb_ProfileParameters.RENVEVIAListSetSelectedItem(param.Y1, True)
+        cmb_ProfileParameters.AFTListSetSelectedItem(param.Y1, True)
         cmb_ProfileParameters_SelectedIndexChanged(cmb_ProfileParameters, Nothing)
-        cmb_ProfileYUnits.RENVEVIAListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
-        cmb_ProfileParametersY2.RENVEVIAListSetSelectedItem(param.Y2, True)
+        cmb_ProfileYUnits.AFTListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
+        cmb_ProfileParametersY2.AFTListSetSelectedItem(param.Y2, True)
         cmb_ProfileParameters_SelectedIndexChanged(cmb_ProfileParametersY2, Nothing)
 
-        cmb_ProfileY2Units.RENVEVIAListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
+        cmb_ProfileY2Units.AFTListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
 
         'set the maxmin menu correctly
         If param.Y2 = -1 Then
@@ -523,39 +523,39 @@ Partial Class GraphData_Form
     End Sub
 
     Public Sub SetComboBoxesTransientJct(ByVal param As GraphMultiParms)
-        cmb_TransientJunctionsParameter.RENVEVIAListSetSelectedItem(param.Y1, True)
+        cmb_TransientJunctionsParameter.AFTListSetSelectedItem(param.Y1, True)
         cmb_TransientJunctionsParameter_SelectedIndexChanged(cmb_TransientJunctionsParameter, Nothing)
-        cmb_TransientJunctionsYUnits.RENVEVIAListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
-        cmb_TransientJunctionsParameterY2.RENVEVIAListSetSelectedItem(param.Y2, True)
+        cmb_TransientJunctionsYUnits.AFTListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
+        cmb_TransientJunctionsParameterY2.AFTListSetSelectedItem(param.Y2, True)
         cmb_TransientJunctionsParameter_SelectedIndexChanged(cmb_TransientJunctionsParameterY2, Nothing)
 
-        cmb_TransientJunctionsY2Units.RENVEVIAListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
+        cmb_TransientJunctionsY2Units.AFTListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
 
         chk_TransientJunctionsDesignAlerts.Checked = param.Y1DesignAlerts Or param.Y2DesignAlerts 'turn it on if either on
         CHK_TransientPipeDesignAlerts.Tag = (New Boolean() {param.Y1DesignAlerts, param.Y2DesignAlerts})
     End Sub
 
     Public Sub SetComboBoxesTransientPipe(ByVal param As GraphMultiParms)
-        cmb_TransientPipeParameters.RENVEVIAListSetSelectedItem(param.Y1, True)
+        cmb_TransientPipeParameters.AFTListSetSelectedItem(param.Y1, True)
         cmb_TransientPipeParameters_SelectedIndexChanged(cmb_TransientPipeParameters, Nothing)
-        cmb_TransientPipeYUnits.RENVEVIAListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
-        cmb_TransientPipeParametersY2.RENVEVIAListSetSelectedItem(param.Y2, True)
+        cmb_TransientPipeYUnits.AFTListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
+        cmb_TransientPipeParametersY2.AFTListSetSelectedItem(param.Y2, True)
         cmb_TransientPipeParameters_SelectedIndexChanged(cmb_TransientPipeParametersY2, Nothing)
-        cmb_TransientPipeYUnitsY2.RENVEVIAListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
+        cmb_TransientPipeYUnitsY2.AFTListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
 
         CHK_TransientPipeDesignAlerts.Checked = param.Y1DesignAlerts Or param.Y2DesignAlerts 'turn it on if either on
         CHK_TransientPipeDesignAlerts.Tag = New Boolean() {param.Y1DesignAlerts, param.Y2DesignAlerts}
     End Sub
 
     Public Sub SetComboBoxesTransientXTS(ByVal param As GraphMultiParms)
-        cmb_XTSParameterY.RENVEVIAListSetSelectedItem(param.Y1, True)
+        cmb_XTSParameterY.AFTListSetSelectedItem(param.Y1, True)
         cmb_XTSParameterY_SelectedIndexChanged(cmb_XTSParameterY, Nothing)
-        cmb_XTSYUnits.RENVEVIAListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
+        cmb_XTSYUnits.AFTListSetSelectedItembyCustomName(param.Y1UnitsDisplay, True)
 
-        cmb_XTSParameterY2.RENVEVIAListSetSelectedItem(param.Y2, True)
+        cmb_XTSParameterY2.AFTListSetSelectedItem(param.Y2, True)
         ' The same handler serves both axes. The sender tells it which combo changed.
         cmb_XTSParameterY_SelectedIndexChanged(cmb_XTSParameterY2, Nothing)
-        cmb_XTSY2Units.RENVEVIAListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
+        cmb_XTSY2Units.AFTListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
 
         ' The checkbox follows Y1 only. The Tag keeps both axis flags so they can be told apart
         ' later.

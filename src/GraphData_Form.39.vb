@@ -111,7 +111,7 @@ Partial Friend Class GraphData_Form
 
     End Sub
 
-    Sub LoadPipeTransientGraphComboBox(ByRef Combo As RENVEVIAUnitComboBox, ByVal Index As Integer, ByVal Units As String)
+    Sub LoadPipeTransientGraphComboBox(ByRef Combo As AFTUnitComboBox, ByVal Index As Integer, ByVal Units As String)
         Dim Worked As Boolean
 
         Try
@@ -133,7 +133,7 @@ Partial Friend Class GraphData_Form
             End If
         End Try
     End Sub
-    Friend Sub LoadJctTransientComboBox(ByRef Combo As RENVEVIAUnitComboBox, ByVal Index As Integer, ByVal Units As String)
+    Friend Sub LoadJctTransientComboBox(ByRef Combo As AFTUnitComboBox, ByVal Index As Integer, ByVal Units As String)
         Dim Worked As Boolean
         ' Errors are suppressed only in EXE_Mode. Otherwise they propagate to the caller, unlike
         ' the pipe version above.

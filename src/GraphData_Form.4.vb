@@ -16,13 +16,13 @@ Partial Friend Class GraphData_Form
 
 #Region " Controls "
   Public WithEvents chk_SlurryShowWaterCurve As System.Windows.Forms.CheckBox
-  Public WithEvents cmb_SlurryXUnits As CodeBase.RENVEVIAUnitComboBox
-  Public WithEvents cmb_SlurryYUnits As CodeBase.RENVEVIAUnitComboBox
-  Public WithEvents cmb_SlurryFlowParameter As CodeBase.RENVEVIAComboBox
-  Public WithEvents cmb_SlurryPressureParameter As CodeBase.RENVEVIAComboBox
+  Public WithEvents cmb_SlurryXUnits As CodeBase.AFTUnitComboBox
+  Public WithEvents cmb_SlurryYUnits As CodeBase.AFTUnitComboBox
+  Public WithEvents cmb_SlurryFlowParameter As CodeBase.AFTComboBox
+  Public WithEvents cmb_SlurryPressureParameter As CodeBase.AFTComboBox
   Public WithEvents txt_SlurryStart As System.Windows.Forms.TextBox
   Public WithEvents txt_SlurryEnd As System.Windows.Forms.TextBox
-  Public WithEvents cmb_SlurryDataPoints As CodeBase.RENVEVIAComboBox
+  Public WithEvents cmb_SlurryDataPoints As CodeBase.AFTComboBox
   Public WithEvents chk_SlurryShowPumpCurve As System.Windows.Forms.CheckBox
 #End Region
 
@@ -268,26 +268,26 @@ Partial Friend Class GraphData_Form
     Dim d1 As String
     Dim d2 As String
 
-    d1 = Me.cmb_SlurryDataPoints.RENVEVIAListSelectedNameText()
+    d1 = Me.cmb_SlurryDataPoints.AFTListSelectedNameText()
     ' NumPoints counts intervals, not points, and every sweep plots NumPoints + 1 points. Choosing
     ' 11 points gives 10 intervals.
     NumPoints = CInteger(d1, False) - 1
 
-    d1 = Me.cmb_SlurryFlowParameter.RENVEVIAListSelectedNameText
+    d1 = Me.cmb_SlurryFlowParameter.AFTListSelectedNameText
 
     ' flowvar is the mass flow in lbm/s for one unit of the chosen X quantity. Ranges are
     ' multiplied by it on entry, and plotted flows are divided by it on output.
     If d1 = "Mass Flowrate" Then
-      flowvar = Convert_To_lbm_s(Me.cmb_SlurryXUnits.RENVEVIAListSelectedNameText, -1)
+      flowvar = Convert_To_lbm_s(Me.cmb_SlurryXUnits.AFTListSelectedNameText, -1)
     ElseIf d1 = "Velocity" Then
       ' Velocity and 8V/D are turned into mass flow through the ratio SlurryMdot / SlurryV at the
       ' current operating point, so flow is taken to scale linearly with velocity. With 100 lbm/s
       ' at 5 ft/s, a start of 2 ft/s becomes 40 lbm/s.
-      flowvar = Convert_to_FPS(Me.cmb_SlurryXUnits.RENVEVIAListSelectedNameText) * SlurryMdot / SlurryV
+      flowvar = Convert_to_FPS(Me.cmb_SlurryXUnits.AFTListSelectedNameText) * SlurryMdot / SlurryV
     ElseIf d1 = "Volumetric Flowrate" Then
-      flowvar = Convert_To_CFS(Me.cmb_SlurryXUnits.RENVEVIAListSelectedNameText) * SlurryRho
+      flowvar = Convert_To_CFS(Me.cmb_SlurryXUnits.AFTListSelectedNameText) * SlurryRho
     ElseIf d1 = "8V/D" Then
-      flowvar = (1 / (Convert_To_seconds(Me.cmb_SlurryXUnits.RENVEVIAListSelectedNameText)) * SlurryMdot * SlurryID) / SlurryV
+      flowvar = (1 / (Convert_To_seconds(Me.cmb_SlurryXUnits.AFTListSelectedNameText)) * SlurryMdot * SlurryID) / SlurryV
     End If
 
     ' Grav is the pressure per foot of head at the current density. Pump dp is divided by it to
@@ -382,19 +382,19 @@ Loop1:
           ' lowers the total.
           TotalHead = TotalHead + dp
         Next
-        Select Case cmb_SlurryPressureParameter.RENVEVIAListSelectedNameText
+        Select Case cmb_SlurryPressureParameter.AFTListSelectedNameText
           Case "Head Frictional", "Head Total"
-            TotalHead = (TotalHead) / Grav * GetConversionFactor(0, "Feet", cmb_SlurryYUnits.RENVEVIAListSelectedNameText)
+            TotalHead = (TotalHead) / Grav * GetConversionFactor(0, "Feet", cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "Im"
-            TotalHead = (TotalHead) / Grav / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sm * Convert_From_FtPerFt(cmb_SlurryYUnits.RENVEVIAListSelectedNameText)
+            TotalHead = (TotalHead) / Grav / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sm * Convert_From_FtPerFt(cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "Jm"
-            TotalHead = (TotalHead) / Grav / TotalLength * Convert_From_FtPerFt(cmb_SlurryYUnits.RENVEVIAListSelectedNameText)
+            TotalHead = (TotalHead) / Grav / TotalLength * Convert_From_FtPerFt(cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "Pressure Frictional", "Pressure Total"
-            TotalHead = TotalHead * Convert_From_psid(cmb_SlurryYUnits.RENVEVIAListSelectedNameText)
+            TotalHead = TotalHead * Convert_From_psid(cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "SEC"
             WriteLog()
           Case "Tau"
-            TotalHead = TotalHead / Grav / TotalLength * SlurryID * SlurryRho * 0.0069444438888889 / 4 * ConvertPressure(1, "", Me.cmb_SlurryYUnits.RENVEVIAListSelectedNameText, -1)
+            TotalHead = TotalHead / Grav / TotalLength * SlurryID * SlurryRho * 0.0069444438888889 / 4 * ConvertPressure(1, "", Me.cmb_SlurryYUnits.AFTListSelectedNameText, -1)
         End Select
 
         ' Beyond runout each point repeats the last in-range flow and head, so the pump curve
@@ -453,7 +453,7 @@ Loop2:
     For i = 1 To NumPoints + 1
       gotgoodset = False
       Flow = CSng((i - 1) / NumPoints * (FlowMax - FlowMin) + FlowMin)
-      Message = " System Curve, Plot Point # = " & ToSTR(i) & ", Flow = " & ToSTR(Flow) & " " & cmb_SlurryXUnits.RENVEVIAListSelectedNameText
+      Message = " System Curve, Plot Point # = " & ToSTR(i) & ", Flow = " & ToSTR(Flow) & " " & cmb_SlurryXUnits.AFTListSelectedNameText
       If PumpFlow > 0 Then
         If WaterGraphFlag = 0 Then
           ' The slurry pass divides by the junction's SlurryFlowMultiplier, while the water pass
@@ -466,7 +466,7 @@ Loop2:
         JctObj(JctTagIndex(PipeTags.Count)).SystemCurveMdot = Flow
       End If
 
-      Graph.FormGraphCancel.DisplayStatus(ErrMsg & " Point " & ToSTR(i) & " of " & ToSTR(NumPoints + 1) & ", Flow = " & ToSTR(Flow) & " " & cmb_SlurryXUnits.RENVEVIAListSelectedNameText & " .", True)
+      Graph.FormGraphCancel.DisplayStatus(ErrMsg & " Point " & ToSTR(i) & " of " & ToSTR(NumPoints + 1) & ", Flow = " & ToSTR(Flow) & " " & cmb_SlurryXUnits.AFTListSelectedNameText & " .", True)
       ' Lets the cancel request be seen between solves.
       System.Windows.Forms.Application.DoEvents()
 
@@ -487,34 +487,34 @@ Loop2:
         Call GetJctOutputVars(Answer, 10, "", JctTagIndex(PipeTags.Count), False, -1, False, 3, True)
         EndHead = CSng(Answer(JctTagIndex(PipeTags.Count)))
 
-        Select Case cmb_SlurryPressureParameter.RENVEVIAListSelectedNameText
+        Select Case cmb_SlurryPressureParameter.AFTListSelectedNameText
           Case "Head Frictional"
-            TotalHead = (StartHead - EndHead) * GetConversionFactor(0, "Feet", cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+            TotalHead = (StartHead - EndHead) * GetConversionFactor(0, "Feet", cmb_SlurryYUnits.AFTListSelectedNameText())
 
           Case "Head Total"
-            TotalHead = (StartHead - EndHead + EndPump - StartPump) * GetConversionFactor(0, "Feet", cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+            TotalHead = (StartHead - EndHead + EndPump - StartPump) * GetConversionFactor(0, "Feet", cmb_SlurryYUnits.AFTListSelectedNameText())
 
           ' Im uses Sm on the slurry pass and Sf on the water pass.
           Case "Im"
             If WaterGraphFlag = 0 Then
-              TotalHead = (StartHead - EndHead) / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sm * Convert_From_FtPerFt(cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+              TotalHead = (StartHead - EndHead) / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sm * Convert_From_FtPerFt(cmb_SlurryYUnits.AFTListSelectedNameText())
             Else
-              TotalHead = (StartHead - EndHead) / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sf * Convert_From_FtPerFt(cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+              TotalHead = (StartHead - EndHead) / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sf * Convert_From_FtPerFt(cmb_SlurryYUnits.AFTListSelectedNameText())
             End If
           Case "Jm"
-            TotalHead = (StartHead - EndHead) / TotalLength * Convert_From_FtPerFt(cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+            TotalHead = (StartHead - EndHead) / TotalLength * Convert_From_FtPerFt(cmb_SlurryYUnits.AFTListSelectedNameText())
 
           Case "Pressure Frictional"
-            TotalHead = (StartHead - EndHead) * SlurryRho * SystemData.Gravity * 0.0069444438888889 * Convert_From_psid(cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+            TotalHead = (StartHead - EndHead) * SlurryRho * SystemData.Gravity * 0.0069444438888889 * Convert_From_psid(cmb_SlurryYUnits.AFTListSelectedNameText())
 
           Case "Pressure Total"
-            TotalHead = (StartHead - EndHead + EndPump - StartPump) * SlurryRho * SystemData.Gravity * 0.0069444438888889 * Convert_From_psid(cmb_SlurryYUnits.RENVEVIAListSelectedNameText())
+            TotalHead = (StartHead - EndHead + EndPump - StartPump) * SlurryRho * SystemData.Gravity * 0.0069444438888889 * Convert_From_psid(cmb_SlurryYUnits.AFTListSelectedNameText())
           Case "SEC"
             'SEC = (DELTA-P/(ft))*(1/Ss)*(1/Cvd)
             TotalHead = (StartHead - EndHead) / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sm      ' Im  -  Which SEC
-            TotalHead = TotalHead / SlurrySs / SlurryCvd * Convert_From_DecimalSEC(cmb_SlurryYUnits.RENVEVIAListSelectedNameText)
+            TotalHead = TotalHead / SlurrySs / SlurryCvd * Convert_From_DecimalSEC(cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "Tau"
-            TotalHead = (StartHead - EndHead) / TotalLength * SlurryID * SlurryRho * 0.0069444438888889 / 4 * ConvertPressure(1, "", Me.cmb_SlurryYUnits.RENVEVIAListSelectedNameText, -1)
+            TotalHead = (StartHead - EndHead) / TotalLength * SlurryID * SlurryRho * 0.0069444438888889 / 4 * ConvertPressure(1, "", Me.cmb_SlurryYUnits.AFTListSelectedNameText, -1)
         End Select
         ' Undo the conversion above so the X value is back in display units.
         If PumpFlow > 0 Then
@@ -573,16 +573,16 @@ Loop2:
         SlurryCvd = PipeObj(1).SLROutput_Cvd
 
 
-        d1 = Me.cmb_SlurryFlowParameter.RENVEVIAListSelectedNameText
+        d1 = Me.cmb_SlurryFlowParameter.AFTListSelectedNameText
 
         If d1 = "Mass Flowrate" Then
-          flowvar = Convert_To_lbm_s(cmb_SlurryXUnits.RENVEVIAListSelectedNameText, -1)
+          flowvar = Convert_To_lbm_s(cmb_SlurryXUnits.AFTListSelectedNameText, -1)
         ElseIf d1 = "Velocity" Then
-          flowvar = Convert_to_FPS(cmb_SlurryXUnits.RENVEVIAListSelectedNameText) * SlurryMdot / SlurryV
+          flowvar = Convert_to_FPS(cmb_SlurryXUnits.AFTListSelectedNameText) * SlurryMdot / SlurryV
         ElseIf d1 = "Volumetric Flowrate" Then
-          flowvar = Convert_To_CFS(cmb_SlurryXUnits.RENVEVIAListSelectedNameText) * SlurryRho
+          flowvar = Convert_To_CFS(cmb_SlurryXUnits.AFTListSelectedNameText) * SlurryRho
         ElseIf d1 = "8V/D" Then
-          flowvar = (1 / (Convert_To_seconds(cmb_SlurryXUnits.RENVEVIAListSelectedNameText)) * SlurryMdot * SlurryID) / SlurryV
+          flowvar = (1 / (Convert_To_seconds(cmb_SlurryXUnits.AFTListSelectedNameText)) * SlurryMdot * SlurryID) / SlurryV
         End If
 
         Grav = SlurryRho * SystemData.Gravity * 0.0069444438888889

@@ -22,16 +22,16 @@ Partial Friend Class GraphData_Form
 	'Default values for Y1 axis
 	'Default values for Y2 axis
 
-	Public WithEvents cmb_XTSYUnits As RENVEVIAUnitComboBox
-	Public WithEvents cmb_XTSXUnits As RENVEVIAUnitComboBox
+	Public WithEvents cmb_XTSYUnits As AFTUnitComboBox
+	Public WithEvents cmb_XTSXUnits As AFTUnitComboBox
 	Public WithEvents opt_XTSTimeRange_AllTimes As System.Windows.Forms.RadioButton
 	Public WithEvents txt_XTSTimeRangeStop As System.Windows.Forms.TextBox
 	Public WithEvents txt_XTSTimeRangeStart As System.Windows.Forms.TextBox
-	Public WithEvents chklst_XTSObjects As RENVEVIACheckedListBox
+	Public WithEvents chklst_XTSObjects As AFTCheckedListBox
 	Public WithEvents chk_XTSDesignAlerts As System.Windows.Forms.CheckBox
-	Public WithEvents cmb_XTSTypes As RENVEVIAComboBox
-	Public WithEvents cmb_XTSParameterY As RENVEVIAComboBox
-	Public WithEvents cmb_XTSY2Units As RENVEVIAUnitComboBox
+	Public WithEvents cmb_XTSTypes As AFTComboBox
+	Public WithEvents cmb_XTSParameterY As AFTComboBox
+	Public WithEvents cmb_XTSY2Units As AFTUnitComboBox
 
 #End Region 'Variables
 
@@ -120,7 +120,7 @@ Partial Friend Class GraphData_Form
 		' These start as sentinels so the first plotted value replaces them.
 		Dim YMin As Single = 1.0E+31
 		'Get X - Units Value
-		V4 = Convert_From_seconds(cmb_XTSXUnits.RENVEVIAListSelectedNameText) 'need time in seconds
+		V4 = Convert_From_seconds(cmb_XTSXUnits.AFTListSelectedNameText) 'need time in seconds
 
 		' Every path after this point must close the file. The early exits above happen before it
 		' is opened.
@@ -194,7 +194,7 @@ Partial Friend Class GraphData_Form
 				UnitsInfoStr = ""
 			Else
 				'Get the unit 
-				UnitsInfoStr = cmb_XTSY2Units.RENVEVIAListSelectedNameText()
+				UnitsInfoStr = cmb_XTSY2Units.AFTListSelectedNameText()
 
 			End If
 		Else
@@ -202,7 +202,7 @@ Partial Friend Class GraphData_Form
 				UnitsInfoStr = ""
 			Else
 				'Get the unit 
-				UnitsInfoStr = cmb_XTSYUnits.RENVEVIAListSelectedNameText()
+				UnitsInfoStr = cmb_XTSYUnits.AFTListSelectedNameText()
 			End If
 		End If
 		'Get conversion constants for conversion 

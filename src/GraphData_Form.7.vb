@@ -11,9 +11,9 @@ Imports System.Xml.Serialization
 Partial Friend Class GraphData_Form
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents lst_TransientJunctionsSelect As RENVEVIAListBox
+    Public WithEvents lst_TransientJunctionsSelect As AFTListBox
     Public WithEvents btn_TransientJunctionsAddJunction As System.Windows.Forms.Button
-    Public WithEvents chklst_ProfilePipes As RENVEVIACheckedListBox
+    Public WithEvents chklst_ProfilePipes As AFTCheckedListBox
 
 #Region "Form variables and Form Subs"
 

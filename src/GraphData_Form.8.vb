@@ -43,7 +43,7 @@ Partial Friend Class GraphData_Form
 
     'determine that all selected pipes have the same pipe type
     Private Sub ChkParamConsistency(ByRef Changed As Boolean, _
-    ByRef List1 As RENVEVIAListBox)
+    ByRef List1 As AFTListBox)
 
         ' With exactly one item selected there is nothing to compare against. Changed is only ever
         ' set to True here, so the caller must clear it first.
@@ -127,7 +127,7 @@ Partial Friend Class GraphData_Form
 
     'determine that all selected pipes have the same pipe type
     Private Sub ChkParamConsistency(ByRef Changed As Boolean, _
-    ByRef List1 As RENVEVIACheckedListBox)
+    ByRef List1 As AFTCheckedListBox)
 
         If List1.CheckedItems.Count = 1 Then
             Exit Sub
@@ -556,7 +556,7 @@ Partial Friend Class GraphData_Form
             'Load single pump into AORPORProcessor as a GraphPump (needed as parameter to FinalizeSeries)
             If MultiPump Then
 
-                For Each pumptag As RENVEVIAListItem In chklst_PvSMultiplePumps.CheckedItems
+                For Each pumptag As AFTListItem In chklst_PvSMultiplePumps.CheckedItems
                     singlepump = New GraphMultiPump
                     singlepump.Tag = pumptag.Value
                     singlepump.index = JctIndexFromTag(singlepump.Tag)
@@ -567,7 +567,7 @@ Partial Friend Class GraphData_Form
                 Next
 
             Else
-                singlepump.Tag = lst_PvSSinglePumps.RENVEVIAListSelectedValue
+                singlepump.Tag = lst_PvSSinglePumps.AFTListSelectedValue
                 singlepump.index = JctIndexFromTag(singlepump.Tag)
                 singlepump.showAOR = True
                 singlepump.showPOR = True

@@ -37,18 +37,18 @@ Partial Class GraphData_Form
     Public WithEvents chk_PvSValveStateChanges As System.Windows.Forms.CheckBox
     Public WithEvents btn_PvSSelectAllControlValves As System.Windows.Forms.Button
     Public WithEvents btn_PvSSelectNoneControlValves As System.Windows.Forms.Button
-    Public WithEvents chklst_PvSMultiplePumps As RENVEVIACheckedListBox
-    Public WithEvents cmb_PvSDataPoints As RENVEVIAComboBox
-    Public WithEvents chklst_PvSControlValves As RENVEVIACheckedListBox
+    Public WithEvents chklst_PvSMultiplePumps As AFTCheckedListBox
+    Public WithEvents cmb_PvSDataPoints As AFTComboBox
+    Public WithEvents chklst_PvSControlValves As AFTCheckedListBox
     Public WithEvents btn_PvSSelectAllPumps As System.Windows.Forms.Button
     Public WithEvents btn_PvSSelectNonePumps As System.Windows.Forms.Button
-    Public WithEvents lst_PvSSinglePumps As RENVEVIAListBox
+    Public WithEvents lst_PvSSinglePumps As AFTListBox
     Public WithEvents lbl_PvSDataPoints As System.Windows.Forms.Label
     Public WithEvents tab_PvS As DevExpress.XtraTab.XtraTabPage
     Public WithEvents tab_SystemCurve As DevExpress.XtraTab.XtraTabPage
-    Public WithEvents cmb_TransientPipeYUnits As RENVEVIAUnitComboBox
-    Public WithEvents cmb_TransientPipeXUnits As RENVEVIAUnitComboBox
-    Public WithEvents lst_TransientPipeSections As RENVEVIAListBox
+    Public WithEvents cmb_TransientPipeYUnits As AFTUnitComboBox
+    Public WithEvents cmb_TransientPipeXUnits As AFTUnitComboBox
+    Public WithEvents lst_TransientPipeSections As AFTListBox
     Public WithEvents btn_TransientPipeSelectAddPipe As System.Windows.Forms.Button
     Public WithEvents btn_TransientPipeSelectRemovePipe As System.Windows.Forms.Button
     Public WithEvents btn_TransientPipeSelectClearPipes As System.Windows.Forms.Button

@@ -19,7 +19,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents btn_TransientJunctionsClearJunctions As System.Windows.Forms.Button
     Friend WithEvents lbl_TransientJunctionsXUnits As System.Windows.Forms.Label
     Friend WithEvents lbl_TransientJunctionsParameterY2 As System.Windows.Forms.Label
-    Friend WithEvents cmb_ProfileXUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents cmb_ProfileXUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents btn_ProfilePipesSelectList_Invert As System.Windows.Forms.Button
     Friend WithEvents btn_ProfilePipesSelectList_None As System.Windows.Forms.Button
     Friend WithEvents btn_ProfilePipesSelectList_All As System.Windows.Forms.Button
@@ -35,7 +35,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents btn_SolutionsComponentsSelectListSelected_None As System.Windows.Forms.Button
     Friend WithEvents btn_SolutionsComponentsSelectListSelected_Invert As System.Windows.Forms.Button
     Friend WithEvents btn_SolutionsComponentsSelectListSelected_Workspace As System.Windows.Forms.Button
-    Friend WithEvents cmb_SolutionsXUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents cmb_SolutionsXUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents lbl_SolutionsXUnits As System.Windows.Forms.Label
     Friend WithEvents lbl_SolutionsYUnits As System.Windows.Forms.Label
     Friend WithEvents tab_Solutions As DevExpress.XtraTab.XtraTabPage
@@ -53,7 +53,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_SlurryFlowParameter As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryPressureParameter As System.Windows.Forms.Label
     Friend WithEvents frm_TimeFrameForce As System.Windows.Forms.Panel
-    Friend WithEvents cmb_YUnits_Forces As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents cmb_YUnits_Forces As CodeBase.AFTUnitComboBox
     Friend WithEvents btn_SelectGridPair_Invert As System.Windows.Forms.Button
     Friend WithEvents btn_SelectGridPair_None As System.Windows.Forms.Button
     Friend WithEvents btn_SelectGridPair_All As System.Windows.Forms.Button
@@ -61,7 +61,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents chk_ForcesComponentsFriction As System.Windows.Forms.CheckBox
     Friend WithEvents btn_ForcesComponentsDefault As System.Windows.Forms.Button
     Friend WithEvents btn_ForcesComponentsIncludeFrictionHelp As System.Windows.Forms.Button
-    Friend WithEvents lst_ForceWarnings As CodeBase.RENVEVIAListBox
+    Friend WithEvents lst_ForceWarnings As CodeBase.AFTListBox
     Friend WithEvents btn_ForcesWarningHelp As System.Windows.Forms.Button
     Friend WithEvents lbl_ForcesXUnits As System.Windows.Forms.Label
     Friend WithEvents lbl_ForcesYUnits As System.Windows.Forms.Label
@@ -127,7 +127,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents cmb_SystemFlowType As System.Windows.Forms.ComboBox
     Friend WithEvents cmb_SystemPressureType As System.Windows.Forms.ComboBox
     Friend WithEvents cmb_SystemSearchMethod As System.Windows.Forms.ComboBox
-    Friend WithEvents cmb_SystemJunctions As CodeBase.RENVEVIAComboBox
+    Friend WithEvents cmb_SystemJunctions As CodeBase.AFTComboBox
     Friend WithEvents lbl_SlurryDataPoints As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryPumpCurve As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryWaterSystemCurve As System.Windows.Forms.Label
@@ -189,7 +189,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_ForcesTimeFrame As System.Windows.Forms.Label
     Friend WithEvents Panel28 As System.Windows.Forms.Panel
     Friend WithEvents pnl_ForceSelected As System.Windows.Forms.Panel
-    Friend WithEvents chklst_Forces As CodeBase.RENVEVIACheckedListBox
+    Friend WithEvents chklst_Forces As CodeBase.AFTCheckedListBox
     Friend WithEvents pnl_Forces As System.Windows.Forms.Panel
     Friend WithEvents lbl_ForcesSets As System.Windows.Forms.Label
     Friend WithEvents pnl_ForcesBtns As System.Windows.Forms.Panel
@@ -224,13 +224,13 @@ Partial Friend Class GraphData_Form
     Friend WithEvents Opt_ProfileAnimateOutput As System.Windows.Forms.RadioButton
     Friend WithEvents opt_ProfileAnimateNone As System.Windows.Forms.RadioButton
     Friend WithEvents lbl_ProfileAnimationTimeUnits As System.Windows.Forms.Label
-    Friend WithEvents cmb_ProfileAnimationTimeUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents cmb_ProfileAnimationTimeUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents pnl_GradelineAnimate As System.Windows.Forms.Panel
     Friend WithEvents OPT_GradelineAnimateSolver As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_GradelineAnimateOutput As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_GradelineAnimateNone As System.Windows.Forms.RadioButton
     Friend WithEvents pnl_GradelineMaxMin As System.Windows.Forms.Panel
-    Friend WithEvents cmb_GradelineAnimationTimeUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents cmb_GradelineAnimationTimeUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents lbl_GradelineAnimationTimeUnits As System.Windows.Forms.Label
     Friend WithEvents lbl_TransientPipeSelectPipeStationsHeader As System.Windows.Forms.Label
     Friend WithEvents tl_TransientPipeTimes As System.Windows.Forms.TableLayoutPanel
@@ -263,7 +263,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents tab_PFA As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents Panel9 As System.Windows.Forms.Panel
     Friend WithEvents RenveviaTableLayout4 As CodeBase.RENVEVIATableLayout
-    Friend WithEvents cmb_PFAPressureUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents cmb_PFAPressureUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents lbl_PFAPipeStationSelect As System.Windows.Forms.Label
     Friend WithEvents pnl_PFAPipeStationSelected As System.Windows.Forms.Panel
     Friend WithEvents lbl_PFAPipeStationSelectedStationHeader As System.Windows.Forms.Label
@@ -278,8 +278,8 @@ Partial Friend Class GraphData_Form
     Friend WithEvents btn_PFAPipeStationSelectRemove As System.Windows.Forms.Button
     Friend WithEvents btn_PFAPipeStationSelectAdd As System.Windows.Forms.Button
     Friend WithEvents pnl_PFAPipeStationSelectedList As System.Windows.Forms.Panel
-    Friend WithEvents lst_PFAPipeStationSelected As CodeBase.RENVEVIAListBox
-    Friend WithEvents cmb_PFAFlowUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents lst_PFAPipeStationSelected As CodeBase.AFTListBox
+    Friend WithEvents cmb_PFAFlowUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents lbl_PFAFlowUnits As System.Windows.Forms.Label
     Friend WithEvents mnuSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuGenerateToCSVFile As System.Windows.Forms.ToolStripMenuItem

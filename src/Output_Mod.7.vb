@@ -98,7 +98,7 @@ Partial Module Output_Mod
     ''' Fills the units combo for one output parameter of the given object type. If Units is set,
     ''' the combo is then moved to that unit.
     ''' </summary>
-    Friend Sub LoadOutputUnitsCombo(ByRef Combo As RENVEVIAUnitComboBox, ByRef ObjType As objtypesEnum, ByVal Index As Integer, ByVal Units As String)
+    Friend Sub LoadOutputUnitsCombo(ByRef Combo As AFTUnitComboBox, ByRef ObjType As objtypesEnum, ByVal Index As Integer, ByVal Units As String)
 
         ' In EXE mode, errors such as an Index outside the chosen parameter array are passed over,
         ' and the procedure carries on.

@@ -73,7 +73,7 @@ Partial Module Output_Mod
                                 ' Only unit types the user left checked in the form are rewritten.
                                 ' Entries of unchecked types keep their current units in this
                                 ' mode.
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     ' With TryToKeepCurrentUnits, three cases apply. A unit equal
                                     ' to the system default is replaced. A non-default unit that
@@ -124,7 +124,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderPipeTrans(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -158,7 +158,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderPipeHT(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -191,7 +191,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderJct(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -225,7 +225,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderJctTrans(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -259,7 +259,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderPumpSum(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -296,7 +296,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderPumpTrans(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -330,7 +330,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderValveSum(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -364,7 +364,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderValveTrans(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -399,7 +399,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderHexSum(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -433,7 +433,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderHexTrans(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -467,7 +467,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderTankSum(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -501,7 +501,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderTankTrans(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -531,7 +531,7 @@ Partial Module Output_Mod
                                 ' CheckUnitsOnly branch. In check mode, sizing entries whose unit
                                 ' type is unchecked in the form are therefore not counted in
                                 ' CheckResult at all.
-                                If ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType) Then
+                                If ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType) Then
                                     If CheckUnitsOnly Then
                                         If OutputData.DisplayOrderPipeOpt(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
                                             '  shows the default for the system
@@ -575,7 +575,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderCostReport(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -607,7 +607,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(PD.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(PD.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderSlurry(i).OutputDisplayUnits = GetDefaultUnits(PD.UnitType, UnitSystemToCheck, CheckMetric) Then
@@ -642,7 +642,7 @@ Partial Module Output_Mod
                                     CheckResult = 2
                                 End If
                             Else
-                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.RENVEVIAListItemDataIsChecked(P2.UnitType)
+                                Dim DoesListItemExist As Boolean = ApplyUnitsForm.LST_Units.AFTListItemDataIsChecked(P2.UnitType)
                                 If DoesListItemExist Then
                                     If TryToKeepCurrentUnits Then
                                         If OutputData.DisplayOrderSlurryTrans(i).OutputDisplayUnits = GetDefaultUnits(P2.UnitType, UnitSystemToCheck, CheckMetric) Then

@@ -78,11 +78,11 @@ Partial Friend Class Pump
 	''' <summary>
 	''' Unchecks as well as checks, so every item ends up matching the current selection.
 	''' </summary>
-	Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+	Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
 		With LocalList
             Dim i As Integer
-			For i = 0 To .RENVEVIAList.Count - 1
-				.SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.RENVEVIAList(i).Value))
+			For i = 0 To .AFTList.Count - 1
+				.SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.AFTList(i).Value))
 			Next i
 		End With
 	End Sub

@@ -503,121 +503,6 @@ End Namespace
     Public UseVisualStyleBackColor As Object
     Public Visible As Object
   End Class
-  Public Class AFTCheckedListBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTDeleteItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTList As Global.CodeBase.AutoTC_AFTCheckedListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListChangeNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CheckedItems As Global.CodeBase.AutoTC_AFTCheckedListBox_CheckedItems
-    Public CheckOnClick As Object
-    Public Function ClearSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public FormattingEnabled As Object
-    Public Function GetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetItemCheckState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event ItemCheck(sender As Object, e As Global.System.Windows.Forms.ItemCheckEventArgs)
-    Public Items As Global.CodeBase.AutoTC_AFTCheckedListBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public Function RENVEVIAListItemDataIsChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(sender As Object, e As Global.System.EventArgs)
-    Public SelectedIndexLast As Object
-    Public Function SetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public TopIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class AFTComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_AFTComboBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_AFTComboBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAList As Global.CodeBase.AutoT_AFTComboBox_RENVEVIAList
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIAListSelectedValue As Object
-    Public Function RENVEVIAListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(sender As Object, e As Global.System.EventArgs)
-    Public SelectedItem As Global.CodeBase.AutoT_AFTComboBox_SelectedItem
-    Public SelectedValue As Object
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Width As Object
-  End Class
   Public Class AFTDiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -757,73 +642,6 @@ End Namespace
     End Sub
     Public Hue As Object
   End Class
-  Public Class AFTListBox
-    Inherits Global.System.Windows.Forms.ListBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTDeleteItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTList As Global.CodeBase.AutoT_AFTListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListChangeNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Function GetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_AFTListBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public SelectedIndexLast As Object
-    Public SelectedItem As Object
-    Public SelectedItems As Global.CodeBase.AutoT_AFTListBox_SelectedItems
-    Public Function SetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Tag As String
-    Public Visible As Object
-  End Class
-  Public Class AFTListItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As String
-    Public Value As Object
-  End Class
-  Public Class AFTListPairItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AFTPanel
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -839,48 +657,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public TabPages As Global.CodeBase.AutoT_AFTTab_TabPages
-    Public Visible As Object
-  End Class
-  Public Class AFTUnitComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_AFTUnitComboBox_AFTList
-    Public Function AFTListSelectedNameDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public Dock As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Left As Object
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAList As Object
-    Public Function RENVEVIAListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As String
     Public Visible As Object
   End Class
   Partial Class AFTView_Annotation
@@ -1315,53 +1091,6 @@ End Namespace
     End Sub
     Public BuildFavoriteString As Object
   End Class
-  Public Class AutoT_AFTCheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTCheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTCheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Insert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTComboBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Insert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTComboBox_SelectedIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AFTComboBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
   Public Class AutoT_AFTDiagram_AFTPageConfiguration
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1388,34 +1117,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AFTListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AFTListBox_AFTList_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AFTListBox_AFTList_Item)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTListBox_SelectedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
   Public Class AutoT_AFTTab_TabPages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1439,16 +1140,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTUnitComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Insert(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -1568,10 +1259,6 @@ End Namespace
     Public Function Substring(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_AFTListBox_AFTList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_AFTTab_TabPages_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1906,10 +1593,6 @@ End Namespace
     Public Function Item(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item_name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3463,19 +3146,11 @@ End Namespace
     Public Temperature As Object
     Public tmPercent As Object
   End Class
-  Public Class AutoT_AutoT_RENVEVIACheckedListBox_Items_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public BackColor As Object
     Public Options As Global.CodeBase.AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
-  End Class
-  Public Class AutoT_AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_ScenarioMgr_ActiveScenario
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4084,16 +3759,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoTC_AFTCheckedListBox_AFTList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AutoTC_AFTCheckedListBox_CheckedItems_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
   Public Class AutoT_AutoTC_AutoT_FORMOutput_GRDLST_Summary_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4168,12 +3833,6 @@ End Namespace
       Return Nothing
     End Function
     Public NumDataPoints As Object
-  End Class
-  Public Class AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Global.CodeBase.AutoT_AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item_name
-    Public Value As Object
   End Class
   Public Class AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7140,69 +6799,6 @@ End Namespace
     End Sub
     Public Checked As Object
   End Class
-  Public Class AutoT_RENVEVIACheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Object
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Global.CodeBase.AutoT_AutoT_RENVEVIACheckedListBox_Items_Name
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_PointToScreen
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_SelectedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public value As Object
-  End Class
   Public Class AutoT_RENVEVIAGraph_Legend
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7214,39 +6810,6 @@ End Namespace
     Public Function AddRange(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_RENVEVIAListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Object
-    Public value As Object
-  End Class
-  Public Class AutoT_RENVEVIAListBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIAListBox_SelectedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoT_RENVEVIATab_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7277,30 +6840,6 @@ End Namespace
     Public Function Add(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_RENVEVIAUnitComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_RENVEVIAUnitComboBox_AFTListSelectedNameDisplayText_Item)
-      End Set
-    End Property
-    Public Trim As Object
-  End Class
-  Public Class AutoT_RENVEVIAUnitComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Object
   End Class
   Public Class AutoT_RENVEVIAView_Annotation_SHAPES
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12380,80 +11919,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_AFTCheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTCheckedListBox_AFTList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTCheckedListBox_AFTList)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_AFTCheckedListBox_AFTList_Item
-  End Class
-  Public Class AutoTC_AFTCheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTCheckedListBox_CheckedItems
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTCheckedListBox_CheckedItems)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_AFTCheckedListBox_CheckedItems_Item
-  End Class
-  Public Class AutoTC_AFTCheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTCheckedListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTCheckedListBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_AFTComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTComboBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTComboBox_Items)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_AFTListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTListBox_Items)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_AutoT_AutoT_FORMOutput_TAB_JunctionOutput_TabPages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12800,85 +12265,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_AFTList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_AFTList)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_CheckedItems
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_CheckedItems)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item
-  End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_RENVEVIAList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_RENVEVIAList)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIAComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIAComboBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIAComboBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIAListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIAListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIAListBox_Items)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_RENVEVIATab_TabPages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12898,18 +12284,6 @@ End Namespace
     Public Function AddRange(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIAUnitComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIAUnitComboBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIAUnitComboBox_Items)
-      End Set
-    End Property
     Public Count As Object
   End Class
   Public Class AutoTC_Series_Points
@@ -18967,134 +18341,6 @@ End Namespace
     Public Height As Object
     Public RENVEVIACheckAndInitialize As Object
   End Class
-  Public Class RENVEVIACheckedListBox
-    Inherits Global.System.Windows.Forms.Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListItemDataIsChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetCheckedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CheckedIndices As Object
-    Public CheckedItems As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_CheckedItems
-    Public CheckOnClick As Object
-    Public Cursor As Object
-    Public DrawMode As Object
-    Public ForeColor As Object
-    Public Function GetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetItemCheckState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HorizontalScrollbar As Object
-    Public Function IndexFromPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event ItemCheck(sender As Object, e As Global.System.Windows.Forms.ItemCheckEventArgs)
-    Public Items As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_Items
-    Public Location As Object
-    Public Event MouseUp(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public PointToScreen() As Global.CodeBase.AutoT_RENVEVIACheckedListBox_PointToScreen
-    Public RENVEVIAList As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_RENVEVIAList
-    Public Function RENVEVIAListSetCheckedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(eventSender As Object, eventArgs As Global.System.EventArgs)
-    Public SelectedIndexLast As Object
-    Public SelectedItem As Global.CodeBase.AutoT_RENVEVIACheckedListBox_SelectedItem
-    Public SelectedItems As Global.CodeBase.AutoT_RENVEVIACheckedListBox_SelectedItems
-    Public Function SetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetItemCheckState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIAComboBox
-    Inherits Global.CodeBase.AFTComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_RENVEVIAComboBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public FormattingEnabled As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_RENVEVIAComboBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAList As Global.CodeBase.AutoT_RENVEVIAComboBox_RENVEVIAList
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public SelectedItem As Global.CodeBase.AutoT_RENVEVIAComboBox_SelectedItem
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public Tag As Object
-    Public Text As Object
-    Public Event TextChanged(sender As Object, e As Global.System.EventArgs)
-  End Class
   Public Class RENVEVIADiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -19173,70 +18419,6 @@ End Namespace
     Public TextMatrix As Object
     Public TopRow As Object
     Public Visible As Object
-  End Class
-  Public Class RENVEVIAListBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_RENVEVIAListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTListSelectedValue As Object
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Function GetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_RENVEVIAListBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIAListSelectedValue As Object
-    Public Function RENVEVIAListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(eventSender As Object, eventArgs As Global.System.EventArgs)
-    Public SelectedIndexLast As Object
-    Public SelectedItem As Global.CodeBase.AutoT_RENVEVIAListBox_SelectedItem
-    Public SelectedItems As Global.CodeBase.AutoT_RENVEVIAListBox_SelectedItems
-    Public Function SetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIAListItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
   End Class
   Public Class RENVEVIATab
     Inherits Global.CodeBase.AFTTab
@@ -19318,58 +18500,6 @@ End Namespace
     Public Function ShowToolTipHTML(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class RENVEVIAUnitComboBox
-    Inherits Global.CodeBase.AFTUnitComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_RENVEVIAUnitComboBox_AFTList
-    Public Function AFTListSelectedNameDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTListSelectedValue As Object
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public DisplayMember As Object
-    Public Dock As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public FormattingEnabled As Object
-    Public IntegralHeight As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_RENVEVIAUnitComboBox_Items
-    Public Left As Object
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAListSelectedNameDisplayText As Object
-    Public Function RENVEVIAListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListSetSelectedItembyCustomName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(sender As Object, e As Global.System.EventArgs)
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Visible As Object
   End Class
   Public Class RENVEVIAView_Annotation
     Public Sub New(ParamArray autoArgs() As Object)
@@ -21571,41 +20701,41 @@ End Namespace
     Public CHK_RepeatTransient_FirstTransient As Global.CodeBase.AutoT_Valve_Form_CHK_RepeatTransient_FirstTransient
     Public CHK_RepeatTransient_SecondTransient As Global.CodeBase.AutoT_Valve_Form_CHK_RepeatTransient_SecondTransient
     Public CHK_Special As Global.CodeBase.AutoT_Valve_Form_CHK_Special
-    Public CMB_AltLoss As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_AutofillGrid As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_BackPressureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_BackTemperatureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_BaseAreaType As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_CustomList As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_ElevationUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_EventFirstLocation_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventFirstLocation_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventFirstObject_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventFirstObject_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventOperator_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventOperator_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventParameter_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventParameter_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondLocation_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondLocation_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondObject_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondObject_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventValueUnits_FirstEvent As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_EventValueUnits_SecondEvent As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_FlowAreaUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_GenericValves As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_GroveFlexFloUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_IconSize As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_IDUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_InitialPressureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_InitialTemperatureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_MultiplierDiameterUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_Name As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_RedPortType As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_RedPortUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_RestrictedAreaUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_SameAs As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_UserBaseAreaUnits As Global.CodeBase.RENVEVIAUnitComboBox
+    Public CMB_AltLoss As Global.CodeBase.AFTComboBox
+    Public CMB_AutofillGrid As Global.CodeBase.AFTComboBox
+    Public CMB_BackPressureUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_BackTemperatureUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_BaseAreaType As Global.CodeBase.AFTComboBox
+    Public CMB_CustomList As Global.CodeBase.AFTComboBox
+    Public CMB_ElevationUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_EventFirstLocation_FirstEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventFirstLocation_SecondEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventFirstObject_FirstEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventFirstObject_SecondEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventOperator_FirstEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventOperator_SecondEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventParameter_FirstEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventParameter_SecondEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventSecondLocation_FirstEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventSecondLocation_SecondEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventSecondObject_FirstEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventSecondObject_SecondEvent As Global.CodeBase.AFTComboBox
+    Public CMB_EventValueUnits_FirstEvent As Global.CodeBase.AFTUnitComboBox
+    Public CMB_EventValueUnits_SecondEvent As Global.CodeBase.AFTUnitComboBox
+    Public CMB_FlowAreaUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_GenericValves As Global.CodeBase.AFTComboBox
+    Public CMB_GroveFlexFloUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_IconSize As Global.CodeBase.AFTComboBox
+    Public CMB_IDUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_InitialPressureUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_InitialTemperatureUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_MultiplierDiameterUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_Name As Global.CodeBase.AFTComboBox
+    Public CMB_RedPortType As Global.CodeBase.AFTComboBox
+    Public CMB_RedPortUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_RestrictedAreaUnits As Global.CodeBase.AFTUnitComboBox
+    Public CMB_SameAs As Global.CodeBase.AFTComboBox
+    Public CMB_UserBaseAreaUnits As Global.CodeBase.AFTUnitComboBox
     Public components As Object
     Public FLY_ReducedPortLarge As Global.DevExpress.Utils.FlyoutPanel
     Public FlyoutPanelControl1 As Global.DevExpress.Utils.FlyoutPanelControl
@@ -21713,10 +20843,10 @@ End Namespace
     Public LBL_Undefined As Global.CodeBase.AutoT_Valve_Form_LBL_Undefined
     Public LBL_UpstreamPipe As Global.CodeBase.AutoT_Valve_Form_LBL_UpstreamPipe
     Public LBL_xt As Global.CodeBase.AutoT_Valve_Form_LBL_xt
-    Public LST_Constraints As Global.CodeBase.RENVEVIACheckedListBox
-    Public LST_CostsInfo As Global.CodeBase.RENVEVIAListBox
-    Public LST_DesignAlerts As Global.CodeBase.RENVEVIACheckedListBox
-    Public LST_Undefined As Global.CodeBase.RENVEVIAListBox
+    Public LST_Constraints As Global.CodeBase.AFTCheckedListBox
+    Public LST_CostsInfo As Global.CodeBase.AFTListBox
+    Public LST_DesignAlerts As Global.CodeBase.AFTCheckedListBox
+    Public LST_Undefined As Global.CodeBase.AFTListBox
     Public mAddTime As Global.CodeBase.AutoT_Valve_Form_mAddTime
     Public mChangeMaxDataPoints As Global.CodeBase.AutoT_Valve_Form_mChangeMaxDataPoints
     Public mClear As Global.CodeBase.AutoT_Valve_Form_mClear

@@ -136,7 +136,7 @@ Partial Friend Class StartupControl_Form
                 ' CSingle converts by the current culture; text that does not parse throws
                 ' InvalidCastException.
                 .FluidPressure = CSingle(TXT_Pressure.Text)
-                .FluidPressureUnits = CMB_PressureUnits.RENVEVIAListSelectedNameText
+                .FluidPressureUnits = CMB_PressureUnits.AFTListSelectedNameText
 
                 If TXT_Temperature.Text = vbNullString Then
                     Msg = "Please enter a fluid temperature to use."
@@ -148,7 +148,7 @@ Partial Friend Class StartupControl_Form
 
                 ' Parsed the same way as pressure; non-numeric text throws.
                 .FluidTemperature = CSingle(TXT_Temperature.Text)
-                .FluidTemperatureUnits = CMB_TemperatureUnits.RENVEVIAListSelectedNameText
+                .FluidTemperatureUnits = CMB_TemperatureUnits.AFTListSelectedNameText
 
             Else
                 .FluidTemperature = 0
@@ -252,7 +252,7 @@ Partial Friend Class StartupControl_Form
 
         ' This reads the item value, while BuildModel uses SelectedIndex + 1; both treat 0 or less
         ' as no recent fluid.
-        RecentFluidIndex = CMB_RecentFluids.RENVEVIAListSelectedValue
+        RecentFluidIndex = CMB_RecentFluids.AFTListSelectedValue
 
         'Recent fluid on main form. Set to current values in userdefinedprops
         If RecentFluidIndex > 0 Then

@@ -29,7 +29,7 @@ Partial Friend Class StartupControl_Form
                 End Select
                 'the index number is used to retrieve the fluid information on selection
                 'in the combo box
-                .RENVEVIAListAdd(AddFluidComma(recFluidName & RecentFluidList(I).Name, True), I)
+                .AFTListAdd(AddFluidComma(recFluidName & RecentFluidList(I).Name, True), I)
             Next 'Recent Fluid
             .BindEnd()
         End With

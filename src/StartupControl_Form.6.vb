@@ -83,7 +83,7 @@ Partial Friend Class StartupControl_Form
 		With LST_Lanquage
 			.BindStart()
 			'add english
-			.RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupMENUS, "English", "", "", "", "", "", ""), 0)
+			.AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupMENUS, "English", "", "", "", "", "", ""), 0)
 			For indx As Integer = 1 To 7
 				Select Case indx
 					Case 1
@@ -111,7 +111,7 @@ Partial Friend Class StartupControl_Form
 				' InpString holds only the file name until it is turned into a full path here.
 				InpString = CommonFiles.BuildFilePath(InpString, 1, 0)
 				If CommonFiles.FileExists(InpString) Then
-					.RENVEVIAListAdd(MenuString, indx)
+					.AFTListAdd(MenuString, indx)
 				End If
 			Next
 
@@ -119,14 +119,14 @@ Partial Friend Class StartupControl_Form
 				InpString = CommonFiles.BuildFilePath(LanguageObj.UserFileName, 1, 0)
 				If CommonFiles.FileExists(InpString) Then
 					MenuString = LanguageObj.GetUserLanguage
-					.RENVEVIAListAdd(MenuString, 99)
+					.AFTListAdd(MenuString, 99)
 				End If
 			End If
 			.BindEnd()
 
 		End With
 
-		LST_Lanquage.RENVEVIAListSetSelectedItem(LanguageObj.OutputLanguage, True)
+		LST_Lanquage.AFTListSetSelectedItem(LanguageObj.OutputLanguage, True)
 
 		If ComponentData.WorkspacePref.PipeDrawMode = ComponentData.PipeDrawModeEnum.Isometric Then
 			OPT_DrawModeIsometric.Checked = True
@@ -146,10 +146,10 @@ Partial Friend Class StartupControl_Form
 			.BindStart()
 			' "(None)" has value -1 and sits at index 0. Materials use their 1-based position in
 			' PipeMaterialList as the value.
-			.RENVEVIAListAdd("(" & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "None", "", "", "", "", "", "") & ")", -1)
+			.AFTListAdd("(" & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "None", "", "", "", "", "", "") & ")", -1)
 			Dim LastItem As Integer = ComponentData.NumberOfPipeMaterials
 			For i As Integer = 1 To LastItem
-				.RENVEVIAListAdd(ComponentData.PipeMaterialList(i).Name, i)
+				.AFTListAdd(ComponentData.PipeMaterialList(i).Name, i)
 			Next i
 			.BindEnd()
 		End With
@@ -157,7 +157,7 @@ Partial Friend Class StartupControl_Form
 		' Selects "(None)" unless a default material is stored.
 		LST_DefaultMaterial.SelectedIndex = 0
 
-		If CommonStrings.EmptyString(ComponentData.ParameterData.DefaultMaterial) = False Then LST_DefaultMaterial.RENVEVIAListSetSelectedItem(ComponentData.ParameterData.DefaultMaterial, True)
+		If CommonStrings.EmptyString(ComponentData.ParameterData.DefaultMaterial) = False Then LST_DefaultMaterial.AFTListSetSelectedItem(ComponentData.ParameterData.DefaultMaterial, True)
 
 		' The absolute-pressure unit list must be loaded before the NFPA block looks up the stored
 		' units in it.

@@ -16,7 +16,7 @@ Partial Friend Class StartupControl_Form
     Friend WithEvents FRM_PipeDrawingMode As System.Windows.Forms.GroupBox
     Friend WithEvents PNL_SampleUnits As System.Windows.Forms.Panel
     Friend WithEvents BTN_CloseUnitTreeView As System.Windows.Forms.Button
-    Friend WithEvents CMB_PressureUnits As RENVEVIAUnitComboBox
+    Friend WithEvents CMB_PressureUnits As AFTUnitComboBox
     Friend WithEvents TXT_Pressure As System.Windows.Forms.TextBox
     Friend WithEvents LBL_FluidPressure As System.Windows.Forms.Label
     Friend WithEvents NavBarGroupPipeMaterial As DevExpress.XtraNavBar.NavBarGroupControlContainer
@@ -25,9 +25,9 @@ Partial Friend Class StartupControl_Form
     Friend WithEvents LBL_OutputLanguage As System.Windows.Forms.Label
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents LBL_ModelPrefSummary As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents LST_DefaultMaterial As RENVEVIAListBox
+    Friend WithEvents LST_DefaultMaterial As AFTListBox
     Friend WithEvents LBL_DefaultMaterial As System.Windows.Forms.Label
-    Friend WithEvents LST_Lanquage As RENVEVIAListBox
+    Friend WithEvents LST_Lanquage As AFTListBox
     Friend WithEvents LBL_PipeMatNote As System.Windows.Forms.Label
     Friend WithEvents CHK_UnitCompressedAir As System.Windows.Forms.CheckBox
     Friend WithEvents pnlAlert As System.Windows.Forms.Panel
