@@ -1382,10 +1382,10 @@ Friend Class DesignAlertMgr_Form
             For LoopIndex = 0 To checkbox.AFTList.Count - 1
                 ObjTag = checkbox.AFTList(LoopIndex).Value
                 ObjIndex = LST_ShowPipesJcts.AFTListGetIndex(ObjTag)
-                If LST_ShowPipesJcts.GetItemChecked(LoopIndex) Then
-                    checkbox.SetItemChecked(ObjIndex, True)
+                If ObjIndex >= 0 AndAlso LST_ShowPipesJcts.GetItemChecked(ObjIndex) Then
+                    checkbox.SetItemChecked(LoopIndex, True)
                 Else
-                    checkbox.SetItemChecked(ObjIndex, False)
+                    checkbox.SetItemChecked(LoopIndex, False)
                 End If
             Next LoopIndex
 

@@ -80,7 +80,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents pnl_PvSPumpsDDRight As System.Windows.Forms.Panel
     Friend WithEvents pnl_PVSPumpsListCommands As System.Windows.Forms.Panel
     Friend WithEvents cmb_PvSGenerationMethod As System.Windows.Forms.ComboBox
-    Friend WithEvents btn_Apply As CodeBase.RENVEVIAButtonSplit
+    Friend WithEvents btn_Apply As CodeBase.AFTButtonSplit
     Friend WithEvents lbl_ProfileParameter As CodeBase.RENVEVIATableLayoutLabelWithButton
     Friend WithEvents lbl_ProfilePipes As System.Windows.Forms.Label
     Friend WithEvents lbl_ProfilePathType As System.Windows.Forms.Label
@@ -303,29 +303,29 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_PVSCurveType As System.Windows.Forms.Label
     Friend WithEvents lbl_PVSPORAOR As System.Windows.Forms.Label
     Friend WithEvents pnl_PVSPORAORChecks As System.Windows.Forms.Panel
-    Friend WithEvents btn_ProfileScenario As CodeBase.RENVEVIAButtonSplit
+    Friend WithEvents btn_ProfileScenario As CodeBase.AFTButtonSplit
     Friend WithEvents pnl_TransientPipeScenarios As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientPipeScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_TransientPipeScenarios As System.Windows.Forms.Label
     Friend WithEvents lbl_ProfileScenario As System.Windows.Forms.Label
     Friend WithEvents pnl_TransientJunctionsScenarios As System.Windows.Forms.Panel
-    Friend WithEvents btn_TransientJunctionsScenario As CodeBase.RENVEVIAButtonSplit
+    Friend WithEvents btn_TransientJunctionsScenario As CodeBase.AFTButtonSplit
     Friend WithEvents pnl_TransientJctScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_TransientJunctionsScenario As System.Windows.Forms.Label
     Friend WithEvents pnl_ForcesScenarios As System.Windows.Forms.Panel
-    Friend WithEvents btn_ForcesScenario As CodeBase.RENVEVIAButtonSplit
+    Friend WithEvents btn_ForcesScenario As CodeBase.AFTButtonSplit
     Friend WithEvents pnl_ForcesScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_ForcesScenario As System.Windows.Forms.Label
     Friend WithEvents pnl_ProfileScenarios As System.Windows.Forms.Panel
     Friend WithEvents pnl_ProfileScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_SlurryError As System.Windows.Forms.Label
     Friend WithEvents tl_SlurryRange As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents btn_TransientPipeScenarios As CodeBase.RENVEVIAButtonSplit
+    Friend WithEvents btn_TransientPipeScenarios As CodeBase.AFTButtonSplit
     Friend WithEvents mnuMultiScenario As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents mSelectScenario As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mCurrentScenarioOnly As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents pnl_XTSScenarios As System.Windows.Forms.Panel
-    Friend WithEvents btn_XTSScenario As CodeBase.RENVEVIAButtonSplit
+    Friend WithEvents btn_XTSScenario As CodeBase.AFTButtonSplit
     Friend WithEvents pnl_XTSScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_XTSScenario As System.Windows.Forms.Label
 

@@ -484,25 +484,6 @@ End Namespace
     Public ItemLinks As Object
     Public Visibility As Object
   End Class
-  Public Class AFTButtonSplit
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-    Public ContextMenuStrip As Object
-    Public Enabled As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SplitMenu As Object
-    Public SplitMenuStrip As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-    Public Visible As Object
-  End Class
   Public Class AFTDiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -9634,47 +9615,14 @@ End Namespace
     End Function
   End Class
   Partial Class DesignAlertMgr_Form
-    Public Function BuildSelectedItemCountDescription(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandEntireTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandTreeView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormWasCancelled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HighlightCurrentNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public LoadJctsAll_j As Object
     Public LoadJctsHeatExch_j As Object
-    Public Function LoadJctsIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public LoadJctsPumpPnts_j As Object
     Public LoadJctsTank As Object
     Public LoadJctsValveResults_j As Object
-    Public Function RemoveListBoxUnselectedItems(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveCheckedItemsInList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SelectItemsInListFromArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SelectItemsInListfromListOfAFTITems(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StripMaxMinWords(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class DesignRequirementMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -14460,26 +14408,6 @@ End Namespace
     Public Enabled As Object
     Public Event ItemClick(sender As Object, e As Global.DevExpress.XtraBars.ItemClickEventArgs)
     Public Visibility As Object
-  End Class
-  Public Class RENVEVIAButtonSplit
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-    Public ContextMenuStrip As Object
-    Public Enabled As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SplitMenu As Object
-    Public SplitMenuStrip As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-    Public Visible As Object
   End Class
   Public Class RENVEVIACheckedGroupBox
     Public Sub New(ParamArray autoArgs() As Object)

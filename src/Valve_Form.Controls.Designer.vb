@@ -35,10 +35,10 @@ Partial Class Valve_Form
     Friend WithEvents BTN_DAInvert As Button
     Friend WithEvents BTN_DAManager As Button
     Friend WithEvents BTN_DANone As Button
-    Friend WithEvents BTN_EditLossGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditPctOpenGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_FirstTransient As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_SecondTransient As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditLossGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditPctOpenGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_FirstTransient As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_SecondTransient As AFTButtonSplit
     Friend WithEvents BTN_FDInfo As Button
     Friend WithEvents BTN_FillXtFromOpenPctTable As Button
     Friend WithEvents BTN_FLInfo As Button
