@@ -38,19 +38,19 @@ Partial Friend Class AnnotationMgr_Form
 
                     ' The combined Workspace-and-ShowOnVR test must come before the plain
                     ' Workspace test, or "Both" would never be written.
-                    If .OwnerForm = FormType.Workspace And .ShowOnVR Then
+                    If .OwnerForm = FormEnum.FormWorkspace And .ShowOnVR Then
                         GRD_Annotations.TextMatrix(k, 4) = "Both"
-                    ElseIf .OwnerForm = FormType.Workspace Then
+                    ElseIf .OwnerForm = FormEnum.FormWorkspace Then
                         GRD_Annotations.TextMatrix(k, 4) = "Workspace"
-                    ElseIf .OwnerForm = FormType.Vis Then
+                    ElseIf .OwnerForm = FormEnum.FormVR Then
                         GRD_Annotations.TextMatrix(k, 4) = "Visual"
                     End If
 
-                    If .AnchorType = AnchorTypes.workspaceAnchor Then
+                    If .AnchorType = AnchorTypeEnum.AnchorObj Then
                         GRD_Annotations.TextMatrix(k, 5) = "Workspace"
-                    ElseIf .AnchorType = AnchorTypes.JunctionAnchor Then
+                    ElseIf .AnchorType = AnchorTypeEnum.AnchorJunction Then
                         GRD_Annotations.TextMatrix(k, 5) = "J" + ToSTR(.AnchorObjTag)
-                    ElseIf .AnchorType = AnchorTypes.PipeAnchor Then
+                    ElseIf .AnchorType = AnchorTypeEnum.AnchorPipe Then
                         GRD_Annotations.TextMatrix(k, 5) = "P" + ToSTR(.AnchorObjTag)
                     End If
 

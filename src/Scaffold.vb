@@ -693,11 +693,6 @@ End Namespace
     analysisTypeTransientWH
     analysisTypeTransientXTS
   End Enum
-  Public Enum AnchorTypeEnum
-    AnchorJunction
-    AnchorObj
-    AnchorPipe
-  End Enum
   Public Enum AnimationModeEnum
     AnimationModeActive
     AnimationModeInitialize
@@ -727,12 +722,7 @@ End Namespace
     Public WorkspacePrePasteObject As Object
   End Class
   Partial Class AnnotationMgr_Form
-    Public AnchorTypes As Global.CodeBase.AutoT_AnnotationMgr_Form_AnchorTypes
     Public AutoSizeSettings As Global.CodeBase.AutoT_AnnotationMgr_Form_AutoSizeSettings
-    Public Function Clean_String(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FormType As Global.CodeBase.AutoT_AnnotationMgr_Form_FormType
   End Class
   Public Class APISetInfo
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1182,23 +1172,10 @@ End Namespace
     End Sub
     Public FirstEnd As Object
   End Class
-  Public Class AutoT_AnnotationMgr_Form_AnchorTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JunctionAnchor As Object
-    Public PipeAnchor As Object
-    Public workspaceAnchor As Object
-  End Class
   Public Class AutoT_AnnotationMgr_Form_AutoSizeSettings
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public flexAutoSizeColWidth As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Form_FormType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Vis As Object
-    Public Workspace As Object
   End Class
   Public Class AutoT_APIGetInfo_ObjectInfo
     Public Sub New(ParamArray autoArgs() As Object)
@@ -9490,11 +9467,10 @@ End Namespace
     Public Shared curvefittypeXYInterpolation As Object
   End Class
   Partial Class CustomizeIcon_Form
+    Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public IconFormXpand As Object
-    Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
   End Class
   Public Class CVFailedCause
     Public Sub New(ParamArray autoArgs() As Object)
@@ -10201,10 +10177,6 @@ End Namespace
     End Sub
     Public Shared PseudoComponentGas As Object
   End Class
-  Public Enum FormEnum
-    FormVR
-    FormWorkspace
-  End Enum
   Public Module FORMMDIControls
     Public Enabled As Object
   End Module
@@ -16426,11 +16398,6 @@ End Namespace
     TransWrkHisOutPipeByTransientFileOutput
     TransWrkHisOutPipeFirstLast
   End Enum
-  Public Class TSRenderer
-    Inherits Global.System.Windows.Forms.ToolStripRenderer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Enum TVSimpleTypeEnum
     Haaland_Fast_Method
     Haaland_Newton
