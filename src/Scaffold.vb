@@ -9915,9 +9915,6 @@ End Namespace
     pdf
   End Enum
   Partial Class ExtendedOptions_Form
-    Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsMetricDefaultUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -11531,6 +11528,9 @@ End Namespace
     End Function
   End Class
   Partial Class IntelliquipSearch_Form
+    Public Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
     Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -11539,9 +11539,6 @@ End Namespace
     End Function
     Public CPipePos As Global.CodeBase.AutoT_IntelliquipSearch_Form_CPipePos
     Public Function GetDir(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -14737,7 +14734,6 @@ End Namespace
     Public Function SetOptControlStatus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public sizingPreferences As Global.CodeBase.AutoT_SizingConfigPanel_Form_sizingPreferences
     Public SuppressCheckEvent As Object
     Public UndoRedoManager As Global.CodeBase.AutoT_SizingConfigPanel_Form_UndoRedoManager
   End Class
