@@ -6495,13 +6495,6 @@ End Namespace
     Public Rectangle As Object
     Public RoundCorner As Object
   End Class
-  Public Class AutoT_Resources_Tee_Background
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_ScenarioMgr
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -16862,85 +16855,6 @@ End Namespace
 Namespace My
   Friend Class AutoStubNsPlaceholder
   End Class
-End Namespace
-Namespace My.Resources
-  Public Module Resources
-    Public aft16_annotation_edit As Object
-    Public aft16_Arrow_Blue_Right_2 As Object
-    Public aft16_check As Object
-    Public aft16_Check_Blue As Object
-    Public aft16_db_add As Object
-    Public aft16_db_cancel_2 As Object
-    Public aft16_Delete As Object
-    Public aft16_Details_Hide As Object
-    Public aft16_Details_Show As Object
-    Public aft16_Help As Object
-    Public aft16_object_rotate_right As Object
-    Public aft16_Open As Object
-    Public aft16_Table_Draw As Object
-    Public aft16_table_edit As Object
-    Public aft16_warning_blueCircle As Object
-    Public aft16_warning_blueTriangle As Object
-    Public aft16_warning_redTriangle As Object
-    Public chevrondown As Object
-    Public chevronup As Object
-    Public Cog As Object
-    Public Darby_3K_Equation As Object
-    Public DesignAlertBlack As Object
-    Public DesignAlertBlack_16 As Object
-    Public guideleftarrowyellow As Object
-    Public ocHEX32 As Object
-    Public ocPumps32 As Object
-    Public ocRes32 As Object
-    Public ocValve32 As Object
-    Public OptSumry_Junction_2 As Object
-    Public RENVEVIA_Header_Fathom As Object
-    Public renvevia16_AnalysisSetup_Undefined As Object
-    Public renvevia16_check As Object
-    Public renvevia16_Check_Blue As Object
-    Public renvevia16_Color_Mode_Spot_Color As Object
-    Public renvevia16_Copy As Object
-    Public renvevia16_db_cancel_2 As Object
-    Public renvevia16_Eraser_2 As Object
-    Public renvevia16_Help As Object
-    Public renvevia16_object_rotate_right As Object
-    Public renvevia16_Paste As Object
-    Public renvevia16_showAll As Object
-    Public renvevia16_showSelected As Object
-    Public renvevia16_Table_Draw As Object
-    Public Sizing_16x16_CandSets As Object
-    Public Sizing_16x16_CostDBs As Object
-    Public Sizing_16x16_Defined As Object
-    Public Sizing_16x16_DesignCases As Object
-    Public Sizing_16x16_DesignReq As Object
-    Public Sizing_16x16_Locked As Object
-    Public Sizing_16x16_Method As Object
-    Public Sizing_16x16_Objective As Object
-    Public Sizing_16x16_SizeCost As Object
-    Public Sizing_16x16_Undefined As Object
-    Public Sizing_16x16_Unlocked As Object
-    Public Sizing_19x19_Cancel As Object
-    Public Sizing_19x19_CancelHover As Object
-    Public Sizing_CostOnly_Config As Object
-    Public Sizing_CostOnly_Config_PipeFluidWeight As Object
-    Public Sizing_CostOnly_Config_PipeWeight As Object
-    Public Sizing_CostOnly_Config_SArea As Object
-    Public Sizing_CostOnly_Config_Volume As Object
-    Public Sizing_NoSizing_Config As Object
-    Public Sizing_SizingOn_Config As Object
-    Public Tee_A As Object
-    Public Tee_Alpha As Object
-    Public Tee_Angle As Object
-    Public Tee_AreaChange_Base As Object
-    Public Tee_AreaChange_Flip_Base As Object
-    Public Tee_B As Object
-    Public Tee_Background As Global.CodeBase.AutoT_Resources_Tee_Background
-    Public Tee_C As Object
-    Public Tee_Round_Base As Object
-    Public Tee_Sharp_Base As Object
-    Public Tee_Wye_Base As Object
-    Public toolboxDrawpipe As Object
-  End Module
 End Namespace
 Namespace Global.Config
   Friend Class AutoStubNsPlaceholder
