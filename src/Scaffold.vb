@@ -4570,46 +4570,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_General_RadioButtons_Form_CHK_RememberSelection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_LBL_GeneralOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Height As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Textbox_Form_LBL_Header
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Textbox_Form_TXT_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
   Public Class AutoT_GeneralPref
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8545,14 +8505,6 @@ End Namespace
   Public Enum CalculationTypeEnum
     RELATIVEVALUE
   End Enum
-  Public Class Cancel_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ShowGenericMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum CBoolEnum
     cTrue
   End Enum
@@ -9644,6 +9596,19 @@ End Namespace
     Public FormSizingSummary As Global.CodeBase.AutoT_DiagramTreeModule_FormSizingSummary
   End Module
   Partial Module Dialog_Mod
+    Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
+    Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
     Public AFTAppNameVer As Object
     Public AFTFiles As Global.CodeBase.AutoT_Dialog_Mod_AFTFiles
     Public AllowGeneralScenarioGroups As Object
@@ -9657,10 +9622,6 @@ End Namespace
     End Function
     Public AutoSaveObj As Global.CodeBase.AutoT_Dialog_Mod_AutoSaveObj
     Public Function BackupModelFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
-    Public Function CLong(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ConvertListToCommaSepString(ParamArray autoArgs() As Object) As Object
@@ -9681,18 +9642,8 @@ End Namespace
       Return Nothing
     End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
-    Public FormSizingSummary As Global.CodeBase.AutoT_Dialog_Mod_FormSizingSummary
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
     Public Function GetGridNumberHeaderLines(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function MakeAllPreferredUnitsAvailable(ParamArray autoArgs() As Object) As Object
@@ -9705,9 +9656,6 @@ End Namespace
     Public Function NewEOF(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function NewFileClose(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function NewFileOpen(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -9717,16 +9665,10 @@ End Namespace
     Public Function NEWLoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public NumberOfProjectCVLists As Object
-    Public NumberOfProjectJctLists As Object
     Public NumberOfProjectPumpLists As Object
     Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PrintFontBold As Object
-    Public PrintFontItalic As Object
-    Public PrintFontName As Object
-    Public PrintFontSize As Object
     Public Function PrintPageConfigRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -9738,18 +9680,6 @@ End Namespace
     Public ProjectOrigAppVer As Object
     Public ProjectPathNamePrev As Object
     Public ProtectionMode As Object
-    Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadCVListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadJctListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadPipeSizeRangesFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -10219,46 +10149,6 @@ End Namespace
     Public Function ShowYesNoCancelWithArray(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class General_ProgressBar_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetUpProgressBarForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateProgressBar(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class General_RadioButtons_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ArrangeForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CHK_RememberSelection As Global.CodeBase.AutoT_General_RadioButtons_Form_CHK_RememberSelection
-    Public HelpID As Object
-    Public LBL_GeneralOptions As Global.CodeBase.AutoT_General_RadioButtons_Form_LBL_GeneralOptions
-    Public NumOptions As Object
-    Public OPT_GeneralOptions_Option1 As Global.CodeBase.AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option1
-    Public OPT_GeneralOptions_Option2 As Global.CodeBase.AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option2
-    Public OPT_GeneralOptions_Option3 As Global.CodeBase.AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option3
-    Public OptChosen As Object
-    Public Function SetTimer(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowCancel As Object
-    Public ShowHelp As Object
-    Public ShowRemember As Object
-  End Class
-  Public Class General_Textbox_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LBL_Header As Global.CodeBase.AutoT_General_Textbox_Form_LBL_Header
-    Public TXT_Name As Global.CodeBase.AutoT_General_Textbox_Form_TXT_Name
   End Class
   Public Class GeneralComponent
     Public Sub New(ParamArray autoArgs() As Object)
