@@ -9441,26 +9441,6 @@ End Namespace
   Public Enum DataListIndexEnum
     jctpumplistIndex
   End Enum
-  Public Class DataSection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Friend Overridable Sub CopyMeFrom(ByVal MiscDataIn As Global.CodeBase.DataSection, Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section))
-    End Sub
-    Public Shared Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Friend Overridable Function GetMyDifferencesListRelativeTo(ByVal MiscDataIn As Global.CodeBase.DataSection, Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section)) As Global.System.Text.StringBuilder
-    Return Nothing
-    End Function
-    Friend Overridable Function IsEquivalentTo(ByVal MiscDataIn As Global.CodeBase.DataSection, Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section)) As Boolean
-    Return Nothing
-    End Function
-    Friend Overridable Function Status(Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section)) As Global.CodeBase.AnalysisSetup.Status
-    Return Nothing
-    End Function
-    Friend Overridable Sub TransferDataToExternalObjects(Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section))
-    End Sub
-  End Class
   Public Enum DataSetTypeEnum
     ySinglePts
   End Enum
@@ -16712,34 +16692,6 @@ Namespace AnalysisSetup
     Public USER_VISCOSITY As Object
     Public varWithEnergyBalance As Object
     Public varWithEnergyBalanceFluidMix As Object
-  End Class
-  Public Enum Section
-    AdvancedParameters
-    ALL_SECTIONS_IN_GROUP
-    ArtificialTransientDetection
-    EnvironmentalProperties
-    Fluid
-    HeatTransfer
-    HeatTransferSectioning
-    JunctionLossModels
-    LaminarNonNewtonianCorrections
-    MultipleFluids
-    NFPA
-    SSL_CarrierFluid
-    SSL_SlurryDefinition
-    SSL_SlurryModel
-    SSL_SolidsDefinition
-    Threading
-    TransientSolverAdvancedParameters
-    ViscosityModel
-  End Enum
-  Public Class Status
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Defined As Object
-    Public Shared OptionalDefault As Object
-    Public Shared OptionalUserDefined As Object
-    Public Shared Undefined As Object
   End Class
 End Namespace
 Namespace My
