@@ -14531,20 +14531,6 @@ End Namespace
   Public Enum SDTypeENUM
     SD_HI_121_6
   End Enum
-  Public Class SelectScenario_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisableCurrent As Object
-  End Class
-  Public Class SelectSpecial_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowOnlyObjType As Object
-    Public LST_ShowJcts As Global.CodeBase.AFTCheckedListBox
-    Public LST_ShowPipes As Global.CodeBase.AFTCheckedListBox
-  End Class
   Public Enum SelObjEnum
     SelObjBoth
     SelObjJct
