@@ -14127,14 +14127,6 @@ End Namespace
   Public Enum RefPressureLocationEnum
     DownStream
   End Enum
-  Public Class RefPressureNeeded_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GRD_PressuresNotDefined As Object
-    Public IsAfterSpecialJctChange As Object
-    Public IsSystemCurve As Object
-  End Class
   Public Enum RelaxationTypeEnum
     AUTORELAX
   End Enum
