@@ -31,7 +31,7 @@ Class GoRENVEVIALegend
 
         TextSections.Add(New GoRENVEVIALegendTextSection(text, nfont, align, textcolor, mapcolor, pad))
 
-        Dim gr As Graphics = FORMVisual.DiagramVR.CreateGraphics()
+        Dim gr As Drawing.Graphics = FORMVisual.DiagramVR.CreateGraphics()
         ' Measured against the current Width less padding, so rows added before the width grows
         ' may come out taller than drawn.
         Dim ff As SizeF = gr.MeasureString(text, nfont, New SizeF(Width - pad.Left - pad.Right, 2000))

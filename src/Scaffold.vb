@@ -175,233 +175,20 @@ Namespace Global.ASCEND.Common
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.C1
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.C1Excel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.C1Report
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.Win
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.Win.C1FlexGrid
-  Public Enum AllowDraggingEnum
-    Columns
-  End Enum
-  Public Class CellStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public ForeColor As Object
-  End Class
-  Public Enum CheckEnum
-    Checked
-    TSChecked
-    TSUnchecked
-    Unchecked
-  End Enum
-  Public Enum FocusRectEnum
-    None
-  End Enum
-  Public Enum HighLightEnum
-    flexHighlightNever
-    Never
-  End Enum
   Public Class NewtonianOrNonNewtonian
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared Newtonian As Object
-  End Class
-  Public Class RangeEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class Row
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class RowColEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Col As Object
-    Public Row As Object
-  End Class
-  Public Class ScrollFlags
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Enum ShowButtonsEnum
-    Always
-    WhenEditing
-    WithFocus
-  End Enum
-  Public Enum ShowSortPositionEnum
-    None
-  End Enum
-  Public Enum TextAlignEnum
-    CenterBottom
-    CenterCenter
-    CenterTop
-    LeftBottom
-    LeftCenter
-    RightBottom
-  End Enum
-  Public Class Util
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared BaseControls As Global.CodeBase.AutoT_Util_BaseControls
   End Class
   Public Class VariableProperty
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared Specified As Object
   End Class
-End Namespace
-Namespace Global.C1.Win.C1FlexGrid.Classic
-  Public Class AlignmentSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexAlignCenterBottom As Object
-    Public Shared flexAlignCenterCenter As Object
-    Public Shared flexAlignLeftBottom As Object
-    Public Shared flexAlignLeftCenter As Object
-  End Class
-  Public Class AllowUserResizeSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexResizeNone As Object
-  End Class
-  Public Class C1FlexGridClassic
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowUserResizing As Object
-    Public Function AutoSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoSizeMode As Object
-    Public BackColorBkg As Object
-    Public BackColorSel As Object
-    Public Event BeforeRowColChange(sender As Object, e As Global.C1.Win.C1FlexGrid.RangeEventArgs)
-    Public BorderStyle As Object
-    Public BottomRow As Object
-    Public Cell As Object
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-    Public Col As Object
-    Public ColAlignment As Object
-    Public Function ColPos(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cols As Object
-    Public ColSel As Object
-    Public ColumnCollection() As Global.CodeBase.AutoT_C1FlexGridClassic_ColumnCollection
-    Public ColumnInfo As Object
-    Public ColWidth As Object
-    Public ComboList As Object
-    Public Controls As Global.CodeBase.AutoT_C1FlexGridClassic_Controls
-    Public Editable As Object
-    Public ExplorerBar As Object
-    Public ExtendLastCol As Object
-    Public FixedAlignment As Object
-    Public FixedCols As Object
-    Public FixedRows As Object
-    Public FocusRect As Object
-    Public Font As Object
-    Public ForeColorSel As Object
-    Public GridColorFixed As Object
-    Public HighLight As Object
-    Public Event KeyUp(sender As Object, e As Global.System.Windows.Forms.KeyEventArgs)
-    Public Location As Object
-    Public Event MouseUp(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Event MouseWheel(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public NodeClosedPicture As Object
-    Public NodeOpenPicture As Object
-    Public OutlineCol As Object
-    Public Row As Object
-    Public Event RowColChange(sender As Object, e As Global.System.EventArgs)
-    Public RowData As Object
-    Public RowHeight As Object
-    Public Function RowHidden(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RowPos(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Rows As Object
-    Public RowSel As Object
-    Public ScrollBars As Object
-    Public ScrollOptions As Object
-    Public Function [Select](ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectionMode As Object
-    Public Function set_ColAlignment(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function set_ColWidth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCellCheck(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCellStyle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowButtons As Object
-    Public ShowSortPosition As Object
-    Public Size As Object
-    Public Event SizeChanged(sender As Object, e As Global.System.EventArgs)
-    Public StyleInfo As Object
-    Public Styles As Global.CodeBase.AutoT_C1FlexGridClassic_Styles
-    Public TabBehavior As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextMatrix(,) As String
-    Public TopRow As Object
-    Public TreeColor As Object
-    Public Visible As Object
-    Public VisualStyle As Object
-  End Class
-  Public Class CellCheckedSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexChecked As Object
-    Public Shared flexUnchecked As Object
-  End Class
-  Public Class CellPropertySettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexcpAlignment As Object
-    Public Shared flexcpChecked As Object
-    Public Shared flexcpData As Object
-    Public Shared flexcpPictureAlignment As Object
-    Public Shared flexcpText As Object
-  End Class
   Public Class DatabaseObject
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared CustomJctType As Object
-  End Class
-  Public Class EditableSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexEDKbdMouse As Object
   End Class
   Public Class ExeSourceState
     Public Sub New(ParamArray autoArgs() As Object)
@@ -410,50 +197,65 @@ Namespace Global.C1.Win.C1FlexGrid.Classic
     Public Shared idesourcestate As Object
     Public Shared Notdemosourcestate As Object
   End Class
-  Public Class ExplorerBarSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexExNone As Object
-  End Class
   Public Class LabelSuffix
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared OptimizeCost As Object
     Public Shared OptimizeDiam As Object
   End Class
-  Public Class OutlineBarSettings
+  Public Class CGraphGroup
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Shared flexOutlineBarSimple As Object
-    Public Shared Simple As Object
+    Public DisplayName As Object
+    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
   End Class
-  Public Class RedrawSettings
+  Public Class CurrentGraphFormat
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Shared Direct As Object
-    Public Shared flexRDDirect As Object
-    Public Shared flexRDNone As Object
-    Public Shared None As Object
+    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
   End Class
-  Public Class SelModeSettings
+  Public Class CurrentGraphGroups
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Shared flexSelectionByRow As Object
+    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
   End Class
-  Public Class TabBehaviorSettings
+  Public Class PumpFlowType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Shared flexTabCells As Object
   End Class
-End Namespace
-Namespace Global.C1.Win.C1Report
-  Friend Class AutoStubNsPlaceholder
+  Public Class PumpPowerUnits
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared BY As Object
+    Public Shared hp As Object
   End Class
-End Namespace
-Namespace Global.C1.Win.C1Ribbon
-  Friend Class AutoStubNsPlaceholder
+  Public Class PumpPressUnits
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared feet As Object
+    Public Shared psi As Object
   End Class
-End Namespace
+  Public Class RelationalOperators
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared EqualTo As Object
+    Public Shared GreaterThanOrEqual As Object
+    Public Shared LessThanOrEqual As Object
+    Public Shared StrictlyGreaterThan As Object
+    Public Shared StrictlyLessThan As Object
+  End Class
   Public Enum ActionTypeEnum
     atInsert
     atIntersection
@@ -634,52 +436,22 @@ End Namespace
     End Enum
   End Class
   Public Class AFTDiagramAnnotationLine
+    Inherits Global.Northwoods.Go.GoLink
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Function AddPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ALign(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public BrushColor As Object
-    Public Function Copy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Deletable As Object
-    Public FromArrow As Object
-    Public FromArrowFilled As Object
-    Public FromArrowLength As Object
-    Public FromArrowShaftLength As Object
-    Public FromArrowWidth As Object
-    Public GetPoint() As Global.CodeBase.AutoT_AFTDiagramAnnotationLine_GetPoint
-    Public Movable As Object
     Public parentAnnotation As Object
-    Public Pen As Global.System.Drawing.Pen
-    Public PenColor As Object
-    Public PenWidth As Object
-    Public Resizable As Object
-    Public Selectable As Object
     Public Function SetInitialLineAlign(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SetPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ToArrow As Object
-    Public ToArrowFilled As Object
-    Public ToArrowLength As Object
-    Public ToArrowShaftLength As Object
-    Public ToArrowWidth As Object
-    Public Visible As Object
   End Class
   Public Class AFTDiagramHexLink
+    Inherits Global.Northwoods.Go.GoLink
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Movable As Object
     Public ParentAFTDiagramHexLink As Object
-    Public Selectable As Object
-    Public Visible As Object
   End Class
   Public Class AFTGraph
     Public Sub New(ParamArray autoArgs() As Object)
@@ -884,31 +656,18 @@ End Namespace
     Public Visible As Object
   End Class
   Partial Class AFTView_Annotation
-    Public Bounds As Global.System.Drawing.RectangleF
-    Public Document As Global.CodeBase.AutoT_AFTView_Annotation_Document
     Public Function GetFolderPathOnly(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Height As Object
-    Public Left As Object
-    Public Movable As Object
-    Public Resizable As Object
-    Public Selectable As Object
-    Public SkipsUndoManager As Object
-    Public Top As Object
-    Public Visible As Object
-    Public Width As Object
   End Class
   Public Class AFTView_Junction
+    Inherits Global.Northwoods.Go.GoNode
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public AFTJunction As Global.CodeBase.JunctionCommon
-    Public Movable As Object
-    Public Printable As Object
-    Public Selectable As Object
-    Public Visible As Object
   End Class
   Public Class AFTView_Pipe
+    Inherits Global.Northwoods.Go.GoLink
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public AFTPipe As Global.CodeBase.Pipe_Cls
@@ -971,7 +730,6 @@ End Namespace
   End Class
   Partial Class AnnotationMgr_Form
     Public AnchorTypes As Global.CodeBase.AutoT_AnnotationMgr_Form_AnchorTypes
-    Public AutoSizeSettings As Global.CodeBase.AutoT_AnnotationMgr_Form_AutoSizeSettings
     Public Function Clean_String(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1178,7 +936,6 @@ End Namespace
     End Function
     Public GraphicsChange As Object
     Public GSCEnabled As Object
-    Public Height As Object
     Public HERSCHEL_BULKLEY As Object
     Public HexSumOutputParams() As Global.CodeBase.OutputParameter
     Public HexTransSumOutputParams() As Global.CodeBase.OutputParameter
@@ -1211,7 +968,6 @@ End Namespace
     End Function
     Public ModelLoadError As Object
     Public ModelSavedFlag As Object
-    Public Movable As Object
     Public Function NEWFindHeading(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1225,8 +981,6 @@ End Namespace
     Public OutputFilePathName As Object
     Public OutputNotesMgr As Global.CodeBase.AutoT_OutputNotesMgr
     Public ParameterData As Object
-    Public PickableBackground As Object
-    Public PictureAlignmentSettings As Global.CodeBase.AutoT_PictureAlignmentSettings
     Public PipeHTOutputParams() As Global.CodeBase.OutputParameter
     Public PipeOptOutputParams() As Global.CodeBase.OutputParameter
     Public PipeOutputParams As Global.CodeBase.AutoTC_PipeOutputParams
@@ -1247,9 +1001,7 @@ End Namespace
       Return Nothing
     End Function
     Public RENVEVIAAppName As Object
-    Public Resizable As Object
     Public ScenarioMgr As Global.CodeBase.AutoT_ScenarioMgr
-    Public Selectable As Object
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1276,7 +1028,6 @@ End Namespace
     Public TankSumOutputParams() As Global.CodeBase.OutputParameter
     Public TankTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
-    Public Top As Object
     Public TransientControl As Global.CodeBase.AutoT_TransientControl
     Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
     Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
@@ -1296,7 +1047,6 @@ End Namespace
     Public ValveSumOutputParams() As Global.CodeBase.OutputParameter
     Public ValveTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ViewerVersion As Object
-    Public Width As Object
     Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
     Public WorkspacePref As Global.CodeBase.AutoT_WorkspacePref
     Public Function Write_INI_GeneralPref(ParamArray autoArgs() As Object) As Object
@@ -1378,12 +1128,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AFTDiagramAnnotationLine_GetPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public X As Object
-    Public Y As Object
-  End Class
   Public Class AutoT_AFTHelp
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1452,13 +1196,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AFTView_Annotation_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AFTView_Pipe_RealLink
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1516,11 +1253,6 @@ End Namespace
     Public JunctionAnchor As Object
     Public PipeAnchor As Object
     Public workspaceAnchor As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Form_AutoSizeSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flexAutoSizeColWidth As Object
   End Class
   Public Class AutoT_AnnotationMgr_Form_FormType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1933,13 +1665,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Image As Object
-  End Class
-  Public Class AutoT_AutoT_C1FlexGridClassic_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BringToFront(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AutoT_ChartControl_Series_Points
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3734,12 +3459,6 @@ End Namespace
     Public Status As Object
     Public UnitSystem As Object
   End Class
-  Public Class AutoT_AutoT_Util_BaseControls_BorderStyleEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FixedSingle As Object
-    Public None As Object
-  End Class
   Public Class AutoT_AutoT_Valve_Form__FRM_DesignAlerts_Controls
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4220,30 +3939,6 @@ End Namespace
   Public Class AutoT_Bend_R_D
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_C1FlexGridClassic_ColumnCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowEditing As Object
-    Public Width As Object
-  End Class
-  Public Class AutoT_C1FlexGridClassic_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_C1FlexGridClassic_Controls_Item
-  End Class
-  Public Class AutoT_C1FlexGridClassic_Styles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_CGraphSetFormat_FormatChildList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5382,18 +5077,6 @@ End Namespace
     End Sub
     Public STATUS_CLOSED As Object
   End Class
-  Public Class AutoT_GoContextMenu_MenuItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GoView_Selection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
   Public Class AutoT_Graph_Cls_Format
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5800,11 +5483,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public PropOFF As Object
-  End Class
-  Public Class AutoT_GraphData_Form_VisualStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Custom As Object
   End Class
   Public Class AutoT_GraphDataMultiGraph_Form_clParameter
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6703,11 +6381,6 @@ End Namespace
     Public UnitIndustries As Object
     Public UnitSystem As Object
     Public UseLastPipeAsDefault As Object
-  End Class
-  Public Class AutoT_PictureAlignmentSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flexPicAlignCenterCenter As Object
   End Class
   Public Class AutoT_Pipe_Cls_GoPipe
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8742,11 +8415,6 @@ End Namespace
       Return Nothing
     End Function
     Public UnitType() As Global.CodeBase.AutoT_AutoT_Units_Mod_UnitFamily_UnitType
-  End Class
-  Public Class AutoT_Util_BaseControls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderStyleEnum As Global.CodeBase.AutoT_AutoT_Util_BaseControls_BorderStyleEnum
   End Class
   Public Class AutoT_Valve_Form__FRM_DesignAlerts
     Inherits Global.System.Windows.Forms.Panel
@@ -15215,10 +14883,6 @@ End Namespace
   Public Enum globalmultEnum
     globalmultPipeMaterial
   End Enum
-  Partial Class GoRENVEVIALegend
-    Public Bottom As Object
-    Public Visible As Object
-  End Class
   Public Class GoRENVEVIAText
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -15532,7 +15196,6 @@ End Namespace
     End Function
     Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
     Public VariablePropertyType As Global.CodeBase.AutoT_GraphData_Form_VariablePropertyType
-    Public VisualStyle As Global.CodeBase.AutoT_GraphData_Form_VisualStyle
   End Class
   Public Class GraphDataMultiGraph_Form
     Inherits Global.System.Windows.Forms.Form
@@ -19098,12 +18761,6 @@ End Namespace
   Public Class RENVEVIADiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Partial Class RENVEVIADiagramAnnotationLine
-    Public Function GetPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Printable As Object
   End Class
   Public Class RENVEVIADiagramLabel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -23014,56 +22671,6 @@ Namespace Global.DevExpress.XtraVerticalGrid.Events
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.EGIS
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.Controls
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.Projection
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.Projections
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.ShapeFileLib
-  Public Class CGraphGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayName As Object
-    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-End Namespace
-Namespace Global.EGIS.ShapeFileTypes
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
 Namespace Global.ExportToLibrary14
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -23267,160 +22874,6 @@ Namespace Global.Microsoft.Office
   End Class
 End Namespace
 Namespace Global.Microsoft.Office.Interop
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Northwoods
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Northwoods.Go
-  Public Class GoContextMenu
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MenuItems As Global.CodeBase.AutoT_GoContextMenu_MenuItems
-  End Class
-  Public Class GoLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Overridable Sub DoMove(ByVal view As Global.Northwoods.Go.GoView, ByVal origLoc As Global.System.Drawing.PointF, ByVal newLoc As Global.System.Drawing.PointF)
-    End Sub
-    Public Overridable Function GetContextMenu(ByVal view As Global.Northwoods.Go.GoView) As Global.Northwoods.Go.GoContextMenu
-    Return Nothing
-    End Function
-    Public Overridable Sub Paint(ByVal g As Global.System.Drawing.Graphics, ByVal view As Global.Northwoods.Go.GoView)
-    End Sub
-    Public Overridable Sub SetPoint(ByVal i As Integer, ByVal p As Global.System.Drawing.PointF)
-    End Sub
-    Public Overridable Property Visible As Boolean
-    Get
-    Return Nothing
-    End Get
-    Set(ByVal autoValue As Boolean)
-    End Set
-    End Property
-  End Class
-  Public Class GoNode
-    Inherits Global.Northwoods.Go.GoObject
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Overridable Sub AddSelectionHandles(ByVal sel As Global.Northwoods.Go.GoSelection, ByVal selectedObj As Global.Northwoods.Go.GoObject)
-    End Sub
-    Public Overridable Property Location As Global.System.Drawing.PointF
-    Get
-    Return Nothing
-    End Get
-    Set(ByVal autoValue As Global.System.Drawing.PointF)
-    End Set
-    End Property
-    Protected Overridable Sub OnBoundsChanged(ByVal old As Global.System.Drawing.RectangleF)
-    End Sub
-    Public Overridable Sub Paint(ByVal g As Global.System.Drawing.Graphics, ByVal view As Global.Northwoods.Go.GoView)
-    End Sub
-    Public Overridable ReadOnly Property SelectionObject As Global.Northwoods.Go.GoObject
-    Get
-    Return Nothing
-    End Get
-    End Property
-    Public Overridable Property Text As String
-    Get
-    Return Nothing
-    End Get
-    Set(ByVal autoValue As String)
-    End Set
-    End Property
-  End Class
-  Public Class GoObject
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Copy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class GoSelection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class GoText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class GoView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Selection As Global.CodeBase.AutoT_GoView_Selection
-  End Class
-  Public Class GoViewGridStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Line As Object
-    Public Shared None As Object
-  End Class
-  Public Class Location
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared X As Object
-    Public Shared Y As Object
-  End Class
-  Public Class PumpFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class PumpPowerUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared BY As Object
-    Public Shared hp As Object
-  End Class
-  Public Class PumpPressUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared feet As Object
-    Public Shared psi As Object
-  End Class
-  Public Class RelationalOperators
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared EqualTo As Object
-    Public Shared GreaterThanOrEqual As Object
-    Public Shared LessThanOrEqual As Object
-    Public Shared StrictlyGreaterThan As Object
-    Public Shared StrictlyLessThan As Object
-  End Class
-End Namespace
-Namespace Global.Northwoods.Go.Draw
-  Public Class GoColorControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Color As Object
-    Public Event ColorChanged(sender As Object, e As Global.System.EventArgs)
-    Public Event Load(sender As Object, e As Global.System.EventArgs)
-    Public Location As Object
-    Public Name As Object
-    Public OldColor As Object
-    Public PropertyChoice As Object
-    Public PropertyPart As Object
-    Public Size As Object
-    Public SolidOnly As Object
-    Public TabIndex As Object
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class GoPropertyModifierChoice
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class GoPropertyModifierPart
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.Northwoods.Go.Layout
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Northwoods.GoXtra
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
