@@ -380,6 +380,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(value As Integer)
                 MoveCursor(value, mCol)
+                mRowSel = value
             End Set
         End Property
 
@@ -389,6 +390,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(value As Integer)
                 MoveCursor(mRow, value)
+                mColSel = value
             End Set
         End Property
 
@@ -416,20 +418,15 @@ Namespace C1.Win.C1FlexGrid
             mColSel = If(colSel < 0, col, colSel)
         End Sub
 
-        ''' <summary>Moves the cursor cell (the selection shrinks to it) and raises the row/column events.</summary>
+        ''' <summary>Moves the cursor cell and raises the row/column events. Setting Row collapses
+        ''' RowSel onto it, setting Col collapses ColSel.</summary>
         Private Sub MoveCursor(row As Integer, col As Integer)
-            If row <> mRow OrElse col <> mCol Then
-                RaiseEvent BeforeRowColChange(Me, New RangeEventArgs)
-                mRow = row
-                mCol = col
-                mRowSel = row
-                mColSel = col
-                ShowCursor()
-                RaiseEvent RowColChange(Me, EventArgs.Empty)
-            Else
-                mRowSel = row
-                mColSel = col
-            End If
+            If row = mRow AndAlso col = mCol Then Exit Sub
+            RaiseEvent BeforeRowColChange(Me, New RangeEventArgs)
+            mRow = row
+            mCol = col
+            ShowCursor()
+            RaiseEvent RowColChange(Me, EventArgs.Empty)
         End Sub
 
         Private Sub ClampCursor()
