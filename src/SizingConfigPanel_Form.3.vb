@@ -247,7 +247,7 @@ Partial Friend Class SizingConfigPanel_Form
         Next
 
         Dim SizingIcon As Bitmap
-        Dim G As Graphics
+        Dim G As Drawing.Graphics
 
         For i = 0 To 6
             ' Clone so the lock and status marks go onto a copy. Drawing on SizingIcons(i) itself
@@ -388,7 +388,7 @@ Partial Friend Class SizingConfigPanel_Form
 
     Private Sub DrawAndSetStatusPanelIcons(ByVal panelIcon As Bitmap, ByVal status As Boolean, ByVal group As NavBarGroup)
         Dim panelStatusIcon As Bitmap
-        Dim G As Graphics
+        Dim G As Drawing.Graphics
 
         ' The canvas is 36 by 16. The 16-pixel status mark sits at x 0, a 2-pixel gap follows, and
         ' the 16-pixel step icon sits at x 18, ending at 34.
