@@ -34,131 +34,6 @@ Namespace Global.AFT.SharedMemory
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.AKSHASP
-  Public Class Encryption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Crypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class Hasp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Decrypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Encrypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetLegacy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSessionInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HasLegacy As Object
-    Public IsLoggedIn As Object
-    Public KeyInfo As Object
-    Public Function Login(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Logout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SessionInfo As Object
-  End Class
-  Public Class HaspApplication
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Collection As Object
-    Public Function FromProgNumFeature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Hasp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProgNumDefaultFeature As Object
-  End Class
-  Public Class HaspCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public [Byte] As Object
-    Public [Integer] As Object
-    Public [Long] As Object
-    Public Status As Object
-    Public [String] As Object
-  End Class
-  Public Class HaspFeature
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetOptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspFile
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FilePos As Object
-    Public Function FileSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsLoggedIn As Object
-    Public Function ReadByte(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TypeSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteByte(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspFileID
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HASPFILEID_LICENSE As Object
-    Public Shared HASPFILEID_MAIN As Object
-  End Class
-  Public Class HaspFileType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HaspFileTypeByte As Object
-  End Class
-  Public Class HaspLegacy
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsLoggedIn As Object
-    Public Function SetIdleTime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HASP_SESSION_ONLY As Object
-  End Class
-End Namespace
 Namespace Global.ASCE
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -724,34 +599,6 @@ End Namespace
     Public TopRow As Object
     Public Visible As Object
   End Class
-  Public Enum aftHASPErrorEnum
-    aftHASPErrorAlreadyRunning
-    aftHASPErrorCannotFindKey
-    aftHASPErrorCannotGetKeyInfo
-    aftHASPErrorCannotParseXMLData
-    aftHASPErrorFeatureNotAvailable
-    aftHASPErrorGeneralKeyReading
-    aftHASPErrorInactiveKey
-    aftHASPErrorInUse
-    aftHASPErrorInvalidEncrypt
-    aftHASPErrorKeyIDInvalid
-    aftHASPErrorKeyIDMismatch
-    aftHASPErrorKeyWiped
-    aftHASPErrorLoginFailed
-    aftHASPErrorNoInteropDLL
-    aftHASPErrorNone
-    aftHASPErrorNoUsers
-    aftHASPErrorWrongVersion
-  End Enum
-  Public Class aftHASPKeyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared aftHASPKeyTypeMax As Object
-    Public Shared aftHASPKeyTypeNet10 As Object
-    Public Shared aftHASPKeyTypeNet250 As Object
-    Public Shared aftHASPKeyTypeNet50 As Object
-    Public Shared aftHASPKeyTypeTime As Object
-  End Class
   Public Class AFTHSLColor
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1157,10 +1004,6 @@ End Namespace
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
     Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
-    Public Function GetAppVersion(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetAppVersionString() As String
     Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -2915,11 +2758,6 @@ End Namespace
     Public Function LoadListBoxes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_General_Info_Form_LST_Info_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5237,32 +5075,6 @@ End Namespace
     Public WorkspaceJctIndex As Object
     Public WorkspacePipeIndex As Object
     Public Zoom As Object
-  End Class
-  Public Class AutoT_General_Info_Form_BTN_Help
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-  End Class
-  Public Class AutoT_General_Info_Form_LBL_Header
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Info_Form_LBL_Question
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Info_Form_LST_Info
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoT_AutoT_General_Info_Form_LST_Info_Items
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_General_RadioButtons_Form_CHK_RememberSelection
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13083,13 +12895,6 @@ End Namespace
   Public Enum CBoolEnum
     cTrue
   End Enum
-  Public Enum cccheckEnum
-    cccheckExceededUsers
-    cccheckNoToken
-    cccheckTokenFound
-    cccheckUSBKeyChanged
-    cccheckWrongVersion
-  End Enum
   Public Class CGraphSetFormat
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13953,10 +13758,6 @@ End Namespace
     Sharp_edged_orifice
     Standard
   End Enum
-  Public Enum copyproStateEnum
-    copyproStateRequested
-    copyproStateUnknown
-  End Enum
   Public Enum CorrelationEnum
     Churchil_and_Berstein
     ChurchillChu_horizontal
@@ -14761,33 +14562,6 @@ End Namespace
     gendebugModelRun
     gendebugStatup
   End Enum
-  Public Class General_Info_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BTN_Cancel As Object
-    Public BTN_Help As Global.CodeBase.AutoT_General_Info_Form_BTN_Help
-    Public Cancelled As Object
-    Public HelpTopic As Object
-    Public LBL_Header As Global.CodeBase.AutoT_General_Info_Form_LBL_Header
-    Public LBL_Question As Global.CodeBase.AutoT_General_Info_Form_LBL_Question
-    Public LST_Info As Global.CodeBase.AutoT_General_Info_Form_LST_Info
-    Public Function PrintFormToBatchLog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowDataWithArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowOKCancel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowYesNoCancelWithArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class General_ProgressBar_Form
     Inherits Global.System.Windows.Forms.Form
     Public Sub New(ParamArray autoArgs() As Object)
@@ -15101,10 +14875,6 @@ End Namespace
     End Enum
     Public Enum pressuretypeEnum
       pressuretypeNPSH
-    End Enum
-    Public Enum protectmodeEnum
-      protectmodeELicense
-      protectmodeUSBKey
     End Enum
     Public Enum pumpcategoryEnum
       BLEED
@@ -16938,14 +16708,6 @@ End Namespace
     RestrictedUserAccessXTS
     Stagnant
     XTSAreBoundaryFlow
-  End Enum
-  Public Enum ModuleEnum
-    ModuleANS
-    ModuleAPS
-    ModuleGSC
-    ModulePFA
-    ModuleSSL
-    ModuleXTS
   End Enum
   Public Class MsgMgrMessage
     Public Sub New(ParamArray autoArgs() As Object)
@@ -20888,13 +20650,7 @@ End Namespace
     Stagnation
   End Enum
   Partial Class StartupControl_Form
-    Public ANSTotkenState As Object
-    Public APSTotkenState As Object
-    Public Function FindValidModuleProtection(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
-    Public GSCTotkenState As Object
     Public INI_FileName As Object
     Public INIFileNotFound As Object
     Public Function LastFile(ParamArray autoArgs() As Object) As Object
@@ -20904,19 +20660,14 @@ End Namespace
       Return Nothing
     End Function
     Public NumRecentFluids As Object
-    Public PFATotkenState As Object
     Public Function Read_INI_UnitPref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
     Public RENVEVIAJunctionImages As Global.CodeBase.AutoT_StartupControl_Form_RENVEVIAJunctionImages
-    Public Function SetModuleInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetShowGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SSLTotkenState As Object
     Public Function TrimFileName(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20938,7 +20689,6 @@ End Namespace
     Public Function Write_INI_WorkspacePref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public XTSTotkenState As Object
   End Class
   Public Enum StateModelEnum
     StateModelIdealGas
@@ -21443,16 +21193,6 @@ End Namespace
     utTemp
   End Enum
   Partial Module USBKey_Mod
-    Public Function Delay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetDecimalSymbol As Object
-    Public Function GetPrivateProfileString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsPrevAppRunning(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function

@@ -456,13 +456,13 @@ ErrHandler:
             ' and skips the model checks.
             If OptimizationData.OptimizeLevel = 0 Then
                 With .LST_Info
-                    Call .RENVEVIAListAdd("The model is not being sized. ")
-                    Call .RENVEVIAListAdd("You can choose the sizing type from the Sizing Control on the Analysis Menu.")
+                    Call .AFTListAdd("The model is not being sized. ")
+                    Call .AFTListAdd("You can choose the sizing type from the Sizing Control on the Analysis Menu.")
                 End With
             ElseIf OptimizationData.NumObjectiveCostTypes = 0 Then
                 With .LST_Info
-                    Call .RENVEVIAListAdd("No goal has been set for the sizing. ")
-                    Call .RENVEVIAListAdd("Please choose an goal from the Sizing Control on the Analysis Menu.")
+                    Call .AFTListAdd("No goal has been set for the sizing. ")
+                    Call .AFTListAdd("Please choose an goal from the Sizing Control on the Analysis Menu.")
                 End With
             Else
                 ' These preparation calls run before the checks, which receive the module
@@ -480,7 +480,7 @@ ErrHandler:
             ' An empty list gets a single "no problems" line. Title and header are the same either
             ' way.
             If .LST_Info.Items.Count = 0 Then
-                Call .LST_Info.RENVEVIAListAdd("No problems found with model.")
+                Call .LST_Info.AFTListAdd("No problems found with model.")
                 .Text = "Automated Sizing Assistant"
                 .LBL_Header.Text = "Items found analyzing model:"
             Else

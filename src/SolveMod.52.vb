@@ -669,7 +669,7 @@ transient_iteration:
                         FORMSolutionProgress.TXT_Opt_Iter.Text = ToSTR(TotalOptimizationCalls)
                         FORMSolutionProgress.TXT_Cost.Text = GetObjectiveString()
                         FORMSolutionProgress.TXT_BestCost.Text = GetBestObjective(1)
-                        My.Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         ' When the optimizer returns a loopcounter of 3, goal seek ends through
                         ' the red handler after the log is written.
                         If loopcounter = 3 Then
