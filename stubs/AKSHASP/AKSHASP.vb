@@ -1,7 +1,8 @@
 ' Stand-in for AKSHASP, the COM interop of the HASP USB-key API that USBKey_Mod calls.
 ' It is a key that is never attached: every login answers "key not found" (status 7), every
 ' session, memory file and legacy object stays logged out, and every call made on them answers
-' with an error status. Nothing it returns lets a licence check pass.
+' with an error status. Nothing it returns lets a licence check pass. It builds as Interop.AKSHASP.dll
+' (AKSHASP.vbproj), the file the key diagnostics look for before they try the key.
 ' Encryption (Crypt, GetKey) is declared with no decoder: it decodes nothing and throws.
 Namespace AKSHASP
 
