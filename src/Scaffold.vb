@@ -469,10 +469,6 @@ End Namespace
       End Function
     End Class
   End Module
-  Partial Class AFTBarButtonItem
-    Public ButtonStyle As Object
-    Public Visibility As Object
-  End Class
   Public Interface AFTBarItem
     Property Delimiter As Boolean
     Property Enabled As Boolean
@@ -480,10 +476,6 @@ End Namespace
     Property UserData As Object
     Property Visible As Boolean
   End Interface
-  Partial Class AFTBarSubItem
-    Public ItemLinks As Object
-    Public Visibility As Object
-  End Class
   Public Class AFTButtonSplit
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1599,16 +1591,6 @@ End Namespace
     Public ShowTextBox As Object
     Public Text As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1661,16 +1643,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Document_Control_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
-  End Class
-  Public Class AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls_Controls
   End Class
   Public Class AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1848,11 +1820,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_AutoT_NavBarControl_Appearance_GroupBackground_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_ParameterData_UnitIndustries_Count
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1861,11 +1828,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_SplitContainerControl_Panel1_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
   End Class
   Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidNameAlias
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1894,45 +1856,9 @@ End Namespace
     End Sub
     Public Length As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item_name
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Checked As Object
-    Public Enabled As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_BarButtonItem_SuperTip_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_BaseButtonEventArgs_Button_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
   End Class
   Public Class AutoT_AutoT_C1FlexGridClassic_Controls_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1940,11 +1866,6 @@ End Namespace
     Public Function BringToFront(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_ChartControl_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_CommonSort_sortsetEnum
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2104,16 +2025,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Replace(,) As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
-  End Class
-  Public Class AutoT_AutoT_Document_Control_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_Document_Control_Controls_Controls
-  End Class
-  Public Class AutoT_AutoT_DocumentGroup_SelectedDocument_Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls
   End Class
   Public Class AutoT_AutoT_FORMMDI_Application_Help
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2959,11 +2870,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphAxisY2_Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visibility As Object
-  End Class
   Public Class AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3072,16 +2978,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_LabelControl_Appearance_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseTextOptions As Object
-  End Class
-  Public Class AutoT_AutoT_LabelControl_Appearance_TextOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public WordWrap As Object
-  End Class
   Public Class AutoT_AutoT_MsgMgrMessage_msgFragments_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3089,17 +2985,6 @@ End Namespace
   Public Class AutoT_AutoT_MsgMgrMessage_objID_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_NavBarControl_Appearance_GroupBackground
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_NavBarControl_Appearance_GroupBackground_Options
-  End Class
-  Public Class AutoT_AutoT_NavBarControl_Groups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoT_OptimizationData_DependentDesignJctMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3603,20 +3488,6 @@ End Namespace
     End Sub
     Public centipoise As Object
   End Class
-  Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Find(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_SplitContainerControl_Panel1_Controls_Item
-  End Class
   Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4051,13 +3922,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Image As Object
-    Public Visible As Object
-  End Class
   Public Class AutoT_AutoT_WorkspacePref_ClosedJctSymbol
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4070,19 +3934,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Style As Object
-  End Class
-  Public Class AutoT_AutoT_XtraTabPage_Appearance_PageClient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
-  End Class
-  Public Class AutoT_AutoT_XtraTabPage_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AutoTC_AFTCheckedListBox_AFTList_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4097,15 +3948,6 @@ End Namespace
   Public Class AutoT_AutoTC_AutoT_FORMOutput_GRDLST_Summary_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoTC_ChartControl_Series_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Name As Object
-    Public Points As Global.CodeBase.AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
-    Public View As Object
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoTC_ComponentData_RawDataManager_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4175,43 +4017,12 @@ End Namespace
     Public name As Global.CodeBase.AutoT_AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item_name
     Public Value As Object
   End Class
-  Public Class AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsChecked As Object
-    Public Properties As Global.CodeBase.AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-  End Class
   Public Class AutoT_AutoTC_WkspGroups_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public GroupName As Object
     Public GroupType As Object
     Public NumPipes As Object
-  End Class
-  Public Class AutoT_AutoTC_XtraTabControl_TabPages_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageVisible As Object
-  End Class
-  Public Class AutoT_Axis2D_Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_BarButtonItem_ImageOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_BarButtonItem_SuperTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Items As Global.CodeBase.AutoT_AutoT_BarButtonItem_SuperTip_Items
-  End Class
-  Public Class AutoT_BaseButtonEventArgs_Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_AutoT_BaseButtonEventArgs_Button_Properties
   End Class
   Public Class AutoT_Bend_Angle
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4260,23 +4071,6 @@ End Namespace
     Public PrevY2Units As Object
     Public PrevYParm As Object
     Public PrevYUnits As Object
-  End Class
-  Public Class AutoT_ChartControl_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visibility As Object
-  End Class
-  Public Class AutoT_ChartControl_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Points As Global.CodeBase.AutoT_AutoT_ChartControl_Series_Points
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_ChartElement_Tag
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_CheckValve_checkvalveInertiaType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4885,16 +4679,6 @@ End Namespace
     Public Scaling As Object
     Public StretchImage As Object
   End Class
-  Public Class AutoT_Document_Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_Document_Control_Controls
-  End Class
-  Public Class AutoT_DocumentGroup_SelectedDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Control As Global.CodeBase.AutoT_AutoT_DocumentGroup_SelectedDocument_Control
-  End Class
   Public Class AutoT_ExcelExportMgr
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4922,26 +4706,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public NumDataPoints As Object
-  End Class
-  Public Class AutoT_FlyoutPanel_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FlyoutPanel_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimationType As Object
-    Public CloseOnOuterClick As Object
-  End Class
-  Public Class AutoT_FlyoutPanelControl_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_FormGraphTabber
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5542,21 +5306,6 @@ End Namespace
     End Property
     Public Count As Object
   End Class
-  Public Class AutoT_Graph_UC_GraphAxisX
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisY
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisY2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphAxisY2_Title
-  End Class
   Public Class AutoT_Graph_UC_GraphFormatIndexes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6067,11 +5816,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_IBaseButton_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tag As Object
-  End Class
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6216,12 +5960,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_LabelControl_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Options As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_Options
-    Public TextOptions As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_TextOptions
-  End Class
   Public Class AutoT_LanguageObj
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6277,30 +6015,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoT_NavBarControl_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GroupBackground As Global.CodeBase.AutoT_AutoT_NavBarControl_Appearance_GroupBackground
-  End Class
-  Public Class AutoT_NavBarControl_Groups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_NavBarControl_Groups_Item
-  End Class
-  Public Class AutoT_NavBarGroupEventArgs_Group
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Expanded As Object
-  End Class
-  Public Class AutoT_NavBarHitInfo_Group
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Expanded As Object
   End Class
   Public Class AutoT_Optimization_Mod_OptLevel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7407,29 +7121,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-    Public NumericalArgument As Object
-    Public Function Values(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SeriesPoint_Values
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Double
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Double)
-      End Set
-    End Property
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SizingConfigPanel_Form_FormChecklist
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8502,18 +8193,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SplitContainerControl_Panel1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_SplitContainerControl_Panel1_Controls
-    Public ShowCaption As Object
-    Public Tag As Object
-  End Class
-  Public Class AutoT_SplitContainerControl_Panel2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
   Public Class AutoT_StartupControl_Form_FluidListType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8540,14 +8219,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ReplaceColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SwiftPlotDiagram_SecondaryAxesY
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -8705,13 +8376,6 @@ End Namespace
       End Set
     End Property
     Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_TreeListNode_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetValue(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -12300,12 +11964,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_WindowsUIButtonPanel_Buttons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsChecked As Object
-    Public Properties As Global.CodeBase.AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
-  End Class
   Public Class AutoT_Workspace_Mod_JunctionImages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12326,39 +11984,6 @@ End Namespace
     Public ShowGrid As Object
     Public UseClosedSymbols As Object
     Public WkspFont As Global.CodeBase.AutoT_AutoT_WorkspacePref_WkspFont
-  End Class
-  Public Class AutoT_XtraTabControl_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageVisible As Object
-  End Class
-  Public Class AutoT_XtraTabPage_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageClient As Global.CodeBase.AutoT_AutoT_XtraTabPage_Appearance_PageClient
-  End Class
-  Public Class AutoT_XtraTabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_XtraTabPage_Controls_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_XtraTabPage_Controls_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_XtraTabPage_Padding
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Bottom As Object
-    Public Top As Object
   End Class
   Public Class AutoTC_AddLossMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12537,28 +12162,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoTC_ChartControl_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_ChartControl_Series
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_ChartControl_Series)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_ChartControl_Series_Item
-    Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoTC_ComponentData_RawDataManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12912,36 +12515,6 @@ End Namespace
     End Property
     Public Count As Object
   End Class
-  Public Class AutoTC_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Series_Points
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Series_Points)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_TreeListNode_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_TreeListNode_Nodes
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_TreeListNode_Nodes)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12955,19 +12528,6 @@ End Namespace
     Public Function GetUpperBound(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoTC_WindowsUIButtonPanel_Buttons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_WindowsUIButtonPanel_Buttons
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_WindowsUIButtonPanel_Buttons)
-      End Set
-    End Property
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
   End Class
   Public Class AutoTC_WkspGroups
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12998,29 +12558,9 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_XtraTabControl_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_XtraTabControl_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_XtraTabControl_TabPages)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoTC_XtraTabControl_TabPages_Item
-  End Class
   Public Enum BaseAreaTypeEnum
     baseareaDownstream
   End Enum
-  Public Class BaseButtonEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Button As Global.CodeBase.AutoT_BaseButtonEventArgs_Button
-  End Class
   Public Module BaseClasses
   End Module
   Public Enum BatchRunTypeEnum
@@ -13060,11 +12600,6 @@ End Namespace
     eTrue
     isTrue
   End Enum
-  Public Class ButtonEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Button As Object
-  End Class
   Public Enum ButtonsEnum
     OKOnly
     YesNo
@@ -14393,11 +13928,6 @@ End Namespace
   Public Enum DifferenceMethodEnum
     DifferenceMethodExplicit
   End Enum
-  Public Class DocumentGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SelectedDocument As Global.CodeBase.AutoT_DocumentGroup_SelectedDocument
-  End Class
   Public Class DynamicArray
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -15338,9 +14868,9 @@ End Namespace
     Public GenerationDetails As Object
     Public GetGraphs As Global.CodeBase.AutoT_Graph_UC_GetGraphs
     Public GRA_Data As Global.DevExpress.XtraCharts.ChartControl
-    Public GraphAxisX As Global.CodeBase.AutoT_Graph_UC_GraphAxisX
-    Public GraphAxisY As Global.CodeBase.AutoT_Graph_UC_GraphAxisY
-    Public GraphAxisY2 As Global.CodeBase.AutoT_Graph_UC_GraphAxisY2
+    Public GraphAxisX As Global.DevExpress.XtraCharts.Axis2D
+    Public GraphAxisY As Global.DevExpress.XtraCharts.Axis2D
+    Public GraphAxisY2 As Global.DevExpress.XtraCharts.Axis2D
     Public GraphAxisY2AddSwift As Object
     Public GraphExists As Object
     Public GraphFormatIndexes As Global.CodeBase.AutoT_Graph_UC_GraphFormatIndexes
@@ -16038,11 +15568,6 @@ End Namespace
     Public Shared NTUEFFECT As Object
     Public Shared TEMPERATUREDIFFERENCE As Object
   End Class
-  Public Class IBaseButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_IBaseButton_Properties
-  End Class
   Public Interface iCommonJunctionForm
   End Interface
   Public Interface iCommonJunctionTransientform
@@ -16537,12 +16062,12 @@ End Namespace
     Public JHeatExch As Global.CodeBase.HeatExchanger
     Public JJetPump As Object
     Public JOrifice As Global.CodeBase.Orifice
-    Public JPresKnown As Global.DevExpress.XtraTreeList.Localization.AssignedPressure
+    Public JPresKnown As Global.CodeBase.AssignedPressure
     Friend JPump As Global.CodeBase.Pump
     Public JReliefValve As Global.CodeBase.ReliefValve
     Public JScreen As Global.CodeBase.Screen_Cls
     Public JSpray As Global.CodeBase.Spray
-    Public JTank As Global.DevExpress.XtraTreeList.Localization.Tank
+    Public JTank As Global.CodeBase.Tank
     Public JTeeWye As Global.CodeBase.AutoT_JunctionCommon_JTeeWye
     Public JThreeWayValve As Global.CodeBase.ThreeWayValve
     Public Shared JunctionType As Global.CodeBase.AutoT_JunctionCommon_JunctionType
@@ -21936,471 +21461,10 @@ End Namespace
       Return Nothing
     End Function
   End Module
-Namespace AnalysisSetup
-  Partial Class FluidPropertiesData
-    Public ASME_Database As Object
-    Public BLACK_OIL As Object
-    Public ChemPak_SI As Object
-    Public ChemPak_Unit As Object
-    Public constantDensityOnly As Object
-    Public constantProps As Object
-    Public Gamma_User As Object
-    Public NEWTONIAN As Object
-    Public PAPER_STOCK_DUFFY As Object
-    Public PAPER_STOCK_HELLER As Object
-    Public POWER_LAW As Object
-    Public REFPROP_SI As Object
-    Public REFPROP_Unit As Object
-    Public SCALE_UP As Object
-    Public StandardAcc As Object
-    Public TelneZa_Database As Object
-    Public USER_VISCOSITY As Object
-    Public varWithEnergyBalance As Object
-    Public varWithEnergyBalanceFluidMix As Object
-  End Class
-  Public Enum Section
-    AdvancedParameters
-    ALL_SECTIONS_IN_GROUP
-    ArtificialTransientDetection
-    EnvironmentalProperties
-    Fluid
-    HeatTransfer
-    HeatTransferSectioning
-    JunctionLossModels
-    LaminarNonNewtonianCorrections
-    MultipleFluids
-    NFPA
-    SSL_CarrierFluid
-    SSL_SlurryDefinition
-    SSL_SlurryModel
-    SSL_SolidsDefinition
-    Threading
-    TransientSolverAdvancedParameters
-    ViscosityModel
-  End Enum
-  Public Class Status
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Defined As Object
-    Public Shared OptionalDefault As Object
-    Public Shared OptionalUserDefined As Object
-    Public Shared Undefined As Object
-  End Class
-End Namespace
-Namespace My
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace My.Resources
-  Public Module Resources
-    Public aft16_annotation_edit As Object
-    Public aft16_Arrow_Blue_Right_2 As Object
-    Public aft16_check As Object
-    Public aft16_Check_Blue As Object
-    Public aft16_db_add As Object
-    Public aft16_db_cancel_2 As Object
-    Public aft16_Delete As Object
-    Public aft16_Details_Hide As Object
-    Public aft16_Details_Show As Object
-    Public aft16_Help As Object
-    Public aft16_object_rotate_right As Object
-    Public aft16_Open As Object
-    Public aft16_Table_Draw As Object
-    Public aft16_table_edit As Object
-    Public aft16_warning_blueCircle As Object
-    Public aft16_warning_blueTriangle As Object
-    Public aft16_warning_redTriangle As Object
-    Public chevrondown As Object
-    Public chevronup As Object
-    Public Cog As Object
-    Public Darby_3K_Equation As Object
-    Public DesignAlertBlack As Object
-    Public DesignAlertBlack_16 As Object
-    Public guideleftarrowyellow As Object
-    Public ocHEX32 As Object
-    Public ocPumps32 As Object
-    Public ocRes32 As Object
-    Public ocValve32 As Object
-    Public OptSumry_Junction_2 As Object
-    Public RENVEVIA_Header_Fathom As Object
-    Public renvevia16_AnalysisSetup_Undefined As Object
-    Public renvevia16_check As Object
-    Public renvevia16_Check_Blue As Object
-    Public renvevia16_Color_Mode_Spot_Color As Object
-    Public renvevia16_Copy As Object
-    Public renvevia16_db_cancel_2 As Object
-    Public renvevia16_Eraser_2 As Object
-    Public renvevia16_Help As Object
-    Public renvevia16_object_rotate_right As Object
-    Public renvevia16_Paste As Object
-    Public renvevia16_showAll As Object
-    Public renvevia16_showSelected As Object
-    Public renvevia16_Table_Draw As Object
-    Public Sizing_16x16_CandSets As Object
-    Public Sizing_16x16_CostDBs As Object
-    Public Sizing_16x16_Defined As Object
-    Public Sizing_16x16_DesignCases As Object
-    Public Sizing_16x16_DesignReq As Object
-    Public Sizing_16x16_Locked As Object
-    Public Sizing_16x16_Method As Object
-    Public Sizing_16x16_Objective As Object
-    Public Sizing_16x16_SizeCost As Object
-    Public Sizing_16x16_Undefined As Object
-    Public Sizing_16x16_Unlocked As Object
-    Public Sizing_19x19_Cancel As Object
-    Public Sizing_19x19_CancelHover As Object
-    Public Sizing_CostOnly_Config As Object
-    Public Sizing_CostOnly_Config_PipeFluidWeight As Object
-    Public Sizing_CostOnly_Config_PipeWeight As Object
-    Public Sizing_CostOnly_Config_SArea As Object
-    Public Sizing_CostOnly_Config_Volume As Object
-    Public Sizing_NoSizing_Config As Object
-    Public Sizing_SizingOn_Config As Object
-    Public Tee_A As Object
-    Public Tee_Alpha As Object
-    Public Tee_Angle As Object
-    Public Tee_AreaChange_Base As Object
-    Public Tee_AreaChange_Flip_Base As Object
-    Public Tee_B As Object
-    Public Tee_Background As Global.CodeBase.AutoT_Resources_Tee_Background
-    Public Tee_C As Object
-    Public Tee_Round_Base As Object
-    Public Tee_Sharp_Base As Object
-    Public Tee_Wye_Base As Object
-    Public toolboxDrawpipe As Object
-  End Module
-End Namespace
-Namespace Global.Config
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Charts
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Charts.Model
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.CodeParser
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Async
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Async.Helpers
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Extensions
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Extensions.QueryableExtender
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Filtering
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Docs
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Export
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Export.Xl
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.LookAndFeel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office.Services
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office.Utils
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Skins
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet.Chart
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet.Export
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils
-  Public Class DefaultBoolean
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared [False] As Object
-    Public Shared [True] As Object
-  End Class
-  Public Class FlyoutPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_FlyoutPanel_Controls
-    Public Location As Object
-    Public Name As Object
-    Public Options As Global.CodeBase.AutoT_FlyoutPanel_Options
-    Public OwnerControl As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class FlyoutPanelControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_FlyoutPanelControl_Controls
-    Public Dock As Object
-    Public FlyoutPanel As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class HyperlinkClickEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Link As Object
-  End Class
   Public Class PumpState
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared normal As Object
-  End Class
-  Public Class SuperToolTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class WordWrap
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Wrap As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Design
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Drawing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Frames
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Gesture
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Win
-  Public Class PopupToolWindowAnimation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Slide As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Zip
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars
-  Public Class Bar
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CanDockStyle As Object
-    Public Function GetBarControl(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public StandaloneBarDockControl As Object
-    Public Visible As Object
-  End Class
-  Public Class BarButtonItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Down As Object
-    Public Enabled As Object
-    Public ImageOptions As Global.CodeBase.AutoT_BarButtonItem_ImageOptions
-    Public SuperTip As Global.CodeBase.AutoT_BarButtonItem_SuperTip
-    Public Tag As Object
-  End Class
-  Public Class BarButtonStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Check As Object
-  End Class
-  Public Class BarCanDockStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Standalone As Object
-  End Class
-  Public Class BarItemLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BeginGroup As Object
-    Public Visible As Object
-  End Class
-  Public Class BarItemLinkCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class BarItemVisibility
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Always As Object
-    Public Shared Never As Object
-  End Class
-  Public Class BarSubItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-    Public Tag As Object
-  End Class
-  Public Class BaseDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class ImageOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Image As Object
-  End Class
-  Public Class ItemClickEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Item As Object
-  End Class
-  Public Class PopupMenu
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class StandaloneBarDockControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Alerter
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010
-  Public Class BaseView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FloatPanels As Object
-  End Class
-  Public Class Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Control As Global.CodeBase.AutoT_Document_Control
-  End Class
-  Public Class WindowsUIButtonPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Buttons As Global.CodeBase.AutoTC_WindowsUIButtonPanel_Buttons
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views.BaseRegistrator
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views.Tabbed
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Ribbon
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Ribbon.ViewInfo
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts
-  Public Class Axis2D
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Global.CodeBase.AutoT_Axis2D_Title
-  End Class
-  Public Class ChartControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Clone As Object
-    Public Diagram As Object
-    Public Function ExportToImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Legend As Global.CodeBase.AutoT_ChartControl_Legend
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Series As Global.CodeBase.AutoTC_ChartControl_Series
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class ChartElement
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tag As Global.CodeBase.AutoT_ChartElement_Tag
-  End Class
-  Public Class ChartElementNamed
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class ChartTitle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
   End Class
   Public Class ClosedType_EnumList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -22419,101 +21483,6 @@ Namespace Global.DevExpress.XtraCharts
     End Sub
     Public Shared eTraditional As Object
   End Class
-  Public Class Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Name As Object
-    Public Points As Global.CodeBase.AutoTC_Series_Points
-    Public Tag As Object
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class SeriesPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-    Public NumericalArgument As Object
-    Public Values As Global.CodeBase.AutoT_SeriesPoint_Values
-  End Class
-  Public Class SwiftPlotDiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AxisX As Object
-    Public AxisY As Object
-    Public SecondaryAxesY As Global.CodeBase.AutoT_SwiftPlotDiagram_SecondaryAxesY
-  End Class
-  Public Class SwiftPlotSeriesView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AxisY As Object
-  End Class
-  Public Class Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As String
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Designer
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Wizard
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors
-  Public Class LabelControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_LabelControl_Appearance
-    Public Height As Object
-    Public Text As Object
-    Public Width As Object
-  End Class
-  Public Class SplitContainerControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-    Public Panel1 As Global.CodeBase.AutoT_SplitContainerControl_Panel1
-    Public Panel2 As Global.CodeBase.AutoT_SplitContainerControl_Panel2
-    Public SplitterPosition As Object
-    Public Visible As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.ButtonPanel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Controls
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Filtering
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Filtering.Templates
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Registrator
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Repository
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.ViewInfo
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid
   Public Class MultiScenDisplayModes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -22529,32 +21498,6 @@ Namespace Global.DevExpress.XtraGrid
     Public Shared PIPE_LAST_ELEMENT_ID As Object
     Public Shared PIPE_USER_BASE_POINT_ID As Object
   End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Columns
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Menu
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.BandedGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Base
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Grid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Grid.ViewInfo
   Public Class TConstantDensity
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -22691,232 +21634,6 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid.ViewInfo
     End Sub
     Public Shared cNone As Object
   End Class
-End Namespace
-Namespace Global.DevExpress.XtraNavBar
-  Public Class NavBarControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Event ActiveGroupChanged(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Appearance As Global.CodeBase.AutoT_NavBarControl_Appearance
-    Public Function BeginUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcHitInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event CustomDrawBackground(sender As Object, e As Global.DevExpress.XtraNavBar.ViewInfo.CustomDrawObjectEventArgs)
-    Public Event CustomDrawGroupClientBackground(sender As Object, e As Global.DevExpress.XtraNavBar.ViewInfo.CustomDrawObjectEventArgs)
-    Public Function EndUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event GroupCollapsed(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Event GroupExpanded(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Groups As Global.CodeBase.AutoT_NavBarControl_Groups
-    Public Height As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event MouseDown(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-  End Class
-  Public Class NavBarGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Expanded As Object
-    Public GroupClientHeight As Object
-    Public SmallImage As Object
-    Public Visible As Object
-  End Class
-  Public Class NavBarGroupControlContainer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-  Public Class NavBarGroupEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Group As Global.CodeBase.AutoT_NavBarGroupEventArgs_Group
-  End Class
-  Public Class NavBarHitInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Group As Global.CodeBase.AutoT_NavBarHitInfo_Group
-    Public HitTest As Object
-  End Class
-  Public Class NavBarHitTest
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared GroupCaption As Object
-  End Class
-  Public Class NavBarItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraNavBar.ViewInfo
-  Public Class CustomDrawObjectEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPivotGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Drawing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Native.ExportOptionsPropertiesNames
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraReports
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraReports.UI
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraRichEdit
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraRichEdit.Commands
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSplashScreen
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.API
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.API.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Commands
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Commands.Internal
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Menu
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Model
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Services
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Utils
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTab
-  Public Class TabHeaderLocation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Bottom As Object
-  End Class
-  Public Class XtraTabControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BringToFront(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Dock As Object
-    Public Height As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Left As Object
-    Public Location As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedTabPage As Global.DevExpress.XtraTab.XtraTabPage
-    Public SelectedTabPageIndex As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabPages As Global.CodeBase.AutoTC_XtraTabControl_TabPages
-    Public Top As Object
-    Public Visible As Object
-    Public Width As Object
-  End Class
-  Public Class XtraTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_XtraTabPage_Appearance
-    Public Controls As Global.CodeBase.AutoT_XtraTabPage_Controls
-    Public Image As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event MouseMove(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public Padding As Global.CodeBase.AutoT_XtraTabPage_Padding
-    Public PageVisible As Object
-    Public Event Paint(sender As Object, e As Global.System.Windows.Forms.PaintEventArgs)
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabVisible As Object
-    Public Text As Object
-    Public Top As Object
-    Public Event VisibleChanged(sender As Object, e As Global.System.EventArgs)
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList
-  Public Class TreeList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AppendNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Nodes As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Columns
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Data
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Localization
   Public Class AssignedPressure
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -22992,25 +21709,141 @@ Namespace Global.DevExpress.XtraTreeList.Localization
     Public UsePipeElevation As Object
     Public UseTankVolumeData As Object
   End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Nodes
-  Public Class TreeListNode
+Namespace AnalysisSetup
+  Partial Class FluidPropertiesData
+    Public ASME_Database As Object
+    Public BLACK_OIL As Object
+    Public ChemPak_SI As Object
+    Public ChemPak_Unit As Object
+    Public constantDensityOnly As Object
+    Public constantProps As Object
+    Public Gamma_User As Object
+    Public NEWTONIAN As Object
+    Public PAPER_STOCK_DUFFY As Object
+    Public PAPER_STOCK_HELLER As Object
+    Public POWER_LAW As Object
+    Public REFPROP_SI As Object
+    Public REFPROP_Unit As Object
+    Public SCALE_UP As Object
+    Public StandardAcc As Object
+    Public TelneZa_Database As Object
+    Public USER_VISCOSITY As Object
+    Public varWithEnergyBalance As Object
+    Public varWithEnergyBalanceFluidMix As Object
+  End Class
+  Public Enum Section
+    AdvancedParameters
+    ALL_SECTIONS_IN_GROUP
+    ArtificialTransientDetection
+    EnvironmentalProperties
+    Fluid
+    HeatTransfer
+    HeatTransferSectioning
+    JunctionLossModels
+    LaminarNonNewtonianCorrections
+    MultipleFluids
+    NFPA
+    SSL_CarrierFluid
+    SSL_SlurryDefinition
+    SSL_SlurryModel
+    SSL_SolidsDefinition
+    Threading
+    TransientSolverAdvancedParameters
+    ViscosityModel
+  End Enum
+  Public Class Status
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-    Public Function GetDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Nodes As Global.CodeBase.AutoTC_TreeListNode_Nodes
-    Public Function SetValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
+    Public Shared Defined As Object
+    Public Shared OptionalDefault As Object
+    Public Shared OptionalUserDefined As Object
+    Public Shared Undefined As Object
   End Class
 End Namespace
-Namespace Global.DevExpress.XtraVerticalGrid
+Namespace My
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.DevExpress.XtraVerticalGrid.Events
+Namespace My.Resources
+  Public Module Resources
+    Public aft16_annotation_edit As Object
+    Public aft16_Arrow_Blue_Right_2 As Object
+    Public aft16_check As Object
+    Public aft16_Check_Blue As Object
+    Public aft16_db_add As Object
+    Public aft16_db_cancel_2 As Object
+    Public aft16_Delete As Object
+    Public aft16_Details_Hide As Object
+    Public aft16_Details_Show As Object
+    Public aft16_Help As Object
+    Public aft16_object_rotate_right As Object
+    Public aft16_Open As Object
+    Public aft16_Table_Draw As Object
+    Public aft16_table_edit As Object
+    Public aft16_warning_blueCircle As Object
+    Public aft16_warning_blueTriangle As Object
+    Public aft16_warning_redTriangle As Object
+    Public chevrondown As Object
+    Public chevronup As Object
+    Public Cog As Object
+    Public Darby_3K_Equation As Object
+    Public DesignAlertBlack As Object
+    Public DesignAlertBlack_16 As Object
+    Public guideleftarrowyellow As Object
+    Public ocHEX32 As Object
+    Public ocPumps32 As Object
+    Public ocRes32 As Object
+    Public ocValve32 As Object
+    Public OptSumry_Junction_2 As Object
+    Public RENVEVIA_Header_Fathom As Object
+    Public renvevia16_AnalysisSetup_Undefined As Object
+    Public renvevia16_check As Object
+    Public renvevia16_Check_Blue As Object
+    Public renvevia16_Color_Mode_Spot_Color As Object
+    Public renvevia16_Copy As Object
+    Public renvevia16_db_cancel_2 As Object
+    Public renvevia16_Eraser_2 As Object
+    Public renvevia16_Help As Object
+    Public renvevia16_object_rotate_right As Object
+    Public renvevia16_Paste As Object
+    Public renvevia16_showAll As Object
+    Public renvevia16_showSelected As Object
+    Public renvevia16_Table_Draw As Object
+    Public Sizing_16x16_CandSets As Object
+    Public Sizing_16x16_CostDBs As Object
+    Public Sizing_16x16_Defined As Object
+    Public Sizing_16x16_DesignCases As Object
+    Public Sizing_16x16_DesignReq As Object
+    Public Sizing_16x16_Locked As Object
+    Public Sizing_16x16_Method As Object
+    Public Sizing_16x16_Objective As Object
+    Public Sizing_16x16_SizeCost As Object
+    Public Sizing_16x16_Undefined As Object
+    Public Sizing_16x16_Unlocked As Object
+    Public Sizing_19x19_Cancel As Object
+    Public Sizing_19x19_CancelHover As Object
+    Public Sizing_CostOnly_Config As Object
+    Public Sizing_CostOnly_Config_PipeFluidWeight As Object
+    Public Sizing_CostOnly_Config_PipeWeight As Object
+    Public Sizing_CostOnly_Config_SArea As Object
+    Public Sizing_CostOnly_Config_Volume As Object
+    Public Sizing_NoSizing_Config As Object
+    Public Sizing_SizingOn_Config As Object
+    Public Tee_A As Object
+    Public Tee_Alpha As Object
+    Public Tee_Angle As Object
+    Public Tee_AreaChange_Base As Object
+    Public Tee_AreaChange_Flip_Base As Object
+    Public Tee_B As Object
+    Public Tee_Background As Global.CodeBase.AutoT_Resources_Tee_Background
+    Public Tee_C As Object
+    Public Tee_Round_Base As Object
+    Public Tee_Sharp_Base As Object
+    Public Tee_Wye_Base As Object
+    Public toolboxDrawpipe As Object
+  End Module
+End Namespace
+Namespace Global.Config
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
