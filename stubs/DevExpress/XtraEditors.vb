@@ -19,7 +19,7 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Appearance As New AppearanceObject
         Public Event HyperlinkClick(sender As Object, e As HyperlinkClickEventArgs)
 
-        Public Overrides Property Text As String
+        Public Shadows Property Text As String
             Get
                 Return rawText
             End Get
