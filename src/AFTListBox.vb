@@ -42,7 +42,10 @@ Public Class AFTListBox
         mBinding = False
     End Sub
 
-    Public Sub AFTListAdd(ByVal Name As String, ByVal Value As Integer)
+    ''' <summary>
+    ''' Adds an entry; a line of text alone gets the value -1, as no object stands behind it.
+    ''' </summary>
+    Public Sub AFTListAdd(ByVal Name As String, Optional ByVal Value As Integer = -1)
         Items.Add(New AFTListItem(Name, Value))
     End Sub
 

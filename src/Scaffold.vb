@@ -34,131 +34,6 @@ Namespace Global.AFT.SharedMemory
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.AKSHASP
-  Public Class Encryption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Crypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class Hasp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Decrypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Encrypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetLegacy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSessionInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HasLegacy As Object
-    Public IsLoggedIn As Object
-    Public KeyInfo As Object
-    Public Function Login(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Logout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SessionInfo As Object
-  End Class
-  Public Class HaspApplication
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Collection As Object
-    Public Function FromProgNumFeature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Hasp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProgNumDefaultFeature As Object
-  End Class
-  Public Class HaspCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public [Byte] As Object
-    Public [Integer] As Object
-    Public [Long] As Object
-    Public Status As Object
-    Public [String] As Object
-  End Class
-  Public Class HaspFeature
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetOptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspFile
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FilePos As Object
-    Public Function FileSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsLoggedIn As Object
-    Public Function ReadByte(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TypeSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteByte(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspFileID
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HASPFILEID_LICENSE As Object
-    Public Shared HASPFILEID_MAIN As Object
-  End Class
-  Public Class HaspFileType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HaspFileTypeByte As Object
-  End Class
-  Public Class HaspLegacy
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsLoggedIn As Object
-    Public Function SetIdleTime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HASP_SESSION_ONLY As Object
-  End Class
-End Namespace
 Namespace Global.ASCE
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -271,10 +146,6 @@ End Namespace
       End Function
     End Class
   End Module
-  Partial Class AFTBarButtonItem
-    Public ButtonStyle As Object
-    Public Visibility As Object
-  End Class
   Public Interface AFTBarItem
     Property Delimiter As Boolean
     Property Enabled As Boolean
@@ -282,10 +153,6 @@ End Namespace
     Property UserData As Object
     Property Visible As Boolean
   End Interface
-  Partial Class AFTBarSubItem
-    Public ItemLinks As Object
-    Public Visibility As Object
-  End Class
   Public Class AFTDiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -361,34 +228,6 @@ End Namespace
     Public Text As Object
     Public TopRow As Object
     Public Visible As Object
-  End Class
-  Public Enum aftHASPErrorEnum
-    aftHASPErrorAlreadyRunning
-    aftHASPErrorCannotFindKey
-    aftHASPErrorCannotGetKeyInfo
-    aftHASPErrorCannotParseXMLData
-    aftHASPErrorFeatureNotAvailable
-    aftHASPErrorGeneralKeyReading
-    aftHASPErrorInactiveKey
-    aftHASPErrorInUse
-    aftHASPErrorInvalidEncrypt
-    aftHASPErrorKeyIDInvalid
-    aftHASPErrorKeyIDMismatch
-    aftHASPErrorKeyWiped
-    aftHASPErrorLoginFailed
-    aftHASPErrorNoInteropDLL
-    aftHASPErrorNone
-    aftHASPErrorNoUsers
-    aftHASPErrorWrongVersion
-  End Enum
-  Public Class aftHASPKeyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared aftHASPKeyTypeMax As Object
-    Public Shared aftHASPKeyTypeNet10 As Object
-    Public Shared aftHASPKeyTypeNet250 As Object
-    Public Shared aftHASPKeyTypeNet50 As Object
-    Public Shared aftHASPKeyTypeTime As Object
   End Class
   Public Class AFTHSLColor
     Public Sub New(ParamArray autoArgs() As Object)
@@ -662,10 +501,6 @@ End Namespace
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
     Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
-    Public Function GetAppVersion(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetAppVersionString() As String
     Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -976,16 +811,6 @@ End Namespace
     Public ShowTextBox As Object
     Public Text As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1038,16 +863,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Document_Control_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
-  End Class
-  Public Class AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls_Controls
   End Class
   Public Class AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1225,11 +1040,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_AutoT_NavBarControl_Appearance_GroupBackground_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_ParameterData_UnitIndustries_Count
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1238,11 +1048,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_SplitContainerControl_Panel1_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
   End Class
   Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidNameAlias
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1270,47 +1075,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Length As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Checked As Object
-    Public Enabled As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_BarButtonItem_SuperTip_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_BaseButtonEventArgs_Button_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_AutoT_ChartControl_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_CommonSort_sortsetEnum
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1470,16 +1234,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Replace(,) As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
-  End Class
-  Public Class AutoT_AutoT_Document_Control_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_Document_Control_Controls_Controls
-  End Class
-  Public Class AutoT_AutoT_DocumentGroup_SelectedDocument_Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls
   End Class
   Public Class AutoT_AutoT_FORMMDI_Application_Help
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2282,11 +2036,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_General_Info_Form_LST_Info_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
   Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2324,11 +2073,6 @@ End Namespace
   Public Class AutoT_AutoT_Graph_UC_GRA_Data_Series
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphAxisY2_Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visibility As Object
   End Class
   Public Class AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2438,16 +2182,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_LabelControl_Appearance_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseTextOptions As Object
-  End Class
-  Public Class AutoT_AutoT_LabelControl_Appearance_TextOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public WordWrap As Object
-  End Class
   Public Class AutoT_AutoT_MsgMgrMessage_msgFragments_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2455,17 +2189,6 @@ End Namespace
   Public Class AutoT_AutoT_MsgMgrMessage_objID_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_NavBarControl_Appearance_GroupBackground
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_NavBarControl_Appearance_GroupBackground_Options
-  End Class
-  Public Class AutoT_AutoT_NavBarControl_Groups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoT_OptimizationData_DependentDesignJctMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2961,20 +2684,6 @@ End Namespace
     End Sub
     Public centipoise As Object
   End Class
-  Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Find(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_SplitContainerControl_Panel1_Controls_Item
-  End Class
   Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3092,13 +2801,6 @@ End Namespace
     Public Status As Object
     Public UnitSystem As Object
   End Class
-  Public Class AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Image As Object
-    Public Visible As Object
-  End Class
   Public Class AutoT_AutoT_WorkspacePref_ClosedJctSymbol
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3112,31 +2814,9 @@ End Namespace
     End Sub
     Public Style As Object
   End Class
-  Public Class AutoT_AutoT_XtraTabPage_Appearance_PageClient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
-  End Class
-  Public Class AutoT_AutoT_XtraTabPage_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoTC_AutoT_FORMOutput_GRDLST_Summary_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoTC_ChartControl_Series_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Name As Object
-    Public Points As Global.CodeBase.AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
-    Public View As Object
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoTC_ComponentData_RawDataManager_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3200,43 +2880,12 @@ End Namespace
     End Function
     Public NumDataPoints As Object
   End Class
-  Public Class AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsChecked As Object
-    Public Properties As Global.CodeBase.AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-  End Class
   Public Class AutoT_AutoTC_WkspGroups_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public GroupName As Object
     Public GroupType As Object
     Public NumPipes As Object
-  End Class
-  Public Class AutoT_AutoTC_XtraTabControl_TabPages_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageVisible As Object
-  End Class
-  Public Class AutoT_Axis2D_Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_BarButtonItem_ImageOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_BarButtonItem_SuperTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Items As Global.CodeBase.AutoT_AutoT_BarButtonItem_SuperTip_Items
-  End Class
-  Public Class AutoT_BaseButtonEventArgs_Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_AutoT_BaseButtonEventArgs_Button_Properties
   End Class
   Public Class AutoT_Bend_Angle
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3261,23 +2910,6 @@ End Namespace
     Public PrevY2Units As Object
     Public PrevYParm As Object
     Public PrevYUnits As Object
-  End Class
-  Public Class AutoT_ChartControl_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visibility As Object
-  End Class
-  Public Class AutoT_ChartControl_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Points As Global.CodeBase.AutoT_AutoT_ChartControl_Series_Points
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_ChartElement_Tag
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_CheckValve_checkvalveInertiaType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3886,16 +3518,6 @@ End Namespace
     Public Scaling As Object
     Public StretchImage As Object
   End Class
-  Public Class AutoT_Document_Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_Document_Control_Controls
-  End Class
-  Public Class AutoT_DocumentGroup_SelectedDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Control As Global.CodeBase.AutoT_AutoT_DocumentGroup_SelectedDocument_Control
-  End Class
   Public Class AutoT_ExcelExportMgr
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3923,26 +3545,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public NumDataPoints As Object
-  End Class
-  Public Class AutoT_FlyoutPanel_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FlyoutPanel_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimationType As Object
-    Public CloseOnOuterClick As Object
-  End Class
-  Public Class AutoT_FlyoutPanelControl_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_FormGraphTabber
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4239,32 +3841,6 @@ End Namespace
     Public WorkspacePipeIndex As Object
     Public Zoom As Object
   End Class
-  Public Class AutoT_General_Info_Form_BTN_Help
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-  End Class
-  Public Class AutoT_General_Info_Form_LBL_Header
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Info_Form_LBL_Question
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Info_Form_LST_Info
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoT_AutoT_General_Info_Form_LST_Info_Items
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_GeneralPref
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4490,21 +4066,6 @@ End Namespace
       End Set
     End Property
     Public Count As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisX
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisY
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisY2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphAxisY2_Title
   End Class
   Public Class AutoT_Graph_UC_GraphFormatIndexes
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5011,11 +4572,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_IBaseButton_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tag As Object
-  End Class
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5160,12 +4716,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_LabelControl_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Options As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_Options
-    Public TextOptions As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_TextOptions
-  End Class
   Public Class AutoT_LanguageObj
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5221,30 +4771,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoT_NavBarControl_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GroupBackground As Global.CodeBase.AutoT_AutoT_NavBarControl_Appearance_GroupBackground
-  End Class
-  Public Class AutoT_NavBarControl_Groups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_NavBarControl_Groups_Item
-  End Class
-  Public Class AutoT_NavBarGroupEventArgs_Group
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Expanded As Object
-  End Class
-  Public Class AutoT_NavBarHitInfo_Group
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Expanded As Object
   End Class
   Public Class AutoT_Optimization_Mod_OptLevel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6216,29 +5742,6 @@ End Namespace
     Public NumSelectedJcts As Object
     Public NumSelectedPipes As Object
     Public Function RemoveSelectedAnnotation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-    Public NumericalArgument As Object
-    Public Function Values(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SeriesPoint_Values
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Double
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Double)
-      End Set
-    End Property
-    Public Function Item(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -7314,18 +6817,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SplitContainerControl_Panel1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_SplitContainerControl_Panel1_Controls
-    Public ShowCaption As Object
-    Public Tag As Object
-  End Class
-  Public Class AutoT_SplitContainerControl_Panel2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
   Public Class AutoT_StartupControl_Form_FluidListType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7352,14 +6843,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ReplaceColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SwiftPlotDiagram_SecondaryAxesY
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -7520,13 +7003,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_TreeListNode_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_UniquePipeManager_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7566,12 +7042,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_WindowsUIButtonPanel_Buttons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsChecked As Object
-    Public Properties As Global.CodeBase.AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
-  End Class
   Public Class AutoT_Workspace_Mod_JunctionImages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7592,39 +7062,6 @@ End Namespace
     Public ShowGrid As Object
     Public UseClosedSymbols As Object
     Public WkspFont As Global.CodeBase.AutoT_AutoT_WorkspacePref_WkspFont
-  End Class
-  Public Class AutoT_XtraTabControl_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageVisible As Object
-  End Class
-  Public Class AutoT_XtraTabPage_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageClient As Global.CodeBase.AutoT_AutoT_XtraTabPage_Appearance_PageClient
-  End Class
-  Public Class AutoT_XtraTabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_XtraTabPage_Controls_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_XtraTabPage_Controls_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_XtraTabPage_Padding
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Bottom As Object
-    Public Top As Object
   End Class
   Public Class AutoTC_AddLossMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7729,28 +7166,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoTC_ChartControl_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_ChartControl_Series
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_ChartControl_Series)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_ChartControl_Series_Item
-    Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoTC_ComponentData_RawDataManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8013,36 +7428,6 @@ End Namespace
     End Function
     Public Count As Object
   End Class
-  Public Class AutoTC_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Series_Points
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Series_Points)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_TreeListNode_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_TreeListNode_Nodes
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_TreeListNode_Nodes)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8056,19 +7441,6 @@ End Namespace
     Public Function GetUpperBound(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoTC_WindowsUIButtonPanel_Buttons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_WindowsUIButtonPanel_Buttons
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_WindowsUIButtonPanel_Buttons)
-      End Set
-    End Property
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
   End Class
   Public Class AutoTC_WkspGroups
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8099,29 +7471,9 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_XtraTabControl_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_XtraTabControl_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_XtraTabControl_TabPages)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoTC_XtraTabControl_TabPages_Item
-  End Class
   Public Enum BaseAreaTypeEnum
     baseareaDownstream
   End Enum
-  Public Class BaseButtonEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Button As Global.CodeBase.AutoT_BaseButtonEventArgs_Button
-  End Class
   Public Module BaseClasses
   End Module
   Public Enum BatchRunTypeEnum
@@ -8161,11 +7513,6 @@ End Namespace
     eTrue
     isTrue
   End Enum
-  Public Class ButtonEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Button As Object
-  End Class
   Public Enum ButtonsEnum
     OKOnly
     YesNo
@@ -8175,13 +7522,6 @@ End Namespace
   End Enum
   Public Enum CBoolEnum
     cTrue
-  End Enum
-  Public Enum cccheckEnum
-    cccheckExceededUsers
-    cccheckNoToken
-    cccheckTokenFound
-    cccheckUSBKeyChanged
-    cccheckWrongVersion
   End Enum
   Public Class CGraphSetFormat
     Public Sub New(ParamArray autoArgs() As Object)
@@ -9046,10 +8386,6 @@ End Namespace
     Sharp_edged_orifice
     Standard
   End Enum
-  Public Enum copyproStateEnum
-    copyproStateRequested
-    copyproStateUnknown
-  End Enum
   Public Enum CorrelationEnum
     Churchil_and_Berstein
     ChurchillChu_horizontal
@@ -9410,11 +8746,6 @@ End Namespace
   Public Enum DifferenceMethodEnum
     DifferenceMethodExplicit
   End Enum
-  Public Class DocumentGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SelectedDocument As Global.CodeBase.AutoT_DocumentGroup_SelectedDocument
-  End Class
   Public Class DynamicArray
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -9771,33 +9102,6 @@ End Namespace
     gendebugModelRun
     gendebugStatup
   End Enum
-  Public Class General_Info_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BTN_Cancel As Object
-    Public BTN_Help As Global.CodeBase.AutoT_General_Info_Form_BTN_Help
-    Public Cancelled As Object
-    Public HelpTopic As Object
-    Public LBL_Header As Global.CodeBase.AutoT_General_Info_Form_LBL_Header
-    Public LBL_Question As Global.CodeBase.AutoT_General_Info_Form_LBL_Question
-    Public LST_Info As Global.CodeBase.AutoT_General_Info_Form_LST_Info
-    Public Function PrintFormToBatchLog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowDataWithArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowOKCancel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowYesNoCancelWithArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class GeneralComponent
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -10072,10 +9376,6 @@ End Namespace
     Public Enum pressuretypeEnum
       pressuretypeNPSH
     End Enum
-    Public Enum protectmodeEnum
-      protectmodeELicense
-      protectmodeUSBKey
-    End Enum
     Public Enum pumpcategoryEnum
       BLEED
       StandardTurbine
@@ -10304,9 +9604,9 @@ End Namespace
     Public GenerationDetails As Object
     Public GetGraphs As Global.CodeBase.AutoT_Graph_UC_GetGraphs
     Public GRA_Data As Global.DevExpress.XtraCharts.ChartControl
-    Public GraphAxisX As Global.CodeBase.AutoT_Graph_UC_GraphAxisX
-    Public GraphAxisY As Global.CodeBase.AutoT_Graph_UC_GraphAxisY
-    Public GraphAxisY2 As Global.CodeBase.AutoT_Graph_UC_GraphAxisY2
+    Public GraphAxisX As Global.DevExpress.XtraCharts.Axis2D
+    Public GraphAxisY As Global.DevExpress.XtraCharts.Axis2D
+    Public GraphAxisY2 As Global.DevExpress.XtraCharts.Axis2D
     Public GraphAxisY2AddSwift As Object
     Public GraphExists As Object
     Public GraphFormatIndexes As Global.CodeBase.AutoT_Graph_UC_GraphFormatIndexes
@@ -11003,11 +10303,6 @@ End Namespace
     Public Shared NTUEFFECT As Object
     Public Shared TEMPERATUREDIFFERENCE As Object
   End Class
-  Public Class IBaseButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_IBaseButton_Properties
-  End Class
   Public Interface iCommonJunctionForm
   End Interface
   Public Interface iCommonJunctionTransientform
@@ -11502,12 +10797,12 @@ End Namespace
     Public JHeatExch As Global.CodeBase.HeatExchanger
     Public JJetPump As Object
     Public JOrifice As Global.CodeBase.Orifice
-    Public JPresKnown As Global.DevExpress.XtraTreeList.Localization.AssignedPressure
+    Public JPresKnown As Global.CodeBase.AssignedPressure
     Friend JPump As Global.CodeBase.Pump
     Public JReliefValve As Global.CodeBase.ReliefValve
     Public JScreen As Global.CodeBase.Screen_Cls
     Public JSpray As Global.CodeBase.Spray
-    Public JTank As Global.DevExpress.XtraTreeList.Localization.Tank
+    Public JTank As Global.CodeBase.Tank
     Public JTeeWye As Global.CodeBase.AutoT_JunctionCommon_JTeeWye
     Public JThreeWayValve As Global.CodeBase.ThreeWayValve
     Public Shared JunctionType As Global.CodeBase.AutoT_JunctionCommon_JunctionType
@@ -11903,14 +11198,6 @@ End Namespace
     RestrictedUserAccessXTS
     Stagnant
     XTSAreBoundaryFlow
-  End Enum
-  Public Enum ModuleEnum
-    ModuleANS
-    ModuleAPS
-    ModuleGSC
-    ModulePFA
-    ModuleSSL
-    ModuleXTS
   End Enum
   Public Class MsgMgrMessage
     Public Sub New(ParamArray autoArgs() As Object)
@@ -15560,13 +14847,7 @@ End Namespace
     Stagnation
   End Enum
   Partial Class StartupControl_Form
-    Public ANSTotkenState As Object
-    Public APSTotkenState As Object
-    Public Function FindValidModuleProtection(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
-    Public GSCTotkenState As Object
     Public INI_FileName As Object
     Public INIFileNotFound As Object
     Public Function LastFile(ParamArray autoArgs() As Object) As Object
@@ -15576,19 +14857,14 @@ End Namespace
       Return Nothing
     End Function
     Public NumRecentFluids As Object
-    Public PFATotkenState As Object
     Public Function Read_INI_UnitPref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
     Public RENVEVIAJunctionImages As Global.CodeBase.AutoT_StartupControl_Form_RENVEVIAJunctionImages
-    Public Function SetModuleInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetShowGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SSLTotkenState As Object
     Public Function TrimFileName(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -15610,7 +14886,6 @@ End Namespace
     Public Function Write_INI_WorkspacePref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public XTSTotkenState As Object
   End Class
   Public Enum StateModelEnum
     StateModelIdealGas
@@ -16110,16 +15385,6 @@ End Namespace
     utTemp
   End Enum
   Partial Module USBKey_Mod
-    Public Function Delay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetDecimalSymbol As Object
-    Public Function GetPrivateProfileString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsPrevAppRunning(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -16306,364 +15571,10 @@ End Namespace
       Return Nothing
     End Function
   End Module
-Namespace AnalysisSetup
-  Partial Class FluidPropertiesData
-    Public ASME_Database As Object
-    Public BLACK_OIL As Object
-    Public ChemPak_SI As Object
-    Public ChemPak_Unit As Object
-    Public constantDensityOnly As Object
-    Public constantProps As Object
-    Public Gamma_User As Object
-    Public NEWTONIAN As Object
-    Public PAPER_STOCK_DUFFY As Object
-    Public PAPER_STOCK_HELLER As Object
-    Public POWER_LAW As Object
-    Public REFPROP_SI As Object
-    Public REFPROP_Unit As Object
-    Public SCALE_UP As Object
-    Public StandardAcc As Object
-    Public TelneZa_Database As Object
-    Public USER_VISCOSITY As Object
-    Public varWithEnergyBalance As Object
-    Public varWithEnergyBalanceFluidMix As Object
-  End Class
-End Namespace
-Namespace My
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Config
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Charts
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Charts.Model
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.CodeParser
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Async
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Async.Helpers
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Extensions
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Extensions.QueryableExtender
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Filtering
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Docs
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Export
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Export.Xl
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.LookAndFeel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office.Services
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office.Utils
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Skins
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet.Chart
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet.Export
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils
-  Public Class DefaultBoolean
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared [False] As Object
-    Public Shared [True] As Object
-  End Class
-  Public Class FlyoutPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_FlyoutPanel_Controls
-    Public Location As Object
-    Public Name As Object
-    Public Options As Global.CodeBase.AutoT_FlyoutPanel_Options
-    Public OwnerControl As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class FlyoutPanelControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_FlyoutPanelControl_Controls
-    Public Dock As Object
-    Public FlyoutPanel As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class HyperlinkClickEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Link As Object
-  End Class
   Public Class PumpState
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared normal As Object
-  End Class
-  Public Class SuperToolTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class WordWrap
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Wrap As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Design
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Drawing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Frames
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Gesture
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Win
-  Public Class PopupToolWindowAnimation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Slide As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Zip
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars
-  Public Class Bar
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CanDockStyle As Object
-    Public Function GetBarControl(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public StandaloneBarDockControl As Object
-    Public Visible As Object
-  End Class
-  Public Class BarButtonItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Down As Object
-    Public Enabled As Object
-    Public ImageOptions As Global.CodeBase.AutoT_BarButtonItem_ImageOptions
-    Public SuperTip As Global.CodeBase.AutoT_BarButtonItem_SuperTip
-    Public Tag As Object
-  End Class
-  Public Class BarButtonStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Check As Object
-  End Class
-  Public Class BarCanDockStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Standalone As Object
-  End Class
-  Public Class BarItemLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BeginGroup As Object
-    Public Visible As Object
-  End Class
-  Public Class BarItemLinkCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class BarItemVisibility
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Always As Object
-    Public Shared Never As Object
-  End Class
-  Public Class BarSubItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-    Public Tag As Object
-  End Class
-  Public Class BaseDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class ImageOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Image As Object
-  End Class
-  Public Class ItemClickEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Item As Object
-  End Class
-  Public Class PopupMenu
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class StandaloneBarDockControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Alerter
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010
-  Public Class BaseView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FloatPanels As Object
-  End Class
-  Public Class Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Control As Global.CodeBase.AutoT_Document_Control
-  End Class
-  Public Class WindowsUIButtonPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Buttons As Global.CodeBase.AutoTC_WindowsUIButtonPanel_Buttons
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views.BaseRegistrator
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views.Tabbed
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Ribbon
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Ribbon.ViewInfo
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts
-  Public Class Axis2D
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Global.CodeBase.AutoT_Axis2D_Title
-  End Class
-  Public Class ChartControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Clone As Object
-    Public Diagram As Object
-    Public Function ExportToImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Legend As Global.CodeBase.AutoT_ChartControl_Legend
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Series As Global.CodeBase.AutoTC_ChartControl_Series
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class ChartElement
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tag As Global.CodeBase.AutoT_ChartElement_Tag
-  End Class
-  Public Class ChartElementNamed
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class ChartTitle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
   End Class
   Public Class ClosedType_EnumList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -16682,101 +15593,6 @@ Namespace Global.DevExpress.XtraCharts
     End Sub
     Public Shared eTraditional As Object
   End Class
-  Public Class Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Name As Object
-    Public Points As Global.CodeBase.AutoTC_Series_Points
-    Public Tag As Object
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class SeriesPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-    Public NumericalArgument As Object
-    Public Values As Global.CodeBase.AutoT_SeriesPoint_Values
-  End Class
-  Public Class SwiftPlotDiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AxisX As Object
-    Public AxisY As Object
-    Public SecondaryAxesY As Global.CodeBase.AutoT_SwiftPlotDiagram_SecondaryAxesY
-  End Class
-  Public Class SwiftPlotSeriesView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AxisY As Object
-  End Class
-  Public Class Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As String
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Designer
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Wizard
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors
-  Public Class LabelControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_LabelControl_Appearance
-    Public Height As Object
-    Public Text As Object
-    Public Width As Object
-  End Class
-  Public Class SplitContainerControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-    Public Panel1 As Global.CodeBase.AutoT_SplitContainerControl_Panel1
-    Public Panel2 As Global.CodeBase.AutoT_SplitContainerControl_Panel2
-    Public SplitterPosition As Object
-    Public Visible As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.ButtonPanel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Controls
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Filtering
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Filtering.Templates
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Registrator
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Repository
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.ViewInfo
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid
   Public Class MultiScenDisplayModes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -16792,32 +15608,6 @@ Namespace Global.DevExpress.XtraGrid
     Public Shared PIPE_LAST_ELEMENT_ID As Object
     Public Shared PIPE_USER_BASE_POINT_ID As Object
   End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Columns
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Menu
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.BandedGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Base
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Grid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Grid.ViewInfo
   Public Class TConstantDensity
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -16954,232 +15744,6 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid.ViewInfo
     End Sub
     Public Shared cNone As Object
   End Class
-End Namespace
-Namespace Global.DevExpress.XtraNavBar
-  Public Class NavBarControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Event ActiveGroupChanged(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Appearance As Global.CodeBase.AutoT_NavBarControl_Appearance
-    Public Function BeginUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcHitInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event CustomDrawBackground(sender As Object, e As Global.DevExpress.XtraNavBar.ViewInfo.CustomDrawObjectEventArgs)
-    Public Event CustomDrawGroupClientBackground(sender As Object, e As Global.DevExpress.XtraNavBar.ViewInfo.CustomDrawObjectEventArgs)
-    Public Function EndUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event GroupCollapsed(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Event GroupExpanded(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Groups As Global.CodeBase.AutoT_NavBarControl_Groups
-    Public Height As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event MouseDown(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-  End Class
-  Public Class NavBarGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Expanded As Object
-    Public GroupClientHeight As Object
-    Public SmallImage As Object
-    Public Visible As Object
-  End Class
-  Public Class NavBarGroupControlContainer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-  Public Class NavBarGroupEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Group As Global.CodeBase.AutoT_NavBarGroupEventArgs_Group
-  End Class
-  Public Class NavBarHitInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Group As Global.CodeBase.AutoT_NavBarHitInfo_Group
-    Public HitTest As Object
-  End Class
-  Public Class NavBarHitTest
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared GroupCaption As Object
-  End Class
-  Public Class NavBarItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraNavBar.ViewInfo
-  Public Class CustomDrawObjectEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPivotGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Drawing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Native.ExportOptionsPropertiesNames
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraReports
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraReports.UI
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraRichEdit
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraRichEdit.Commands
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSplashScreen
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.API
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.API.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Commands
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Commands.Internal
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Menu
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Model
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Services
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Utils
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTab
-  Public Class TabHeaderLocation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Bottom As Object
-  End Class
-  Public Class XtraTabControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BringToFront(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Dock As Object
-    Public Height As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Left As Object
-    Public Location As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedTabPage As Global.DevExpress.XtraTab.XtraTabPage
-    Public SelectedTabPageIndex As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabPages As Global.CodeBase.AutoTC_XtraTabControl_TabPages
-    Public Top As Object
-    Public Visible As Object
-    Public Width As Object
-  End Class
-  Public Class XtraTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_XtraTabPage_Appearance
-    Public Controls As Global.CodeBase.AutoT_XtraTabPage_Controls
-    Public Image As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event MouseMove(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public Padding As Global.CodeBase.AutoT_XtraTabPage_Padding
-    Public PageVisible As Object
-    Public Event Paint(sender As Object, e As Global.System.Windows.Forms.PaintEventArgs)
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabVisible As Object
-    Public Text As Object
-    Public Top As Object
-    Public Event VisibleChanged(sender As Object, e As Global.System.EventArgs)
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList
-  Public Class TreeList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AppendNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Nodes As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Columns
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Data
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Localization
   Public Class AssignedPressure
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -17255,25 +15819,34 @@ Namespace Global.DevExpress.XtraTreeList.Localization
     Public UsePipeElevation As Object
     Public UseTankVolumeData As Object
   End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Nodes
-  Public Class TreeListNode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Nodes As Global.CodeBase.AutoTC_TreeListNode_Nodes
-    Public Function SetValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
+Namespace AnalysisSetup
+  Partial Class FluidPropertiesData
+    Public ASME_Database As Object
+    Public BLACK_OIL As Object
+    Public ChemPak_SI As Object
+    Public ChemPak_Unit As Object
+    Public constantDensityOnly As Object
+    Public constantProps As Object
+    Public Gamma_User As Object
+    Public NEWTONIAN As Object
+    Public PAPER_STOCK_DUFFY As Object
+    Public PAPER_STOCK_HELLER As Object
+    Public POWER_LAW As Object
+    Public REFPROP_SI As Object
+    Public REFPROP_Unit As Object
+    Public SCALE_UP As Object
+    Public StandardAcc As Object
+    Public TelneZa_Database As Object
+    Public USER_VISCOSITY As Object
+    Public varWithEnergyBalance As Object
+    Public varWithEnergyBalanceFluidMix As Object
   End Class
 End Namespace
-Namespace Global.DevExpress.XtraVerticalGrid
+Namespace My
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.DevExpress.XtraVerticalGrid.Events
+Namespace Global.Config
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
