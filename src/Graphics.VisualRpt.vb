@@ -966,7 +966,7 @@ Partial Module Graphics
     ''' <param name="MouseX">Mouse X position.</param>
     ''' <param name="MouseY">Mouse Y position.</param>
     ''' <returns>True when the click is inside the grid cells.</returns>
-    Friend Function GridClickedInValidRegion(ByVal grd As RENVEVIAGrid, ByVal MouseX As Integer, ByVal MouseY As Integer) As Boolean
+    Friend Function GridClickedInValidRegion(ByVal grd As AFTGrid, ByVal MouseX As Integer, ByVal MouseY As Integer) As Boolean
         ' Only the right and bottom edges of the last cell are checked, so clicks left of or above
         ' the cells still count as valid.
         Dim CellRect As System.Drawing.Rectangle

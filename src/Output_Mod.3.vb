@@ -107,7 +107,7 @@ Partial Module Output_Mod
     ''' This overload indexes pages from 0 and matches on Name instead of Text. A miss also returns
     ''' 0, the same value as the first page.
     ''' </summary>
-    Friend Function GetTabIndex(ByRef LocalTab As RENVEVIATab, Optional ByRef TabTag As Integer = -9999, Optional ByRef TabName As String = "") As Integer
+    Friend Function GetTabIndex(ByRef LocalTab As AFTTab, Optional ByRef TabTag As Integer = -9999, Optional ByRef TabName As String = "") As Integer
 
         'Purpose: use a control's tag value to find its tab index. Note: a C1Tab can only tag with strings.
 

@@ -3,16 +3,6 @@ Option Strict Off
 Option Explicit On
 Option Infer On
 Namespace Global.AFT
-  Public Class AFTTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AFTTabPage_Controls
-    Public Name As Object
-    Public Size As Object
-    Public Tag As Object
-    Public Text As Object
-  End Class
 End Namespace
 Namespace Global.AFT_FathomCOMInterop
   Friend Class AutoStubNsPlaceholder
@@ -193,42 +183,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AFTGrid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Clip As Object
-    Public Col As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LeftCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public Rows As Object
-    Public RowSel As Object
-    Public Text As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
   Public Class AFTHSLColor
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -244,12 +198,6 @@ End Namespace
     Public GradientButtonNormalDark As Object
     Public GradientButtonNormalLight As Object
     Public TextAlign As Object
-  End Class
-  Public Class AFTTab
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TabPages As Global.CodeBase.AutoT_AFTTab_TabPages
-    Public Visible As Object
   End Class
   Partial Class AFTView_Annotation
     Public Function GetFolderPathOnly(ParamArray autoArgs() As Object) As Object
@@ -667,32 +615,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AFTTab_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AFTTab_TabPages_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AFTTab_TabPages_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_AFTTab_TabPages_Item
-  End Class
-  Public Class AutoT_AFTTabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AFTView_Pipe_RealLink
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -784,10 +706,6 @@ End Namespace
     Public Function Substring(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_AFTTab_TabPages_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_AnnotationMgr_Annotation
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1043,11 +961,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_ParameterData_UnitIndustries_Count
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
   End Class
   Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_FluidNameAlias
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2552,12 +2465,6 @@ End Namespace
     Public Temperature As Object
     Public tmPercent As Object
   End Class
-  Public Class AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
-  End Class
   Public Class AutoT_AutoT_ScenarioMgr_ActiveScenario
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3685,7 +3592,7 @@ End Namespace
     Public GRD_CostReport As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_CostReport
     Public GRD_ForceSummary As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_ForceSummary
     Public GRD_GSCGoals As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_GSCGoals
-    Public GRD_GSCVariables As Global.CodeBase.RENVEVIAGrid
+    Public GRD_GSCVariables As Global.CodeBase.AFTGrid
     Public GRD_JctComposition As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_JctComposition
     Public GRD_JunctionDBSource As Global.CodeBase.AutoT_AutoT_FORMOutput_GRD_JunctionDBSource
     Public GRD_JunctionLoss As Global.CodeBase.AFTGrid
@@ -3759,9 +3666,9 @@ End Namespace
     End Function
     Public SLD_TimeStep As Global.CodeBase.AutoT_AutoT_FORMOutput_SLD_TimeStep
     Public SLD_TransientGrid As Global.CodeBase.AutoT_AutoT_FORMOutput_SLD_TransientGrid
-    Public TAB_GeneralOutput As Global.CodeBase.RENVEVIATab
+    Public TAB_GeneralOutput As Global.CodeBase.AFTTab
     Public TAB_JunctionOutput As Global.CodeBase.AFTTab
-    Public TAB_PipeOutput As Global.CodeBase.RENVEVIATab
+    Public TAB_PipeOutput As Global.CodeBase.AFTTab
     Public TAB_Warnings As Global.CodeBase.AutoT_AutoT_FORMOutput_TAB_Warnings
     Public tb_ZoomGlobalTrack As Object
     Public Function tb_ZoomGlobalTrack_ValueChanged(ParamArray autoArgs() As Object) As Object
@@ -5617,35 +5524,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_RENVEVIATab_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIATab_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Tag As Object
-  End Class
   Public Class AutoT_RENVEVIATableLayoutLabelWithButton_RENVEVIACollapseButton
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Visible As Object
-  End Class
-  Public Class AutoT_RENVEVIATabPage_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageClient As Global.CodeBase.AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient
-  End Class
-  Public Class AutoT_RENVEVIATabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_RENVEVIAView_Annotation_SHAPES
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7406,27 +7288,6 @@ End Namespace
     Public Function WriteAllRawDataSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoTC_RENVEVIATab_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIATab_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIATab_TabPages)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoTC_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13222,79 +13083,6 @@ End Namespace
     Public TabIndex As Object
     Public Titles As Global.CodeBase.AutoT_RENVEVIAGraph_Titles
   End Class
-  Public Class RENVEVIAGrid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Clip As Object
-    Public Col As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public Function ColWidth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Dock As Object
-    Public Enabled As Object
-    Public Function GetCellRect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Height As Object
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LeftCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Function RowHeight(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Rows As Object
-    Public RowSel As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIATab
-    Inherits Global.CodeBase.AFTTab
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Alignment As Object
-    Public Anchor As Object
-    Public Controls As Global.CodeBase.AutoT_RENVEVIATab_Controls
-    Public HeaderLocation As Object
-    Public ImageList As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedIndex As Object
-    Public SelectedTab As Object
-    Public SelectedTabPage As Object
-    Public ShowTabHeader As Object
-    Public ShowTabs As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Function TabPageFromKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabPages As Global.CodeBase.AutoTC_RENVEVIATab_TabPages
-    Public TabsSpacing As Object
-    Public Visible As Object
-  End Class
   Public Class RENVEVIATableLayout
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13315,25 +13103,6 @@ End Namespace
       Return Nothing
     End Function
     Public Visible As Object
-  End Class
-  Public Class RENVEVIATabPage
-    Inherits Global.DevExpress.XtraTab.XtraTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_RENVEVIATabPage_Appearance
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_RENVEVIATabPage_Controls
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabVisible As Object
-    Public Tag As Object
-    Public Text As Object
   End Class
   Public Class RENVEVIATooltipHTML2
     Public Sub New(ParamArray autoArgs() As Object)

@@ -108,7 +108,7 @@ Partial Module SolveMod
 
                 .Cols = NumCols
 				.Dock = DockStyle.Fill
-				.InitRENVEVIAGrid(FORMOutput.Name, True)
+				.InitAFTGrid(FORMOutput.Name, True)
 				.Enabled = True
 			End With
 				
@@ -116,9 +116,9 @@ Partial Module SolveMod
 			' refill the grid where it already is.
 			If (SetupOutput) Then
 				'tab page stuff
-				Dim RENVEVIATab1 As RENVEVIATab = FORMOutput.TAB_GeneralOutput
+				Dim RENVEVIATab1 As AFTTab = FORMOutput.TAB_GeneralOutput
 				RENVEVIATab1.Visible = False
-				Dim NewTabPage As New RENVEVIATabPage
+				Dim NewTabPage As New AFTTabPage
 				With NewTabPage
 					.Name = "GSC_Variables"
 					.Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "GSC Variables", "", "", "", "", "", "")
@@ -191,7 +191,7 @@ Partial Module SolveMod
 			
             Err.Clear()
 
-            Dim grd As RENVEVIAGrid = FORMOutput.GRD_GSCVariables
+            Dim grd As AFTGrid = FORMOutput.GRD_GSCVariables
             ' Row 0 is the heading and is written separately below.
             For RowCounter = 1 To NumVariables - 1
                 grd.InitCellDataStructForRow(RowCounter)

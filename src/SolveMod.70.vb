@@ -27,7 +27,7 @@ Partial Module SolveMod
         Dim JctEnergy(MaxJctIndex) As Double
         Dim InPipeName As String
         Dim OutName As String
-        Dim SummaryPage As RENVEVIATabPage
+        Dim SummaryPage As AFTTabPage
 
         OutName = GetSpecialOutputTextNA()
 
@@ -76,7 +76,7 @@ Partial Module SolveMod
         If SetupOutput Then
             'Set up summary table to identify solution chain information
             With FORMOutput.TAB_GeneralOutput
-                SummaryPage = New RENVEVIATabPage
+                SummaryPage = New AFTTabPage
                 With SummaryPage
                     .Name = "Solution_Balance_Summary"
                     .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupSPECIAL_VALVE_INFO, "Solution Balance Summary", "", "", "", "", "", "")
@@ -92,7 +92,7 @@ Partial Module SolveMod
         With FORMOutput.GRDLST_Summary(11)
             .Clear()
             If SetupOutput = True Then
-                .InitRENVEVIAGrid(FORMOutput.Name, True)
+                .InitAFTGrid(FORMOutput.Name, True)
                 .Dock = System.Windows.Forms.DockStyle.Fill
                 .Tag = "Solution Balance Summary" 'Used when exporting text files
                 .Cols = 4

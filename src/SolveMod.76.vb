@@ -108,7 +108,7 @@ Partial Module SolveMod
             .Rows = 1
             .Visible = False
             .Dock = DockStyle.Fill
-            .InitRENVEVIAGrid(FORMOutput.Name, True)
+            .InitAFTGrid(FORMOutput.Name, True)
             .Tag = FORMOutput.GridTagPipeSlurryTransient
 
             ' Integer division counts the sampled steps 0, Frequency, 2*Frequency and so on up to
@@ -191,7 +191,7 @@ Partial Module SolveMod
 
         Err.Clear()
         With FORMOutput.TAB_PipeOutput
-            Dim TabPage As New RENVEVIATabPage
+            Dim TabPage As New AFTTabPage
             With TabPage
                 .Name = "Slurry_Transient_Output"
                 .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Slurry Transient", "", "", "", "", "", "")

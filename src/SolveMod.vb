@@ -514,12 +514,12 @@ Partial Module SolveMod
         Next
 
         Err.Clear()
-        Dim UseTab As RENVEVIATab
-        Dim UseTabPage As RENVEVIATabPage
+        Dim UseTab As AFTTab
+        Dim UseTabPage As AFTTabPage
         If SetupOutput = True Then
             'set up the tab strip for the pipe slurry output data
             UseTab = FORMOutput.TAB_PipeOutput
-            UseTabPage = New RENVEVIATabPage
+            UseTabPage = New AFTTabPage
             With UseTabPage
                 .Name = "Slurry_Output_Table"
                 .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Slurry", "", "", "", "", "", "")
@@ -537,7 +537,7 @@ Partial Module SolveMod
                 .Clear()
                 .Tag = FORMOutput.GridTagPipeSlurry   'PARAM_GRD_PIPE_SLURRY
                 .Dock = DockStyle.Fill
-                .InitRENVEVIAGrid(FORMOutput.Name, True)
+                .InitAFTGrid(FORMOutput.Name, True)
                 ' Starting comparison value for the banding pass below.
                 PIndex = 0
                 .Rows = NumCols

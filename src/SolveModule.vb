@@ -87,7 +87,7 @@ Partial Module SolveMod
             With FORMOutput.GRD_PipeOptOutput
                 .Tag = FORMOutput.GridTagPipeOptimization
                 .Dock = System.Windows.Forms.DockStyle.Fill
-                .InitRENVEVIAGrid(FORMOutput.Name, True)
+                .InitAFTGrid(FORMOutput.Name, True)
                 .Redraw = RedrawSettings.flexRDDirect
                 .Visible = False
                 ' One row per result plus the header row.
@@ -108,7 +108,7 @@ Partial Module SolveMod
             With FORMOutput.TAB_PipeOutput
                 .Visible = False
                 ' add a pipe output tab
-                Dim NewPipeOutput = New RENVEVIATabPage
+                Dim NewPipeOutput = New AFTTabPage
                 With NewPipeOutput
                     .Name = "Pipe_Sized_Output_Table"
                     .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Sizing", "", "", "", "", "", "")
@@ -312,7 +312,7 @@ Partial Module SolveMod
             .Visible = False
             .Tag = FORMOutput.GridTagJctTransient
             .Dock = System.Windows.Forms.DockStyle.Fill
-            .InitRENVEVIAGrid(FORMOutput.Name, True)
+            .InitAFTGrid(FORMOutput.Name, True)
             If FieldMaxIndex = 1 Then
                 .Enabled = False
                 Exit Sub
@@ -337,7 +337,7 @@ Partial Module SolveMod
             .Enabled = True
         End With
 
-        Dim NewTransientGrid = New RENVEVIATabPage
+        Dim NewTransientGrid = New AFTTabPage
         With NewTransientGrid
             .Name = "Junction_Transient_Data"
             .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Transient", "", "", "", "", "", "")

@@ -257,24 +257,24 @@ Partial Class Valve_Form
     Friend WithEvents Panel2 As Panel
     Friend WithEvents Panel3 As Panel
     Friend WithEvents PNL_ReducedPortLarge As Panel
-    Friend WithEvents TAB_Curve As RENVEVIATab
-    Friend WithEvents TAB_Curve_Graph As RENVEVIATabPage
-    Friend WithEvents TAB_Curve_LossMultipliers As RENVEVIATabPage
-    Friend WithEvents TAB_Curve_ParametersAndConstants As RENVEVIATabPage
-    Friend WithEvents TAB_DesignAlerts As RENVEVIATabPage
-    Friend WithEvents TAB_Event As RENVEVIATab
-    Friend WithEvents TAB_Event_FirstEvent As RENVEVIATabPage
-    Friend WithEvents TAB_Event_SecondEvent As RENVEVIATabPage
-    Friend WithEvents TAB_LossModel As RENVEVIATabPage
-    Friend WithEvents TAB_Notes As RENVEVIATabPage
-    Friend WithEvents TAB_Optional As RENVEVIATabPage
-    Friend WithEvents TAB_Sizing As RENVEVIATabPage
-    Friend WithEvents TAB_Specs As RENVEVIATab
-    Friend WithEvents TAB_Status As RENVEVIATabPage
-    Friend WithEvents TAB_Transient As RENVEVIATabPage
-    Friend WithEvents TAB_TransientData As RENVEVIATab
-    Friend WithEvents TAB_TransientData_FirstTransient As RENVEVIATabPage
-    Friend WithEvents TAB_TransientData_SecondTransient As RENVEVIATabPage
+    Friend WithEvents TAB_Curve As AFTTab
+    Friend WithEvents TAB_Curve_Graph As AFTTabPage
+    Friend WithEvents TAB_Curve_LossMultipliers As AFTTabPage
+    Friend WithEvents TAB_Curve_ParametersAndConstants As AFTTabPage
+    Friend WithEvents TAB_DesignAlerts As AFTTabPage
+    Friend WithEvents TAB_Event As AFTTab
+    Friend WithEvents TAB_Event_FirstEvent As AFTTabPage
+    Friend WithEvents TAB_Event_SecondEvent As AFTTabPage
+    Friend WithEvents TAB_LossModel As AFTTabPage
+    Friend WithEvents TAB_Notes As AFTTabPage
+    Friend WithEvents TAB_Optional As AFTTabPage
+    Friend WithEvents TAB_Sizing As AFTTabPage
+    Friend WithEvents TAB_Specs As AFTTab
+    Friend WithEvents TAB_Status As AFTTabPage
+    Friend WithEvents TAB_Transient As AFTTabPage
+    Friend WithEvents TAB_TransientData As AFTTab
+    Friend WithEvents TAB_TransientData_FirstTransient As AFTTabPage
+    Friend WithEvents TAB_TransientData_SecondTransient As AFTTabPage
     Friend WithEvents TIM_ButtonFlash As Timer
     Friend WithEvents TIM_Flyout As Timer
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
