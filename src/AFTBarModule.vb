@@ -42,12 +42,12 @@ Module AFTBarModule
 
 End Module
 ''' <summary>
-''' Button item exposing the AFTBarItem properties, mapped onto DevExpress members.
+''' Button item exposing the RENVEVIABarItem properties, mapped onto DevExpress members.
 ''' </summary>
 Public Class AFTBarButtonItem
     Inherits BarButtonItem
-    Implements AFTBarItem
-    Friend Property Enabled As Boolean Implements AFTBarItem.Enabled
+    Implements RENVEVIABarItem
+    Friend Property Enabled As Boolean Implements RENVEVIABarItem.Enabled
         Get
             Return MyBase.Enabled
         End Get
@@ -60,7 +60,7 @@ Public Class AFTBarButtonItem
     ''' <summary>
     ''' Always gives True and Never gives False. Any other visibility mode counts as visible.
     ''' </summary>
-    Friend Property Visible As Boolean Implements AFTBarItem.Visible
+    Friend Property Visible As Boolean Implements RENVEVIABarItem.Visible
         Get
             Select Case Me.Visibility
                 Case BarItemVisibility.Always
@@ -134,7 +134,7 @@ Public Class AFTBarButtonItem
     ''' <summary>
     ''' Text is the Caption.
     ''' </summary>
-    Public Overloads Property Text As String Implements AFTBarItem.Text
+    Public Overloads Property Text As String Implements RENVEVIABarItem.Text
         Get
             Return Caption
         End Get
@@ -155,7 +155,7 @@ Public Class AFTBarButtonItem
     ''' <summary>
     ''' UserData is stored in Tag.
     ''' </summary>
-    Public Overloads Property UserData As Object Implements AFTBarItem.UserData
+    Public Overloads Property UserData As Object Implements RENVEVIABarItem.UserData
         Get
             Return MyBase.Tag
         End Get
@@ -179,7 +179,7 @@ Public Class AFTBarButtonItem
     ''' The getter always returns False. The setter marks a group start only on links that already
     ''' exist, so links added later are not affected.
     ''' </summary>
-    Public Property Delimiter As Boolean Implements AFTBarItem.Delimiter
+    Public Property Delimiter As Boolean Implements RENVEVIABarItem.Delimiter
         Get
             Return Nothing
         End Get
@@ -197,12 +197,12 @@ Public Class AFTBarButtonItem
 End Class
 
 ''' <summary>
-''' Submenu item with the same AFTBarItem mapping as AFTBarButtonItem.
+''' Submenu item with the same RENVEVIABarItem mapping as AFTBarButtonItem.
 ''' </summary>
 Public Class AFTBarSubItem
     Inherits BarSubItem
-    Implements AFTBarItem
-    Friend Property Enabled As Boolean Implements AFTBarItem.Enabled
+    Implements RENVEVIABarItem
+    Friend Property Enabled As Boolean Implements RENVEVIABarItem.Enabled
         Get
             Return MyBase.Enabled
         End Get
@@ -214,7 +214,7 @@ Public Class AFTBarSubItem
     ''' <summary>
     ''' Same visibility rules as AFTBarButtonItem, including the ts_File case.
     ''' </summary>
-    Friend Property Visible As Boolean Implements AFTBarItem.Visible
+    Friend Property Visible As Boolean Implements RENVEVIABarItem.Visible
         Get
             Select Case Me.Visibility
                 Case BarItemVisibility.Always
@@ -279,7 +279,7 @@ Public Class AFTBarSubItem
 
         End Set
     End Property
-    Public Overloads Property Text As String Implements AFTBarItem.Text
+    Public Overloads Property Text As String Implements RENVEVIABarItem.Text
         Get
             Return Caption
         End Get
@@ -298,7 +298,7 @@ Public Class AFTBarSubItem
         End Set
     End Property
 
-    Public Overloads Property UserData As Object Implements AFTBarItem.UserData
+    Public Overloads Property UserData As Object Implements RENVEVIABarItem.UserData
         Get
             Return MyBase.Tag
         End Get
@@ -320,7 +320,7 @@ Public Class AFTBarSubItem
     ''' <summary>
     ''' The getter always returns False. The setter affects only existing links.
     ''' </summary>
-    Public Property Delimiter As Boolean Implements AFTBarItem.Delimiter
+    Public Property Delimiter As Boolean Implements RENVEVIABarItem.Delimiter
         Get
             Return Nothing
         End Get

@@ -3,12 +3,12 @@
 
 
     Private mAnnotation As Annotation
-    Private mLine As New AFTDiagramAnnotationLine
-    Friend Property Line As AFTDiagramAnnotationLine
+    Private mLine As New RENVEVIADiagramAnnotationLine
+    Friend Property Line As RENVEVIADiagramAnnotationLine
         Get
             Return mLine
         End Get
-        Set(ByVal value As AFTDiagramAnnotationLine)
+        Set(ByVal value As RENVEVIADiagramAnnotationLine)
             mLine = value
         End Set
     End Property

@@ -29,7 +29,7 @@ Partial Module Graphics
         Dim i As Integer
         Dim copyJct As AFTView_Junction
         Dim copyAnnot As AFTView_Annotation
-        Dim NewAnTextLine As AFTDiagramAnnotationLine
+        Dim NewAnTextLine As RENVEVIADiagramAnnotationLine
         Dim PipeStr As System.Text.StringBuilder
         Dim MyLink As AFTDiagramHexLink
         Dim LinkPipesColored As Boolean, ShowLinkedPipes As Boolean
@@ -272,7 +272,7 @@ Partial Module Graphics
                 ' replaced with a new object. The text line is copied separately and added to the
                 ' document as well.
                 copyAnnot.AFTAnnotation = CType(o, AFTView_Annotation).AFTAnnotation
-                NewAnTextLine = CType(copyAnnot.Line.Copy(), AFTDiagramAnnotationLine)
+                NewAnTextLine = CType(copyAnnot.Line.Copy(), RENVEVIADiagramAnnotationLine)
                 copyAnnot.Line = NewAnTextLine
 
                 ' Annotations stay selectable in the report, unlike pipes, junctions and links.

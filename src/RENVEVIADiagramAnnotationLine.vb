@@ -6,7 +6,7 @@ Imports Northwoods.Go
 Friend Class RENVEVIADiagramAnnotationLine
     Inherits GoLink
 
-    Friend parentAnnotation As RENVEVIAView_Annotation
+    Friend parentAnnotation As AFTView_Annotation
 
     ''' <summary>
     ''' 0 means no anchor chosen yet; ALign then picks one from where point 1 currently lies.
@@ -29,7 +29,7 @@ Friend Class RENVEVIADiagramAnnotationLine
 
             Try
                 Select Case parentAnnotation.BorderShape
-                    Case RENVEVIAView_Annotation.SHAPES.Rectangle
+                    Case AFTView_Annotation.SHAPES.Rectangle
                         Select Case al
                             Case ContentAlignment.BottomCenter : point = New PointF(r.X + r.Width / 2, r.Bottom)
                             Case ContentAlignment.BottomLeft : point = New PointF(r.Left, r.Bottom)
@@ -43,7 +43,7 @@ Friend Class RENVEVIADiagramAnnotationLine
                             Case ContentAlignment.TopLeft : point = New PointF(r.Left, r.Top)
                             Case ContentAlignment.TopRight : point = New PointF(r.Right, r.Top)
                         End Select
-                    Case RENVEVIAView_Annotation.SHAPES.Oval
+                    Case AFTView_Annotation.SHAPES.Oval
                         Select Case al
                             Case ContentAlignment.BottomCenter : point = New PointF(r.X + r.Width / 2, r.Bottom)
                             Case ContentAlignment.BottomLeft : point = New PointF(ellipseR.Left, ellipseR.Bottom)
@@ -57,7 +57,7 @@ Friend Class RENVEVIADiagramAnnotationLine
                             Case ContentAlignment.TopLeft : point = New PointF(ellipseR.Left, ellipseR.Top)
                             Case ContentAlignment.TopRight : point = New PointF(ellipseR.Right, ellipseR.Top)
                         End Select
-                    Case RENVEVIAView_Annotation.SHAPES.RoundCorner         'series of intialized case statments checking for types of shape ending with round corner
+                    Case AFTView_Annotation.SHAPES.RoundCorner         'series of intialized case statments checking for types of shape ending with round corner
                         Select Case al
                             Case ContentAlignment.BottomCenter : point = New PointF(r.X + r.Width / 2, r.Bottom)
                             Case ContentAlignment.BottomLeft : point = New PointF(quaddR.Left, quaddR.Bottom)

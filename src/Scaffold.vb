@@ -136,13 +136,6 @@ End Namespace
       End Function
     End Class
   End Module
-  Public Interface AFTBarItem
-    Property Delimiter As Boolean
-    Property Enabled As Boolean
-    Property Text As String
-    Property UserData As Object
-    Property Visible As Boolean
-  End Interface
   Public Class AFTDiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -157,18 +150,6 @@ End Namespace
       Isometric
       line
     End Enum
-  End Class
-  Public Class AFTDiagramAnnotationLine
-    Inherits Global.Northwoods.Go.GoLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ALign(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public parentAnnotation As Object
-    Public Function SetInitialLineAlign(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AFTDiagramHexLink
     Inherits Global.Northwoods.Go.GoLink
@@ -5528,13 +5509,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Visible As Object
-  End Class
-  Public Class AutoT_RENVEVIAView_Annotation_SHAPES
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Oval As Object
-    Public Rectangle As Object
-    Public RoundCorner As Object
   End Class
   Public Class AutoT_ScenarioMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13037,13 +13011,6 @@ End Namespace
     valveCheck
     valveNormal
   End Enum
-  Public Class RENVEVIABarButtonItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-    Public Event ItemClick(sender As Object, e As Global.DevExpress.XtraBars.ItemClickEventArgs)
-    Public Visibility As Object
-  End Class
   Public Class RENVEVIACheckedGroupBox
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13113,18 +13080,6 @@ End Namespace
     Public Function ShowToolTipHTML(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class RENVEVIAView_Annotation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderCornerRadius As Object
-    Public BorderShape As Object
-    Public BorderWidth As Object
-    Public Bounds As Object
-    Public Function GetEllipseRectangle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared SHAPES As Global.CodeBase.AutoT_RENVEVIAView_Annotation_SHAPES
   End Class
   Public Enum rootEnum
     AutoStubNone

@@ -288,12 +288,12 @@ Partial Friend Class SizingConfigPanel_Form
 
     '************************************************************************
     'NAME:                      BTN_Redo
-    'TYPE:                      RENVEVIABarButtonItem
+    'TYPE:                      AFTBarButtonItem
     'DATE CREATED:              11/05/16
     'MODIFICATION DATES:        
     'DESCRIPTION:               Redo Button
     '************************************************************************
-    Friend WithEvents BTN_Redo As RENVEVIABarButtonItem
+    Friend WithEvents BTN_Redo As AFTBarButtonItem
 
     '************************************************************************
     'NAME:                      MNU_Undo
