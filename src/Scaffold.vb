@@ -151,23 +151,12 @@ End Namespace
       line
     End Enum
   End Class
-  Public Class AFTDiagramHexLink
-    Inherits Global.Northwoods.Go.GoLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParentAFTDiagramHexLink As Object
-  End Class
   Public Class AFTGraph
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function GetDataString(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AFTHSLColor
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Hue As Object
   End Class
   Public Class AFTPanel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -184,22 +173,6 @@ End Namespace
     Public Function GetFolderPathOnly(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AFTView_Junction
-    Inherits Global.Northwoods.Go.GoNode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTJunction As Global.CodeBase.JunctionCommon
-  End Class
-  Public Class AFTView_Pipe
-    Inherits Global.Northwoods.Go.GoLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTPipe As Global.CodeBase.Pipe_Cls
-    Public ColorMapColor As Object
-    Public ColorMapDashStyle As Object
-    Public ColorMapLineThickness As Object
-    Public RealLink As Global.CodeBase.AutoT_AFTView_Pipe_RealLink
   End Class
   Public Enum AirCorrectionEnum
     InputValues
@@ -595,14 +568,6 @@ End Namespace
   Public Class AutoT_AFTHelp
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AFTView_Pipe_RealLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Movable As Object
-    Public Printable As Object
-    Public Selectable As Object
-    Public Visible As Object
   End Class
   Public Class AutoT_AnnotationMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -9320,16 +9285,6 @@ End Namespace
   Public Enum globalmultEnum
     globalmultPipeMaterial
   End Enum
-  Public Class GoRENVEVIAText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public Left As Object
-    Public Text As Object
-    Public TextColor As Object
-    Public Top As Object
-    Public Visible As Object
-  End Class
   Public Class Graph
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub

@@ -218,6 +218,12 @@ Namespace Northwoods.Go
             End Set
         End Property
 
+        Public ReadOnly Property PointsCount As Integer
+            Get
+                Return mPoints.Count
+            End Get
+        End Property
+
         Public Sub AddPoint(x As Single, y As Single)
             mPoints.Add(New PointF(x, y))
             UpdateBounds()
