@@ -516,7 +516,7 @@ Partial Module Graphics
 
     End Function
 
-    Public Sub CopyGraph(ByVal LocalGraph As RENVEVIAGraph)
+    Public Sub CopyGraph(ByVal LocalGraph As AFTGraph)
         ' Copying to the clipboard is blocked only when DemoType is 1.
         If DemoType = 1 Then
             ShowMessage("You cannot copy graphs to clipboard in Demo Option 1.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Nothing, -1, MessageBoxDefaultButton.Button1, Nothing)

@@ -505,7 +505,7 @@ Partial Module Graphics
     '          rendering is critical to the visual reports.  So, this wrapper
     '          function allows to quickly evaluate different graph applications.
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Public Sub DrawCurveOnGraph(ByVal LocalGraph As RENVEVIAGraph, ByVal curvetype As curvefittypeEnums,
+    Public Sub DrawCurveOnGraph(ByVal LocalGraph As AFTGraph, ByVal curvetype As curvefittypeEnums,
        ByVal NumConstants As Integer, ByVal LocalConst() As Single, ByRef xMax As Single,
        ByRef XMin As Single, ByRef NumPoints As Integer, Optional ByVal IsOverlay As Boolean = False,
        Optional EndOfCurve As Single = 0, Optional ByVal SeriesName As String = "")
@@ -540,7 +540,7 @@ Partial Module Graphics
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     ' N a m e :   DrawXYDataOnGraph
     '
-    ' Paramters:  LocalGraph    -  instance of RENVEVIAGraph
+    ' Paramters:  LocalGraph    -  instance of AFTGraph
     '             RawData       -  metadata table used for input datd
     '             YColumn       -  defines the yColumn that is graph
     '             IsOverlay     - boolean to determine if overlay curve
@@ -549,10 +549,10 @@ Partial Module Graphics
     '             SeriesName    - Series name for exported series in exported chart
     '
     ' Descrip:    This function is a wrapper function to the drawXYData method
-    '             of RENVEVIAGraph, to display the X / Y data on the curve
+    '             of AFTGraph, to display the X / Y data on the curve
     '
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Public Sub DrawXYDataOnGraph(ByVal LocalGraph As RENVEVIAGraph, ByVal LocalRawData As RawDataSet,
+    Public Sub DrawXYDataOnGraph(ByVal LocalGraph As AFTGraph, ByVal LocalRawData As RawDataSet,
                                  Optional YColumn As Integer = 1, Optional IsOverlay As Boolean = False,
                                  Optional XFactor As Single = 1.0, Optional YFactor As Single = 1.0,
                                  Optional SeriesName As String = "")

@@ -151,13 +151,6 @@ End Namespace
       line
     End Enum
   End Class
-  Public Class AFTGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetDataString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AFTPanel
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5457,18 +5450,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Checked As Object
-  End Class
-  Public Class AutoT_RENVEVIAGraph_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_RENVEVIAGraph_Titles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_RENVEVIATableLayoutLabelWithButton_RENVEVIACollapseButton
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12981,29 +12962,6 @@ End Namespace
   Public Class RENVEVIADiagramLabel
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class RENVEVIAGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoLayout As Object
-    Public BackColor As Object
-    Public BorderStyle As Object
-    Public Function DrawCurve(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawXYData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExportToImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Legend As Global.CodeBase.AutoT_RENVEVIAGraph_Legend
-    Public Location As Object
-    Public Name As Object
-    Public SeriesSerializable As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Titles As Global.CodeBase.AutoT_RENVEVIAGraph_Titles
   End Class
   Public Class RENVEVIATableLayout
     Public Sub New(ParamArray autoArgs() As Object)

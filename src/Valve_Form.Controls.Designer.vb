@@ -131,7 +131,7 @@ Partial Class Valve_Form
     Friend WithEvents FRM_ValveDef As GroupBox
     Friend WithEvents FRM_ValveSource As GroupBox
     Friend WithEvents FRM_XtSource As GroupBox
-    Friend WithEvents GRA_Curve As RENVEVIAGraph
+    Friend WithEvents GRA_Curve As AFTGraph
     Friend WithEvents GRD_Constants As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Friend WithEvents GRD_LossMultiplier As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Friend WithEvents GRD_PctOpen As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic

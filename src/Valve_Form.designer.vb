@@ -75,7 +75,7 @@ Partial Class Valve_Form
         BTN_ScaleMultiplier = New System.Windows.Forms.Button()
         TAB_Curve_Graph = New AFTTabPage()
         Panel2 = New System.Windows.Forms.Panel()
-        GRA_Curve = New RENVEVIAGraph()
+        GRA_Curve = New AFTGraph()
         LBL_MaxAxis = New System.Windows.Forms.Label()
         TXT_MaxAxisValue = New System.Windows.Forms.TextBox()
         BTN_UpdateGraph = New System.Windows.Forms.Button()
