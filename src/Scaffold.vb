@@ -151,17 +151,6 @@ End Namespace
       line
     End Enum
   End Class
-  Public Class AFTPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Dock As Object
-    Public GradientButtonHoverDark As Object
-    Public GradientButtonHoverLight As Object
-    Public GradientButtonNormalDark As Object
-    Public GradientButtonNormalLight As Object
-    Public TextAlign As Object
-  End Class
   Partial Class AFTView_Annotation
     Public Function GetFolderPathOnly(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -5445,16 +5434,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public closingTypePiston As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedGroupBox_AFTCheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-  End Class
-  Public Class AutoT_RENVEVIATableLayoutLabelWithButton_RENVEVIACollapseButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
   End Class
   Public Class AutoT_ScenarioMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12947,14 +12926,6 @@ End Namespace
     valveCheck
     valveNormal
   End Enum
-  Public Class RENVEVIACheckedGroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTCheckBox As Global.CodeBase.AutoT_RENVEVIACheckedGroupBox_AFTCheckBox
-    Public AFTText As Object
-    Public Height As Object
-    Public RENVEVIACheckAndInitialize As Object
-  End Class
   Public Class RENVEVIADiagram
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12962,37 +12933,6 @@ End Namespace
   Public Class RENVEVIADiagramLabel
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class RENVEVIATableLayout
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTHeightAdjust As Object
-    Public Height As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIATableLayoutLabelWithButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTCollapse As Object
-    Public RENVEVIACollapseButton As Global.CodeBase.AutoT_RENVEVIATableLayoutLabelWithButton_RENVEVIACollapseButton
-    Public SuppressButtonClick As Object
-    Public Function UpdateText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIATooltipHTML2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function HideToolTipHTML(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowToolTipHTML(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Enum rootEnum
     AutoStubNone
