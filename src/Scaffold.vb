@@ -151,11 +151,6 @@ End Namespace
       line
     End Enum
   End Class
-  Partial Class AFTView_Annotation
-    Public Function GetFolderPathOnly(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum AirCorrectionEnum
     InputValues
   End Enum
@@ -10053,10 +10048,6 @@ End Namespace
     Public Shared NTUEFFECT As Object
     Public Shared TEMPERATUREDIFFERENCE As Object
   End Class
-  Public Interface iCommonJunctionForm
-  End Interface
-  Public Interface iCommonJunctionTransientform
-  End Interface
   Public Enum IconsEnum
     Critical
     Exclamation
