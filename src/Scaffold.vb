@@ -198,22 +198,11 @@ End Namespace
     End Function
     Public WorkspacePrePasteObject As Object
   End Class
-  Partial Class AnnotationMgr_Form
-  End Class
   Public Class APISetInfo
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public ParamInfo As Global.CodeBase.AutoT_APISetInfo_ParamInfo
     Public ParamPreviousValue As Object
-  End Class
-  Public Class ApplyUnits_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LoadPreferredUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LST_Units As Global.CodeBase.AutoT_ApplyUnits_Form_LST_Units
   End Class
   Public Enum appNumbers
     appNumberArrow
@@ -615,13 +604,6 @@ End Namespace
     Public ID As Object
     Public ParamError As Object
     Public Value As Object
-  End Class
-  Public Class AutoT_ApplyUnits_Form_LST_Units
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function RENVEVIAListItemDataIsChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AppVersion
     Public Sub New(ParamArray autoArgs() As Object)
