@@ -1033,10 +1033,6 @@ End Namespace
     End Sub
     Public Lines() As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_AFTFiles_Item_Lines
   End Class
-  Public Class AutoT_AutoT_Dialog_Mod_FontToString_Replace
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3282,11 +3278,6 @@ End Namespace
     Public Function SaveAllBookmarks(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_Dialog_Mod_FontToString
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Replace(,) As Global.CodeBase.AutoT_AutoT_Dialog_Mod_FontToString_Replace
   End Class
   Public Class AutoT_Dialog_Mod_FormOverview
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8342,12 +8333,6 @@ End Namespace
       Return Nothing
     End Function
     Public AutoSaveObj As Global.CodeBase.AutoT_Dialog_Mod_AutoSaveObj
-    Public Function BackupModelFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertListToCommaSepString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ConvertMercuryTitanPipeMaterialsOnRangeSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8358,15 +8343,11 @@ End Namespace
       Return Nothing
     End Function
     Public DBJUNCTIONSTATE As Object
-    Public FontToString() As Global.CodeBase.AutoT_Dialog_Mod_FontToString
     Public Function FormInputFillData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
-    Public Function GetGridNumberHeaderLines(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function MakeAllPreferredUnitsAvailable(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8436,9 +8417,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function ToolboxPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TrimScenarioName(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function UnitPrefRead(ParamArray autoArgs() As Object) As Object
