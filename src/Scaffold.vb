@@ -2386,11 +2386,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_SizingConfigPanel_Form_SCL_SizingButtons_HorizontalScroll
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
   Public Class AutoT_AutoT_SizingConfigPanel_Form_sizingPreferences_SNPOrientationEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5505,11 +5500,6 @@ End Namespace
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_SCL_SizingButtons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HorizontalScroll As Global.CodeBase.AutoT_AutoT_SizingConfigPanel_Form_SCL_SizingButtons_HorizontalScroll
   End Class
   Public Class AutoT_SizingConfigPanel_Form_sizingPreferences
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13032,22 +13022,14 @@ End Namespace
     sizingColorSized
   End Enum
   Partial Class SizingConfigPanel_Form
-    Public FirstPanelLoad As Object
     Public FormChecklist As Global.CodeBase.AutoT_SizingConfigPanel_Form_FormChecklist
-    Public Function GetSizingCostString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadUndoRedoMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PreviousButton As Object
     Public PrimaryWindowTools As Global.CodeBase.AutoT_SizingConfigPanel_Form_PrimaryWindowTools
-    Public RefreshingScenario As Object
-    Public SCL_SizingButtons As Global.CodeBase.AutoT_SizingConfigPanel_Form_SCL_SizingButtons
     Public Function SetOptControlStatus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SuppressCheckEvent As Object
     Public UndoRedoManager As Global.CodeBase.AutoT_SizingConfigPanel_Form_UndoRedoManager
   End Class
   Public Class SizingCostAssignments_UC
