@@ -2386,12 +2386,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_SizingConfigPanel_Form_sizingPreferences_SNPOrientationEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SNPOrientBottom As Object
-    Public SNPOrientTop As Object
-  End Class
   Public Class AutoT_AutoT_SolutionProgress_Form_LST_Message_Items
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5500,11 +5494,6 @@ End Namespace
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_sizingPreferences
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_SizingConfigPanel_Form_sizingPreferences_SNPOrientationEnum
   End Class
   Public Class AutoT_SizingConfigPanel_Form_UndoRedoManager
     Public Sub New(ParamArray autoArgs() As Object)
