@@ -7944,18 +7944,6 @@ End Namespace
     Visual_Comp
     Workspace_Comp
   End Enum
-  Public Class ComponentSelection_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Class ComponentSelectionItem
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Enum SelectionTypeEnum
-      AutoStubNone
-    End Enum
-  End Class
   Public Enum ComponentTypeEnum
     Branch
     CheckValve
