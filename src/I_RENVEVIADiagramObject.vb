@@ -28,7 +28,7 @@ Friend Interface RENVEVIADiagramObject
     Property RENVEVIAPipe As Pipe_Cls
 
     Sub RENVEVIAAlignLabel(ByVal alignment As RENVEVIADiagramAlign)
-    Sub RENVEVIASnapToGrid(ByVal view As RENVEVIADiagram, Optional ByVal OriginalActionType As UndoRedoMgr.ActionSetTypeEnum = UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+    Sub RENVEVIASnapToGrid(ByVal view As AFTDiagram, Optional ByVal OriginalActionType As UndoRedoMgr.ActionSetTypeEnum = UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
 
 End Interface
 

@@ -136,21 +136,6 @@ End Namespace
       End Function
     End Class
   End Module
-  Public Class AFTDiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTCustomPagePrinting As Object
-    Public AFTCustomPrintSectionNewPage As Object
-    Public AFTPageConfiguration As Global.CodeBase.AutoT_AFTDiagram_AFTPageConfiguration
-    Public Document As Global.CodeBase.AutoT_AFTDiagram_Document
-    Public Function Print(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum AFTPipeDrawStyleEnum
-      Isometric
-      line
-    End Enum
-  End Class
   Public Enum AirCorrectionEnum
     InputValues
   End Enum
@@ -515,22 +500,6 @@ End Namespace
     End Sub
     Public BuildFavoriteString As Object
   End Class
-  Public Class AutoT_AFTDiagram_AFTPageConfiguration
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ExportAs As Object
-    Public Filename As Object
-  End Class
-  Public Class AutoT_AFTDiagram_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AFTHelp
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -680,10 +649,6 @@ End Namespace
     Public Trim As Object
   End Class
   Public Class AutoT_AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
@@ -1043,11 +1008,6 @@ End Namespace
       Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData_Item)
       End Set
     End Property
-  End Class
-  Public Class AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Replace(,) As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
   End Class
   Public Class AutoT_AutoT_FORMMDI_Application_Help
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3286,29 +3246,6 @@ End Namespace
     Public Function BuildMDParams(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_Dialog_Mod_PrintPageConfigs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BoxFont As Object
-    Public BoxHeight As Object
-    Public BoxMiddleText As Global.CodeBase.AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText
-    Public BoxPosition As Object
-    Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ImagePath As Object
-    Public Landscape As Object
-    Public LineColor As Object
-    Public LineStyle As Object
-    Public LineWidth As Object
-    Public marginBottom As Object
-    Public marginLeft As Object
-    Public marginRight As Object
-    Public marginTop As Object
-    Public PaperKind As Object
-    Public Scaling As Object
-    Public StretchImage As Object
   End Class
   Public Class AutoT_ExcelExportMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8338,13 +8275,6 @@ End Namespace
     Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function PrintPageConfigRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PrintPageConfigs() As Global.CodeBase.AutoT_Dialog_Mod_PrintPageConfigs
-    Public Function PrintPageConfigsInitialize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public ProjectDir As Object
     Public ProjectOrigAppVer As Object
     Public ProjectPathNamePrev As Object
@@ -12844,14 +12774,6 @@ End Namespace
     valveCheck
     valveNormal
   End Enum
-  Public Class RENVEVIADiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class RENVEVIADiagramLabel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Enum rootEnum
     AutoStubNone
   End Enum
