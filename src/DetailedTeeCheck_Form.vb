@@ -21,6 +21,12 @@ Public Class DetailedTeeCheck_Form
     Private OldPipeOrders As New SortedList(Of Integer, String)
 
     ''' <summary>
+    ''' Arrangements made by Arrange and not reset, by junction index: the three pipe numbers from
+    ''' index 1, the rotation and the flip (1 when flipped). OK writes them to JctObj.
+    ''' </summary>
+    Private NewArrangements As New SortedList(Of Integer, Integer())
+
+    ''' <summary>
     ''' LoadData runs inside the constructor, so JctTeeWye and JctObj must be filled before the form
     ''' is created.
     ''' </summary>
@@ -186,8 +192,8 @@ Public Class DetailedTeeCheck_Form
 
                 Dim str As String = ""
                 Dim jctTag As String = .TextMatrix(i, 0)
-                ' Nothing in this handler writes to JctObj. Only grid text, cell style and the
-                ' diagram fields change.
+                ' Only grid text, cell style and the diagram fields change here; OK writes the
+                ' new arrangements to JctObj.
                 Dim jctIndex As Integer = JctIndexFromTag(CInteger(jctTag, False))
                 Dim icn As Integer = 0
                 Dim arrangeType As Integer = -1
@@ -215,6 +221,7 @@ Public Class DetailedTeeCheck_Form
 
                             'Highlight the updated arrangement
                             .SetCellStyle(i, 3, "ChangedCellStyle")
+                            NewArrangements(jctIndex) = {0, arrangement(1), arrangement(2), arrangement(3), arrangeType, If(flipType, 1, 0)}
 
                             'Set shown Tee arrangement to the newly arranged one, if it is the current row
                             If i = GRD_Tees.Row Then
@@ -309,6 +316,7 @@ Public Class DetailedTeeCheck_Form
 
                     'Remove the highlight
                     .SetCellStyle(i, 3, "DefaultCellStyle")
+                    NewArrangements.Remove(jctIndex)
 
                 End If
 
@@ -855,6 +863,20 @@ Public Class DetailedTeeCheck_Form
     End Sub
 
     Private Sub BTN_Cancel_Click(sender As Object, e As EventArgs) Handles BTN_Cancel.Click
+        Me.Close()
+    End Sub
+
+    Private Sub BTN_OK_Click(sender As Object, e As EventArgs) Handles BTN_OK.Click
+        For Each NewArrangement In NewArrangements
+            With JctObj(NewArrangement.Key)
+                For j As Integer = 1 To 3
+                    .PipeNumber(j) = NewArrangement.Value(j)
+                Next
+                .JTeeWye.Rotation = NewArrangement.Value(4)
+                .JTeeWye.DiagramFlipped = NewArrangement.Value(5) = 1
+            End With
+        Next
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

@@ -558,9 +558,15 @@ Partial Module Dialog_Mod
 
         DlgResult = DisplaySaveFileDialog(Title, FileFilter, DefaultExt, FileSpec)
         If DlgResult = DialogResult.OK Then
+            Dim ImgFormat As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Jpeg
+            Select Case LCase(System.IO.Path.GetExtension(FORMMDI.CMDialogSave.FileName))
+                Case ".bmp" : ImgFormat = System.Drawing.Imaging.ImageFormat.Bmp
+                Case ".gif" : ImgFormat = System.Drawing.Imaging.ImageFormat.Gif
+                Case ".wmf" : ImgFormat = System.Drawing.Imaging.ImageFormat.Wmf
+            End Select
             FORMGraph.GRA_Data.ExportToImage(
                     FORMMDI.CMDialogSave.FileName _
-                    , System.Drawing.Imaging.ImageFormat.Jpeg)
+                    , ImgFormat)
         End If
 
     End Sub

@@ -433,8 +433,8 @@ Partial Module Dialog_Mod
         'Set back to positive
         GeneralPref.NumBackups = -GeneralPref.NumBackups
 
-        ' The recent-file list and captions change only in these two demo modes. The INI list is
-        ' updated before the menus and the INI write, which depend on it.
+        ' The recent-file list and captions change in the stand-alone program and in this demo
+        ' mode. The INI list is updated before the menus and the INI write, which depend on it.
         If DemoType = DemoTypeEnum.UpdateFileName Or DemoType = DemoTypeEnum.stndAlone Then
             'Assure INI file is updated properly when a file is saved
             Update_INI_LastFiles()

@@ -62,9 +62,11 @@ Partial Module Dialog_Mod
             '--- Get the SuperFile path/name
             SuperfilePathName = FORMMDI.CMDialogSave.FileName
             FileID = FreeFile()
+            FileOpen(FileID, SuperfilePathName, OpenMode.Output)
 
             '---- Write job header
             PrintLine(FileID, ToUpperAFT(Version.GetAppVersionString(6)) & " SUPERFILE")
+            FileClose(FileID)
 
 
         End If

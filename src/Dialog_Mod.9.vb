@@ -343,6 +343,20 @@ Partial Module Dialog_Mod
 
         SetupNeededModules = True
 
+        ' ANS and GSC may not both be on; each module the file needs is turned on only with its
+        ' licence found on the key, else the load is abandoned.
+        If GSCNeeded And ANSNeeded Then
+            If Not CheckANSGSCSimultaneous(GSCNeeded, XTSNeeded) Then Return False
+        End If
+        If GSCNeeded Then FindValidModuleProtection(ModuleEnum.ModuleGSC, True)
+        If XTSNeeded Then FindValidModuleProtection(ModuleEnum.ModuleXTS, True)
+        If SSLNeeded Then FindValidModuleProtection(ModuleEnum.ModuleSSL, True)
+        If APSNeeded Then FindValidModuleProtection(ModuleEnum.ModuleAPS, True)
+        If ANSNeeded Then FindValidModuleProtection(ModuleEnum.ModuleANS, True)
+        If (GSCNeeded And GSCTotkenState <> copyproStateEnum.copyproStateFound) Or (XTSNeeded And XTSTotkenState <> copyproStateEnum.copyproStateFound) Or
+           (SSLNeeded And SSLTotkenState <> copyproStateEnum.copyproStateFound) Or (APSNeeded And APSTotkenState <> copyproStateEnum.copyproStateFound) Or
+           (ANSNeeded And ANSTotkenState <> copyproStateEnum.copyproStateFound) Then Return False
+
         GSCEnabled = GSCNeeded
         XTSEnabled = XTSNeeded
         APSEnabled = APSNeeded

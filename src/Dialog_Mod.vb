@@ -578,7 +578,7 @@ Partial Module Dialog_Mod
                         ' The name is taken after the last "User: " in the lock text. Only the
                         ' part after the last backslash is kept, so a domain-qualified login shows
                         ' just the account name in the warning.
-                        User = LockText.Substring(LockText.LastIndexOf("User: ") + 7)
+                        User = LockText.Substring(LockText.LastIndexOf("User: ") + 6)
                         If User.Contains("\") Then
                             User = User.Substring(User.LastIndexOf("\") + 1)
                         End If

@@ -13048,15 +13048,6 @@ End Namespace
     datasourceParent
     datasourceScenario
   End Enum
-  Public Enum DemoTypeEnum
-    demoFactory
-    demoLicensed
-    DemoType_KLEAN_HS1
-    netpressure
-    Option1
-    stndAlone
-    UpdateFileName
-  End Enum
   Public Enum DerateMethodEnum
     UserSpecifiedCHCQCE
   End Enum

@@ -100,7 +100,7 @@ Partial Friend Class StartupControl_Form
                 'Set DB based upon track recent array
                 If RecentFluidIndex > 0 Then
                     .WorkingFluidDB = RecentFluidList(RecentFluidIndex).FluidDBType
-                    .WorkingFluidName = CMB_RecentFluids.SelectedIndex.ToString
+                    .WorkingFluidName = RecentFluidList(RecentFluidIndex).Name
                     .WorkingFluidIndex = RecentFluidIndex
                 Else
                     ' A recent fluid was chosen but none is selected, so this gives the same
@@ -329,9 +329,11 @@ Partial Friend Class StartupControl_Form
 
     Private Sub StartupControl_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
 
-        ' Escape does not cancel here; like Enter, it runs the fast-track build.
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Escape Then
+        ' Enter runs the fast-track build; Escape closes the window, which goes to the workspace.
+        If e.KeyCode = Keys.Enter Then
             Me.BTN_BuildModel.PerformClick()
+        ElseIf e.KeyCode = Keys.Escape Then
+            Me.Close()
         End If
 
     End Sub
