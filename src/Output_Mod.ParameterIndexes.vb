@@ -116,6 +116,20 @@ Partial Module Output_Mod
         cMassFluidContained = 174
     End Enum
 
+    ''' <summary>OutputParameter.ObjType: the table a parameter belongs to.</summary>
+    Friend Enum ObjectType As Integer
+        cPipe = 1
+        cJunction = 2
+        cPipeOptimization = 3
+        cPump = 4
+        cValve = 5
+        cHeatExchanger = 6
+        cTank = 7
+        cCostReport = 8
+        cPipeHeatTransfer = 9
+        cSlurry = 10
+    End Enum
+
     ''' <summary>OutputParameter.DisplayStatus: negative is hidden, 0 is available, above 0 is shown.</summary>
     Friend Enum CompDisplayType As Integer
         cDisplayHidden = -1

@@ -100,7 +100,7 @@ Partial Friend Class StartupControl_Form
                 'Set DB based upon track recent array
                 If RecentFluidIndex > 0 Then
                     .WorkingFluidDB = RecentFluidList(RecentFluidIndex).FluidDBType
-                    .WorkingFluidName = CMB_RecentFluids.SelectedIndex.ToString
+                    .WorkingFluidName = RecentFluidList(RecentFluidIndex).Name
                     .WorkingFluidIndex = RecentFluidIndex
                 Else
                     ' A recent fluid was chosen but none is selected, so this gives the same
@@ -136,7 +136,7 @@ Partial Friend Class StartupControl_Form
                 ' CSingle converts by the current culture; text that does not parse throws
                 ' InvalidCastException.
                 .FluidPressure = CSingle(TXT_Pressure.Text)
-                .FluidPressureUnits = CMB_PressureUnits.RENVEVIAListSelectedNameText
+                .FluidPressureUnits = CMB_PressureUnits.AFTListSelectedNameText
 
                 If TXT_Temperature.Text = vbNullString Then
                     Msg = "Please enter a fluid temperature to use."
@@ -148,7 +148,7 @@ Partial Friend Class StartupControl_Form
 
                 ' Parsed the same way as pressure; non-numeric text throws.
                 .FluidTemperature = CSingle(TXT_Temperature.Text)
-                .FluidTemperatureUnits = CMB_TemperatureUnits.RENVEVIAListSelectedNameText
+                .FluidTemperatureUnits = CMB_TemperatureUnits.AFTListSelectedNameText
 
             Else
                 .FluidTemperature = 0
@@ -252,7 +252,7 @@ Partial Friend Class StartupControl_Form
 
         ' This reads the item value, while BuildModel uses SelectedIndex + 1; both treat 0 or less
         ' as no recent fluid.
-        RecentFluidIndex = CMB_RecentFluids.RENVEVIAListSelectedValue
+        RecentFluidIndex = CMB_RecentFluids.AFTListSelectedValue
 
         'Recent fluid on main form. Set to current values in userdefinedprops
         If RecentFluidIndex > 0 Then
@@ -329,9 +329,11 @@ Partial Friend Class StartupControl_Form
 
     Private Sub StartupControl_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
 
-        ' Escape does not cancel here; like Enter, it runs the fast-track build.
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Escape Then
+        ' Enter runs the fast-track build; Escape closes the window, which goes to the workspace.
+        If e.KeyCode = Keys.Enter Then
             Me.BTN_BuildModel.PerformClick()
+        ElseIf e.KeyCode = Keys.Escape Then
+            Me.Close()
         End If
 
     End Sub
