@@ -63,19 +63,14 @@ Public Class TransientOutputFile
             FilePath = .TransientOutputFileNameFullPath
         End With
         ScenarioIndexForFile = ScenarioMgr.CurrentNumber
-        XTSFlag = FORMMDI.AnalysisType
-        If XTSFlag = analysisTypeEnum.analysisTypeSteady Then
-            StartSeconds = 0 : StepSeconds = 0 : Frequency = 1 : TotalSteps = 0
+        If FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeSteady Then
+            StartFile(FilePath, FORMMDI.AnalysisType, 0, 0, 1, 0)
         Else
             With TransientControl
-                StartSeconds = .StartTimeSeconds
-                StepSeconds = .TimeStepSeconds
-                Frequency = Math.Max(1, CInt(.Frequency))
-                TotalSteps = .TotalTimeSteps
+                StartFile(FilePath, FORMMDI.AnalysisType, .StartTimeSeconds, .TimeStepSeconds, CInt(.Frequency), .TotalTimeSteps)
             End With
         End If
 
-        Blocks.Clear() : PipeSegments.Clear() : Costs.Clear()
         Dim Pipes As New List(Of Integer), Jcts As New List(Of Integer)
         For i As Integer = 1 To MaxPipeIndex : Pipes.Add(i) : Next
         For i As Integer = 1 To MaxJctIndex : Jcts.Add(i) : Next
@@ -91,9 +86,30 @@ Public Class TransientOutputFile
             PipeSegments.Add(CInt(PipeObj(i).NumLengthSegments))
         Next
         FillTagTables()
+        SaveToDisk()
+    End Sub
+
+    ''' <summary>Starts an empty file at a path with the run's timing (seconds; a save every Frequency steps).</summary>
+    Friend Sub StartFile(ByVal PathName As String, ByVal AnalysisType As Integer, ByVal StartTime As Double, ByVal TimeStep As Double, ByVal SaveFrequency As Integer, ByVal NumTimeSteps As Integer)
+        FilePath = PathName
+        XTSFlag = AnalysisType
+        StartSeconds = StartTime : StepSeconds = TimeStep : Frequency = Math.Max(1, SaveFrequency) : TotalSteps = NumTimeSteps
+        Blocks.Clear() : PipeSegments.Clear() : Costs.Clear()
         Writing = True
         FileIsOpen = True
-        SaveToDisk()
+    End Sub
+
+    ''' <summary>Lists the objects (by tag) of a type and the parameters (IDs, unit families) archived for them.</summary>
+    Friend Sub DefineObjects(ByVal ObjType As Integer, ByVal Tags As IEnumerable(Of Integer), ByVal ParamIDs As IEnumerable(Of Integer), ByVal UnitTypes As IEnumerable(Of Integer))
+        Dim B As New ObjectBlock With {.ObjType = ObjType}
+        B.Tags.AddRange(Tags) : B.ModelIndex.AddRange(Tags) : B.ParamIDs.AddRange(ParamIDs) : B.UnitTypes.AddRange(UnitTypes)
+        Blocks.Add(B)
+        FillTagTables()
+    End Sub
+
+    ''' <summary>Adds a record of values (object in the file, parameter) for one object type; base units.</summary>
+    Friend Sub AddRecord(ByVal ObjType As Integer, ByVal Values As Single(,))
+        FindBlock(ObjType).Records.Add(Values)
     End Sub
 
     ''' <summary>Adds one record of the current values of every archived parameter of every object.</summary>
@@ -237,14 +253,16 @@ Public Class TransientOutputFile
         If ScenarioIndex < 0 Then ScenarioIndex = ScenarioMgr.CurrentNumber
         If ScenarioIndex < 1 OrElse ScenarioIndex > ScenarioMgr.NumScenarios Then Exit Sub
         If EmptyString(ScenarioMgr.Scenario(ScenarioIndex).TransientOutputFileName) Then Exit Sub
-        Dim PathName As String = ScenarioMgr.Scenario(ScenarioIndex).TransientOutputFileNameFullPath
-        If Not File.Exists(PathName) Then Exit Sub
-        If ReadFromDisk(PathName) Then
-            FilePath = PathName
-            ScenarioIndexForFile = ScenarioIndex
-            FileIsOpen = True
-        End If
+        If OpenPath(ScenarioMgr.Scenario(ScenarioIndex).TransientOutputFileNameFullPath) Then ScenarioIndexForFile = ScenarioIndex
     End Sub
+
+    ''' <summary>Reads the output file at a path; False when it is not there or not an output file.</summary>
+    Friend Function OpenPath(ByVal PathName As String) As Boolean
+        If Not File.Exists(PathName) OrElse Not ReadFromDisk(PathName) Then Return False
+        FilePath = PathName
+        FileIsOpen = True
+        Return True
+    End Function
 
     ''' <summary>Ends reading or writing; a file being written is complete on disk. DeleteFile removes it.</summary>
     Public Sub CloseFile(Optional ByVal DeleteFile As Boolean = False)
