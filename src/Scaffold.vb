@@ -3484,21 +3484,6 @@ End Namespace
     End Sub
     Public aReadOnly As Object
   End Class
-  Public Class AutoT_GraphData_Form_AFTAnimationUsingOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimateUsingRawSolverData As Object
-    Public AnimateUsingReducedOutput As Object
-    Public NoAnimation As Object
-  End Class
-  Public Class AutoT_GraphData_Form_AFTMaxMinOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MaxAndMin As Object
-    Public MaxOnly As Object
-    Public MinOnly As Object
-    Public NoMaxMin As Object
-  End Class
   Public Class AutoT_GraphData_Form_CopyJunctionCallType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3508,11 +3493,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_faParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public paramSeparator As Object
   End Class
   Public Class AutoT_GraphData_Form_FormGraphCancel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3557,12 +3537,6 @@ End Namespace
     Public DisplayStatus As Object
     Public JctType As Object
   End Class
-  Public Class AutoT_GraphData_Form_OutputComponentType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public compTypeJct As Object
-    Public compTypePipe As Object
-  End Class
   Public Class AutoT_GraphData_Form_PipeOutputs
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3571,25 +3545,11 @@ End Namespace
     Public transient_head As Object
     Public velocity As Object
   End Class
-  Public Class AutoT_GraphData_Form_profileMaxMin
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public both As Object
-    Public max As Object
-    Public min As Object
-  End Class
   Public Class AutoT_GraphData_Form_PropertyCodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Jct_VolumeFlowInLink_Code As Object
     Public Jct_WtFlowInLink_Code As Object
-  End Class
-  Public Class AutoT_GraphData_Form_pumpCurveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PumpCurveTypeAOR As Object
-    Public PumpCurveTypeAORPOR As Object
-    Public PumpCurveTypePOR As Object
   End Class
   Public Class AutoT_GraphData_Form_PumpSummaryOutputs
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8376,8 +8336,6 @@ End Namespace
   End Class
   Partial Class GraphData_Form
     Public AccessType As Global.CodeBase.AutoT_GraphData_Form_AccessType
-    Public AFTAnimationUsingOptions As Global.CodeBase.AutoT_GraphData_Form_AFTAnimationUsingOptions
-    Public AFTMaxMinOptions As Global.CodeBase.AutoT_GraphData_Form_AFTMaxMinOptions
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8393,7 +8351,6 @@ End Namespace
     Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
     Public cu As Object
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
-    Public faParameter As Global.CodeBase.AutoT_GraphData_Form_faParameter
     Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8418,10 +8375,6 @@ End Namespace
     Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public GraphHighlightcolor As Object
-    Public GraphHighlightcolorEdit As Object
-    Public GraphHighlightcolorEditNew As Object
-    Public GraphMaxTotalPoints As Object
     Public HeadCapacityFlowType As Global.CodeBase.AutoT_GraphData_Form_HeadCapacityFlowType
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8473,16 +8426,13 @@ End Namespace
     Public Function LoadPipesIntoListDisabled(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MaxAllowedJcts As Object
     Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public OutputComponentType As Global.CodeBase.AutoT_GraphData_Form_OutputComponentType
     Public PipeOutputs As Global.CodeBase.AutoT_GraphData_Form_PipeOutputs
     Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public profileMaxMin As Global.CodeBase.AutoT_GraphData_Form_profileMaxMin
     Public PropertyCodes As Global.CodeBase.AutoT_GraphData_Form_PropertyCodes
     Public Function PumpConfigurationEfficiencyDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8490,7 +8440,6 @@ End Namespace
     Public Function PumpConfigurationHeadDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public pumpCurveType As Global.CodeBase.AutoT_GraphData_Form_pumpCurveType
     Public PumpSummaryOutputs As Global.CodeBase.AutoT_GraphData_Form_PumpSummaryOutputs
     Public RENVEVIAFlowType As Global.CodeBase.AutoT_GraphData_Form_RENVEVIAFlowType
     Public ScenarioOutputType As Global.CodeBase.AutoT_GraphData_Form_ScenarioOutputType
