@@ -3,16 +3,6 @@ Option Strict Off
 Option Explicit On
 Option Infer On
 Namespace Global.AFT
-  Public Class AFTTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AFTTabPage_Controls
-    Public Name As Object
-    Public Size As Object
-    Public Tag As Object
-    Public Text As Object
-  End Class
 End Namespace
 Namespace Global.AFT_FathomCOMInterop
   Friend Class AutoStubNsPlaceholder
@@ -34,131 +24,6 @@ Namespace Global.AFT.SharedMemory
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.AKSHASP
-  Public Class Encryption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Crypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class Hasp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Decrypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Encrypt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetLegacy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSessionInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HasLegacy As Object
-    Public IsLoggedIn As Object
-    Public KeyInfo As Object
-    Public Function Login(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Logout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SessionInfo As Object
-  End Class
-  Public Class HaspApplication
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Collection As Object
-    Public Function FromProgNumFeature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Hasp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProgNumDefaultFeature As Object
-  End Class
-  Public Class HaspCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public [Byte] As Object
-    Public [Integer] As Object
-    Public [Long] As Object
-    Public Status As Object
-    Public [String] As Object
-  End Class
-  Public Class HaspFeature
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetOptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspFile
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FilePos As Object
-    Public Function FileSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public IsLoggedIn As Object
-    Public Function ReadByte(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TypeSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteByte(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspFileID
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HASPFILEID_LICENSE As Object
-    Public Shared HASPFILEID_MAIN As Object
-  End Class
-  Public Class HaspFileType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HaspFileTypeByte As Object
-  End Class
-  Public Class HaspLegacy
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsLoggedIn As Object
-    Public Function SetIdleTime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class HaspOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HASP_SESSION_ONLY As Object
-  End Class
-End Namespace
 Namespace Global.ASCE
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -172,285 +37,6 @@ Namespace Global.ASCEND
   End Class
 End Namespace
 Namespace Global.ASCEND.Common
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.C1Excel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.C1Report
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.Win
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.Win.C1FlexGrid
-  Public Enum AllowDraggingEnum
-    Columns
-  End Enum
-  Public Class CellStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public ForeColor As Object
-  End Class
-  Public Enum CheckEnum
-    Checked
-    TSChecked
-    TSUnchecked
-    Unchecked
-  End Enum
-  Public Enum FocusRectEnum
-    None
-  End Enum
-  Public Enum HighLightEnum
-    flexHighlightNever
-    Never
-  End Enum
-  Public Class NewtonianOrNonNewtonian
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Newtonian As Object
-  End Class
-  Public Class RangeEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class Row
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class RowColEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Col As Object
-    Public Row As Object
-  End Class
-  Public Class ScrollFlags
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Enum ShowButtonsEnum
-    Always
-    WhenEditing
-    WithFocus
-  End Enum
-  Public Enum ShowSortPositionEnum
-    None
-  End Enum
-  Public Enum TextAlignEnum
-    CenterBottom
-    CenterCenter
-    CenterTop
-    LeftBottom
-    LeftCenter
-    RightBottom
-  End Enum
-  Public Class Util
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared BaseControls As Global.CodeBase.AutoT_Util_BaseControls
-  End Class
-  Public Class VariableProperty
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Specified As Object
-  End Class
-End Namespace
-Namespace Global.C1.Win.C1FlexGrid.Classic
-  Public Class AlignmentSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexAlignCenterBottom As Object
-    Public Shared flexAlignCenterCenter As Object
-    Public Shared flexAlignLeftBottom As Object
-    Public Shared flexAlignLeftCenter As Object
-  End Class
-  Public Class AllowUserResizeSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexResizeNone As Object
-  End Class
-  Public Class C1FlexGridClassic
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowUserResizing As Object
-    Public Function AutoSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoSizeMode As Object
-    Public BackColorBkg As Object
-    Public BackColorSel As Object
-    Public Event BeforeRowColChange(sender As Object, e As Global.C1.Win.C1FlexGrid.RangeEventArgs)
-    Public BorderStyle As Object
-    Public BottomRow As Object
-    Public Cell As Object
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-    Public Col As Object
-    Public ColAlignment As Object
-    Public Function ColPos(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cols As Object
-    Public ColSel As Object
-    Public ColumnCollection() As Global.CodeBase.AutoT_C1FlexGridClassic_ColumnCollection
-    Public ColumnInfo As Object
-    Public ColWidth As Object
-    Public ComboList As Object
-    Public Controls As Global.CodeBase.AutoT_C1FlexGridClassic_Controls
-    Public Editable As Object
-    Public ExplorerBar As Object
-    Public ExtendLastCol As Object
-    Public FixedAlignment As Object
-    Public FixedCols As Object
-    Public FixedRows As Object
-    Public FocusRect As Object
-    Public Font As Object
-    Public ForeColorSel As Object
-    Public GridColorFixed As Object
-    Public HighLight As Object
-    Public Event KeyUp(sender As Object, e As Global.System.Windows.Forms.KeyEventArgs)
-    Public Location As Object
-    Public Event MouseUp(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Event MouseWheel(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public NodeClosedPicture As Object
-    Public NodeOpenPicture As Object
-    Public OutlineCol As Object
-    Public Row As Object
-    Public Event RowColChange(sender As Object, e As Global.System.EventArgs)
-    Public RowData As Object
-    Public RowHeight As Object
-    Public Function RowHidden(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RowPos(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Rows As Object
-    Public RowSel As Object
-    Public ScrollBars As Object
-    Public ScrollOptions As Object
-    Public Function [Select](ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectionMode As Object
-    Public Function set_ColAlignment(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function set_ColWidth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCellCheck(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCellStyle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowButtons As Object
-    Public ShowSortPosition As Object
-    Public Size As Object
-    Public Event SizeChanged(sender As Object, e As Global.System.EventArgs)
-    Public StyleInfo As Object
-    Public Styles As Global.CodeBase.AutoT_C1FlexGridClassic_Styles
-    Public TabBehavior As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextMatrix(,) As String
-    Public TopRow As Object
-    Public TreeColor As Object
-    Public Visible As Object
-    Public VisualStyle As Object
-  End Class
-  Public Class CellCheckedSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexChecked As Object
-    Public Shared flexUnchecked As Object
-  End Class
-  Public Class CellPropertySettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexcpAlignment As Object
-    Public Shared flexcpChecked As Object
-    Public Shared flexcpData As Object
-    Public Shared flexcpPictureAlignment As Object
-    Public Shared flexcpText As Object
-  End Class
-  Public Class DatabaseObject
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared CustomJctType As Object
-  End Class
-  Public Class EditableSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexEDKbdMouse As Object
-  End Class
-  Public Class ExeSourceState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared fathomdemosourcestate As Object
-    Public Shared idesourcestate As Object
-    Public Shared Notdemosourcestate As Object
-  End Class
-  Public Class ExplorerBarSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexExNone As Object
-  End Class
-  Public Class LabelSuffix
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OptimizeCost As Object
-    Public Shared OptimizeDiam As Object
-  End Class
-  Public Class OutlineBarSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexOutlineBarSimple As Object
-    Public Shared Simple As Object
-  End Class
-  Public Class RedrawSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Direct As Object
-    Public Shared flexRDDirect As Object
-    Public Shared flexRDNone As Object
-    Public Shared None As Object
-  End Class
-  Public Class SelModeSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexSelectionByRow As Object
-  End Class
-  Public Class TabBehaviorSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared flexTabCells As Object
-  End Class
-End Namespace
-Namespace Global.C1.Win.C1Report
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.C1.Win.C1Ribbon
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
@@ -469,456 +55,6 @@ End Namespace
       End Function
     End Class
   End Module
-  Partial Class AFTBarButtonItem
-    Public ButtonStyle As Object
-    Public Visibility As Object
-  End Class
-  Public Interface AFTBarItem
-    Property Delimiter As Boolean
-    Property Enabled As Boolean
-    Property Text As String
-    Property UserData As Object
-    Property Visible As Boolean
-  End Interface
-  Partial Class AFTBarSubItem
-    Public ItemLinks As Object
-    Public Visibility As Object
-  End Class
-  Public Class AFTButtonSplit
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-    Public ContextMenuStrip As Object
-    Public Enabled As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SplitMenu As Object
-    Public SplitMenuStrip As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-    Public Visible As Object
-  End Class
-  Public Class AFTCheckedListBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTDeleteItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTList As Global.CodeBase.AutoTC_AFTCheckedListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListChangeNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CheckedItems As Global.CodeBase.AutoTC_AFTCheckedListBox_CheckedItems
-    Public CheckOnClick As Object
-    Public Function ClearSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public FormattingEnabled As Object
-    Public Function GetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetItemCheckState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event ItemCheck(sender As Object, e As Global.System.Windows.Forms.ItemCheckEventArgs)
-    Public Items As Global.CodeBase.AutoTC_AFTCheckedListBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public Function RENVEVIAListItemDataIsChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(sender As Object, e As Global.System.EventArgs)
-    Public SelectedIndexLast As Object
-    Public Function SetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public TopIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class AFTComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_AFTComboBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_AFTComboBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAList As Global.CodeBase.AutoT_AFTComboBox_RENVEVIAList
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIAListSelectedValue As Object
-    Public Function RENVEVIAListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(sender As Object, e As Global.System.EventArgs)
-    Public SelectedItem As Global.CodeBase.AutoT_AFTComboBox_SelectedItem
-    Public SelectedValue As Object
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Width As Object
-  End Class
-  Public Class AFTDiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTCustomPagePrinting As Object
-    Public AFTCustomPrintSectionNewPage As Object
-    Public AFTPageConfiguration As Global.CodeBase.AutoT_AFTDiagram_AFTPageConfiguration
-    Public Document As Global.CodeBase.AutoT_AFTDiagram_Document
-    Public Function Print(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum AFTPipeDrawStyleEnum
-      Isometric
-      line
-    End Enum
-  End Class
-  Public Class AFTDiagramAnnotationLine
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ALign(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BrushColor As Object
-    Public Function Copy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Deletable As Object
-    Public FromArrow As Object
-    Public FromArrowFilled As Object
-    Public FromArrowLength As Object
-    Public FromArrowShaftLength As Object
-    Public FromArrowWidth As Object
-    Public GetPoint() As Global.CodeBase.AutoT_AFTDiagramAnnotationLine_GetPoint
-    Public Movable As Object
-    Public parentAnnotation As Object
-    Public Pen As Global.System.Drawing.Pen
-    Public PenColor As Object
-    Public PenWidth As Object
-    Public Resizable As Object
-    Public Selectable As Object
-    Public Function SetInitialLineAlign(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ToArrow As Object
-    Public ToArrowFilled As Object
-    Public ToArrowLength As Object
-    Public ToArrowShaftLength As Object
-    Public ToArrowWidth As Object
-    Public Visible As Object
-  End Class
-  Public Class AFTDiagramHexLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Movable As Object
-    Public ParentAFTDiagramHexLink As Object
-    Public Selectable As Object
-    Public Visible As Object
-  End Class
-  Public Class AFTGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetDataString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AFTGrid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AllowDragging As Object
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Clip As Object
-    Public Col As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public Dock As Object
-    Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LeftCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public Rows As Object
-    Public RowSel As Object
-    Public Text As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Enum aftHASPErrorEnum
-    aftHASPErrorAlreadyRunning
-    aftHASPErrorCannotFindKey
-    aftHASPErrorCannotGetKeyInfo
-    aftHASPErrorCannotParseXMLData
-    aftHASPErrorFeatureNotAvailable
-    aftHASPErrorGeneralKeyReading
-    aftHASPErrorInactiveKey
-    aftHASPErrorInUse
-    aftHASPErrorInvalidEncrypt
-    aftHASPErrorKeyIDInvalid
-    aftHASPErrorKeyIDMismatch
-    aftHASPErrorKeyWiped
-    aftHASPErrorLoginFailed
-    aftHASPErrorNoInteropDLL
-    aftHASPErrorNone
-    aftHASPErrorNoUsers
-    aftHASPErrorWrongVersion
-  End Enum
-  Public Class aftHASPKeyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared aftHASPKeyTypeMax As Object
-    Public Shared aftHASPKeyTypeNet10 As Object
-    Public Shared aftHASPKeyTypeNet250 As Object
-    Public Shared aftHASPKeyTypeNet50 As Object
-    Public Shared aftHASPKeyTypeTime As Object
-  End Class
-  Public Class AFTHSLColor
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Hue As Object
-  End Class
-  Public Class AFTListBox
-    Inherits Global.System.Windows.Forms.ListBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTDeleteItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTList As Global.CodeBase.AutoT_AFTListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListChangeNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Function GetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_AFTListBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public SelectedIndexLast As Object
-    Public SelectedItem As Object
-    Public SelectedItems As Global.CodeBase.AutoT_AFTListBox_SelectedItems
-    Public Function SetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Tag As String
-    Public Visible As Object
-  End Class
-  Public Class AFTListItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As String
-    Public Value As Object
-  End Class
-  Public Class AFTListPairItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AFTPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Dock As Object
-    Public GradientButtonHoverDark As Object
-    Public GradientButtonHoverLight As Object
-    Public GradientButtonNormalDark As Object
-    Public GradientButtonNormalLight As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AFTTab
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TabPages As Global.CodeBase.AutoT_AFTTab_TabPages
-    Public Visible As Object
-  End Class
-  Public Class AFTUnitComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_AFTUnitComboBox_AFTList
-    Public Function AFTListSelectedNameDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public Dock As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Left As Object
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAList As Object
-    Public Function RENVEVIAListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As String
-    Public Visible As Object
-  End Class
-  Partial Class AFTView_Annotation
-    Public Bounds As Global.System.Drawing.RectangleF
-    Public Document As Global.CodeBase.AutoT_AFTView_Annotation_Document
-    Public Function GetFolderPathOnly(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Height As Object
-    Public Left As Object
-    Public Movable As Object
-    Public Resizable As Object
-    Public Selectable As Object
-    Public SkipsUndoManager As Object
-    Public Top As Object
-    Public Visible As Object
-    Public Width As Object
-  End Class
-  Public Class AFTView_Junction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTJunction As Global.CodeBase.JunctionCommon
-    Public AFTAnchoredAnnotation As Object
-    Public Movable As Object
-    Public Printable As Object
-    Public Selectable As Object
-    Public Visible As Object
-  End Class
-  Public Class AFTView_Pipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTPipe As Global.CodeBase.Pipe_Cls
-    Public AFTAnchoredAnnotation As Object
-    Public ColorMapColor As Object
-    Public ColorMapDashStyle As Object
-    Public ColorMapLineThickness As Object
-    Public RealLink As Global.CodeBase.AutoT_AFTView_Pipe_RealLink
-  End Class
   Public Enum AirCorrectionEnum
     InputValues
   End Enum
@@ -937,11 +73,6 @@ End Namespace
     analysisTypeSteady
     analysisTypeTransientWH
     analysisTypeTransientXTS
-  End Enum
-  Public Enum AnchorTypeEnum
-    AnchorJunction
-    AnchorObj
-    AnchorPipe
   End Enum
   Public Enum AnimationModeEnum
     AnimationModeActive
@@ -971,28 +102,11 @@ End Namespace
     End Function
     Public WorkspacePrePasteObject As Object
   End Class
-  Partial Class AnnotationMgr_Form
-    Public AnchorTypes As Global.CodeBase.AutoT_AnnotationMgr_Form_AnchorTypes
-    Public AutoSizeSettings As Global.CodeBase.AutoT_AnnotationMgr_Form_AutoSizeSettings
-    Public Function Clean_String(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FormType As Global.CodeBase.AutoT_AnnotationMgr_Form_FormType
-  End Class
   Public Class APISetInfo
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public ParamInfo As Global.CodeBase.AutoT_APISetInfo_ParamInfo
     Public ParamPreviousValue As Object
-  End Class
-  Public Class ApplyUnits_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LoadPreferredUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LST_Units As Global.CodeBase.AutoT_ApplyUnits_Form_LST_Units
   End Class
   Public Enum appNumbers
     appNumberArrow
@@ -1111,7 +225,7 @@ End Namespace
     Public Function DisplaySaveFileDialog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ExcelExportMgr As Global.CodeBase.AutoT_ExcelExportMgr
+    Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
     Public Function FileExists(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1126,10 +240,6 @@ End Namespace
     End Function
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
-    Public Function GetAppVersion(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetAppVersionString() As String
     Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1147,7 +257,6 @@ End Namespace
     End Function
     Public GraphicsChange As Object
     Public GSCEnabled As Object
-    Public Height As Object
     Public HERSCHEL_BULKLEY As Object
     Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1172,7 +281,6 @@ End Namespace
     End Function
     Public ModelLoadError As Object
     Public ModelSavedFlag As Object
-    Public Movable As Object
     Public Function NEWFindHeading(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1180,9 +288,7 @@ End Namespace
       Return Nothing
     End Function
     Public OutputFilePathName As Object
-    Public OutputNotesMgr As Global.CodeBase.AutoT_OutputNotesMgr
-    Public PickableBackground As Object
-    Public PictureAlignmentSettings As Global.CodeBase.AutoT_PictureAlignmentSettings
+    Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
     Public PrevAppVersion As Object
     Public Function PrintReport(ParamArray autoArgs() As Object) As Object
@@ -1196,8 +302,6 @@ End Namespace
       Return Nothing
     End Function
     Public RENVEVIAAppName As Object
-    Public Resizable As Object
-    Public Selectable As Object
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1217,7 +321,6 @@ End Namespace
       Return Nothing
     End Function
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
-    Public Top As Object
     Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
     Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
     Public UnitFamily() As Global.CodeBase.AutoT_UnitFamily
@@ -1234,7 +337,6 @@ End Namespace
       Return Nothing
     End Function
     Public ViewerVersion As Object
-    Public Width As Object
     Public Function Write_INI_GeneralPref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1246,150 +348,6 @@ End Namespace
     End Function
     Public XTSEnabled As Object
   End Module
-  Public Class AutoT_AFTCheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTCheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTCheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Insert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTComboBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Insert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTComboBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTDiagram_AFTPageConfiguration
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ExportAs As Object
-    Public Filename As Object
-  End Class
-  Public Class AutoT_AFTDiagram_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTDiagramAnnotationLine_GetPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public X As Object
-    Public Y As Object
-  End Class
-  Public Class AutoT_AFTListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AFTListBox_AFTList_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AFTListBox_AFTList_Item)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AFTListBox_SelectedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
-  Public Class AutoT_AFTTab_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AFTTab_TabPages_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AFTTab_TabPages_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_AFTTab_TabPages_Item
-  End Class
-  Public Class AutoT_AFTTabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTUnitComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Insert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTView_Annotation_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AFTView_Pipe_RealLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Movable As Object
-    Public Printable As Object
-    Public Selectable As Object
-    Public Visible As Object
-  End Class
   Public Class AutoT_AnnotationMgr_Cls_e_ModelViews
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1418,24 +376,6 @@ End Namespace
     End Sub
     Public FirstEnd As Object
   End Class
-  Public Class AutoT_AnnotationMgr_Form_AnchorTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JunctionAnchor As Object
-    Public PipeAnchor As Object
-    Public workspaceAnchor As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Form_AutoSizeSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flexAutoSizeColWidth As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Form_FormType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Vis As Object
-    Public Workspace As Object
-  End Class
   Public Class AutoT_APIGetInfo_ObjectInfo
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1462,31 +402,6 @@ End Namespace
     Public ID As Object
     Public ParamError As Object
     Public Value As Object
-  End Class
-  Public Class AutoT_ApplyUnits_Form_LST_Units
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function RENVEVIAListItemDataIsChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AFTListBox_AFTList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AFTTab_TabPages_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
   End Class
   Public Class AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1528,24 +443,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Trim As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Document_Control_Controls_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_Document_Control_Controls_Controls_Controls
-  End Class
-  Public Class AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls_Controls
   End Class
   Public Class AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1622,11 +519,6 @@ End Namespace
     End Function
     Public CopyArray As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GetProperties As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1645,73 +537,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_NavBarControl_Appearance_GroupBackground_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_SplitContainerControl_Panel1_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseBackColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item_name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Checked As Object
-    Public Enabled As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_BarButtonItem_SuperTip_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_BaseButtonEventArgs_Button_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_AutoT_C1FlexGridClassic_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BringToFront(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_ChartControl_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_CommonSort_sortsetEnum
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1733,36 +558,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Lines() As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_AFTFiles_Item_Lines
-  End Class
-  Public Class AutoT_AutoT_Dialog_Mod_FontToString_Replace
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData_Item)
-      End Set
-    End Property
-  End Class
-  Public Class AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Replace(,) As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
-  End Class
-  Public Class AutoT_AutoT_Document_Control_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_Document_Control_Controls_Controls
-  End Class
-  Public Class AutoT_AutoT_DocumentGroup_SelectedDocument_Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_AutoT_DocumentGroup_SelectedDocument_Control_Controls
   End Class
   Public Class AutoT_AutoT_FORMMDI_Application_Help
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1967,11 +762,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_General_Info_Form_LST_Info_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
   Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1988,28 +778,9 @@ End Namespace
     Public SNPOrientBottom As Object
     Public SNPOrientTop As Object
   End Class
-  Public Class AutoT_AutoT_Graph_Cls_Format_FormatChildList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_List2_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_Parameters_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_Graph_UC_GetGraphs_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphAxisY2_Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visibility As Object
   End Class
   Public Class AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2090,30 +861,9 @@ End Namespace
     Public SolverFailureState As Object
     Public ValveType As Object
   End Class
-  Public Class AutoT_AutoT_LabelControl_Appearance_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseTextOptions As Object
-  End Class
-  Public Class AutoT_AutoT_LabelControl_Appearance_TextOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public WordWrap As Object
-  End Class
   Public Class AutoT_AutoT_MsgMgrMessage_msgFragments_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_NavBarControl_Appearance_GroupBackground
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_NavBarControl_Appearance_GroupBackground_Options
-  End Class
-  Public Class AutoT_AutoT_NavBarControl_Groups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoT_OptimizationData_DependentDesignJctMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2142,50 +892,10 @@ End Namespace
     End Function
     Public Count As Object
   End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsoluteAndRelative As Object
-    Public AbsoluteOrRelative As Object
-    Public Pressure As Object
-    Public Relative As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_TriState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Automatic As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_VariableProperties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AsLoaded As Object
-    Public FluidCallBackfromRENVEVIAMethods As Object
-    Public FluidCallbackFromRENVEVIAModule As Object
-    Public PowerCallbackFromRENVEVIAPowerLibrary As Object
-  End Class
   Public Class AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public HeadingPipe As Object
-  End Class
-  Public Class AutoT_AutoT_PrintFormatProps_ParentForm_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Substring(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_PrintInfo_TabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AFTListBox
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AFTListBox)
-      End Set
-    End Property
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_Pump_clsPump_optControlTypeEnum
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2334,33 +1044,12 @@ End Namespace
     Public Temperature As Object
     Public tmPercent As Object
   End Class
-  Public Class AutoT_AutoT_RENVEVIACheckedListBox_Items_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient_Options
-  End Class
   Public Class AutoT_AutoT_SizingConfigPanel_Form_FormChecklist_CheckListUC_OnForm
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function LBL_Check_OptControl_DoubleClick(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_SizingConfigPanel_Form_SCL_SizingButtons_HorizontalScroll
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AutoT_SizingConfigPanel_Form_sizingPreferences_SNPOrientationEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SNPOrientBottom As Object
-    Public SNPOrientTop As Object
   End Class
   Public Class AutoT_AutoT_SolutionProgress_Form_LST_Message_Items
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2457,20 +1146,6 @@ End Namespace
     End Sub
     Public centipoise As Object
   End Class
-  Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Find(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_SplitContainerControl_Panel1_Controls_Item
-  End Class
   Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2484,310 +1159,6 @@ End Namespace
     End Sub
     Public Status As Object
     Public UnitSystem As Object
-  End Class
-  Public Class AutoT_AutoT_Util_BaseControls_BorderStyleEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FixedSingle As Object
-    Public None As Object
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_DesignAlerts_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_TabFolder_0_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_TabFolder_1_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_TabFolder_2_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_TabFolder_3_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_TabFolder_4_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form__FRM_TabFolder_5_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_ApplyTransient_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_BaseAreaType_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Design_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Display_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Elevation_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Event_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_EventTab_FirstEvent_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_EventTab_SecondEvent_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_ExitValve_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_GroveFlexFlo_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Icon_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_InitialPressure_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_LossModel_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_LossSource_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_OpenPct_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Pipes_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_RedPortLoss_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_RestrictedArea_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_Sizing_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_SpecialCondition_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_TransientData_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_TransientTab_FirstTransient_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_TransientTab_SecondTransient_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_ValveDef_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_ValveSource_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_FRM_XtSource_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_mEditGrid_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_Panel1_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_Panel2_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Valve_Form_Panel3_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Image As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_XtraTabPage_Appearance_PageClient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Options As Global.CodeBase.AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
-  End Class
-  Public Class AutoT_AutoT_XtraTabPage_Controls_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoTC_AFTCheckedListBox_AFTList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_AutoTC_AFTCheckedListBox_CheckedItems_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoTC_ChartControl_Series_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Name As Object
-    Public Points As Global.CodeBase.AutoT_AutoT_AutoTC_ChartControl_Series_Item_Points
-    Public View As Object
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2807,100 +1178,6 @@ End Namespace
     Public Function UpdateLabel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Global.CodeBase.AutoT_AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item_name
-    Public Value As Object
-  End Class
-  Public Class AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsChecked As Object
-    Public Properties As Global.CodeBase.AutoT_AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item_Properties
-  End Class
-  Public Class AutoT_AutoTC_XtraTabControl_TabPages_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageVisible As Object
-  End Class
-  Public Class AutoT_Axis2D_Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_BarButtonItem_ImageOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_BarButtonItem_SuperTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Items As Global.CodeBase.AutoT_AutoT_BarButtonItem_SuperTip_Items
-  End Class
-  Public Class AutoT_BaseButtonEventArgs_Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_AutoT_BaseButtonEventArgs_Button_Properties
-  End Class
-  Public Class AutoT_C1FlexGridClassic_ColumnCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowEditing As Object
-    Public Width As Object
-  End Class
-  Public Class AutoT_C1FlexGridClassic_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_C1FlexGridClassic_Controls_Item
-  End Class
-  Public Class AutoT_C1FlexGridClassic_Styles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_CGraphSetFormat_FormatChildList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GraphFormatIndex As Object
-    Public KeepHeader As Object
-    Public KeepX As Object
-    Public KeepY As Object
-    Public KeepY2 As Object
-    Public PrevGraphType As Object
-    Public PrevXParm As Object
-    Public PrevXUnits As Object
-    Public PrevY2Parm As Object
-    Public PrevY2Units As Object
-    Public PrevYParm As Object
-    Public PrevYUnits As Object
-  End Class
-  Public Class AutoT_ChartControl_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visibility As Object
-  End Class
-  Public Class AutoT_ChartControl_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Points As Global.CodeBase.AutoT_AutoT_ChartControl_Series_Points
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_ChartElement_Tag
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_CommonFiles
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3008,11 +1285,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_Dialog_Mod_FontToString
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Replace(,) As Global.CodeBase.AutoT_AutoT_Dialog_Mod_FontToString_Replace
-  End Class
   Public Class AutoT_Dialog_Mod_FormOverview
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3020,84 +1292,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_Dialog_Mod_FormSizingSummary
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BuildTreeData As Global.CodeBase.AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData
-  End Class
   Public Class AutoT_Dialog_Mod_GeneralPipeDataObj
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function BuildMDParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Dialog_Mod_PrintPageConfigs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BoxFont As Object
-    Public BoxHeight As Object
-    Public BoxMiddleText As Global.CodeBase.AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText
-    Public BoxPosition As Object
-    Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ImagePath As Object
-    Public Landscape As Object
-    Public LineColor As Object
-    Public LineStyle As Object
-    Public LineWidth As Object
-    Public marginBottom As Object
-    Public marginLeft As Object
-    Public marginRight As Object
-    Public marginTop As Object
-    Public PaperKind As Object
-    Public Scaling As Object
-    Public StretchImage As Object
-  End Class
-  Public Class AutoT_Document_Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls() As Global.CodeBase.AutoT_AutoT_Document_Control_Controls
-  End Class
-  Public Class AutoT_DocumentGroup_SelectedDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Control As Global.CodeBase.AutoT_AutoT_DocumentGroup_SelectedDocument_Control
-  End Class
-  Public Class AutoT_ExcelExportMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ExecuteExcelExport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExportBatchRun(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllExcelExportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllExcelExportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FlyoutPanel_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FlyoutPanel_Options
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimationType As Object
-    Public CloseOnOuterClick As Object
-  End Class
-  Public Class AutoT_FlyoutPanelControl_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -3273,72 +1471,6 @@ End Namespace
     Public WorkspacePipeIndex As Object
     Public Zoom As Object
   End Class
-  Public Class AutoT_General_Info_Form_BTN_Help
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-  End Class
-  Public Class AutoT_General_Info_Form_LBL_Header
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Info_Form_LBL_Question
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Info_Form_LST_Info
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoT_AutoT_General_Info_Form_LST_Info_Items
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_CHK_RememberSelection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_LBL_GeneralOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-    Public Height As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Textbox_Form_LBL_Header
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_General_Textbox_Form_TXT_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
   Public Class AutoT_GlobalDeclarations_eMultiScenDisplay
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3390,140 +1522,6 @@ End Namespace
     End Sub
     Public STATUS_CLOSED As Object
   End Class
-  Public Class AutoT_GoContextMenu_MenuItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GoView_Selection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Format
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormatChildList As Global.CodeBase.AutoT_AutoT_Graph_Cls_Format_FormatChildList
-    Public GetProperties As Object
-  End Class
-  Public Class AutoT_Graph_Cls_List1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_Cls_List2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_Cls_List2_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_Cls_List2_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_List3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_Cls_Multiparams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_MultiPumps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Parameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_Cls_Parameters_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_Cls_Parameters_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Scenarios
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_FormGraphCancel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function DisplayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DisplayStatusCancel As Object
-  End Class
-  Public Class AutoT_Graph_GraphIcons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Images(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Graph_UC_ErrorMessages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3549,21 +1547,6 @@ End Namespace
       End Set
     End Property
     Public Count As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisX
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisY
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphAxisY2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphAxisY2_Title
   End Class
   Public Class AutoT_Graph_UC_GraphFormatIndexes
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3636,21 +1619,6 @@ End Namespace
     End Sub
     Public aReadOnly As Object
   End Class
-  Public Class AutoT_GraphData_Form_AFTAnimationUsingOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimateUsingRawSolverData As Object
-    Public AnimateUsingReducedOutput As Object
-    Public NoAnimation As Object
-  End Class
-  Public Class AutoT_GraphData_Form_AFTMaxMinOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MaxAndMin As Object
-    Public MaxOnly As Object
-    Public MinOnly As Object
-    Public NoMaxMin As Object
-  End Class
   Public Class AutoT_GraphData_Form_CopyJunctionCallType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3660,11 +1628,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_faParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public paramSeparator As Object
   End Class
   Public Class AutoT_GraphData_Form_FormGraphCancel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3709,12 +1672,6 @@ End Namespace
     Public DisplayStatus As Object
     Public JctType As Object
   End Class
-  Public Class AutoT_GraphData_Form_OutputComponentType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public compTypeJct As Object
-    Public compTypePipe As Object
-  End Class
   Public Class AutoT_GraphData_Form_PipeOutputs
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3723,25 +1680,11 @@ End Namespace
     Public transient_head As Object
     Public velocity As Object
   End Class
-  Public Class AutoT_GraphData_Form_profileMaxMin
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public both As Object
-    Public max As Object
-    Public min As Object
-  End Class
   Public Class AutoT_GraphData_Form_PropertyCodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Jct_VolumeFlowInLink_Code As Object
     Public Jct_WtFlowInLink_Code As Object
-  End Class
-  Public Class AutoT_GraphData_Form_pumpCurveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PumpCurveTypeAOR As Object
-    Public PumpCurveTypeAORPOR As Object
-    Public PumpCurveTypePOR As Object
   End Class
   Public Class AutoT_GraphData_Form_PumpSummaryOutputs
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3773,11 +1716,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public PropOFF As Object
-  End Class
-  Public Class AutoT_GraphData_Form_VisualStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Custom As Object
   End Class
   Public Class AutoT_GraphDataMultiGraph_Form_clParameter
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3995,11 +1933,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_IBaseButton_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tag As Object
-  End Class
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4035,12 +1968,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_LabelControl_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Options As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_Options
-    Public TextOptions As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_TextOptions
-  End Class
   Public Class AutoT_MsgMgrMessage_msgFragments
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4063,30 +1990,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoT_NavBarControl_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GroupBackground As Global.CodeBase.AutoT_AutoT_NavBarControl_Appearance_GroupBackground
-  End Class
-  Public Class AutoT_NavBarControl_Groups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_NavBarControl_Groups_Item
-  End Class
-  Public Class AutoT_NavBarGroupEventArgs_Group
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Expanded As Object
-  End Class
-  Public Class AutoT_NavBarHitInfo_Group
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Expanded As Object
   End Class
   Public Class AutoT_Optimization_Mod_OptLevel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4117,173 +2020,10 @@ End Namespace
     Public OptIterIsFunctionCall As Object
     Public PanelLockStatus As Object
   End Class
-  Public Class AutoT_Output_Mod_CompDisplayType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cDisplayDefault As Object
-    Public cDisplayHidden As Object
-  End Class
-  Public Class AutoT_Output_Mod_CompResultType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cArea As Object
-    Public cCpAvg As Object
-    Public cDensityAvg As Object
-    Public cDesignFactor As Object
-    Public cDesignFactorFitting As Object
-    Public cDesignFactorHeatXfer As Object
-    Public cDiamHydraulic As Object
-    Public cEffectiveHW As Object
-    Public cEGLAvg As Object
-    Public cElevInlet As Object
-    Public cElevOutlet As Object
-    Public cEquivLength As Object
-    Public cFf As Object
-    Public cFlowEnergyInlet As Object
-    Public cFlowEnergyOutlet As Object
-    Public cFluid As Object
-    Public cGradeStagInlet As Object
-    Public cGradeStagOutlet As Object
-    Public cGradeStaticInlet As Object
-    Public cGradeStaticOutlet As Object
-    Public cHDynamic As Object
-    Public cHeadGrad As Object
-    Public cHeatArea As Object
-    Public cHeatCoefConv As Object
-    Public cHeatCoefConvExt As Object
-    Public cHeatCoefConvOverall As Object
-    Public cHGLAvg As Object
-    Public cHLossTot As Object
-    Public cHTModel As Object
-    Public cId As Object
-    Public cJunc2Side As Object
-    Public cKAvg As Object
-    Public cKfTotal As Object
-    Public cKtot As Object
-    Public cKtotTot As Object
-    Public cLength As Object
-    Public cMassFluidContained As Object
-    Public cMaterial As Object
-    Public cMaxPressureInstant As Object
-    Public cMFRate As Object
-    Public cMFRateAcc As Object
-    Public cMinPressureInstant As Object
-    Public cModStatus As Object
-    Public cPAmbientInlet As Object
-    Public cPAmbientOutlet As Object
-    Public cPDynamic As Object
-    Public cPGradFrictionWall As Object
-    Public cPGradGrav As Object
-    Public cPGradStagTot As Object
-    Public cPipeSize As Object
-    Public cPipeSizeOriginal As Object
-    Public cPLossComp As Object
-    Public cPLossFric As Object
-    Public cPLossFricTot As Object
-    Public cPLossGrav As Object
-    Public cPLossStagTot As Object
-    Public cPLossTot As Object
-    Public cPrNumber As Object
-    Public cPStagAvg As Object
-    Public cPStagInlet As Object
-    Public cPStagOutlet As Object
-    Public cPStaticAvg As Object
-    Public cPStaticInlet As Object
-    Public cPStaticMax As Object
-    Public cPStaticMin As Object
-    Public cPStaticOutlet As Object
-    Public cPvMarginMin As Object
-    Public cPvMin As Object
-    Public cQHeatFlux As Object
-    Public cQHeatRate As Object
-    Public cReNumber As Object
-    Public cReNumberCritical As Object
-    Public cResidenceTime As Object
-    Public cResistanceTot As Object
-    Public cResistanceWall As Object
-    Public cRoughness As Object
-    Public cScaleFactor As Object
-    Public cSoluCondition As Object
-    Public cSoluStatus As Object
-    Public cStatus As Object
-    Public cSubmergenceInlet As Object
-    Public cSubmergenceInletDistance As Object
-    Public cSubmergenceInletMargin As Object
-    Public cSubmergenceOutlet As Object
-    Public cSubmergenceOutletDistance As Object
-    Public cSubmergenceOutletMargin As Object
-    Public cTAmbient As Object
-    Public cTLoss As Object
-    Public cTStagnationAvg As Object
-    Public cTStagnationInlet As Object
-    Public cTStagnationOutlet As Object
-    Public cTStaticOuterSurfAvg As Object
-    Public cTStaticOuterSurfInlet As Object
-    Public cTStaticOuterSurfOutlet As Object
-    Public cTWallAvg As Object
-    Public cTWallInlet As Object
-    Public cTWallOutlet As Object
-    Public [cType] As Object
-    Public cTypeOriginal As Object
-    Public cVaAvg As Object
-    Public cVelocity As Object
-    Public cVFRate As Object
-    Public cVFRateAcc As Object
-    Public cViscosityAvg As Object
-    Public cVolumeFluidContained As Object
-    Public cXTSCost As Object
-    Public cXTSCostOriginal As Object
-  End Class
-  Public Class AutoT_Output_Mod_FathomEnums
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Solution_Convergence_Tolerance_Type As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
-    Public TriState As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_TriState
-    Public VariableProperties As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_VariableProperties
-  End Class
-  Public Class AutoT_Output_Mod_FormWindow
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ModelData As Object
-    Public Output As Object
-  End Class
   Public Class AutoT_Output_Mod_Language
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public OutputParamHeadingEnum As Global.CodeBase.AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
-  End Class
-  Public Class AutoT_Output_Mod_OutputGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cInputForId As Object
-    Public cOutputCosts10 As Object
-    Public cOutputCosts11 As Object
-    Public cOutputDimension As Object
-    Public cOutputEnergy As Object
-    Public cOutputFlowRates As Object
-    Public cOutputHeatFlow As Object
-    Public cOutputPressures As Object
-    Public cOutputProperties As Object
-    Public cOutputSizing As Object
-    Public cOutputTemp As Object
-  End Class
-  Public Class AutoT_OutputNotesMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReadAllOutputNoteData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RefreshOutputGridNotes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllOutputNoteData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_PictureAlignmentSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flexPicAlignCenterCenter As Object
   End Class
   Public Class AutoT_pipeListLoadType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4299,37 +2039,6 @@ End Namespace
     Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_PrintFormatProps_General
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_Junction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_ParentForm
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Global.CodeBase.AutoT_AutoT_PrintFormatProps_ParentForm_Name
-  End Class
-  Public Class AutoT_PrintFormatProps_Pipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_Special
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintInfo_TabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_PrintInfo_TabPage_Controls
-    Public Text As Object
   End Class
   Public Class AutoT_Pump_clsPump
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4571,175 +2280,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_RENVEVIACheckedGroupBox_AFTCheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Object
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Global.CodeBase.AutoT_AutoT_RENVEVIACheckedListBox_Items_Name
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_PointToScreen
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIACheckedListBox_SelectedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAComboBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public value As Object
-  End Class
-  Public Class AutoT_RENVEVIAGraph_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_RENVEVIAGraph_Titles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Object
-    Public value As Object
-  End Class
-  Public Class AutoT_RENVEVIAListBox_SelectedItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class AutoT_RENVEVIAListBox_SelectedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_RENVEVIATab_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIATab_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Tag As Object
-  End Class
-  Public Class AutoT_RENVEVIATableLayoutLabelWithButton_RENVEVIACollapseButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_RENVEVIATabPage_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageClient As Global.CodeBase.AutoT_AutoT_RENVEVIATabPage_Appearance_PageClient
-  End Class
-  Public Class AutoT_RENVEVIATabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAUnitComboBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_RENVEVIAUnitComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public name As Object
-  End Class
-  Public Class AutoT_RENVEVIAView_Annotation_SHAPES
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Oval As Object
-    Public Rectangle As Object
-    Public RoundCorner As Object
-  End Class
-  Public Class AutoT_Resources_Tee_Background
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clone(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SelectedObjs
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4755,29 +2295,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-    Public NumericalArgument As Object
-    Public Function Values(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SeriesPoint_Values
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Double
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Double)
-      End Set
-    End Property
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SizingConfigPanel_Form_FormChecklist
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4789,16 +2306,6 @@ End Namespace
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_SCL_SizingButtons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HorizontalScroll As Global.CodeBase.AutoT_AutoT_SizingConfigPanel_Form_SCL_SizingButtons_HorizontalScroll
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_sizingPreferences
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_SizingConfigPanel_Form_sizingPreferences_SNPOrientationEnum
   End Class
   Public Class AutoT_SizingConfigPanel_Form_UndoRedoManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5804,18 +3311,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SplitContainerControl_Panel1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_SplitContainerControl_Panel1_Controls
-    Public ShowCaption As Object
-    Public Tag As Object
-  End Class
-  Public Class AutoT_SplitContainerControl_Panel2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
   Public Class AutoT_StartupControl_Form_FluidListType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5842,14 +3337,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ReplaceColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SwiftPlotDiagram_SecondaryAxesY
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -5897,13 +3384,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_TreeListNode_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_UniquePipeManager_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5932,3671 +3412,12 @@ End Namespace
     End Function
     Public UnitType() As Global.CodeBase.AutoT_AutoT_Units_Mod_UnitFamily_UnitType
   End Class
-  Public Class AutoT_Util_BaseControls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderStyleEnum As Global.CodeBase.AutoT_AutoT_Util_BaseControls_BorderStyleEnum
-  End Class
-  Public Class AutoT_Valve_Form__FRM_DesignAlerts
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_DesignAlerts_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form__FRM_TabFolder_0
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_TabFolder_0_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form__FRM_TabFolder_1
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_TabFolder_1_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form__FRM_TabFolder_2
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_TabFolder_2_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form__FRM_TabFolder_3
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_TabFolder_3_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form__FRM_TabFolder_4
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_TabFolder_4_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form__FRM_TabFolder_5
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form__FRM_TabFolder_5_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_AltLossInfo
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Font As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_AutofillGrid
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_Cancel
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public DialogResult As Object
-    Public ForeColor As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_ChangeIcon
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_ClearText
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_Constants
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_Constraints
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_CreateCVVS
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_CVGuide
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_CVInfo
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Font As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_DAAll
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_DAInvert
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_DAManager
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_DANone
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_FDInfo
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Font As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_FillXtFromOpenPctTable
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Enabled As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_FLInfo
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Font As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_GetNominalID
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_Help
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_IDInfo
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Font As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_Jump
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_OK
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_ScaleMultiplier
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_SelectConstraint_All
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_SelectConstraint_Invert
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_SelectConstraint_None
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_SetJctCost
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_ShowCVOpenPctGraph
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_ShowGraph_FirstTransient
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_ShowGraph_SecondTransient
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_SizingSummary
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_BTN_UpdateGraph
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_AngleSame
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_DefaultIconSize
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_DisplayName
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_DisplayNumber
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_ElevationSame
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_ExitValve
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_GroveFlexFlo
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_RedPortLoss
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_RepeatTransient_FirstTransient
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_RepeatTransient_SecondTransient
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_CHK_Special
-    Inherits Global.System.Windows.Forms.CheckBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_ApplyTransient
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_ApplyTransient_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_BaseAreaType
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_BaseAreaType_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Design
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Design_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Display
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Display_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Elevation
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Elevation_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Event
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Event_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_EventTab_FirstEvent
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_EventTab_FirstEvent_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_EventTab_SecondEvent
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_EventTab_SecondEvent_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_ExitValve
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_ExitValve_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_GroveFlexFlo
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_GroveFlexFlo_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Icon
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Icon_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_InitialPressure
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_InitialPressure_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_LossModel
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_LossModel_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_LossSource
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_LossSource_Controls
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_OpenPct
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_OpenPct_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Pipes
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Pipes_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_RedPortLoss
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_RedPortLoss_Controls
-    Public Enabled As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_RestrictedArea
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_RestrictedArea_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_Sizing
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_Sizing_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_SpecialCondition
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_SpecialCondition_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_TransientData
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_TransientData_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_TransientTab_FirstTransient
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_TransientTab_FirstTransient_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_TransientTab_SecondTransient
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_TransientTab_SecondTransient_Controls
-    Public Cursor As Object
-    Public Dock As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_ValveDef
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_ValveDef_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_ValveSource
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_ValveSource_Controls
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Padding As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_FRM_XtSource
-    Inherits Global.System.Windows.Forms.GroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_FRM_XtSource_Controls
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_IMG_3KEquation
-    Inherits Global.System.Windows.Forms.PictureBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderStyle As Object
-    Public Image As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_IMG_Equation
-    Inherits Global.System.Windows.Forms.PictureBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderStyle As Object
-    Public Cursor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SizeMode As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_IMG_Icon
-    Inherits Global.System.Windows.Forms.PictureBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Cursor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_IMG_LargeRedPortType
-    Inherits Global.System.Windows.Forms.PictureBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackgroundImageLayout As Object
-    Public BorderStyle As Object
-    Public Dock As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SizeMode As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-  End Class
-  Public Class AutoT_Valve_Form_IMG_RedPortType
-    Inherits Global.System.Windows.Forms.PictureBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderStyle As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SizeMode As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_Label3
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_Abbreviations
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_AreaRatio
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_Crane
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_Degrees
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_Dia
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_Idelchik
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_Miller
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Abbreviations_PctOpen
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Autofill
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_BackPressure
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_BackTemperature
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_ConnectedPipe_Downstream
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_ConnectedPipe_Upstream
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Constraints
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_CostDBDesc
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_CustomList
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_DesignFactorJct
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_DownstreamPipe
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_ElevationIn
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_ElevationOut
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EquivLength_Note
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EquivLengthModified_Units
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EquivLengthTable_Units
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventFirstObject_FirstEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventFirstObject_SecondEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventParameter_FirstEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventParameter_SecondEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventSecondObject_FirstEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventSecondObject_SecondEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventValue_FirstEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_EventValue_SecondEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_FD
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_FDOptional
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_FL
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_FLOptional
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_FlowAreaUnits
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_GenericValveMessage
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_GroveFlexFlo
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_IconSize
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_ID
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_IDOptional
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Image
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_InitialPressure
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_InitialTemperature
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_InletAngle
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_JctNumber
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Loss
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Loss2
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Loss3
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_MaxAxis
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_MultiplierDiameterUnits
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Name
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_OpenPctOptionalData
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public BorderStyle As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Operator_FirstEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Operator_SecondEvent
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_OptionalColor
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public BorderStyle As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public TextAlign As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_OptionalTabNote
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_OutletAngle
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_PctOpen
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_PortDia
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_ReadOnly
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_RedPortType
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_SameAs
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_Undefined
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_UpstreamPipe
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_LBL_xt
-    Inherits Global.System.Windows.Forms.Label
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mAddTime
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mChangeMaxDataPoints
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mClear
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mCopy
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mCvVsOpenPct
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mCvVsTime
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mEditGrid
-    Inherits Global.System.Windows.Forms.ContextMenuStrip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Items As Global.CodeBase.AutoT_AutoT_Valve_Form_mEditGrid_Items
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Valve_Form_mImport
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_mPaste
-    Inherits Global.System.Windows.Forms.ToolStripMenuItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-    Public Name As Object
-    Public Size As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_AbsoluteTransient_Absolute
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_AbsoluteTransient_OpenPct
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_AbsoluteTransient_Relative
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_ApplyTransient_Ignore
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_ApplyTransient_None
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_BackPressureType_Head
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_BackPressureType_Pressure
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_FixedLoss
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_FromOpenPctTable
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSize As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_IncludeCost_All
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_IncludeCost_CostReportOnly
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_IncludeCost_DoNotInclude
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_InitialPressure_Head
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_InitialPressure_Pressure
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_Loss_CvConstant
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_Loss_EquivLength
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseMnemonic As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_Loss_KConstant
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_Loss_KvConstant
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_Loss_ResistanceCurve
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_SpecialCondition_Closed
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_SpecialCondition_None
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_StartTransient_DualCyclic
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_StartTransient_DualSequential
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_StartTransient_Single
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_StartTransient_Time
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_ValveSource_Darby3K
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_ValveSource_EquivLength
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_ValveSource_Handbook
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_ValveSource_User
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_XtSource_OpenPct
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_OPT_XtSource_User
-    Inherits Global.System.Windows.Forms.RadioButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Tag As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-  End Class
-  Public Class AutoT_Valve_Form_Panel1
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_Panel1_Controls
-    Public Dock As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_Panel2
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_Panel2_Controls
-    Public Dock As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_Panel3
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_AutoT_Valve_Form_Panel3_Controls
-    Public Dock As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_PNL_ReducedPortLarge
-    Inherits Global.System.Windows.Forms.Panel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TIM_ButtonFlash
-    Inherits Global.System.Windows.Forms.Timer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Interval As Object
-  End Class
-  Public Class AutoT_Valve_Form_ToolStripSeparator1
-    Inherits Global.System.Windows.Forms.ToolStripSeparator
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-  End Class
-  Public Class AutoT_Valve_Form_ToolStripSeparator2
-    Inherits Global.System.Windows.Forms.ToolStripSeparator
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Size As Object
-  End Class
-  Public Class AutoT_Valve_Form_ToolTip1
-    Inherits Global.System.Windows.Forms.ToolTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetToolTip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Valve_Form_TXT_BackPressure
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_BackTemperature
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_BaseArea
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public HideSelection As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Multiline As Object
-    Public Name As Object
-    Public [ReadOnly] As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_Check
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_CheckOpenPct
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_DesignFactorJct
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_Elevation
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_ElevationOut
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_EventValue_FirstEvent
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_EventValue_SecondEvent
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_FD
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_FL
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_ID
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_InitialPressure
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_InitialTemperature
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_InletAngle
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_JctNumber
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_Loss
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_Loss2
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_Loss3
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_MaxAxisValue
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_Notes
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Multiline As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public ScrollBars As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_OutletAngle
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_PctOpen
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_PortDia
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_RestrictedArea
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_UserBaseArea
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_Valve_Form_TXT_xt
-    Inherits Global.System.Windows.Forms.TextBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AcceptsReturn As Object
-    Public BackColor As Object
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Location As Object
-    Public MaxLength As Object
-    Public Name As Object
-    Public RightToLeft As Object
-    Public Size As Object
-    Public TabIndex As Object
-  End Class
-  Public Class AutoT_WindowsUIButtonPanel_Buttons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsChecked As Object
-    Public Properties As Global.CodeBase.AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
-  End Class
   Public Class AutoT_Workspace_Mod_JunctionImages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function IdealTextColor(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_XtraTabControl_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageVisible As Object
-  End Class
-  Public Class AutoT_XtraTabPage_Appearance
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PageClient As Global.CodeBase.AutoT_AutoT_XtraTabPage_Appearance_PageClient
-  End Class
-  Public Class AutoT_XtraTabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_XtraTabPage_Controls_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_XtraTabPage_Controls_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_XtraTabPage_Padding
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Bottom As Object
-    Public Top As Object
-  End Class
-  Public Class AutoTC_AFTCheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTCheckedListBox_AFTList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTCheckedListBox_AFTList)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_AFTCheckedListBox_AFTList_Item
-  End Class
-  Public Class AutoTC_AFTCheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTCheckedListBox_CheckedItems
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTCheckedListBox_CheckedItems)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_AFTCheckedListBox_CheckedItems_Item
-  End Class
-  Public Class AutoTC_AFTCheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTCheckedListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTCheckedListBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_AFTComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTComboBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTComboBox_Items)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_AFTListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AFTListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AFTListBox_Items)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
@@ -9615,67 +3436,6 @@ End Namespace
     Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoTC_CGraphSetFormat_FormatChildList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_CGraphSetFormat_FormatChildList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_CGraphSetFormat_FormatChildList)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_ChartControl_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_ChartControl_Series
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_ChartControl_Series)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_ChartControl_Series_Item
-    Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoTC_Graph_Cls_List1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Graph_Cls_List1
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Graph_Cls_List1)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoTC_GraphData_Form_JctTransGraphOutputParams
     Public Sub New(ParamArray autoArgs() As Object)
@@ -9768,148 +3528,6 @@ End Namespace
     Public Item() As Global.CodeBase.AutoT_AutoTC_PipeObj_Item
     Public Length As Object
   End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_AFTList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_AFTList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_AFTList)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_CheckedItems
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_CheckedItems
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_CheckedItems)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_RENVEVIACheckedListBox_CheckedItems_Item
-  End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIACheckedListBox_RENVEVIAList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIACheckedListBox_RENVEVIAList
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIACheckedListBox_RENVEVIAList)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIAComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIAComboBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIAComboBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIAListBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIAListBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIAListBox_Items)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIATab_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIATab_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIATab_TabPages)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_RENVEVIAUnitComboBox_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_RENVEVIAUnitComboBox_Items
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_RENVEVIAUnitComboBox_Items)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoTC_Series_Points
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Series_Points
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Series_Points)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_TreeListNode_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_TreeListNode_Nodes
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_TreeListNode_Nodes)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -9924,42 +3542,9 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_WindowsUIButtonPanel_Buttons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_WindowsUIButtonPanel_Buttons
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_WindowsUIButtonPanel_Buttons)
-      End Set
-    End Property
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoTC_WindowsUIButtonPanel_Buttons_Item
-  End Class
-  Public Class AutoTC_XtraTabControl_TabPages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_XtraTabControl_TabPages
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_XtraTabControl_TabPages)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoTC_XtraTabControl_TabPages_Item
-  End Class
   Public Enum BaseAreaTypeEnum
     baseareaDownstream
   End Enum
-  Public Class BaseButtonEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Button As Global.CodeBase.AutoT_BaseButtonEventArgs_Button
-  End Class
   Public Module BaseClasses
   End Module
   Public Enum BatchRunTypeEnum
@@ -9976,11 +3561,6 @@ End Namespace
     eTrue
     isTrue
   End Enum
-  Public Class ButtonEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Button As Object
-  End Class
   Public Enum ButtonsEnum
     OKOnly
     YesNo
@@ -9988,59 +3568,9 @@ End Namespace
   Public Enum CalculationTypeEnum
     RELATIVEVALUE
   End Enum
-  Public Class Cancel_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ShowGenericMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum CBoolEnum
     cTrue
   End Enum
-  Public Enum cccheckEnum
-    cccheckExceededUsers
-    cccheckNoToken
-    cccheckTokenFound
-    cccheckUSBKeyChanged
-    cccheckWrongVersion
-  End Enum
-  Public Class CGraphSetFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ApplyProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoScaleX As Object
-    Public AutoScaleY As Object
-    Public AutoScaleY2 As Object
-    Public FormatChildList As Global.CodeBase.AutoTC_CGraphSetFormat_FormatChildList
-    Public Function GetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphFormatIndex As Object
-    Public KeepHeader As Object
-    Public KeepX As Object
-    Public KeepY As Object
-    Public KeepY2 As Object
-    Public NewXParm As Object
-    Public NewXUnits As Object
-    Public NewY2Parm As Object
-    Public NewY2Units As Object
-    Public NewYParm As Object
-    Public NewYUnits As Object
-    Public PrevGraphType As Object
-    Public PrevXParm As Object
-    Public PrevXUnits As Object
-    Public PrevY2Parm As Object
-    Public PrevY2Units As Object
-    Public PrevYParm As Object
-    Public PrevYUnits As Object
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum ChangeCodeEnum
     chngAddValue
     chngSetEqualTo
@@ -10371,18 +3901,6 @@ End Namespace
     Visual_Comp
     Workspace_Comp
   End Enum
-  Public Class ComponentSelection_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Class ComponentSelectionItem
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Enum SelectionTypeEnum
-      AutoStubNone
-    End Enum
-  End Class
   Public Enum ComponentTypeEnum
     Branch
     CheckValve
@@ -10438,10 +3956,6 @@ End Namespace
     Sharp_edged_orifice
     Standard
   End Enum
-  Public Enum copyproStateEnum
-    copyproStateRequested
-    copyproStateUnknown
-  End Enum
   Public Enum CorrelationEnum
     Churchil_and_Berstein
     ChurchillChu_horizontal
@@ -10475,7 +3989,6 @@ End Namespace
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public IconFormXpand As Object
     Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
   End Class
   Public Enum cvoverrideFunctionEnum
@@ -10492,41 +4005,12 @@ End Namespace
   Public Enum DataListIndexEnum
     jctpumplistIndex
   End Enum
-  Public Class DataSection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Friend Overridable Sub CopyMeFrom(ByVal MiscDataIn As Global.CodeBase.DataSection, Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section))
-    End Sub
-    Public Shared Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Friend Overridable Function GetMyDifferencesListRelativeTo(ByVal MiscDataIn As Global.CodeBase.DataSection, Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section)) As Global.System.Text.StringBuilder
-    Return Nothing
-    End Function
-    Friend Overridable Function IsEquivalentTo(ByVal MiscDataIn As Global.CodeBase.DataSection, Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section)) As Boolean
-    Return Nothing
-    End Function
-    Friend Overridable Function Status(Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section)) As Global.CodeBase.AnalysisSetup.Status
-    Return Nothing
-    End Function
-    Friend Overridable Sub TransferDataToExternalObjects(Optional ByVal SubSection As Global.CodeBase.AnalysisSetup.Section = CType(1, Global.CodeBase.AnalysisSetup.Section))
-    End Sub
-  End Class
   Public Enum DataSetTypeEnum
     ySinglePts
   End Enum
   Public Enum datasourceEnum
     datasourceParent
     datasourceScenario
-  End Enum
-  Public Enum DemoTypeEnum
-    demoFactory
-    demoLicensed
-    DemoType_KLEAN_HS1
-    netpressure
-    Option1
-    stndAlone
-    UpdateFileName
   End Enum
   Public Enum DerateMethodEnum
     UserSpecifiedCHCQCE
@@ -10587,47 +4071,14 @@ End Namespace
     End Function
   End Class
   Partial Class DesignAlertMgr_Form
-    Public Function BuildSelectedItemCountDescription(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandEntireTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandTreeView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormWasCancelled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HighlightCurrentNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public LoadJctsAll_j As Object
     Public LoadJctsHeatExch_j As Object
-    Public Function LoadJctsIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public LoadJctsPumpPnts_j As Object
     Public LoadJctsTank As Object
     Public LoadJctsValveResults_j As Object
-    Public Function RemoveListBoxUnselectedItems(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveCheckedItemsInList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SelectItemsInListFromArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SelectItemsInListfromListOfAFTITems(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StripMaxMinWords(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class DesignRequirementMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -10691,16 +4142,7 @@ End Namespace
       Return Nothing
     End Function
     Public AutoSaveObj As Global.CodeBase.AutoT_Dialog_Mod_AutoSaveObj
-    Public Function BackupModelFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
-    Public Function CLong(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertListToCommaSepString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ConvertMercuryTitanPipeMaterialsOnRangeSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -10711,16 +4153,11 @@ End Namespace
       Return Nothing
     End Function
     Public DBJUNCTIONSTATE As Object
-    Public FontToString() As Global.CodeBase.AutoT_Dialog_Mod_FontToString
     Public Function FormInputFillData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
-    Public FormSizingSummary As Global.CodeBase.AutoT_Dialog_Mod_FormSizingSummary
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
-    Public Function GetGridNumberHeaderLines(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -10740,9 +4177,6 @@ End Namespace
     Public Function NewEOF(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function NewFileClose(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function NewFileOpen(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -10752,21 +4186,8 @@ End Namespace
     Public Function NEWLoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public NumberOfProjectCVLists As Object
-    Public NumberOfProjectJctLists As Object
     Public NumberOfProjectPumpLists As Object
     Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PrintFontBold As Object
-    Public PrintFontItalic As Object
-    Public PrintFontName As Object
-    Public PrintFontSize As Object
-    Public Function PrintPageConfigRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PrintPageConfigs() As Global.CodeBase.AutoT_Dialog_Mod_PrintPageConfigs
-    Public Function PrintPageConfigsInitialize(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public ProjectDir As Object
@@ -10774,15 +4195,6 @@ End Namespace
     Public ProjectPathNamePrev As Object
     Public ProtectionMode As Object
     Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadCVListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadJctListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadPipeSizeRangesFromFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
@@ -10820,9 +4232,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function ToolboxPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TrimScenarioName(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function UnitPrefRead(ParamArray autoArgs() As Object) As Object
@@ -10867,11 +4276,6 @@ End Namespace
   Public Enum DifferenceMethodEnum
     DifferenceMethodExplicit
   End Enum
-  Public Class DocumentGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SelectedDocument As Global.CodeBase.AutoT_DocumentGroup_SelectedDocument
-  End Class
   Public Class DynamicArray
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -10939,13 +4343,7 @@ End Namespace
     ExceedAtObj_DS
     ExceedAtObj_US
   End Enum
-  Public Enum ExportEnum
-    pdf
-  End Enum
   Partial Class ExtendedOptions_Form
-    Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsMetricDefaultUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -11113,10 +4511,6 @@ End Namespace
     StanmixMixture
     Steam
   End Enum
-  Public Enum FormEnum
-    FormVR
-    FormWorkspace
-  End Enum
   Public Module FORMMDIControls
     Public Enabled As Object
   End Module
@@ -11143,73 +4537,6 @@ End Namespace
     gendebugModelRun
     gendebugStatup
   End Enum
-  Public Class General_Info_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BTN_Cancel As Object
-    Public BTN_Help As Global.CodeBase.AutoT_General_Info_Form_BTN_Help
-    Public Cancelled As Object
-    Public HelpTopic As Object
-    Public LBL_Header As Global.CodeBase.AutoT_General_Info_Form_LBL_Header
-    Public LBL_Question As Global.CodeBase.AutoT_General_Info_Form_LBL_Question
-    Public LST_Info As Global.CodeBase.AutoT_General_Info_Form_LST_Info
-    Public Function PrintFormToBatchLog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowDataWithArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowOKCancel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowYesNoCancelWithArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class General_ProgressBar_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SetUpProgressBarForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateProgressBar(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class General_RadioButtons_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ArrangeForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CHK_RememberSelection As Global.CodeBase.AutoT_General_RadioButtons_Form_CHK_RememberSelection
-    Public HelpID As Object
-    Public LBL_GeneralOptions As Global.CodeBase.AutoT_General_RadioButtons_Form_LBL_GeneralOptions
-    Public NumOptions As Object
-    Public OPT_GeneralOptions_Option1 As Global.CodeBase.AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option1
-    Public OPT_GeneralOptions_Option2 As Global.CodeBase.AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option2
-    Public OPT_GeneralOptions_Option3 As Global.CodeBase.AutoT_General_RadioButtons_Form_OPT_GeneralOptions_Option3
-    Public OptChosen As Object
-    Public Function SetTimer(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowCancel As Object
-    Public ShowHelp As Object
-    Public ShowRemember As Object
-  End Class
-  Public Class General_Textbox_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LBL_Header As Global.CodeBase.AutoT_General_Textbox_Form_LBL_Header
-    Public TXT_Name As Global.CodeBase.AutoT_General_Textbox_Form_TXT_Name
-  End Class
   Public Module GenericFunctions
   End Module
   Public Enum GetSpecialOutputFlagsEnum
@@ -11274,7 +4601,7 @@ End Namespace
     Public SystemCurveValveStateChangesAllowed As Object
     Public TransientDataSpeed As Object
     Public TransientSpecialCondition As Global.CodeBase.AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public TransOutFile As Global.CodeBase.TransientOutputFile
+    Public TransOutFile As New Global.CodeBase.TransientOutputFile
     Public USBNetworkIdleTimeMin As Object
     Public UseNewGraphCopyMethod As Object
     Public wqControlStatus As Global.CodeBase.AutoT_GlobalDeclarations_wqControlStatus
@@ -11462,10 +4789,6 @@ End Namespace
     Public Enum pressuretypeEnum
       pressuretypeNPSH
     End Enum
-    Public Enum protectmodeEnum
-      protectmodeELicense
-      protectmodeUSBKey
-    End Enum
     Public Enum pumpcategoryEnum
       BLEED
       StandardTurbine
@@ -11502,9 +4825,6 @@ End Namespace
       Public PumpStationPipingdP As Global.CodeBase.RawDataSet
       Public SystemdH As Object
     End Class
-    Public Enum pumpsumOutputEnum
-      AutoStubNone
-    End Enum
     Public Class pumptakeoffConfig
       Public Sub New(ParamArray autoArgs() As Object)
       End Sub
@@ -11541,9 +4861,6 @@ End Namespace
       slurrymodeJalbelia
       slurrymodeSettling
     End Enum
-    Public Enum SlurryOutputEnum
-      AutoStubNone
-    End Enum
     Public Enum solverValueTypeEnum
       solverValueTypeGSC
       solverValueTypeXTS
@@ -11575,105 +4892,6 @@ End Namespace
   Public Enum globalmultEnum
     globalmultPipeMaterial
   End Enum
-  Partial Class GoRENVEVIALegend
-    Public Bottom As Object
-    Public Visible As Object
-  End Class
-  Public Class GoRENVEVIAText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public Left As Object
-    Public Text As Object
-    Public TextColor As Object
-    Public Top As Object
-    Public Visible As Object
-  End Class
-  Public Class Graph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared FormGraphCancel As Global.CodeBase.AutoT_Graph_FormGraphCancel
-    Public Shared GraphIcons As Global.CodeBase.AutoT_Graph_GraphIcons
-    Public Shared GraphIconsloaded As Object
-    Public Shared Function SetGraphForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Class AORPORProcessor
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddPump(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function Clear(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function FinalizePoints(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function FinalizeSeries(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function ProcessPoints(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Enum PumpSpeedEnum
-        FullSpeed
-        MinSpeed
-        None
-      End Enum
-    End Class
-  End Class
-  Public Class Graph_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowValveStateChanges As Object
-    Public AnalysisType As Object
-    Public AutoRun As Object
-    Public ComponentsFilter As Object
-    Public Converted As Object
-    Public CurveType As Object
-    Public DataPointPerCurve As Object
-    Public FlowRateAuto As Object
-    Public FlowRateEnd As Object
-    Public FlowRateStart As Object
-    Public FlowType As Object
-    Public Format As Global.CodeBase.AutoT_Graph_Cls_Format
-    Public GenerationMethod As Object
-    Public Function GetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphType As Object
-    Public List1 As Global.CodeBase.AutoTC_Graph_Cls_List1
-    Public List2 As Global.CodeBase.AutoT_Graph_Cls_List2
-    Public List3 As Global.CodeBase.AutoT_Graph_Cls_List3
-    Public Multiparams As Global.CodeBase.AutoT_Graph_Cls_Multiparams
-    Public MultiPumps As Global.CodeBase.AutoT_Graph_Cls_MultiPumps
-    Public ParameterFilter As Object
-    Public Parameters As Global.CodeBase.AutoT_Graph_Cls_Parameters
-    Public PathType As Object
-    Public PORAOR As Object
-    Public PressureType As Object
-    Public Shared Function ReadAllGraphSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Scenarios As Global.CodeBase.AutoT_Graph_Cls_Scenarios
-    Public SearchMethod As Object
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowAllCompositeCombinations As Object
-    Public ShowAnimationUsing As Object
-    Public ShowDesignAlerts As Object
-    Public ShowEfficiencyCurve As Object
-    Public ShowIndividualPumpCurves As Object
-    Public ShowMaxMin As Object
-    Public ShowSteadyState As Object
-    Public XUnits As Object
-    Public YUnits As Object
-  End Class
   Public Class Graph_UC
     Inherits Global.System.Windows.Forms.UserControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -11698,9 +4916,9 @@ End Namespace
     Public GenerationDetails As Object
     Public GetGraphs As Global.CodeBase.AutoT_Graph_UC_GetGraphs
     Public GRA_Data As Global.DevExpress.XtraCharts.ChartControl
-    Public GraphAxisX As Global.CodeBase.AutoT_Graph_UC_GraphAxisX
-    Public GraphAxisY As Global.CodeBase.AutoT_Graph_UC_GraphAxisY
-    Public GraphAxisY2 As Global.CodeBase.AutoT_Graph_UC_GraphAxisY2
+    Public GraphAxisX As Global.DevExpress.XtraCharts.Axis2D
+    Public GraphAxisY As Global.DevExpress.XtraCharts.Axis2D
+    Public GraphAxisY2 As Global.DevExpress.XtraCharts.Axis2D
     Public GraphAxisY2AddSwift As Object
     Public GraphExists As Object
     Public GraphFormatIndexes As Global.CodeBase.AutoT_Graph_UC_GraphFormatIndexes
@@ -11755,8 +4973,6 @@ End Namespace
   End Class
   Partial Class GraphData_Form
     Public AccessType As Global.CodeBase.AutoT_GraphData_Form_AccessType
-    Public AFTAnimationUsingOptions As Global.CodeBase.AutoT_GraphData_Form_AFTAnimationUsingOptions
-    Public AFTMaxMinOptions As Global.CodeBase.AutoT_GraphData_Form_AFTMaxMinOptions
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -11772,7 +4988,6 @@ End Namespace
     Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
     Public cu As Object
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
-    Public faParameter As Global.CodeBase.AutoT_GraphData_Form_faParameter
     Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -11797,10 +5012,6 @@ End Namespace
     Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public GraphHighlightcolor As Object
-    Public GraphHighlightcolorEdit As Object
-    Public GraphHighlightcolorEditNew As Object
-    Public GraphMaxTotalPoints As Object
     Public HeadCapacityFlowType As Global.CodeBase.AutoT_GraphData_Form_HeadCapacityFlowType
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -11852,16 +5063,13 @@ End Namespace
     Public Function LoadPipesIntoListDisabled(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MaxAllowedJcts As Object
     Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public OutputComponentType As Global.CodeBase.AutoT_GraphData_Form_OutputComponentType
     Public PipeOutputs As Global.CodeBase.AutoT_GraphData_Form_PipeOutputs
     Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public profileMaxMin As Global.CodeBase.AutoT_GraphData_Form_profileMaxMin
     Public PropertyCodes As Global.CodeBase.AutoT_GraphData_Form_PropertyCodes
     Public Function PumpConfigurationEfficiencyDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -11869,7 +5077,6 @@ End Namespace
     Public Function PumpConfigurationHeadDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public pumpCurveType As Global.CodeBase.AutoT_GraphData_Form_pumpCurveType
     Public PumpSummaryOutputs As Global.CodeBase.AutoT_GraphData_Form_PumpSummaryOutputs
     Public RENVEVIAFlowType As Global.CodeBase.AutoT_GraphData_Form_RENVEVIAFlowType
     Public ScenarioOutputType As Global.CodeBase.AutoT_GraphData_Form_ScenarioOutputType
@@ -11892,7 +5099,6 @@ End Namespace
     End Function
     Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
     Public VariablePropertyType As Global.CodeBase.AutoT_GraphData_Form_VariablePropertyType
-    Public VisualStyle As Global.CodeBase.AutoT_GraphData_Form_VisualStyle
   End Class
   Public Class GraphDataMultiGraph_Form
     Inherits Global.System.Windows.Forms.Form
@@ -12032,62 +5238,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class GraphMultiParms
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormatIndex As Object
-    Public Y1 As Object
-    Public Y1DesignAlerts As Object
-    Public Y1Maximum As Object
-    Public Y1Minimum As Object
-    Public Y1Show As Object
-    Public Y1SteadyState As Object
-    Public Y1Units As Object
-    Public Y1UnitsDisplay As Object
-    Public Y2 As Object
-    Public Y2DesignAlerts As Object
-    Public Y2Maximum As Object
-    Public Y2Minimum As Object
-    Public Y2Show As Object
-    Public Y2SteadyState As Object
-    Public Y2Units As Object
-    Public Y2UnitsDisplay As Object
-  End Class
-  Public Class GraphMultiPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public index As Object
-    Public show As Object
-    Public showAOR As Object
-    Public showCatalog As Object
-    Public showCorrected As Object
-    Public showCorrection As Object
-    Public showFull As Object
-    Public ShowMin As Object
-    Public showPOR As Object
-    Public Tag As Object
-  End Class
-  Public Class GraphMultiPumps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.GraphMultiPump
-  End Class
   Public Enum GraphProfileEnum
     GraphProfileEGL
     GraphProfileElevation
@@ -12318,15 +5468,6 @@ End Namespace
     HexSumName
     HexSumThermalLink
   End Enum
-  Public Class IBaseButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_IBaseButton_Properties
-  End Class
-  Public Interface iCommonJunctionForm
-  End Interface
-  Public Interface iCommonJunctionTransientform
-  End Interface
   Public Enum IconsEnum
     Critical
     Exclamation
@@ -12402,76 +5543,6 @@ End Namespace
     JctFlowOut
     JctMassFlowOut
   End Enum
-  Public Class JctOutputParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OUT_JCT_CONC_MASS As Object
-    Public Shared OUT_JCT_CONC_MOLE As Object
-    Public Shared OUT_JCT_CONC_VOL As Object
-    Public Shared OUT_JCT_DH As Object
-    Public Shared OUT_JCT_DHO As Object
-    Public Shared OUT_JCT_DP As Object
-    Public Shared OUT_JCT_DPF As Object
-    Public Shared OUT_JCT_DPG As Object
-    Public Shared OUT_JCT_DPO As Object
-    Public Shared OUT_JCT_DSGNFCT As Object
-    Public Shared OUT_JCT_DTO As Object
-    Public Shared OUT_JCT_EGL_IN As Object
-    Public Shared OUT_JCT_EGL_OUT As Object
-    Public Shared OUT_JCT_ELEV_IN As Object
-    Public Shared OUT_JCT_ELEV_OUT As Object
-    Public Shared OUT_JCT_EQIV_LEN As Object
-    Public Shared OUT_JCT_H_IN As Object
-    Public Shared OUT_JCT_H_OUT As Object
-    Public Shared OUT_JCT_H_REST As Object
-    Public Shared OUT_JCT_HEAT_RATE As Object
-    Public Shared OUT_JCT_HGL_IN As Object
-    Public Shared OUT_JCT_HGL_OUT As Object
-    Public Shared OUT_JCT_HO_IN As Object
-    Public Shared OUT_JCT_HO_OUT As Object
-    Public Shared OUT_JCT_K As Object
-    Public Shared OUT_JCT_M_THRU As Object
-    Public Shared OUT_JCT_M_THRU_ACC As Object
-    Public Shared OUT_JCT_MACH_REST As Object
-    Public Shared OUT_JCT_MASS_FLOW As Object
-    Public Shared OUT_JCT_MASS_FLOW_ACC As Object
-    Public Shared OUT_JCT_MODEL_STATUS As Object
-    Public Shared OUT_JCT_NAME As Object
-    Public Shared OUT_JCT_OPT_COST As Object
-    Public Shared OUT_JCT_OPT_CUSTNAME As Object
-    Public Shared OUT_JCT_OPT_LINK As Object
-    Public Shared OUT_JCT_P_IN As Object
-    Public Shared OUT_JCT_P_OUT As Object
-    Public Shared OUT_JCT_P_REST As Object
-    Public Shared OUT_JCT_PAMBIENT_IN As Object
-    Public Shared OUT_JCT_PAMBIENT_OUT As Object
-    Public Shared OUT_JCT_PIPE As Object
-    Public Shared OUT_JCT_PO_IN As Object
-    Public Shared OUT_JCT_PO_OUT As Object
-    Public Shared OUT_JCT_Q_THRU As Object
-    Public Shared OUT_JCT_Q_THRU_ACC As Object
-    Public Shared OUT_JCT_RHO_REST As Object
-    Public Shared OUT_JCT_S_IN As Object
-    Public Shared OUT_JCT_S_OUT As Object
-    Public Shared OUT_JCT_SHO As Object
-    Public Shared OUT_JCT_SO_IN As Object
-    Public Shared OUT_JCT_SO_OUT As Object
-    Public Shared OUT_JCT_SOLUTION_STATUS As Object
-    Public Shared OUT_JCT_SONIC As Object
-    Public Shared OUT_JCT_SPECIAL_COND As Object
-    Public Shared OUT_JCT_STATE As Object
-    Public Shared OUT_JCT_STATUS As Object
-    Public Shared OUT_JCT_SUB_TYPE As Object
-    Public Shared OUT_JCT_T_IN As Object
-    Public Shared OUT_JCT_T_OUT As Object
-    Public Shared OUT_JCT_T_REST As Object
-    Public Shared OUT_JCT_TO_IN As Object
-    Public Shared OUT_JCT_TO_OUT As Object
-    Public Shared OUT_JCT_TYPE As Object
-    Public Shared OUT_JCT_V_REST As Object
-    Public Shared OUT_JCT_VOL_FLOW As Object
-    Public Shared OUT_JCT_VOL_FLOW_ACC As Object
-  End Class
   Public Enum JctOutputTypeEnum
     jtypeJSpecCondStatus
   End Enum
@@ -12756,14 +5827,6 @@ End Namespace
     Stagnant
     XTSAreBoundaryFlow
   End Enum
-  Public Enum ModuleEnum
-    ModuleANS
-    ModuleAPS
-    ModuleGSC
-    ModulePFA
-    ModuleSSL
-    ModuleXTS
-  End Enum
   Public Class MsgMgrMessage
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13005,308 +6068,12 @@ End Namespace
     End Enum
   End Class
   Partial Module Output_Mod
-    Public AFTStandardFluid As Object
-    Public atkfOriginal As Object
-    Public BayerLiquor As Object
-    Public BPm As Object
-    Public BPT0 As Object
-    Public Function CalcSteamCalcTempLimits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Carreau_Yassuda As Object
-    Public ccfittingsCOMPONENT As Object
-    Public ccjunctionkfactor As Object
-    Public ccjunctionpolynomialCOMPONENT As Object
-    Public ccjunctionspecialCOMPONENT As Object
-    Public ChempakFluids As Object
-    Public ChempakMixtureFluid As Object
-    Public cHtSumIDPipe As Object
-    Public cHtSumKIns1InletPipe As Object
-    Public cHtSumKIns1OutletPipe As Object
-    Public cHtSumKIns2InletPipe As Object
-    Public cHtSumKIns2OutletPipe As Object
-    Public cHtSumKIns3InletPipe As Object
-    Public cHtSumKIns3OutletPipe As Object
-    Public cHtSumQPipe As Object
-    Public cHtSumQPPipe As Object
-    Public cHtSumTAmbientPipe As Object
-    Public cHtSumTFluidInletPipe As Object
-    Public cHtSumTFluidOutletPipe As Object
-    Public cHtSumTIns1InnerInletPipe As Object
-    Public cHtSumTIns1InnerOutletPipe As Object
-    Public cHtSumTIns1OuterInletPipe As Object
-    Public cHtSumTIns1OuterOutletPipe As Object
-    Public cHtSumTIns2InnerInletPipe As Object
-    Public cHtSumTIns2InnerOutletPipe As Object
-    Public cHtSumTIns2OuterInletPipe As Object
-    Public cHtSumTIns2OuterOutletPipe As Object
-    Public cHtSumTIns3InnerInletPipe As Object
-    Public cHtSumTIns3InnerOutletPipe As Object
-    Public cHtSumTIns3OuterInletPipe As Object
-    Public cHtSumTIns3OuterOutletPipe As Object
-    Public cHtSumTStagnationFluidInletPipe As Object
-    Public cHtSumTStagnationFluidOutletPipe As Object
-    Public cHtSumTWallInnerInletPipe As Object
-    Public cHtSumTWallInnerOutletPipe As Object
-    Public cHtSumTWallOuterInletPipe As Object
-    Public cHtSumTWallOuterOutletPipe As Object
-    Public CompDisplayType As Global.CodeBase.AutoT_Output_Mod_CompDisplayType
-    Public CompResultType As Global.CodeBase.AutoT_Output_Mod_CompResultType
-    Public ConstantFluidProperty As Object
-    Public cOpSizeArea As Object
-    Public cOpSizeCommonSizeGroup As Object
-    Public cOpSizeContHeight As Object
-    Public cOpSizeContHydDiameter As Object
-    Public cOpSizeContWidth As Object
-    Public cOpSizeCost As Object
-    Public cOpSizeCostOriginal As Object
-    Public cOpSizeDiameter As Object
-    Public cOpSizeHeight As Object
-    Public cOpSizeId As Object
-    Public cOpSizeMaterial As Object
-    Public cOpSizeNomSize As Object
-    Public cOpSizeNomSizeOriginal As Object
-    Public cOpSizeNumDiscreteDiamFromCont As Object
-    Public cOpSizeNumDiscreteHeightFromCont As Object
-    Public cOpSizeNumDiscreteWidthFromCont As Object
-    Public cOpSizeSchedule As Object
-    Public cOpSizeScheduleOriginal As Object
-    Public cOpSizeWidth As Object
-    Public Function CostReportOutputParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DEMO_2 As Object
-    Public FathomEnums As Global.CodeBase.AutoT_Output_Mod_FathomEnums
-    Public FluidLibrary As Object
-    Public ForceSumOutputParams() As Global.CodeBase.OutputParameter
-    Public FormWindow As Global.CodeBase.AutoT_Output_Mod_FormWindow
-    Public FractionBasedOnMass As Object
-    Public FractionBasedOnMole As Object
-    Public Function GetDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HBK As Object
-    Public HBn As Object
-    Public HighAccuracy As Object
-    Public Function IsUnitsCurrentlyAvaiable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public kcorrectATKF As Object
-    Public kcorrectNone As Object
-    Public kcorrectPipeFriction As Object
-    Public langgroupGENERAL As Object
-    Public langgroupSYSTEM_PROPERTIES As Object
-    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MultiFluidHeatTransfer As Object
-    Public Function Non_vbCrLf_String(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NormalAccuracy As Object
+    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public NumDatabases As Object
-    Public NumJctDeltas As Object
-    Public OpCostRAreaTot As Object
-    Public OpCostRMassPlusFldTot As Object
-    Public OpCostRMassTot As Object
-    Public OpCostRObjectName As Object
-    Public OpCostRObjectType As Object
-    Public OpCostROp As Object
-    Public OpCostRTotDowntime As Object
-    Public OpCostRTotInstall As Object
-    Public OpCostRTotMaint As Object
-    Public OpCostRTotMat As Object
-    Public OpCostRTotNRecur As Object
-    Public OpCostRTotRecur As Object
-    Public OpCostRTotTot As Object
-    Public OpCostRVolTot As Object
-    Public OpHexSumDH As Object
-    Public OpHexSumDPStag As Object
-    Public OpHexSumDTLoss As Object
-    Public OpHexSumHRateIn As Object
-    Public OpHexSumHRateInAcc As Object
-    Public OpHexSumHXLMTD As Object
-    Public OpHexSumHXThermalLink As Object
-    Public OpHexSumIdJunc As Object
-    Public OpHexSumMFrate As Object
-    Public OpHexSumMFrateAcc As Object
-    Public OpHexSumTStagInlet As Object
-    Public OpHexSumTStagInletSecondary As Object
-    Public OpHexSumTStagOutlet As Object
-    Public OpHexSumTStagOutletSecondary As Object
-    Public OpHexSumTypeModel As Object
-    Public OpHexSumVFrate As Object
-    Public OpHexSumVFrateAcc As Object
-    Public OpPumpSumAccelHeadTot As Object
-    Public OpPumpSumBEP As Object
-    Public OpPumpSumCE As Object
-    Public OpPumpSumCH As Object
-    Public OpPumpSumCQ As Object
-    Public OpPumpSumEfficiencyMotor As Object
-    Public OpPumpSumEfficiencyOverall As Object
-    Public OpPumpSumEfficiencyPump As Object
-    Public OpPumpSumEfficiencyVFD As Object
-    Public OpPumpSumEnergyCost As Object
-    Public OpPumpSumHeadRise As Object
-    Public OpPumpSumIdealPowerAcc As Object
-    Public OpPumpSumIdPump As Object
-    Public OpPumpSumImpellerInfo As Object
-    Public OpPumpSumMassFlowRate As Object
-    Public OpPumpSumMassFlowRateAcc As Object
-    Public OpPumpSumModelType As Object
-    Public OpPumpSumNPSHA As Object
-    Public OpPumpSumNPSHMargin As Object
-    Public OpPumpSumNPSHProportion As Object
-    Public OpPumpSumNPSHR As Object
-    Public OpPumpSumNumPumps As Object
-    Public OpPumpSumOverallPowerAcc As Object
-    Public OpPumpSumPercentBEP As Object
-    Public OpPumpSumPowerIdeal As Object
-    Public OpPumpSumPowerMotor As Object
-    Public OpPumpSumPowerMotorAcc As Object
-    Public OpPumpSumPowerOverall As Object
-    Public OpPumpSumPowerShaft As Object
-    Public OpPumpSumPowerShaftAcc As Object
-    Public OpPumpSumPressureRiseStagnation As Object
-    Public OpPumpSumPStagDischarge As Object
-    Public OpPumpSumPStagSuction As Object
-    Public OpPumpSumPStaticDischarge As Object
-    Public OpPumpSumPStaticSuction As Object
-    Public OpPumpSumRFBEP As Object
-    Public OpPumpSumRFDiameter As Object
-    Public OpPumpSumRFSpeed As Object
-    Public OpPumpSumRFTotal As Object
-    Public OpPumpSumRotSpeedR As Object
-    Public OpPumpSumSpeed As Object
-    Public OpPumpSumVolumetricFlowRate As Object
-    Public OpPumpSumVolumetricFlowRateAcc As Object
-    Public OpSlurryChw As Object
-    Public OpSlurryConcentrationMass As Object
-    Public OpSlurryConcentrationVolumetric As Object
-    Public OpSlurryd50 As Object
-    Public OpSlurryd85 As Object
-    Public OpSlurryDeliveredSolids As Object
-    Public OpSlurryDensityFluid As Object
-    Public OpSlurryDensitySlurry As Object
-    Public OpSlurryDensitySolid As Object
-    Public OpSlurryDPFluid As Object
-    Public OpSlurryDPSlurry As Object
-    Public OpSlurryDPTot As Object
-    Public OpSlurryFFluid As Object
-    Public OpSlurryFSlurry As Object
-    Public OpSlurryIDPipe As Object
-    Public OpSlurryIm As Object
-    Public OpSlurryIm_MinusIw_ As Object
-    Public OpSlurryIm_MinusIw_Sm_MinusSw As Object
-    Public OpSlurryImMin As Object
-    Public OpSlurryIw As Object
-    Public OpSlurryJm As Object
-    Public OpSlurryJoStd As Object
-    Public OpSlurryM As Object
-    Public OpSlurryMFlowMinIm As Object
-    Public OpSlurryMFlowStd As Object
-    Public OpSlurryMFRate As Object
-    Public OpSlurryMFRateLiquid As Object
-    Public OpSlurryMFRateSolid As Object
-    Public OpSlurryPipeAngle As Object
-    Public OpSlurryRe As Object
-    Public OpSlurrySEC As Object
-    Public OpSlurryV50 As Object
-    Public OpSlurryVelocity As Object
-    Public OpSlurryVFRateLiquid As Object
-    Public OpSlurryVFRateMinIm As Object
-    Public OpSlurryVFRateSlurry As Object
-    Public OpSlurryVFRateSolid As Object
-    Public OpSlurryVFRateStd As Object
-    Public OpSlurryViscosityFluid As Object
-    Public OpSlurryViscositySlurry As Object
-    Public OpSlurryVMinIm As Object
-    Public OpSlurryVmOverVs As Object
-    Public OpSlurryVmOverVsSettling As Object
-    Public OpSlurryVoStd As Object
-    Public OpSlurryVs As Object
-    Public OpSlurryVsSettling As Object
-    Public OpSlurryVt As Object
-    Public OpTankSumIdjunc As Object
-    Public OpTankSumLiqElevation As Object
-    Public OpTankSumLiqHeight As Object
-    Public OpTankSumMassLiq As Object
-    Public OpTankSumMFlowAcc As Object
-    Public OpTankSumMFlowNet As Object
-    Public OpTankSumPresSurface As Object
-    Public OpTankSumType As Object
-    Public OpTankSumVFlowAcc As Object
-    Public OpTankSumVFlowNet As Object
-    Public OpTankSumVolumeGas As Object
-    Public OpTankSumVolumeLiq As Object
-    Public OpValveSumCV As Object
-    Public OpValveSumDH As Object
-    Public OpValveSumDPStag As Object
-    Public OpValveSumEquivOriAreaSI As Object
-    Public OpValveSumEquivOriDiamSI As Object
-    Public OpValveSumFlowArea As Object
-    Public OpValveSumIDValv As Object
-    Public OpValveSumKV As Object
-    Public OpValveSumKVV As Object
-    Public OpValveSumMFrate As Object
-    Public OpValveSumMFrateAcc As Object
-    Public OpValveSumOpenPercentage As Object
-    Public OpValveSumPStaticInlet As Object
-    Public OpValveSumPStaticOutlet As Object
-    Public OpValveSumValveState As Object
-    Public OpValveSumValveType As Object
-    Public OpValveSumVFRate As Object
-    Public OpValveSumVFrateAcc As Object
-    Public OutputGroup As Global.CodeBase.AutoT_Output_Mod_OutputGroup
-    Public PipeInternalParams As Object
-    Public pipeNewtonian As Object
-    Public pipestockbh As Object
-    Public pipestocksmall As Object
-    Public pressuretemp As Object
-    Public Refprop7Mix As Object
-    Public Refprop7NoMix As Object
-    Public Function SetControlBorders(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGeneralToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetJctGridToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPipeGridToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public slurrymodeSettling As Object
-    Public SSCorrSafetyFactor As Object
-    Public SSPulpConsistency As Object
-    Public steam97 As Object
-    Public Substance_1 As Object
-    Public substancial As Object
-    Public temppressure As Object
-    Public temppressurevapor As Object
-    Public Function ToUpperRENVEVIA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public VariableFluidProperty As Object
-    Public VariableTempFluidProperty As Object
-    Public Yieldstress As Object
-    Public Enum OutputGroupEnum
-      FixedCosts
-      UserDefinedPerItemCostPerHour
-    End Enum
   End Module
-  Public Class OutputDisplayStruct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans
   End Enum
@@ -13320,39 +6087,6 @@ End Namespace
     optID
     optLength
   End Enum
-  Public Class OutputParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AppDefault As Object
-    Public ArchiveTransient As Object
-    Public CanBeSorted As Object
-    Public Description As Object
-    Public DescriptionTextENGLISH As Object
-    Public DisplayStatus As Object
-    Public HeaderNoUnits As Object
-    Public Function HeaderText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HeaderText3Lines(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HeaderTextENGLISH As Object
-    Public ID As Object
-    Public InputType As Object
-    Public ObjType As Object
-    Public OutputCtrlName As Object
-    Public OutputCtrlNameENGLISH As Object
-    Public OutputGroup As Object
-    Public Selected As Object
-    Public Function SetHeaderText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TextOnlyOutput As Object
-    Public UnitType As Object
-    Public UsesUnits As Object
-    Public VRText As Object
-    Public VRTextENGLISH As Object
-  End Class
   Public Enum OutputReportForm_TypeEnum
     Dlg
   End Enum
@@ -13413,177 +6147,6 @@ End Namespace
     End Function
     Public pipeListLoadType As Global.CodeBase.AutoT_pipeListLoadType
   End Module
-  Public Class PipeOutputParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OUT_PIPE_A_AVG As Object
-    Public Shared OUT_PIPE_A_IN As Object
-    Public Shared OUT_PIPE_A_OUT As Object
-    Public Shared OUT_PIPE_ADJ_RESISTANCE As Object
-    Public Shared OUT_PIPE_AREA As Object
-    Public Shared OUT_PIPE_COMMUNICATION_TIME As Object
-    Public Shared OUT_PIPE_CONC_MASS As Object
-    Public Shared OUT_PIPE_CONC_MOLE As Object
-    Public Shared OUT_PIPE_CONC_VOL As Object
-    Public Shared OUT_PIPE_CP_AVG As Object
-    Public Shared OUT_PIPE_CP_IN As Object
-    Public Shared OUT_PIPE_CP_OUT As Object
-    Public Shared OUT_PIPE_D As Object
-    Public Shared OUT_PIPE_DENTHO As Object
-    Public Shared OUT_PIPE_DEPTH_IN As Object
-    Public Shared OUT_PIPE_DEPTH_OUT As Object
-    Public Shared OUT_PIPE_DH As Object
-    Public Shared OUT_PIPE_DHFDX As Object
-    Public Shared OUT_PIPE_DP As Object
-    Public Shared OUT_PIPE_DPA As Object
-    Public Shared OUT_PIPE_DPC As Object
-    Public Shared OUT_PIPE_DPF As Object
-    Public Shared OUT_PIPE_DPFC As Object
-    Public Shared OUT_PIPE_DPFDX As Object
-    Public Shared OUT_PIPE_DPG As Object
-    Public Shared OUT_PIPE_DPGDX As Object
-    Public Shared OUT_PIPE_DPO As Object
-    Public Shared OUT_PIPE_DPODX As Object
-    Public Shared OUT_PIPE_DSGNFCT As Object
-    Public Shared OUT_PIPE_DSGNFCT_HT As Object
-    Public Shared OUT_PIPE_DSGNFCT_LOSS As Object
-    Public Shared OUT_PIPE_DSO As Object
-    Public Shared OUT_PIPE_DT As Object
-    Public Shared OUT_PIPE_DTO As Object
-    Public Shared OUT_PIPE_E_IN As Object
-    Public Shared OUT_PIPE_E_OUT As Object
-    Public Shared OUT_PIPE_EFF_HAZEN_WILLIAMS As Object
-    Public Shared OUT_PIPE_EGL_AVG As Object
-    Public Shared OUT_PIPE_EGL_IN As Object
-    Public Shared OUT_PIPE_EGL_OUT As Object
-    Public Shared OUT_PIPE_ELEV_IN As Object
-    Public Shared OUT_PIPE_ELEV_OUT As Object
-    Public Shared OUT_PIPE_ENTH_AVG As Object
-    Public Shared OUT_PIPE_ENTH_IN As Object
-    Public Shared OUT_PIPE_ENTH_OUT As Object
-    Public Shared OUT_PIPE_ENTHO_AVG As Object
-    Public Shared OUT_PIPE_ENTHO_IN As Object
-    Public Shared OUT_PIPE_ENTHO_OUT As Object
-    Public Shared OUT_PIPE_EPS As Object
-    Public Shared OUT_PIPE_EQIV_LEN As Object
-    Public Shared OUT_PIPE_FF As Object
-    Public Shared OUT_PIPE_FLUID As Object
-    Public Shared OUT_PIPE_FLUID_VOL As Object
-    Public Shared OUT_PIPE_GAMMA_AVG As Object
-    Public Shared OUT_PIPE_GAMMA_IN As Object
-    Public Shared OUT_PIPE_GAMMA_OUT As Object
-    Public Shared OUT_PIPE_HCONV_INT As Object
-    Public Shared OUT_PIPE_HDYN As Object
-    Public Shared OUT_PIPE_HEDSTROM_NUMBER As Object
-    Public Shared OUT_PIPE_HGL_AVG As Object
-    Public Shared OUT_PIPE_HGL_IN As Object
-    Public Shared OUT_PIPE_HGL_OUT As Object
-    Public Shared OUT_PIPE_HTAREA As Object
-    Public Shared OUT_PIPE_HTMODEL As Object
-    Public Shared OUT_PIPE_JCT As Object
-    Public Shared OUT_PIPE_KC As Object
-    Public Shared OUT_PIPE_KF As Object
-    Public Shared OUT_PIPE_KT_AVG As Object
-    Public Shared OUT_PIPE_KT_IN As Object
-    Public Shared OUT_PIPE_KT_OUT As Object
-    Public Shared OUT_PIPE_KTOTAL As Object
-    Public Shared OUT_PIPE_L As Object
-    Public Shared OUT_PIPE_MACH_AVG As Object
-    Public Shared OUT_PIPE_MACH_IN As Object
-    Public Shared OUT_PIPE_MACH_OUT As Object
-    Public Shared OUT_PIPE_MAT As Object
-    Public Shared OUT_PIPE_MDOT As Object
-    Public Shared OUT_PIPE_MDOT_ACC As Object
-    Public Shared OUT_PIPE_MODEL_STATUS As Object
-    Public Shared OUT_PIPE_MU_AVG As Object
-    Public Shared OUT_PIPE_MU_IN As Object
-    Public Shared OUT_PIPE_MU_OUT As Object
-    Public Shared OUT_PIPE_NAME As Object
-    Public Shared OUT_PIPE_OPT_AREA_DEAD As Object
-    Public Shared OUT_PIPE_OPT_COST As Object
-    Public Shared OUT_PIPE_OPT_D_DEAD As Object
-    Public Shared OUT_PIPE_OPT_LINK_DEAD As Object
-    Public Shared OUT_PIPE_OPT_MAT_DEAD As Object
-    Public Shared OUT_PIPE_OPT_SCH_DEAD As Object
-    Public Shared OUT_PIPE_OPT_SIZE_DEAD As Object
-    Public Shared OUT_PIPE_P_AVG As Object
-    Public Shared OUT_PIPE_P_IN As Object
-    Public Shared OUT_PIPE_P_OUT As Object
-    Public Shared OUT_PIPE_PAMBIENT_IN As Object
-    Public Shared OUT_PIPE_PAMBIENT_OUT As Object
-    Public Shared OUT_PIPE_PDYN As Object
-    Public Shared OUT_PIPE_PMAX As Object
-    Public Shared OUT_PIPE_PMAX_GAGE As Object
-    Public Shared OUT_PIPE_PMIN As Object
-    Public Shared OUT_PIPE_PMIN_GAGE As Object
-    Public Shared OUT_PIPE_PO_AVG As Object
-    Public Shared OUT_PIPE_PO_IN As Object
-    Public Shared OUT_PIPE_PO_OUT As Object
-    Public Shared OUT_PIPE_PR_AVG As Object
-    Public Shared OUT_PIPE_PR_IN As Object
-    Public Shared OUT_PIPE_PR_OUT As Object
-    Public Shared OUT_PIPE_Q_ACC As Object
-    Public Shared OUT_PIPE_Q_AVG As Object
-    Public Shared OUT_PIPE_Q_IN As Object
-    Public Shared OUT_PIPE_Q_OUT As Object
-    Public Shared OUT_PIPE_QFLUX As Object
-    Public Shared OUT_PIPE_QRATE As Object
-    Public Shared OUT_PIPE_R_WALL As Object
-    Public Shared OUT_PIPE_RESIDENCE As Object
-    Public Shared OUT_PIPE_RHO_AVG As Object
-    Public Shared OUT_PIPE_RHO_IN As Object
-    Public Shared OUT_PIPE_RHO_O_AVG As Object
-    Public Shared OUT_PIPE_RHO_O_IN As Object
-    Public Shared OUT_PIPE_RHO_O_OUT As Object
-    Public Shared OUT_PIPE_RHO_OUT As Object
-    Public Shared OUT_PIPE_RN_AVG As Object
-    Public Shared OUT_PIPE_RN_IN As Object
-    Public Shared OUT_PIPE_RN_OUT As Object
-    Public Shared OUT_PIPE_S_AVG As Object
-    Public Shared OUT_PIPE_S_IN As Object
-    Public Shared OUT_PIPE_S_OUT As Object
-    Public Shared OUT_PIPE_SCALE_FACTOR As Object
-    Public Shared OUT_PIPE_SCH As Object
-    Public Shared OUT_PIPE_SIZE As Object
-    Public Shared OUT_PIPE_SOLUTION_STATUS As Object
-    Public Shared OUT_PIPE_SPECIAL_COND As Object
-    Public Shared OUT_PIPE_STATUS As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_IN As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_IN_MARGIN As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_OUT As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_OUT_MARGIN As Object
-    Public Shared OUT_PIPE_SV_AVG As Object
-    Public Shared OUT_PIPE_SV_IN As Object
-    Public Shared OUT_PIPE_SV_OUT As Object
-    Public Shared OUT_PIPE_T_AVG As Object
-    Public Shared OUT_PIPE_T_IN As Object
-    Public Shared OUT_PIPE_T_OUT As Object
-    Public Shared OUT_PIPE_TAMB As Object
-    Public Shared OUT_PIPE_TO_AVG As Object
-    Public Shared OUT_PIPE_TO_IN As Object
-    Public Shared OUT_PIPE_TO_OUT As Object
-    Public Shared OUT_PIPE_TOUTERSURF_AVG As Object
-    Public Shared OUT_PIPE_TOUTERSURF_IN As Object
-    Public Shared OUT_PIPE_TOUTERSURF_OUT As Object
-    Public Shared OUT_PIPE_TSAT_IN As Object
-    Public Shared OUT_PIPE_TSAT_OUT As Object
-    Public Shared OUT_PIPE_TSUPHEAT_IN As Object
-    Public Shared OUT_PIPE_TSUPHEAT_OUT As Object
-    Public Shared OUT_PIPE_TWALL_AVG As Object
-    Public Shared OUT_PIPE_TWALL_IN As Object
-    Public Shared OUT_PIPE_TWALL_OUT As Object
-    Public Shared OUT_PIPE_U_TOT As Object
-    Public Shared OUT_PIPE_V_AVG As Object
-    Public Shared OUT_PIPE_V_IN As Object
-    Public Shared OUT_PIPE_V_OUT As Object
-    Public Shared OUT_PIPE_VISC_MODEL As Object
-    Public Shared OUT_PIPE_VP As Object
-    Public Shared OUT_PIPE_VP_MARGIN_MIN As Object
-    Public Shared OUT_PIPE_WAVESPEED As Object
-    Public Shared OUT_PIPE_Z_AVG As Object
-    Public Shared OUT_PIPE_Z_IN As Object
-    Public Shared OUT_PIPE_Z_OUT As Object
-  End Class
   Public Enum PipeOutputTypeEnum
     ptypePSpecCondStatus
   End Enum
@@ -13653,31 +6216,6 @@ End Namespace
     Public PrintGrid As Object
     Public PrintHiddenObjects As Object
     Public PrintSelectedObjects As Object
-  End Class
-  Public Module Printer_Mod
-    Public Enum ExportEnum
-      none
-    End Enum
-  End Module
-  Public Class PrintFormatProps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public General As Global.CodeBase.AutoT_PrintFormatProps_General
-    Public Junction As Global.CodeBase.AutoT_PrintFormatProps_Junction
-    Public ParentForm As Global.CodeBase.AutoT_PrintFormatProps_ParentForm
-    Public Pipe As Global.CodeBase.AutoT_PrintFormatProps_Pipe
-    Public PrintModelDataExtra As Object
-    Public PrintSectionNewPage As Object
-    Public Special As Global.CodeBase.AutoT_PrintFormatProps_Special
-  End Class
-  Public Class PrintInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Selected As Object
-    Public Show As Object
-    Public TabPage As Global.CodeBase.AutoT_PrintInfo_TabPage
-    Public Text As Object
   End Class
   Public Enum ProblemTypeFlowEnum
     psigpm
@@ -14006,51 +6544,6 @@ End Namespace
     Public OperatingHeadFeet As Object
     Public OperatingNPSHAFeet As Object
   End Class
-  Public Enum pumpsumOutputEnum
-    pumpsumBEP
-    pumpsumCE
-    pumpsumCH
-    pumpsumCQ
-    pumpsumDH
-    pumpsumDP
-    pumpsumEnergyCost
-    pumpsumIdealPower
-    pumpsumIdealPowerAcc
-    pumpsumImpellerInfo
-    pumpsumMassFlow
-    pumpsumMassFlowAcc
-    pumpsumModel
-    pumpsumMotorEff
-    pumpsumMotorPower
-    pumpsumMotorPowerAcc
-    pumpsumName
-    pumpsumNPSHA
-    pumpsumNPSHMarginAbsolute
-    pumpsumNPSHMarginRatio
-    pumpsumNPSHR
-    pumpsumNumPumps
-    pumpsumOverallEff
-    pumpsumOverallPower
-    pumpsumOverallPowerAcc
-    pumpsumPctBEP
-    pumpsumPDAccHead
-    pumpsumPStagIn
-    pumpsumPStagOut
-    pumpsumPStaticIn
-    pumpsumPStaticOut
-    pumpsumPumpEff
-    pumpsumRFd
-    pumpsumRFq
-    pumpsumRFr
-    pumpsumRFt
-    pumpsumShaftPower
-    pumpsumShaftPowerAcc
-    pumpsumSpeed
-    pumpsumSteadyCurveType
-    pumpsumVFDEff
-    pumpsumVolumeFlow
-    pumpsumVolumeFlowAcc
-  End Enum
   Public Enum PumpTransientAbsoluteTimeEnum
     TimeInitiationAbsoluteTime
     TimeInitiationDualCyclic
@@ -14119,14 +6612,6 @@ End Namespace
   Public Enum RefPressureLocationEnum
     DownStream
   End Enum
-  Public Class RefPressureNeeded_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GRD_PressuresNotDefined As Object
-    Public IsAfterSpecialJctChange As Object
-    Public IsSystemCurve As Object
-  End Class
   Public Enum RelaxationTypeEnum
     AUTORELAX
   End Enum
@@ -14153,457 +6638,6 @@ End Namespace
     valveCheck
     valveNormal
   End Enum
-  Public Class RENVEVIABarButtonItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-    Public Event ItemClick(sender As Object, e As Global.DevExpress.XtraBars.ItemClickEventArgs)
-    Public Visibility As Object
-  End Class
-  Public Class RENVEVIAButtonSplit
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackColor As Object
-    Public Event Click(sender As Object, e As Global.System.EventArgs)
-    Public ContextMenuStrip As Object
-    Public Enabled As Object
-    Public Image As Object
-    Public ImageAlign As Object
-    Public Location As Object
-    Public Name As Object
-    Public Size As Object
-    Public SplitMenu As Object
-    Public SplitMenuStrip As Object
-    Public TabIndex As Object
-    Public TabStop As Object
-    Public Text As Object
-    Public UseVisualStyleBackColor As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIACheckedGroupBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTCheckBox As Global.CodeBase.AutoT_RENVEVIACheckedGroupBox_AFTCheckBox
-    Public AFTText As Object
-    Public Height As Object
-    Public RENVEVIACheckAndInitialize As Object
-  End Class
-  Public Class RENVEVIACheckedListBox
-    Inherits Global.System.Windows.Forms.Control
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListItemDataIsChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetCheckedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CheckedIndices As Object
-    Public CheckedItems As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_CheckedItems
-    Public CheckOnClick As Object
-    Public Cursor As Object
-    Public DrawMode As Object
-    Public ForeColor As Object
-    Public Function GetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetItemCheckState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HorizontalScrollbar As Object
-    Public Function IndexFromPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event ItemCheck(sender As Object, e As Global.System.Windows.Forms.ItemCheckEventArgs)
-    Public Items As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_Items
-    Public Location As Object
-    Public Event MouseUp(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public PointToScreen() As Global.CodeBase.AutoT_RENVEVIACheckedListBox_PointToScreen
-    Public RENVEVIAList As Global.CodeBase.AutoTC_RENVEVIACheckedListBox_RENVEVIAList
-    Public Function RENVEVIAListSetCheckedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(eventSender As Object, eventArgs As Global.System.EventArgs)
-    Public SelectedIndexLast As Object
-    Public SelectedItem As Global.CodeBase.AutoT_RENVEVIACheckedListBox_SelectedItem
-    Public SelectedItems As Global.CodeBase.AutoT_RENVEVIACheckedListBox_SelectedItems
-    Public Function SetItemChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetItemCheckState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIAComboBox
-    Inherits Global.CodeBase.AFTComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_RENVEVIAComboBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public FormattingEnabled As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_RENVEVIAComboBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAList As Global.CodeBase.AutoT_RENVEVIAComboBox_RENVEVIAList
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public SelectedItem As Global.CodeBase.AutoT_RENVEVIAComboBox_SelectedItem
-    Public Size As Object
-    Public Sorted As Object
-    Public TabIndex As Object
-    Public Tag As Object
-    Public Text As Object
-    Public Event TextChanged(sender As Object, e As Global.System.EventArgs)
-  End Class
-  Public Class RENVEVIADiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Partial Class RENVEVIADiagramAnnotationLine
-    Public Function GetPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Printable As Object
-  End Class
-  Public Class RENVEVIADiagramLabel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class RENVEVIAGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoLayout As Object
-    Public BackColor As Object
-    Public BorderStyle As Object
-    Public Function DrawCurve(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawXYData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExportToImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Legend As Global.CodeBase.AutoT_RENVEVIAGraph_Legend
-    Public Location As Object
-    Public Name As Object
-    Public SeriesSerializable As Object
-    Public Size As Object
-    Public TabIndex As Object
-    Public Titles As Global.CodeBase.AutoT_RENVEVIAGraph_Titles
-  End Class
-  Public Class RENVEVIAGrid
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Clip As Object
-    Public Col As Object
-    Public Cols As Object
-    Public ColSel As Object
-    Public Function ColWidth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Dock As Object
-    Public Enabled As Object
-    Public Function GetCellRect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Height As Object
-    Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LeftCol As Object
-    Public Redraw As Object
-    Public Row As Object
-    Public RowData As Object
-    Public Function RowHeight(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Rows As Object
-    Public RowSel As Object
-    Public Text As Object
-    Public TextMatrix As Object
-    Public TopRow As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIAListBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_RENVEVIAListBox_AFTList
-    Public Function AFTListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListGetIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTListSelectedValue As Object
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Anchor As Object
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public ForeColor As Object
-    Public Function GetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_RENVEVIAListBox_Items
-    Public Location As Object
-    Public Name As Object
-    Public Function RENVEVIAListAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIAListSelectedValue As Object
-    Public Function RENVEVIAListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(eventSender As Object, eventArgs As Global.System.EventArgs)
-    Public SelectedIndexLast As Object
-    Public SelectedItem As Global.CodeBase.AutoT_RENVEVIAListBox_SelectedItem
-    Public SelectedItems As Global.CodeBase.AutoT_RENVEVIAListBox_SelectedItems
-    Public Function SetSelected(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIAListItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Value As Object
-  End Class
-  Public Class RENVEVIATab
-    Inherits Global.CodeBase.AFTTab
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Alignment As Object
-    Public Anchor As Object
-    Public Controls As Global.CodeBase.AutoT_RENVEVIATab_Controls
-    Public HeaderLocation As Object
-    Public ImageList As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedIndex As Object
-    Public SelectedTab As Object
-    Public SelectedTabPage As Object
-    Public ShowTabHeader As Object
-    Public ShowTabs As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-    Public Function TabPageFromKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabPages As Global.CodeBase.AutoTC_RENVEVIATab_TabPages
-    Public TabsSpacing As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIATableLayout
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTHeightAdjust As Object
-    Public Height As Object
-    Public Function PerformLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIATableLayoutLabelWithButton
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTCollapse As Object
-    Public RENVEVIACollapseButton As Global.CodeBase.AutoT_RENVEVIATableLayoutLabelWithButton_RENVEVIACollapseButton
-    Public SuppressButtonClick As Object
-    Public Function UpdateText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIATabPage
-    Inherits Global.DevExpress.XtraTab.XtraTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_RENVEVIATabPage_Appearance
-    Public BackColor As Object
-    Public Controls As Global.CodeBase.AutoT_RENVEVIATabPage_Controls
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabVisible As Object
-    Public Tag As Object
-    Public Text As Object
-  End Class
-  Public Class RENVEVIATooltipHTML2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function HideToolTipHTML(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowToolTipHTML(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class RENVEVIAUnitComboBox
-    Inherits Global.CodeBase.AFTUnitComboBox
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTList As Global.CodeBase.AutoT_RENVEVIAUnitComboBox_AFTList
-    Public Function AFTListSelectedNameDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTListSelectedValue As Object
-    Public Function AFTListSetSelectedItem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackColor As Object
-    Public Function BindEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BindStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Cursor As Object
-    Public DisplayMember As Object
-    Public Dock As Object
-    Public DropDownStyle As Object
-    Public Enabled As Object
-    Public ForeColor As Object
-    Public FormattingEnabled As Object
-    Public IntegralHeight As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Items As Global.CodeBase.AutoTC_RENVEVIAUnitComboBox_Items
-    Public Left As Object
-    Public Location As Object
-    Public Name As Object
-    Public RENVEVIAListSelectedNameDisplayText As Object
-    Public Function RENVEVIAListSelectedNameText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAListSetSelectedItembyCustomName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RightToLeft As Object
-    Public SelectedIndex As Object
-    Public Event SelectedIndexChanged(sender As Object, e As Global.System.EventArgs)
-    Public Size As Object
-    Public TabIndex As Object
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class RENVEVIAView_Annotation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BorderCornerRadius As Object
-    Public BorderShape As Object
-    Public BorderWidth As Object
-    Public Bounds As Object
-    Public Function GetEllipseRectangle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared SHAPES As Global.CodeBase.AutoT_RENVEVIAView_Annotation_SHAPES
-  End Class
   Public Enum rootEnum
     AutoStubNone
   End Enum
@@ -14647,20 +6681,6 @@ End Namespace
   Public Enum SDTypeENUM
     SD_HI_121_6
   End Enum
-  Public Class SelectScenario_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisableCurrent As Object
-  End Class
-  Public Class SelectSpecial_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowOnlyObjType As Object
-    Public LST_ShowJcts As Global.CodeBase.AFTCheckedListBox
-    Public LST_ShowPipes As Global.CodeBase.AFTCheckedListBox
-  End Class
   Public Enum SelObjEnum
     SelObjBoth
     SelObjJct
@@ -14698,23 +6718,14 @@ End Namespace
     sizingColorSized
   End Enum
   Partial Class SizingConfigPanel_Form
-    Public FirstPanelLoad As Object
     Public FormChecklist As Global.CodeBase.AutoT_SizingConfigPanel_Form_FormChecklist
-    Public Function GetSizingCostString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadUndoRedoMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PreviousButton As Object
     Public PrimaryWindowTools As Global.CodeBase.AutoT_SizingConfigPanel_Form_PrimaryWindowTools
-    Public RefreshingScenario As Object
-    Public SCL_SizingButtons As Global.CodeBase.AutoT_SizingConfigPanel_Form_SCL_SizingButtons
     Public Function SetOptControlStatus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public sizingPreferences As Global.CodeBase.AutoT_SizingConfigPanel_Form_sizingPreferences
-    Public SuppressCheckEvent As Object
     Public UndoRedoManager As Global.CodeBase.AutoT_SizingConfigPanel_Form_UndoRedoManager
   End Class
   Public Class SizingCostAssignments_UC
@@ -14813,62 +6824,6 @@ End Namespace
   Public Enum slurrymodulesAccessEnum
     slurrymodulesDisable
     slurrymodulesSettling
-  End Enum
-  Public Enum SlurryOutputEnum
-    AccumulatedSolidsMass
-    AzimuthOfPipe_Beta
-    BetaAngle
-    CriticalDepositionVelocity
-    CriticalDepositionVelocityAtImEqualsIw
-    CriticalH_F__LD_at_ImEqualsIw
-    CriticalH_L__D
-    CriticalMassFlowRate_at_ImEqualsIw
-    CriticalQ_ft3Sec_at_ImEqualsIw
-    DensityOfSlurryMixture
-    DynamicViscosity_Poise
-    EquivSettlingVelDiamSphere
-    EquivSettlingVelDiamSpheremm
-    FractionSolids
-    FractionSolidsMassBased
-    FrictionCoeffiencet_mu
-    FrictionFactorWallliquid_fw
-    HeadGradientDifference_im_if
-    HeadGradientLiquid_if
-    HeadGradientMixture_im
-    HeadGradientMixture_jm
-    HeadLoss_if_Length
-    HeadLoss_jm_Length
-    HydraulicGradeLine_p2ft
-    LiquidFrictionFactor_fm
-    MassFlowRate_Q
-    MassFlowRateLiquid_Q
-    MassFlowRateSolids_Q
-    MinimumDepositionMassFlowRate
-    MinimumDepositionVelocity_qcft3sec
-    Model_ID
-    Model_LiquidReynoldsNumber
-    particlediam_d50
-    particlediam_d85
-    PressureDrop_dp
-    ReynoldsNumberHorizontal_Rew
-    SettlingVelocity_V50
-    SettlingVelocity_Vsm50
-    slurryoutMdotSolids
-    slurryoutName
-    slurryoutQSolids
-    slurryoutRe
-    SpecificGravitySlurryFlow
-    SpecificGravitySlurryMixture
-    SSLVel_Vss
-    TerminalSettlingVelocity_Vt50
-    Velocity_V
-    Velocity_V1
-    Velocity_V2
-    VelocityRatio_V_Vss
-    ViscosityCarrierPureFluid_Cp
-    VolumetricFlowRate_Q
-    VolumetricFlowRateLiquid_Q
-    VolumetricFlowRateSolids_Q
   End Enum
   Public Enum SlurryPumpDeRatingOptionEnum
     cUserSelectedHeadFlowEfficiency_ConstantFSU
@@ -16006,13 +7961,7 @@ End Namespace
     Stagnation
   End Enum
   Partial Class StartupControl_Form
-    Public ANSTotkenState As Object
-    Public APSTotkenState As Object
-    Public Function FindValidModuleProtection(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
-    Public GSCTotkenState As Object
     Public INI_FileName As Object
     Public INIFileNotFound As Object
     Public Function LastFile(ParamArray autoArgs() As Object) As Object
@@ -16022,19 +7971,14 @@ End Namespace
       Return Nothing
     End Function
     Public NumRecentFluids As Object
-    Public PFATotkenState As Object
     Public Function Read_INI_UnitPref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
     Public RENVEVIAJunctionImages As Global.CodeBase.AutoT_StartupControl_Form_RENVEVIAJunctionImages
-    Public Function SetModuleInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetShowGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SSLTotkenState As Object
     Public Function TrimFileName(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -16056,7 +8000,6 @@ End Namespace
     Public Function Write_INI_WorkspacePref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public XTSTotkenState As Object
   End Class
   Public Enum StateModelEnum
     StateModelIdealGas
@@ -16182,75 +8125,6 @@ End Namespace
   Public Enum TransientModelTypeEnum
     DecoupledFromGSC
   End Enum
-  Public Class TransientOutputFile
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CheckMultiScenFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CloseAndDeleteFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CloseFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CreateAndOpenFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FileIsOpen As Object
-    Public Function GetFrequencyForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetMaxMinValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNearestTimeStepInFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNumberOfTimeSteps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjIndexFromTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPipeInputValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetRangeValues(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSingleValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStartTimeSecondsForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStopTimeSecondsForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTimeStepSecondsForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctTagTable As Object
-    Public Function OpenFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PipeTagTable As Object
-    Public ScenarioIndexForFile As Object
-    Public Function UpdateTankOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteCostReportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteCurrentOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public XTSFlag As Object
-    Public Enum PipeInputDataEnum
-      pipeinputNumLenSegs
-    End Enum
-  End Class
   Public Enum transJctOutEnum
     transJctOutAllPStagIn
     transJctOutAllPStaticIn
@@ -16274,11 +8148,6 @@ End Namespace
     TransWrkHisOutPipeByTransientFileOutput
     TransWrkHisOutPipeFirstLast
   End Enum
-  Public Class TSRenderer
-    Inherits Global.System.Windows.Forms.ToolStripRenderer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Enum TVSimpleTypeEnum
     Haaland_Fast_Method
     Haaland_Newton
@@ -16456,16 +8325,6 @@ End Namespace
     utTemp
   End Enum
   Partial Module USBKey_Mod
-    Public Function Delay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetDecimalSymbol As Object
-    Public Function GetPrivateProfileString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsPrevAppRunning(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -16473,303 +8332,6 @@ End Namespace
   Public Enum UseTankVolumeDataEnum
     DontUseTVTable
   End Enum
-  Partial Class Valve_Form
-    Public _FRM_DesignAlerts As Global.CodeBase.AutoT_Valve_Form__FRM_DesignAlerts
-    Public _FRM_TabFolder_0 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_0
-    Public _FRM_TabFolder_1 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_1
-    Public _FRM_TabFolder_2 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_2
-    Public _FRM_TabFolder_3 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_3
-    Public _FRM_TabFolder_4 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_4
-    Public _FRM_TabFolder_5 As Global.CodeBase.AutoT_Valve_Form__FRM_TabFolder_5
-    Public BTN_AltLossInfo As Global.CodeBase.AutoT_Valve_Form_BTN_AltLossInfo
-    Public BTN_AutofillGrid As Global.CodeBase.AutoT_Valve_Form_BTN_AutofillGrid
-    Public BTN_Cancel As Global.CodeBase.AutoT_Valve_Form_BTN_Cancel
-    Public BTN_ChangeIcon As Global.CodeBase.AutoT_Valve_Form_BTN_ChangeIcon
-    Public BTN_ClearText As Global.CodeBase.AutoT_Valve_Form_BTN_ClearText
-    Public BTN_Constants As Global.CodeBase.AutoT_Valve_Form_BTN_Constants
-    Public BTN_Constraints As Global.CodeBase.AutoT_Valve_Form_BTN_Constraints
-    Public BTN_CreateCVVS As Global.CodeBase.AutoT_Valve_Form_BTN_CreateCVVS
-    Public BTN_CVGuide As Global.CodeBase.AutoT_Valve_Form_BTN_CVGuide
-    Public BTN_CVInfo As Global.CodeBase.AutoT_Valve_Form_BTN_CVInfo
-    Public BTN_DAAll As Global.CodeBase.AutoT_Valve_Form_BTN_DAAll
-    Public BTN_DAInvert As Global.CodeBase.AutoT_Valve_Form_BTN_DAInvert
-    Public BTN_DAManager As Global.CodeBase.AutoT_Valve_Form_BTN_DAManager
-    Public BTN_DANone As Global.CodeBase.AutoT_Valve_Form_BTN_DANone
-    Public BTN_EditLossGrid As Global.CodeBase.RENVEVIAButtonSplit
-    Public BTN_EditPctOpenGrid As Global.CodeBase.RENVEVIAButtonSplit
-    Public BTN_EditTransGrid_FirstTransient As Global.CodeBase.RENVEVIAButtonSplit
-    Public BTN_EditTransGrid_SecondTransient As Global.CodeBase.RENVEVIAButtonSplit
-    Public BTN_FDInfo As Global.CodeBase.AutoT_Valve_Form_BTN_FDInfo
-    Public BTN_FillXtFromOpenPctTable As Global.CodeBase.AutoT_Valve_Form_BTN_FillXtFromOpenPctTable
-    Public BTN_FLInfo As Global.CodeBase.AutoT_Valve_Form_BTN_FLInfo
-    Public BTN_GetNominalID As Global.CodeBase.AutoT_Valve_Form_BTN_GetNominalID
-    Public BTN_Help As Global.CodeBase.AutoT_Valve_Form_BTN_Help
-    Public BTN_IDInfo As Global.CodeBase.AutoT_Valve_Form_BTN_IDInfo
-    Public BTN_Jump As Global.CodeBase.AutoT_Valve_Form_BTN_Jump
-    Public BTN_OK As Global.CodeBase.AutoT_Valve_Form_BTN_OK
-    Public BTN_ScaleMultiplier As Global.CodeBase.AutoT_Valve_Form_BTN_ScaleMultiplier
-    Public BTN_SelectConstraint_All As Global.CodeBase.AutoT_Valve_Form_BTN_SelectConstraint_All
-    Public BTN_SelectConstraint_Invert As Global.CodeBase.AutoT_Valve_Form_BTN_SelectConstraint_Invert
-    Public BTN_SelectConstraint_None As Global.CodeBase.AutoT_Valve_Form_BTN_SelectConstraint_None
-    Public BTN_SetJctCost As Global.CodeBase.AutoT_Valve_Form_BTN_SetJctCost
-    Public BTN_ShowCVOpenPctGraph As Global.CodeBase.AutoT_Valve_Form_BTN_ShowCVOpenPctGraph
-    Public BTN_ShowGraph_FirstTransient As Global.CodeBase.AutoT_Valve_Form_BTN_ShowGraph_FirstTransient
-    Public BTN_ShowGraph_SecondTransient As Global.CodeBase.AutoT_Valve_Form_BTN_ShowGraph_SecondTransient
-    Public BTN_SizingSummary As Global.CodeBase.AutoT_Valve_Form_BTN_SizingSummary
-    Public BTN_UpdateGraph As Global.CodeBase.AutoT_Valve_Form_BTN_UpdateGraph
-    Public CHK_AngleSame As Global.CodeBase.AutoT_Valve_Form_CHK_AngleSame
-    Public CHK_DefaultIconSize As Global.CodeBase.AutoT_Valve_Form_CHK_DefaultIconSize
-    Public CHK_DisplayName As Global.CodeBase.AutoT_Valve_Form_CHK_DisplayName
-    Public CHK_DisplayNumber As Global.CodeBase.AutoT_Valve_Form_CHK_DisplayNumber
-    Public CHK_ElevationSame As Global.CodeBase.AutoT_Valve_Form_CHK_ElevationSame
-    Public CHK_ExitValve As Global.CodeBase.AutoT_Valve_Form_CHK_ExitValve
-    Public CHK_GroveFlexFlo As Global.CodeBase.AutoT_Valve_Form_CHK_GroveFlexFlo
-    Public CHK_RedPortLoss As Global.CodeBase.AutoT_Valve_Form_CHK_RedPortLoss
-    Public CHK_RepeatTransient_FirstTransient As Global.CodeBase.AutoT_Valve_Form_CHK_RepeatTransient_FirstTransient
-    Public CHK_RepeatTransient_SecondTransient As Global.CodeBase.AutoT_Valve_Form_CHK_RepeatTransient_SecondTransient
-    Public CHK_Special As Global.CodeBase.AutoT_Valve_Form_CHK_Special
-    Public CMB_AltLoss As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_AutofillGrid As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_BackPressureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_BackTemperatureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_BaseAreaType As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_CustomList As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_ElevationUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_EventFirstLocation_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventFirstLocation_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventFirstObject_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventFirstObject_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventOperator_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventOperator_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventParameter_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventParameter_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondLocation_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondLocation_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondObject_FirstEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventSecondObject_SecondEvent As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_EventValueUnits_FirstEvent As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_EventValueUnits_SecondEvent As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_FlowAreaUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_GenericValves As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_GroveFlexFloUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_IconSize As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_IDUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_InitialPressureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_InitialTemperatureUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_MultiplierDiameterUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_Name As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_RedPortType As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_RedPortUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_RestrictedAreaUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public CMB_SameAs As Global.CodeBase.RENVEVIAComboBox
-    Public CMB_UserBaseAreaUnits As Global.CodeBase.RENVEVIAUnitComboBox
-    Public components As Object
-    Public FLY_ReducedPortLarge As Global.DevExpress.Utils.FlyoutPanel
-    Public FlyoutPanelControl1 As Global.DevExpress.Utils.FlyoutPanelControl
-    Public FRM_ApplyTransient As Global.CodeBase.AutoT_Valve_Form_FRM_ApplyTransient
-    Public FRM_BaseAreaType As Global.CodeBase.AutoT_Valve_Form_FRM_BaseAreaType
-    Public FRM_Design As Global.CodeBase.AutoT_Valve_Form_FRM_Design
-    Public FRM_Display As Global.CodeBase.AutoT_Valve_Form_FRM_Display
-    Public FRM_Elevation As Global.CodeBase.AutoT_Valve_Form_FRM_Elevation
-    Public FRM_Event As Global.CodeBase.AutoT_Valve_Form_FRM_Event
-    Public FRM_EventTab_FirstEvent As Global.CodeBase.AutoT_Valve_Form_FRM_EventTab_FirstEvent
-    Public FRM_EventTab_SecondEvent As Global.CodeBase.AutoT_Valve_Form_FRM_EventTab_SecondEvent
-    Public FRM_ExitValve As Global.CodeBase.AutoT_Valve_Form_FRM_ExitValve
-    Public FRM_GroveFlexFlo As Global.CodeBase.AutoT_Valve_Form_FRM_GroveFlexFlo
-    Public FRM_Icon As Global.CodeBase.AutoT_Valve_Form_FRM_Icon
-    Public FRM_InitialPressure As Global.CodeBase.AutoT_Valve_Form_FRM_InitialPressure
-    Public FRM_LossModel As Global.CodeBase.AutoT_Valve_Form_FRM_LossModel
-    Public FRM_LossSource As Global.CodeBase.AutoT_Valve_Form_FRM_LossSource
-    Public FRM_OpenPct As Global.CodeBase.AutoT_Valve_Form_FRM_OpenPct
-    Public FRM_Pipes As Global.CodeBase.AutoT_Valve_Form_FRM_Pipes
-    Public FRM_RedPortLoss As Global.CodeBase.AutoT_Valve_Form_FRM_RedPortLoss
-    Public FRM_RestrictedArea As Global.CodeBase.AutoT_Valve_Form_FRM_RestrictedArea
-    Public FRM_Sizing As Global.CodeBase.AutoT_Valve_Form_FRM_Sizing
-    Public FRM_SpecialCondition As Global.CodeBase.AutoT_Valve_Form_FRM_SpecialCondition
-    Public FRM_TransientData As Global.CodeBase.AutoT_Valve_Form_FRM_TransientData
-    Public FRM_TransientTab_FirstTransient As Global.CodeBase.AutoT_Valve_Form_FRM_TransientTab_FirstTransient
-    Public FRM_TransientTab_SecondTransient As Global.CodeBase.AutoT_Valve_Form_FRM_TransientTab_SecondTransient
-    Public FRM_ValveDef As Global.CodeBase.AutoT_Valve_Form_FRM_ValveDef
-    Public FRM_ValveSource As Global.CodeBase.AutoT_Valve_Form_FRM_ValveSource
-    Public FRM_XtSource As Global.CodeBase.AutoT_Valve_Form_FRM_XtSource
-    Public GRA_Curve As Global.CodeBase.RENVEVIAGraph
-    Public GRD_Constants As Global.C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public GRD_LossMultiplier As Global.C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public GRD_PctOpen As Global.C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public GRD_TransientData_FirstTransient As Global.C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public GRD_TransientData_SecondTransient As Global.C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public IMG_3KEquation As Global.CodeBase.AutoT_Valve_Form_IMG_3KEquation
-    Public IMG_Equation As Global.CodeBase.AutoT_Valve_Form_IMG_Equation
-    Public IMG_Icon As Global.CodeBase.AutoT_Valve_Form_IMG_Icon
-    Public IMG_LargeRedPortType As Global.CodeBase.AutoT_Valve_Form_IMG_LargeRedPortType
-    Public IMG_RedPortType As Global.CodeBase.AutoT_Valve_Form_IMG_RedPortType
-    Public Label3 As Global.CodeBase.AutoT_Valve_Form_Label3
-    Public LBL_Abbreviations_Abbreviations As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_Abbreviations
-    Public LBL_Abbreviations_AreaRatio As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_AreaRatio
-    Public LBL_Abbreviations_Crane As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_Crane
-    Public LBL_Abbreviations_Degrees As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_Degrees
-    Public LBL_Abbreviations_Dia As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_Dia
-    Public LBL_Abbreviations_Idelchik As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_Idelchik
-    Public LBL_Abbreviations_Miller As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_Miller
-    Public LBL_Abbreviations_PctOpen As Global.CodeBase.AutoT_Valve_Form_LBL_Abbreviations_PctOpen
-    Public LBL_Autofill As Global.CodeBase.AutoT_Valve_Form_LBL_Autofill
-    Public LBL_BackPressure As Global.CodeBase.AutoT_Valve_Form_LBL_BackPressure
-    Public LBL_BackTemperature As Global.CodeBase.AutoT_Valve_Form_LBL_BackTemperature
-    Public LBL_ConnectedPipe_Downstream As Global.CodeBase.AutoT_Valve_Form_LBL_ConnectedPipe_Downstream
-    Public LBL_ConnectedPipe_Upstream As Global.CodeBase.AutoT_Valve_Form_LBL_ConnectedPipe_Upstream
-    Public LBL_Constraints As Global.CodeBase.AutoT_Valve_Form_LBL_Constraints
-    Public LBL_CostDBDesc As Global.CodeBase.AutoT_Valve_Form_LBL_CostDBDesc
-    Public LBL_CustomList As Global.CodeBase.AutoT_Valve_Form_LBL_CustomList
-    Public LBL_DesignFactorJct As Global.CodeBase.AutoT_Valve_Form_LBL_DesignFactorJct
-    Public LBL_DownstreamPipe As Global.CodeBase.AutoT_Valve_Form_LBL_DownstreamPipe
-    Public LBL_ElevationIn As Global.CodeBase.AutoT_Valve_Form_LBL_ElevationIn
-    Public LBL_ElevationOut As Global.CodeBase.AutoT_Valve_Form_LBL_ElevationOut
-    Public LBL_EquivLength_Note As Global.CodeBase.AutoT_Valve_Form_LBL_EquivLength_Note
-    Public LBL_EquivLengthModified_Units As Global.CodeBase.AutoT_Valve_Form_LBL_EquivLengthModified_Units
-    Public LBL_EquivLengthTable_Units As Global.CodeBase.AutoT_Valve_Form_LBL_EquivLengthTable_Units
-    Public LBL_EventFirstObject_FirstEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventFirstObject_FirstEvent
-    Public LBL_EventFirstObject_SecondEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventFirstObject_SecondEvent
-    Public LBL_EventParameter_FirstEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventParameter_FirstEvent
-    Public LBL_EventParameter_SecondEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventParameter_SecondEvent
-    Public LBL_EventSecondObject_FirstEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventSecondObject_FirstEvent
-    Public LBL_EventSecondObject_SecondEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventSecondObject_SecondEvent
-    Public LBL_EventValue_FirstEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventValue_FirstEvent
-    Public LBL_EventValue_SecondEvent As Global.CodeBase.AutoT_Valve_Form_LBL_EventValue_SecondEvent
-    Public LBL_FD As Global.CodeBase.AutoT_Valve_Form_LBL_FD
-    Public LBL_FDOptional As Global.CodeBase.AutoT_Valve_Form_LBL_FDOptional
-    Public LBL_FL As Global.CodeBase.AutoT_Valve_Form_LBL_FL
-    Public LBL_FLOptional As Global.CodeBase.AutoT_Valve_Form_LBL_FLOptional
-    Public LBL_FlowAreaUnits As Global.CodeBase.AutoT_Valve_Form_LBL_FlowAreaUnits
-    Public LBL_GenericValveMessage As Global.CodeBase.AutoT_Valve_Form_LBL_GenericValveMessage
-    Public LBL_GroveFlexFlo As Global.CodeBase.AutoT_Valve_Form_LBL_GroveFlexFlo
-    Public LBL_IconSize As Global.CodeBase.AutoT_Valve_Form_LBL_IconSize
-    Public LBL_ID As Global.CodeBase.AutoT_Valve_Form_LBL_ID
-    Public LBL_IDOptional As Global.CodeBase.AutoT_Valve_Form_LBL_IDOptional
-    Public LBL_Image As Global.CodeBase.AutoT_Valve_Form_LBL_Image
-    Public LBL_InitialPressure As Global.CodeBase.AutoT_Valve_Form_LBL_InitialPressure
-    Public LBL_InitialTemperature As Global.CodeBase.AutoT_Valve_Form_LBL_InitialTemperature
-    Public LBL_InletAngle As Global.CodeBase.AutoT_Valve_Form_LBL_InletAngle
-    Public LBL_JctNumber As Global.CodeBase.AutoT_Valve_Form_LBL_JctNumber
-    Public LBL_Loss As Global.CodeBase.AutoT_Valve_Form_LBL_Loss
-    Public LBL_Loss2 As Global.CodeBase.AutoT_Valve_Form_LBL_Loss2
-    Public LBL_Loss3 As Global.CodeBase.AutoT_Valve_Form_LBL_Loss3
-    Public LBL_MaxAxis As Global.CodeBase.AutoT_Valve_Form_LBL_MaxAxis
-    Public LBL_MultiplierDiameterUnits As Global.CodeBase.AutoT_Valve_Form_LBL_MultiplierDiameterUnits
-    Public LBL_Name As Global.CodeBase.AutoT_Valve_Form_LBL_Name
-    Public LBL_OpenPctOptionalData As Global.CodeBase.AutoT_Valve_Form_LBL_OpenPctOptionalData
-    Public LBL_Operator_FirstEvent As Global.CodeBase.AutoT_Valve_Form_LBL_Operator_FirstEvent
-    Public LBL_Operator_SecondEvent As Global.CodeBase.AutoT_Valve_Form_LBL_Operator_SecondEvent
-    Public LBL_OptionalColor As Global.CodeBase.AutoT_Valve_Form_LBL_OptionalColor
-    Public LBL_OptionalTabNote As Global.CodeBase.AutoT_Valve_Form_LBL_OptionalTabNote
-    Public LBL_OutletAngle As Global.CodeBase.AutoT_Valve_Form_LBL_OutletAngle
-    Public LBL_PctOpen As Global.CodeBase.AutoT_Valve_Form_LBL_PctOpen
-    Public LBL_PortDia As Global.CodeBase.AutoT_Valve_Form_LBL_PortDia
-    Public LBL_ReadOnly As Global.CodeBase.AutoT_Valve_Form_LBL_ReadOnly
-    Public LBL_RedPortType As Global.CodeBase.AutoT_Valve_Form_LBL_RedPortType
-    Public LBL_SameAs As Global.CodeBase.AutoT_Valve_Form_LBL_SameAs
-    Public LBL_Undefined As Global.CodeBase.AutoT_Valve_Form_LBL_Undefined
-    Public LBL_UpstreamPipe As Global.CodeBase.AutoT_Valve_Form_LBL_UpstreamPipe
-    Public LBL_xt As Global.CodeBase.AutoT_Valve_Form_LBL_xt
-    Public LST_Constraints As Global.CodeBase.RENVEVIACheckedListBox
-    Public LST_CostsInfo As Global.CodeBase.RENVEVIAListBox
-    Public LST_DesignAlerts As Global.CodeBase.RENVEVIACheckedListBox
-    Public LST_Undefined As Global.CodeBase.RENVEVIAListBox
-    Public mAddTime As Global.CodeBase.AutoT_Valve_Form_mAddTime
-    Public mChangeMaxDataPoints As Global.CodeBase.AutoT_Valve_Form_mChangeMaxDataPoints
-    Public mClear As Global.CodeBase.AutoT_Valve_Form_mClear
-    Public mCopy As Global.CodeBase.AutoT_Valve_Form_mCopy
-    Public mCvVsOpenPct As Global.CodeBase.AutoT_Valve_Form_mCvVsOpenPct
-    Public mCvVsTime As Global.CodeBase.AutoT_Valve_Form_mCvVsTime
-    Public mEditGrid As Global.CodeBase.AutoT_Valve_Form_mEditGrid
-    Public mImport As Global.CodeBase.AutoT_Valve_Form_mImport
-    Public mPaste As Global.CodeBase.AutoT_Valve_Form_mPaste
-    Public OPT_AbsoluteTransient_Absolute As Global.CodeBase.AutoT_Valve_Form_OPT_AbsoluteTransient_Absolute
-    Public OPT_AbsoluteTransient_OpenPct As Global.CodeBase.AutoT_Valve_Form_OPT_AbsoluteTransient_OpenPct
-    Public OPT_AbsoluteTransient_Relative As Global.CodeBase.AutoT_Valve_Form_OPT_AbsoluteTransient_Relative
-    Public OPT_ApplyTransient_Ignore As Global.CodeBase.AutoT_Valve_Form_OPT_ApplyTransient_Ignore
-    Public OPT_ApplyTransient_None As Global.CodeBase.AutoT_Valve_Form_OPT_ApplyTransient_None
-    Public OPT_BackPressureType_Head As Global.CodeBase.AutoT_Valve_Form_OPT_BackPressureType_Head
-    Public OPT_BackPressureType_Pressure As Global.CodeBase.AutoT_Valve_Form_OPT_BackPressureType_Pressure
-    Public OPT_FixedLoss As Global.CodeBase.AutoT_Valve_Form_OPT_FixedLoss
-    Public OPT_FromOpenPctTable As Global.CodeBase.AutoT_Valve_Form_OPT_FromOpenPctTable
-    Public OPT_IncludeCost_All As Global.CodeBase.AutoT_Valve_Form_OPT_IncludeCost_All
-    Public OPT_IncludeCost_CostReportOnly As Global.CodeBase.AutoT_Valve_Form_OPT_IncludeCost_CostReportOnly
-    Public OPT_IncludeCost_DoNotInclude As Global.CodeBase.AutoT_Valve_Form_OPT_IncludeCost_DoNotInclude
-    Public OPT_InitialPressure_Head As Global.CodeBase.AutoT_Valve_Form_OPT_InitialPressure_Head
-    Public OPT_InitialPressure_Pressure As Global.CodeBase.AutoT_Valve_Form_OPT_InitialPressure_Pressure
-    Public OPT_Loss_CvConstant As Global.CodeBase.AutoT_Valve_Form_OPT_Loss_CvConstant
-    Public OPT_Loss_EquivLength As Global.CodeBase.AutoT_Valve_Form_OPT_Loss_EquivLength
-    Public OPT_Loss_KConstant As Global.CodeBase.AutoT_Valve_Form_OPT_Loss_KConstant
-    Public OPT_Loss_KvConstant As Global.CodeBase.AutoT_Valve_Form_OPT_Loss_KvConstant
-    Public OPT_Loss_ResistanceCurve As Global.CodeBase.AutoT_Valve_Form_OPT_Loss_ResistanceCurve
-    Public OPT_SpecialCondition_Closed As Global.CodeBase.AutoT_Valve_Form_OPT_SpecialCondition_Closed
-    Public OPT_SpecialCondition_None As Global.CodeBase.AutoT_Valve_Form_OPT_SpecialCondition_None
-    Public OPT_StartTransient_DualCyclic As Global.CodeBase.AutoT_Valve_Form_OPT_StartTransient_DualCyclic
-    Public OPT_StartTransient_DualSequential As Global.CodeBase.AutoT_Valve_Form_OPT_StartTransient_DualSequential
-    Public OPT_StartTransient_Single As Global.CodeBase.AutoT_Valve_Form_OPT_StartTransient_Single
-    Public OPT_StartTransient_Time As Global.CodeBase.AutoT_Valve_Form_OPT_StartTransient_Time
-    Public OPT_ValveSource_Darby3K As Global.CodeBase.AutoT_Valve_Form_OPT_ValveSource_Darby3K
-    Public OPT_ValveSource_EquivLength As Global.CodeBase.AutoT_Valve_Form_OPT_ValveSource_EquivLength
-    Public OPT_ValveSource_Handbook As Global.CodeBase.AutoT_Valve_Form_OPT_ValveSource_Handbook
-    Public OPT_ValveSource_User As Global.CodeBase.AutoT_Valve_Form_OPT_ValveSource_User
-    Public OPT_XtSource_OpenPct As Global.CodeBase.AutoT_Valve_Form_OPT_XtSource_OpenPct
-    Public OPT_XtSource_User As Global.CodeBase.AutoT_Valve_Form_OPT_XtSource_User
-    Public Panel1 As Global.CodeBase.AutoT_Valve_Form_Panel1
-    Public Panel2 As Global.CodeBase.AutoT_Valve_Form_Panel2
-    Public Panel3 As Global.CodeBase.AutoT_Valve_Form_Panel3
-    Public PNL_ReducedPortLarge As Global.CodeBase.AutoT_Valve_Form_PNL_ReducedPortLarge
-    Public TAB_Curve As Global.CodeBase.RENVEVIATab
-    Public TAB_Curve_Graph As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Curve_LossMultipliers As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Curve_ParametersAndConstants As Global.CodeBase.RENVEVIATabPage
-    Public TAB_DesignAlerts As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Event As Global.CodeBase.RENVEVIATab
-    Public TAB_Event_FirstEvent As Global.DevExpress.XtraTab.XtraTabPage
-    Public TAB_Event_SecondEvent As Global.DevExpress.XtraTab.XtraTabPage
-    Public TAB_LossModel As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Notes As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Optional As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Sizing As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Specs As Global.CodeBase.RENVEVIATab
-    Public TAB_Status As Global.CodeBase.RENVEVIATabPage
-    Public TAB_Transient As Global.CodeBase.RENVEVIATabPage
-    Public TAB_TransientData As Global.CodeBase.RENVEVIATab
-    Public TAB_TransientData_FirstTransient As Global.DevExpress.XtraTab.XtraTabPage
-    Public TAB_TransientData_SecondTransient As Global.DevExpress.XtraTab.XtraTabPage
-    Public TIM_ButtonFlash As Global.CodeBase.AutoT_Valve_Form_TIM_ButtonFlash
-    Public TIM_Flyout As Object
-    Public ToolStripSeparator1 As Global.CodeBase.AutoT_Valve_Form_ToolStripSeparator1
-    Public ToolStripSeparator2 As Global.CodeBase.AutoT_Valve_Form_ToolStripSeparator2
-    Public ToolTip1 As Global.CodeBase.AutoT_Valve_Form_ToolTip1
-    Public TXT_BackPressure As Global.CodeBase.AutoT_Valve_Form_TXT_BackPressure
-    Public TXT_BackTemperature As Global.CodeBase.AutoT_Valve_Form_TXT_BackTemperature
-    Public TXT_BaseArea As Global.CodeBase.AutoT_Valve_Form_TXT_BaseArea
-    Public TXT_Check As Global.CodeBase.AutoT_Valve_Form_TXT_Check
-    Public TXT_CheckOpenPct As Global.CodeBase.AutoT_Valve_Form_TXT_CheckOpenPct
-    Public TXT_DesignFactorJct As Global.CodeBase.AutoT_Valve_Form_TXT_DesignFactorJct
-    Public TXT_Elevation As Global.CodeBase.AutoT_Valve_Form_TXT_Elevation
-    Public TXT_ElevationOut As Global.CodeBase.AutoT_Valve_Form_TXT_ElevationOut
-    Public TXT_EventValue_FirstEvent As Global.CodeBase.AutoT_Valve_Form_TXT_EventValue_FirstEvent
-    Public TXT_EventValue_SecondEvent As Global.CodeBase.AutoT_Valve_Form_TXT_EventValue_SecondEvent
-    Public TXT_FD As Global.CodeBase.AutoT_Valve_Form_TXT_FD
-    Public TXT_FL As Global.CodeBase.AutoT_Valve_Form_TXT_FL
-    Public TXT_ID As Global.CodeBase.AutoT_Valve_Form_TXT_ID
-    Public TXT_InitialPressure As Global.CodeBase.AutoT_Valve_Form_TXT_InitialPressure
-    Public TXT_InitialTemperature As Global.CodeBase.AutoT_Valve_Form_TXT_InitialTemperature
-    Public TXT_InletAngle As Global.CodeBase.AutoT_Valve_Form_TXT_InletAngle
-    Public TXT_JctNumber As Global.CodeBase.AutoT_Valve_Form_TXT_JctNumber
-    Public TXT_Loss As Global.CodeBase.AutoT_Valve_Form_TXT_Loss
-    Public TXT_Loss2 As Global.CodeBase.AutoT_Valve_Form_TXT_Loss2
-    Public TXT_Loss3 As Global.CodeBase.AutoT_Valve_Form_TXT_Loss3
-    Public TXT_MaxAxisValue As Global.CodeBase.AutoT_Valve_Form_TXT_MaxAxisValue
-    Public TXT_Notes As Global.CodeBase.AutoT_Valve_Form_TXT_Notes
-    Public TXT_OutletAngle As Global.CodeBase.AutoT_Valve_Form_TXT_OutletAngle
-    Public TXT_PctOpen As Global.CodeBase.AutoT_Valve_Form_TXT_PctOpen
-    Public TXT_PortDia As Global.CodeBase.AutoT_Valve_Form_TXT_PortDia
-    Public TXT_RestrictedArea As Global.CodeBase.AutoT_Valve_Form_TXT_RestrictedArea
-    Public TXT_UserBaseArea As Global.CodeBase.AutoT_Valve_Form_TXT_UserBaseArea
-    Public TXT_xt As Global.CodeBase.AutoT_Valve_Form_TXT_xt
-  End Class
   Public Enum ValveConditionEnum
     ClosedCondition
     NormalCondition
@@ -16898,1034 +8460,12 @@ Namespace AnalysisSetup
     Public varWithEnergyBalance As Object
     Public varWithEnergyBalanceFluidMix As Object
   End Class
-  Public Enum Section
-    AdvancedParameters
-    ALL_SECTIONS_IN_GROUP
-    ArtificialTransientDetection
-    EnvironmentalProperties
-    Fluid
-    HeatTransfer
-    HeatTransferSectioning
-    JunctionLossModels
-    LaminarNonNewtonianCorrections
-    MultipleFluids
-    NFPA
-    SSL_CarrierFluid
-    SSL_SlurryDefinition
-    SSL_SlurryModel
-    SSL_SolidsDefinition
-    Threading
-    TransientSolverAdvancedParameters
-    ViscosityModel
-  End Enum
-  Public Class Status
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Defined As Object
-    Public Shared OptionalDefault As Object
-    Public Shared OptionalUserDefined As Object
-    Public Shared Undefined As Object
-  End Class
 End Namespace
 Namespace My
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace My.Resources
-  Public Module Resources
-    Public aft16_annotation_edit As Object
-    Public aft16_Arrow_Blue_Right_2 As Object
-    Public aft16_check As Object
-    Public aft16_Check_Blue As Object
-    Public aft16_db_add As Object
-    Public aft16_db_cancel_2 As Object
-    Public aft16_Delete As Object
-    Public aft16_Details_Hide As Object
-    Public aft16_Details_Show As Object
-    Public aft16_Help As Object
-    Public aft16_object_rotate_right As Object
-    Public aft16_Open As Object
-    Public aft16_Table_Draw As Object
-    Public aft16_table_edit As Object
-    Public aft16_warning_blueCircle As Object
-    Public aft16_warning_blueTriangle As Object
-    Public aft16_warning_redTriangle As Object
-    Public chevrondown As Object
-    Public chevronup As Object
-    Public Cog As Object
-    Public Darby_3K_Equation As Object
-    Public DesignAlertBlack As Object
-    Public DesignAlertBlack_16 As Object
-    Public guideleftarrowyellow As Object
-    Public ocHEX32 As Object
-    Public ocPumps32 As Object
-    Public ocRes32 As Object
-    Public ocValve32 As Object
-    Public OptSumry_Junction_2 As Object
-    Public RENVEVIA_Header_Fathom As Object
-    Public renvevia16_AnalysisSetup_Undefined As Object
-    Public renvevia16_check As Object
-    Public renvevia16_Check_Blue As Object
-    Public renvevia16_Color_Mode_Spot_Color As Object
-    Public renvevia16_Copy As Object
-    Public renvevia16_db_cancel_2 As Object
-    Public renvevia16_Eraser_2 As Object
-    Public renvevia16_Help As Object
-    Public renvevia16_object_rotate_right As Object
-    Public renvevia16_Paste As Object
-    Public renvevia16_showAll As Object
-    Public renvevia16_showSelected As Object
-    Public renvevia16_Table_Draw As Object
-    Public Sizing_16x16_CandSets As Object
-    Public Sizing_16x16_CostDBs As Object
-    Public Sizing_16x16_Defined As Object
-    Public Sizing_16x16_DesignCases As Object
-    Public Sizing_16x16_DesignReq As Object
-    Public Sizing_16x16_Locked As Object
-    Public Sizing_16x16_Method As Object
-    Public Sizing_16x16_Objective As Object
-    Public Sizing_16x16_SizeCost As Object
-    Public Sizing_16x16_Undefined As Object
-    Public Sizing_16x16_Unlocked As Object
-    Public Sizing_19x19_Cancel As Object
-    Public Sizing_19x19_CancelHover As Object
-    Public Sizing_CostOnly_Config As Object
-    Public Sizing_CostOnly_Config_PipeFluidWeight As Object
-    Public Sizing_CostOnly_Config_PipeWeight As Object
-    Public Sizing_CostOnly_Config_SArea As Object
-    Public Sizing_CostOnly_Config_Volume As Object
-    Public Sizing_NoSizing_Config As Object
-    Public Sizing_SizingOn_Config As Object
-    Public Tee_A As Object
-    Public Tee_Alpha As Object
-    Public Tee_Angle As Object
-    Public Tee_AreaChange_Base As Object
-    Public Tee_AreaChange_Flip_Base As Object
-    Public Tee_B As Object
-    Public Tee_Background As Global.CodeBase.AutoT_Resources_Tee_Background
-    Public Tee_C As Object
-    Public Tee_Round_Base As Object
-    Public Tee_Sharp_Base As Object
-    Public Tee_Wye_Base As Object
-    Public toolboxDrawpipe As Object
-  End Module
-End Namespace
 Namespace Global.Config
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Charts
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Charts.Model
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.CodeParser
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Async
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Async.Helpers
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Extensions
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Extensions.QueryableExtender
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Data.Filtering
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Docs
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Export
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Export.Xl
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.LookAndFeel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office.Services
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Office.Utils
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Skins
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet.Chart
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Spreadsheet.Export
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils
-  Public Class DefaultBoolean
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared [False] As Object
-    Public Shared [True] As Object
-  End Class
-  Public Class FlyoutPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_FlyoutPanel_Controls
-    Public Location As Object
-    Public Name As Object
-    Public Options As Global.CodeBase.AutoT_FlyoutPanel_Options
-    Public OwnerControl As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class FlyoutPanelControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_FlyoutPanelControl_Controls
-    Public Dock As Object
-    Public FlyoutPanel As Object
-    Public Location As Object
-    Public Name As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabIndex As Object
-  End Class
-  Public Class HyperlinkClickEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Link As Object
-  End Class
-  Public Class PumpState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared normal As Object
-  End Class
-  Public Class SuperToolTip
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class WordWrap
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Wrap As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Design
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Drawing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Frames
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Gesture
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Win
-  Public Class PopupToolWindowAnimation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Slide As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.Utils.Zip
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars
-  Public Class Bar
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CanDockStyle As Object
-    Public Function GetBarControl(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public StandaloneBarDockControl As Object
-    Public Visible As Object
-  End Class
-  Public Class BarButtonItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Down As Object
-    Public Enabled As Object
-    Public ImageOptions As Global.CodeBase.AutoT_BarButtonItem_ImageOptions
-    Public SuperTip As Global.CodeBase.AutoT_BarButtonItem_SuperTip
-    Public Tag As Object
-  End Class
-  Public Class BarButtonStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Check As Object
-  End Class
-  Public Class BarCanDockStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Standalone As Object
-  End Class
-  Public Class BarItemLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BeginGroup As Object
-    Public Visible As Object
-  End Class
-  Public Class BarItemLinkCollection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class BarItemVisibility
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Always As Object
-    Public Shared Never As Object
-  End Class
-  Public Class BarSubItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-    Public Tag As Object
-  End Class
-  Public Class BaseDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class ImageOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Image As Object
-  End Class
-  Public Class ItemClickEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Item As Object
-  End Class
-  Public Class PopupMenu
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class StandaloneBarDockControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Alerter
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010
-  Public Class BaseView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FloatPanels As Object
-  End Class
-  Public Class Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Control As Global.CodeBase.AutoT_Document_Control
-  End Class
-  Public Class WindowsUIButtonPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Buttons As Global.CodeBase.AutoTC_WindowsUIButtonPanel_Buttons
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views.BaseRegistrator
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Docking2010.Views.Tabbed
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Ribbon
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraBars.Ribbon.ViewInfo
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts
-  Public Class Axis2D
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Title As Global.CodeBase.AutoT_Axis2D_Title
-  End Class
-  Public Class ChartControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Clone As Object
-    Public Diagram As Object
-    Public Function ExportToImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Legend As Global.CodeBase.AutoT_ChartControl_Legend
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Series As Global.CodeBase.AutoTC_ChartControl_Series
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class ChartElement
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tag As Global.CodeBase.AutoT_ChartElement_Tag
-  End Class
-  Public Class ChartElementNamed
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class ChartTitle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class ClosedType_EnumList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared FullOpen As Object
-    Public Shared NeverFail As Object
-  End Class
-  Public Class PressureDischargeType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Differential As Object
-    Public Shared HGL_difference As Object
-  End Class
-  Public Class PumpTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared eTraditional As Object
-  End Class
-  Public Class Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public LegendText As Object
-    Public Name As Object
-    Public Points As Global.CodeBase.AutoTC_Series_Points
-    Public Tag As Object
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class SeriesPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public IsEmpty As Object
-    Public NumericalArgument As Object
-    Public Values As Global.CodeBase.AutoT_SeriesPoint_Values
-  End Class
-  Public Class SwiftPlotDiagram
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AxisX As Object
-    Public AxisY As Object
-    Public SecondaryAxesY As Global.CodeBase.AutoT_SwiftPlotDiagram_SecondaryAxesY
-  End Class
-  Public Class SwiftPlotSeriesView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AxisY As Object
-  End Class
-  Public Class Title
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As String
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Designer
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraCharts.Wizard
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors
-  Public Class LabelControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_LabelControl_Appearance
-    Public Height As Object
-    Public Text As Object
-    Public Width As Object
-  End Class
-  Public Class SplitContainerControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-    Public Panel1 As Global.CodeBase.AutoT_SplitContainerControl_Panel1
-    Public Panel2 As Global.CodeBase.AutoT_SplitContainerControl_Panel2
-    Public SplitterPosition As Object
-    Public Visible As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.ButtonPanel
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Controls
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Filtering
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Filtering.Templates
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Registrator
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.Repository
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraEditors.ViewInfo
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid
-  Public Class MultiScenDisplayModes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared msNone As Object
-  End Class
-  Public Class PipeParamIndices
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared PIPE_CPI_BUILDING As Object
-    Public Shared PIPE_CPI_SLURRY_COMPOSITION As Object
-    Public Shared PIPE_CPI_TOTAL_RESUSPENDED_MASS As Object
-    Public Shared PIPE_FIRST_ELEMENT_ID As Object
-    Public Shared PIPE_LAST_ELEMENT_ID As Object
-    Public Shared PIPE_USER_BASE_POINT_ID As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Columns
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Menu
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.BandedGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Base
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Grid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraGrid.Views.Grid.ViewInfo
-  Public Class TConstantDensity
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cConstant As Object
-  End Class
-  Public Class TControlValveControlType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cPressureSet As Object
-  End Class
-  Public Class TControlValveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cCheckValve As Object
-    Public Shared cControlValve As Object
-    Public Shared cInverseControlValve As Object
-    Public Shared cPressureRegulating As Object
-  End Class
-  Public Class TCVState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cNormallyClosed As Object
-  End Class
-  Public Class THEXCurveFitOption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cEquation As Object
-    Public Shared cTable As Object
-  End Class
-  Public Class THexType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cCalc_Flow As Object
-    Public Shared cCurveFitHeat As Object
-    Public Shared cInputHeatRate As Object
-    Public Shared cInputPrimaryTwo As Object
-    Public Shared cInputPrimaryTwo_old As Object
-    Public Shared cInputTubeTwo As Object
-    Public Shared cInputTubeTwoNG As Object
-    Public Shared cInputZetaCalcArea As Object
-    Public Shared cInputZetaEnterArea As Object
-  End Class
-  Public Class TIndependantVariableType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cConstant As Object
-  End Class
-  Public Class TJunctionModelStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cCheckAndActivate As Object
-    Public Shared cCheckIfActive As Object
-    Public Shared cInActive As Object
-  End Class
-  Public Class TJunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cAirOrVapor As Object
-    Public Shared cAndValve As Object
-    Public Shared cBranch As Object
-    Public Shared cButterflyValve As Object
-    Public Shared cChokedFlow As Object
-    Public Shared cControlValve As Object
-    Public Shared cDeadEndJct As Object
-    Public Shared cFloodLevel As Object
-    Public Shared cFlowAndPressureKnown As Object
-    Public Shared cFlowKnown As Object
-    Public Shared cHalonTank As Object
-    Public Shared cHeatExchanger As Object
-    Public Shared cJetPump As Object
-    Public Shared cJT_Junction As Object
-    Public Shared cJunction3Way As Object
-    Public Shared cNullJct As Object
-    Public Shared cOrifice As Object
-    Public Shared cPressureKnown As Object
-    Public Shared cPressureRegulator As Object
-    Public Shared cPump As Object
-    Public Shared cReliefValve As Object
-    Public Shared cSelfControllingValve As Object
-    Public Shared cSpecialCondition As Object
-    Public Shared cSprayHeader As Object
-    Public Shared cSteamLeak As Object
-    Public Shared cTank As Object
-    Public Shared cValve As Object
-    Public Shared cWeir As Object
-  End Class
-  Public Class TPumpCategory
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cSubmergedPump As Object
-  End Class
-  Public Class TPumpExceededAction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cShutDownPump As Object
-  End Class
-  Public Class TPumpMaxEfficiencyOption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cNoMaxEfficiencyFlow As Object
-  End Class
-  Public Class TPumpType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cHeadInFeet As Object
-    Public Shared cHeadInFeetLbftPerLbm As Object
-    Public Shared cHeadInPSID As Object
-    Public Shared cVariableFlowHead As Object
-    Public Shared cVariableFlowStaticHead As Object
-  End Class
-  Public Class TReliefValveCrackPressureType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cAbs As Object
-    Public Shared cGage As Object
-  End Class
-  Public Class TReliefValveState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cInactive As Object
-  End Class
-  Public Class TReliefValveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cVacuumBreaker As Object
-  End Class
-  Public Class TSpecialJctCondition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cOneWay As Object
-  End Class
-  Public Class TVariableProperties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cNone As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraNavBar
-  Public Class NavBarControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Event ActiveGroupChanged(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Appearance As Global.CodeBase.AutoT_NavBarControl_Appearance
-    Public Function BeginUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcHitInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event CustomDrawBackground(sender As Object, e As Global.DevExpress.XtraNavBar.ViewInfo.CustomDrawObjectEventArgs)
-    Public Event CustomDrawGroupClientBackground(sender As Object, e As Global.DevExpress.XtraNavBar.ViewInfo.CustomDrawObjectEventArgs)
-    Public Function EndUpdate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event GroupCollapsed(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Event GroupExpanded(sender As Object, e As Global.DevExpress.XtraNavBar.NavBarGroupEventArgs)
-    Public Groups As Global.CodeBase.AutoT_NavBarControl_Groups
-    Public Height As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event MouseDown(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-  End Class
-  Public Class NavBarGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Caption As Object
-    Public Expanded As Object
-    Public GroupClientHeight As Object
-    Public SmallImage As Object
-    Public Visible As Object
-  End Class
-  Public Class NavBarGroupControlContainer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-  End Class
-  Public Class NavBarGroupEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Group As Global.CodeBase.AutoT_NavBarGroupEventArgs_Group
-  End Class
-  Public Class NavBarHitInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Group As Global.CodeBase.AutoT_NavBarHitInfo_Group
-    Public HitTest As Object
-  End Class
-  Public Class NavBarHitTest
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared GroupCaption As Object
-  End Class
-  Public Class NavBarItem
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraNavBar.ViewInfo
-  Public Class CustomDrawObjectEventArgs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPivotGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Drawing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraPrinting.Native.ExportOptionsPropertiesNames
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraReports
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraReports.UI
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraRichEdit
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraRichEdit.Commands
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSplashScreen
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.API
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.API.Native
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Commands
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Commands.Internal
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Menu
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Model
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Services
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraSpreadsheet.Utils
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTab
-  Public Class TabHeaderLocation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Bottom As Object
-  End Class
-  Public Class XtraTabControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BringToFront(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Dock As Object
-    Public Height As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Left As Object
-    Public Location As Object
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedTabPage As Global.DevExpress.XtraTab.XtraTabPage
-    Public SelectedTabPageIndex As Object
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabPages As Global.CodeBase.AutoTC_XtraTabControl_TabPages
-    Public Top As Object
-    Public Visible As Object
-    Public Width As Object
-  End Class
-  Public Class XtraTabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Appearance As Global.CodeBase.AutoT_XtraTabPage_Appearance
-    Public Controls As Global.CodeBase.AutoT_XtraTabPage_Controls
-    Public Image As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Event MouseMove(sender As Object, e As Global.System.Windows.Forms.MouseEventArgs)
-    Public Name As Object
-    Public Padding As Global.CodeBase.AutoT_XtraTabPage_Padding
-    Public PageVisible As Object
-    Public Event Paint(sender As Object, e As Global.System.Windows.Forms.PaintEventArgs)
-    Public Function ResumeLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Size As Object
-    Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TabVisible As Object
-    Public Text As Object
-    Public Top As Object
-    Public Event VisibleChanged(sender As Object, e As Global.System.EventArgs)
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList
-  Public Class TreeList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AppendNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExpandAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Nodes As Object
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Columns
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Data
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Localization
-End Namespace
-Namespace Global.DevExpress.XtraTreeList.Nodes
-  Public Class TreeListNode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetDisplayText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Nodes As Global.CodeBase.AutoTC_TreeListNode_Nodes
-    Public Function SetValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraVerticalGrid
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.DevExpress.XtraVerticalGrid.Events
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.Controls
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.Projection
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.Projections
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.EGIS.ShapeFileLib
-  Public Class CGraphGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayName As Object
-    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-End Namespace
-Namespace Global.EGIS.ShapeFileTypes
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
@@ -18135,160 +8675,6 @@ Namespace Global.Microsoft.Office.Interop
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.Northwoods
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Northwoods.Go
-  Public Class GoContextMenu
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MenuItems As Global.CodeBase.AutoT_GoContextMenu_MenuItems
-  End Class
-  Public Class GoLink
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Overridable Sub DoMove(ByVal view As Global.Northwoods.Go.GoView, ByVal origLoc As Global.System.Drawing.PointF, ByVal newLoc As Global.System.Drawing.PointF)
-    End Sub
-    Public Overridable Function GetContextMenu(ByVal view As Global.Northwoods.Go.GoView) As Global.Northwoods.Go.GoContextMenu
-    Return Nothing
-    End Function
-    Public Overridable Sub Paint(ByVal g As Global.System.Drawing.Graphics, ByVal view As Global.Northwoods.Go.GoView)
-    End Sub
-    Public Overridable Sub SetPoint(ByVal i As Integer, ByVal p As Global.System.Drawing.PointF)
-    End Sub
-    Public Overridable Property Visible As Boolean
-    Get
-    Return Nothing
-    End Get
-    Set(ByVal autoValue As Boolean)
-    End Set
-    End Property
-  End Class
-  Public Class GoNode
-    Inherits Global.Northwoods.Go.GoObject
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Overridable Sub AddSelectionHandles(ByVal sel As Global.Northwoods.Go.GoSelection, ByVal selectedObj As Global.Northwoods.Go.GoObject)
-    End Sub
-    Public Overridable Property Location As Global.System.Drawing.PointF
-    Get
-    Return Nothing
-    End Get
-    Set(ByVal autoValue As Global.System.Drawing.PointF)
-    End Set
-    End Property
-    Protected Overridable Sub OnBoundsChanged(ByVal old As Global.System.Drawing.RectangleF)
-    End Sub
-    Public Overridable Sub Paint(ByVal g As Global.System.Drawing.Graphics, ByVal view As Global.Northwoods.Go.GoView)
-    End Sub
-    Public Overridable ReadOnly Property SelectionObject As Global.Northwoods.Go.GoObject
-    Get
-    Return Nothing
-    End Get
-    End Property
-    Public Overridable Property Text As String
-    Get
-    Return Nothing
-    End Get
-    Set(ByVal autoValue As String)
-    End Set
-    End Property
-  End Class
-  Public Class GoObject
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Copy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class GoSelection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class GoText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class GoView
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-    Public Selection As Global.CodeBase.AutoT_GoView_Selection
-  End Class
-  Public Class GoViewGridStyle
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Line As Object
-    Public Shared None As Object
-  End Class
-  Public Class Location
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared X As Object
-    Public Shared Y As Object
-  End Class
-  Public Class PumpFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class PumpPowerUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared BY As Object
-    Public Shared hp As Object
-  End Class
-  Public Class PumpPressUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared feet As Object
-    Public Shared psi As Object
-  End Class
-  Public Class RelationalOperators
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared EqualTo As Object
-    Public Shared GreaterThanOrEqual As Object
-    Public Shared LessThanOrEqual As Object
-    Public Shared StrictlyGreaterThan As Object
-    Public Shared StrictlyLessThan As Object
-  End Class
-End Namespace
-Namespace Global.Northwoods.Go.Draw
-  Public Class GoColorControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Color As Object
-    Public Event ColorChanged(sender As Object, e As Global.System.EventArgs)
-    Public Event Load(sender As Object, e As Global.System.EventArgs)
-    Public Location As Object
-    Public Name As Object
-    Public OldColor As Object
-    Public PropertyChoice As Object
-    Public PropertyPart As Object
-    Public Size As Object
-    Public SolidOnly As Object
-    Public TabIndex As Object
-    Public View As Object
-    Public Visible As Object
-  End Class
-  Public Class GoPropertyModifierChoice
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class GoPropertyModifierPart
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-End Namespace
-Namespace Global.Northwoods.Go.Layout
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Northwoods.GoXtra
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
 Namespace Global.OpenSoftware
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -18361,3 +8747,258 @@ Namespace Global.ThermoClass
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
+
+  Public Class NewtonianOrNonNewtonian
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Newtonian As Object
+  End Class
+  Public Class VariableProperty
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Specified As Object
+  End Class
+  Public Class DatabaseObject
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared CustomJctType As Object
+  End Class
+  Public Class ExeSourceState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared fathomdemosourcestate As Object
+    Public Shared idesourcestate As Object
+    Public Shared Notdemosourcestate As Object
+  End Class
+  Public Class LabelSuffix
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared OptimizeCost As Object
+    Public Shared OptimizeDiam As Object
+  End Class
+  Public Class CGraphGroup
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public DisplayName As Object
+    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+  End Class
+  Public Class CurrentGraphFormat
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+  End Class
+  Public Class CurrentGraphGroups
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+  End Class
+  Public Class PumpFlowType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+  End Class
+  Public Class PumpPowerUnits
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared BY As Object
+    Public Shared hp As Object
+  End Class
+  Public Class PumpPressUnits
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared feet As Object
+    Public Shared psi As Object
+  End Class
+  Public Class RelationalOperators
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared EqualTo As Object
+    Public Shared GreaterThanOrEqual As Object
+    Public Shared LessThanOrEqual As Object
+    Public Shared StrictlyGreaterThan As Object
+    Public Shared StrictlyLessThan As Object
+  End Class
+  Public Class PumpState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared normal As Object
+  End Class
+  Public Class ClosedType_EnumList
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared FullOpen As Object
+    Public Shared NeverFail As Object
+  End Class
+  Public Class PressureDischargeType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Differential As Object
+    Public Shared HGL_difference As Object
+  End Class
+  Public Class PumpTypes
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared eTraditional As Object
+  End Class
+  Public Class MultiScenDisplayModes
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared msNone As Object
+  End Class
+  Public Class PipeParamIndices
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared PIPE_CPI_BUILDING As Object
+    Public Shared PIPE_CPI_SLURRY_COMPOSITION As Object
+    Public Shared PIPE_CPI_TOTAL_RESUSPENDED_MASS As Object
+    Public Shared PIPE_FIRST_ELEMENT_ID As Object
+    Public Shared PIPE_LAST_ELEMENT_ID As Object
+    Public Shared PIPE_USER_BASE_POINT_ID As Object
+  End Class
+  Public Class TConstantDensity
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cConstant As Object
+  End Class
+  Public Class TControlValveControlType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cPressureSet As Object
+  End Class
+  Public Class TControlValveType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cCheckValve As Object
+    Public Shared cControlValve As Object
+    Public Shared cInverseControlValve As Object
+    Public Shared cPressureRegulating As Object
+  End Class
+  Public Class TCVState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cNormallyClosed As Object
+  End Class
+  Public Class THEXCurveFitOption
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cEquation As Object
+    Public Shared cTable As Object
+  End Class
+  Public Class THexType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cCalc_Flow As Object
+    Public Shared cCurveFitHeat As Object
+    Public Shared cInputHeatRate As Object
+    Public Shared cInputPrimaryTwo As Object
+    Public Shared cInputPrimaryTwo_old As Object
+    Public Shared cInputTubeTwo As Object
+    Public Shared cInputTubeTwoNG As Object
+    Public Shared cInputZetaCalcArea As Object
+    Public Shared cInputZetaEnterArea As Object
+  End Class
+  Public Class TIndependantVariableType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cConstant As Object
+  End Class
+  Public Class TJunctionModelStatus
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cCheckAndActivate As Object
+    Public Shared cCheckIfActive As Object
+    Public Shared cInActive As Object
+  End Class
+  Public Class TJunctionType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cAirOrVapor As Object
+    Public Shared cAndValve As Object
+    Public Shared cBranch As Object
+    Public Shared cButterflyValve As Object
+    Public Shared cChokedFlow As Object
+    Public Shared cControlValve As Object
+    Public Shared cDeadEndJct As Object
+    Public Shared cFloodLevel As Object
+    Public Shared cFlowAndPressureKnown As Object
+    Public Shared cFlowKnown As Object
+    Public Shared cHalonTank As Object
+    Public Shared cHeatExchanger As Object
+    Public Shared cJetPump As Object
+    Public Shared cJT_Junction As Object
+    Public Shared cJunction3Way As Object
+    Public Shared cNullJct As Object
+    Public Shared cOrifice As Object
+    Public Shared cPressureKnown As Object
+    Public Shared cPressureRegulator As Object
+    Public Shared cPump As Object
+    Public Shared cReliefValve As Object
+    Public Shared cSelfControllingValve As Object
+    Public Shared cSpecialCondition As Object
+    Public Shared cSprayHeader As Object
+    Public Shared cSteamLeak As Object
+    Public Shared cTank As Object
+    Public Shared cValve As Object
+    Public Shared cWeir As Object
+  End Class
+  Public Class TPumpCategory
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cSubmergedPump As Object
+  End Class
+  Public Class TPumpExceededAction
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cShutDownPump As Object
+  End Class
+  Public Class TPumpMaxEfficiencyOption
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cNoMaxEfficiencyFlow As Object
+  End Class
+  Public Class TPumpType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cHeadInFeet As Object
+    Public Shared cHeadInFeetLbftPerLbm As Object
+    Public Shared cHeadInPSID As Object
+    Public Shared cVariableFlowHead As Object
+    Public Shared cVariableFlowStaticHead As Object
+  End Class
+  Public Class TReliefValveCrackPressureType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cAbs As Object
+    Public Shared cGage As Object
+  End Class
+  Public Class TReliefValveState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cInactive As Object
+  End Class
+  Public Class TReliefValveType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cVacuumBreaker As Object
+  End Class
+  Public Class TSpecialJctCondition
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cOneWay As Object
+  End Class
+  Public Class TVariableProperties
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cNone As Object
+  End Class
