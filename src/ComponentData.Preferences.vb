@@ -104,6 +104,21 @@ Partial Friend Class ComponentData
         Public NumHexTransSumParamsUsed As Integer
         Public NumCostReportParamsUsed As Integer
         Public NumForceSumParamsUsed As Integer
+        Public SubtotalNumDecimal As Integer = 2
+        Public Exponential As Boolean
+        Public DecAlign As Boolean
+        Public Limit As Single
+        Public XferValveState As Boolean
+        Public DesignAlertForeColor As Color = Color.White
+        Public FixedColColor As Color = Color.LightGray
+        Public HeaderColor As Color = Color.LightSteelBlue
+        Public ShowGridsBW As Boolean
+        Public ShowJctConnectors As Boolean
+        Public ShowControlValves As Boolean = True
+        Public ShowReliefValves As Boolean = True
+        Public ShowCheckValves As Boolean = True
+        Public ShowRegularValves As Boolean = True
+        Public ShowThreeWayValves As Boolean = True
     End Class
 
     ''' <summary>General program preferences.</summary>
@@ -279,23 +294,31 @@ Partial Friend Class ComponentData
         Public UnitFilter As Integer
         Public DefaultMaterial As String = ""
         Public UnitIndustries As New List(Of String)
-        Private mvarPreferredUnits() As String = New String(40) {}
+        ''' <summary>Preferred units by unit type slot (0 head, 4 volumetric flow, 5 mass flow, 6 pressure, 7 temperature, 11 pressure drop, 20 cost, 24 time, 25 energy ...).</summary>
+        Public PreferredUnits() As String = New String(40) {}
+        Public LossType As Integer
+        Public ElevationSpecified As Boolean
+        Public DefaultElevation As Single
+        Public DefaultElevationUnits As String = "feet"
+        Public TankDefaultUseElevation As Boolean
+        Public ControlValveDefaultAlwaysControl As Boolean
+        Public DesignFactorPipe As Single = 1.0!
+        Public DesignFactorPipeLosses As Single = 1.0!
+        Public DesignFactorHeatTransfer As Single = 1.0!
+        Public DesignFactorJct As Single = 1.0!
+        Public DesignFactorPump As Single = 1.0!
+        Public UseLastPipeAsDefault As Boolean
+        Public LastMaterial As String = ""
+        Public LastSize As String = ""
+        Public LastType As String = ""
+        Public MaxDataPointsInTablesThisModel As Integer
+        Public Enum PumpSumParamENUM
+            PumpParamPDAccHeadTotal_ft = pumpsumOutputEnum.pumpsumPDAccHead
+        End Enum
 
         Public Sub New()
             LoadUnitDefaults()
         End Sub
-
-        ''' <summary>Preferred units of unit type slot Index (0 head, 4 volumetric flow, 5 mass flow, 6 pressure, 7 temperature, 11 pressure drop, 20 cost, 24 time, 25 energy ...).</summary>
-        Public Property PreferredUnits(ByVal Index As Integer) As String
-            Get
-                If Index < 0 OrElse Index > mvarPreferredUnits.GetUpperBound(0) Then Return ""
-                Return If(mvarPreferredUnits(Index), "")
-            End Get
-            Set(ByVal value As String)
-                If Index > mvarPreferredUnits.GetUpperBound(0) Then ReDim Preserve mvarPreferredUnits(Index)
-                mvarPreferredUnits(Index) = value
-            End Set
-        End Property
 
         ''' <summary>English engineering units for every slot that has a default.</summary>
         Public Sub LoadUnitDefaults()
@@ -312,6 +335,19 @@ Partial Friend Class ComponentData
     Public Class DatabaseObj_Cls
         Public DBCategory As Integer
         Private mvarMultipliers As New List(Of Single)
+        Private mvarDefaults As New Dictionary(Of Integer, Integer)
+
+        ''' <summary>The library's default entry for field Index (0 when none).</summary>
+        Default Public Property Item(ByVal Index As Integer) As Integer
+            Get
+                Dim V As Integer
+                If mvarDefaults.TryGetValue(Index, V) Then Return V
+                Return 0
+            End Get
+            Set(ByVal value As Integer)
+                mvarDefaults(Index) = value
+            End Set
+        End Property
         Private mvarScaleFlags As New Dictionary(Of Integer, Integer)
         Private Shared ReadOnly SectionHeaders() As String = {"", "[PIPES]", "[JUNCTIONS]", "[SYSTEM PROPERTIES]", "[SOLUTION CONTROL]",
             "[OUTPUT CONTROL]", "[TOOLBOX PREFERENCES]", "[WORKSPACE PREFERENCES]", "[PARAMETER PREFERENCES]", "[MODEL DATA PREFERENCES]",

@@ -211,7 +211,7 @@ Partial Friend Class ComponentData
     Public Shared AnnotationMgr As New AnnotationMgr_Cls
     Public Shared Bookmarks As New Bookmarks_Cls
     Public Shared PipeCostDatabase As New PipeCostDatabase_Cls
-    Public Shared DatabaseObj() As DatabaseObj_Cls = {New DatabaseObj_Cls, New DatabaseObj_Cls}
+    Public Shared DatabaseObj As New List(Of DatabaseObj_Cls) From {New DatabaseObj_Cls, New DatabaseObj_Cls}
     Public Shared PipeMaterialList() As PipeMaterial_Cls = {}
     Public Shared NumberOfPipeMaterials As Integer
     Public Shared JctDeltas() As JctDelta_Cls = {New JctDelta_Cls}

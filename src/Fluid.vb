@@ -12,7 +12,7 @@ End Enum
 ''' (one constant: a constant property). Get*Value take the temperature in the fluid's
 ''' TemperatureUnits and return the value in the property's units (DensityUnits ...).
 ''' </summary>
-Public Class Fluid
+Friend Class Fluid
 
     Public Const ASMEWaterName As String = "ASME '97 Water"
 
@@ -26,6 +26,7 @@ Public Class Fluid
     ''' <summary>One component of a Chempak mixture.</summary>
     Public Class MixtureComponent
         Public Fluidname As String = ""
+        Public FluidNameAlias As String = ""
         Public Fluid_IR As Integer
         Public MixtureFraction As Single
     End Class
@@ -54,7 +55,7 @@ Public Class Fluid
 #End Region
 
 #Region "Slurry and scaling data"
-    Public FluidSolid As String = ""
+    Public FluidSolid As New Solid
     Public FluidSolidSource As Integer
     Public NumSolidsAdded As Integer
     Public SolidConcentration As Single
@@ -145,7 +146,7 @@ Public Class Fluid
     End Function
 
 #Region "Property values"
-    Public Function GetDensityValue(ByVal Temperature As Double, ByVal ConvertUnits As Boolean) As Double
+    Public Function GetDensityValue(ByVal Temperature As Double, Optional ByVal ConvertUnits As Boolean = True) As Double
         If IsASMEWater Then
             Dim TK As Double = Kelvin(Temperature)
             Return 1.0 / WaterSpecificVolume(TK, WaterPressureMPa(TK))
@@ -153,7 +154,7 @@ Public Class Fluid
         Return Polynomial("Density", Temperature)
     End Function
 
-    Public Function GetViscosityValue(ByVal Temperature As Double, ByVal ConvertUnits As Boolean) As Double
+    Public Function GetViscosityValue(ByVal Temperature As Double, Optional ByVal ConvertUnits As Boolean = True) As Double
         If IsASMEWater Then
             Dim TK As Double = Kelvin(Temperature)
             Return WaterViscosity(TK, 1.0 / WaterSpecificVolume(TK, WaterPressureMPa(TK)))
@@ -161,12 +162,12 @@ Public Class Fluid
         Return Polynomial("Viscosity", Temperature)
     End Function
 
-    Public Function GetVaporPressureValue(ByVal Temperature As Double, ByVal ConvertUnits As Boolean) As Double
+    Public Function GetVaporPressureValue(ByVal Temperature As Double, Optional ByVal ConvertUnits As Boolean = True) As Double
         If IsASMEWater Then Return WaterSaturationPressureMPa(Kelvin(Temperature)) * 1000.0
         Return Polynomial("VaporPressure", Temperature)
     End Function
 
-    Public Function GetSpecificHeatValue(ByVal Temperature As Double, ByVal ConvertUnits As Boolean) As Double
+    Public Function GetSpecificHeatValue(ByVal Temperature As Double, Optional ByVal ConvertUnits As Boolean = True) As Double
         If IsASMEWater Then
             Dim TK As Double = Kelvin(Temperature)
             Return WaterSpecificHeat(TK, WaterPressureMPa(TK))
@@ -174,7 +175,7 @@ Public Class Fluid
         Return Polynomial("SpecificHeat", Temperature)
     End Function
 
-    Public Function GetThermalConductivityValue(ByVal Temperature As Double, ByVal ConvertUnits As Boolean) As Double
+    Public Function GetThermalConductivityValue(ByVal Temperature As Double, Optional ByVal ConvertUnits As Boolean = True) As Double
         If IsASMEWater Then Return WaterThermalConductivity(Kelvin(Temperature))
         Return Polynomial("ThermalConductivity", Temperature)
     End Function
@@ -292,6 +293,7 @@ Public Class Fluid
             F.SetValue(Me, F.GetValue(Source))
         Next
         NSLScaleData = New RawDataSet : NSLScaleData.CopyMeFrom(Source.NSLScaleData)
+        FluidSolid = New Solid : FluidSolid.CopyMeFrom(Source.FluidSolid)
         mvarConst = New Dictionary(Of String, Double())(Source.mvarConst)
         CPMixture = CType(Source.CPMixture.Clone, MixtureComponent())
     End Sub

@@ -104,6 +104,7 @@ Public Class JunctionCommon
     Public TransientOutput As Boolean
     Public ThisIsATempObj As Boolean
     Public GoJunction As AFTView_Junction
+    Public VRObject As AFTView_Junction
     Public IconIndex As Integer
     Public IconRotation As Single
     Public CenterX As Single
@@ -806,6 +807,10 @@ Public Class JunctionCommon
         Next
         Return False
     End Function
+
+    Public Sub ClearDesignAlerts()
+        mvarDesignAlertSetID.Clear()
+    End Sub
 
     Public Sub UpdateDesignAlertUsage(ByVal DASetIndex As Integer, ByVal IsSelected As Boolean)
         Dim SetID As Integer = ComponentData.DesignAlertMgr.DesignAlertSet(DASetIndex).SetID

@@ -154,6 +154,8 @@ Public Class Pipe_Cls
     Public PipeClosedBy As String = ""
     Public PipeColor As Color = Color.Empty
     Public GoPipe As AFTView_Pipe
+    Public VRObject As AFTView_Pipe
+    Public WkspLinkPipeColor As Color = Color.Black
     Public NumVerticies As Integer
     Public XCenter As Single
     Public YCenter As Single
@@ -828,6 +830,10 @@ Public Class Pipe_Cls
     End Function
 
     ''' <summary>Adds or removes the design alert set (by its index in DesignAlertMgr) from this pipe.</summary>
+    Public Sub ClearDesignAlerts()
+        mvarDesignAlertSetID.Clear()
+    End Sub
+
     Public Sub UpdateDesignAlertUsage(ByVal DASetIndex As Integer, ByVal IsSelected As Boolean)
         Dim SetID As Integer = ComponentData.DesignAlertMgr.DesignAlertSet(DASetIndex).SetID
         If IsSelected Then

@@ -108,6 +108,15 @@ Public Class RawDataSet
         End Get
     End Property
 
+    ''' <summary>How many points have a non-zero value in group YGroup.</summary>
+    Public Function NumValidYDataPoints(ByVal YGroup As Integer) As Integer
+        Dim N As Integer = 0
+        For i As Integer = 1 To NumDataPoints
+            If YValue(i, YGroup) <> 0 Then N += 1
+        Next
+        Return N
+    End Function
+
     ''' <summary>True when group YGroup holds a non-zero value.</summary>
     Public Function YDataExists(ByVal YGroup As Integer) As Boolean
         For i As Integer = 1 To NumDataPoints

@@ -1237,15 +1237,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_DesignAlertGroup_DesignAlertParam
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GetDisplayString As Object
-    Public MinMax As Object
-    Public Parameter As Object
-    Public Units As Object
-    Public Value As Object
-  End Class
   Public Class AutoT_DesignRequirementMgr_ConstraintSet
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2330,37 +2321,6 @@ End Namespace
     Public Function FinishEditing(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_Solid_EnumCurveFitTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CONSTANT_VALUE As Object
-  End Class
-  Public Class AutoT_Solid_EnumPropertyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BULK_MOD As Object
-    Public DENS_SOLID As Object
-    Public DENSITY As Object
-    Public SP_HEAT As Object
-    Public THERM_COND As Object
-    Public VAPOR_PRES As Object
-    Public VISC As Object
-  End Class
-  Public Class AutoT_Solid_EnumSolidTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SOLID_PARTICLES As Object
-  End Class
-  Public Class AutoT_Solid_EnumUnitFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DENS_UNITS As Object
-    Public NA As Object
-    Public NONE_SELECTED As Object
-    Public PRES_UNITS As Object
-    Public SPHEAT_UNITS As Object
-    Public THERM_COND_UNITS As Object
   End Class
   Public Class AutoT_SolutionProgress_Form_BTN_Pause
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4015,61 +3975,6 @@ End Namespace
   Public Enum DerateMethodEnum
     UserSpecifiedCHCQCE
   End Enum
-  Public Class DesignAlert
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MinMax As Object
-    Public Parameter As Object
-    Public Units As Object
-    Public Value As Object
-  End Class
-  Public Class DesignAlertGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ActionType As Object
-    Public Function AddDAParameter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddObjectIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearAllDAParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearAllObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DASetName As Object
-    Public DASetObjType As Object
-    Public DesignAlertParam() As Global.CodeBase.AutoT_DesignAlertGroup_DesignAlertParam
-    Public Function FillDAParamListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsObjectIndexUsed(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDesignAlertParams As Object
-    Public Function RemoveDAParameter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveObjectTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum actiontypeEnum
-      actiontypeAll_AND
-      actiontypeAny_OR
-    End Enum
-  End Class
-  Public Class DesignAlertMgr_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Partial Class DesignAlertMgr_Form
     Public Function LoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -5353,45 +5258,6 @@ End Namespace
   Public Enum GridTagControlEnum
     ctrPipeHT
   End Enum
-  Public Class Group_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GroupName As Object
-    Public Function IsJctInGroup(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsPipeInGroup(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function JctIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumJcts As Object
-    Public NumPipes As Object
-    Public NumSubGroups As Object
-    Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetObjectIndices(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum grouptypeEnum
-      grouptypeGeneral
-      grouptypeMaxCostPumpInstall
-      grouptypeMaxCostPumpMaint
-      grouptypeMaxCostPumpMaterial
-    End Enum
-  End Class
-  Public Class GroupManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum gscAccessEnum
     gscAccessUnavailable
     gscAccessUse
@@ -6592,11 +6458,6 @@ End Namespace
   Public Enum QLEnteredInTermsOfEnum
     pressureEntered
   End Enum
-  Partial Class RawDataSetMgr
-    Public Function NEWReadNumberOfItems(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum refdensityEnum
     NoCorrection
     UserSpecified
@@ -6828,12 +6689,6 @@ End Namespace
   Public Enum SlurryPumpDeRatingOptionEnum
     cUserSelectedHeadFlowEfficiency_ConstantFSU
   End Enum
-  Partial Class Solid
-    Public EnumCurveFitTypes As Global.CodeBase.AutoT_Solid_EnumCurveFitTypes
-    Public EnumPropertyType As Global.CodeBase.AutoT_Solid_EnumPropertyType
-    Public EnumSolidTypes As Global.CodeBase.AutoT_Solid_EnumSolidTypes
-    Public EnumUnitFamily As Global.CodeBase.AutoT_Solid_EnumUnitFamily
-  End Class
   Public Enum solidsourceEnum
     solidsourceMaterialsManager
     solidsourceNone

@@ -38,9 +38,10 @@ Friend Class Scenarios_Cls
             Return mvarScenarios(Index - 1)
         End Get
     End Property
-    Default Public ReadOnly Property Item(ByVal Index As Integer) As Scenario
+    ''' <summary>The scenario index of the selected scenario Index (1..NumberOfSelectedScenarios).</summary>
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Integer
         Get
-            Return Scenario(Index)
+            Return MSOutputScenarioIndex(Index)
         End Get
     End Property
     Public ReadOnly Property ActiveScenario As Scenario
@@ -406,7 +407,7 @@ Friend Class Scenarios_Cls
     ''' <summary>Keeps the message manager's messages with the current scenario.</summary>
     Public Sub ArchiveMsgMgrOutput()
         Dim Lines As New List(Of String)
-        MessageManager.saveMsgs(Lines)
+        GlobalDeclarations.MessageManager.saveMsgs(Lines)
         ActiveScenario.MsgArchive = Lines
     End Sub
 

@@ -570,7 +570,7 @@ Handler:
 
         End Set
     End Property
-    Friend Property DensityConstant(ByVal Index As Integer) As Single
+    Friend Property DensityConstant(Optional ByVal Index As Integer = 0) As Single
         '************************************************************************
         'This procedure sets and checks the density equation temperature constants.
         '
