@@ -64,7 +64,7 @@ Partial Friend Class MessageMgr
   ''' </summary>
   Dim moList As New List(Of messageTypeEnum)(New messageTypeEnum() {messageTypeEnum.ConstFrictionFactorsUsedInTransAnalysisFrictionEstimated, messageTypeEnum.ConstFrictionFactorsUsedInTransAnalysisSteadyStFriction,
       messageTypeEnum.PipeLargeVaporVolume, messageTypeEnum.PipeVaporVolumeOver100, messageTypeEnum.PipeNegFlowInNFPAPath,
-      messageTypeEnum.ChempakPipeTempBelowSaturation, messageTypeEnum.SteamCalcPipeTempBelowSaturation, messageTypeEnum.SyroRenPipePressAboveSaturation,
+      messageTypeEnum.ChempakPipeTempBelowSaturation, messageTypeEnum.SteamCalcPipeTempBelowSaturation, messageTypeEnum.AFTStandardPipePressAboveSaturation,
       messageTypeEnum.CPPipeInletTempLow, messageTypeEnum.CPPipeOutletTempLow, messageTypeEnum.CPPipeInletTempHigh, messageTypeEnum.CPPipeOutletTempHigh, messageTypeEnum.CPPipeInletPressureLow,
       messageTypeEnum.CPPipeOutletPressureLow, messageTypeEnum.CPPipeInletPressureHigh, messageTypeEnum.CPPipeOutletPressureHigh,
       messageTypeEnum.MultiScenarioOutputScenarioList, messageTypeEnum.MultiScnearioOutputErrorList})

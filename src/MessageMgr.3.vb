@@ -340,16 +340,17 @@ Partial Friend Class MessageMgr
         DAPumpMaxWH = 268
         DAValveMinWH = 269
         DAValveMaxWH = 270
+        DAForceMaxWH = 271
         ''' <summary>
-        ''' maxEnum shares 271 with this name and must always equal the highest value in the enum.
+        ''' maxEnum shares 272 with this name and must always equal the highest value in the enum.
         ''' Both dump loops run UnknownMessage To maxEnum, so any type above it is never built or
         ''' shown.
         ''' </summary>
-        DAForceMaxWH = 271
+        warning_Renamed = 272
 
         '<NO NEW CRITICAL MESSAGES
 
-        maxEnum = 271
+        maxEnum = 272
 
     End Enum
 

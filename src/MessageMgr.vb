@@ -34,7 +34,7 @@ Partial Friend Class MessageMgr
         If ComponentData.ScenarioMgr.ProcessingUnarchive Then
             Exit Sub
         Else
-            If CInt(msgType) > 271 Or CInt(msgType) < 0 Then Exit Sub
+            If CInt(msgType) > CInt(messageTypeEnum.maxEnum) Or CInt(msgType) < 0 Then Exit Sub
         End If
 
         Dim msg As New MsgMgrMessage

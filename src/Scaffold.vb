@@ -91,17 +91,6 @@ End Namespace
     End Function
     Public ShowAnnotationsInCurrentScenario As Object
   End Class
-  Partial Class AnnotationMgr_Cls
-    Public e_ModelViews As Global.CodeBase.AutoT_AnnotationMgr_Cls_e_ModelViews
-    Public eAnnotationAnchor As Global.CodeBase.AutoT_AnnotationMgr_Cls_eAnnotationAnchor
-    Public eHandleIndex As Global.CodeBase.AutoT_AnnotationMgr_Cls_eHandleIndex
-    Public eTransformEnds As Global.CodeBase.AutoT_AnnotationMgr_Cls_eTransformEnds
-    Public HideAllAnnotations As Object
-    Public Function IsMouseClickOnLine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public WorkspacePrePasteObject As Object
-  End Class
   Public Class APISetInfo
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -348,34 +337,6 @@ End Namespace
     End Function
     Public XTSEnabled As Object
   End Module
-  Public Class AutoT_AnnotationMgr_Cls_e_ModelViews
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public VR As Object
-    Public WKSP As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Cls_eAnnotationAnchor
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JunctionAnchor As Object
-    Public NoAnchore As Object
-    Public PipeAnchor As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Cls_eHandleIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DiagLeftHandle As Object
-    Public DiagRightHandle As Object
-    Public EndArrowHandle As Object
-    Public OppositeEndHandle As Object
-    Public StartArrowHandle As Object
-    Public StartHandle As Object
-  End Class
-  Public Class AutoT_AnnotationMgr_Cls_eTransformEnds
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FirstEnd As Object
-  End Class
   Public Class AutoT_APIGetInfo_ObjectInfo
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -861,10 +822,6 @@ End Namespace
     Public SolverFailureState As Object
     Public ValveType As Object
   End Class
-  Public Class AutoT_AutoT_MsgMgrMessage_msgFragments_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_OptimizationData_DependentDesignJctMgr
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1209,50 +1166,12 @@ End Namespace
     End Function
     Public sortsetEnum As Global.CodeBase.AutoT_AutoT_CommonSort_sortsetEnum
   End Class
-  Public Class AutoT_CostSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CostDataType As Object
-    Public CostLevel As Object
-    Public CostType As Object
-    Public EnergyCostPerUnits As Object
-    Public EnergyCostSource As Object
-    Public EnergyCostUnits As Object
-    Public EnergyCostValue As Object
-    Public InflationRate As Object
-    Public InterestRate As Object
-    Public NumCostTypes As Object
-    Public RatePerPeriod As Object
-    Public SystemLife As Object
-    Public SystemLifeUnits As Object
-    Public UserCostUnits As Object
-  End Class
   Public Class AutoT_CustomizeIcon_Form_JunctionImages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function GetNextRotation(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_DesignRequirementMgr_ConstraintSet
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ConstraintType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConstraintUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConstraintUnitType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConstraintValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SetName As Object
   End Class
   Public Class AutoT_DiagramTreeModule_FormSizingSummary
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1958,29 +1877,6 @@ End Namespace
     Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_MsgMgrMessage_msgFragments
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_MsgMgrMessage_msgFragments_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_MsgMgrMessage_msgFragments_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_MsgMgrMessage_paramList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoT_Optimization_Mod_OptLevel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3344,13 +3240,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_UniquePipeManager_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddNewAddLossID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3926,13 +3815,6 @@ End Namespace
   Public Enum costcalcmodeEnum
     costcalcPumpEnergy
   End Enum
-  Public Class CostInfoType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum CurveFitEnum
     OnePointCurveFit
     XYInterpolation
@@ -3984,29 +3866,6 @@ End Namespace
     Public LoadJctsPumpPnts_j As Object
     Public LoadJctsTank As Object
     Public LoadJctsValveResults_j As Object
-  End Class
-  Public Class DesignRequirementMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function ClearAllSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ConstraintSet() As Global.CodeBase.AutoT_DesignRequirementMgr_ConstraintSet
-    Public Function ConstraintType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumConstraintSets As Object
-    Public NumConstraintTypes As Object
-    Public Function ReadConstraintSetsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Partial Class DetailedTeeCheck_Form
     Public Function ChangeWorkspaceCenter(ParamArray autoArgs() As Object) As Object
@@ -4332,28 +4191,6 @@ End Namespace
     eFlowIn
     eFlowOut
   End Enum
-  Public Class FlowPath
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GroupName As Object
-    Public NumPipes As Object
-    Public PipeIndexCommon As Object
-    Public PipeIndexFirst As Object
-    Public PipeIndexLast As Object
-    Public PipeTagCommon As Object
-    Public PipeTagFirst As Object
-    Public PipeTagLast As Object
-    Public Function ReverseObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selected As Object
-  End Class
   Public Enum FlowType_Enum
     Mass
     Volumetric
@@ -5262,43 +5099,10 @@ End Namespace
     gscAccessUnavailable
     gscAccessUse
   End Enum
-  Public Class GSCGoal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Apply As Object
-    Public Differential As Object
-    Public GoalActualUser As Object
-    Public GoalValue As Object
-    Public GoalValueUnits As Object
-    Public GroupMaxMinJctType As Object
-    Public MaxMinObjIndex As Object
-    Public Object1Location As Object
-    Public Object1Tag As Object
-    Public Object2Location As Object
-    Public Object2Tag As Object
-    Public ObjectType As Object
-    Public ParameterType As Object
-  End Class
   Public Enum GSCTypeEnum
     SetHeadPressure
     SetRotationalSpeed
   End Enum
-  Public Class GSCVariable
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Apply As Object
-    Public BoundLower As Object
-    Public BoundLowerSolver As Object
-    Public BoundUpper As Object
-    Public BoundUpperSolver As Object
-    Public DesignVariableIndex As Object
-    Public LinkTag As Object
-    Public ObjectIndex As Object
-    Public ObjectType As Object
-    Public ParameterType As Object
-    Public VariableUserUnits As Object
-    Public VariableValueUser As Object
-  End Class
   Public Enum gTagTypeEnum
     gJctAvalvArea_ft2
     gJctDeltaH_ft
@@ -5555,41 +5359,6 @@ End Namespace
     LiqLevelHydro
     LiqLevelInitial
   End Enum
-  Public Class Loop_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function AddLeg(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckLoop(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function dbgPrintLoopInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LegPositionInLoop(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LoopType As Object
-    Public NumLegs As Object
-    Public PressureJctIndex As Object
-    Public Function StartingEndpoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum looptypeEnum
-      looptypeCalcPressure
-      looptypeNoPressure
-      looptypeNotIsolated
-      looptypeSetPressure
-    End Enum
-  End Class
   Public Enum lossModelEnum
     lossModelCraneSmthBend
     lossModelDarby3K
@@ -5646,11 +5415,6 @@ End Namespace
   Public Enum MenuOptionsEnum
     MENUOPTION_VIEW
   End Enum
-  Partial Class MessageMgr
-    Public Function buildMsg(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum messageTypeEnum
     PumpNoEffCurve
     PumpNoEffCurveNoNominalEffData
@@ -5693,30 +5457,6 @@ End Namespace
     Stagnant
     XTSAreBoundaryFlow
   End Enum
-  Public Class MsgMgrMessage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public dbgDisplay As Object
-    Public Function display(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public isTransient As Object
-    Public msgFragments As Global.CodeBase.AutoT_MsgMgrMessage_msgFragments
-    Public msgType As Object
-    Public multiObjFgmntSkip As Object
-    Public Function objID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public objtype As Object
-    Public outputType As Object
-    Public paramList As Global.CodeBase.AutoT_MsgMgrMessage_paramList
-    Public warningLevel As Object
-    Public Enum messageOutputTypeEnum
-      critical
-      transient
-      XTS
-    End Enum
-  End Class
   Public Enum MultiScenarioDisplayEnum
     AllScenarios
   End Enum
@@ -5756,7 +5496,7 @@ End Namespace
     Public Function ConvertEngCostValue(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CostSettings As Global.CodeBase.AutoT_CostSettings
+    Public CostSettings As Global.CodeBase.CostInfoType
     Public CVConstraints As Global.CodeBase.DesignRequirementMgr
     Public Function DispJctConstraintOutput(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -6506,23 +6246,6 @@ End Namespace
     roughnessChen
     roughnessCommercialSteelTurbulentOnly
   End Enum
-  Public Class saJct_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum jctstatenum
-      JCT_STAT_CLOSE
-      JCT_STAT_CLOSED_BY
-      JCT_STAT_CLOSED_BY_PRIOR_JCT
-      JCT_STAT_CRACKED
-      JCT_STAT_FAILED_ADDED_P
-      JCT_STAT_FAILED_CLOSED
-      JCT_STAT_FAILED_OPEN
-      JCT_STAT_INDETERMINENT
-      JCT_STAT_OPEN
-      JCT_STAT_OPENED_BY_USER
-      JCT_STAT_TERMINATED
-    End Enum
-  End Class
   Public Enum scaletableEnum
     scaletableCv
     scaletablePower
@@ -7961,22 +7684,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class TransientEventMultiCondition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Events As Object
-    Public Oper As Object
-  End Class
-  Public Enum TransientEventOperatorEnum
-    opAND
-    opNOT
-    opOR
-  End Enum
-  Public Class TransientEventSimple
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Data As Object
-  End Class
   Public Enum TransientModelTypeEnum
     DecoupledFromGSC
   End Enum
@@ -8010,28 +7717,6 @@ End Namespace
     None
     Swamee_Fast_Method
   End Enum
-  Public Class UndoRedoMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum actionListArchetypeEnum
-      listArchetypeSizing
-    End Enum
-    Public Enum ActionSetTypeEnum
-      actionSetUndefined
-    End Enum
-  End Class
-  Public Class UniquePipeManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_UniquePipeManager_Item
-    Public NumUniquePipes As Object
-    Public Function UniquePipes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum UnitCommonLevelEnum
     unitcommonlevelCommon
   End Enum
