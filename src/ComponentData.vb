@@ -207,7 +207,7 @@ Partial Friend Class ComponentData
     Public Shared WkspGroups As New GroupManager
     Public Shared DesignAlertMgr As New DesignAlertMgr_Cls
     Public Shared RawDataManager As New RawDataSetMgr
-    Public Shared AddLossMgr As New AddLossMgr
+    Public Shared AddLossMgr As New AddLossMgr_Cls
     Public Shared AnnotationMgr As New AnnotationMgr_Cls
     Public Shared Bookmarks As New Bookmarks_Cls
     Public Shared PipeCostDatabase As New PipeCostDatabase_Cls
@@ -241,14 +241,8 @@ Partial Friend Class ComponentData
 #End Region
 
 #Region "Model queries and connections"
-    ''' <summary>How many junctions of type JctTypeNum the model holds.</summary>
-    Public Shared Function NumberOfComponentTypes(ByVal JctTypeNum As Integer) As Integer
-        Dim N As Integer = 0
-        For i As Integer = 1 To MaxJctIndex
-            If JctObj(i) IsNot Nothing AndAlso JctObj(i).JctType = JctTypeNum Then N += 1
-        Next
-        Return N
-    End Function
+    ''' <summary>How many junctions of each type (by type number) the model holds; AutoConnectAll counts them.</summary>
+    Public Shared NumberOfComponentTypes() As Integer = New Integer(40) {}
 
     ''' <summary>The name of junction type JctTypeNum.</summary>
     Public Shared Function JunctionTypeText(ByVal JctTypeNum As Integer) As String
@@ -300,9 +294,11 @@ Partial Friend Class ComponentData
                 If .UpstreamJctIndex = 0 OrElse .DownstreamJctIndex = 0 Then Unconnected.Add(.NumberAndName(True, 1, False))
             End With
         Next
+        NumberOfComponentTypes = New Integer(40) {}
         For J As Integer = 1 To MaxJctIndex
             JctObj(J).JctIndex = J
             JctObj(J).ConnectPipes()
+            If JctObj(J).JctType >= 0 AndAlso JctObj(J).JctType <= 40 Then NumberOfComponentTypes(JctObj(J).JctType) += 1
         Next
         If ShowMessages AndAlso Unconnected.Count > 0 Then
             MsgBox("These pipes are not connected at both ends: " & String.Join(", ", Unconnected), MsgBoxStyle.Exclamation)

@@ -42,10 +42,17 @@ Public Class DesignRequirementMgr
         If Index < 1 OrElse Index > mvarSets.Count Then Return New ConstraintSetData
         Return mvarSets(Index - 1)
     End Function
-    Default Public ReadOnly Property Item(ByVal Index As Integer) As ConstraintSetData
+    Private mvarLimitSide As New Dictionary(Of Integer, Integer)
+    ''' <summary>Whether constraint type N is an upper (1) or a lower (-1) limit.</summary>
+    Default Public Property Item(ByVal N As Integer) As Integer
         Get
-            Return ConstraintSet(Index)
+            Dim V As Integer
+            If mvarLimitSide.TryGetValue(N, V) Then Return V
+            Return 1
         End Get
+        Set(ByVal value As Integer)
+            mvarLimitSide(N) = value
+        End Set
     End Property
     ''' <summary>The constraint type code of calculation type N (1..NumConstraintTypes).</summary>
     Public Function ConstraintType(ByVal N As Integer) As Integer

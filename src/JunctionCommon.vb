@@ -365,12 +365,19 @@ Public Class JunctionCommon
         Return -P
     End Function
 
-    ''' <summary>The pipe number at position 1..n, signed as PipeIndexSigned.</summary>
-    Public Function PipeNumber(ByVal Position As Integer) As Integer
-        Dim P As Integer = PipeIndexSigned(Position)
-        If P = 0 Then Return 0
-        Return Math.Sign(P) * PipeObj(Math.Abs(P)).Number
-    End Function
+    ''' <summary>The pipe number at position 1..n, signed as PipeIndexSigned; setting it puts the pipe with that number at the position.</summary>
+    Public Property PipeNumber(ByVal Position As Integer) As Integer
+        Get
+            Dim P As Integer = PipeIndexSigned(Position)
+            If P = 0 Then Return 0
+            Return Math.Sign(P) * PipeObj(Math.Abs(P)).Number
+        End Get
+        Set(ByVal value As Integer)
+            For P As Integer = 1 To MaxPipeIndex
+                If PipeObj(P).Number = Math.Abs(value) Then PipeIndex(Position) = P : Exit For
+            Next
+        End Set
+    End Property
 
     ''' <summary>The position 1..n of the pipe numbered PipeNum, or 0 when it is not connected here.</summary>
     Public Function PipeConnectedAt(ByVal PipeNum As Integer) As Integer

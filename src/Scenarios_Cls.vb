@@ -11,7 +11,7 @@
 Friend Class Scenarios_Cls
 
     Private mvarScenarios As New List(Of Scenario)
-    Public CurrentNumber As Integer
+    Public Property CurrentNumber As Integer
     Public InitialScenarioNum As Integer = 1
     Public ProcessingUnarchive As Boolean
     Public MSOutputDispCurrent As Boolean = True
@@ -49,11 +49,16 @@ Friend Class Scenarios_Cls
             Return Scenario(CurrentNumber)
         End Get
     End Property
-    Public ReadOnly Property CurrentPathName As String
+    ''' <summary>The current scenario's full path; setting it makes the scenario at that path current without loading its data.</summary>
+    Public Property CurrentPathName As String
         Get
             If ActiveScenario Is Nothing Then Return ""
             Return ActiveScenario.FullPath
         End Get
+        Set(ByVal value As String)
+            Dim Index As Integer = GetScenarioIndex(value)
+            If Index > 0 Then CurrentNumber = Index
+        End Set
     End Property
 
     ''' <summary>Adds a child of scenario ParentIndex holding a copy of its model data; returns its index.</summary>
@@ -365,7 +370,7 @@ Friend Class Scenarios_Cls
     End Function
 
     ''' <summary>Puts the current scenario's archived results back into the model (and the run records into the solver).</summary>
-    Public Sub UnarchiveOutput(ByVal AccessMode As Integer, ByVal Quiet As Boolean)
+    Public Sub UnarchiveOutput(Optional ByVal AccessMode As Integer = 0, Optional ByVal Quiet As Boolean = False)
         If Not DoesCurrentHaveDataAvailable() Then Exit Sub
         ProcessingUnarchive = True
         Try

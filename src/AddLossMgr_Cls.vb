@@ -3,15 +3,15 @@
 ''' [USER FITTINGS & LOSSES] section of the model file; the favorites of each category; and the
 ''' loss strings of pipes ("ID,model,connector,K,eps/f,flag;..." one entry per added fitting).
 ''' </summary>
-Friend Class AddLossMgr
+Friend Class AddLossMgr_Cls
 
     Private ReadOnly mvarItems As New List(Of FittingLossItem)
 
     ''' <summary>The favorite fittings of one category.</summary>
     Friend Class CategoryFavorites
         Private ReadOnly mvarCategory As Integer
-        Private ReadOnly mvarMgr As AddLossMgr
-        Friend Sub New(ByVal Mgr As AddLossMgr, ByVal Category As Integer)
+        Private ReadOnly mvarMgr As AddLossMgr_Cls
+        Friend Sub New(ByVal Mgr As AddLossMgr_Cls, ByVal Category As Integer)
             mvarMgr = Mgr : mvarCategory = Category
         End Sub
         ''' <summary>The IDs of the category's favorite items, comma separated.</summary>
