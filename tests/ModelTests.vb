@@ -1,0 +1,93 @@
+Public Class ModelTests
+
+    Private Shared Function MakePipe(ByVal Number As Integer, ByVal Up As Integer, ByVal Down As Integer, ByVal IDInches As Single) As Pipe_Cls
+        Dim P As New Pipe_Cls With {.Number = Number, .Name = "Line, main", .UpstreamJctLabel = Up, .DownstreamJctLabel = Down,
+            .IDInput = IDInches, .IDUnits = "inches", .Roughness = 0.0018, .RoughnessUnits = "inches", .Losses = 1.5}
+        P.SetLength(100, "feet")
+        P.SetVertex(1, 10, 20) : P.SetVertex(2, 110, 20)
+        Return P
+    End Function
+
+    ' A pipe and a junction written as model-file lines and read back are the same objects.
+    <Fact>
+    Public Sub PipeAndJunctionRoundTripThroughModelText()
+        Dim P As Pipe_Cls = MakePipe(7, 1, 2, 6)
+        Dim Line As String = P.BuildData()
+        Dim Q As New Pipe_Cls, IPos As Integer = 1, Err As Integer
+        Q.ParseData(Line, IPos, 0, Err)
+        Assert.Equal(0, Err)
+        Assert.Equal("Line, main", Q.Name)
+        Assert.Equal(2, Q.DownstreamJctLabel)
+        Assert.Equal(100.0, Q.LengthTotalFeet, 6)
+        Assert.Equal(0.5, Q.IDFeet(diaChangeEnum.diaInput), 6)
+        Assert.Equal(110.0!, Q.Xwksp(2))
+        Assert.Equal(Line, Q.BuildData())
+
+        Dim J As New JunctionCommon With {.Number = 2, .Elevation = 12.5!, .ElevationUnits = "feet"}
+        J.InitializeJctType(JunctionCommon.JunctionType.Valve)
+        J.Name = "Isolation valve"
+        J.JValve.LossValue = 4.2!
+        J.JValve.OpenPctInfo.AddXYData(50, 20, 1, 0, False)
+        J.JValve.OpenPctInfo.AddXYData(100, 90, 1, 0, False)
+        Dim JLine As String = J.BuildData()
+        Dim K As New JunctionCommon, JPos As Integer = 1
+        K.ParseData(JLine, JPos, 0, Err)
+        Assert.Equal(JunctionCommon.JunctionType.Valve, CType(K.JctType, JunctionCommon.JunctionType))
+        Assert.Equal("Isolation valve", K.Name)
+        Assert.Equal(4.2!, K.JValve.LossValue)
+        Assert.Equal(75.0, K.JValve.GetOpenPctFromCV(55), 6)
+        Assert.Equal(JLine, K.BuildData())
+    End Sub
+
+    ' A round pipe's flow area comes from its diameter; scaling narrows the solver's diameter.
+    <Fact>
+    Public Sub PipeAreaFromDiameterAndScaling()
+        Dim P As Pipe_Cls = MakePipe(1, 1, 2, 12)
+        P.ResetPipeIDandArea()
+        Assert.Equal(Math.PI / 4, P.Area(diaChangeEnum.diaSolver), 9)
+        P.ScalingPercent = 10
+        Assert.Equal(0.9, P.IDFeet(diaChangeEnum.diaSolverReduced), 9)
+        Assert.Equal(Math.PI / 4 * 0.81, P.Area(diaChangeEnum.diaSolverReduced), 9)
+    End Sub
+
+    ' ASME '97 water against published values at 20 and 80 deg. C, 1 atm.
+    <Fact>
+    Public Sub WaterPropertiesAtTwoTemperatures()
+        ComponentData.SystemData.Pressure = 1 : ComponentData.SystemData.PressureUnits = "atm"
+        Dim W As New Fluid
+        W.SetAsASMEWater()
+        Assert.Equal(998.21, W.GetDensityValue(20), 1)
+        Assert.Equal(971.8, W.GetDensityValue(80), 1)
+        Assert.Equal(0.0010016, W.GetViscosityValue(20), 6)
+        Assert.Equal(0.0003544, W.GetViscosityValue(80), 6)
+        Assert.Equal(2.339, W.GetVaporPressureValue(20), 2)
+        Assert.Equal(47.41, W.GetVaporPressureValue(80), 1)
+        Assert.Equal(4.184, W.GetSpecificHeatValue(20), 2)
+    End Sub
+
+    ' Switching scenarios swaps the model data: each scenario keeps its own pipes, and the pipes
+    ' come back connected to their junctions.
+    <Fact>
+    Public Sub ScenarioSwitchSwapsModelData()
+        Dim Mgr As New Scenarios_Cls
+        ComponentData.ScenarioMgr = Mgr
+        PipeObj = {Nothing, MakePipe(1, 1, 2, 6)}
+        Dim J1 As New JunctionCommon With {.Number = 1} : J1.InitializeJctType(JunctionCommon.JunctionType.Tank)
+        Dim J2 As New JunctionCommon With {.Number = 2} : J2.InitializeJctType(JunctionCommon.JunctionType.AssignedPressure)
+        JctObj = {Nothing, J1, J2}
+        MaxPipeIndex = 1 : MaxJctIndex = 2
+        Mgr.UpdateCurrentScenario(False)
+        Dim Child As Integer = Mgr.AddScenario("Bigger pipe", 1)
+        Assert.Equal("", Mgr.SetScenario("Base Scenario\Bigger pipe"))
+        PipeObj(1).IDInput = 8
+        Assert.Equal("", Mgr.SetScenario("Base Scenario"))
+        Assert.Equal(6.0!, PipeObj(1).IDInput)
+        Assert.Equal(1, Mgr.CurrentNumber)
+        Assert.Equal(1, PipeObj(1).UpstreamJctIndex)
+        Assert.Equal(-1, JctObj(1).PipeIndexSigned(1))
+        Assert.Equal(1, JctObj(2).PipeIndexSigned(1))
+        Assert.Equal("", Mgr.SetScenario("Base Scenario\Bigger pipe"))
+        Assert.Equal(8.0!, PipeObj(1).IDInput)
+        Assert.Equal(Child, Mgr.CurrentNumber)
+    End Sub
+End Class
