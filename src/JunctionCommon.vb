@@ -223,11 +223,10 @@ Public Class JunctionCommon
     Public MaxNumPipes As Integer = 2
     Public SpecialCondition As Integer
 
-    ''' <summary>The object of the junction's type (Pump, Tank, Valve ...), or Nothing for a type without data.</summary>
+    ''' <summary>The object of the junction's type (Pump, Tank, Valve ...); branches and the types without a class of their own give their JctTypeBasic data.</summary>
     Public ReadOnly Property SpecificJunctionType As Object
         Get
             Select Case JctType
-                Case JunctionType.Branch : Return JBranch
                 Case JunctionType.Tank : Return JTank
                 Case JunctionType.AssignedFlow : Return JFlowKnown
                 Case JunctionType.AssignedPressure : Return JPresKnown
@@ -266,7 +265,10 @@ Public Class JunctionCommon
         Dim SpcCond As Integer = 0
         Dim MaxPipes As Integer = MaxNumPipes
         Select Case JctTypeNum
-            Case JunctionType.Branch : JBranch = New Global.Fathom.Branch : MaxPipes = 25 : TypeName = "Branch"
+            Case JunctionType.Branch
+                JBranch = New Global.Fathom.Branch
+                JBasic = New JctTypeBasic : JBasic.InitializeJctType(TypeName, MaxPipes, SpcCond)
+                MaxPipes = 25 : TypeName = "Branch"
             Case JunctionType.Tank : JTank = New Tank : JTank.InitializeJctType(TypeName, MaxPipes, SpcCond)
             Case JunctionType.AssignedFlow : JFlowKnown = New AssignedFlow : JFlowKnown.InitializeJctType(TypeName, MaxPipes, SpcCond)
             Case JunctionType.AssignedPressure : JPresKnown = New AssignedPressure : JPresKnown.InitializeJctType(TypeName, MaxPipes, SpcCond)
@@ -911,9 +913,8 @@ Public Class JunctionCommon
             JPump.ParentJctIndex = Source.JPump.ParentJctIndex
         ElseIf Source.TypeData IsNot Nothing Then
             SetTypeObject(Source.TypeData.CloneType())
-        ElseIf Source.JctType = JunctionType.Branch Then
-            JBranch = Source.JBranch
         End If
+        If Source.JctType = JunctionType.Branch Then JBranch = Source.JBranch
     End Sub
 
     ''' <summary>Puts a junction-type object into the field that holds objects of its class.</summary>
