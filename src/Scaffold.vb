@@ -14741,20 +14741,6 @@ End Namespace
   Public Enum FourQuadTypeEnum
     DynamicPump
   End Enum
-  Public Module GaussElim_Mod
-    Public Function GaussElimStandard(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GaussElimWithPivoting(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetMatrixMethodText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LUD(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum gendebugEnum
     gendebugInterCancel
     gendebugMatLib
@@ -16874,10 +16860,6 @@ End Namespace
   End Module
   Public Module MathUtility
   End Module
-  Public Class MatLibF12
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Enum MaxEfficiencyEnum
     NoCorrection
     UserSpecifiedFlow
@@ -18202,11 +18184,6 @@ End Namespace
   Public Enum PipeSpecCondEnum
     scpipeClosed
   End Enum
-  Public Module PolynomialRoot_Mod
-    Public Function CUBIC(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum PORSourceENUM
     API610ISO13709
     FixedSpeed
@@ -20234,9 +20211,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function GetGSCGoalUnitType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetMatrixMethodText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetNthPipeIndex(ParamArray autoArgs() As Object) As Object

@@ -1,0 +1,45 @@
+Imports CodeBase
+
+Public Class SolverTests
+
+    ' 2x + y - z = 8, -3x - y + 2z = -11, -2x + y + 2z = -3  ->  (2, 3, -1); index 0 is spare as in SolveMod.
+    Private Shared Function System3(ByRef F() As Double) As Double(,)
+        F = New Double() {0, 8, -11, -3}
+        Return New Double(,) {{0, 0, 0, 0}, {0, 2, 1, -1}, {0, -3, -1, 2}, {0, -2, 1, 2}}
+    End Function
+
+    <Fact>
+    Public Sub LinearSolve_EachMatrixMethod_SolvesSystem()
+        For Each solve As Action(Of Double(,), Double()) In {
+                Sub(a, f) GaussElim_Mod.GaussElimStandard(a, f, 3),
+                Sub(a, f) GaussElim_Mod.GaussElimWithPivoting(a, f, 3),
+                Sub(a, f) GaussElim_Mod.LUD(a, f, 3)}
+            Dim F() As Double = Nothing
+            Dim A = System3(F)
+            solve(A, F)
+            Assert.Equal(2.0, F(1), 9) : Assert.Equal(3.0, F(2), 9) : Assert.Equal(-1.0, F(3), 9)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LinearSolve_ZeroLeadingPivot_StandardFailsPivotingSolves()
+        Dim A(,) As Double = {{0, 0, 0}, {0, 0, 1}, {0, 1, 1}}
+        Dim F() As Double = {0, 2, 5}
+        SolveMod.SolverError = SolveMod.SolverErrorEnum.NO_ERRORS
+        GaussElim_Mod.GaussElimStandard(A.Clone(), F.Clone(), 2)
+        Assert.Equal(SolveMod.SolverErrorEnum.MATRIX_ERROR, SolveMod.SolverError)
+        SolveMod.SolverError = SolveMod.SolverErrorEnum.NO_ERRORS
+        GaussElim_Mod.GaussElimWithPivoting(A, F, 2)
+        Assert.Equal(SolveMod.SolverErrorEnum.NO_ERRORS, SolveMod.SolverError)
+        Assert.Equal(3.0, F(1), 9) : Assert.Equal(2.0, F(2), 9)
+    End Sub
+
+    <Fact>
+    Public Sub Cubic_ThreeRealRoots_ReturnedInAscendingOrder()
+        Dim x1, x2, x3 As Double, n As Integer
+        PolynomialRoot_Mod.CUBIC(1, -6, 11, -6, x1, x2, x3, n) ' (x-1)(x-2)(x-3)
+        Assert.Equal(3, n)
+        Assert.Equal(1.0, x1, 9) : Assert.Equal(2.0, x2, 9) : Assert.Equal(3.0, x3, 9)
+    End Sub
+
+End Class
