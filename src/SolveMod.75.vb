@@ -440,7 +440,7 @@ CheckConvection:
 
         'Make pipe in this leg Closed or Stopped
         '---------------------------------------
-        Jnum = SolverLegObj(LegIndex).get_PipeIndex(1)
+        Jnum = SolverLegObj(LegIndex).PipeIndex(1)
         PipeObj(Jnum).PipeClosedBy = ClosedBy
 
         'Stop or Close the pipes using the closed by control word
@@ -448,7 +448,7 @@ CheckConvection:
         Closed = GetStatusFromClosedBy(ClosedBy)
         For i = 1 To SolverLegObj(LegIndex).NumPipes
 
-            Jnum = SolverLegObj(LegIndex).get_PipeIndex(i)
+            Jnum = SolverLegObj(LegIndex).PipeIndex(i)
 
             If PipeObj(Jnum).ModelStatus <> 1 Then      'Do not change the model status of the control pipe.
                 PipeObj(Jnum).ModelStatus = Closed
