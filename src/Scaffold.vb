@@ -3521,15 +3521,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_SolveMod_CComponent_eComponentType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CompTypeCheckValve As Object
-    Public CompTypeOrifice As Object
-    Public CompTypeReliefValve As Object
-    Public CompTypeScreen As Object
-    Public CompTypeValve As Object
-  End Class
   Public Class AutoT_AutoT_SolveMod_GSCData_DOTCtrlData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7716,23 +7707,6 @@ End Namespace
     Public NoWrapHeader As Object
     Public SingleScenDisp As Object
   End Class
-  Public Class AutoT_SolveMod_BasicFluidType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public eCompressibleGas As Object
-    Public eImmiscibleLiquid As Object
-    Public eIncompressibleLiquid As Object
-    Public eInCompressibleVariableDensityLiquid As Object
-    Public eSimpleCompressibleGas As Object
-    Public eSteam As Object
-    Public eTwophaseSolidLiquid As Object
-    Public eUndefined As Object
-  End Class
-  Public Class AutoT_SolveMod_CComponent
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public eComponentType As Global.CodeBase.AutoT_AutoT_SolveMod_CComponent_eComponentType
-  End Class
   Public Class AutoT_SolveMod_Chempak
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7743,115 +7717,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_clsJunction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctTypeArbitraryFlow As Object
-    Public JctTypeBranchingFlow As Object
-    Public JctTypeControlValve As Object
-    Public JctTypeFCV As Object
-    Public JctTypeInternal As Object
-    Public JctTypeJunction As Object
-    Public JctTypeMeterPump As Object
-    Public JctTypeOrifice As Object
-    Public JctTypePressureReliefValve As Object
-    Public JctTypePump As Object
-    Public JctTypeReservoir As Object
-    Public JctTypeSinkForPipes As Object
-    Public JctTypeSourceForPipes As Object
-    Public JctTypeSourceSink As Object
-    Public JctTypeSpray As Object
-    Public JctTypeSpring As Object
-    Public JctTypeSubmPump As Object
-    Public JctTypeVacuumBreaker As Object
-    Public JctTypeValve As Object
-    Public JctTypeWeir As Object
-    Public jslAtPRV_RV As Object
-    Public jslAtPSV As Object
-    Public jslOutOfBalance As Object
-    Public jslUnknown As Object
-    Public ModelStatusDeadEndNormal As Object
-    Public ModelStatusInlet As Object
-    Public ModelStatusNormalOperation As Object
-  End Class
-  Public Class AutoT_SolveMod_ClsOrifice
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TypeOrificeExit As Object
-  End Class
-  Public Class AutoT_SolveMod_ClsReliefValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TypeReliefValve As Object
-    Public TypeReliefValveExit As Object
-    Public TypeReliefValveTank As Object
-    Public TypeVacuumBreaker As Object
-  End Class
-  Public Class AutoT_SolveMod_clsTANK
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public tankPress1Depth As Object
-    Public tankPress2Depth As Object
-  End Class
-  Public Class AutoT_SolveMod_ClsValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TypePrvExit As Object
-  End Class
-  Public Class AutoT_SolveMod_ComponentDataEnumType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctElev As Object
-    Public JctElev2 As Object
-  End Class
-  Public Class AutoT_SolveMod_ComponentIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ctJetPump As Object
-    Public ctPump As Object
-  End Class
-  Public Class AutoT_SolveMod_CompType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Branch As Object
-    Public CtlV As Object
-    Public JetPump As Object
-    Public Orif As Object
-    Public PressureKnown As Object
-    Public Pump As Object
-    Public RelV As Object
-    Public SetFlow As Object
-    Public Spray As Object
-    Public Tank As Object
-    Public Valv As Object
-    Public Weir As Object
-  End Class
-  Public Class AutoT_SolveMod_ControlStatusEs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CtrlActive As Object
-    Public CtrlTripped As Object
-  End Class
-  Public Class AutoT_SolveMod_ControlValveFailureState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CVFail As Object
-    Public CVNoFailure As Object
-  End Class
-  Public Class AutoT_SolveMod_ControlValveTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FlowControlValve_Enum As Object
-  End Class
   Public Class AutoT_SolveMod_ConvectionFluidsNotFound
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Count As Object
-  End Class
-  Public Class AutoT_SolveMod_CorrectionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public None As Object
   End Class
   Public Class AutoT_SolveMod_CtrlValve
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7859,70 +7728,6 @@ End Namespace
     Public Function Is_FCV_Active(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_eCheckValveLoss
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public UseCvAtZeroTheta As Object
-    Public UseKv As Object
-  End Class
-  Public Class AutoT_SolveMod_eComponentType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Pump As Object
-  End Class
-  Public Class AutoT_SolveMod_eModelParametersOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputELEVATION As Object
-    Public OutputFLOW As Object
-    Public OutputQJA As Object
-    Public OutputQJunction As Object
-  End Class
-  Public Class AutoT_SolveMod_eMSOutputOption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AlignedOption As Object
-  End Class
-  Public Class AutoT_SolveMod_ePositiveNegative
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Negative As Object
-    Public Positive As Object
-  End Class
-  Public Class AutoT_SolveMod_ePRValveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BackPressure As Object
-  End Class
-  Public Class AutoT_SolveMod_eRegimeLossType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CheckValve As Object
-    Public ReliefValve As Object
-  End Class
-  Public Class AutoT_SolveMod_eReliefLoss
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public RawCvVsPrDiff As Object
-    Public RawCvVsPrDwn As Object
-  End Class
-  Public Class AutoT_SolveMod_eResultFlxCmp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ePAmbientAtIn As Object
-    Public ePAmbientAtOut As Object
-  End Class
-  Public Class AutoT_SolveMod_eSpecCondControlByRow
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SpecCondControlByDStatus As Object
-  End Class
-  Public Class AutoT_SolveMod_eVariableDataType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FixedSize As Object
-    Public VariableSize As Object
   End Class
   Public Class AutoT_SolveMod_FilePath
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7953,23 +7758,11 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_GeneralComponentType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctCtrlVlv As Object
-    Public PosDisplacePump As Object
-    Public Pump As Object
-  End Class
   Public Class AutoT_SolveMod_GSCData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public DOTCtrlData() As Global.CodeBase.AutoT_AutoT_SolveMod_GSCData_DOTCtrlData
     Public OptIterIsFunctionCall As Object
-  End Class
-  Public Class AutoT_SolveMod_HMBPumpType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HMBPump As Object
   End Class
   Public Class AutoT_SolveMod_InputTypeOffset
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8004,11 +7797,6 @@ End Namespace
     End Function
     Public OutputPressureStag As Object
   End Class
-  Public Class AutoT_SolveMod_JctSpecialCondition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctNone As Object
-  End Class
   Public Class AutoT_SolveMod_JctTank
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8020,12 +7808,6 @@ End Namespace
     Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_JctType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ePump As Object
-    Public eVolumeBalanceJoin As Object
   End Class
   Public Class AutoT_SolveMod_JctV
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8042,75 +7824,6 @@ End Namespace
     Public Function PipeNumber(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_jtypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jtypeAssignedFlow As Object
-    Public jtypeAssignedPressure As Object
-    Public jtypeBranch As Object
-    Public jtypeBurstOrule As Object
-    Public jtypeCheckValve As Object
-    Public jtypeControlValve As Object
-    Public jtypeGasInLine As Object
-    Public jtypeHeelOrTee As Object
-    Public jtypeMetering As Object
-    Public jtypeMeteringPump As Object
-    Public jtypePressDiff As Object
-    Public jtypePump As Object
-    Public jtypeRE As Object
-    Public jtypeReliefValve As Object
-    Public jtypeRestriction As Object
-    Public jtypeRotary As Object
-    Public jtypeSeal As Object
-    Public jtypeSpray As Object
-    Public jtypeTank As Object
-    Public jtypeThreeWayValve As Object
-    Public jtypeValve As Object
-  End Class
-  Public Class AutoT_SolveMod_JunctionModelStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jctClosedByReliefValve As Object
-  End Class
-  Public Class AutoT_SolveMod_JunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BoilerJct As Object
-    Public CheckValve As Object
-    Public CombiningTeeJct As Object
-    Public Damper As Object
-    Public EquipmentJct As Object
-    Public FlowJct As Object
-    Public FlowToCavity As Object
-    Public GeneralJct As Object
-    Public HeatExchJct As Object
-    Public JctTypeBoundary As Object
-    Public JctTypeCtrlValve As Object
-    Public JctTypePump As Object
-    Public NoSpecialLoss As Object
-    Public Orifice As Object
-    Public PipeEntrance As Object
-    Public PipeExit As Object
-    Public PipeJunction As Object
-    Public PipeSpecific As Object
-    Public PumpJct As Object
-    Public ReliefValve As Object
-    Public Screen As Object
-    Public SetAreaJct As Object
-    Public SplittingTeeJct As Object
-    Public Spray As Object
-    Public SubmergedFlowOutlet As Object
-    Public TankJct As Object
-    Public TeeBranch As Object
-    Public Valve As Object
-    Public Venturi As Object
-  End Class
-  Public Class AutoT_SolveMod_JuncType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jrelief As Object
-    Public pump As Object
   End Class
   Public Class AutoT_SolveMod_MessageManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8132,38 +7845,6 @@ End Namespace
     End Sub
     Public Count As Object
   End Class
-  Public Class AutoT_SolveMod_ModBoundaryFlow
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BoundaryFlowFlowrate As Object
-  End Class
-  Public Class AutoT_SolveMod_ModJctType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public boundary As Object
-    Public checkValve As Object
-    Public controlvalve As Object
-    Public flow As Object
-    Public genComp As Object
-    Public heatExchanger As Object
-    Public jetPump As Object
-    Public orifice As Object
-    Public pressure As Object
-    Public pump As Object
-    Public reliefValve As Object
-    Public screen As Object
-    Public sprinkler As Object
-    Public tank As Object
-    Public Valve As Object
-    Public Venturi As Object
-  End Class
-  Public Class AutoT_SolveMod_ModuleJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ModLossNLF As Object
-    Public ModReliefValveTypeBackPressureRelief As Object
-    Public ModReliefValveTypeProRegulator As Object
-  End Class
   Public Class AutoT_SolveMod_MultiScenarios
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8174,11 +7855,6 @@ End Namespace
     End Sub
     Public Dock As Object
     Public MaximumSize As Object
-  End Class
-  Public Class AutoT_SolveMod_NusseltEqType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HallEquation As Object
   End Class
   Public Class AutoT_SolveMod_OptDebugControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8192,12 +7868,6 @@ End Namespace
     Public GAEngine As Object
     Public InteriorPointPenalty As Object
     Public ModernPenalty As Object
-  End Class
-  Public Class AutoT_SolveMod_OUTPUT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public lowestFlag As Object
-    Public noData As Object
   End Class
   Public Class AutoT_SolveMod_OutputType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8248,42 +7918,6 @@ End Namespace
     Public NumAddLosses As Object
     Public NumDiscreteSizes As Object
   End Class
-  Public Class AutoT_SolveMod_PropertyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PropFixed As Object
-  End Class
-  Public Class AutoT_SolveMod_PumpControlType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DischargePressureControl As Object
-    Public DynamicPressureDifferenceControl As Object
-    Public DynPressureControl As Object
-    Public FlowControl As Object
-    Public PositiveDisplacement As Object
-    Public PressureDifferenceControl As Object
-  End Class
-  Public Class AutoT_SolveMod_PumpHeadStagnation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Stagnation As Object
-  End Class
-  Public Class AutoT_SolveMod_PumpInOutType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PUMPINOUT_FLOW_LIMITED As Object
-  End Class
-  Public Class AutoT_SolveMod_RawCurveFitType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Polynomial As Object
-    Public RawXYData As Object
-  End Class
-  Public Class AutoT_SolveMod_RawXVarCode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MDot As Object
-  End Class
   Public Class AutoT_SolveMod_RefProp
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8307,29 +7941,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_ReliefValveOpeningType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GradualOpeningLinearSpray As Object
-  End Class
-  Public Class AutoT_SolveMod_ReliefValvePressure
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BalancedBellowsPSV As Object
-    Public ConventionalPSV As Object
-    Public OpenChannelPSV As Object
-  End Class
-  Public Class AutoT_SolveMod_ReliefValveTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ConstantBackPressure As Object
-    Public VariableBackPressure As Object
-  End Class
-  Public Class AutoT_SolveMod_RemoteSensingLocationType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public RemoteSensingLinksPipe As Object
-  End Class
   Public Class AutoT_SolveMod_ScenarioManager
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8347,41 +7958,15 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_SourceType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public User As Object
-  End Class
-  Public Class AutoT_SolveMod_spvTransientIdent
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public NegFlowAtMaxPressure As Object
-  End Class
   Public Class AutoT_SolveMod_SystemFluidIRsNotFound
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Count As Object
   End Class
-  Public Class AutoT_SolveMod_TTankType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CONSTANT_VOLUME As Object
-  End Class
   Public Class AutoT_SolveMod_UnitFamilyCode
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public kPressure As Object
-  End Class
-  Public Class AutoT_SolveMod_ValveOperationType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public InletControl As Object
-    Public OutletControl As Object
-  End Class
-  Public Class AutoT_SolveMod_ValveStagnationType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Stagnation As Object
   End Class
   Public Class AutoT_SolveMod_VariableObjectType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8393,35 +7978,11 @@ End Namespace
     End Sub
     Public ViscosityUnitsENUM As Global.CodeBase.AutoT_AutoT_SolveMod_ViscosityData_ViscosityUnitsENUM
   End Class
-  Public Class AutoT_SolveMod_ViscosityModels
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HBP As Object
-    Public HerschelBulkley As Object
-    Public Newtonian As Object
-    Public NSLSpecialPowLaw As Object
-    Public PowerLaw As Object
-    Public SRC2Layer As Object
-    Public Vriend As Object
-    Public Vriend_MINI As Object
-    Public WilsonANDClift As Object
-  End Class
   Public Class AutoT_SolveMod_wqControlStatus
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public STATUS_CLOSED As Object
     Public STATUS_OPEN As Object
-  End Class
-  Public Class AutoT_SolveMod_wqModelStatusType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CheckValveClosed As Object
-    Public JctIsOK As Object
-    Public PRVNoControl As Object
-    Public PRVNoFlow As Object
-    Public PumpNegativePowerDecoupled As Object
-    Public ReliefValveClosed As Object
-    Public ReliefValveOpen As Object
   End Class
   Public Class AutoT_Solver3
     Public Sub New(ParamArray autoArgs() As Object)
@@ -19779,7 +19340,6 @@ End Namespace
     Public Function Abs(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public AcrossJct As Object
     Public Function AddBlankLineIfNeeded(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19821,21 +19381,15 @@ End Namespace
     Public Function AvgRhoAtJct(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public BasicFluidType As Global.CodeBase.AutoT_SolveMod_BasicFluidType
     Public BatchExportOnly As Object
     Public BatchFileError As Object
     Public Function BatchFiles(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public BatchRunTypeSelected As Object
-    Public BendIdelchik As Object
-    Public BendLiu As Object
-    Public BendMiller As Object
-    Public BoundaryStatus As Object
     Public Function BuildEventMessage(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public BulkTotalMassIndex As Object
     Public Function CalcCtrlPumpSpeed(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19869,7 +19423,6 @@ End Namespace
     Public Function CanFlowGoThroughJct(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CComponent As Global.CodeBase.AutoT_SolveMod_CComponent
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19897,7 +19450,6 @@ End Namespace
     Public Function CheckEventPipes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CheckFlowPump As Object
     Public Function CheckForPipeCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19928,7 +19480,6 @@ End Namespace
     Public Function CheckTimingParameters(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CheckValveType As Object
     Public Function CheckVariableDensityUse(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19945,10 +19496,6 @@ End Namespace
     Public Function ChkPumpViscosityCorrections(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CIdx0 As Object
-    Public CIdx1 As Object
-    Public CIdx2 As Object
-    Public CIdx3 As Object
     Public Function ClearBestObjective(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19958,21 +19505,12 @@ End Namespace
     Public Function CloseOptFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public clsJunction As Global.CodeBase.AutoT_SolveMod_clsJunction
-    Public ClsOrifice As Global.CodeBase.AutoT_SolveMod_ClsOrifice
-    Public ClsReliefValve As Global.CodeBase.AutoT_SolveMod_ClsReliefValve
-    Public clsTANK As Global.CodeBase.AutoT_SolveMod_clsTANK
-    Public ClsValve As Global.CodeBase.AutoT_SolveMod_ClsValve
     Public Function CnvToAbsPress(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CollapseEntireGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ComponentDataEnumType As Global.CodeBase.AutoT_SolveMod_ComponentDataEnumType
-    Public ComponentIndex As Global.CodeBase.AutoT_SolveMod_ComponentIndex
-    Public ComponentTankType As Object
-    Public CompType As Global.CodeBase.AutoT_SolveMod_CompType
     Public Function ConfigureProjectFluidCompositionArrays(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19985,9 +19523,6 @@ End Namespace
     Public Function ControlledPumpsExist(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ControlStatusEs As Global.CodeBase.AutoT_SolveMod_ControlStatusEs
-    Public ControlValveFailureState As Global.CodeBase.AutoT_SolveMod_ControlValveFailureState
-    Public ControlValveTypes As Global.CodeBase.AutoT_SolveMod_ControlValveTypes
     Public ConvectionFluidsNotFound As Global.CodeBase.AutoT_SolveMod_ConvectionFluidsNotFound
     Public Function Convert_From_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20067,19 +19602,13 @@ End Namespace
     Public Function Convert_To_psid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CorrectionType As Global.CodeBase.AutoT_SolveMod_CorrectionType
     Public Function CP_Fathom(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public CtrlValve As Global.CodeBase.AutoT_SolveMod_CtrlValve
-    Public CurveFitCoeffsVar As Object
-    Public CV_FCV As Object
     Public Function Cv_From_K_Fathom(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CV_PDCV As Object
-    Public CV_PRV As Object
-    Public CV_PSV As Object
     Public Function Cv_To_Kv(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20087,7 +19616,6 @@ End Namespace
       Return Nothing
     End Function
     Public dCallersF As Object
-    Public DefaultEmptyInteger As Object
     Public Function DesignVariableIsDiscrete(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20112,26 +19640,7 @@ End Namespace
     Public Function DispPipeTransientResults(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public eCheckValveLoss As Global.CodeBase.AutoT_SolveMod_eCheckValveLoss
-    Public eComponentType As Global.CodeBase.AutoT_SolveMod_eComponentType
-    Public ELEV As Object
-    Public eModelParametersOutput As Global.CodeBase.AutoT_SolveMod_eModelParametersOutput
-    Public eMSOutputOption As Global.CodeBase.AutoT_SolveMod_eMSOutputOption
     Public EnableJalbeliaFeatures As Object
-    Public ePositiveNegative As Global.CodeBase.AutoT_SolveMod_ePositiveNegative
-    Public ePRValveType As Global.CodeBase.AutoT_SolveMod_ePRValveType
-    Public Eq1Mode As Object
-    Public Eq1Mode_C2 As Object
-    Public Eq2Mode As Object
-    Public Eq4Mode As Object
-    Public Eq5Mode As Object
-    Public Eq8Mode As Object
-    Public eRegimeLossType As Global.CodeBase.AutoT_SolveMod_eRegimeLossType
-    Public eReliefLoss As Global.CodeBase.AutoT_SolveMod_eReliefLoss
-    Public eResultFlxCmp As Global.CodeBase.AutoT_SolveMod_eResultFlxCmp
-    Public eSpecCondControlByRow As Global.CodeBase.AutoT_SolveMod_eSpecCondControlByRow
-    Public eVariableDataType As Global.CodeBase.AutoT_SolveMod_eVariableDataType
-    Public FeetToMeters As Object
     Public FilePath As Global.CodeBase.AutoT_SolveMod_FilePath
     Public Function FillJctArray(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20168,11 +19677,6 @@ End Namespace
     Public FormCancelGlobal As Global.CodeBase.AutoT_SolveMod_FormCancelGlobal
     Public FormGlobalMesssage As Global.CodeBase.Cancel_Form
     Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
-    Public FT_FPS As Object
-    Public FT_GS As Object
-    Public FT_LBMS As Object
-    Public FT_LBMWT As Object
-    Public GeneralComponentType As Global.CodeBase.AutoT_SolveMod_GeneralComponentType
     Public GeneralDebugFlag As Object
     Public Function GeometryText(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20285,7 +19789,6 @@ End Namespace
     Public Function GetWarmanERFromHR(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public GPMHW As Object
     Public GSCData As Global.CodeBase.AutoT_SolveMod_GSCData
     Public Function HeatExchTypeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20296,8 +19799,6 @@ End Namespace
     Public Function HedstromNumberHB(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public HMBPumpType As Global.CodeBase.AutoT_SolveMod_HMBPumpType
-    Public IMBALANCEFLOW As Object
     Public IMBMDOT As Object
     Public Function InitializeDOC(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20310,7 +19811,6 @@ End Namespace
     End Function
     Public InitialObjectiveFeasible As Object
     Public InitialObjectiveValue As Object
-    Public Inlet As Object
     Public InputTypeOffset As Global.CodeBase.AutoT_SolveMod_InputTypeOffset
     Public Function IPRMSaveContinuous(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20351,36 +19851,17 @@ End Namespace
     Public Function IsStdNormFlow(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public IsTank As Object
     Public IsThereOutput As Object
     Public Function IsUnitEng(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public JCT_Cont As Object
-    Public JCT_CV As Object
-    Public JCT_DefinedPressure As Object
-    Public JCT_HGL As Object
-    Public JCT_Prescribed As Object
-    Public JCT_PressureElevTank As Object
-    Public JCT_PressureTank As Object
-    Public JCT_Pump As Object
-    Public JCT_ReducerExpander As Object
-    Public JCT_Summer As Object
-    Public JCT_Tank As Object
     Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
     Public JctJetPump() As Global.CodeBase.AutoT_SolveMod_JctJetPump
     Public JctPressureKnown() As Global.CodeBase.AutoT_SolveMod_JctPressureKnown
     Public JctReliefValve() As Global.CodeBase.AutoT_SolveMod_JctReliefValve
-    Public JctSpecialCondition As Global.CodeBase.AutoT_SolveMod_JctSpecialCondition
     Public JctTank() As Global.CodeBase.AutoT_SolveMod_JctTank
-    Public JctType As Global.CodeBase.AutoT_SolveMod_JctType
-    Public JctType_JetPump As Object
     Public JctV As Global.CodeBase.AutoT_SolveMod_JctV
     Public JctVolBal() As Global.CodeBase.AutoT_SolveMod_JctVolBal
-    Public jtypes As Global.CodeBase.AutoT_SolveMod_jtypes
-    Public JunctionModelStatus As Global.CodeBase.AutoT_SolveMod_JunctionModelStatus
-    Public JunctionType As Global.CodeBase.AutoT_SolveMod_JunctionType
-    Public JuncType As Global.CodeBase.AutoT_SolveMod_JuncType
     Public Function K_Bend_Miller_Smooth(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20411,14 +19892,9 @@ End Namespace
     Public Function Kv_To_Cv(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public LBS_PSI As Object
-    Public LIQVOL As Object
     Public Function log10(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public lossTypePiezometric As Object
-    Public lossTypePressureDrop As Object
-    Public MASS As Object
     Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
     Public Function MIN_DR(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20426,32 +19902,21 @@ End Namespace
     Public Function Minimum(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MissingMsg As Object
     Public MixtureFluidIRsNotFound As Global.CodeBase.AutoT_SolveMod_MixtureFluidIRsNotFound
-    Public ModBoundaryFlow As Global.CodeBase.AutoT_SolveMod_ModBoundaryFlow
-    Public ModControlValveControlPressureOrFlow As Object
-    Public ModFlowKnownFlowrate As Object
-    Public ModJctType As Global.CodeBase.AutoT_SolveMod_ModJctType
-    Public ModLossNLF As Object
-    Public ModuleJct As Global.CodeBase.AutoT_SolveMod_ModuleJct
     Public MultiScenarios As Global.CodeBase.AutoT_SolveMod_MultiScenarios
     Public Function NearInteger(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public NFPASpreadSheetControl As Global.CodeBase.AutoT_SolveMod_NFPASpreadSheetControl
-    Public NotAvailable As Object
     Public Function NPSHDataExists(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public NumAutoVaryValves As Object
     Public NumberOfBatchFiles As Object
     Public NumStoredWarnings As Object
-    Public NusseltCorrelation As Object
-    Public NusseltEqType As Global.CodeBase.AutoT_SolveMod_NusseltEqType
     Public Function OldProject(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ONE_SINGLE As Object
     Public OptAFTFileName As Object
     Public OptDebugControl As Global.CodeBase.AutoT_SolveMod_OptDebugControl
     Public OptimizationUse As Object
@@ -20469,15 +19934,6 @@ End Namespace
       Return Nothing
     End Function
     Public OriginalDesignInitalCost As Object
-    Public Outlet As Object
-    Public OutletCtlVlvFixedDP As Object
-    Public OutletJctFlag As Object
-    Public OutletJctTankPress As Object
-    Public OutletJunction_InFlowPump As Object
-    Public OutletRegulatorType As Object
-    Public OutletSingleJctFlow As Object
-    Public OUTLEV As Object
-    Public OUTPUT As Global.CodeBase.AutoT_SolveMod_OUTPUT
     Public OutputFileName As Object
     Public Function OutputNFPAData(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20494,41 +19950,19 @@ End Namespace
     End Function
     Public PrefUnitFlowKGS As Object
     Public PrefUnitFlowPsiGPM As Object
-    Public PRESCOL As Object
-    Public PropertyType As Global.CodeBase.AutoT_SolveMod_PropertyType
-    Public PRV As Object
-    Public PRVValveType As Object
-    Public PSI As Object
-    Public PSID As Object
-    Public PSVValveType As Object
-    Public PumpControlType As Global.CodeBase.AutoT_SolveMod_PumpControlType
-    Public PumpCtrlLimitOn As Object
     Public Function PumpCtrlState(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function PumpCurveOK(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PumpHeadStagnation As Global.CodeBase.AutoT_SolveMod_PumpHeadStagnation
-    Public PumpInOutType As Global.CodeBase.AutoT_SolveMod_PumpInOutType
-    Public PumpStartFlow As Object
-    Public RawCurveFitType As Global.CodeBase.AutoT_SolveMod_RawCurveFitType
-    Public RawXVarCode As Global.CodeBase.AutoT_SolveMod_RawXVarCode
     Public Function ReCriticalHerschelBulkley(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public RefProp As Global.CodeBase.AutoT_SolveMod_RefProp
-    Public ReliefValveCurve As Object
-    Public ReliefValveFixedK As Object
-    Public ReliefValveOpeningType As Global.CodeBase.AutoT_SolveMod_ReliefValveOpeningType
-    Public ReliefValvePressure As Global.CodeBase.AutoT_SolveMod_ReliefValvePressure
-    Public ReliefValvePump As Object
-    Public ReliefValveTurbine As Object
-    Public ReliefValveTypes As Global.CodeBase.AutoT_SolveMod_ReliefValveTypes
     Public Function Remainder(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public RemoteSensingLocationType As Global.CodeBase.AutoT_SolveMod_RemoteSensingLocationType
     Public Function RemoveDecimalZeroes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20551,7 +19985,6 @@ End Namespace
       Return Nothing
     End Function
     Public ScenarioManager As Global.CodeBase.AutoT_SolveMod_ScenarioManager
-    Public SCOutOfService As Object
     Public Function SetAndCheckJctCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20592,7 +20025,6 @@ End Namespace
       Return Nothing
     End Function
     Public slnIgnore As Object
-    Public SlurryVMinFlag As Object
     Public Function SolidsExistInModel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20601,14 +20033,9 @@ End Namespace
     Public Function Sort_String_Array_With_LongData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SourceType As Global.CodeBase.AutoT_SolveMod_SourceType
     Public Function SplitTextInTwo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SprayLossCurve As Object
-    Public SprayLossCv As Object
-    Public SprayLossK As Object
-    Public spvTransientIdent As Global.CodeBase.AutoT_SolveMod_spvTransientIdent
     Public Function SSLVsmEstimate(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20618,26 +20045,18 @@ End Namespace
     End Function
     Public StoredWarnings As Object
     Public SystemFluidIRsNotFound As Global.CodeBase.AutoT_SolveMod_SystemFluidIRsNotFound
-    Public TANKTOTALVOLUME As Object
-    Public TANKVOL As Object
     Public Function TAU(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public TEMPERATURE As Object
-    Public TGAS As Object
     Public Function TimeDisplay(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function TimeElapsedDisplay(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public TopOrLeft As Object
-    Public TOTALINERTGAS As Object
-    Public TOTALMASS As Object
     Public Function TransferContinuousDataToPipes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public TTankType As Global.CodeBase.AutoT_SolveMod_TTankType
     Public TVSimpleType As Object
     Public UniquePipeSet As Global.CodeBase.UniquePipeManager
     Public UnitFamilyCode As Global.CodeBase.AutoT_SolveMod_UnitFamilyCode
@@ -20653,24 +20072,13 @@ End Namespace
     Public Function UpdateWeirDownstreamLiqLevel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public US As Object
     Public UserATKFRoughnessFeet As Object
     Public UserMinFlowSplit As Object
     Public UseStaticPressureAtDeadTee As Object
     Public VacValveMgsShown As Object
-    Public ValveOperationType As Global.CodeBase.AutoT_SolveMod_ValveOperationType
-    Public ValveStagnationType As Global.CodeBase.AutoT_SolveMod_ValveStagnationType
     Public VariableObjectType As Global.CodeBase.AutoT_SolveMod_VariableObjectType
-    Public vbDwnstrm As Object
-    Public vbUpstrm As Object
     Public ViscosityData As Global.CodeBase.AutoT_SolveMod_ViscosityData
-    Public ViscosityModels As Global.CodeBase.AutoT_SolveMod_ViscosityModels
-    Public VOLUME As Object
     Public wqControlStatus As Global.CodeBase.AutoT_SolveMod_wqControlStatus
-    Public wqModelStatusType As Global.CodeBase.AutoT_SolveMod_wqModelStatusType
-    Public ZERO_DOUBLE As Object
-    Public Const ZERO_INTEGER As Integer = 0
-    Public ZERO_SINGLE As Object
   End Module
   Public Enum SolveOKEnum
     SolOK
