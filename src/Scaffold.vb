@@ -3531,25 +3531,6 @@ End Namespace
     End Sub
     Public HexType As Object
   End Class
-  Public Class AutoT_AutoT_SolveMod_JctTank_JTank
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BottomTankElevationFt As Object
-    Public KnownParametersInitially As Object
-    Public LevelChangeNew As Object
-    Public LevelChangeOld As Object
-    Public Function PipeElevFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TankElevationBottom As Object
-    Public TankElevationBottomUnits As Object
-    Public TankType As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_JctV_StagOption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MinorStag As Object
-  End Class
   Public Class AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteHeightList
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3577,22 +3558,6 @@ End Namespace
     Public Enthalpy As Object
     Public ThermalConductivity As Object
     Public Viscosity As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_ScenarioManager_outscenDispCurrentEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public outscenDispCurrentBoth As Object
-    Public outscenDispCurrentFirst As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_ScenarioManager_outscenNameEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public outscenNameShort As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_ViscosityData_ViscosityUnitsENUM
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public centipoise As Object
   End Class
   Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7701,12 +7666,6 @@ End Namespace
     End Sub
     Public Text As Object
   End Class
-  Public Class AutoT_SolveMod_AFTOutput
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public NoWrapHeader As Object
-    Public SingleScenDisp As Object
-  End Class
   Public Class AutoT_SolveMod_Chempak
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7717,11 +7676,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_ConvectionFluidsNotFound
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
   Public Class AutoT_SolveMod_CtrlValve
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7729,27 +7683,11 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_FilePath
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AppPath As Object
-  End Class
   Public Class AutoT_SolveMod_FlowSolverIncludedCosts
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public INSTALLED_COST_CONSTANT_PIPE_PROP As Object
     Public NO_COST_INFO As Object
-  End Class
-  Public Class AutoT_SolveMod_FormBatchManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CHK_File As Object
-    Public CHK_PDFFile As Object
-  End Class
-  Public Class AutoT_SolveMod_FormCancelGlobal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DialogResult As Object
   End Class
   Public Class AutoT_SolveMod_FORMSizingPanel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7764,66 +7702,11 @@ End Namespace
     Public DOTCtrlData() As Global.CodeBase.AutoT_AutoT_SolveMod_GSCData_DOTCtrlData
     Public OptIterIsFunctionCall As Object
   End Class
-  Public Class AutoT_SolveMod_InputTypeOffset
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
   Public Class AutoT_SolveMod_JctHeatExch
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public JHeatExch As Global.CodeBase.AutoT_AutoT_SolveMod_JctHeatExch_JHeatExch
     Public SpecialConditionSolver As Object
-  End Class
-  Public Class AutoT_SolveMod_JctJetPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JJetPump As Object
-    Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SolveMod_JctPressureKnown
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctIndex As Object
-  End Class
-  Public Class AutoT_SolveMod_JctReliefValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JReliefValve As Object
-    Public Function NumberAndName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputPressureStag As Object
-  End Class
-  Public Class AutoT_SolveMod_JctTank
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JctIndex As Object
-    Public JctInWhichLeg As Object
-    Public JTank As Global.CodeBase.AutoT_AutoT_SolveMod_JctTank_JTank
-    Public Number As Object
-    Public NumberOfPipes As Object
-    Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SolveMod_JctV
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public StagOption As Global.CodeBase.AutoT_AutoT_SolveMod_JctV_StagOption
-  End Class
-  Public Class AutoT_SolveMod_JctVolBal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Number As Object
-    Public Function PipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_SolveMod_MessageManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7839,16 +7722,6 @@ End Namespace
     Public Function NumMessagesOfLevel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_MixtureFluidIRsNotFound
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
-  Public Class AutoT_SolveMod_MultiScenarios
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Single_Scenario As Object
   End Class
   Public Class AutoT_SolveMod_NFPASpreadSheetControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7892,21 +7765,6 @@ End Namespace
     Public outputTypeOutTemp As Object
     Public outputTypeVelocity As Object
   End Class
-  Public Class AutoT_SolveMod_PathObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CurrentPath As Object
-  End Class
-  Public Class AutoT_SolveMod_PFAParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PFAPulseLocationJctIndex As Object
-  End Class
-  Public Class AutoT_SolveMod_PipeJctParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PIPE_PROPERTIES As Object
-  End Class
   Public Class AutoT_SolveMod_PipeSizeRange
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7941,12 +7799,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SolveMod_ScenarioManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public outscenDispCurrentEnum As Global.CodeBase.AutoT_AutoT_SolveMod_ScenarioManager_outscenDispCurrentEnum
-    Public outscenNameEnum As Global.CodeBase.AutoT_AutoT_SolveMod_ScenarioManager_outscenNameEnum
-  End Class
   Public Class AutoT_SolveMod_SolverTimeElapsed
     Inherits Global.System.Diagnostics.Stopwatch
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7957,26 +7809,6 @@ End Namespace
     Public Function [Stop](ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_SystemFluidIRsNotFound
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-  End Class
-  Public Class AutoT_SolveMod_UnitFamilyCode
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public kPressure As Object
-  End Class
-  Public Class AutoT_SolveMod_VariableObjectType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OBJECT_PIPE As Object
-  End Class
-  Public Class AutoT_SolveMod_ViscosityData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ViscosityUnitsENUM As Global.CodeBase.AutoT_AutoT_SolveMod_ViscosityData_ViscosityUnitsENUM
   End Class
   Public Class AutoT_SolveMod_wqControlStatus
     Public Sub New(ParamArray autoArgs() As Object)
@@ -16089,7 +15921,7 @@ End Namespace
     Public JReliefValve As Global.CodeBase.ReliefValve
     Public JScreen As Global.CodeBase.Screen_Cls
     Public JSpray As Global.CodeBase.Spray
-    Public JTank As Global.DevExpress.XtraTreeList.Localization.Tank
+    Public JTank As Object
     Public JTeeWye As Global.CodeBase.AutoT_JunctionCommon_JTeeWye
     Public JThreeWayValve As Global.CodeBase.ThreeWayValve
     Public Shared JunctionType As Global.CodeBase.AutoT_JunctionCommon_JunctionType
@@ -19355,7 +19187,6 @@ End Namespace
     Public Function AFTGetPureProperty(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public AFTOutput As Global.CodeBase.AutoT_SolveMod_AFTOutput
     Public Function AFTSetPipeConcentrations(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19365,28 +19196,12 @@ End Namespace
     Public Function APrime(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ATKFMethodUndefined As Object
-    Public AutoVaryBatchError As Object
-    Public AutoVaryComplete As Object
-    Public AutoVaryCurrentCycleTime_ms As Object
-    Public Function AutoVaryValveJctIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoVaryValveSearchIncrTime_ms As Object
-    Public AutoVaryValveSearchMaxTime_ms As Object
-    Public AutoVaryValveSearchMinTime_ms As Object
     Public Function Avg_D(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function AvgRhoAtJct(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public BatchExportOnly As Object
-    Public BatchFileError As Object
-    Public Function BatchFiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BatchRunTypeSelected As Object
     Public Function BuildEventMessage(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19523,7 +19338,6 @@ End Namespace
     Public Function ControlledPumpsExist(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ConvectionFluidsNotFound As Global.CodeBase.AutoT_SolveMod_ConvectionFluidsNotFound
     Public Function Convert_From_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19615,7 +19429,6 @@ End Namespace
     Public Function dbgPrintAllCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public dCallersF As Object
     Public Function DesignVariableIsDiscrete(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19640,8 +19453,6 @@ End Namespace
     Public Function DispPipeTransientResults(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public EnableJalbeliaFeatures As Object
-    Public FilePath As Global.CodeBase.AutoT_SolveMod_FilePath
     Public Function FillJctArray(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19673,11 +19484,7 @@ End Namespace
     Public Function FormatStandard(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public FormBatchManager As Global.CodeBase.AutoT_SolveMod_FormBatchManager
-    Public FormCancelGlobal As Global.CodeBase.AutoT_SolveMod_FormCancelGlobal
-    Public FormGlobalMesssage As Global.CodeBase.Cancel_Form
     Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
-    Public GeneralDebugFlag As Object
     Public Function GeometryText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19799,7 +19606,6 @@ End Namespace
     Public Function HedstromNumberHB(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public IMBMDOT As Object
     Public Function InitializeDOC(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19811,7 +19617,6 @@ End Namespace
     End Function
     Public InitialObjectiveFeasible As Object
     Public InitialObjectiveValue As Object
-    Public InputTypeOffset As Global.CodeBase.AutoT_SolveMod_InputTypeOffset
     Public Function IPRMSaveContinuous(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19851,17 +19656,10 @@ End Namespace
     Public Function IsStdNormFlow(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public IsThereOutput As Object
     Public Function IsUnitEng(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
-    Public JctJetPump() As Global.CodeBase.AutoT_SolveMod_JctJetPump
-    Public JctPressureKnown() As Global.CodeBase.AutoT_SolveMod_JctPressureKnown
-    Public JctReliefValve() As Global.CodeBase.AutoT_SolveMod_JctReliefValve
-    Public JctTank() As Global.CodeBase.AutoT_SolveMod_JctTank
-    Public JctV As Global.CodeBase.AutoT_SolveMod_JctV
-    Public JctVolBal() As Global.CodeBase.AutoT_SolveMod_JctVolBal
     Public Function K_Bend_Miller_Smooth(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19902,8 +19700,6 @@ End Namespace
     Public Function Minimum(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MixtureFluidIRsNotFound As Global.CodeBase.AutoT_SolveMod_MixtureFluidIRsNotFound
-    Public MultiScenarios As Global.CodeBase.AutoT_SolveMod_MultiScenarios
     Public Function NearInteger(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19911,9 +19707,6 @@ End Namespace
     Public Function NPSHDataExists(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public NumAutoVaryValves As Object
-    Public NumberOfBatchFiles As Object
-    Public NumStoredWarnings As Object
     Public Function OldProject(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19934,22 +19727,15 @@ End Namespace
       Return Nothing
     End Function
     Public OriginalDesignInitalCost As Object
-    Public OutputFileName As Object
     Public Function OutputNFPAData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public OutputPDFFilePathName As Object
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
-    Public PathObj() As Global.CodeBase.AutoT_SolveMod_PathObj
     Public PenaltyPhase As Object
-    Public PFAParameters As Global.CodeBase.AutoT_SolveMod_PFAParameters
-    Public PipeJctParameter As Global.CodeBase.AutoT_SolveMod_PipeJctParameter
     Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
     Public Function PipeViscosity(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PrefUnitFlowKGS As Object
-    Public PrefUnitFlowPsiGPM As Object
     Public Function PumpCtrlState(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19984,7 +19770,6 @@ End Namespace
     Public Function RPRMSaveDiscrete(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ScenarioManager As Global.CodeBase.AutoT_SolveMod_ScenarioManager
     Public Function SetAndCheckJctCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20024,11 +19809,9 @@ End Namespace
     Public Function SetUserCostReportUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public slnIgnore As Object
     Public Function SolidsExistInModel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SolutionStage As Object
     Public SolverTimeElapsed As Global.CodeBase.AutoT_SolveMod_SolverTimeElapsed
     Public Function Sort_String_Array_With_LongData(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -20039,12 +19822,9 @@ End Namespace
     Public Function SSLVsmEstimate(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public statSet As Object
     Public Function SteamCalcProp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public StoredWarnings As Object
-    Public SystemFluidIRsNotFound As Global.CodeBase.AutoT_SolveMod_SystemFluidIRsNotFound
     Public Function TAU(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20057,9 +19837,7 @@ End Namespace
     Public Function TransferContinuousDataToPipes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public TVSimpleType As Object
     Public UniquePipeSet As Global.CodeBase.UniquePipeManager
-    Public UnitFamilyCode As Global.CodeBase.AutoT_SolveMod_UnitFamilyCode
     Public Function UpdateDesignVariables(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20072,12 +19850,6 @@ End Namespace
     Public Function UpdateWeirDownstreamLiqLevel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public UserATKFRoughnessFeet As Object
-    Public UserMinFlowSplit As Object
-    Public UseStaticPressureAtDeadTee As Object
-    Public VacValveMgsShown As Object
-    Public VariableObjectType As Global.CodeBase.AutoT_SolveMod_VariableObjectType
-    Public ViscosityData As Global.CodeBase.AutoT_SolveMod_ViscosityData
     Public wqControlStatus As Global.CodeBase.AutoT_SolveMod_wqControlStatus
   End Module
   Public Enum SolveOKEnum
