@@ -17674,15 +17674,6 @@ End Namespace
     Public clsPump As Global.CodeBase.AutoT_Pump_clsPump
     Public ConnectionStatus As Global.CodeBase.AutoT_Pump_ConnectionStatus
     Public constraintsOPField As Object
-    Public Function Convert_To_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Decimal(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_psid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CURVESHIFT As Object
     Public DecimalSymbol As Object
     Public Function DerateMethodText(ParamArray autoArgs() As Object) As Object
@@ -17903,9 +17894,6 @@ End Namespace
     pumpcategoryPumpAsTurbine
   End Enum
   Partial Class PumpConfig
-    Public Function Convert_To_Decimal(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public eFlowType As Global.CodeBase.AutoT_PumpConfig_eFlowType
     Public ePowerType As Global.CodeBase.AutoT_PumpConfig_ePowerType
     Public ePressureType As Global.CodeBase.AutoT_PumpConfig_ePressureType
@@ -19336,84 +19324,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function ControlledPumpsExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_hr_ft2_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_lbm_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_s_ft2(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_decimal(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_DecimalSEC(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_DegreesAngle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_DeltaRankine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Feet_Cubed(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Feet_Squared(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_ft3_lbm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_FtPerFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_kW_hr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_lbm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_lbm_p_sec_ft(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_psiaPerFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_psid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_s2_ft5(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_USDollars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Btu_p_lbm_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Feet_Squared(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_kW_hr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_lbm_p_sec_ft(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_psid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CP_Fathom(ParamArray autoArgs() As Object) As Object
