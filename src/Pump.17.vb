@@ -487,7 +487,7 @@ Partial Friend Class Pump
                         ' This is a polynomial in flow. Constants 5, 0.1 and 0.01 at flow 10 give
                         ' 5 + 1 + 1 = 7 ft. At zero flow only the first constant remains.
                         For index As Int32 = 0 To .NumNPSHCurveFitConsts - 1
-                            NPSHR_ft = NPSHR_ft + (.NPSHCurveFitData(index) * (Flowrate ^ index))
+                            NPSHR_ft = NPSHR_ft + (.NPSHCurveFitConstant(index) * (Flowrate ^ index))
                         Next index
                     Case 2
                         flowrateValue = Flowrate

@@ -56,7 +56,7 @@ Partial Friend Class Pump
         ImpellerDiaSave(1) = PumpConfig(CurrentConfig).ImpellerDia
         mvarConfigsAtRPM(1) = CurrentConfig  ' save the index of the current config
         ' For other variation types only the current config is used, so NumImpellersAtRPM stays 1.
-        If ImpellerVariationType = PumpConfig.Type.ImpellerSize Then  ' only count impellers and sort if type is "impeller size"
+        If ImpellerVariationType = Global.CodeBase.PumpConfig.Type.ImpellerSize Then  ' only count impellers and sort if type is "impeller size"
             For J = 1 To NumConfigs
                 If J = CurrentConfig Then GoTo NextJ
                 If ToSTR(PumpConfig(J).RPM) = SubData Then
@@ -85,7 +85,7 @@ NextJ:
         For J = 1 To NumImpellersAtRPM
             mvarPumpConfigUnadjusted(J) = PumpConfig(mvarConfigsAtRPM(J))
             Config = mvarPumpConfigUnadjusted(J)
-            If Config.CurveFitType = PumpConfig.CurveType.RawDataInterp Then
+            If Config.CurveFitType = Global.CodeBase.PumpConfig.CurveType.RawDataInterp Then
                 DataIndex = RawDataManager.GetDataSetIndex(Config.RawDataFileName) 'try to match the filename
                 mvarRawDataUnadjusted(J) = RawDataManager.DataSet(DataIndex)
                 mvarRawDataUnadjusted(J).SetupArraysInSolverUnits(-1, -1, -1, False)
@@ -122,7 +122,7 @@ NextJ:
             End If
 
             IRatio = GetImpellerRatio(J)
-            If Config.CurveFitType = PumpConfig.CurveType.RawDataInterp Then
+            If Config.CurveFitType = Global.CodeBase.PumpConfig.CurveType.RawDataInterp Then
                 DataIndex = RawDataManager.GetDataSetIndex(mvarPumpConfigUnadjusted(J).RawDataFileName) 'try to match the filename
                 mvarRawDataAdjusted(J).CopyMeFrom(RawDataManager.DataSet(DataIndex))
                 mvarRawDataAdjusted(J).SetupArraysInSolverUnits(-1, -1, -1, False)
@@ -502,7 +502,7 @@ NextEnergyPost:
                 For J = 0 To .NumNPSHCurveFitConsts - 1
                     ' With the impeller ratio variation type, NPSH constants scale with speed only
                     ' and the impeller ratio is ignored.
-                    If ImpellerVariationType = PumpConfig.Type.ImpellerRatio Then
+                    If ImpellerVariationType = Global.CodeBase.PumpConfig.Type.ImpellerRatio Then
                         AdjustedConfig.NPSHCurveFitConstantSolver(J) = (.NPSHCurveFitConstantSolver(J) * (NewSpeed ^ (AffinityExp - J))) / (NewCQ ^ J)
                     Else
                         AdjustedConfig.NPSHCurveFitConstantSolver(J) = (.NPSHCurveFitConstantSolver(J) * (NewSpeed ^ (AffinityExp - J)) * (NewImpellerRatio ^ (AffinityExp - J))) / (NewCQ ^ J)
@@ -587,17 +587,17 @@ NextEnergyPost:
                     End If
                     'get Impeller ratio   (New ratio to Old ratio)
                     Select Case ImpellerVariationType
-                        Case PumpConfig.Type.ImpellerSpeed
+                        Case Global.CodeBase.PumpConfig.Type.ImpellerSpeed
                             IRatio = 1
-                        Case PumpConfig.Type.ImpellerRatio
+                        Case Global.CodeBase.PumpConfig.Type.ImpellerRatio
                             IRatio = ImpellerRatioLocal
-                        Case PumpConfig.Type.ImpellerSize
+                        Case Global.CodeBase.PumpConfig.Type.ImpellerSize
                             ' The new diameter is divided by this config's diameter in feet.
                             ' Example: 0.75 ft over 0.8333 ft gives 0.9.
                             IRatio = ImpellerSizeLocal / Config.ImpellerDiaSolver
                     End Select
 
-                    If Config.CurveFitType = PumpConfig.CurveType.RawDataInterp Then
+                    If Config.CurveFitType = Global.CodeBase.PumpConfig.CurveType.RawDataInterp Then
                         Call AdjustRawDataForPumpData(mvarRawDataUnadjusted(J), mvarRawDataAdjusted(J), Config.NPSHDataExists, Config.EfficiencyDataExists, SpeedLocal, IRatio, CHLocal, CQLocal, CELocal, AffinityExp)
                     Else
                         ' because of pointer problems in .SetupSolverConstants. also, we're changing the definition of RHO.
@@ -631,7 +631,7 @@ NextEnergyPost:
         ' A PAT keeps a single configuration in slot 1.
         With mvarPumpConfigAdjusted(1) ' should always be "1" for PAT
             ' adjust curve for unadjusted configuration
-            If .CurveFitType = PumpConfig.CurveType.RawDataInterp Then
+            If .CurveFitType = Global.CodeBase.PumpConfig.CurveType.RawDataInterp Then
                 AdjustRawDataForPATData(mvarRawDataUnadjusted(1), mvarRawDataAdjusted(1), .EfficiencyDataExists, TurbineSpeedLocal) ' don't care about return values
             Else
                 ' because of pointer problems in .SetupSolverConstants. also, we're changing the definition of RHO.

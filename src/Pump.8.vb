@@ -253,7 +253,7 @@ Partial Friend Class Pump
                             For i2 As Integer = 0 To 4
                                 If i2 <> 0 Then str2 = str2 & ", "
                                 If i2 <= .NumNPSHCurveFitConsts Then
-                                    str2 = str2 & CommonStrings.ToSTR(.NPSHConst(i2))
+                                    str2 = str2 & CommonStrings.ToSTR(.NPSHCurveFitConstant(i2))
                                 Else
                                     str2 = str2 & "0"
                                 End If
