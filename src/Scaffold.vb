@@ -6631,42 +6631,6 @@ End Namespace
     Public Controls As Global.CodeBase.AutoT_AutoT_PrintInfo_TabPage_Controls
     Public Text As Object
   End Class
-  Public Class AutoT_PumpStationClass_dEGL
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_FlowPoint
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_GroupIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_InletJctIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_NumFlowPoints
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_OutletJctIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_PipingdH
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_PumpdH
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_PumpStationClass_PumpJctIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_RawDataManager
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12069,11 +12033,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Enum BEPTypeENUM
-    BEP_Undefined
-    Default_Formula
-    User_Flow_Spec
-  End Enum
   Public Enum BooleanEnum
     eTrue
     isTrue
@@ -12999,11 +12958,6 @@ End Namespace
   Public Enum CurveFitTypeEnum
     XYData
   End Enum
-  Public Class curvefittypeEnums
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared curvefittypeXYInterpolation As Object
-  End Class
   Partial Class CustomizeIcon_Form
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -13955,10 +13909,6 @@ End Namespace
     Public Enum CurveFitTypeEnum
       Polynomial
     End Enum
-    Public Enum curvefittypeEnums
-      curvefittypePolynomial
-      curvefittypeXYInterpolation
-    End Enum
     Public Class CVFailedCause
       Public Sub New(ParamArray autoArgs() As Object)
       End Sub
@@ -14131,21 +14081,6 @@ End Namespace
       PumpCurve
       RatedFlow
     End Enum
-    Public Class PumpStationClass
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public dEGL As Object
-      Public FlowPoint As Object
-      Public GroupIndex As Global.CodeBase.AutoT_PumpStationClass_GroupIndex
-      Public InletJctIndex As Object
-      Public NumFlowPoints As Global.CodeBase.AutoT_PumpStationClass_NumFlowPoints
-      Public OutletJctIndex As Object
-      Public PipingdH As Object
-      Public PumpdH() As Global.CodeBase.AutoT_PumpStationClass_PumpdH
-      Public PumpJctIndex As Object
-      Public PumpStationPipingdP As Global.CodeBase.RawDataSet
-      Public SystemdH As Object
-    End Class
     Public Enum pumpsumOutputEnum
       AutoStubNone
     End Enum
@@ -15107,10 +15042,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Interface iSpecWinCurveData
-  End Interface
-  Public Interface iSpecWinOptimization
-  End Interface
   Public Class JctClass
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -15852,25 +15783,6 @@ End Namespace
     lossModelNone
     lossModelPolynomial
     lossModelSpecific
-  End Enum
-  Public Enum LossTypeENUM
-    CVCdLoss
-    CVCVChangingLoss
-    CVCvLinearLoss
-    CVCvLoss
-    CVKChangingLoss
-    CVKLinearLoss
-    CVKLoss
-    CVKvLoss
-    lkAPI526Valve
-    lossCd
-    lossCv
-    lossK
-    lossKv
-    orificeCdLoss
-    orificeLoss
-    valveCheckCurvesLoss
-    valveCheckDetailedLoss
   End Enum
   Public Module MathFunctions
   End Module
@@ -17202,13 +17114,6 @@ End Namespace
   Public Enum PipeSpecCondEnum
     scpipeClosed
   End Enum
-  Public Enum PORSourceENUM
-    API610ISO13709
-    FixedSpeed
-    VarSpeed_1496
-    VarSpeed_447
-    VarSpeed_610
-  End Enum
   Public Enum Position_Enum
     cEntering
     cLeaving
@@ -17286,13 +17191,6 @@ End Namespace
   Public Enum ProblemTypeFlowEnum
     psigpm
   End Enum
-  Public Class Pump_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum PumpCategoryENUM
-      pumprac_PositiveDisplacementPump
-    End Enum
-  End Class
   Public Module Pump_Mod
     Public Function CalcCHSolids(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -17336,15 +17234,6 @@ End Namespace
     PumpCtrlTypeVolFlow
     SPressureCtrlPmp
   End Enum
-  Public Class PumpCurveModels
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared ConstantHP As Object
-    Public Shared ConstantKWHP As Object
-    Public Shared ConstantKWNoVar As Object
-    Public Shared ConstantKWQ As Object
-    Public Shared CurveFit As Object
-  End Class
   Public Enum PumpGroupEnum
     ParallelLoad
   End Enum
@@ -17356,21 +17245,6 @@ End Namespace
   Public Enum PumpStagnationConditionEnum
     Stagnation
   End Enum
-  Public Class PumpStationClass
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public dEGL As Object
-    Public FlowPoint As Object
-    Public GroupIndex As Object
-    Public InletJctIndex As Object
-    Public NumFlowPoints As Object
-    Public OutletJctIndex As Object
-    Public PipingdH As Object
-    Public PumpdH As Object
-    Public PumpJctIndex As Object
-    Public PumpStationPipingdP As Global.CodeBase.RawDataSet
-    Public SystemdH As Object
-  End Class
   Public Enum PumpStatusEnum
     PUMP_CLOSED
   End Enum
@@ -18258,9 +18132,6 @@ End Namespace
   End Class
   Public Enum ScreenLossCalcTypeEnum
     BlockedFraction
-  End Enum
-  Public Enum SDTypeENUM
-    SD_HI_121_6
   End Enum
   Public Class SelectScenario_Form
     Inherits Global.System.Windows.Forms.Form
@@ -20262,10 +20133,6 @@ End Namespace
     Public PressureType As Object
     Public PressureUnits As Object
   End Class
-  Public Enum ViscTypeENUM
-    VC_HI_99676
-    VC_None
-  End Enum
   Public Class VisualReportControl_Form
     Inherits Global.System.Windows.Forms.Form
     Public Sub New(ParamArray autoArgs() As Object)

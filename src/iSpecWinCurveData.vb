@@ -1,0 +1,3 @@
+''' <summary>Marks a junction window that holds curve data.</summary>
+Public Interface iSpecWinCurveData
+End Interface
