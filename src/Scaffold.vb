@@ -15142,11 +15142,6 @@ End Namespace
   Public Enum JctOutputTypeEnum
     jtypeJSpecCondStatus
   End Enum
-  Public Enum JctSolutionStatusEnum
-    Q_SecStObj1_Lft_Solved_Rgt_Given_T_SecStObj1_Lft_Solved_Rgt_Given
-    Q_SecStObj2_Lft_Solved_Rgt_Given_T_SecStObj2_Lft_Solved_Rgt_Given
-    SolutionNotPossible
-  End Enum
   Public Enum JctSpecCondEnum
     jctCondCheckValveBack
     scjctClosed
@@ -19374,8 +19369,6 @@ End Namespace
     transFilePipeElevation
     transFilePipePressureStatic
   End Enum
-  Public Module Transient_Mod
-  End Module
   Public Class TransientEventMultiCondition
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -21339,185 +21332,7 @@ Namespace Global.EXTERNAL.ReadWriteDelimitedTextFiles
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.FATHOM
-  Public Class Branch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BoundaryFlow As Object
-    Public BoundaryFlowSolver As Object
-    Public BoundaryFlowType As Object
-    Public BoundaryFlowUnits As Object
-    Public BoundaryTemperature As Object
-    Public BoundaryTemperatureUnits As Object
-    Public IsThereBoundaryFlow As Object
-    Public SteadyFlow As Object
-    Public TransientExists As Object
-  End Class
-  Public Class ComponentDefinitions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared pumpcurve As Object
-    Public Shared pumpcurvesimple As Object
-  End Class
-End Namespace
-Namespace Global.Fathom_Constants_Functions
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.fathom_core_automation
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Fathom.ComponentData
-  Public Class ControlValveActionConstant
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared MaintainsOutletFlowDirection As Object
-  End Class
-  Public Class ControlValveStatusConstant
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared statusCLSD As Object
-    Public Shared statusFCPV As Object
-    Public Shared statusFOPV As Object
-    Public Shared statusOPNV As Object
-  End Class
-  Public Class CVPumpSolverConstant
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared pressure_controlled_on As Object
-  End Class
-  Public Class DataObjNumber
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared AFTPressureRegulatorObjCode As Object
-    Public Shared MixedObjCode As Object
-    Public Shared SpecialValveObjCode As Object
-  End Class
-  Public Enum JctSolutionStatusEnum
-    Q_SecStObj1_Lft_Solved_Rgt_Given_T_SecStObj1_Lft_Solved_Rgt_Given
-    Q_SecStObj2_Lft_Solved_Rgt_Given_T_SecStObj1_Lft_Solved_Rgt_Given
-    Q_SecStObj2_Lft_Solved_Rgt_Given_T_SecStObj2_Lft_Solved_Rgt_Given
-  End Enum
-  Public Class JctSpecCondCVSolverConstant
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared HxUsed As Object
-  End Class
-  Public Class JctSpecialCondSolverConstant
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared pdefined As Object
-  End Class
-  Public Enum JctTypeEnum
-    PumpJctType
-    RelationalJunctionType
-    UniformFlowJctType
-    ValveJctType
-  End Enum
-  Public Class JunctionData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum JctTypeEnum
-      JctType_2_Way
-      JctType_Atomizer_List
-      JctType_Closed_Capped
-      JctType_Control_Valve_List
-      JctType_Dummy
-      JctType_Reducing
-      JctType_Relief_Valve
-      JctType_Sprinkler_Head
-      JctType_Tee
-      JctType_Users_K_factor
-      JctType_Weir_Special
-      RelationalJunctionType
-    End Enum
-  End Class
-  Public Class UFJSolverConstant
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared uflow_out_2 As Object
-    Public Shared uflow_out_all As Object
-    Public Shared uflow_out1 As Object
-  End Class
-End Namespace
-Namespace Global.Fathom.DouBINGEpsilon
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Fathom.fcBasicNetwork
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Fathom.LinkData
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.Fathom.MathLib_Mod
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomData
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomGlobals
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomGlobals.FathomGlobalModule
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomLibrary
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomLicensing
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomViewer
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomViewer.Exceptions
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomViewer.ImportFromCSV
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.FathomXXIV
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
 Namespace Global.Floor
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.MatLib
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.MatLibFathom12
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.MatLibFathom12V
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.MatLibFathom12V.MatBase
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.MatLibFathom12V.Scenario
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
-Namespace Global.MatLibFathom12V.XtraCharts
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
