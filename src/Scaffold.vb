@@ -1889,11 +1889,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_AutoT_SystemData_ProjectFluid_RefPropComposition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Length As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_XtraTabPage_Appearance_PageClient_Options
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3402,16 +3397,6 @@ End Namespace
     End Sub
     Public TrueDuctWidth As Object
   End Class
-  Public Class AutoT_AutoT_SolveMod_RefProp_DynamicPropertyEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BETA As Object
-    Public Cp As Object
-    Public Density As Object
-    Public Enthalpy As Object
-    Public ThermalConductivity As Object
-    Public Viscosity As Object
-  End Class
   Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3494,7 +3479,7 @@ End Namespace
     Public NSLScaleData As Global.CodeBase.AutoT_AutoT_AutoT_SystemData_ProjectFluid_NSLScaleData
     Public NumSolidsAdded As Object
     Public OverrideViscosity As Object
-    Public RefPropComposition As Global.CodeBase.AutoT_AutoT_AutoT_SystemData_ProjectFluid_RefPropComposition
+    Public RefPropComposition() As Double
     Public SolidConcentration As Object
     Public SolidConcentrationType As Object
     Public SolidConcentrationUnits As Object
@@ -7255,16 +7240,6 @@ End Namespace
     End Sub
     Public Text As Object
   End Class
-  Public Class AutoT_SolveMod_Chempak
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AFTGetChempakPropertyPT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RENVEVIAGetChempakPropertyPT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SolveMod_CtrlValve
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7364,29 +7339,6 @@ End Namespace
     Public Material As Object
     Public NumAddLosses As Object
     Public NumDiscreteSizes As Object
-  End Class
-  Public Class AutoT_SolveMod_RefProp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ConfigCompositionArray_SingleFLuid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DynamicPropertyEnum As Global.CodeBase.AutoT_AutoT_SolveMod_RefProp_DynamicPropertyEnum
-    Public Function GetMaxTemp_FromPandPhase(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetMinTemp_FromPandPhase(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetProperty_FromPT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetT_FromPh(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetVaporPressure_FromT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_SolveMod_SolverTimeElapsed
     Inherits Global.System.Diagnostics.Stopwatch
@@ -12183,8 +12135,6 @@ End Namespace
   Public Enum CheckValveStateEnum
     Normal
   End Enum
-  Public Module Chempak_Functions
-  End Module
   Public Enum ClosStatEnum
     CLOSCODE_FAILED
     CLOSCODE_FAILED_OPEN
@@ -18446,18 +18396,6 @@ End Namespace
     Public Function AddStringToBatchErrorArray(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function AFTGetChempakPropertyPT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTGetPureProperty(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTSetPipeConcentrations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AFTSetupChempak(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function APrime(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18507,9 +18445,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function ChangeProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckChempakPropertyRange(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
@@ -18563,10 +18498,6 @@ End Namespace
     Public Function CheckVariableDensityUse(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Chempak As Global.CodeBase.AutoT_SolveMod_Chempak
-    Public Function ChempakFluidIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ChkFluidSolids(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18589,9 +18520,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function CollapseEntireGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConfigureProjectFluidCompositionArrays(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ConnectPipeText(ParamArray autoArgs() As Object) As Object
@@ -18696,9 +18624,6 @@ End Namespace
     Public Function GetEngUnitConversionFactor(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetFluidAlias(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetFunctionCalls(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18753,9 +18678,6 @@ End Namespace
     Public Function GetPreferredPressureUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetProperty_FromPT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetRoughText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18805,12 +18727,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function IPRMSaveDiscrete(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsAChempakFluidUsed(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsARefpropFluidUsed(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function IsBoolArrayAll(ParamArray autoArgs() As Object) As Object
@@ -18929,7 +18845,6 @@ End Namespace
     Public Function ReCriticalHerschelBulkley(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public RefProp As Global.CodeBase.AutoT_SolveMod_RefProp
     Public Function Remainder(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function

@@ -510,7 +510,7 @@ Partial Module SolveMod
                 ChempakPropertyFromP_Any = h
             Case Is >= 2
                 ' FlagG and FlagL are passed in as 0 and their returned values are not used.
-                ChempakPropertyFromP_Any = AFTGetChempakPropertyPT(UnknownType, P1, h, 0, FlagG, FlagL, True, 1)
+                ChempakPropertyFromP_Any = Chempak.AFTGetChempakPropertyPT(UnknownType, P1, h, 0, FlagG, FlagL, True, 1)
         End Select
 
     End Function

@@ -45,22 +45,22 @@ Partial Module SolveMod
         'Determine an estimated temperature for the vapor
         If (PureFluidIR(1) > 600 And PureFluidIR(1) < 755) Then
             'Hydrocarbon  - the estimate is a high value since the vapor line begins to dip
-            TGuess = Chempak.RENVEVIAGetChempakPropertyPT(1, PKnown, 1, -1, ErrorNumber, 0, True, 1)
+            TGuess = Chempak.AFTGetChempakPropertyPT(1, PKnown, 1, -1, ErrorNumber, 0, True, 1)
         Else
             'Water or halogen
-            TGuess = Chempak.RENVEVIAGetChempakPropertyPT(1, PKnown, 0, -1, ErrorNumber, 0, True, 1)
+            TGuess = Chempak.AFTGetChempakPropertyPT(1, PKnown, 0, -1, ErrorNumber, 0, True, 1)
         End If
 
         ' Error 4 falls back to a 560 start and any other error to 750. The known property is then
         ' evaluated at that temperature.
         If ErrorNumber = 4 Then
             TGuess = 560
-            KnownGuess = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, TGuess, 0, ErrorNumber, 0, True, 1)
+            KnownGuess = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, TGuess, 0, ErrorNumber, 0, True, 1)
         ElseIf ErrorNumber > 0 Then
             TGuess = 750
-            KnownGuess = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, TGuess, 0, ErrorNumber, 0, True, 1)
+            KnownGuess = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, TGuess, 0, ErrorNumber, 0, True, 1)
         Else
-            KnownGuess = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, 0, -1, ErrorNumber, 0, True, 1)
+            KnownGuess = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, 0, -1, ErrorNumber, 0, True, 1)
         End If
 
         '***Determine the temperature range (3 values separated by DeltaH or 25 F)***
@@ -71,9 +71,9 @@ Partial Module SolveMod
             HTemp(1) = TGuess
             HTemp(3) = HTemp(1) + DeltaH
             HTemp(2) = CommonNumbers.Avg_D(HTemp(1), HTemp(3))
-            KnownTemp(1) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
-            KnownTemp(2) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
-            KnownTemp(3) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(3), 0, ErrorNumber, 0, True, 1)
+            KnownTemp(1) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
+            KnownTemp(2) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
+            KnownTemp(3) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(3), 0, ErrorNumber, 0, True, 1)
             ' Steps upward 10 at a time until Known falls below KnownTemp(3). There is no step
             ' limit. Only reaching the bracket or a property error on the new point ends it, and
             ' an error returns 100.
@@ -83,7 +83,7 @@ Partial Module SolveMod
                 KnownTemp(1) = KnownTemp(3)
                 HTemp(1) = HTemp(3)
                 HTemp(3) = HTemp(3) + DeltaH
-                KnownTemp(3) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(3), 0, ErrorNumber, 0, True, 1)
+                KnownTemp(3) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(3), 0, ErrorNumber, 0, True, 1)
                 If ErrorNumber > 0 Then
                     WriteLog()
                     SolverError = SolverErrorEnum.ENTHALPY_INTERPOLATION
@@ -95,9 +95,9 @@ Partial Module SolveMod
             HTemp(3) = TGuess - 10
             HTemp(1) = HTemp(3) - DeltaH
             HTemp(2) = CommonNumbers.Avg_D(HTemp(1), HTemp(3))
-            KnownTemp(1) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
-            KnownTemp(2) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
-            KnownTemp(3) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(3), 0, ErrorNumber, 0, True, 1)
+            KnownTemp(1) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
+            KnownTemp(2) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
+            KnownTemp(3) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(3), 0, ErrorNumber, 0, True, 1)
             ' Known already lies between the upper point and the estimate, so the bracket becomes
             ' TGuess-10 to TGuess and no marching is needed.
             If Known > KnownTemp(3) Then
@@ -115,14 +115,14 @@ Partial Module SolveMod
                 KnownTemp(3) = KnownTemp(1)
                 HTemp(3) = HTemp(1)
                 HTemp(1) = HTemp(1) - DeltaH
-                KnownTemp(1) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
+                KnownTemp(1) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
                 ' The first error 1 jumps once to CP_LowTemp. A later error 1 falls through to the
                 ' general error exit and returns 100.
                 If ErrorNumber = 1 And QNeg = False Then
                     'Skip pressures above saturation and solve for only liquid portion of density curve
                     QNeg = True
                     HTemp(1) = CP_LowTemp
-                    KnownTemp(1) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
+                    KnownTemp(1) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(1), 0, ErrorNumber, 0, True, 1)
                 ElseIf ErrorNumber > 0 Then
                     WriteLog()
                     SolverError = SolverErrorEnum.ENTHALPY_INTERPOLATION
@@ -136,7 +136,7 @@ LocateHPointsDone:
 
         HTemp(2) = CommonNumbers.Avg_D(HTemp(1), HTemp(3))
         ' Marching leaves the midpoint stale, so it is rebuilt here from the final bracket.
-        KnownTemp(2) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
+        KnownTemp(2) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
 
         ' Equal end values would make the fit degenerate, so the midpoint temperature is used as
         ' the answer.
@@ -154,7 +154,7 @@ LocateHPointsDone:
                 ' The fit maps the known property to temperature, so evaluating it at Known gives
                 ' the temperature directly.
                 TCurvefit = C(0) + C(1) * Known + C(2) * Known ^ 2
-                KnownCalc = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, TCurvefit, 0, ErrorNumber, 0, True, 1)
+                KnownCalc = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, TCurvefit, 0, ErrorNumber, 0, True, 1)
 
                 If PV = True Then
                     'Inverse Interpolate if known value is lower
@@ -193,7 +193,7 @@ LocateHPointsDone:
                     'the extremes will be moved automatically to the point of the best fit curve, but the best fit curve gets
                     'divided by half to wiggle closer
                     HTemp(2) = CommonNumbers.Avg_D(HTemp(1), HTemp(3))
-                    KnownTemp(2) = Chempak.RENVEVIAGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
+                    KnownTemp(2) = Chempak.AFTGetChempakPropertyPT(KnownStateType, PKnown, HTemp(2), 0, ErrorNumber, 0, True, 1)
                     TCurvefit = HTemp(2)
                     KnownCalc = KnownTemp(2)
                 Else

@@ -267,9 +267,9 @@ Partial Module SolveMod
                     Pr = .GetSpecificHeatValue(LocalPressure, True) * Convert_To_Btu_p_lbm_R(.SpecificHeatUnits)
                     ThermalConductivity = .GetThermalConductivityValue(LocalPressure, True) * Convert_To_Btu_p_hr_ft_R(.ThermalConductivityUnits)
                 Case CodeBase.FluidDatabaseEnum.ChemPak_Frozen, CodeBase.FluidDatabaseEnum.ChemPack_Gas
-                    Visc = Chempak.RENVEVIAGetChempakPropertyPT(6, PStat, T_Bulk, 0, errind, 0, True, 1)
-                    Pr = Chempak.RENVEVIAGetChempakPropertyPT(5, PStat, T_Bulk, 0, errind, 0, True, 1)
-                    ThermalConductivity = Chempak.RENVEVIAGetChempakPropertyPT(7, PStat, T_Bulk, 0, errind, 0, True, 1)
+                    Visc = Chempak.AFTGetChempakPropertyPT(6, PStat, T_Bulk, 0, errind, 0, True, 1)
+                    Pr = Chempak.AFTGetChempakPropertyPT(5, PStat, T_Bulk, 0, errind, 0, True, 1)
+                    ThermalConductivity = Chempak.AFTGetChempakPropertyPT(7, PStat, T_Bulk, 0, errind, 0, True, 1)
                 Case CodeBase.FluidDatabaseEnum.StmH2O
                     Visc = SteamCalcProp(stmcalcPropEnum.stmcalcPressure, stmcalcPropEnum.stmcalcTemperature, stmcalcPropEnum.stmcalcViscosity,
                                                 PStat, T_Bulk, -1, True, Speciesnum)

@@ -157,7 +157,7 @@ Partial Module SolveMod
                                                 PressureP = ConvertPressure(SystemData.Pressure, SystemData.PressureUnits, "psia", -1.0F)
                                                 TempR = ConvertTemperature(SystemData.Temperature, SystemData.TemperatureUnits, "deg. R")
                                             End If
-                                            DensityP = AFTGetChempakPropertyPT(2, PressureP, TempR, 0, ChempakStatus, SystemData.ChempakPhase, False, 1)
+                                            DensityP = Chempak.AFTGetChempakPropertyPT(2, PressureP, TempR, 0, ChempakStatus, SystemData.ChempakPhase, False, 1)
                                             DensityP = DensityP * Units_Mod.Convert_From_lbm_ft3("S.G.")
                                         Case BasicFluidType.eSteam
                                             If SystemData.VariableProperties = BooleanEnum.eTrue Then
@@ -177,7 +177,7 @@ Partial Module SolveMod
                                                 PressureP = ConvertPressure(SystemData.Pressure, SystemData.PressureUnits, "psia", -1.0F)
                                                 TempR = ConvertTemperature(SystemData.Temperature, SystemData.TemperatureUnits, "deg. R")
                                             End If
-                                            DensityP = GetProperty_FromPT(DynamicPropertyEnum.Density, PressureP, TempR, SystemData.ProjectFluid(NowFluidType).RefPropComposition, SystemData.ChempakPhase, False, False, "")
+                                            DensityP = RefProp.GetProperty_FromPT(RefProp.DynamicPropertyEnum.Density, PressureP, TempR, SystemData.ProjectFluid(NowFluidType).RefPropComposition, SystemData.ChempakPhase, False, False, "")
                                             DensityP = DensityP * Units_Mod.Convert_From_lbm_ft3("S.G.")
                                     End Select
                                     'resume with percent solids and performance correction
