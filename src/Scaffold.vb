@@ -1262,7 +1262,6 @@ End Namespace
     Public SlurryOutputParams() As Global.CodeBase.OutputParameter
     Public SlurryTransOutputParams() As Global.CodeBase.OutputParameter
     Public SolutionData As Global.CodeBase.AutoT_SolutionData
-    Public Solver3 As Global.CodeBase.AutoT_Solver3
     Public Function StripAvg(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -7356,85 +7355,6 @@ End Namespace
     End Sub
     Public STATUS_CLOSED As Object
     Public STATUS_OPEN As Object
-  End Class
-  Public Class AutoT_Solver3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddMessageToIterateForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddStringToBatchErrorArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AvgRhoAtJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildEventMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcSSLVs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CanFlowGoThroughJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ChangeProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckEventsExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearTransientMessagesByTime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ControlledPumpsExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CP_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Cv_From_K_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function fBinghamPlastic(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function fHerschelBulkley(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function fNSLScaleUp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function fPowerLaw(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function fSRC2LayerModel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function fWilsonAddieClift(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetEventStartTime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPipeLinkCSGText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetWeirKValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_From_Cv_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_From_Kv_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ThreeWayValveCanPassPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WeakestControlValve(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_SplitContainerControl_Panel1
     Public Sub New(ParamArray autoArgs() As Object)
@@ -18390,22 +18310,7 @@ End Namespace
     Public Function AddBlankLineIfNeeded(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function AddMessageToIterateForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddStringToBatchErrorArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function APrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Avg_D(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AvgRhoAtJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildEventMessage(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CalcCtrlPumpSpeed(ParamArray autoArgs() As Object) As Object
@@ -18438,13 +18343,7 @@ End Namespace
     Public Function CalcRFr(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CanFlowGoThroughJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ChangeProperties(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
@@ -18519,28 +18418,13 @@ End Namespace
     Public Function CnvToAbsPress(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CollapseEntireGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ConnectPipeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ConstraintViolated(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function ControlledPumpsExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CP_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CtrlValve As Global.CodeBase.AutoT_SolveMod_CtrlValve
-    Public Function Cv_From_K_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Cv_To_Kv(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function dbgPrintAllCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18577,9 +18461,6 @@ End Namespace
     Public Function FillPipeArray(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Find_MaxMin_AbsoluteValues_In_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function FindIndexJustAfterInteger(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18594,9 +18475,6 @@ End Namespace
     End Function
     Public FlowSolverIncludedCosts As Global.CodeBase.AutoT_SolveMod_FlowSolverIncludedCosts
     Public Function FormatIntValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatStandard(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
@@ -18636,9 +18514,6 @@ End Namespace
     Public Function GetGSCGoalUnitType(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetNthPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetNumberFormatTextFromIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18672,18 +18547,6 @@ End Namespace
     Public Function GetPipeSizeRangeNumber(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetPreferredFlowUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPreferredPressureUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetRoughText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetStockCoeffBH(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18691,9 +18554,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function GetTankTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetUnitIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetViscosityConstants(ParamArray autoArgs() As Object) As Object
@@ -18750,9 +18610,6 @@ End Namespace
     Public Function IsPumpOKForReliability(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsSettlingSlurryMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsStdNormFlow(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18766,28 +18623,13 @@ End Namespace
     Public Function K_DivergingAreaChange(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function K_From_Cv_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_From_Kv_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function K_Orifice_From_Cd(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function KsDPrime(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function KsPrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Kss(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Kv_From_K_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Kv_To_Cv(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function log10(ParamArray autoArgs() As Object) As Object
@@ -18795,9 +18637,6 @@ End Namespace
     End Function
     Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
     Public Function MIN_DR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Minimum(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function NearInteger(ParamArray autoArgs() As Object) As Object
@@ -18833,12 +18672,6 @@ End Namespace
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
     Public PenaltyPhase As Object
     Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
-    Public Function PipeViscosity(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpCtrlState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function PumpCurveOK(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18849,9 +18682,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function RemoveDecimalZeroes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveTabFromTabStrip(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ResetNFPAOutput(ParamArray autoArgs() As Object) As Object
@@ -18870,15 +18700,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function SetAndCheckJctCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridCellColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridCellColorInvert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridColAlignment(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function SetOutputCostUnits(ParamArray autoArgs() As Object) As Object
@@ -18915,13 +18736,7 @@ End Namespace
     Public Function Sort_String_Array_With_LongData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SplitTextInTwo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SSLVsmEstimate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SteamCalcProp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function TAU(ParamArray autoArgs() As Object) As Object

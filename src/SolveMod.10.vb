@@ -91,7 +91,7 @@ Partial Module SolveMod
                 NumRows = NumRows + 1
                 PipeNumber(NumRows) = PipeObj(PipeIndex).Number
                 PipeName(NumRows) = Format(PipeNumber(NumRows), "###0")
-                If PipeObj(PipeIndex).SpecialConditionSolver = Solver.closedjct Then
+                If PipeObj(PipeIndex).SpecialConditionSolver = ClosedJct Then
                     ' The closed-junction symbol is prefixed to the pipe number. "###0" gives no
                     ' group separator, so 1234 shows as "1234".
                     PipeName(NumRows) = WorkspacePref.ClosedJctSymbol.ToString.Trim & PipeName(NumRows)
@@ -282,7 +282,7 @@ Partial Module SolveMod
                             ' A negative UnitType marks a unitless parameter. Its column stores
                             ' -1, as the diagram and text columns do.
                             If .UnitType >= 0 Then
-                                UnitIndex = GetUnitIndex(.UnitType, ParamUnits(ColumnIndex))
+                                UnitIndex = Units_Mod.GetUnitIndex(.UnitType, ParamUnits(ColumnIndex))
                             Else
                                 UnitIndex = -1
                             End If

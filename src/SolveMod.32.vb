@@ -51,7 +51,7 @@ Partial Module SolveMod
                     RevisedPressure = T.SurfacePressureSolver 'psig
                     ' Adds pressure for the tank fluid density differing from the pipe fluid
                     ' density over the pipe depth; equal densities add nothing.
-                    RevisedPressure += HToP(PipeIndex, G, HeadFlag:=True, MassFlag:=False) * T.PipeDepthFt(0, PipeIndex) * (T.TankDensity - PipeObj(PipeIndex).rho) / PipeObj(PipeIndex).rho
+                    RevisedPressure += HToP(PipeIndex, G, True, False) * T.PipeDepthFt(0, PipeIndex) * (T.TankDensity - PipeObj(PipeIndex).rho) / PipeObj(PipeIndex).rho
                 End If
                 T = Nothing
             ElseIf JctObj(JctIndex).JctType = 4 Then
@@ -109,7 +109,7 @@ Partial Module SolveMod
                 ' Adds the elevation drop from the current junction to the next as pressure; going
                 ' from 10 ft down to 4 ft adds 6 ft times the head-to-pressure factor, and
                 ' climbing subtracts.
-                RevisedPressure += (TempElevationTank - TempElevationNext) * HToP(PipeIndex, G, HeadFlag:=True, MassFlag:=False)
+                RevisedPressure += (TempElevationTank - TempElevationNext) * HToP(PipeIndex, G, True, False)
 
                 'determine next junction for loop
                 x = 0

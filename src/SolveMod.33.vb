@@ -175,7 +175,7 @@ Partial Module SolveMod
                             If AttrIndex(j) = PipeParamIndices.PIPE_CPI_SLURRY_COMPOSITION Then
                                 'Slurry composition uses exponential formatted numbers
                                 ValueString = "0." & New String("0"c, OutputData.Digits - 1) & "E+00"
-                                colstring(i).Append(Format(VarArray(i), ValueString)).Append(vbTab)
+                                colstring(i).Append(VB.Format(VarArray(i), ValueString)).Append(vbTab)
                             Else
                                 ' Values at or below the flag from GetSpecialOutputFlags are
                                 ' codes, not results, and are shown as their text instead of a
@@ -261,7 +261,7 @@ Partial Module SolveMod
                             ' A negative UnitType has no unit list, so the column gets -1 as its
                             ' unit index.
                             If Not (.UnitType < 0) Then
-                                UnitIndex = GetUnitIndex(.UnitType, AttrUnits(j))
+                                UnitIndex = Units_Mod.GetUnitIndex(.UnitType, AttrUnits(j))
                             Else
                                 UnitIndex = -1
                             End If

@@ -213,7 +213,7 @@ Partial Module SolveMod
         ' above.
         FlowRelaxLoweredVal = -1.0 : FlowTolLoweredVal = -1.0 : SolverTimeElapsed = New Stopwatch
         SolverTimeElapsed.Start()
-        ProtectCheckTime = Timer
+        ProtectCheckTime = DateAndTime.Timer
 
         If FORMSolutionProgress IsNot Nothing Then
             ' The old cancel state is copied into SolverCancelFlag before the form's flag is
@@ -280,7 +280,7 @@ re2:    numErrorTraps = numErrorTraps + 1
 
         If IsAutomatedSizingUsedAny() Then
             If OptimizationData.OptimizeLevel > 0 And RunSolverFlag <> runsolverEnum.runsolverGraph Then
-                Start_Time = Timer
+                Start_Time = DateAndTime.Timer
                 Select Case OptimizationData.OptimizeLevel
                     Case 4, 5
                         ' Levels 4 and 5 need at least one objective cost type. The dynamic cost
@@ -320,7 +320,7 @@ re2:    numErrorTraps = numErrorTraps + 1
 
                 SortOutputByTag()
 
-                Start_Time = Timer
+                Start_Time = DateAndTime.Timer
 
                 '-------------------------------------------------------------------------------------------------------------
                 'All pipe and joint costs must be input by the user and the user should input a cost for every item
@@ -363,7 +363,7 @@ re2:    numErrorTraps = numErrorTraps + 1
                 SetPipeCosts()
                 SortOutputByTag()
 
-                Start_Time = Timer
+                Start_Time = DateAndTime.Timer
 
                 SolverError = CheckForPipeCosts(PipeIndexFromRow, True)
                 If (FatalSolverErrorExists() = True) Then

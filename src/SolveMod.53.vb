@@ -315,7 +315,7 @@ Partial Module SolveMod
         Else
             PreferredFlowUnitFactor = Convert_from_lbm_s(ParameterData.PreferredUnits(5), -1)
         End If
-        PreferredFlowUnitsAbbr = GetPreferredFlowUnits(ParameterData.FlowType)
+        PreferredFlowUnitsAbbr = ComponentData.GetPreferredFlowUnits(ParameterData.FlowType)
 
         For PipeNum = 1 To MaxPipeIndex
             With PipeObj(PipeNum)
@@ -334,7 +334,7 @@ Partial Module SolveMod
         ' PreferredFlowUnitFactor is reused here as the length factor for head. It is only read in
         ' the head branch below, and only when PressureType is 0.
         If ParameterData.PressureType = 0 Then PreferredFlowUnitFactor = Convert_From_Feet(ParameterData.PreferredUnits(0))
-        PreferredPressureUnitsAbbr = GetPreferredPressureUnits(ParameterData.PressureType, False)
+        PreferredPressureUnitsAbbr = ComponentData.GetPreferredPressureUnits(ParameterData.PressureType, False)
 
         For JctNum = 1 To MaxJctIndex
             With JctObj(JctNum)

@@ -422,7 +422,7 @@ Partial Module SolveMod
                             ' Pressure and crack-pressure-differential valves share one path. Only
                             ' the FlowControl type below also resets the junction's outlet
                             ' stagnation pressure.
-                            Case ReliefValveType.Pressure, ReliefValveType.CrackPressureDifferential
+                            Case ReliefValveKind.Pressure, ReliefValveKind.CrackPressureDifferential
                                 If ReliefValveStateChange(JctNum, DeltaPressure) = True Then
 
                                     Select Case .ValveState
@@ -539,7 +539,7 @@ Partial Module SolveMod
 
                                     End Select
                                 End If
-                            Case ReliefValveType.FlowControl
+                            Case ReliefValveKind.FlowControl
                                 If ReliefValveStateChange(JctNum, DeltaPressure) = True Then
                                     Select Case .ValveState
                                         Case wqControlStatus.STATUS_OPEN

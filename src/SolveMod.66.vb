@@ -197,7 +197,7 @@ Partial Module SolveMod
         If ComponentData.NumberOfComponentTypes(ComponentIndex.ctPump) > 0 Then
             ' Viscosity constants are refreshed before any pump DP is evaluated, and only when
             ' pumps exist.
-            UpdateViscConst()
+            UpdateViscConst(False)
         End If
 
         ' DP totals are accumulated with +=, so every leg is cleared first. Several pumps in one

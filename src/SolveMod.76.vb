@@ -294,7 +294,7 @@ Partial Module SolveMod
                         If .UnitType < 0 Then
                             UnitIndex = -1
                         Else
-                            UnitIndex = GetUnitIndex(.UnitType, UnitCode(ColNumberer))
+                            UnitIndex = Units_Mod.GetUnitIndex(.UnitType, UnitCode(ColNumberer))
                         End If
                     End With
                     ' ColData keeps the unit index for each column. It is -1 when the parameter

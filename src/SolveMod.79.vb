@@ -140,7 +140,7 @@ Partial Module SolveMod
     Public Sub DispGenFlowBal()
         Dim TestImbalance As Single
         Dim Imbalance As Single
-        Dim MeasurementUnits As String = GetPreferredFlowUnits(ParameterData.FlowType)
+        Dim MeasurementUnits As String = ComponentData.GetPreferredFlowUnits(ParameterData.FlowType)
         Dim JctFlow() As Double
         Dim JctFlowArray(,) As Double
         Dim TstCount As Integer

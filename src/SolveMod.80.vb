@@ -248,7 +248,7 @@ Partial Module SolveMod
                 End If
                 With ComponentData.HexSumOutputParams(OutColumns(j))
                     If .UnitType >= 0 Then
-                        UnitIndex = GetUnitIndex(.UnitType, textOut(j))
+                        UnitIndex = Units_Mod.GetUnitIndex(.UnitType, textOut(j))
                     Else
                         UnitIndex = -1
                     End If

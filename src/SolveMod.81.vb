@@ -329,7 +329,7 @@ Partial Module SolveMod
                     ' A negative UnitType marks a parameter without units. Its column gets -1 as
                     ' its unit index.
                     If .UnitType >= 0 Then
-                        OutputUnit = GetUnitIndex(.UnitType, OutputParamDisplayOrderText(LoopVarJ))
+                        OutputUnit = Units_Mod.GetUnitIndex(.UnitType, OutputParamDisplayOrderText(LoopVarJ))
                     Else
                         OutputUnit = -1
                     End If

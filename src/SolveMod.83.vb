@@ -336,7 +336,7 @@ Partial Module SolveMod
                         ' A negative UnitType means the parameter has no unit, so the column's
                         ' data is -1.
                         If .UnitType >= 0 Then
-                            UnitCode = GetUnitIndex(.UnitType, OutputUnits(parami))
+                            UnitCode = Units_Mod.GetUnitIndex(.UnitType, OutputUnits(parami))
                         Else
                             UnitCode = -1
                         End If

@@ -43,7 +43,7 @@ Partial Module SolveMod
 
                     ' Select Case takes the first match, so the infeasible sizing errors above
                     ' must stay ahead of this catch-all for every other error.
-                    Case Is <> SolverErrorEnum.NO_ERROR
+                    Case Is <> SolverErrorEnum.NO_ERRORS
 
                         'All other cases....
                         ErrorMsg = "*** " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "CRITICAL WARNING") & "*** "
@@ -61,7 +61,7 @@ Partial Module SolveMod
 
                 ' ErrorMsg and EndErrorMsg are set only in the error branches above, so this block
                 ' must keep the same NO_ERROR test.
-                If SolverError <> SolverErrorEnum.NO_ERROR And (Not BatchMode Or BatchExport = True) Then
+                If SolverError <> SolverErrorEnum.NO_ERRORS And (Not BatchMode Or BatchExport = True) Then
                     .Items.Add(ErrorMsg & GetErrorMessage(SolverError))
                     .Items.Add(EndErrorMsg)
                     .Items.Add("")

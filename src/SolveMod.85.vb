@@ -291,7 +291,7 @@ Partial Module SolveMod
                         If .UnitType >= 0 Then
                             ' Grp is reused here to hold the unit index. The grouping loop above
                             ' has finished by this point.
-                            Grp = GetUnitIndex(.UnitType, ValveDisplayUnits(DispParamIndex))
+                            Grp = Units_Mod.GetUnitIndex(.UnitType, ValveDisplayUnits(DispParamIndex))
                         Else
                             Grp = -1
                         End If

@@ -485,7 +485,7 @@ NextCol:
                                 If .UnitType >= 0 Then
                                     ' ColData holds the display-unit index for columns with a unit
                                     ' type and -1 for the rest. JctIndex is only a temporary here.
-                                    JctIndex = GetUnitIndex(.UnitType, StdOutputDisplayUnits(Col))
+                                    JctIndex = Units_Mod.GetUnitIndex(.UnitType, StdOutputDisplayUnits(Col))
                                 Else
                                     JctIndex = -1
                                 End If

@@ -319,7 +319,7 @@ Partial Module SolveMod
                             ' Jumping to EarlyExit skips Return Twc, so the function returns 0.0
                             ' here. Callers must check SolverError rather than the returned
                             ' temperature.
-                            If SolverError <> SolverErrorEnum.NoError Then GoTo EarlyExit
+                            If SolverError <> SolverErrorEnum.NO_ERRORS Then GoTo EarlyExit
                             CPfluid = CP_Fathom(TcMean, .OutputPipePressureAverage(iterations), PipeObj(PipeIndex).FluidIndex)
 
                             If Q <> 0 Then

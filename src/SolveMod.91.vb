@@ -171,7 +171,7 @@ Partial Module SolveMod
                                     Cv = GetControlParameterValue(jct, TimeNow, .SteadyCv, -1)
                                     JctConstant(jct, 0) = K_From_Cv_Fathom(pipeindex, Cv)
                                 Case 1
-                                    JctConstant(jct, 0) = GetControlParameterValue(jct, TimeNow, .SteadyK, -1, ITRANP:=True, ISTEADYP:=True)
+                                    JctConstant(jct, 0) = GetControlParameterValue(jct, TimeNow, .SteadyK, -1, ValveWithKData:=True)
                                 Case 7
                                     Cv = GetControlParameterValue(jct, TimeNow, .SteadyKv, -1)
                                     JctConstant(jct, 0) = K_From_Kv_Fathom(pipeindex, Cv)
@@ -279,7 +279,7 @@ Partial Module SolveMod
                                     ' For this valve type, the control value lives in JctConstant,
                                     ' so its old value is saved there before the overwrite.
                                     .LastPressure = JctConstant(jct, 0)
-                                    JctConstant(jct, 0) = GetControlParameterValue(jct, TimeNow, .PressureControlSteady, -1, .ControlType, ISMCPRN:=True)
+                                    JctConstant(jct, 0) = GetControlParameterValue(jct, TimeNow, .PressureControlSteady, -1, .ControlType, PressureTypeDiffential:=True)
                                 End If
                         End Select
                     End With
@@ -459,11 +459,11 @@ Partial Module SolveMod
                                     ' The pressure rise is per pump and is multiplied by the
                                     ' series count. For example, a rise of 50 with 3 pumps in
                                     ' series gives 150.
-                                    .PressureRiseSolver = GetControlParameterValue(jct, TimeNow, .SteadyPressureRise, -1, 0, ISMCPRN:=True) * .NumberSeriesPumps
+                                    .PressureRiseSolver = GetControlParameterValue(jct, TimeNow, .SteadyPressureRise, -1, 0, PressureTypeDiffential:=True) * .NumberSeriesPumps
                                 Case 4 'generic exit
-                                    .PressureRiseSolver = GetControlParameterValue(jct, TimeNow, .SteadyPressureRise, -1, 1, ISMCPRN:=True) * .NumberSeriesPumps
+                                    .PressureRiseSolver = GetControlParameterValue(jct, TimeNow, .SteadyPressureRise, -1, 1, PressureTypeDiffential:=True) * .NumberSeriesPumps
                                 Case 5
-                                    .PressureRiseSolver = GetControlParameterValue(jct, TimeNow, .SteadyPressureRise, -1, 8, ISMCPRN:=True) * .NumberSeriesPumps
+                                    .PressureRiseSolver = GetControlParameterValue(jct, TimeNow, .SteadyPressureRise, -1, 8, PressureTypeDiffential:=True) * .NumberSeriesPumps
                             End Select
                         End If
                     End With

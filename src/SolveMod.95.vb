@@ -307,7 +307,7 @@ Partial Module SolveMod
 
                 With ComponentData.PumpTransSumOutputParams(TransOutputParams(col))
                     If .UnitType >= 0 Then
-                        JctListIndex = GetUnitIndex(.UnitType, columnTextHeader(col))
+                        JctListIndex = Units_Mod.GetUnitIndex(.UnitType, columnTextHeader(col))
                     Else
                         JctListIndex = -1
                     End If

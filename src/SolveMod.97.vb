@@ -262,7 +262,7 @@ Partial Module SolveMod
 
                     With ComponentData.TankTransSumOutputParams(Params(col))
                         If .UnitType >= 0 Then
-                            unitIndex = GetUnitIndex(.UnitType, ParamDataUnits(col))
+                            unitIndex = Units_Mod.GetUnitIndex(.UnitType, ParamDataUnits(col))
                         Else
                             unitIndex = -1
                         End If

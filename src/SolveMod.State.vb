@@ -55,8 +55,8 @@ Partial Module SolveMod
     Friend TVSimpleType As TVSimpleTypeEnum = TVSimpleTypeEnum.None
     ' Index of the friction-factor caller argument that asks f_factor for the Darcy value.
     Friend Const dCallersF As Integer = -1
-    ' Index of the tolerance that marks an ignored solution entry.
-    Friend Const slnIgnore As Integer = 0
+    ' Diameter state whose roughness the stock friction model reads (PipeObj.eps(slnIgnore)).
+    Friend Const slnIgnore As diaChangeEnum = diaChangeEnum.diaSolver
     ' Scale-table flag that marks a table set to be used.
     Friend Const statSet As Integer = 1
     Friend Const IMBMDOT As Integer = 13

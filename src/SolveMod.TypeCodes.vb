@@ -227,6 +227,13 @@ Partial Module SolveMod
         OpenChannelPSV = 2
     End Enum
 
+    ' Relief valve kinds (JReliefValve.ValveType) that the transient control checks
+    Friend Enum ReliefValveKind
+        Pressure = 0
+        CrackPressureDifferential = 4
+        FlowControl = 5
+    End Enum
+
     Friend Enum ReliefValveOpeningType
         GradualOpeningLinearSpray = 1
     End Enum
@@ -323,6 +330,7 @@ Partial Module SolveMod
 
     ' SpecialConditionSolver and ModelStatus values
     Friend Const SCOutOfService As Integer = 1
+    Friend Const ClosedJct As Integer = 1
     Friend Const BoundaryStatus As Integer = 0
     Friend Enum JunctionModelStatus
         jctClosedByReliefValve = 3
@@ -527,6 +535,8 @@ Partial Module SolveMod
     Friend Const ZERO_SINGLE As Single = 0.0!
     Friend Const ZERO_DOUBLE As Double = 0.0#
     Friend Const ONE_SINGLE As Single = 1.0!
+    ' Gravitational constant (lbm-ft/lbf-sec2)
+    Friend Const GC As Double = 32.174
     Friend Const ZERO_INTEGER As Integer = 0
 #End Region
 
