@@ -18304,16 +18304,10 @@ End Namespace
     PipeSolved
   End Enum
   Partial Module SolveMod
-    Public Function Abs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function AddBlankLineIfNeeded(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function APrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcCtrlPumpSpeed(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CalcFinalCosts(ParamArray autoArgs() As Object) As Object
@@ -18323,24 +18317,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function CalcInitalCostOnly(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcNPSHA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcNPSHR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcPumpTempRise(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcRFd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcRFq(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcRFr(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
@@ -18556,12 +18532,6 @@ End Namespace
     Public Function GetTankTypeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetViscosityConstants(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetWarmanERFromHR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public GSCData As Global.CodeBase.AutoT_SolveMod_GSCData
     Public Function HeatExchTypeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -18607,9 +18577,6 @@ End Namespace
     Public Function IsPressAbsolute(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsPumpOKForReliability(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsStdNormFlow(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18643,9 +18610,6 @@ End Namespace
       Return Nothing
     End Function
     Public NFPASpreadSheetControl As Global.CodeBase.AutoT_SolveMod_NFPASpreadSheetControl
-    Public Function NPSHDataExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function OldProject(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18672,9 +18636,6 @@ End Namespace
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
     Public PenaltyPhase As Object
     Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
-    Public Function PumpCurveOK(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ReCriticalHerschelBulkley(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function

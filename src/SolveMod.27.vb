@@ -398,10 +398,10 @@ Partial Module SolveMod
             With PipeObj(PipeIndex)
                 If JctObj(JctIndex).PipeIndexSigned(Count) > 0 Then
                     'If flow coming in
-                    PipeAreaAvg = PipeAreaAvg + Abs(.OutputFlowPipe / (.rho * .Area(diaChangeEnum.diaSolverReduced)))
+                    PipeAreaAvg = PipeAreaAvg + Math.Abs(.OutputFlowPipe / (.rho * .Area(diaChangeEnum.diaSolverReduced)))
                 ElseIf JctObj(JctIndex).PipeIndexSigned(Count) < 0 Then
                     'If flow going out
-                    PipeAreaAvg = PipeAreaAvg + Abs(.OutputFlowPipe / (.rho * .Area(diaChangeEnum.diaSolverReduced)))
+                    PipeAreaAvg = PipeAreaAvg + Math.Abs(.OutputFlowPipe / (.rho * .Area(diaChangeEnum.diaSolverReduced)))
                 End If
                 PipeDensAvg = PipeDensAvg + .rho
 

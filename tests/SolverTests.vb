@@ -42,4 +42,22 @@ Public Class SolverTests
         Assert.Equal(1.0, x1, 9) : Assert.Equal(2.0, x2, 9) : Assert.Equal(3.0, x3, 9)
     End Sub
 
+    <Fact>
+    Public Sub NPSHA_IsSuctionAboveVaporPressureInFeetOfFluid()
+        ' Water at 62.4 lbm/ft3, 14.7 psia suction, 0.5 psia vapor pressure: 14.2 psi = 32.77 ft.
+        Assert.Equal(14.2 * 144 / 62.4, SolveMod.NPSHFromPressures(14.7, 0.5, 62.4, 32.174), 3)
+        Assert.True(SolveMod.NPSHFromPressures(0.4, 0.5, 62.4, 32.174) < 0)
+    End Sub
+
+    <Fact>
+    Public Sub PumpCurve_PolynomialHeadReadAtFlow()
+        Dim p As New Pump
+        p.AddPumpConfig()
+        With p.PumpConfig(1)
+            .CurveFitConstant(0) = 100 : .CurveFitConstant(1) = 0 : .CurveFitConstant(2) = -0.5
+        End With
+        Assert.Equal(50.0, p.CalcHeadRise(1, 10.0), 3)
+        Assert.Equal(100.0, p.CalcHeadRise(1, 0.0), 3)
+    End Sub
+
 End Class
