@@ -107,10 +107,9 @@ Partial Friend Class Pump
                     speedRange = Avg_S(dpPlus1, dpMinus1)
 
                     ' The quadratic needs a third point, so one is made between the two bracketing
-                    ' impellers. Its diameter sits a quarter of the way up the gap and its head is
-                    ' the average of the two curves. With diameters 10 and 12 it lands at 10.5, so
-                    ' the fitted head bows away from a straight line between the bracket values.
-                    ImpellerSizeSolverPlus = (mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver + 0.25 * (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver - mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver))
+                    ' impellers: at the middle of the gap with the average of the two curves, so
+                    ' the head varies linearly in diameter between the bracket values.
+                    ImpellerSizeSolverPlus = (mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver + 0.5 * (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver - mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver))
 
                     dpsolved = CSng(Interpolate_Quadratic(ImpellerSizeSolver, mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver, ImpellerSizeSolverPlus, mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver, dpMinus1, speedRange, dpPlus1))
                 End If
@@ -307,11 +306,8 @@ Partial Friend Class Pump
                         End If
                         speedRange = Avg_S(BHPPlus1, BHPMinus1)
 
-                        ' Power puts the same averaged midpoint an eighth of the way up the gap
-                        ' rather than a quarter, so with diameters 10 and 12 it sits at 10.25.
-                        ' Changing either fraction shifts the result for every impeller between
-                        ' two configurations.
-                        ImpellerSizeSolverPlus = (mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver + 0.125 * (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver - mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver))
+                        ' Power uses the same averaged midpoint at the middle of the gap as head.
+                        ImpellerSizeSolverPlus = (mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver + 0.5 * (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver - mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver))
 
                         BHPsolved = CSng(Interpolate_Quadratic(ImpellerSizeSolver, mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver, ImpellerSizeSolverPlus, mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver, BHPMinus1, speedRange, BHPPlus1))
                     End If
@@ -410,9 +406,9 @@ Partial Friend Class Pump
                         EFFsolved = rdsa.GetInterpolatedValueSolverUnits(mdotpump, RawDataCellsY.EfficiencyValue, True, RawDataCellsY.QValue, False, False, False)
                     End If
                 Else
-                    ' Short-circuits to the pump configuration just larger than the target impeller diameter
+                    ' Short-circuits to the pump configuration just below the target impeller diameter (and the next one above it)
                     targSpeed = 1
-                    Do Until (ImpellerSizeSolver >= mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver)
+                    Do Until (ImpellerSizeSolver < mvarPumpConfigAdjusted(targSpeed + 1).ImpellerDiaSolver)
                         targSpeed = targSpeed + 1
                     Loop
                     targSpeedPlus1 = targSpeed + 1
@@ -421,7 +417,7 @@ Partial Friend Class Pump
                         pumpcfu = mvarPumpConfigAdjusted(targSpeed)
                         EFFMinus1 = 0
 
-                        For i = 0 To pumpcfu.NumEffCurveFitConsts
+                        For i = 0 To pumpcfu.NumEffCurveFitConsts - 1
                             EFFMinus1 = EFFMinus1 + pumpcfu.EffCurveFitConstantSolver(i) * mdotpump ^ i
                         Next
                         pumpcfu = Nothing
@@ -434,7 +430,7 @@ Partial Friend Class Pump
                         pumpcfu = mvarPumpConfigAdjusted(targSpeedPlus1)
                         EFFPlus1 = 0
 
-                        For i = 0 To pumpcfu.NumEffCurveFitConsts
+                        For i = 0 To pumpcfu.NumEffCurveFitConsts - 1
                             ' Interpolation is for chumps!
                             EFFPlus1 = EFFPlus1 + pumpcfu.EffCurveFitConstantSolver(i) * mdotpump ^ i
                         Next
@@ -444,10 +440,9 @@ Partial Friend Class Pump
                         EFFPlus1 = rdsa.GetInterpolatedValueSolverUnits(mdotpump, RawDataCellsY.EfficiencyValue, True, RawDataCellsY.QValue, False, False, False)
                     End If
 
-                    ' Unlike head, power and NPSH, efficiency is a plain average of the two
-                    ' bracketing curves with no weighting by diameter, so any target between them
-                    ' gets the same value.
-                    EFFsolved = CommonNumbers.Avg_S(EFFPlus1, EFFMinus1)
+                    ' Like head, power and NPSH, efficiency varies linearly in diameter between the
+                    ' two bracketing curves.
+                    EFFsolved = CSng(Interpolate_Quadratic(ImpellerSizeSolver, mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver, 0.5 * (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver + mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver), mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver, EFFMinus1, Avg_S(EFFPlus1, EFFMinus1), EFFPlus1))
 
                 End If
             End If
@@ -561,7 +556,7 @@ Partial Friend Class Pump
                     Else
                         ' Short-circuit to largest minimum impeller before reaching target size
                         minImpIndex = 1
-                        Do Until ImpellerSizeSolver >= mvarPumpConfigAdjusted(minImpIndex).ImpellerDiaSolver
+                        Do Until ImpellerSizeSolver < mvarPumpConfigAdjusted(minImpIndex + 1).ImpellerDiaSolver
                             minImpIndex = minImpIndex + 1
                         Loop
                         lrgImpIndex = minImpIndex + 1
@@ -652,9 +647,9 @@ Partial Friend Class Pump
                         NPSHsolved = rdsa.GetInterpolatedValueSolverUnits(mdotpump, RawDataCellsY.NPSH, True, RawDataCellsY.QValue, False, False, False)
                     End If
                 Else
-                    ' Short-circuits to the pump configuration just larger than the target impeller diameter
+                    ' Short-circuits to the pump configuration just below the target impeller diameter (and the next one above it)
                     targSpeed = 1
-                    Do Until ImpellerSizeSolver >= mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver
+                    Do Until ImpellerSizeSolver < mvarPumpConfigAdjusted(targSpeed + 1).ImpellerDiaSolver
                         targSpeed = targSpeed + 1
                     Loop
                     targSpeedPlus1 = targSpeed + 1
@@ -663,7 +658,7 @@ Partial Friend Class Pump
                         pumpcfu = mvarPumpConfigAdjusted(targSpeed)
                         NPSHMinus1 = 0
 
-                        For i = 0 To pumpcfu.NumNPSHCurveFitConsts
+                        For i = 0 To pumpcfu.NumNPSHCurveFitConsts - 1
                             NPSHMinus1 = NPSHMinus1 + pumpcfu.NPSHCurveFitConstantSolver(i) * mdotpump ^ i
                         Next
                         pumpcfu = Nothing
@@ -676,7 +671,7 @@ Partial Friend Class Pump
                         pumpcfu = mvarPumpConfigAdjusted(targSpeedPlus1)
                         NPSHPlus1 = 0
 
-                        For i = 0 To pumpcfu.NumNPSHCurveFitConsts
+                        For i = 0 To pumpcfu.NumNPSHCurveFitConsts - 1
                             ' Interpolation is for chumps!
                             NPSHPlus1 = NPSHPlus1 + pumpcfu.NPSHCurveFitConstantSolver(i) * mdotpump ^ i
                         Next
@@ -687,10 +682,8 @@ Partial Friend Class Pump
                     End If
                     speedRange = Avg_S(NPSHPlus1, NPSHMinus1)
 
-                    ' Here the quarter step runs from targSpeed toward targSpeedPlus1, the reverse
-                    ' of the head lookup. The quadratic is passed those two ends in the same
-                    ' order.
-                    ImpellerSizeSolverPlus = (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver + 0.25 * (mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver - mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver))
+                    ' The midpoint of the gap between the two bracketing impellers, as for head.
+                    ImpellerSizeSolverPlus = (mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver + 0.5 * (mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver - mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver))
 
                     NPSHsolved = CSng(Interpolate_Quadratic(ImpellerSizeSolver, mvarPumpConfigAdjusted(targSpeed).ImpellerDiaSolver, ImpellerSizeSolverPlus, mvarPumpConfigAdjusted(targSpeedPlus1).ImpellerDiaSolver, NPSHMinus1, speedRange, NPSHPlus1))
                 End If
