@@ -217,7 +217,7 @@ Partial Module SolveMod
                         ' divided by density and by the square of the reduced solver area, so
                         ' RToPipe is a resistance per flow squared.
                         RToPipe = (f_factor(PipeNum, FlowinPipe, -1.0#, False, -1.0F, True, -1.0F) * (PipeObj(PipeNum).LengthTotalFeet + PipeObj(PipeNum).PipeTotalEquivLengthFeet) / PipeObj(PipeNum).IDFeet(GlobalDeclarations.diaChangeEnum.diaSolverReduced) + _
-                          GetPipeKFactor(PipeNum, -1.2201901E+20F)) * 0.5 * 0.0069444438888889 / (32.17404 * PipeObj(PipeNum).rho * PipeObj(PipeNum).Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) ^ 2) * NomRatio
+                          GetPipeKFactor(PipeNum, -1.2201901E+20F)) * 0.5 * 0.0069444438888889 / (32.17404 * PipeObj(PipeNum).rho * PipeObj(PipeNum).Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) ^ 2)
                     Else
                         RToPipe = PipeObj(PipeNum).OutputRPipe
                     End If

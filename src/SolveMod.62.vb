@@ -38,27 +38,12 @@ Partial Module SolveMod
             End If
         End If
 
-        'This is to start the icon in screens with trial readouts
+        'This is to start the icon in screens
         If GeneralDebugFlag = gendebugEnum.gendebugModelRun Then WriteDebugLineToFile("Setting icons", 0, "", 1, 0, False)
 
         With AllJctTypeObj
             ' The rotation count stops at 10000.
             If .IconRotation < 10000 Then .IconRotation += 1
-            ' This runs only while IconIndex is 1 or less. Setting it to 2 stops later runs from
-            ' repeating it.
-            If .IconIndex <= 1 Then
-
-                .OutputPressureStag = .InitialPressure / 1
-                .OutputTemperatureStag = .InitialTemperature / 2
-                .SolverCost = .InitialCost / 3
-
-                .IconIndex = 2
-
-                If GeneralDebugFlag = gendebugEnum.gendebugMatLib Then WriteDebugLineToFile("AllJctTypeObj.OutputPressureStag = " & .OutputPressureStag, 0, "", 1, 0, False)
-                If GeneralDebugFlag = gendebugEnum.gendebugMatLib Then WriteDebugLineToFile("AllJctTypeObj.OutputTemperatureStag = " & .OutputTemperatureStag, 0, "", 1, 0, False)
-                If GeneralDebugFlag = gendebugEnum.gendebugMatLib Then WriteDebugLineToFile("AllJctTypeObj.SolverCost = " & .SolverCost, 0, "", 1, 0, False)
-
-            End If
         End With
 
         'Save the project so we can export things to new directory
