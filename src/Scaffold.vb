@@ -18307,13 +18307,7 @@ End Namespace
     Public Function AddBlankLineIfNeeded(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function APrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CalcFinalCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcHexEffectiveness(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CalcInitalCostOnly(ParamArray autoArgs() As Object) As Object
@@ -18391,9 +18385,6 @@ End Namespace
     Public Function CloseOptFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CnvToAbsPress(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ConnectPipeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18454,12 +18445,6 @@ End Namespace
       Return Nothing
     End Function
     Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
-    Public Function GeometryText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Get_API526_DesignationText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetBestObjective(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18488,9 +18473,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function GetGSCGoalUnitType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNumberFormatTextFromIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetNumConstraints(ParamArray autoArgs() As Object) As Object
@@ -18523,25 +18505,7 @@ End Namespace
     Public Function GetPipeSizeRangeNumber(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetStockCoeffBH(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStockCoeffDuffy(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTankTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public GSCData As Global.CodeBase.AutoT_SolveMod_GSCData
-    Public Function HeatExchTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HedstromNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HedstromNumberHB(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function InitializeDOC(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18574,41 +18538,8 @@ End Namespace
     Public Function IsObjClosedByItself(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsPressAbsolute(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsStdNormFlow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsUnitEng(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
-    Public Function K_Bend_Miller_Smooth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_DivergingAreaChange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function K_Orifice_From_Cd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function KsDPrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Kss(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function log10(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
-    Public Function MIN_DR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NearInteger(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public NFPASpreadSheetControl As Global.CodeBase.AutoT_SolveMod_NFPASpreadSheetControl
     Public Function OldProject(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -18626,9 +18557,6 @@ End Namespace
       Return Nothing
     End Function
     Public OptimMethod As Global.CodeBase.AutoT_SolveMod_OptimMethod
-    Public Function Orifice_Area_From_K(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public OriginalDesignInitalCost As Object
     Public Function OutputNFPAData(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -18636,12 +18564,6 @@ End Namespace
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
     Public PenaltyPhase As Object
     Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
-    Public Function ReCriticalHerschelBulkley(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remainder(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function RemoveDecimalZeroes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18695,12 +18617,6 @@ End Namespace
     End Function
     Public SolverTimeElapsed As Global.CodeBase.AutoT_SolveMod_SolverTimeElapsed
     Public Function Sort_String_Array_With_LongData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SSLVsmEstimate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TAU(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function TimeDisplay(ParamArray autoArgs() As Object) As Object
