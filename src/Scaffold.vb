@@ -18304,9 +18304,6 @@ End Namespace
     PipeSolved
   End Enum
   Partial Module SolveMod
-    Public Function AddBlankLineIfNeeded(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CalcFinalCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18379,13 +18376,7 @@ End Namespace
     Public Function ClearBestObjective(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function ClearClosedByFlags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CloseOptFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConnectPipeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ConstraintViolated(ParamArray autoArgs() As Object) As Object
@@ -18419,31 +18410,10 @@ End Namespace
     Public Function DispPipeTransientResults(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function FillJctArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillJctTypeArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillPipeArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindIndexJustAfterInteger(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindIndexJustAfterSingle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function FindMaxMinDia(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function FindMaxMinLimitInArrayD(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FlowSolverIncludedCosts As Global.CodeBase.AutoT_SolveMod_FlowSolverIncludedCosts
-    Public Function FormatIntValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
     Public Function GetBestObjective(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -18455,9 +18425,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function GetDesignVariableValueUnscaled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetElapsedRunTimeSeconds(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetEngUnitConversionFactor(ParamArray autoArgs() As Object) As Object
@@ -18523,19 +18490,10 @@ End Namespace
     Public Function IPRMSaveDiscrete(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsBoolArrayAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsFormLoaded(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsGAContinuousTypeMethod(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function IsGATypeMethod(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsObjClosedByItself(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
@@ -18564,13 +18522,7 @@ End Namespace
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
     Public PenaltyPhase As Object
     Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
-    Public Function RemoveDecimalZeroes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ResetNFPAOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResetOutputGridInformation(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ReviewControlValveFailure(ParamArray autoArgs() As Object) As Object
@@ -18589,12 +18541,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function SetPipeCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetSelectedArrays(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetSelectedArraysForDiagram(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function SetSolidInformationInPipes(ParamArray autoArgs() As Object) As Object
@@ -18616,15 +18562,6 @@ End Namespace
       Return Nothing
     End Function
     Public SolverTimeElapsed As Global.CodeBase.AutoT_SolveMod_SolverTimeElapsed
-    Public Function Sort_String_Array_With_LongData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TimeDisplay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TimeElapsedDisplay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function TransferContinuousDataToPipes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function

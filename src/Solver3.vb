@@ -38,9 +38,9 @@ Public Module Solver3
         End Get
     End Property
 
-    ''' <summary>Text of a transient event of a junction: time, junction and what happened.</summary>
+    ''' <summary>Text of a transient event of a junction: what happened, then the time after the first colon (where the output rewrites it).</summary>
     Friend Function BuildEventMessage(ByVal JctIndex As Integer, ByVal EventTime As Single, ByVal Description As String) As String
-        Return "Time " & ToSTR(EventTime) & " " & TransientControl.TimeUnits & ": " & JctObj(JctIndex).NumberAndName(True, 1, False) & " " & Description
+        Return JctObj(JctIndex).NumberAndName(True, 1, False) & " " & Description & " at time: " & ToSTR(EventTime) & " " & TransientControl.TimeUnits
     End Function
 
     ''' <summary>Removes the transient messages of every junction before a run.</summary>
