@@ -6,7 +6,7 @@ Namespace Global.Fathom.ComponentData
     Public Enum JctTypeEnum
         ValveJctType = 8
         PumpJctType = 17
-        UniformFlowJctType = 160
+        UniformFlowJctType = 27
         RelationalJunctionType = 161
     End Enum
 
@@ -21,7 +21,7 @@ Namespace Global.Fathom.ComponentData
             JctType_Sprinkler_Head = 16
             JctType_Users_K_factor = 20
             JctType_Relief_Valve = 21
-            JctType_Weir_Special = 27
+            JctType_Weir_Special = 28
             RelationalJunctionType = 161
             JctType_Dummy = 162
             JctType_Atomizer_List = 163
@@ -72,7 +72,7 @@ Namespace Global.Fathom.ComponentData
     Public Class DataObjNumber
         Public Const AFTPressureRegulatorObjCode As Integer = 9
         Public Const MixedObjCode As Integer = 19
-        Public Const SpecialValveObjCode As Integer = 28
+        Public Const SpecialValveObjCode As Integer = 170
     End Class
 
 End Namespace

@@ -18316,31 +18316,10 @@ End Namespace
     Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CheckDemoOK(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckDepositionVelocity(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckDisabledBalance(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckEqLengthRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckEventPipes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CheckForPipeCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CheckForUserPipeMaterials(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckHeatTransferData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckInterstageBleedConfigurations(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function CheckLimitingPipeSizes(ParamArray autoArgs() As Object) As Object
@@ -18355,22 +18334,7 @@ End Namespace
     Public Function CheckModelSize(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CheckMultiEventsConsistent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckTimingParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckVariableDensityUse(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ChkFluidSolids(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ChkPipeAndJctCostDBs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ChkPumpViscosityCorrections(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ClearBestObjective(ParamArray autoArgs() As Object) As Object
@@ -18556,9 +18520,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function SetUserCostReportUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SolidsExistInModel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public SolverTimeElapsed As Global.CodeBase.AutoT_SolveMod_SolverTimeElapsed

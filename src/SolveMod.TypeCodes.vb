@@ -7,7 +7,7 @@ Option Explicit On
 ''' 7 tee/wye, 8 valve, 9 control valve, 10 check valve, 11 dead end, 12 orifice, 13 screen,
 ''' 14 venturi, 15 heat exchanger, 16 spray, 17 pump, 18 jet pump, 19 volume balance,
 ''' 20 general component, 21 relief valve, 25 vacuum breaker, 26 pressure relief exit,
-''' 27 weir, 28 three-way valve); a kind with no code of its own gets one above 100, so it
+''' 27 uniform flow junction, 28 weir); a kind with no code of its own gets one above 100, so it
 ''' matches no junction.
 ''' </summary>
 Partial Module SolveMod
@@ -41,7 +41,7 @@ Partial Module SolveMod
         JctTypeBranchingFlow = 21
         JctTypeVacuumBreaker = 25
         JctTypePressureReliefValve = 26
-        JctTypeWeir = 27
+        JctTypeWeir = 28
         JctTypeSubmPump = 101
         JctTypeSourceForPipes = 102
         JctTypeSinkForPipes = 103
@@ -124,7 +124,7 @@ Partial Module SolveMod
         jtypeSpray = 16
         jtypePump = 17
         jtypeReliefValve = 21
-        jtypeThreeWayValve = 28
+        jtypeThreeWayValve = 170
         jtypePressDiff = 131
         jtypeMetering = 132
         jtypeMeteringPump = 133
@@ -147,7 +147,7 @@ Partial Module SolveMod
         Pump = 17
         JetPump = 18
         RelV = 21
-        Weir = 27
+        Weir = 28
     End Enum
 
     Friend Enum JuncType
