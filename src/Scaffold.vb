@@ -7239,13 +7239,6 @@ End Namespace
     End Sub
     Public Text As Object
   End Class
-  Public Class AutoT_SolveMod_CtrlValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Is_FCV_Active(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SolveMod_FlowSolverIncludedCosts
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7285,12 +7278,6 @@ End Namespace
     Public Function NumMessagesOfLevel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_NFPASpreadSheetControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Dock As Object
-    Public MaximumSize As Object
   End Class
   Public Class AutoT_SolveMod_OptDebugControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -18310,9 +18297,6 @@ End Namespace
     Public Function CalcInitalCostOnly(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18346,7 +18330,6 @@ End Namespace
     Public Function ConstraintViolated(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CtrlValve As Global.CodeBase.AutoT_SolveMod_CtrlValve
     Public Function dbgPrintAllCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18462,10 +18445,6 @@ End Namespace
     End Function
     Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
     Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
-    Public NFPASpreadSheetControl As Global.CodeBase.AutoT_SolveMod_NFPASpreadSheetControl
-    Public Function OldProject(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public OptAFTFileName As Object
     Public OptDebugControl As Global.CodeBase.AutoT_SolveMod_OptDebugControl
     Public OptimizationUse As Object
@@ -18480,18 +18459,9 @@ End Namespace
     End Function
     Public OptimMethod As Global.CodeBase.AutoT_SolveMod_OptimMethod
     Public OriginalDesignInitalCost As Object
-    Public Function OutputNFPAData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
     Public PenaltyPhase As Object
     Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
-    Public Function ResetNFPAOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReviewControlValveFailure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function RPRMSaveContinuous(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18507,18 +18477,6 @@ End Namespace
     Public Function SetPipeCosts(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SetSolidInformationInPipes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetUpCustomFluidData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupMultiEventsForSolver(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupNewProject(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetUserCostReportUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18531,12 +18489,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function UpdateInitialRPRM(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateTankDensities(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateWeirDownstreamLiqLevel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public wqControlStatus As Global.CodeBase.AutoT_SolveMod_wqControlStatus
