@@ -3095,33 +3095,6 @@ End Namespace
     End Sub
     Public Visible As Object
   End Class
-  Public Class AutoT_AutoT_OptimizationData_DependentDesignJctMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReconstructOnLoad(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_OptimizationData_DOTCtrlData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamName As Object
-    Public ParamVal As Object
-  End Class
-  Public Class AutoT_AutoT_OptimizationData_GACtrlData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamName As Object
-    Public ParamVal As Object
-  End Class
-  Public Class AutoT_AutoT_OptimizationData_InfoOnlyCostTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3368,33 +3341,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_SolveMod_GSCData_DOTCtrlData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamVal As Object
-  End Class
   Public Class AutoT_AutoT_SolveMod_JctHeatExch_JHeatExch
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public HexType As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteHeightList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TrueDuctHeight As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteSizeList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MSize As Object
-    Public MType As Object
-    Public TrueDiameter As Object
-    Public UniquePipeIndex As Object
-  End Class
-  Public Class AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteWidthList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public TrueDuctWidth As Object
   End Class
   Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4477,27 +4427,6 @@ End Namespace
     Public Function YUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_CostSettings
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CostDataType As Object
-    Public CostLevel As Object
-    Public CostType As Object
-    Public EnergyCostPerUnits As Object
-    Public EnergyCostSource As Object
-    Public EnergyCostUnits As Object
-    Public EnergyCostValue As Object
-    Public InflationRate As Object
-    Public InterestRate As Object
-    Public NumCostTypes As Object
-    Public RatePerPeriod As Object
-    Public SystemLife As Object
-    Public SystemLifeUnits As Object
-    Public UserCostUnits As Object
   End Class
   Public Class AutoT_CustomizeIcon_Form_JunctionImages
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6095,35 +6024,6 @@ End Namespace
     End Sub
     Public Expanded As Object
   End Class
-  Public Class AutoT_Optimization_Mod_OptLevel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OptLevelModerate As Object
-  End Class
-  Public Class AutoT_OptimizationData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DependentDesignCase As Object
-    Public DependentDesignJctMgr As Global.CodeBase.AutoT_AutoT_OptimizationData_DependentDesignJctMgr
-    Public DOTCtrlData() As Global.CodeBase.AutoT_AutoT_OptimizationData_DOTCtrlData
-    Public GACtrlData() As Global.CodeBase.AutoT_AutoT_OptimizationData_GACtrlData
-    Public GeneralStrategy As Object
-    Public InfoOnlyCostTypes As Global.CodeBase.AutoT_AutoT_OptimizationData_InfoOnlyCostTypes
-    Public LockAfterRun As Object
-    Public Method As Object
-    Public MinMaxFlag As Object
-    Public NumDOTCtrlData As Object
-    Public NumGACtrlData As Object
-    Public NumObjectiveCostTypes As Object
-    Public ObjectiveCategory As Object
-    Public Function ObjectiveCostType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ObjScaleFactor As Object
-    Public OptimizeLevel As Object
-    Public OptIterIsFunctionCall As Object
-    Public PanelLockStatus As Object
-  End Class
   Public Class AutoT_Output_Mod_CompDisplayType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7239,24 +7139,12 @@ End Namespace
     End Sub
     Public Text As Object
   End Class
-  Public Class AutoT_SolveMod_FlowSolverIncludedCosts
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public INSTALLED_COST_CONSTANT_PIPE_PROP As Object
-    Public NO_COST_INFO As Object
-  End Class
   Public Class AutoT_SolveMod_FORMSizingPanel
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function LockAllSizingControls(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_GSCData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DOTCtrlData() As Global.CodeBase.AutoT_AutoT_SolveMod_GSCData_DOTCtrlData
-    Public OptIterIsFunctionCall As Object
   End Class
   Public Class AutoT_SolveMod_JctHeatExch
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7278,19 +7166,6 @@ End Namespace
     Public Function NumMessagesOfLevel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_SolveMod_OptDebugControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CostDebugEndIter As Object
-    Public CostDebugStartIter As Object
-  End Class
-  Public Class AutoT_SolveMod_OptimMethod
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GAEngine As Object
-    Public InteriorPointPenalty As Object
-    Public ModernPenalty As Object
   End Class
   Public Class AutoT_SolveMod_OutputType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7314,17 +7189,6 @@ End Namespace
     Public outputTypeOutStagTemp As Object
     Public outputTypeOutTemp As Object
     Public outputTypeVelocity As Object
-  End Class
-  Public Class AutoT_SolveMod_PipeSizeRange
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AddLossID As Object
-    Public DiscreteHeightList() As Global.CodeBase.AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteHeightList
-    Public DiscreteSizeList() As Global.CodeBase.AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteSizeList
-    Public DiscreteWidthList() As Global.CodeBase.AutoT_AutoT_SolveMod_PipeSizeRange_DiscreteWidthList
-    Public Material As Object
-    Public NumAddLosses As Object
-    Public NumDiscreteSizes As Object
   End Class
   Public Class AutoT_SolveMod_SolverTimeElapsed
     Inherits Global.System.Diagnostics.Stopwatch
@@ -12804,6 +12668,20 @@ End Namespace
   Public Class CostInfoType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public CostDataType As Object
+    Public CostLevel As Object
+    Public CostType As Object
+    Public EnergyCostPerUnits As Object
+    Public EnergyCostSource As Object
+    Public EnergyCostUnits As Object
+    Public EnergyCostValue As Object
+    Public InflationRate As Object
+    Public InterestRate As Object
+    Public NumCostTypes As Object
+    Public RatePerPeriod As Object
+    Public SystemLife As Object
+    Public SystemLifeUnits As Object
+    Public UserCostUnits As Object
     Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -13107,8 +12985,6 @@ End Namespace
     Public Function NEWLoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public NumberOfProjectCVLists As Object
-    Public NumberOfProjectJctLists As Object
     Public NumberOfProjectPumpLists As Object
     Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -15804,77 +15680,6 @@ End Namespace
     objtypeValveSummary
     objtypeValveTransient
   End Enum
-  Public Module Optimization_Mod
-    Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertEngCostValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CostSettings As Global.CodeBase.AutoT_CostSettings
-    Public CVConstraints As Global.CodeBase.DesignRequirementMgr
-    Public Function DispJctConstraintOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DispPipeConstraintOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EraseOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetEngUnitConversionFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetGSCVarText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveCostTypeName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveCostTypeNameFromID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsGAContinuousTypeMethod(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctConstraints As Global.CodeBase.DesignRequirementMgr
-    Public NumberOfProjectCVLists As Object
-    Public NumberOfProjectJctLists As Object
-    Public NumberOfProjectPipeSizeRanges As Object
-    Public OptimizationData As Global.CodeBase.AutoT_OptimizationData
-    Public OptimizationUse As Object
-    Public OptLevel As Global.CodeBase.AutoT_Optimization_Mod_OptLevel
-    Public PipeConstraints As Global.CodeBase.DesignRequirementMgr
-    Public Function ReadCVListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadJctListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadPipeSizeRangesFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetUserCostReportUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnarchiveGeneralOptInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateConstraintValues(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateObjectiveFunction(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum OptimizationUseEnum
-      OptimizationUseGSC
-      OptimizationUseOptimize
-    End Enum
-    Public Enum optobjCategoryEnum
-      optobjCatEngineering
-      optobjCatMonetary
-    End Enum
-  End Module
   Public Enum OptimizationCostEnum
     optCostNone
   End Enum
@@ -18291,206 +18096,11 @@ End Namespace
     PipeSolved
   End Enum
   Partial Module SolveMod
-    Public Function CalcFinalCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CalcInitalCostOnly(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckCostReportConsistency(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckForPipeCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckForUserPipeMaterials(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckLimitingPipeSizes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckModelSetup(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckModelSetupNonCritical(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckModelSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ChkPipeAndJctCostDBs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearBestObjective(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CloseOptFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConstraintViolated(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function dbgPrintAllCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DesignVariableIsDiscrete(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DispJctConstraintOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DispJctOptOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayCostReport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayJctDBSources(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayPipeDBSources(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DispPipeConstraintOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DispPipeTransientResults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindMaxMinDia(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FlowSolverIncludedCosts As Global.CodeBase.AutoT_SolveMod_FlowSolverIncludedCosts
     Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
-    Public Function GetBestObjective(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDerivativeMethodText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDesignVariableValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetDesignVariableValueUnscaled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetEngUnitConversionFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetFunctionCalls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetGAPopulation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetGSCGoalText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetGSCGoalUnitType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNumConstraints(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNumDesignVariables(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveCategoryName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveCostTypeName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveCostTypeNameFromID(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjectiveValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOptimizationLevelText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetOptimizationMethodText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPipeSizeRangeNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GSCData As Global.CodeBase.AutoT_SolveMod_GSCData
-    Public Function InitializeDOC(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitializeDOT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitializeGA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public InitialObjectiveFeasible As Object
-    Public InitialObjectiveValue As Object
-    Public Function IPRMSaveContinuous(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IPRMSaveDiscrete(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsGAContinuousTypeMethod(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsGATypeMethod(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
     Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
-    Public OptAFTFileName As Object
-    Public OptDebugControl As Global.CodeBase.AutoT_SolveMod_OptDebugControl
-    Public OptimizationUse As Object
-    Public Function OptimizeContinuous(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function OptimizeDiscrete(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function OptimizeGA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OptimMethod As Global.CodeBase.AutoT_SolveMod_OptimMethod
-    Public OriginalDesignInitalCost As Object
     Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
-    Public PenaltyPhase As Object
-    Public PipeSizeRange() As Global.CodeBase.AutoT_SolveMod_PipeSizeRange
-    Public Function RPRMSaveContinuous(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RPRMSaveDiscrete(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetAndCheckJctCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetOutputCostUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPipeCosts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetUserCostReportUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public SolverTimeElapsed As Global.CodeBase.AutoT_SolveMod_SolverTimeElapsed
-    Public Function TransferContinuousDataToPipes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UniquePipeSet As Global.CodeBase.UniquePipeManager
-    Public Function UpdateDesignVariables(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateInitialRPRM(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public wqControlStatus As Global.CodeBase.AutoT_SolveMod_wqControlStatus
   End Module
   Public Enum SolveOKEnum
