@@ -2923,6 +2923,7 @@ End Namespace
   Public Class AutoT_AutoT_GlobalDeclarations_JctHeatExch_JHeatExch
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public HexType As Object
     Public ParentJctIndex As Object
   End Class
   Public Class AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
@@ -3340,11 +3341,6 @@ End Namespace
     Public Function Count(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_SolveMod_JctHeatExch_JHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HexType As Object
   End Class
   Public Class AutoT_AutoT_SplitContainerControl_Panel1_Controls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5060,6 +5056,9 @@ End Namespace
   Public Class AutoT_GlobalDeclarations_FORMSizingPanel
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public Function LockAllSizingControls(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
     Public BTN_Lock As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
   End Class
   Public Class AutoT_GlobalDeclarations_HT
@@ -5072,11 +5071,20 @@ End Namespace
   Public Class AutoT_GlobalDeclarations_JctHeatExch
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public SpecialConditionSolver As Object
     Public JHeatExch As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_JctHeatExch_JHeatExch
   End Class
   Public Class AutoT_GlobalDeclarations_MessageManager
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public Function Clear(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public NumDesignAlerts As Object
+    Public NumMessages As Object
+    Public Function NumMessagesOfLevel(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
     Public Function addMessage(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -5084,6 +5092,25 @@ End Namespace
   Public Class AutoT_GlobalDeclarations_OutputType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public outputTypeDeltaElev As Object
+    Public outputTypeDeltaStatic As Object
+    Public outputTypeDeltaT As Object
+    Public outputTypeDeltaT2 As Object
+    Public outputTypeDeltaTLMTD As Object
+    Public outputTypeFlow As Object
+    Public outputTypeHeatFlow As Object
+    Public outputTypeInAccEnergy As Object
+    Public outputTypeInAccMassFlow As Object
+    Public outputTypeInAccVolFlow As Object
+    Public outputTypeInSecondTemp As Object
+    Public outputTypeInStagTemp As Object
+    Public outputTypeInTemp As Object
+    Public outputTypeLength As Object
+    Public outputTypeMassFlow As Object
+    Public outputTypeOutSecondTemp As Object
+    Public outputTypeOutStagTemp As Object
+    Public outputTypeOutTemp As Object
+    Public outputTypeVelocity As Object
     Public Single_line As Object
   End Class
   Public Class AutoT_GlobalDeclarations_sizingPreferences
@@ -5102,6 +5129,7 @@ End Namespace
   Public Class AutoT_GlobalDeclarations_wqControlStatus
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
+    Public STATUS_OPEN As Object
     Public STATUS_CLOSED As Object
   End Class
   Public Class AutoT_GoContextMenu_MenuItems
@@ -7138,74 +7166,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Text As Object
-  End Class
-  Public Class AutoT_SolveMod_FORMSizingPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockAllSizingControls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SolveMod_JctHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JHeatExch As Global.CodeBase.AutoT_AutoT_SolveMod_JctHeatExch_JHeatExch
-    Public SpecialConditionSolver As Object
-  End Class
-  Public Class AutoT_SolveMod_MessageManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function addMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDesignAlerts As Object
-    Public NumMessages As Object
-    Public Function NumMessagesOfLevel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SolveMod_OutputType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public outputTypeDeltaElev As Object
-    Public outputTypeDeltaStatic As Object
-    Public outputTypeDeltaT As Object
-    Public outputTypeDeltaT2 As Object
-    Public outputTypeDeltaTLMTD As Object
-    Public outputTypeFlow As Object
-    Public outputTypeHeatFlow As Object
-    Public outputTypeInAccEnergy As Object
-    Public outputTypeInAccMassFlow As Object
-    Public outputTypeInAccVolFlow As Object
-    Public outputTypeInSecondTemp As Object
-    Public outputTypeInStagTemp As Object
-    Public outputTypeInTemp As Object
-    Public outputTypeLength As Object
-    Public outputTypeMassFlow As Object
-    Public outputTypeOutSecondTemp As Object
-    Public outputTypeOutStagTemp As Object
-    Public outputTypeOutTemp As Object
-    Public outputTypeVelocity As Object
-  End Class
-  Public Class AutoT_SolveMod_SolverTimeElapsed
-    Inherits Global.System.Diagnostics.Stopwatch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Start(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function [Stop](ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SolveMod_wqControlStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public STATUS_CLOSED As Object
-    Public STATUS_OPEN As Object
   End Class
   Public Class AutoT_SplitContainerControl_Panel1
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13599,7 +13559,7 @@ End Namespace
     Public PrintFontName As Object
     Public PrintFontSize As Object
     Public sizingPreferences As Global.CodeBase.AutoT_GlobalDeclarations_sizingPreferences
-    Public SolverTimeElapsed As Object
+    Public SolverTimeElapsed As New Global.System.Diagnostics.Stopwatch
     Public SSLEnabled As Object
     Public SystemCurveValveStateChangesAllowed As Object
     Public TransientDataSpeed As Object
@@ -18095,14 +18055,6 @@ End Namespace
     PipeIsolatedRunHasStagnantRef
     PipeSolved
   End Enum
-  Partial Module SolveMod
-    Public FORMSizingPanel As Global.CodeBase.AutoT_SolveMod_FORMSizingPanel
-    Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
-    Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
-    Public OutputType As Global.CodeBase.AutoT_SolveMod_OutputType
-    Public SolverTimeElapsed As Global.CodeBase.AutoT_SolveMod_SolverTimeElapsed
-    Public wqControlStatus As Global.CodeBase.AutoT_SolveMod_wqControlStatus
-  End Module
   Public Enum SolveOKEnum
     SolOK
   End Enum
