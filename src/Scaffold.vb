@@ -14,10 +14,6 @@ Namespace Global.AFT
     Public Text As Object
   End Class
 End Namespace
-Namespace Global.AFT_FathomCOMInterop
-  Friend Class AutoStubNsPlaceholder
-  End Class
-End Namespace
 Namespace Global.AFT.CommonRoutines
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -1276,7 +1272,6 @@ End Namespace
     Public TankTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public Top As Object
-    Public TransientControl As Global.CodeBase.AutoT_TransientControl
     Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
     Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
     Public UnitFamily() As Global.CodeBase.AutoT_UnitFamily
@@ -7323,27 +7318,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Trim As Object
-  End Class
-  Public Class AutoT_TransientControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsoluteTolerance As Object
-    Public AbsoluteToleranceFt As Object
-    Public AbsoluteToleranceUnits As Object
-    Public DifferenceMethod As Object
-    Public Frequency As Object
-    Public MaxIterations As Object
-    Public RelativeTolerance As Object
-    Public Relaxation As Object
-    Public StartTime As Object
-    Public StartTimeSeconds As Object
-    Public StopTime As Object
-    Public StopTimeSeconds As Object
-    Public TimeFormat As Object
-    Public TimeStepSeconds As Object
-    Public TimeStepUnits As Object
-    Public TimeUnits As Object
-    Public TotalTimeSteps As Object
   End Class
   Public Class AutoT_TransientEventMultiConditionList
     Public Sub New(ParamArray autoArgs() As Object)

@@ -65,6 +65,15 @@ Partial Module SolveMod
     Friend Const PrefUnitFlowKGS As Integer = 5
 #End Region
 
+#Region "Transient control"
+    ''' <summary>The model's transient control settings (time step, start and stop times, units), as the solver reads them.</summary>
+    Friend ReadOnly Property TransientControl As Object
+        Get
+            Return ComponentData.TransientControl
+        End Get
+    End Property
+#End Region
+
 #Region "Junctions of one type"
     ''' <summary>The junctions whose JctType is Code, numbered from 1 (index 0 is spare).</summary>
     Private Function JctsOfType(ByVal Code As Integer) As JunctionCommon()
