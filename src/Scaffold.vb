@@ -4,8 +4,6 @@ Option Explicit On
 Option Infer On
 Namespace Global.AFT
 End Namespace
-Namespace Global.AFT_FathomCOMInterop
-End Namespace
 Namespace Global.AFT.CommonRoutines
   Friend Class AutoStubNsPlaceholder
   End Class
@@ -10517,55 +10515,9 @@ Namespace Global.EXTERNAL.ReadWriteDelimitedTextFiles
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-Namespace Global.FATHOM
-End Namespace
-Namespace Global.Fathom_Constants_Functions
-End Namespace
-Namespace Global.fathom_core_automation
-End Namespace
-Namespace Global.Fathom.ComponentData
-End Namespace
-Namespace Global.Fathom.DouBINGEpsilon
-End Namespace
-Namespace Global.Fathom.fcBasicNetwork
-End Namespace
-Namespace Global.Fathom.LinkData
-End Namespace
-Namespace Global.Fathom.MathLib_Mod
-End Namespace
-Namespace Global.FathomData
-End Namespace
-Namespace Global.FathomGlobals
-End Namespace
-Namespace Global.FathomGlobals.FathomGlobalModule
-End Namespace
-Namespace Global.FathomLibrary
-End Namespace
-Namespace Global.FathomLicensing
-End Namespace
-Namespace Global.FathomViewer
-End Namespace
-Namespace Global.FathomViewer.Exceptions
-End Namespace
-Namespace Global.FathomViewer.ImportFromCSV
-End Namespace
-Namespace Global.FathomXXIV
-End Namespace
 Namespace Global.Floor
   Friend Class AutoStubNsPlaceholder
   End Class
-End Namespace
-Namespace Global.MatLib
-End Namespace
-Namespace Global.MatLibFathom12
-End Namespace
-Namespace Global.MatLibFathom12V
-End Namespace
-Namespace Global.MatLibFathom12V.MatBase
-End Namespace
-Namespace Global.MatLibFathom12V.Scenario
-End Namespace
-Namespace Global.MatLibFathom12V.XtraCharts
 End Namespace
 Namespace Global.Microsoft
   Friend Class AutoStubNsPlaceholder
