@@ -7,5 +7,7 @@ Public Class AFTView_Junction
     Inherits GoNode
 
     Public Property AFTJunction As JunctionCommon
+    ''' <summary>The annotation anchored to this junction (Annotation.AnchorObjTag sets it).</summary>
+    Friend Property AFTAnchoredAnnotation As AFTView_Annotation
 
 End Class

@@ -10,6 +10,8 @@ Public Class AFTView_Pipe
     Inherits GoLink
 
     Public Property AFTPipe As Pipe_Cls
+    ''' <summary>The annotation anchored to this pipe (Annotation.AnchorObjTag sets it).</summary>
+    Friend Property AFTAnchoredAnnotation As AFTView_Annotation
     Public Property ColorMapColor As Color = Color.Empty
     Public Property ColorMapLineThickness As Single = 1
     Public Property ColorMapDashStyle As DashStyle = DashStyle.Solid

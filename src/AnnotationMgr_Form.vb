@@ -63,8 +63,8 @@ Partial Friend Class AnnotationMgr_Form
                         Else
                             ' "Current" needs exactly one scenario shown and a true result from
                             ' either ShowInScenario check for the current path.
-                            If .NumScenariosShown = 1 And (.ShowInScenario(1, ScenarioMgr.CurrentPathName) Or _
-                                .ShowInScenario(2, ScenarioMgr.CurrentPathName)) Then
+                            If .NumScenariosShown = 1 And (.IsAnnotationInScenario(1, ScenarioMgr.CurrentPathName) Or _
+                                .IsAnnotationInScenario(2, ScenarioMgr.CurrentPathName)) Then
                                 GRD_Annotations.TextMatrix(k, 6) = "Current"
                             Else
                                 ' Any other positive count shows "Some"; zero shows "None".

@@ -437,7 +437,7 @@ Partial Module Dialog_Mod
             'Close file
             FileClose(FileNum)
 
-            Cursor.Current = Cursors.Default
+            System.Windows.Forms.Cursor.Current = Cursors.Default
             msg = "When the file is saved it will be in " & RENVEVIAAppNameVer & " format. "
             msg = msg & "Do you want to rename the file with .FTH extension?"
             mResult = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, , , MessageBoxDefaultButton.Button2)
@@ -458,7 +458,7 @@ Partial Module Dialog_Mod
         End If
 
         'Error encountered reading file
-        Cursor.Current = Cursors.Default
+        System.Windows.Forms.Cursor.Current = Cursors.Default
         Dim DispMsg As New StringBuilder
 
         DispMsg.Append("An Error occurred reading file into ").Append(RENVEVIAAppName).AppendLine(".")

@@ -160,7 +160,7 @@ Partial Class SizingConfigPanel_Form
                         ElseIf changeType = WorkspaceSizingChangeEnum.workspaceJctChanged Then
                             ' A junction change reloads this page unless it is currently listing
                             ' junctions.
-                            If mostRecentCostAssignObjectType <> sizingpanelObjectTypes.sizingpanelJunctions Then
+                            If mostRecentCostAssignObjectType <> sizingpanelObjectTypes.sizingpanelJcts Then
                                 CheckWasClicked = True
                             End If
                         ElseIf changeType = WorkspaceSizingChangeEnum.workspaceJctAndPipeChanged Then
@@ -201,7 +201,7 @@ Partial Class SizingConfigPanel_Form
                                 CheckWasClicked = True
                             End If
                         ElseIf changeType = WorkspaceSizingChangeEnum.workspaceJctChanged Then
-                            If mostRecentDRObjectType <> sizingpanelObjectTypes.sizingpanelJunctions Then
+                            If mostRecentDRObjectType <> sizingpanelObjectTypes.sizingpanelJcts Then
                                 CheckWasClicked = True
                             End If
                         ElseIf changeType = WorkspaceSizingChangeEnum.workspaceJctAndPipeChanged Then
@@ -229,7 +229,7 @@ Partial Class SizingConfigPanel_Form
                                 CheckWasClicked = True
                             End If
                         ElseIf changeType = WorkspaceSizingChangeEnum.workspaceJctChanged Then
-                            If mostRecentCostDBObjectType <> sizingpanelObjectTypes.sizingpanelJunctions Then
+                            If mostRecentCostDBObjectType <> sizingpanelObjectTypes.sizingpanelJcts Then
                                 CheckWasClicked = True
                             End If
                         ElseIf changeType = WorkspaceSizingChangeEnum.workspaceJctAndPipeChanged Then
@@ -258,7 +258,7 @@ Partial Class SizingConfigPanel_Form
                             CheckWasClicked = True
                         ElseIf (changeType = WorkspaceSizingChangeEnum.workspaceJctChanged Or
                               changeType = WorkspaceSizingChangeEnum.workspaceJctAndPipeChanged) And
-                        mostRecentDDCObjectType <> sizingpanelObjectTypes.sizingpanelJunctions Then
+                        mostRecentDDCObjectType <> sizingpanelObjectTypes.sizingpanelJcts Then
                             CheckWasClicked = True
                         End If
                         If CheckWasClicked Then
