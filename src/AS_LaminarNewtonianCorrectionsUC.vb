@@ -167,7 +167,7 @@ Partial Public Class AS_LaminarNewtonianCorrectionsUC
 
     Private Sub BTN_ATKFInfo_Click(sender As Object, e As EventArgs) Handles BTN_ATKFInfo.Click
 
-        HelpSource.AFTHelp(HelpSource.HelpEnum.System_Properties_ATKF_Info).OpenHelpFile()
+        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.System_Properties_ATKF_Info).OpenHelpFile()
 
     End Sub
 

@@ -172,7 +172,7 @@ Partial Friend Class AnnotationMgr_Form
     End Sub
 
     Private Sub BTN_Help_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
-        AFTHelp(HelpEnum.Annotations).OpenHelpFile()
+        RENVEVIAHelp(HelpEnum.Annotations).OpenHelpFile()
     End Sub
     Private Sub BTN_Hide_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Hide.Click
         If EXE_Mode Then On Error Resume Next

@@ -1870,7 +1870,7 @@ Friend Class DesignAlertMgr_Form
 
     Private Sub BTN_Help_Click(sender As System.Object, e As System.EventArgs) Handles BTN_Help.Click
 
-        AFTHelp(HelpEnum.Design_Alerts).OpenHelpFile()
+        RENVEVIAHelp(HelpEnum.Design_Alerts).OpenHelpFile()
 
     End Sub
 

@@ -528,10 +528,10 @@ Module Dialog_Mod
             UpdateWorkspaceLabels(0)
             ' Junction and pipe collections are indexed from 1 to their maximum index.
             For I = 1 To MaxJctIndex
-                JctObj.Item(I).UpdateJctLabel(True)
+                JctObj(I).UpdateJctLabel(True)
             Next I
             For I = 1 To MaxPipeIndex
-                PipeObj.Item(I).UpdateLabel(True)
+                PipeObj(I).UpdateLabel(True)
             Next I
             'Update INI files for last files
             Update_INI_LastFiles()

@@ -426,7 +426,7 @@ Partial Module Dialog_Mod
     ''' Called to open fathom help file
     ''' </summary>
     Private Sub OnFileOPen_HelpClick(sender As System.Object, e As System.EventArgs)
-        HelpSource.AFTHelp(HelpSource.HelpEnum.Open_Menu).OpenHelpFile()
+        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Open_Menu).OpenHelpFile()
     End Sub
 
 
@@ -444,9 +444,9 @@ Partial Module Dialog_Mod
     Friend Sub Get_ExamplesHelp(UnitsType As Units_Mod.unitsystemEnum, HelpTopic As Integer)
         Select Case UnitsType
             Case Units_Mod.unitsystemEnum.unitsystemEnglish
-                HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview).OpenHelpFile()
+                HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview).OpenHelpFile()
             Case Units_Mod.unitsystemEnum.unitsystemSI
-                HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview_Metric).OpenHelpFile()
+                HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview_Metric).OpenHelpFile()
         End Select
     End Sub
     Private Sub LoadReference(FileNum As Integer, ByRef ErrFlag As Integer)

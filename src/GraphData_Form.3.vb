@@ -120,7 +120,7 @@ Partial Friend Class GraphData_Form
 	
 	
 	Private Sub BTN_PumpSystemCurveGenerationHelp_Click(eventSender As Object, eventArgs As EventArgs)
-		Call HelpSource.AFTHelp(HelpSource.HelpEnum.Pump_vs_System_Curve_Methods).OpenHelpFile()
+		Call HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Pump_vs_System_Curve_Methods).OpenHelpFile()
 	End Sub
 	
 	Private Sub BTN_SelectAllPumpSystemControlValves_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_PvSSelectAllControlValves.Click

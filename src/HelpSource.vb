@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Xml.Serialization
 Module HelpSource
-    Friend RENVEVIAHelp As RENVEVIAHelpClass
+    Friend RENVEVIAHelp As New RENVEVIAHelpClass
     ''' <summary>
     ''' Maps every HelpEnum value to its help entry. After construction every HelpEnum member has a
     ''' key, even when the XML did not load, so indexing by any member does not throw
@@ -616,6 +616,10 @@ Module HelpSource
         ZeroLengthConnectorRestrictions
         SupersonicFlow
         JoinPipesForm
+        None = -1
+        NoHelp = -1
+        helpNone = -1
+        UseDefault = -2
     End Enum
 
 

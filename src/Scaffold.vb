@@ -920,21 +920,10 @@ End Namespace
   Public Enum AirCorrectionEnum
     InputValues
   End Enum
-  Public Enum alternateLossMethodEnum
-    alternateLossMethod3K
-    alternateLossMethodEquivLength_English
-    alternateLossMethodEquivLength_Metric
-    alternateLossMethodNone
-  End Enum
   Public Enum AmbientPressureVariationEnum
     ConstantPressure
     SubZeroDensity
     UseTable
-  End Enum
-  Public Enum analysisTypeEnum
-    analysisTypeSteady
-    analysisTypeTransientWH
-    analysisTypeTransientXTS
   End Enum
   Public Enum AnchorTypeEnum
     AnchorJunction
@@ -992,16 +981,6 @@ End Namespace
     End Function
     Public LST_Units As Global.CodeBase.AutoT_ApplyUnits_Form_LST_Units
   End Class
-  Public Enum appNumbers
-    appNumberArrow
-    appNumberCurrent
-    appNumberFathom
-    appNumberImpulse
-    appNumberMercury
-    appNumberPSIM
-    appNumberTitan
-    appNumberXStream
-  End Enum
   Public Enum aps_ans_sizingmodeEnum
     aps_ans_sizingmodeNetwork
   End Enum
@@ -1053,15 +1032,11 @@ End Namespace
       Return Nothing
     End Function
     Public AddLossMgr As Global.CodeBase.AutoTC_AddLossMgr
-    Public AFTAppName As Object
     Public Function AFTtoAsc(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public AnnotationMgr As Global.CodeBase.AutoT_AnnotationMgr
-    Public AnsEnabled As Object
     Public AppVersion As Object
-    Public APSEnabled As Object
-    Public BatchMode As Object
     Public BINGHAM_PLASTIC As Object
     Public Function BuildFilePath(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1073,9 +1048,6 @@ End Namespace
     Public Function CDouble(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CMDialogErrorCheck(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CommonFiles As Global.CodeBase.AutoT_CommonFiles
     Public CommonSort As Global.CodeBase.AutoT_CommonSort
     Public Function CompareDataString(ParamArray autoArgs() As Object) As Object
@@ -1084,7 +1056,6 @@ End Namespace
     Public Function CompareVariableDataString(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ComplexityLevel As Object
     Public Function Convert_From_CFS(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1136,11 +1107,7 @@ End Namespace
     Public Function DatabaseObj(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public DemoType As Object
     Public DesignAlertMgr As Global.CodeBase.AutoT_DesignAlertMgr
-    Public Function DisplaySaveFileDialog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public ExcelExportMgr As Global.CodeBase.AutoT_ExcelExportMgr
     Public Function FileExists(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1176,8 +1143,6 @@ End Namespace
     Public Function GetInputLine(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public GraphicsChange As Object
-    Public GSCEnabled As Object
     Public Height As Object
     Public HERSCHEL_BULKLEY As Object
     Public HexSumOutputParams() As Global.CodeBase.OutputParameter
@@ -1202,15 +1167,10 @@ End Namespace
     Public Function JunctionTypeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function LaunchApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Links As Object
     Public Function LoadUnitsInCombo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ModelLoadError As Object
-    Public ModelSavedFlag As Object
     Public Movable As Object
     Public Function NEWFindHeading(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1222,7 +1182,6 @@ End Namespace
       Return Nothing
     End Function
     Public OutputData As Global.CodeBase.AutoT_OutputData
-    Public OutputFilePathName As Object
     Public OutputNotesMgr As Global.CodeBase.AutoT_OutputNotesMgr
     Public ParameterData As Object
     Public PickableBackground As Object
@@ -1232,13 +1191,9 @@ End Namespace
     Public PipeOutputParams As Global.CodeBase.AutoTC_PipeOutputParams
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
     Public PipeTransOutputParams() As Global.CodeBase.OutputParameter
-    Public PrevAppVersion As Object
     Public Function PrintReport(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ProjectName As String
-    Public ProjectPathName As Object
-    Public PulsePakMode As Object
     Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
     Public PumpSumOutputParams() As Global.CodeBase.OutputParameter
     Public PumpTransSumOutputParams() As Global.CodeBase.OutputParameter
@@ -1246,7 +1201,6 @@ End Namespace
     Public Function RemoveNotesCRLF(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public RENVEVIAAppName As Object
     Public Resizable As Object
     Public ScenarioMgr As Global.CodeBase.AutoT_ScenarioMgr
     Public Selectable As Object
@@ -1254,7 +1208,6 @@ End Namespace
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SilentBatchRun As Object
     Public Function SizeGridGeneric(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1295,7 +1248,6 @@ End Namespace
     End Function
     Public ValveSumOutputParams() As Global.CodeBase.OutputParameter
     Public ValveTransSumOutputParams() As Global.CodeBase.OutputParameter
-    Public ViewerVersion As Object
     Public Width As Object
     Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
     Public WorkspacePref As Global.CodeBase.AutoT_WorkspacePref
@@ -1308,7 +1260,6 @@ End Namespace
     Public Function WriteLog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public XTSEnabled As Object
   End Module
   Public Class AutoT_AddLossMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1383,10 +1334,6 @@ End Namespace
     End Sub
     Public X As Object
     Public Y As Object
-  End Class
-  Public Class AutoT_AFTHelp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AFTListBox_AFTList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2128,17 +2075,6 @@ End Namespace
     Public Function ShowDialog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogOpen
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FileName As Object
-    Public SafeFileName As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogSave
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FileName As Object
   End Class
   Public Class AutoT_AutoT_FORMMDI_DockLayer
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2921,16 +2857,6 @@ End Namespace
     End Sub
     Public Count As Object
   End Class
-  Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Down As Object
-  End Class
-  Public Class AutoT_AutoT_GlobalDeclarations_JctHeatExch_JHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParentJctIndex As Object
-  End Class
   Public Class AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3148,11 +3074,6 @@ End Namespace
     Public FluidCallBackfromRENVEVIAMethods As Object
     Public FluidCallbackFromRENVEVIAModule As Object
     Public PowerCallbackFromRENVEVIAPowerLibrary As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HeadingPipe As Object
   End Class
   Public Class AutoT_AutoT_OutputData_DisplayOrderCostReport
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4137,24 +4058,10 @@ End Namespace
     End Sub
     Public OutputCtrlName As Object
   End Class
-  Public Class AutoT_AutoTC_JctObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function UpdateJctLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoTC_JctOutputParams_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public OutputCtrlName As Object
-  End Class
-  Public Class AutoT_AutoTC_PipeObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function UpdateLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AutoTC_PipeOutputParams_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4974,9 +4881,9 @@ End Namespace
     End Function
     Public CMDialogColor As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogColor
     Public CMDialogFont As Object
-    Public CMDialogOpen As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogOpen
+    Public CMDialogOpen As New System.Windows.Forms.OpenFileDialog
     Public CMDialogPrint As Object
-    Public CMDialogSave As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogSave
+    Public CMDialogSave As New System.Windows.Forms.SaveFileDialog
     Public costcalcMode As Object
     Public Function DeactivateHelperForms(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -5324,22 +5231,6 @@ End Namespace
     Public ShowStartUpWindow As Object
     Public ShowTipAtStartup As Object
   End Class
-  Public Class AutoT_GlobalDeclarations_eMultiScenDisplay
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MultiScenAlterations As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_enumJoinVarType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public joinMdot As Object
-    Public joinMdot_FromTank As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_FORMSizingPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BTN_Lock As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
-  End Class
   Public Class AutoT_GlobalDeclarations_HT
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -5347,40 +5238,10 @@ End Namespace
     Public Convection_HeatFlux As Object
     Public Convection_HeatTrace As Object
   End Class
-  Public Class AutoT_GlobalDeclarations_JctHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JHeatExch As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_JctHeatExch_JHeatExch
-  End Class
-  Public Class AutoT_GlobalDeclarations_MessageManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function addMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GlobalDeclarations_OutputType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Single_line As Object
-  End Class
   Public Class AutoT_GlobalDeclarations_sizingPreferences
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
-  End Class
-  Public Class AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SpecialConditionIgnoreTransient As Object
-    Public SpecialConditionInfinitePipe As Object
-    Public SpecialConditionNA As Object
-    Public SpecialConditionNone As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_wqControlStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public STATUS_CLOSED As Object
   End Class
   Public Class AutoT_GoContextMenu_MenuItems
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6060,13 +5921,6 @@ End Namespace
     Public BasedOnParallelFlow As Object
     Public NONE As Object
   End Class
-  Public Class AutoT_HelpSource_AFTHelp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function OpenHelpFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_IBaseButton_Properties
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6093,17 +5947,6 @@ End Namespace
     Public DownJct As Object
     Public JctDeltaUnits As Global.CodeBase.AutoT_AutoT_JctDeltas_JctDeltaUnits
     Public UpJct As Object
-  End Class
-  Public Class AutoT_JctPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetUpstreamPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctClosedBy As Object
-    Public JctIndex As Object
-    Friend JPump As Global.CodeBase.Pump
-    Public Number As Object
   End Class
   Public Class AutoT_JctTagRegister
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6221,25 +6064,6 @@ End Namespace
     End Sub
     Public Options As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_Options
     Public TextOptions As Global.CodeBase.AutoT_AutoT_LabelControl_Appearance_TextOptions
-  End Class
-  Public Class AutoT_LanguageObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetLangString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetUserLanguage As Object
-    Public Function GiveUpdateMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputLanguage As Object
-    Public Function SetOutputParameterGroupPhrasesForSingleParameter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateLanguage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UserFileName As Object
   End Class
   Public Class AutoT_MsgMgrMessage_msgFragments
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6460,11 +6284,6 @@ End Namespace
     End Sub
     Public ModelData As Object
     Public Output As Object
-  End Class
-  Public Class AutoT_Output_Mod_Language
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputParamHeadingEnum As Global.CodeBase.AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
   End Class
   Public Class AutoT_Output_Mod_OutputGroup
     Public Sub New(ParamArray autoArgs() As Object)
@@ -12720,19 +12539,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_JctObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.JunctionCommon
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.JunctionCommon)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_JctObj_Item
-    Public Length As Object
-  End Class
   Public Class AutoTC_JctOutputParams
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12744,19 +12550,6 @@ End Namespace
       End Set
     End Property
     Public Item() As Global.CodeBase.AutoT_AutoTC_JctOutputParams_Item
-  End Class
-  Public Class AutoTC_PipeObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.Pipe_Cls
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.Pipe_Cls)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_PipeObj_Item
-    Public Length As Object
   End Class
   Public Class AutoTC_PipeOutputParams
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13065,10 +12858,6 @@ End Namespace
     End Sub
     Public Button As Object
   End Class
-  Public Enum ButtonsEnum
-    OKOnly
-    YesNo
-  End Enum
   Public Enum CalculationTypeEnum
     RELATIVEVALUE
   End Enum
@@ -13220,35 +13009,6 @@ End Namespace
   Public Enum ComboPosEnum
     ComboOnStart
   End Enum
-  Public Module Common_Mod
-    Public Function Delay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayOpenFileDialog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetAppNameFromNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetAppNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPrivateProfileString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputFlags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputTextNA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Module CommonControls
     Public Function AddStringArrayToListBox(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -13835,9 +13595,6 @@ End Namespace
     AreaSqFt
     MoneySingle
   End Enum
-  Public Enum CompTypeEnum
-    compjctTypePump
-  End Enum
   Public Enum ConditionSolverEnum
     CloseCommonPipe
     ClosedDownStream
@@ -13974,13 +13731,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Enum CurveFitEnum
-    OnePointCurveFit
-    XYInterpolation
-  End Enum
-  Public Enum CurveFitTypeEnum
-    XYData
-  End Enum
   Public Class curvefittypeEnums
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -14195,11 +13945,6 @@ End Namespace
   End Class
   Public Enum DeviceOperateEnum
     DeviceOperateSpray
-  End Enum
-  Public Enum diaChangeEnum
-    diaInput
-    diaSolver
-    diaSolverReduced
   End Enum
   Public Module DiagramTreeModule
     Public FormSizingSummary As Global.CodeBase.AutoT_DiagramTreeModule_FormSizingSummary
@@ -14596,21 +14341,6 @@ End Namespace
     Mass
     Volumetric
   End Enum
-  Public Enum FlowTypeEnum
-    abs_and_rel
-    abs_rel
-    CompRelative
-    Gravimetric
-    MassFlow
-    MASSFLOWTYPE
-    OutRelative
-    TYPE_MASSFLOW
-    TYPE_VELOCITY
-    TYPE_VOLFLOW
-    VolFlow
-    VOLFLOWTYPE
-    Volumetric
-  End Enum
   Public Class Fluid
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -14850,9 +14580,6 @@ End Namespace
   End Class
   Public Module GenericFunctions
   End Module
-  Public Enum GetSpecialOutputFlagsEnum
-    NaO_WPNotDefined
-  End Enum
   Public Enum gKTypeEnum
     gCVKv
     gRelKCalc
@@ -14869,88 +14596,17 @@ End Namespace
     Public PHYSICALPROPERTIESONLY As Object
     Public SINGLEPHASEINDEX As Object
   End Module
-  Public Module GlobalDeclarations
-    Public AllJctTypeObj As Global.CodeBase.JunctionCommon
-    Public DebugTokens As Object
-    Public eMultiScenDisplay As Global.CodeBase.AutoT_GlobalDeclarations_eMultiScenDisplay
-    Public EnableMisaVoFeatures As Object
-    Public enumJoinVarType As Global.CodeBase.AutoT_GlobalDeclarations_enumJoinVarType
-    Public EventType1 As Object
-    Public EventType2 As Object
-    Public EXE_Mode As Object
-    Public FORMGraph As Global.CodeBase.Graph_UC
+  Partial Public Module GlobalDeclarations
     Public FORMMDI As Global.CodeBase.AutoT_FORMMDI
     Public FORMMenus As Global.CodeBase.AutoT_FORMMenus
     Public Function FORMOutput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public FORMSizingPanel As Global.CodeBase.AutoT_GlobalDeclarations_FORMSizingPanel
-    Public FORMSolutionProgress As Global.CodeBase.SolutionProgress_Form
     Public FORMVisual As Global.CodeBase.AutoT_FORMVisual
     Public FORMWorkspace As Global.CodeBase.AutoT_FORMWorkspace
     Public GSCManager As Global.CodeBase.AutoT_GSCManager
     Public HT As Global.CodeBase.AutoT_GlobalDeclarations_HT
-    Public Function IsAutomatedSizingUsedAny(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public iTrue As Object
-    Public JctHeatExch() As Global.CodeBase.AutoT_GlobalDeclarations_JctHeatExch
-    Public JctObj As Global.CodeBase.AutoTC_JctObj
-    Public JctPump() As Global.CodeBase.AutoT_JctPump
-    Public LanguageObj As Object
-    Public MaxJctIndex As Object
-    Public MaxPipeIndex As Object
-    Public MessageManager As Global.CodeBase.AutoT_GlobalDeclarations_MessageManager
-    Public OutputType As Global.CodeBase.AutoT_GlobalDeclarations_OutputType
-    Public PipeObj As Global.CodeBase.AutoTC_PipeObj
-    Public PrintFontBold As Object
-    Public PrintFontItalic As Object
-    Public PrintFontName As Object
-    Public PrintFontSize As Object
     Public sizingPreferences As Global.CodeBase.AutoT_GlobalDeclarations_sizingPreferences
-    Public SolverTimeElapsed As Object
-    Public SSLEnabled As Object
-    Public SystemCurveValveStateChangesAllowed As Object
-    Public TransientDataSpeed As Object
-    Public TransientSpecialCondition As Global.CodeBase.AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public TransOutFile As Global.CodeBase.TransientOutputFile
-    Public USBNetworkIdleTimeMin As Object
-    Public UseNewGraphCopyMethod As Object
-    Public wqControlStatus As Global.CodeBase.AutoT_GlobalDeclarations_wqControlStatus
-    Public Enum alternateLossMethodEnum
-      alternateLossMethod3K
-      alternateLossMethodEquivLength_English
-      alternateLossMethodEquivLength_Metric
-      alternateLossMethodNone
-    End Enum
-    Public Enum analysisTypeEnum
-      analysisTypeSteady
-      analysisTypeTransientXTS
-    End Enum
-    Public Enum appNumbers
-      appNumberCurrent
-    End Enum
-    Public Enum CompTypeEnum
-      compCheckValve
-      compControlValve
-      compHeatExchanger
-      compPRV
-      compPump
-      compReservoir
-      compSystemValve
-      compTCV
-    End Enum
-    Public Enum CtrlExceedEnum
-      Above
-      Below
-      None
-    End Enum
-    Public Enum curvefitEnum
-      curvefitRawData
-    End Enum
-    Public Enum CurveFitTypeEnum
-      Polynomial
-    End Enum
     Public Enum curvefittypeEnums
       curvefittypePolynomial
       curvefittypeXYInterpolation
@@ -14959,173 +14615,9 @@ End Namespace
       Public Sub New(ParamArray autoArgs() As Object)
       End Sub
     End Class
-    Public Enum datadefstatusEnum
-      datadefstatusDefined
-      datadefstatusUndefined
-    End Enum
-    Public Enum diaChangeEnum
-      diaInput
-      diaSolverReduced
-    End Enum
-    Public Enum EventParameterTypeEnum
-      Events
-    End Enum
-    Public Enum flowtypeEnum
-      flowtypeWater_CFS
-    End Enum
-    Public Class GlobalArrays_VB
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Class GlobalSubs_VB
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Enum GraphProfileEnum
-      AutoStubNone
-    End Enum
-    Public Enum gscAccessEnum
-      gscAccessUse
-    End Enum
-    Public Enum jctstatusEnum
-      jctstatusOpen
-    End Enum
-    Public Enum juncEnum
-      juncBACKFLOW_VALVE
-      juncCHECK_VALVE
-      juncCONTROL_VALVE
-      juncELBOW
-      juncFILL
-      juncFILTER
-      juncFLOWKNOWN
-      juncHeatExch
-      juncInvalid
-      juncNATURAL_CIRCULATION1
-      juncNO_CONNECT
-      juncOrifice
-      juncPIPE_SINGLE
-      juncPIPE_WYE
-      juncPRESSURE_BOUNDARY_CONDITION
-      juncPressureBoundary
-      juncRELIEF_VALVE
-      juncSPRAY
-      juncSTRAINER
-      juncSURGE_FEEDTANK
-      juncTEE_SINGLE
-      juncThreeWayValve
-      juncValve
-      juncVenturi
-      juncXCONN
-      juncXCONN3
-      juncXCONN4
-    End Enum
-    Public Enum JunctionTypeEnum
-      AutoStubNone
-    End Enum
-    Public Enum LangGroupEnum
-      langgroupGENERAL
-      langgroupGRAPH_INFO
-      langgroupJCT_STATUS
-      langgroupJCT_TYPE
-      langgroupOVERALL_VALUES
-      langgroupPUMP_INFO
-      langgroupVALVE_INFO
-    End Enum
-    Public Enum LiqLevelEnum
-      LiqLevelInitial
-    End Enum
-    Public Enum ModelSaveFlagEnum
-      modelNotSavedEraseOutputRequired
-    End Enum
-    Public Enum MultiScenErrorEnum
-      multiscenerrorNone
-      multiscenerrorNoOutputFile
-      multiscenerrorXTSDeltaTime
-      multiscenerrorXTSFrequency
-      multiscenerrorXTSStartTime
-      multiscenerrorXTSSteps
-    End Enum
-    Public Enum optConstraintSpecEnum
-      optConstSpecUserSpecified
-    End Enum
-    Public Enum optlevelEnum
-      optlevelNone
-    End Enum
-    Public Enum optobjCostTypeEnum
-      optobjCostTypeFlowVolume
-      optobjCostTypeInnerSurface
-      optobjCostTypeInstallation
-      optobjCostTypeMaintenance
-      optobjCostTypeMaterial
-      optobjCostTypeOperation
-      optobjCostTypePipeFluidWeight
-      optobjCostTypePipeWeight
-    End Enum
-    Public Enum paramValEnum
-      AutoStubNone
-    End Enum
-    Public Enum paramValGradelineEnum
-      EGLAnimateOutfile
-      EGLAnimateSolver
-      EGLDesignAlertMax
-      EGLDesignAlertMin
-      EGLMax
-      EGLMin
-      EGLSteadyState
-      Elevation
-      HGLAnimateOutfile
-      HGLAnimateSolver
-      HGLDesignAlertMax
-      HGLDesignAlertMin
-      HGLMax
-      HGLMin
-      HGLSteadyState
-      None
-    End Enum
-    Public Enum PD_FlowrateTypeEnum
-      PDFlowrate
-      PDSpeed
-    End Enum
-    Public Enum PORSourceTypeEnum
-      API610
-      HI963_High
-      HI963_Low
-      HI963_Medium
-      HI963_VeryHigh
-      Undefined
-      UserSpecified
-    End Enum
-    Public Enum PressureAmbientLocationEnum
-      UseElevation
-      UsePipeIndex
-    End Enum
-    Public Enum pressuretypeEnum
-      pressuretypeNPSH
-    End Enum
     Public Enum protectmodeEnum
       protectmodeELicense
       protectmodeUSBKey
-    End Enum
-    Public Enum pumpcategoryEnum
-      BLEED
-      StandardTurbine
-      Turbine
-    End Enum
-    Public Enum PumpCatEnum
-      Centrifugal
-      CentrifugalInterstageBleed
-      PositiveDisplacement
-    End Enum
-    Public Enum PumpCtrlTypeEnum
-      None
-    End Enum
-    Public Enum PumpDataEnum
-      FixedCompressionRatio
-      FixedFlow
-      FixedHead
-      HeadRise
-      PumpCurve
-      RatedFlow
     End Enum
     Public Class PumpStationClass
       Public Sub New(ParamArray autoArgs() As Object)
@@ -15145,71 +14637,8 @@ End Namespace
     Public Enum pumpsumOutputEnum
       AutoStubNone
     End Enum
-    Public Class pumptakeoffConfig
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Shared DownStreamOfTakeoff As Object
-      Public Shared UpstreamOfTakeoff As Object
-    End Class
-    Public Enum PumpTypeEnum
-      Curve
-      FixedCompressionRatio
-      FixedHeadRise
-      FixedPressure
-      FlowRate
-      MassFlowRate
-    End Enum
-    Public Enum refdensityEnum
-      NoCorrection
-      UserSpecified
-      WaterAtSTP
-    End Enum
-    Public Enum refInletConditionsEnum
-      ISO
-      UserSpecified
-    End Enum
-    Public Enum sepTypeEnum
-      SepTypeComma
-    End Enum
-    Public Enum slurryderateimpellerlinkEnum
-      onatPump
-    End Enum
-    Public Enum slurryeffderatingtypeEnum
-      seUserDerating
-    End Enum
-    Public Enum slurrymodeEnum
-      slurrymodeJalbelia
-      slurrymodeSettling
-    End Enum
     Public Enum SlurryOutputEnum
       AutoStubNone
-    End Enum
-    Public Enum solverValueTypeEnum
-      solverValueTypeGSC
-      solverValueTypeXTS
-    End Enum
-    Public Enum SubmergedPumpSurfaceTypeEnum
-      SurfaceConditions
-    End Enum
-    Public Enum TimeTypeEnum
-      ATEventTime1Only
-      ATEventTime1or2
-    End Enum
-    Public Enum TransientModelEnum
-      SpeedRamp
-      SpeedTimeCurve
-    End Enum
-    Public Enum TransObjTypeEnum
-      TransObjTypeHex
-      TransObjTypeJct
-      TransObjTypePipe
-      TransObjTypePump
-      TransObjTypeTank
-      TransObjTypeValve
-    End Enum
-    Public Enum valveSourceEnum
-      valveSourceEquivLength
-      valveSourceHandbook
     End Enum
   End Module
   Public Enum globalmultEnum
@@ -15728,22 +15157,6 @@ End Namespace
     End Function
     Public Item() As Global.CodeBase.GraphMultiPump
   End Class
-  Public Enum GraphProfileEnum
-    GraphProfileEGL
-    GraphProfileElevation
-    GraphProfileFrictionFactor
-    GraphProfileHGL
-    GraphProfileMassFlowrate
-    GraphProfilePressureStagnation
-    GraphProfilePressureStatic
-    GraphProfileResidenceTime
-    GraphProfileReynoldsNumber
-    GraphProfileTemperature
-    GraphProfileTemperatureOuterSurf
-    GraphProfileTemperatureWall
-    GraphProfileVelocity
-    GraphProfileVolumetricFlowrate
-  End Enum
   Public Class GraphTiler_UC
     Inherits Global.System.Windows.Forms.UserControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -15882,10 +15295,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Enum gscAccessEnum
-    gscAccessUnavailable
-    gscAccessUse
-  End Enum
   Public Class GSCGoal
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -16004,7 +15413,6 @@ End Namespace
     HexVolumeflowOverall
   End Enum
   Partial Module HelpSource
-    Public AFTHelp() As Global.CodeBase.AutoT_HelpSource_AFTHelp
     Partial Class RENVEVIAHelpClass
       Public Function DeleteFile(ParamArray autoArgs() As Object) As Object
         Return Nothing
@@ -16047,10 +15455,6 @@ End Namespace
   End Interface
   Public Interface iCommonJunctionTransientform
   End Interface
-  Public Enum IconsEnum
-    Critical
-    Exclamation
-  End Enum
   Public Enum impellerRatingEnum
     ratio
     size
@@ -16217,12 +15621,6 @@ End Namespace
     scjctClosed
     scjctPrValveCloseNeg
     scjctPrValveClosePos
-  End Enum
-  Public Enum jctstatusEnum
-    jctnormal
-    jctstatusClosed
-    jctstatusInadequate
-    jctstatusOpen
   End Enum
   Public Enum JctTeeWyeLossTypeEnum
     JctTeeWyeLossTypeLocal
@@ -16728,40 +16126,6 @@ End Namespace
   Public Enum JunctionEnum
     TANK
   End Enum
-  Public Enum JunctionTypeEnum
-    HEAT_EXCHANGER_JUNC
-    HeatExchanger
-    jct3WayValve
-    jctAxialFan
-    jctBndry
-    jctCheckValve
-    jctControlValve
-    jctDebrisMixer
-    jctDebrisSink
-    jctDiverge
-    jctFireBallAuto
-    jctFireBallManual
-    jctFlowKnown
-    jctGenComp
-    jctHeatEx
-    jctMerge
-    jctOrfManual
-    jctPipeEntrance
-    jctPipeExit
-    jctPoolFire
-    jctPressureKnown
-    jctPump
-    jctRelief
-    jctScreen
-    jctSolidsSep
-    jctSpray
-    jctTank
-    jctValve
-    jctVenturi
-    Pump
-    Tank
-    Weir
-  End Enum
   Public Enum JunctionTypesEnum
     TankType
   End Enum
@@ -16773,34 +16137,10 @@ End Namespace
   Public Enum KnownParametersEnum
     Pressure
   End Enum
-  Public Enum LangGroupEnum
-    langgroupCONSTRAINTS
-    langgroupCOST_INFO
-    langgroupGENERAL
-    langgroupGRAPH_INFO
-    langgroupHEX_INFO
-    langgroupJCT_STATUS
-    langgroupJCT_TYPE
-    langgroupMENUS
-    langgroupOPTIMIZATION
-    langgroupOVERALL_VALUES
-    langgroupPIPE_SPECS
-    langgroupPUMP_INFO
-    langgroupSOLUTION_INFO
-    langgroupSPECIAL_VALVE_INFO
-    langgroupSTARTUP_CONTROL
-    langgroupSYSTEM_PROPERTIES
-    langgroupTANK_INFO
-    langgroupVALVE_INFO
-  End Enum
   Public Class languageNames
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Enum LiqLevelEnum
-    LiqLevelHydro
-    LiqLevelInitial
-  End Enum
   Public Class Loop_Cls
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -16916,16 +16256,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Enum ModelLoadErrorEnum
-    FluidsHaveBeenUpdated
-    FluidUpdateInBaseScenario
-    NoErrors
-  End Enum
-  Public Enum ModelSaveFlagEnum
-    modelIsSaved
-    modelNotSavedDoNotEraseOutput
-    modelNotSavedEraseOutputRequired
-  End Enum
   Public Enum ModelStatusEnum
     DeadEnd
     DeadEndClosure
@@ -17126,26 +16456,9 @@ End Namespace
     OptimizationUseGSC
     OptimizationUseOptimize
   End Enum
-  Public Enum optlevelEnum
-    FixedSize
-    optlevelCostReportOnly
-    optlevelDependentDesignCase
-    optlevelDiscrete
-    optlevelNone
-  End Enum
   Public Enum optobjCategoryEnum
     optobjCatEngineering
     optobjCatMonetary
-  End Enum
-  Public Enum optobjCostTypeEnum
-    optobjCostTypeFlowVolume
-    optobjCostTypeInnerSurface
-    optobjCostTypeInstallation
-    optobjCostTypeMaintenance
-    optobjCostTypeMaterial
-    optobjCostTypeOperation
-    optobjCostTypePipeFluidWeight
-    optobjCostTypePipeWeight
   End Enum
   Public Class Orifice
     Public Sub New(ParamArray autoArgs() As Object)
@@ -17349,7 +16662,6 @@ End Namespace
     Public kcorrectPipeFriction As Object
     Public langgroupGENERAL As Object
     Public langgroupSYSTEM_PROPERTIES As Object
-    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -17631,17 +16943,6 @@ End Namespace
   Public Enum ParameterDataColIdxEnum
     massflow
     volumetricflow
-  End Enum
-  Public Enum paramValEnum
-    paramValAnimateOutfile
-    paramValAnimateSolver
-    paramValDesignAlertMax
-    paramValDesignAlertMin
-    paramValMax
-    paramValMaxMin
-    paramValMin
-    paramValSteadyState
-    paramValTime
   End Enum
   Public Enum PDPumpFlowRateTypeEnum
     PeriodicDetailed
@@ -18221,18 +17522,9 @@ End Namespace
   Public Enum PreferredUnitsArrayENUM
     ColFT
   End Enum
-  Public Enum PressureAmbientLocationEnum
-    UseElevation
-    UsePipeIndex
-  End Enum
   Public Enum PressureEqnTypeEnum
     Head
     Pressure
-  End Enum
-  Public Enum PressureTypeEnum
-    AbsolutePressure
-    TYPE_HGL
-    TYPE_PRESSURE
   End Enum
   Public Enum PresType_Enum
     Head
@@ -18520,15 +17812,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Enum PumpCategoryEnum
-    BoosterPump
-    GeneratorMode
-    pumptypePOVariableSpeed
-    Turbine
-  End Enum
-  Public Enum PumpCatEnum
-    AutoStubNone
-  End Enum
   Public Enum PumpClsCategoryEnum
     pumpcategoryPumpAsTurbine
   End Enum
@@ -18555,17 +17838,6 @@ End Namespace
   End Class
   Public Enum PumpControlEnum
     None
-  End Enum
-  Public Enum PumpCtrlTypeEnum
-    DPressureCtrlPmp
-    NoControl
-    PumpCtrlTypeHeadDischarge
-    PumpCtrlTypeHeadSuction
-    PumpCtrlTypeMassFlow
-    PumpCtrlTypePressureDischarge
-    PumpCtrlTypePressureSuction
-    PumpCtrlTypeVolFlow
-    SPressureCtrlPmp
   End Enum
   Public Class PumpCurveModels
     Public Sub New(ParamArray autoArgs() As Object)
@@ -18665,38 +17937,6 @@ End Namespace
     TimeInitiationDualCyclic
     timeInitiationStart
     TimeInitiationTwoSequential
-  End Enum
-  Public Enum PumpTypeEnum
-    ApplyCurve
-    Centrifugal
-    ConstantCompressionRatio
-    ConstantEfficiency
-    ConstantFlow
-    ConstantHeadRise
-    ConstantPressureRise
-    eCentrifugal
-    eLowSpecificSpeed
-    ePositiveDisplacement
-    FlowControlVFD
-    FlowControlWOVFD
-    GenericPumpType
-    HeadControlVFD
-    None
-    NotSubmerged
-    PositiveDisp
-    PressureControlVFD
-    PumpTypeCurve
-    PumpTypeFixedHeadRise
-    pumptypeFixedMassFlow
-    pumptypeFixedPressureRatio
-    PumpTypeFixedPressureRise
-    pumptypeFixedVolFlow
-    PumpTypeMassFlow
-    PumpTypeVolFlow
-    RatedPump
-    Turbine
-    VariableSpeedPumpBySpecificCurve
-    VFD
   End Enum
   Public Enum PWSurgeEnum
     pwSSCentBoosterCurve
@@ -18810,17 +18050,8 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Enum refdensityEnum
-    NoCorrection
-    UserSpecified
-    WaterAtSTP
-  End Enum
   Public Enum ReferencePressureEnum
     GaugePressures
-  End Enum
-  Public Enum refInletConditionsEnum
-    ISO
-    UserSpecified
   End Enum
   Public Enum RefPressureLocationEnum
     DownStream
@@ -19518,14 +18749,6 @@ End Namespace
     NO_SENSITIVITY
     STEP_SENSITIVITY
   End Enum
-  Public Enum sepTypeEnum
-    sepCharComma
-    sepCharSpace
-    septypeColon
-    SepTypeComma
-    sepTypeTab
-    SPACE_SEP
-  End Enum
   Public Enum ShowButtonsEnum
     Always
     Never
@@ -19648,13 +18871,6 @@ End Namespace
   End Enum
   Public Enum SlurryDerateMethodEnum
     BahadoriPercentFines
-  End Enum
-  Public Enum SlurryEffDeratingTypeEnum
-    SameAsHead
-  End Enum
-  Public Enum slurrymodeEnum
-    slurrymodeNone
-    slurrymodeSettling
   End Enum
   Public Enum slurrymodulesAccessEnum
     slurrymodulesDisable
@@ -20777,10 +19993,6 @@ End Namespace
     statusCutSegment
     statusReductionExpansion
   End Enum
-  Public Enum solverValueTypeEnum
-    solverValueTypeAll
-    solverValueTypeGSC
-  End Enum
   Public Enum SpeccondEnum
     SpecCondIgnore
     SpecCondNone
@@ -20806,15 +20018,6 @@ End Namespace
   End Enum
   Public Enum SpecialJctsEnum
     SPEC_NO_DATA
-  End Enum
-  Public Enum SpecialOutputFlagsEnum
-    ReportValue
-  End Enum
-  Public Enum SpecialOutputTypesEnum
-    OutputTypeClosed
-    OutputTypeClosedOrOpen
-    OutputTypeMerge
-    OutputTypeSpecificFailed
   End Enum
   Public Class Spray
     Public Sub New(ParamArray autoArgs() As Object)
@@ -20956,11 +20159,6 @@ End Namespace
     stmcalcTemperature
     stmcalcThermalConductivity
     stmcalcViscosity
-  End Enum
-  Public Enum SubmergedPumpSurfaceTypeEnum
-    Head
-    Pressure
-    SurfaceConditions
   End Enum
   Public Class SystemData_Cls
     Public Sub New(ParamArray autoArgs() As Object)
@@ -21201,21 +20399,6 @@ End Namespace
     transJctOutAllPStagIn
     transJctOutAllPStaticIn
   End Enum
-  Public Enum TransObjTypeEnum
-    TransObjTypeAddLossCostReport
-    TransObjTypeGoal
-    TransObjTypeHex
-    TransObjTypeJct
-    TransObjTypeJctCostReport
-    TransObjTypeOptPipe
-    TransObjTypePipe
-    TransObjTypePipeCostReport
-    TransobjTypePump
-    TransObjTypeSlurry
-    TransobjTypeTank
-    TransObjTypeValve
-    TransObjTypeVariable
-  End Enum
   Public Enum TransWrkHisOutTypeEnum
     TransWrkHisOutPipeByTransientFileOutput
     TransWrkHisOutPipeFirstLast
@@ -21443,19 +20626,10 @@ End Namespace
     utTemp
   End Enum
   Partial Module USBKey_Mod
-    Public Function Delay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public GetDecimalSymbol As Object
-    Public Function GetPrivateProfileString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsPrevAppRunning(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Module
   Public Enum UseTankVolumeDataEnum
     DontUseTVTable
@@ -21826,11 +21000,6 @@ End Namespace
     LossLooking
     ValveLossCvValve
     ValveLossLinear
-  End Enum
-  Public Enum valveSourceEnum
-    valveSourceDarby3K
-    valveSourceEquivLength
-    valveSourceHandbook
   End Enum
   Public Enum ValveStateEnum
     Normal

@@ -1,0 +1,191 @@
+Imports System.Text
+
+''' <summary>
+''' Messages, file dialogs, the application numbers, INI reading, other programs, and the special
+''' values that the output arrays hold in place of a result.
+''' </summary>
+Public Module Common_Mod
+
+    '//** Special output values. A flag is a large negative number: every real result lies
+    '//** above GetSpecialOutputFlags(0), and flag n lies further below as n grows.
+    Private Const SpecialFlagBase As Single = -1.0E+30!
+    Private Const SpecialFlagStep As Single = 0.001!
+    Private ReadOnly SpecialFlagText() As String = {"N/A", "N/A", "No Solution", "N/A", "Missing", "Closed", "Closed/Open", "Merge", "Failed", "Not Defined"}
+
+    ''' <summary>The value that stands for special output FlagIndex (0 is the highest flag).</summary>
+    Public Function GetSpecialOutputFlags(Optional ByVal FlagIndex As Integer = 0, Optional ByVal Missing As Boolean = True) As Single
+        Return SpecialFlagBase * (1.0! + SpecialFlagStep * FlagIndex)
+    End Function
+
+    ''' <summary>The text shown for a special output value.</summary>
+    Public Function GetSpecialOutputText(ByVal FlagValue As Double) As String
+        Dim FlagIndex As Integer = CInt(Math.Round((FlagValue / SpecialFlagBase - 1.0#) / SpecialFlagStep))
+        If FlagIndex < 0 Or FlagIndex > SpecialFlagText.GetUpperBound(0) Then Return GetSpecialOutputTextNA()
+        Return SpecialFlagText(FlagIndex)
+    End Function
+
+    Public Function GetSpecialOutputTextNA() As String
+        Return SpecialFlagText(0)
+    End Function
+
+    '//** Messages
+
+    ''' <summary>Shows a message box over Owner (or the active window) and returns the answer.</summary>
+    Friend Function ShowMessage(ByVal Message As Object,
+                                Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK,
+                                Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.None,
+                                Optional ByVal Owner As IWin32Window = Nothing,
+                                Optional ByVal HelpTopic As HelpSource.HelpEnum = HelpSource.HelpEnum.UseDefault,
+                                Optional ByVal Defaultbutton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1,
+                                Optional ByVal Caption As String = Nothing) As DialogResult
+        If Caption Is Nothing Then Caption = AFTAppName
+        If Owner Is Nothing Then Owner = Form.ActiveForm
+        Return MessageBox.Show(Owner, Message.ToString, Caption, Buttons, Icon, Defaultbutton)
+    End Function
+
+    Friend Function ShowMessage(ByVal Message As String, ByVal Buttons As ButtonsEnum, ByVal Icon As IconsEnum) As DialogResult
+        Return ShowMessage(Message, CType(Buttons, MessageBoxButtons), CType(Icon, MessageBoxIcon))
+    End Function
+
+    ''' <summary>Reports an exception, with the place where it was raised.</summary>
+    Friend Function ShowMessage(ByVal ex As Exception, ByVal Owner As IWin32Window, ByVal Caption As String) As DialogResult
+        Dim Msg As String = ex.Message & vbCrLf & vbCrLf & ex.StackTrace
+        Return ShowMessage(Msg, MessageBoxButtons.OK, MessageBoxIcon.Error, Owner, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, If(Caption = "", Nothing, Caption))
+    End Function
+
+    ''' <summary>Waits Seconds while the window keeps answering.</summary>
+    Public Sub Delay(ByVal Seconds As Single)
+        Dim Timer As Stopwatch = Stopwatch.StartNew
+        Do While Timer.Elapsed.TotalSeconds < Seconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    '//** File dialogs of the main window; the chosen file stays in FORMMDI.CMDialogOpen / CMDialogSave
+
+    Public Function DisplayOpenFileDialog(ByVal Title As String, ByVal Filter As String, ByVal DefaultExt As String, ByVal FileName As String,
+                                          Optional ByVal Owner As IWin32Window = Nothing, Optional ByVal InitialDirectory As String = Nothing) As DialogResult
+        Dim Dlg As OpenFileDialog = FORMMDI.CMDialogOpen
+        SetUpFileDialog(Dlg, Title, Filter, DefaultExt, FileName, InitialDirectory)
+        Dlg.CheckFileExists = True
+        Return Dlg.ShowDialog(Owner)
+    End Function
+
+    Public Function DisplaySaveFileDialog(ByVal Title As String, ByVal Filter As String, ByVal DefaultExt As String, ByVal FileName As String,
+                                          Optional ByVal Owner As IWin32Window = Nothing, Optional ByVal InitialDirectory As String = Nothing,
+                                          Optional ByVal OverwritePrompt As Boolean = True) As DialogResult
+        Dim Dlg As SaveFileDialog = FORMMDI.CMDialogSave
+        SetUpFileDialog(Dlg, Title, Filter, DefaultExt, FileName, InitialDirectory)
+        Dlg.OverwritePrompt = OverwritePrompt
+        Return Dlg.ShowDialog(Owner)
+    End Function
+
+    Private Sub SetUpFileDialog(ByVal Dlg As FileDialog, ByVal Title As String, ByVal Filter As String, ByVal DefaultExt As String,
+                                ByVal FileName As String, ByVal InitialDirectory As String)
+        Dlg.Title = Title
+        Dlg.Filter = Filter
+        Dlg.DefaultExt = DefaultExt.TrimStart("."c)
+        Dlg.AddExtension = True
+        ' A pattern such as "*.dat" only chooses the filter; it is no file name.
+        Dlg.FileName = If(FileName Is Nothing OrElse FileName.Contains("*"), "", FileName)
+        If Not String.IsNullOrEmpty(InitialDirectory) Then Dlg.InitialDirectory = InitialDirectory
+    End Sub
+
+    ''' <summary>The text of an error raised while a file dialog was open.</summary>
+    Public Function CMDialogErrorCheck(ByVal ErrNumber As Integer) As String
+        If ErrNumber = 0 Then Return ""
+        Return "Error " & ErrNumber & ": " & ErrorToString(ErrNumber)
+    End Function
+
+    '//** Applications
+
+    ''' <summary>The number of the running application; AppName receives its name.</summary>
+    Public Function GetAppNumber(Optional ByRef AppName As String = "") As Integer
+        AppName = GetAppNameFromNumber(appNumbers.appNumberCurrent)
+        Return appNumbers.appNumberCurrent
+    End Function
+
+    ''' <summary>The name of an application from its number, taken from the appNumbers names.</summary>
+    Public Function GetAppNameFromNumber(ByVal AppNumber As Integer) As String
+        For Each Name As String In [Enum].GetNames(GetType(appNumbers))
+            If Name <> "appNumberCurrent" AndAlso CInt([Enum].Parse(GetType(appNumbers), Name)) = AppNumber Then Return Name.Substring(9)
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>True when another copy of this program is already running.</summary>
+    Public Function IsPrevAppRunning() As Boolean
+        Dim Current As Process = Process.GetCurrentProcess
+        Return Process.GetProcessesByName(Current.ProcessName).Length > 1
+    End Function
+
+    ''' <summary>Opens a program, document or web address. False when it cannot be started.</summary>
+    Public Function LaunchApp(ByVal Path As String, ByVal WindowStyle As Integer, ByVal WaitForExit As Boolean, ByVal Arguments As String) As Boolean
+        Try
+            Dim Info As New ProcessStartInfo(Path, Arguments)
+            Info.UseShellExecute = True
+            Info.WindowStyle = CType(WindowStyle, ProcessWindowStyle)
+            Dim Proc As Process = Process.Start(Info)
+            If WaitForExit AndAlso Proc IsNot Nothing Then Proc.WaitForExit()
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reads Key of [Section] from an INI file into ReturnedString (at most Size - 1 characters);
+    ''' Default when the file, section or key is missing. Returns the number of characters.
+    ''' </summary>
+    Public Function GetPrivateProfileString(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String,
+                                            ByVal ReturnedString As StringBuilder, ByVal Size As Integer, ByVal FileName As String) As Integer
+        Dim Value As String = DefaultValue
+        If IO.File.Exists(FileName) Then
+            Dim InSection As Boolean = False
+            For Each Line As String In IO.File.ReadAllLines(FileName)
+                Dim T As String = Line.Trim
+                If T.StartsWith("[") And T.EndsWith("]") Then
+                    InSection = String.Equals(T.Substring(1, T.Length - 2).Trim, Section, StringComparison.OrdinalIgnoreCase)
+                ElseIf InSection And T.Contains("=") Then
+                    If String.Equals(T.Substring(0, T.IndexOf("=")).Trim, Key, StringComparison.OrdinalIgnoreCase) Then
+                        Value = T.Substring(T.IndexOf("=") + 1).Trim
+                        Exit For
+                    End If
+                End If
+            Next
+        End If
+        If Value.Length > Size - 1 Then Value = Value.Substring(0, Math.Max(Size - 1, 0))
+        ReturnedString.Clear().Append(Value)
+        Return Value.Length
+    End Function
+
+End Module
+
+Public Enum ButtonsEnum
+    OKOnly = MessageBoxButtons.OK
+    YesNo = MessageBoxButtons.YesNo
+End Enum
+
+Public Enum IconsEnum
+    Critical = MessageBoxIcon.Error
+    Exclamation = MessageBoxIcon.Exclamation
+    Information = MessageBoxIcon.Information
+End Enum
+
+'//** Codes of GetSpecialOutputFlags with a name
+Public Enum SpecialOutputTypesEnum
+    OutputTypeClosed = 5
+    OutputTypeClosedOrOpen = 6
+    OutputTypeMerge = 7
+    OutputTypeSpecificFailed = 8
+End Enum
+
+Public Enum GetSpecialOutputFlagsEnum
+    NaO_WPNotDefined = 9
+End Enum
+
+Public Enum SpecialOutputFlagsEnum
+    ReportFlag
+    ReportValue
+End Enum

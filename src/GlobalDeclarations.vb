@@ -1,0 +1,589 @@
+''' <summary>
+''' The program-wide state: the pipe and junction objects, the module switches set by the licence
+''' and the start, the project file names and the enums that the files name through
+''' GlobalDeclarations.
+''' </summary>
+Partial Public Module GlobalDeclarations
+
+    '//** Model objects, indexed from 1 to MaxPipeIndex / MaxJctIndex
+    Public PipeObj() As Pipe_Cls
+    Public JctObj() As JunctionCommon
+    Public MaxPipeIndex As Integer
+    Public MaxJctIndex As Integer
+    Public AllJctTypeObj As JunctionCommon
+    Public JctPump() As JunctionCommon
+    Public JctHeatExch() As JunctionCommon
+    Friend MessageManager As MessageMgr
+    Public TransOutFile As TransientOutputFile
+    Public LanguageObj As New Language
+
+    '//** Program mode, licence and module switches
+    Public EXE_Mode As Boolean = True
+    Public DemoType As Integer
+    Public ViewerVersion As Boolean
+    Public PulsePakMode As Boolean
+    Public AnsEnabled As Boolean
+    Public APSEnabled As Boolean
+    Public GSCEnabled As Boolean
+    Public XTSEnabled As Boolean
+    Public SSLEnabled As Boolean
+    Public EnableMisaVoFeatures As Boolean
+    Public DebugTokens As Boolean
+    Public USBNetworkIdleTimeMin As Integer
+    Public ComplexityLevel As Integer
+    Public BatchMode As Boolean
+    Public SilentBatchRun As Boolean
+    Public UseNewGraphCopyMethod As Boolean = True
+    Public SystemCurveValveStateChangesAllowed As Boolean
+    Public GraphicsChange As Boolean
+    Public SolverTimeElapsed As New Stopwatch
+
+    '//** Application and project
+    Public AFTAppName As String = GetAppNameFromNumber(GetAppNumber(""))
+    Public RENVEVIAAppName As String = AFTAppName
+    Public PrevAppVersion As Single
+    Public ProjectName As String = ""
+    Public ProjectPathName As String = ""
+    Public OutputFilePathName As String = ""
+    Public ModelSavedFlag As ModelSaveFlagEnum = ModelSaveFlagEnum.modelIsSaved
+    Public ModelLoadError As ModelLoadErrorEnum = ModelLoadErrorEnum.NoErrors
+
+    '//** Print font of the text reports
+    Public PrintFontName As String = "Courier New"
+    Public PrintFontSize As Single = 9.0!
+    Public PrintFontBold As Boolean
+    Public PrintFontItalic As Boolean
+
+    '//** Windows with a fixed class
+    Public FORMGraph As Graph_UC
+    Public FORMSolutionProgress As SolutionProgress_Form
+    Friend FORMSizingPanel As SizingConfigPanel_Form
+
+    '//** Indices into a pump's event parameters and transient data sets
+    Public Const EventType1 As Integer = 0
+    Public Const EventType2 As Integer = 1
+    Public Const TransientDataSpeed As Integer = 0
+    Public Const iTrue As Integer = 1
+
+    ''' <summary>
+    ''' True when automated sizing (the sizing module) is enabled and some pipe or junction of
+    ''' the model is sized by it.
+    ''' </summary>
+    Public Function IsAutomatedSizingUsedAny() As Boolean
+        If Not AnsEnabled Then Return False
+        For i As Integer = 1 To MaxPipeIndex
+            If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).OptimizeFlag >= optlevelEnum.optlevelDiscrete Then Return True
+        Next i
+        For i As Integer = 1 To MaxJctIndex
+            If JctObj(i) IsNot Nothing AndAlso JctObj(i).JctOptimizationLevel >= optlevelEnum.optlevelDiscrete Then Return True
+        Next i
+        Return False
+    End Function
+
+    Public NotInheritable Class GlobalSubs_VB
+    End Class
+
+    Public NotInheritable Class GlobalArrays_VB
+    End Class
+
+    Public Enum alternateLossMethodEnum
+        alternateLossMethodNone
+        alternateLossMethod3K
+        alternateLossMethodEquivLength_English
+        alternateLossMethodEquivLength_Metric
+    End Enum
+
+    Public Enum analysisTypeEnum
+        analysisTypeSteady
+        analysisTypeTransientWH
+        analysisTypeTransientXTS
+    End Enum
+
+    Public Enum CompTypeEnum
+        compPump
+        compCheckValve
+        compControlValve
+        compHeatExchanger
+        compPRV
+        compReservoir
+        compSystemValve
+        compTCV
+        compjctTypePump = compPump
+    End Enum
+
+    Public Enum CtrlExceedEnum
+        None
+        Above
+        Below
+    End Enum
+
+    Public Enum curvefitEnum
+        curvefitRawData
+        OnePointCurveFit
+        XYInterpolation
+    End Enum
+
+    Public Enum CurveFitTypeEnum
+        Polynomial
+        XYData
+    End Enum
+
+    Public Enum datadefstatusEnum
+        datadefstatusUndefined
+        datadefstatusDefined
+    End Enum
+
+    Public Enum diaChangeEnum
+        diaInput
+        diaSolver
+        diaSolverReduced
+    End Enum
+
+    Public Enum EventParameterTypeEnum
+        Events
+    End Enum
+
+    Public Enum flowtypeEnum
+        flowtypeWater_CFS
+        VolFlow
+        MassFlow
+        Volumetric
+        Gravimetric
+        VOLFLOWTYPE
+        MASSFLOWTYPE
+        TYPE_VOLFLOW
+        TYPE_MASSFLOW
+        TYPE_VELOCITY
+        abs_and_rel
+        abs_rel
+        CompRelative
+        OutRelative
+    End Enum
+
+    Public Enum GraphProfileEnum
+        GraphProfileHGL
+        GraphProfileEGL
+        GraphProfilePressureStatic
+        GraphProfilePressureStagnation
+        GraphProfileVolumetricFlowrate
+        GraphProfileMassFlowrate
+        GraphProfileVelocity
+        GraphProfileTemperature
+        GraphProfileElevation
+        GraphProfileReynoldsNumber
+        GraphProfileFrictionFactor
+        GraphProfileResidenceTime
+        GraphProfileTemperatureWall
+        GraphProfileTemperatureOuterSurf
+    End Enum
+
+    Public Enum gscAccessEnum
+        gscAccessUnavailable
+        gscAccessUse
+    End Enum
+
+    Public Enum jctstatusEnum
+        jctstatusOpen
+        jctstatusClosed
+        jctstatusInadequate
+        jctnormal = jctstatusOpen
+    End Enum
+
+    Public Enum juncEnum
+        juncInvalid
+        juncPIPE_SINGLE
+        juncPIPE_WYE
+        juncTEE_SINGLE
+        juncXCONN
+        juncXCONN3
+        juncXCONN4
+        juncELBOW
+        juncNO_CONNECT
+        juncPRESSURE_BOUNDARY_CONDITION
+        juncPressureBoundary
+        juncFLOWKNOWN
+        juncFILL
+        juncSURGE_FEEDTANK
+        juncValve
+        juncCHECK_VALVE
+        juncBACKFLOW_VALVE
+        juncCONTROL_VALVE
+        juncRELIEF_VALVE
+        juncThreeWayValve
+        juncOrifice
+        juncVenturi
+        juncSPRAY
+        juncFILTER
+        juncSTRAINER
+        juncHeatExch
+        juncNATURAL_CIRCULATION1
+    End Enum
+
+    Public Enum JunctionTypeEnum
+        jctPipeEntrance
+        jctPipeExit
+        jctBndry
+        jctPressureKnown
+        jctFlowKnown
+        jctTank
+        jctPump
+        jctValve
+        jctCheckValve
+        jctControlValve
+        jct3WayValve
+        jctRelief
+        jctHeatEx
+        jctOrfManual
+        jctVenturi
+        jctSpray
+        jctScreen
+        jctMerge
+        jctDiverge
+        jctGenComp
+        jctAxialFan
+        jctSolidsSep
+        jctDebrisMixer
+        jctDebrisSink
+        jctFireBallAuto
+        jctFireBallManual
+        jctPoolFire
+        Weir
+        Pump = jctPump
+        Tank = jctTank
+        HeatExchanger = jctHeatEx
+        HEAT_EXCHANGER_JUNC = jctHeatEx
+    End Enum
+
+    Public Enum LangGroupEnum
+        langgroupGENERAL
+        langgroupMENUS
+        langgroupGRAPH_INFO
+        langgroupJCT_STATUS
+        langgroupJCT_TYPE
+        langgroupOVERALL_VALUES
+        langgroupPIPE_SPECS
+        langgroupPUMP_INFO
+        langgroupVALVE_INFO
+        langgroupSPECIAL_VALVE_INFO
+        langgroupTANK_INFO
+        langgroupHEX_INFO
+        langgroupSYSTEM_PROPERTIES
+        langgroupSOLUTION_INFO
+        langgroupCONSTRAINTS
+        langgroupCOST_INFO
+        langgroupOPTIMIZATION
+        langgroupSTARTUP_CONTROL
+    End Enum
+
+    Public Enum LiqLevelEnum
+        LiqLevelInitial
+        LiqLevelHydro
+    End Enum
+
+    Public Enum ModelSaveFlagEnum
+        modelIsSaved
+        modelNotSavedDoNotEraseOutput
+        modelNotSavedEraseOutputRequired
+    End Enum
+
+    Public Enum MultiScenErrorEnum
+        multiscenerrorNone
+        multiscenerrorNoOutputFile
+        multiscenerrorXTSStartTime
+        multiscenerrorXTSDeltaTime
+        multiscenerrorXTSSteps
+        multiscenerrorXTSFrequency
+    End Enum
+
+    Public Enum optConstraintSpecEnum
+        optConstSpecUserSpecified
+    End Enum
+
+    Public Enum optlevelEnum
+        optlevelNone
+        optlevelCostReportOnly
+        FixedSize
+        optlevelDiscrete
+        optlevelDependentDesignCase
+    End Enum
+
+    Public Enum optobjCostTypeEnum
+        optobjCostTypeMaterial
+        optobjCostTypeInstallation
+        optobjCostTypeMaintenance
+        optobjCostTypeOperation
+        optobjCostTypePipeWeight
+        optobjCostTypePipeFluidWeight
+        optobjCostTypeInnerSurface
+        optobjCostTypeFlowVolume
+    End Enum
+
+    Public Enum paramValEnum
+        paramValSteadyState
+        paramValMax
+        paramValMin
+        paramValMaxMin
+        paramValTime
+        paramValAnimateOutfile
+        paramValAnimateSolver
+        paramValDesignAlertMax
+        paramValDesignAlertMin
+    End Enum
+
+    Public Enum paramValGradelineEnum
+        None
+        HGLSteadyState
+        HGLMax
+        HGLMin
+        HGLAnimateOutfile
+        HGLAnimateSolver
+        HGLDesignAlertMax
+        HGLDesignAlertMin
+        EGLSteadyState
+        EGLMax
+        EGLMin
+        EGLAnimateOutfile
+        EGLAnimateSolver
+        EGLDesignAlertMax
+        EGLDesignAlertMin
+        Elevation
+    End Enum
+
+    ' PD_FlowrateType 1 and 2 are entered as percent speed (Pump.19).
+    Public Enum PD_FlowrateTypeEnum
+        PDFlowrate
+        PDSpeed
+    End Enum
+
+    Public Enum PORSourceTypeEnum
+        Undefined
+        UserSpecified
+        API610
+        HI963_Low
+        HI963_Medium
+        HI963_High
+        HI963_VeryHigh
+    End Enum
+
+    Public Enum PressureAmbientLocationEnum
+        UseElevation
+        UsePipeIndex
+    End Enum
+
+    Public Enum pressuretypeEnum
+        TYPE_PRESSURE
+        TYPE_HGL
+        AbsolutePressure
+        pressuretypeNPSH
+    End Enum
+
+    Public Enum pumpcategoryEnum
+        StandardTurbine
+        Turbine
+        BLEED
+        BoosterPump
+        GeneratorMode
+        pumptypePOVariableSpeed
+    End Enum
+
+    Public Enum PumpCatEnum
+        Centrifugal
+        PositiveDisplacement
+        CentrifugalInterstageBleed
+        AutoStubNone
+    End Enum
+
+    Public Enum PumpCtrlTypeEnum
+        None
+        PumpCtrlTypeVolFlow
+        PumpCtrlTypeMassFlow
+        PumpCtrlTypePressureDischarge
+        PumpCtrlTypePressureSuction
+        PumpCtrlTypeHeadDischarge
+        PumpCtrlTypeHeadSuction
+        DPressureCtrlPmp
+        SPressureCtrlPmp
+        NoControl = None
+    End Enum
+
+    Public Enum PumpDataEnum
+        PumpCurve
+        RatedFlow
+        FixedFlow
+        FixedHead
+        HeadRise
+        FixedCompressionRatio
+    End Enum
+
+    ' PumpType 0 is a pump curve, 1 a fixed volumetric flow and 2 a fixed mass flow (GraphData_Form.17).
+    Public Enum PumpTypeEnum
+        Curve
+        FlowRate
+        MassFlowRate
+        FixedHeadRise
+        FixedPressure
+        FixedCompressionRatio
+        PumpTypeCurve = Curve
+        PumpTypeVolFlow = FlowRate
+        PumpTypeMassFlow = MassFlowRate
+        PumpTypeFixedHeadRise = FixedHeadRise
+        PumpTypeFixedPressureRise = FixedPressure
+        pumptypeFixedVolFlow = FlowRate
+        pumptypeFixedMassFlow = MassFlowRate
+        pumptypeFixedPressureRatio = FixedCompressionRatio
+        ApplyCurve = Curve
+        ConstantFlow = FlowRate
+        ConstantHeadRise = FixedHeadRise
+        ConstantPressureRise = FixedPressure
+        ConstantCompressionRatio = FixedCompressionRatio
+        ConstantEfficiency = 6
+        None
+        Centrifugal
+        PositiveDisp
+        eCentrifugal
+        eLowSpecificSpeed
+        ePositiveDisplacement
+        GenericPumpType
+        RatedPump
+        Turbine
+        NotSubmerged
+        VFD
+        FlowControlVFD
+        FlowControlWOVFD
+        HeadControlVFD
+        PressureControlVFD
+        VariableSpeedPumpBySpecificCurve
+    End Enum
+
+    Public Enum refdensityEnum
+        NoCorrection
+        WaterAtSTP
+        UserSpecified
+    End Enum
+
+    Public Enum refInletConditionsEnum
+        ISO
+        UserSpecified
+    End Enum
+
+    ' GetSepTypeCharacter: 1 is a comma, 3 a tab.
+    Public Enum sepTypeEnum
+        SPACE_SEP
+        SepTypeComma
+        septypeColon
+        sepTypeTab
+        sepCharSpace = SPACE_SEP
+        sepCharComma = SepTypeComma
+    End Enum
+
+    Public Enum slurryderateimpellerlinkEnum
+        onatPump
+    End Enum
+
+    Public Enum slurryeffderatingtypeEnum
+        SameAsHead
+        seUserDerating
+    End Enum
+
+    Public Enum slurrymodeEnum
+        slurrymodeNone
+        slurrymodeSettling
+        slurrymodeJalbelia
+    End Enum
+
+    Public Enum solverValueTypeEnum
+        solverValueTypeAll
+        solverValueTypeGSC
+        solverValueTypeXTS
+    End Enum
+
+    Public Enum SubmergedPumpSurfaceTypeEnum
+        SurfaceConditions
+        Pressure
+        Head
+    End Enum
+
+    ' AbsoluteTime 0 is absolute time; 1 and above are tied to events (Pump.12, Pump.14).
+    Public Enum TimeTypeEnum
+        ATAbsolute
+        ATEventTime1Only
+        ATEventTime1or2
+    End Enum
+
+    Public Enum TransientModelEnum
+        SpeedTimeCurve
+        SpeedRamp
+    End Enum
+
+    Public Enum TransObjTypeEnum
+        TransObjTypePipe
+        TransObjTypeJct
+        TransObjTypePump
+        TransObjTypeValve
+        TransObjTypeTank
+        TransObjTypeHex
+        TransObjTypeSlurry
+        TransObjTypeOptPipe
+        TransObjTypeGoal
+        TransObjTypeVariable
+        TransObjTypePipeCostReport
+        TransObjTypeJctCostReport
+        TransObjTypeAddLossCostReport
+    End Enum
+
+    Public Enum pumptakeoffConfig
+        UpstreamOfTakeoff
+        DownStreamOfTakeoff
+    End Enum
+
+    Public Enum valveSourceEnum
+        valveSourceHandbook
+        valveSourceEquivLength
+        valveSourceDarby3K
+    End Enum
+
+    ' A pump's TransientSpecialCondition: 1 ignores the transient data (Pump.4).
+    Public Enum TransientSpecialCondition
+        SpecialConditionNA = -1
+        SpecialConditionNone
+        SpecialConditionIgnoreTransient
+        SpecialConditionInfinitePipe
+    End Enum
+
+    Public Enum eMultiScenDisplay
+        MultiScenAlterations = 1
+    End Enum
+
+    Public Enum enumJoinVarType
+        joinMdot
+        joinMdot_FromTank
+    End Enum
+
+    Public Enum OutputType
+        Single_line
+    End Enum
+
+    ' A control valve's ValveState 1 holds it closed (SolveMod.30).
+    Public Enum wqControlStatus
+        STATUS_OPEN
+        STATUS_CLOSED
+    End Enum
+
+    Public Enum appNumbers
+        appNumberFathom = 1
+        appNumberMercury = 2
+        appNumberPSIM = 3
+        appNumberArrow = 6
+        appNumberTitan = 7
+        appNumberImpulse = 9
+        appNumberXStream = 10
+        appNumberCurrent = appNumberFathom
+    End Enum
+
+End Module
+
+Public Enum ModelLoadErrorEnum
+    NoErrors
+    FluidsHaveBeenUpdated
+    FluidUpdateInBaseScenario
+End Enum
