@@ -939,9 +939,6 @@ End Namespace
     AnimationModeTerminate
   End Enum
   Partial Class Annotation
-    Public Function AddNotesCRLF(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsScenarioChecked(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1032,24 +1029,10 @@ End Namespace
       Return Nothing
     End Function
     Public AddLossMgr As Global.CodeBase.AutoTC_AddLossMgr
-    Public Function AFTtoAsc(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public AnnotationMgr As Global.CodeBase.AutoT_AnnotationMgr
     Public AppVersion As Object
     Public BINGHAM_PLASTIC As Object
-    Public Function BuildFilePath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Caption As Object
-    Public Function CBoolean(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CDouble(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CommonFiles As Global.CodeBase.AutoT_CommonFiles
-    Public CommonSort As Global.CodeBase.AutoT_CommonSort
     Public Function CompareDataString(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1109,12 +1092,6 @@ End Namespace
     End Function
     Public DesignAlertMgr As Global.CodeBase.AutoT_DesignAlertMgr
     Public ExcelExportMgr As Global.CodeBase.AutoT_ExcelExportMgr
-    Public Function FileExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FileNameWithoutExtension(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Find_ComboBox_ListIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1198,9 +1175,6 @@ End Namespace
     Public PumpSumOutputParams() As Global.CodeBase.OutputParameter
     Public PumpTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public RawDataManager As Global.CodeBase.AutoTC_RawDataManager
-    Public Function RemoveNotesCRLF(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Resizable As Object
     Public ScenarioMgr As Global.CodeBase.AutoT_ScenarioMgr
     Public Selectable As Object
@@ -1216,15 +1190,6 @@ End Namespace
     Public SlurryTransOutputParams() As Global.CodeBase.OutputParameter
     Public SolutionData As Global.CodeBase.AutoT_SolutionData
     Public Solver3 As Global.CodeBase.AutoT_Solver3
-    Public Function StripAvg(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SwapIntegers(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SwapSingle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public SystemData As Global.CodeBase.AutoT_SystemData
     Public TankSumOutputParams() As Global.CodeBase.OutputParameter
     Public TankTransSumOutputParams() As Global.CodeBase.OutputParameter
@@ -1252,12 +1217,6 @@ End Namespace
     Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
     Public WorkspacePref As Global.CodeBase.AutoT_WorkspacePref
     Public Function Write_INI_GeneralPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteDebugLineToFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteLog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Module
@@ -1892,11 +1851,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Count As Object
-  End Class
-  Public Class AutoT_AutoT_CommonSort_sortsetEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public sortsetAll As Object
   End Class
   Public Class AutoT_AutoT_ComponentData_AddLossMgr_AddLossItem
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4190,43 +4144,6 @@ End Namespace
     End Sub
     Public SwingCheck As Object
     Public TranslatingDisk As Object
-  End Class
-  Public Class AutoT_CommonFiles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BuildFilePath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FileExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteDebugLineToFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteLog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_CommonSort
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Sort_Integer_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Sort_Integer_Array_With_IntegerData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SortedObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public sortsetEnum As Global.CodeBase.AutoT_AutoT_CommonSort_sortsetEnum
-  End Class
-  Public Class AutoT_CommonStrings_RightX
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Trim(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_ComponentData_AddLossMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13083,86 +13000,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Module CommonNumbers
-    Public Function Avg_D(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Avg_S(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CautionBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CBooleanWrite(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CDecimalRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CDecimalWrite(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CInteger(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CLong(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CSingle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Find_MaxMin_AbsoluteValues_In_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindPumpCurveZero(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormattedNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetBit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetLocInIntegerArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStraightLineEqn(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Incr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Interpolate_Y(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Maximum(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Minimum(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NearLong(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NearRealNumbers(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PolynomialCurveFitD(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PutBit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Sign(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Sqrt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Class CommonRootFinders
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13188,62 +13025,6 @@ End Namespace
       RS_ERR_ROOT_NOT_FOUND
     End Enum
   End Class
-  Public Module CommonStrings
-    Public Function AddFluidComma(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddParen(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildFormatString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CountCharacterOccurence(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EmptyString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatCostValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatStandard(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTrimmedScenarioName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NullFieldInString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemDupsInStrArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveFluidComma(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReplaceStringWithString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RightX(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCounterFieldInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SplitTextInTwo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToSTR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToUpperAFT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnitsExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum CompGeometryEnum
     CompGeomCircular
     CompGeomRect
@@ -13966,9 +13747,6 @@ End Namespace
       Return Nothing
     End Function
     Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
-    Public Function CLong(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ConvertListToCommaSepString(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -14874,9 +14652,6 @@ End Namespace
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Incr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function InitializeComponent(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -14946,9 +14721,6 @@ End Namespace
       Return Nothing
     End Function
     Public ShowSolutionsGraph As Object
-    Public Function Sort_Integer_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public spTypeConditionNumber As Global.CodeBase.AutoT_GraphData_Form_spTypeConditionNumber
     Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -15095,9 +14867,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function ShowLinkPipesInColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToLowerAFT(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Module
@@ -15412,13 +15181,6 @@ End Namespace
     HexMassflowOverall
     HexVolumeflowOverall
   End Enum
-  Partial Module HelpSource
-    Partial Class RENVEVIAHelpClass
-      Public Function DeleteFile(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-  End Module
   Public Enum HexSumOutputEnum
     HexSumHexType
     HexSumName
@@ -17584,9 +17346,6 @@ End Namespace
     psigpm
   End Enum
   Partial Class Pump
-    Public Function Avg_S(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ChangeIntegerValue(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19054,9 +18813,6 @@ End Namespace
     Public AutoVaryValveSearchIncrTime_ms As Object
     Public AutoVaryValveSearchMaxTime_ms As Object
     Public AutoVaryValveSearchMinTime_ms As Object
-    Public Function Avg_D(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function AvgRhoAtJct(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19381,9 +19137,6 @@ End Namespace
     Public Function FillPipeArray(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Find_MaxMin_AbsoluteValues_In_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function FindIndexJustAfterInteger(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19398,9 +19151,6 @@ End Namespace
     End Function
     Public FlowSolverIncludedCosts As Global.CodeBase.AutoT_SolveMod_FlowSolverIncludedCosts
     Public Function FormatIntValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatStandard(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public FormBatchManager As Global.CodeBase.AutoT_SolveMod_FormBatchManager
@@ -19504,9 +19254,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function GetSepTypeCharacter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetStockCoeffBH(ParamArray autoArgs() As Object) As Object
@@ -19663,9 +19410,6 @@ End Namespace
     Public MASS As Object
     Public MessageManager As Global.CodeBase.AutoT_SolveMod_MessageManager
     Public Function MIN_DR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Minimum(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public MissingMsg As Object
@@ -19844,9 +19588,6 @@ End Namespace
       Return Nothing
     End Function
     Public SourceType As Global.CodeBase.AutoT_SolveMod_SourceType
-    Public Function SplitTextInTwo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public SprayLossCurve As Object
     Public SprayLossCv As Object
     Public SprayLossK As Object
@@ -20626,10 +20367,6 @@ End Namespace
     utTemp
   End Enum
   Partial Module USBKey_Mod
-    Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetDecimalSymbol As Object
   End Module
   Public Enum UseTankVolumeDataEnum
     DontUseTVTable
