@@ -73,9 +73,13 @@ Public Module CommonStrings
         Return If(FileReady, CDecimalWrite(Text), Text)
     End Function
 
-    ''' <summary>A cost with grouping in the format NumFormat, right aligned in Width characters (no padding when -1).</summary>
+    ''' <summary>
+    ''' A cost in the unit style (1 thousands, 2 millions) with grouping in the format NumFormat,
+    ''' right aligned in Width characters (no padding when -1).
+    ''' </summary>
     Public Function FormatCostValue(ByVal Value As Double, ByVal UnitStyle As Integer, ByVal Width As Integer, ByVal NumFormat As String) As String
         Dim Fmt As String = If(String.IsNullOrEmpty(NumFormat), "0", NumFormat)
+        If UnitStyle > 0 Then Value /= 1000.0# ^ UnitStyle
         Dim Text As String = Value.ToString("#,##" & Fmt)
         If Width > 0 Then Text = Text.PadLeft(Width)
         Return Text

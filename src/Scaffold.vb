@@ -1039,48 +1039,6 @@ End Namespace
     Public Function CompareVariableDataString(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Convert_From_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_from_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_to_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertTemperature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Darby3KLossTypeValues_Elbows(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1108,12 +1066,6 @@ End Namespace
     Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetConversionFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCustomDisplayUnit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1133,9 +1085,6 @@ End Namespace
     Public Function IsJctTypeValidForApp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsUnitsInFamily(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
     Public JctDeltas() As Global.CodeBase.AutoT_JctDeltas
     Public JctOutputParams As Global.CodeBase.AutoTC_JctOutputParams
@@ -1145,9 +1094,6 @@ End Namespace
       Return Nothing
     End Function
     Public Links As Object
-    Public Function LoadUnitsInCombo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Movable As Object
     Public Function NEWFindHeading(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1198,7 +1144,6 @@ End Namespace
     Public TransientControl As Global.CodeBase.AutoT_TransientControl
     Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
     Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
-    Public UnitFamily() As Global.CodeBase.AutoT_UnitFamily
     Public Function UpdateTimeFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8458,16 +8403,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_UnitFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BaseUnit As Object
-  End Class
-  Public Class AutoT_Units_Mod_eDisplayUnitsCodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public unitsCodeTime As Object
-  End Class
   Public Class AutoT_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -12652,20 +12587,6 @@ End Namespace
     End Function
     Public Count As Object
   End Class
-  Public Class AutoTC_Units_Mod_UnitFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Units_Mod_UnitFamily
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Units_Mod_UnitFamily)
-      End Set
-    End Property
-    Public Function GetUpperBound(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoTC_WindowsUIButtonPanel_Buttons
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -14611,9 +14532,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function ClearOptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_seconds(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
@@ -17281,9 +17199,6 @@ End Namespace
     cEntering
     cLeaving
   End Enum
-  Public Enum PreferredUnitsArrayENUM
-    ColFT
-  End Enum
   Public Enum PressureEqnTypeEnum
     Head
     Pressure
@@ -17355,15 +17270,6 @@ End Namespace
     Public clsPump As Global.CodeBase.AutoT_Pump_clsPump
     Public ConnectionStatus As Global.CodeBase.AutoT_Pump_ConnectionStatus
     Public constraintsOPField As Object
-    Public Function Convert_To_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Decimal(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_psid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CURVESHIFT As Object
     Public DecimalSymbol As Object
     Public Function DerateMethodText(ParamArray autoArgs() As Object) As Object
@@ -17575,9 +17481,6 @@ End Namespace
     pumpcategoryPumpAsTurbine
   End Enum
   Partial Class PumpConfig
-    Public Function Convert_To_Decimal(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public eFlowType As Global.CodeBase.AutoT_PumpConfig_eFlowType
     Public ePowerType As Global.CodeBase.AutoT_PumpConfig_ePowerType
     Public ePressureType As Global.CodeBase.AutoT_PumpConfig_ePressureType
@@ -18984,84 +18887,6 @@ End Namespace
     Public ControlValveFailureState As Global.CodeBase.AutoT_SolveMod_ControlValveFailureState
     Public ControlValveTypes As Global.CodeBase.AutoT_SolveMod_ControlValveTypes
     Public ConvectionFluidsNotFound As Global.CodeBase.AutoT_SolveMod_ConvectionFluidsNotFound
-    Public Function Convert_From_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_hr_ft2_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_lbm_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Btu_p_s_ft2(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_decimal(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_DecimalSEC(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_DegreesAngle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_DeltaRankine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Feet_Cubed(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Feet_Squared(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_ft3_lbm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_FtPerFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_kW_hr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_lbm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_lbm_p_sec_ft(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_psiaPerFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_psid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_s2_ft5(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_USDollars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Btu_p_lbm_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Feet_Squared(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_kW_hr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_lbm_p_sec_ft(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_psid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CorrectionType As Global.CodeBase.AutoT_SolveMod_CorrectionType
     Public Function CP_Fathom(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -19263,9 +19088,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function GetTankTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetUnitIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetViscosityConstants(ParamArray autoArgs() As Object) As Object
@@ -20178,194 +20000,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Enum UnitCommonLevelEnum
-    unitcommonlevelCommon
-  End Enum
-  Public Class UnitFamily_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Enum UnitFamilyEnum
-    DensitySpGravityUnitFamily
-    DiameterUnitFamily
-    ElevationUnitFamily
-    MassFlowUnitFamily
-    MoneyFamily
-    PercentUnitFamily
-    PressureHeadUnitFamily
-    TemperatureUnitFamily
-    VolumetricFlowUnitFamily
-  End Enum
-  Public Class Units_Mod
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function AddIndustryUnitTypes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_from_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_USDollars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Btu_p_lbm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Btu_p_s_ft(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_to_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_hrs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ConvertPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ConvertTemperature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared eDisplayUnitsCodes As Global.CodeBase.AutoT_Units_Mod_eDisplayUnitsCodes
-    Public Shared Function FilterUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetConversionFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetCustomDisplayUnit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetUnitIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetUnitStyleText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Load_PressureAbsolute_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ReadCustomUnitCSV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ResetUnitSystem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared UnitFamily As Global.CodeBase.AutoTC_Units_Mod_UnitFamily
-    Public Enum unitcommonlevelEnum
-      unitcommonlevelCommon
-      unitcommonlevelComplete
-    End Enum
-    Public Enum unitsystemEnum
-      unitsystemBoth
-      unitsystemEnglish
-      unitsystemSI
-    End Enum
-  End Class
-  Public Enum UnitsEnum
-    unitsCost
-  End Enum
-  Public Enum unitstyleEnum
-    unitstyleUS
-  End Enum
-  Public Enum UnitsTypeEnum
-    timeType
-  End Enum
-  Public Enum unitsystemEnum
-    unitsystemBoth
-    unitsystemEnglish
-    unitsystemSI
-  End Enum
-  Public Enum UnitTypeEnum
-    Density
-    Length
-    Pressure
-    unitsTIME
-    utAngle
-    utArea
-    utConductivity
-    utCost
-    utDensity
-    utDiameter
-    utDistance
-    utEfficiency
-    utEnergy
-    utFlow
-    utFlowAcc
-    utHead
-    utHeadGradient
-    utHeatFlowCoefficient
-    utHeatFlowRate
-    utHeatFlux
-    utMassFlow
-    utMassFlowAcc
-    utPower
-    utPressure
-    utPressureAbsolute
-    utPressureDrop
-    utPressureGradient
-    utPumpEnergyConsumption
-    utResistance
-    utSpecificHeat
-    utSVolume
-    utTemperature
-    utTemperatureDrop
-    utTime
-    utVelocity
-    utViscosity
-  End Enum
-  Public Enum UnitTypesEnum
-    unitsTIME
-    utDim1D
-    utDim2D
-    utDim3D
-    utTemp
-  End Enum
   Partial Module USBKey_Mod
   End Module
   Public Enum UseTankVolumeDataEnum
