@@ -982,16 +982,7 @@ End Namespace
     aps_ans_sizingmodeNetwork
   End Enum
   Partial Class AS_LaminarNewtonianCorrectionsUC
-    Public Function CheckINIFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetNonNewtonianJctApplyDefault(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Read_INI_SystemDataPreferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_SystemDataPreferences(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -1161,9 +1152,6 @@ End Namespace
     Public Width As Object
     Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
     Public WorkspacePref As Global.CodeBase.AutoT_WorkspacePref
-    Public Function Write_INI_GeneralPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Module
   Public Class AutoT_AddLossMgr
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13798,9 +13786,6 @@ End Namespace
     Public Function UnitPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Update_INI_LastFiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Update_LastFileOnMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -13822,9 +13807,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function WorkspacePrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_Lastfiles(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function WriteCustomUnits(ParamArray autoArgs() As Object) As Object
@@ -19661,19 +19643,11 @@ End Namespace
     End Function
     Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
     Public GSCTotkenState As Object
-    Public INI_FileName As Object
-    Public INIFileNotFound As Object
-    Public Function LastFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadUnitTypeIntoTreeview(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public NumRecentFluids As Object
     Public PFATotkenState As Object
-    Public Function Read_INI_UnitPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
     Public RENVEVIAJunctionImages As Global.CodeBase.AutoT_StartupControl_Form_RENVEVIAJunctionImages
     Public Function SetModuleInfo(ParamArray autoArgs() As Object) As Object
@@ -19687,21 +19661,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function UpdateViewSettings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_Language(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_OutputPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_ParamPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_UnitPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_WorkspacePref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public XTSTotkenState As Object
