@@ -466,14 +466,15 @@ Partial Public Module GlobalDeclarations
         UserSpecified
     End Enum
 
+    ' A second field delimiter beside the comma of the data strings; 0 adds none.
     ' GetSepTypeCharacter: 1 is a comma, 3 a tab.
     Public Enum sepTypeEnum
-        SPACE_SEP
-        SepTypeComma
-        septypeColon
-        sepTypeTab
-        sepCharSpace = SPACE_SEP
+        SepTypeComma = 1
+        SPACE_SEP = 2
+        sepTypeTab = 3
+        septypeColon = 4
         sepCharComma = SepTypeComma
+        sepCharSpace = SPACE_SEP
     End Enum
 
     Public Enum slurryderateimpellerlinkEnum

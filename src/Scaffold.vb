@@ -1044,9 +1044,6 @@ End Namespace
     Public Function Find_ComboBox_ListIndex(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function FindHeading(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
     Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
@@ -1054,13 +1051,7 @@ End Namespace
       Return Nothing
     End Function
     Public GetAppVersionString() As String
-    Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetInputLine(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Height As Object
@@ -1086,12 +1077,6 @@ End Namespace
     End Function
     Public Links As Object
     Public Movable As Object
-    Public Function NEWFindHeading(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewLineInput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function NumberOfComponentTypes(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1487,11 +1472,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Dialog_Mod_AFTFiles_Item_Lines
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Trim As Object
   End Class
   Public Class AutoT_AutoT_AutoT_Dialog_Mod_FormSizingSummary_BuildTreeData_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1913,11 +1893,6 @@ End Namespace
       Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item)
       End Set
     End Property
-  End Class
-  Public Class AutoT_AutoT_Dialog_Mod_AFTFiles_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Lines() As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_AFTFiles_Item_Lines
   End Class
   Public Class AutoT_AutoT_Dialog_Mod_FontToString_Replace
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4569,11 +4544,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public BuildTreeData As Global.CodeBase.AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
-  End Class
-  Public Class AutoT_Dialog_Mod_AFTFiles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Item() As Global.CodeBase.AutoT_AutoT_Dialog_Mod_AFTFiles_Item
   End Class
   Public Class AutoT_Dialog_Mod_AppProtectionID
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13641,7 +13611,6 @@ End Namespace
   End Module
   Partial Module Dialog_Mod
     Public AFTAppNameVer As Object
-    Public AFTFiles As Global.CodeBase.AutoT_Dialog_Mod_AFTFiles
     Public AllowGeneralScenarioGroups As Object
     Public AppKeyType As Object
     Public AppLicenseNum As Object
@@ -13693,21 +13662,6 @@ End Namespace
     End Function
     Public MaxAllowedPipes As Object
     Public Function MDPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewEOF(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewFileClose(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewFileOpen(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function newFreeFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NEWLoadHeadingData(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public NumberOfProjectCVLists As Object
@@ -15904,20 +15858,6 @@ End Namespace
     PumpNoEffCurveNoNominalEffData
     PumpPropOutsideValidRangeViscCorrection
   End Enum
-  Public Module ModelFileRead_Mod
-    Public Function GetIntegerData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSingleData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStringData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewFileClose(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum ModelStatusEnum
     DeadEnd
     DeadEndClosure
@@ -17690,9 +17630,6 @@ End Namespace
     End Function
   End Class
   Partial Class RawDataSetMgr
-    Public Function NEWReadNumberOfItems(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Enum ReferencePressureEnum
     GaugePressures
