@@ -100,10 +100,22 @@ Public Module Common_Mod
 
     '//** Applications
 
-    ''' <summary>The number of the running application; AppName receives its name.</summary>
+    ''' <summary>
+    ''' With an empty AppName, the number of the running application, whose name AppName then
+    ''' receives. Otherwise the number of the application named in AppName (a name or a version
+    ''' text such as a model file's "Version=" line); 0 when it names none.
+    ''' </summary>
     Public Function GetAppNumber(Optional ByRef AppName As String = "") As Integer
-        AppName = GetAppNameFromNumber(appNumbers.appNumberCurrent)
-        Return appNumbers.appNumberCurrent
+        If String.IsNullOrEmpty(AppName) Then
+            AppName = GetAppNameFromNumber(appNumbers.appNumberCurrent)
+            Return appNumbers.appNumberCurrent
+        End If
+        For Each Name As String In [Enum].GetNames(GetType(appNumbers))
+            If Name <> "appNumberCurrent" AndAlso AppName.IndexOf(Name.Substring(9), StringComparison.OrdinalIgnoreCase) >= 0 Then
+                Return CInt([Enum].Parse(GetType(appNumbers), Name))
+            End If
+        Next
+        Return 0
     End Function
 
     ''' <summary>The name of an application from its number, taken from the appNumbers names.</summary>

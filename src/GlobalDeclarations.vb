@@ -41,7 +41,7 @@ Partial Public Module GlobalDeclarations
     '//** Application and project
     Public AFTAppName As String = GetAppNameFromNumber(GetAppNumber(""))
     Public RENVEVIAAppName As String = AFTAppName
-    Public PrevAppVersion As Single
+    Public PrevAppVersion As String = ""
     Public ProjectName As String = ""
     Public ProjectPathName As String = ""
     Public OutputFilePathName As String = ""

@@ -1022,7 +1022,6 @@ End Namespace
     Public AddLossMgr As Global.CodeBase.AutoTC_AddLossMgr
     Public AnnotationMgr As Global.CodeBase.AutoT_AnnotationMgr
     Public AppVersion As Object
-    Public BINGHAM_PLASTIC As Object
     Public Caption As Object
     Public Function CompareDataString(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1055,7 +1054,6 @@ End Namespace
       Return Nothing
     End Function
     Public Height As Object
-    Public HERSCHEL_BULKLEY As Object
     Public HexSumOutputParams() As Global.CodeBase.OutputParameter
     Public HexTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
@@ -3318,11 +3316,6 @@ End Namespace
     End Sub
     Public ParamVal As Object
   End Class
-  Public Class AutoT_AutoT_SolveMod_JctHeatExch_JHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HexType As Object
-  End Class
   Public Class AutoT_AutoT_SolveMod_JctTank_JTank
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4437,13 +4430,6 @@ End Namespace
     Public SystemLife As Object
     Public SystemLifeUnits As Object
     Public UserCostUnits As Object
-  End Class
-  Public Class AutoT_CustomizeIcon_Form_JunctionImages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetNextRotation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_DatabaseObj
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7615,12 +7601,6 @@ End Namespace
     End Sub
     Public Name As Object
   End Class
-  Public Class AutoT_SolveMod_JctHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JHeatExch As Global.CodeBase.AutoT_AutoT_SolveMod_JctHeatExch_JHeatExch
-    Public SpecialConditionSolver As Object
-  End Class
   Public Class AutoT_SolveMod_JctJetPump
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8174,13 +8154,6 @@ End Namespace
     Public PressureUnits As Object
     Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
     Public TemperatureUnits As Object
-  End Class
-  Public Class AutoT_StartupControl_Form_RENVEVIAJunctionImages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReplaceColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_SwiftPlotDiagram_SecondaryAxesY
     Public Sub New(ParamArray autoArgs() As Object)
@@ -11935,13 +11908,6 @@ End Namespace
     Public IsChecked As Object
     Public Properties As Global.CodeBase.AutoT_AutoT_WindowsUIButtonPanel_Buttons_Properties
   End Class
-  Public Class AutoT_Workspace_Mod_JunctionImages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function IdealTextColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_WorkspacePref
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13401,7 +13367,6 @@ End Namespace
       Return Nothing
     End Function
     Public IconFormXpand As Object
-    Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
   End Class
   Public Class CVFailedCause
     Public Sub New(ParamArray autoArgs() As Object)
@@ -14221,16 +14186,6 @@ End Namespace
     gRelKMinor
     gRelKv
   End Enum
-  Public Module GlobalConstants
-    Public CHEMPAKTYPE As Object
-    Public CONSTANTCONDITION As Object
-    Public DEBUGDIRECTORY As Object
-    Public FIXEDMIXTURE As Object
-    Public HEAT_EXCHANGER_TYPE As Object
-    Public MIXTURE_VISCOSITY As Object
-    Public PHYSICALPROPERTIESONLY As Object
-    Public SINGLEPHASEINDEX As Object
-  End Module
   Partial Public Module GlobalDeclarations
     Public FORMMDI As Global.CodeBase.AutoT_FORMMDI
     Public FORMMenus As Global.CodeBase.AutoT_FORMMenus
@@ -19097,7 +19052,6 @@ End Namespace
     Public JCT_ReducerExpander As Object
     Public JCT_Summer As Object
     Public JCT_Tank As Object
-    Public JctHeatExch() As Global.CodeBase.AutoT_SolveMod_JctHeatExch
     Public JctJetPump() As Global.CodeBase.AutoT_SolveMod_JctJetPump
     Public JctPressureKnown() As Global.CodeBase.AutoT_SolveMod_JctPressureKnown
     Public JctReliefValve() As Global.CodeBase.AutoT_SolveMod_JctReliefValve
@@ -19586,7 +19540,6 @@ End Namespace
     Public NumRecentFluids As Object
     Public PFATotkenState As Object
     Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
-    Public RENVEVIAJunctionImages As Global.CodeBase.AutoT_StartupControl_Form_RENVEVIAJunctionImages
     Public Function SetModuleInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -20354,24 +20307,6 @@ End Namespace
       Selected
     End Enum
   End Class
-  Public Module Workspace_Mod
-    Public Function ClearModelObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsSettlingSlurryMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function JctIndexFromTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JunctionImages As Global.CodeBase.AutoT_Workspace_Mod_JunctionImages
-    Public Function PipeIndexFromTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SlurryMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
 Namespace AnalysisSetup
   Partial Class FluidPropertiesData
     Public ASME_Database As Object

@@ -679,7 +679,7 @@ wrong:
 	End Sub
 
 	Public Sub ShowToolTip()
-		picAlert.Image = RENVEVIAJunctionImages.ReplaceColor(My.Resources.guideleftarrowyellow, Color.Green)
+		picAlert.Image = JunctionImages.ReplaceColor(My.Resources.guideleftarrowyellow, Color.Green)
 	End Sub
 
 	Private Sub PNL_FastTrack_VisibleChanged(sender As Object, e As EventArgs) Handles PNL_FastTrack.VisibleChanged

@@ -1,0 +1,69 @@
+''' <summary>The model objects of the workspace: finding them by number, clearing them, the slurry mode.</summary>
+Public Module Workspace_Mod
+
+    Public JunctionImages As New JunctionImages_Cls
+
+    ''' <summary>The index of the junction with number Tag; 0 when there is none.</summary>
+    Public Function JctIndexFromTag(ByVal Tag As Integer) As Integer
+        For i As Integer = 1 To MaxJctIndex
+            If JctObj(i) IsNot Nothing AndAlso JctObj(i).Number = Tag Then Return i
+        Next i
+        Return 0
+    End Function
+
+    ''' <summary>The index of the pipe with number Tag; 0 when there is none.</summary>
+    Public Function PipeIndexFromTag(ByVal Tag As Integer) As Integer
+        For i As Integer = 1 To MaxPipeIndex
+            If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Number = Tag Then Return i
+        Next i
+        Return 0
+    End Function
+
+    ''' <summary>Removes every pipe and junction of the model.</summary>
+    Public Sub ClearModelObjects()
+        MaxPipeIndex = 0
+        MaxJctIndex = 0
+        ReDim PipeObj(0)
+        ReDim JctObj(0)
+        ReDim JctPump(0)
+        ReDim JctHeatExch(0)
+    End Sub
+
+    ''' <summary>The slurry mode of the model: settling slurry while the settling slurry module is in use.</summary>
+    Public Function SlurryMode() As GlobalDeclarations.slurrymodeEnum
+        Return If(SSLEnabled, GlobalDeclarations.slurrymodeEnum.slurrymodeSettling, GlobalDeclarations.slurrymodeEnum.slurrymodeNone)
+    End Function
+
+    Public Function IsSettlingSlurryMode() As Boolean
+        Return SlurryMode() = GlobalDeclarations.slurrymodeEnum.slurrymodeSettling
+    End Function
+
+End Module
+
+''' <summary>Helpers for the junction icons and pictures of the workspace.</summary>
+Public Class JunctionImages_Cls
+
+    ''' <summary>The next rotation of an icon, in quarter turns (degrees 0, 90, 180, 270).</summary>
+    Public Function GetNextRotation(ByVal JctType As Integer, ByVal IconIndex As Integer, ByVal Rotation As Integer) As Integer
+        Return (Rotation + 90) Mod 360
+    End Function
+
+    ''' <summary>Black or white, whichever reads better on BackColor.</summary>
+    Public Function IdealTextColor(ByVal BackColor As Color) As Color
+        Dim Brightness As Double = 0.299 * BackColor.R + 0.587 * BackColor.G + 0.114 * BackColor.B
+        Return If(Brightness > 128, Color.Black, Color.White)
+    End Function
+
+    ''' <summary>A copy of Picture whose visible pixels take NewColor (transparency kept).</summary>
+    Public Function ReplaceColor(ByVal Picture As Image, ByVal NewColor As Color) As Image
+        Dim Result As New Bitmap(Picture)
+        For x As Integer = 0 To Result.Width - 1
+            For y As Integer = 0 To Result.Height - 1
+                Dim A As Integer = Result.GetPixel(x, y).A
+                If A > 0 Then Result.SetPixel(x, y, Color.FromArgb(A, NewColor))
+            Next y
+        Next x
+        Return Result
+    End Function
+
+End Class
