@@ -139,8 +139,17 @@ Partial Public Module GlobalDeclarations
         diaSolverReduced
     End Enum
 
+    ' Where a transient event parameter is measured (Pipe_Mod.EventParameterType). The kinds at
+    ' or below Events need units; states do not.
     Public Enum EventParameterTypeEnum
-        Events
+        PipeTwoLocations = -2
+        PipeLocation = -1
+        NoLocation = 0
+        JunctionLocation = 1
+        JunctionTwoLocations = 2
+        TankLocation = 3
+        Events = 3
+        State = 4
     End Enum
 
     Public Enum flowtypeEnum

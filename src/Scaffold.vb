@@ -6401,11 +6401,6 @@ End Namespace
     Public ViscosityModelIndex As Object
     Public wa As Object
   End Class
-  Public Class AutoT_pipeListLoadType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public All As Object
-  End Class
   Public Class AutoT_PipeTagRegister
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8024,12 +8019,6 @@ End Namespace
     Public Vriend As Object
     Public Vriend_MINI As Object
     Public WilsonANDClift As Object
-  End Class
-  Public Class AutoT_SolveMod_wqControlStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public STATUS_CLOSED As Object
-    Public STATUS_OPEN As Object
   End Class
   Public Class AutoT_SolveMod_wqModelStatusType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -13814,9 +13803,6 @@ End Namespace
     pdf
   End Enum
   Partial Class ExtendedOptions_Form
-    Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsMetricDefaultUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -15067,9 +15053,6 @@ End Namespace
     Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Convert_to_SSU(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CPipePos As Global.CodeBase.AutoT_IntelliquipSearch_Form_CPipePos
     Public Function GetDir(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -15315,38 +15298,6 @@ End Namespace
       modelstatusOpened
     End Enum
   End Class
-  Public Module Junction_Mod
-    Public Function ConvertExitValueToPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EquivLengthLossTypeText_Elbows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EquivLengthLossTypeText_Tees(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EquivLengthLossTypeText_Valves(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FlowParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Get_PDAccHead_C_Text(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Get_PDAccHead_K_Text(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNthPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadJctsIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Class JunctionCommon
     Inherits Global.CodeBase.JctClass
     Public Sub New(ParamArray autoArgs() As Object)
@@ -16857,21 +16808,6 @@ End Namespace
       MITCrudeRE
     End Enum
   End Class
-  Public Module Pipe_Mod
-    Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventParameterType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetRoughText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadPipesIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public pipeListLoadType As Global.CodeBase.AutoT_pipeListLoadType
-  End Module
   Public Enum PipeDrawModeEnum
     Isometric
     Line
@@ -17337,23 +17273,6 @@ End Namespace
       pumprac_PositiveDisplacementPump
     End Enum
   End Class
-  Public Module Pump_Mod
-    Public Function CalcCHSolids(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_to_CStoke(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPumpModelText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpCtrlState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum PumpClsCategoryEnum
     pumpcategoryPumpAsTurbine
   End Enum
@@ -18949,9 +18868,6 @@ End Namespace
     Public Function GetProperty_FromPT(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetRoughText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetSepTypeCharacter(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19184,9 +19100,6 @@ End Namespace
     Public PSVValveType As Object
     Public PumpControlType As Global.CodeBase.AutoT_SolveMod_PumpControlType
     Public PumpCtrlLimitOn As Object
-    Public Function PumpCtrlState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function PumpCurveOK(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -19344,7 +19257,6 @@ End Namespace
     Public ViscosityData As Global.CodeBase.AutoT_SolveMod_ViscosityData
     Public ViscosityModels As Global.CodeBase.AutoT_SolveMod_ViscosityModels
     Public VOLUME As Object
-    Public wqControlStatus As Global.CodeBase.AutoT_SolveMod_wqControlStatus
     Public wqModelStatusType As Global.CodeBase.AutoT_SolveMod_wqModelStatusType
     Public ZERO_DOUBLE As Object
     Public Const ZERO_INTEGER As Integer = 0

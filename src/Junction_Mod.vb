@@ -1,0 +1,113 @@
+''' <summary>Junction helpers: connected pipes, lists of junctions, exit pressures and parameter texts.</summary>
+Public Module Junction_Mod
+
+    ''' <summary>The index of the Nth pipe connected to a junction (0 when it has fewer pipes).</summary>
+    Public Function GetNthPipeIndex(ByVal JctIndex As Integer, ByVal N As Integer, ByRef IsOrificeLeg As Boolean) As Integer
+        If JctIndex < 1 Or JctIndex > MaxJctIndex Then Return 0
+        If N < 1 Or N > JctObj(JctIndex).NumberOfPipes Then Return 0
+        Return JctObj(JctIndex).PipeIndex(N)
+    End Function
+
+    ''' <summary>
+    ''' Converts a junction's exit value into psia. Pressure units give the pressure itself; length
+    ''' units give a head of the junction's fluid, measured from the elevation of junction node
+    ''' Node unless it is a hydraulic grade line (pressuretypeEnum.TYPE_HGL, measured from datum).
+    ''' </summary>
+    Public Function ConvertExitValueToPressure(ByVal JctIndex As Integer, ByVal PressureType As Integer, ByVal Value As Double,
+                                               ByVal Units As String, ByVal Node As Integer) As Double
+        If IsUnitsInFamily(UnitTypeEnum.utPressure, Units) Or IsUnitsInFamily(UnitTypeEnum.utPressureDrop, Units) Then
+            Return ConvertPressure(Value, Units, "")
+        End If
+        Dim HeadFeet As Double = Value * Convert_To_Feet(Units)
+        If PressureType = GlobalDeclarations.pressuretypeEnum.TYPE_HGL Then HeadFeet -= JctObj(JctIndex).JctElevation(Node)
+        Return ConvertPressure(HeadFeet, "feet", "", JctObj(JctIndex).rho)
+    End Function
+
+    ''' <summary>
+    ''' Adds junctions of type JType (0 all) to a list control as "number and name" items valued
+    ''' by junction number, ordered by number. SelectNumber selects that junction's item.
+    ''' </summary>
+    Public Sub LoadJctsIntoList(ByVal List As Object, ByVal JType As Integer, ByVal SelectedOnly As Boolean, ByVal SelectNumber As Integer,
+                                ByVal TransientOutputOnly As Boolean, ByVal NumbersOnly As Boolean, ByVal SortByNumber As Boolean,
+                                ByVal ClearList As Boolean)
+        If ClearList Then List.AFTList.Clear()
+        Dim Order() As Integer = Nothing
+        If SortByNumber Then
+            CommonSort.SortedObjects(ComponentData.objtypesEnum.objtypeJct, CommonSort.sortsetEnum.sortsetAll, MaxJctIndex, Order)
+        Else
+            ReDim Order(MaxJctIndex)
+            For i As Integer = 1 To MaxJctIndex
+                Order(i) = i
+            Next i
+        End If
+        For k As Integer = 1 To MaxJctIndex
+            With JctObj(Order(k))
+                If JType <> 0 AndAlso .JctType <> JType Then Continue For
+                If SelectedOnly And Not .Selected Then Continue For
+                If TransientOutputOnly And Not .TransientOutput Then Continue For
+                List.AFTListAdd(If(NumbersOnly, "J" & .Number, .NumberAndName(True, 1, False)), .Number)
+                If .Number = SelectNumber And SelectNumber > 0 Then List.AFTListSetSelectedItem(.Number, True)
+            End With
+        Next k
+    End Sub
+
+    '//** Texts
+
+    ''' <summary>The flow parameter of a flow type (0 volumetric, 1 mass); Form 1 is the short form.</summary>
+    Public Function FlowParameterText(ByVal FlowType As Integer, Optional ByVal Form As Integer = 0) As String
+        Select Case FlowType
+            Case 1 : Return If(Form = 1, "Mass Flow", "Mass Flow Rate")
+            Case Else : Return If(Form = 1, "Vol. Flow", "Volumetric Flow Rate")
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' The pressure parameter of a pressure type (0 stagnation pressure, 1 static pressure, 2
+    ''' head); Form 2 names the rise (as on pump curves), Form 1 the drop. Abbreviated gives the short form.
+    ''' </summary>
+    Public Function PressureParameterText(ByVal PressureType As Integer, Optional ByVal Form As Integer = 0, Optional ByVal Style As Integer = 0,
+                                          Optional ByVal Abbreviated As Boolean = False) As String
+        Dim Text As String
+        Select Case PressureType
+            Case 1 : Text = If(Abbreviated, "P Static", "Static Pressure")
+            Case 2 : Text = "Head"
+            Case Else : Text = If(Abbreviated, "P Stag.", "Stagnation Pressure")
+        End Select
+        Select Case Form
+            Case 1 : Text &= " Drop"
+            Case 2 : Text &= " Rise"
+        End Select
+        Return Text
+    End Function
+
+    ''' <summary>Equivalent length fittings of the elbow family: 0 standard 45 deg., 1 standard 90 deg., 2 long radius 90 deg.</summary>
+    Public Function EquivLengthLossTypeText_Elbows(ByVal Index As Integer) As String
+        Return TextAt({"Elbow, Standard 45 Degree", "Elbow, Standard 90 Degree", "Elbow, Long Radius 90 Degree"}, Index)
+    End Function
+
+    Public Function EquivLengthLossTypeText_Tees(ByVal Index As Integer) As String
+        Return TextAt({"Tee, Flow Through Branch"}, Index)
+    End Function
+
+    ''' <summary>Entrance and exit fittings: 0 and 1 the two pipe entrances, 2 the pipe exit.</summary>
+    Public Function EquivLengthLossTypeText_Valves(ByVal Index As Integer) As String
+        Return TextAt({"Pipe Entrance, Sharp Edged", "Pipe Entrance, Inward Projecting", "Pipe Exit"}, Index)
+    End Function
+
+    ''' <summary>Acceleration head constant C of a positive displacement pump by its number of plungers.</summary>
+    Public Function Get_PDAccHead_C_Text(ByVal PumpType As Integer) As String
+        Return TextAt({"Simplex Single Acting", "Simplex Double Acting", "Duplex Single Acting", "Duplex Double Acting",
+                       "Triplex", "Quintuplex", "Septuplex", "Nonuplex", "User Specified"}, PumpType)
+    End Function
+
+    ''' <summary>Acceleration head factor K of the liquid pumped.</summary>
+    Public Function Get_PDAccHead_K_Text(ByVal FluidType As Integer) As String
+        Return TextAt({"Hot Oil", "Most Hydrocarbons", "Amine, Glycol, Water", "Deaerated Water", "User Specified"}, FluidType)
+    End Function
+
+    Private Function TextAt(ByVal Texts() As String, ByVal Index As Integer) As String
+        If Index < 0 Or Index > Texts.GetUpperBound(0) Then Return ""
+        Return Texts(Index)
+    End Function
+
+End Module
