@@ -83,3 +83,16 @@ Public Class Language
     End Function
 
 End Class
+
+''' <summary>The output languages offered (LanguageObj.OutputLanguage); 99 is the user's own file.</summary>
+Public Enum languageNames
+    English
+    German
+    French
+    Japanese
+    Italian
+    Portuguese
+    Chinese
+    SpanishIberian
+    UserDefined = 99
+End Enum

@@ -12565,8 +12565,6 @@ End Namespace
     End Sub
     Public Button As Global.CodeBase.AutoT_BaseButtonEventArgs_Button
   End Class
-  Public Module BaseClasses
-  End Module
   Public Enum BatchRunTypeEnum
     AutomaticVariation
     ProjectFileList
@@ -13597,7 +13595,6 @@ End Namespace
       Return Nothing
     End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
-    Public FormSizingSummary As Global.CodeBase.AutoT_Dialog_Mod_FormSizingSummary
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
     Public Function GetGridNumberHeaderLines(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -13732,17 +13729,6 @@ End Namespace
     End Sub
     Public SelectedDocument As Global.CodeBase.AutoT_DocumentGroup_SelectedDocument
   End Class
-  Public Class DynamicArray
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddElement(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumElements As Object
-  End Class
   Public Enum DynamicPropertyEnum
     Density
   End Enum
@@ -13807,8 +13793,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Module FATHOM_GUI_Mod
-  End Module
   Public Enum FathomAppEnum
     App_FathomGWV1
     App_FathomV7
@@ -14164,8 +14148,6 @@ End Namespace
     Public PressureType As Object
     Public PressureUnits As Object
   End Class
-  Public Module GenericFunctions
-  End Module
   Public Enum gKTypeEnum
     gCVKv
     gRelKCalc
@@ -15659,10 +15641,6 @@ End Namespace
   Public Enum KnownParametersEnum
     Pressure
   End Enum
-  Public Class languageNames
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class Loop_Cls
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -15730,12 +15708,6 @@ End Namespace
     valveCheckCurvesLoss
     valveCheckDetailedLoss
   End Enum
-  Public Module MathFunctions
-  End Module
-  Public Module MathR
-  End Module
-  Public Module MathUtility
-  End Module
   Public Class MatLibF12
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -20204,8 +20176,6 @@ End Namespace
       paramGroupValveTransient
     End Enum
   End Class
-  Public Module Water_Quality_Mod
-  End Module
   Public Enum WindowFormEnum
     diagramVisual
     diagramWorkspace
