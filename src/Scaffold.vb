@@ -12832,31 +12832,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class CommonRootFinders
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Class Brent
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddErroredEvaluation(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function AddEvaluation(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function GetNextEvaluation(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function IterationComplete(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-    Public Enum RootFinderErrorEnum
-      RS_ERR_MAX_EVAL
-      RS_ERR_NONE
-      RS_ERR_ROOT_NOT_FOUND
-    End Enum
-  End Class
   Public Enum CompGeometryEnum
     CompGeomCircular
     CompGeomRect
