@@ -15,6 +15,8 @@ Partial Public Module GlobalDeclarations
     Public JctHeatExch() As JunctionCommon
     Friend MessageManager As MessageMgr
     Public TransOutFile As TransientOutputFile
+    Public TransientEventSimpleList As New Dictionary(Of String, TransientEventSimple)
+    Public TransientEventMultiConditionList As New Dictionary(Of String, TransientEventMultiCondition)
     Public LanguageObj As New Language
 
     '//** Program mode, licence and module switches

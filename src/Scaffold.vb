@@ -963,12 +963,6 @@ End Namespace
     End Function
     Public FormType As Global.CodeBase.AutoT_AnnotationMgr_Form_FormType
   End Class
-  Public Class APISetInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamInfo As Global.CodeBase.AutoT_APISetInfo_ParamInfo
-    Public ParamPreviousValue As Object
-  End Class
   Public Class ApplyUnits_Form
     Inherits Global.System.Windows.Forms.Form
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1116,8 +1110,6 @@ End Namespace
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public Top As Object
     Public TransientControl As Global.CodeBase.AutoT_TransientControl
-    Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
-    Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
     Public Function UpdateTimeFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -1349,33 +1341,6 @@ End Namespace
     End Sub
     Public Vis As Object
     Public Workspace As Object
-  End Class
-  Public Class AutoT_APIGetInfo_ObjectInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ObjError As Object
-  End Class
-  Public Class AutoT_APIGetInfo_ParamInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamError As Object
-  End Class
-  Public Class AutoT_APISetInfo_ObjectInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Index As Object
-    Public JctType As Object
-    Public ObjError As Object
-    Public Type As Object
-  End Class
-  Public Class AutoT_APISetInfo_ParamInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ChangeParamEquivalentID As Object
-    Public DataType As Object
-    Public ID As Object
-    Public ParamError As Object
-    Public Value As Object
   End Class
   Public Class AutoT_ApplyUnits_Form_LST_Units
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8281,34 +8246,6 @@ End Namespace
     Public TimeUnits As Object
     Public TotalTimeSteps As Object
   End Class
-  Public Class AutoT_TransientEventMultiConditionList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.TransientEventMultiCondition
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.TransientEventMultiCondition)
-      End Set
-    End Property
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_TransientEventSimpleList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.TransientEventSimple
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.TransientEventSimple)
-      End Set
-    End Property
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_TreeListNode_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -13611,9 +13548,6 @@ End Namespace
     Public ProjectOrigAppVer As Object
     Public ProjectPathNamePrev As Object
     Public ProtectionMode As Object
-    Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ReadCVListsFromFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -13772,75 +13706,6 @@ End Namespace
     App_FathomGWV1
     App_FathomV7
   End Enum
-  Public Class FileIO_Mod
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Class APIGetInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public ObjectInfo As Global.CodeBase.AutoT_APIGetInfo_ObjectInfo
-      Public ParamInfo As Global.CodeBase.AutoT_APIGetInfo_ParamInfo
-    End Class
-    Public Class APIObjectInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Index As Object
-      Public JctType As Object
-      Public Name As Object
-      Public ObjError As Object
-      Public Tag As Object
-      Public Type As Object
-    End Class
-    Public Class APIParameterInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public DataType As Object
-      Public ID As Object
-      Public Name As Object
-      Public ParamError As Object
-      Public TimeStep As Object
-      Public Units As Object
-      Public Value As Object
-    End Class
-    Public Class APISetInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public ChangeCodeEquivalentID As Object
-      Public ObjectInfo As Global.CodeBase.AutoT_APISetInfo_ObjectInfo
-      Public ParamInfo As Global.CodeBase.AutoT_APISetInfo_ParamInfo
-      Public ParamPreviousValue As Object
-      Public UserValue As Object
-    End Class
-    Public Class XMLStringWriter
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddFullElement(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function BeginElement(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function CloseAllOpenedElements(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function EndElement(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-  End Class
-  Public Module FileIOSharedMod
-    Public Enum DataTypeEnum
-      AutoSized_DT
-      GeneralInfo_DT
-      RunCompleteFlag
-      SpecialValve_DT
-      TransientExtrap_DT
-      TransientMessageList_DT
-    End Enum
-  End Module
   Partial Class FittingLossItem
     Public Function Darby3KLossTypeText_Elbows(ParamArray autoArgs() As Object) As Object
       Return Nothing
