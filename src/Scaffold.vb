@@ -1007,12 +1007,6 @@ End Namespace
     atkfUndefined
   End Enum
   Public Module AutoStub_Globals
-    Public Function AddCheckBoxGridHeaderSection(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddCheckBoxGridRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public AddLossMgr As Global.CodeBase.AutoTC_AddLossMgr
     Public AnnotationMgr As Global.CodeBase.AutoT_AnnotationMgr
     Public AppVersion As Object
@@ -1034,9 +1028,6 @@ End Namespace
     End Function
     Public DesignAlertMgr As Global.CodeBase.AutoT_DesignAlertMgr
     Public ExcelExportMgr As Global.CodeBase.AutoT_ExcelExportMgr
-    Public Function Find_ComboBox_ListIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
     Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
@@ -1094,9 +1085,6 @@ End Namespace
     Public Selectable As Object
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SizeGridGeneric(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public SizingPrefs As Global.CodeBase.AutoT_SizingPrefs
@@ -12695,80 +12683,6 @@ End Namespace
   Public Enum ComboPosEnum
     ComboOnStart
   End Enum
-  Public Module CommonControls
-    Public Function AddStringArrayToListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Change_ComboBox_ListIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckListSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CollapseEntireGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyListToList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EnableControlsInContainer(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormWasCancelled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitListControls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsCheckBoxChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ItemIsInList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ListSelect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveTabFromTabStrip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveUnusedColumns(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCheckBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetFonts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetFormStyles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridCellColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridCellColorInvert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridColAlignment(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInAFTListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInCheckedListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StoreListSelections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum CompGeometryEnum
     CompGeomCircular
     CompGeomRect
