@@ -13737,20 +13737,6 @@ End Namespace
       conctypeVolFraction
     End Enum
   End Class
-  Public Module Fluid_Mod
-    Public Function FindProjectFluidIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SteamCalcProp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum stmcalcPropEnum
-      stmcalcDensity
-      stmcalcPressure
-      stmcalcSaturatedLiquid
-      stmcalcTemperature
-    End Enum
-  End Module
   Public Enum FluidDatabaseEnum
     ChemPack_Gas
     ChemPak_Frozen
@@ -18930,9 +18916,6 @@ End Namespace
       Return Nothing
     End Function
     Public statSet As Object
-    Public Function SteamCalcProp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public StoredWarnings As Object
     Public SystemFluidIRsNotFound As Global.CodeBase.AutoT_SolveMod_SystemFluidIRsNotFound
     Public TANKTOTALVOLUME As Object
@@ -19263,26 +19246,6 @@ End Namespace
   Public Enum TankVolumeDataEnum
     TANK_USE_FIXED_AREA
   End Enum
-  Public Module TeeWye_Mod
-    Public Function A_Tee(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function KsPrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MillerTeeBranchFlow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TeeConvergeBranchRoundData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TeeConvergeStraightRoundData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TeeDivergeRoundData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum TemperatureEnthalpyOptionEnum
     Absolute
   End Enum
