@@ -1011,12 +1011,6 @@ End Namespace
     Public AnnotationMgr As Global.CodeBase.AutoT_AnnotationMgr
     Public AppVersion As Object
     Public Caption As Object
-    Public Function CompareDataString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CompareVariableDataString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Darby3KLossTypeValues_Elbows(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -17000,9 +16994,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function NPSHCurveFitData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCounterFieldInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
