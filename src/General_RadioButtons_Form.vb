@@ -81,7 +81,7 @@ Friend Class General_RadioButtons_Form
     End Sub
 
     Private Sub BTN_Help_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_Help.Click
-        AFTHelp(CType(HelpID, HelpEnum)).OpenHelpFile()
+        RENVEVIAHelp(CType(HelpID, HelpEnum)).OpenHelpFile()
     End Sub
 
 End Class

@@ -54,21 +54,10 @@ End Namespace
   Public Enum AirCorrectionEnum
     InputValues
   End Enum
-  Public Enum alternateLossMethodEnum
-    alternateLossMethod3K
-    alternateLossMethodEquivLength_English
-    alternateLossMethodEquivLength_Metric
-    alternateLossMethodNone
-  End Enum
   Public Enum AmbientPressureVariationEnum
     ConstantPressure
     SubZeroDensity
     UseTable
-  End Enum
-  Public Enum analysisTypeEnum
-    analysisTypeSteady
-    analysisTypeTransientWH
-    analysisTypeTransientXTS
   End Enum
   Public Enum AnimationModeEnum
     AnimationModeActive
@@ -79,170 +68,34 @@ End Namespace
     AnimationModeTerminate
   End Enum
   Partial Class Annotation
-    Public Function AddNotesCRLF(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsScenarioChecked(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public ShowAnnotationsInCurrentScenario As Object
   End Class
-  Public Class APISetInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamInfo As Global.CodeBase.AutoT_APISetInfo_ParamInfo
-    Public ParamPreviousValue As Object
-  End Class
-  Public Enum appNumbers
-    appNumberArrow
-    appNumberCurrent
-    appNumberFathom
-    appNumberImpulse
-    appNumberMercury
-    appNumberPSIM
-    appNumberTitan
-    appNumberXStream
-  End Enum
   Public Enum aps_ans_sizingmodeEnum
     aps_ans_sizingmodeNetwork
   End Enum
   Partial Class AS_LaminarNewtonianCorrectionsUC
-    Public Function CheckINIFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetNonNewtonianJctApplyDefault(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Read_INI_SystemDataPreferences(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_SystemDataPreferences(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
   Public Module AutoStub_Globals
-    Public Function AddCheckBoxGridHeaderSection(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddCheckBoxGridRow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTAppName As Object
-    Public Function AFTtoAsc(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AnsEnabled As Object
     Public AppVersion As Object
-    Public APSEnabled As Object
-    Public BatchMode As Object
-    Public BINGHAM_PLASTIC As Object
-    Public Function BuildFilePath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Caption As Object
-    Public Function CBoolean(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CDouble(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CMDialogErrorCheck(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CommonFiles As Global.CodeBase.AutoT_CommonFiles
-    Public CommonSort As Global.CodeBase.AutoT_CommonSort
-    Public Function CompareDataString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CompareVariableDataString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ComplexityLevel As Object
-    Public Function Convert_From_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_from_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_From_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_to_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_To_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ConvertTemperature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Darby3KLossTypeValues_Elbows(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function Darby3KLossTypeValues_Valves(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public DemoType As Object
-    Public Function DisplaySaveFileDialog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
-    Public Function FileExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FileNameWithoutExtension(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Find_ComboBox_ListIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindHeading(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
     Public FORMInput As Global.CodeBase.AutoT_FORMInput
-    Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetConversionFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCustomDisplayUnit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetInputLine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphicsChange As Object
-    Public GSCEnabled As Object
-    Public HERSCHEL_BULKLEY As Object
     Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -252,62 +105,20 @@ End Namespace
     Public Function IsJctTypeValidForApp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsUnitsInFamily(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
     Public JctTagRegister As Global.CodeBase.AutoT_JctTagRegister
-    Public Function LaunchApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Links As Object
-    Public Function LoadUnitsInCombo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ModelLoadError As Object
-    Public ModelSavedFlag As Object
-    Public Function NEWFindHeading(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewLineInput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public OutputFilePathName As Object
     Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public PrevAppVersion As Object
     Public Function PrintReport(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ProjectName As String
-    Public ProjectPathName As Object
-    Public PulsePakMode As Object
     Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
-    Public Function RemoveNotesCRLF(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIAAppName As Object
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public SilentBatchRun As Object
-    Public Function SizeGridGeneric(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StripAvg(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SwapIntegers(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SwapSingle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
-    Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
-    Public TransientEventSimpleList As Global.CodeBase.AutoT_TransientEventSimpleList
-    Public UnitFamily() As Global.CodeBase.AutoT_UnitFamily
     Public Function UpdateTimeFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -320,45 +131,7 @@ End Namespace
     Public Function UpdateTimeLabelTooltip(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ViewerVersion As Object
-    Public Function Write_INI_GeneralPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteDebugLineToFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteLog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public XTSEnabled As Object
   End Module
-  Public Class AutoT_APIGetInfo_ObjectInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ObjError As Object
-  End Class
-  Public Class AutoT_APIGetInfo_ParamInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParamError As Object
-  End Class
-  Public Class AutoT_APISetInfo_ObjectInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Index As Object
-    Public JctType As Object
-    Public ObjError As Object
-    Public Type As Object
-  End Class
-  Public Class AutoT_APISetInfo_ParamInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ChangeParamEquivalentID As Object
-    Public DataType As Object
-    Public ID As Object
-    Public ParamError As Object
-    Public Value As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -394,11 +167,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Dialog_Mod_AFTFiles_Item_Lines
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Trim As Object
   End Class
   Public Class AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
     Public Sub New(ParamArray autoArgs() As Object)
@@ -494,11 +262,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_CommonSort_sortsetEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public sortsetAll As Object
-  End Class
   Public Class AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -509,11 +272,6 @@ End Namespace
       Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item)
       End Set
     End Property
-  End Class
-  Public Class AutoT_AutoT_Dialog_Mod_AFTFiles_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Lines() As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_AFTFiles_Item_Lines
   End Class
   Public Class AutoT_AutoT_FORMMDI_Application_Help
     Public Sub New(ParamArray autoArgs() As Object)
@@ -528,17 +286,6 @@ End Namespace
     Public Function ShowDialog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogOpen
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FileName As Object
-    Public SafeFileName As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogSave
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FileName As Object
   End Class
   Public Class AutoT_AutoT_FORMMDI_DockLayer
     Public Sub New(ParamArray autoArgs() As Object)
@@ -718,17 +465,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Down As Object
-  End Class
-  Public Class AutoT_AutoT_GlobalDeclarations_JctHeatExch_JHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ParentJctIndex As Object
-    Public HexType As Object
-  End Class
   Public Class AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -818,11 +554,6 @@ End Namespace
     Public SolverFailureState As Object
     Public ValveType As Object
   End Class
-  Public Class AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HeadingPipe As Object
-  End Class
   Public Class AutoT_AutoT_SizingConfigPanel_Form_FormChecklist_CheckListUC_OnForm
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -862,66 +593,10 @@ End Namespace
     End Sub
     Public OutputCtrlName As Object
   End Class
-  Public Class AutoT_AutoTC_JctObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function UpdateJctLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoTC_PipeObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function UpdateLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_CommonFiles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BuildFilePath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FileExists(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteDebugLineToFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteLog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_CommonSort
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Sort_Integer_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Sort_Integer_Array_With_IntegerData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SortedObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public sortsetEnum As Global.CodeBase.AutoT_AutoT_CommonSort_sortsetEnum
-  End Class
-  Public Class AutoT_CustomizeIcon_Form_JunctionImages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetNextRotation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_DiagramTreeModule_FormSizingSummary
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public BuildTreeData As Global.CodeBase.AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
-  End Class
-  Public Class AutoT_Dialog_Mod_AFTFiles
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Item() As Global.CodeBase.AutoT_AutoT_Dialog_Mod_AFTFiles_Item
   End Class
   Public Class AutoT_Dialog_Mod_AutoSaveObj
     Public Sub New(ParamArray autoArgs() As Object)
@@ -980,9 +655,9 @@ End Namespace
     End Function
     Public CMDialogColor As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogColor
     Public CMDialogFont As Object
-    Public CMDialogOpen As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogOpen
+    Public CMDialogOpen As New System.Windows.Forms.OpenFileDialog
     Public CMDialogPrint As Object
-    Public CMDialogSave As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogSave
+    Public CMDialogSave As New System.Windows.Forms.SaveFileDialog
     Public costcalcMode As Object
     Public Function DeactivateHelperForms(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1121,88 +796,10 @@ End Namespace
     Public WorkspacePipeIndex As Object
     Public Zoom As Object
   End Class
-  Public Class AutoT_GlobalDeclarations_eMultiScenDisplay
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MultiScenAlterations As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_enumJoinVarType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public joinMdot As Object
-    Public joinMdot_FromTank As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_FORMSizingPanel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BTN_Lock As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
-    Public Function LockAllSizingControls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GlobalDeclarations_JctHeatExch
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JHeatExch As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_JctHeatExch_JHeatExch
-    Public SpecialConditionSolver As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_MessageManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function addMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDesignAlerts As Object
-    Public NumMessages As Object
-    Public Function NumMessagesOfLevel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GlobalDeclarations_OutputType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Single_line As Object
-    Public outputTypeDeltaElev As Object
-    Public outputTypeDeltaStatic As Object
-    Public outputTypeDeltaT As Object
-    Public outputTypeDeltaT2 As Object
-    Public outputTypeDeltaTLMTD As Object
-    Public outputTypeFlow As Object
-    Public outputTypeHeatFlow As Object
-    Public outputTypeInAccEnergy As Object
-    Public outputTypeInAccMassFlow As Object
-    Public outputTypeInAccVolFlow As Object
-    Public outputTypeInSecondTemp As Object
-    Public outputTypeInStagTemp As Object
-    Public outputTypeInTemp As Object
-    Public outputTypeLength As Object
-    Public outputTypeMassFlow As Object
-    Public outputTypeOutSecondTemp As Object
-    Public outputTypeOutStagTemp As Object
-    Public outputTypeOutTemp As Object
-    Public outputTypeVelocity As Object
-  End Class
   Public Class AutoT_GlobalDeclarations_sizingPreferences
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
-  End Class
-  Public Class AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SpecialConditionIgnoreTransient As Object
-    Public SpecialConditionInfinitePipe As Object
-    Public SpecialConditionNA As Object
-    Public SpecialConditionNone As Object
-  End Class
-  Public Class AutoT_GlobalDeclarations_wqControlStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public STATUS_CLOSED As Object
-    Public STATUS_OPEN As Object
   End Class
   Public Class AutoT_Graph_UC_ErrorMessages
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1608,13 +1205,6 @@ End Namespace
     End Function
     Public VariableObj() As Global.CodeBase.GSCVariable
   End Class
-  Public Class AutoT_HelpSource_AFTHelp
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function OpenHelpFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1629,17 +1219,6 @@ End Namespace
     Public Number As Object
     Public SpecialCondition As Object
   End Class
-  Public Class AutoT_JctPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetUpstreamPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctClosedBy As Object
-    Public JctIndex As Object
-    Friend JPump As Global.CodeBase.Pump
-    Public Number As Object
-  End Class
   Public Class AutoT_JctTagRegister
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1649,16 +1228,6 @@ End Namespace
     Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_Output_Mod_Language
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputParamHeadingEnum As Global.CodeBase.AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
-  End Class
-  Public Class AutoT_pipeListLoadType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public All As Object
   End Class
   Public Class AutoT_PipeTagRegister
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1900,13 +1469,6 @@ End Namespace
     Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
     Public TemperatureUnits As Object
   End Class
-  Public Class AutoT_StartupControl_Form_RENVEVIAJunctionImages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReplaceColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_ToolboxData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1923,44 +1485,6 @@ End Namespace
     Public UserDefaultIcon As Object
     Public UserDefaultRotation As Object
   End Class
-  Public Class AutoT_TransientEventMultiConditionList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.TransientEventMultiCondition
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.TransientEventMultiCondition)
-      End Set
-    End Property
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_TransientEventSimpleList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.TransientEventSimple
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.TransientEventSimple)
-      End Set
-    End Property
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_UnitFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BaseUnit As Object
-  End Class
-  Public Class AutoT_Units_Mod_eDisplayUnitsCodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public unitsCodeTime As Object
-  End Class
   Public Class AutoT_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1971,13 +1495,6 @@ End Namespace
       Return Nothing
     End Function
     Public UnitType() As Global.CodeBase.AutoT_AutoT_Units_Mod_UnitFamily_UnitType
-  End Class
-  Public Class AutoT_Workspace_Mod_JunctionImages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function IdealTextColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2062,51 +1579,9 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_JctObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.JunctionCommon
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.JunctionCommon)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_JctObj_Item
-    Public Length As Object
-  End Class
-  Public Class AutoTC_PipeObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.Pipe_Cls
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.Pipe_Cls)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_PipeObj_Item
-    Public Length As Object
-  End Class
-  Public Class AutoTC_Units_Mod_UnitFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Units_Mod_UnitFamily
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Units_Mod_UnitFamily)
-      End Set
-    End Property
-    Public Function GetUpperBound(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum BaseAreaTypeEnum
     baseareaDownstream
   End Enum
-  Public Module BaseClasses
-  End Module
   Public Enum BatchRunTypeEnum
     AutomaticVariation
     ProjectFileList
@@ -2115,10 +1590,6 @@ End Namespace
   Public Enum BooleanEnum
     eTrue
     isTrue
-  End Enum
-  Public Enum ButtonsEnum
-    OKOnly
-    YesNo
   End Enum
   Public Enum CalculationTypeEnum
     RELATIVEVALUE
@@ -2170,270 +1641,6 @@ End Namespace
   Public Enum ComboPosEnum
     ComboOnStart
   End Enum
-  Public Module Common_Mod
-    Public Function Delay(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayOpenFileDialog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetAppNameFromNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetAppNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPrivateProfileString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputFlags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSpecialOutputTextNA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowMessage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
-  Public Module CommonControls
-    Public Function AddStringArrayToListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Change_ComboBox_ListIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckListSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CollapseEntireGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CopyListToList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EnableControlsInContainer(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormWasCancelled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitListControls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsCheckBoxChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ItemIsInList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ListSelect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveTabFromTabStrip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveUnusedColumns(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCheckBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetFonts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetFormStyles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridCellColor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridCellColorInvert(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGridColAlignment(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInAFTListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInCheckedListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StoreListSelections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
-  Public Module CommonNumbers
-    Public Function Avg_D(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Avg_S(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CautionBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CBooleanWrite(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CDecimalRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CDecimalWrite(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CInteger(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CLong(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CSingle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Find_MaxMin_AbsoluteValues_In_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindPumpCurveZero(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormattedNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetBit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCRCValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetLocInIntegerArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStraightLineEqn(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Incr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Interpolate_Y(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Maximum(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Minimum(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NearLong(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NearRealNumbers(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PolynomialCurveFitD(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PutBit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Sign(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Sqrt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
-  Public Class CommonRootFinders
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Class Brent
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddErroredEvaluation(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function AddEvaluation(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function GetNextEvaluation(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function IterationComplete(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-    Public Enum RootFinderErrorEnum
-      RS_ERR_MAX_EVAL
-      RS_ERR_NONE
-      RS_ERR_ROOT_NOT_FOUND
-    End Enum
-  End Class
-  Public Module CommonStrings
-    Public Function AddFluidComma(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddParen(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BuildFormatString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CountCharacterOccurence(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EmptyString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatCostValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatStandard(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTrimmedScenarioName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NullFieldInString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemDupsInStrArray(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RemoveFluidComma(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReplaceStringWithString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RightX(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetCounterFieldInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SplitTextInTwo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToSTR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToUpperAFT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnitsExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum ComponentClassEnum
     ComponentClassIdJctPump
   End Enum
@@ -2472,9 +1679,6 @@ End Namespace
   Public Enum CompPropNumEnum
     AreaSqFt
     MoneySingle
-  End Enum
-  Public Enum CompTypeEnum
-    compjctTypePump
   End Enum
   Public Enum ConditionSolverEnum
     CloseCommonPipe
@@ -2519,18 +1723,10 @@ End Namespace
   Public Enum costcalcmodeEnum
     costcalcPumpEnergy
   End Enum
-  Public Enum CurveFitEnum
-    OnePointCurveFit
-    XYInterpolation
-  End Enum
-  Public Enum CurveFitTypeEnum
-    XYData
-  End Enum
   Partial Class CustomizeIcon_Form
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
   End Class
   Public Enum cvoverrideFunctionEnum
     cvoverrideFunctionHighFlow
@@ -2584,17 +1780,11 @@ End Namespace
   Public Enum DeviceOperateEnum
     DeviceOperateSpray
   End Enum
-  Public Enum diaChangeEnum
-    diaInput
-    diaSolver
-    diaSolverReduced
-  End Enum
   Public Module DiagramTreeModule
     Public FormSizingSummary As Global.CodeBase.AutoT_DiagramTreeModule_FormSizingSummary
   End Module
   Partial Module Dialog_Mod
     Public AFTAppNameVer As Object
-    Public AFTFiles As Global.CodeBase.AutoT_Dialog_Mod_AFTFiles
     Public AllowGeneralScenarioGroups As Object
     Public AppKeyType As Object
     Public AppLicenseNum As Object
@@ -2637,18 +1827,6 @@ End Namespace
     Public Function MDPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function NewEOF(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewFileOpen(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function newFreeFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NEWLoadHeadingData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public NumberOfProjectPumpLists As Object
     Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -2657,9 +1835,6 @@ End Namespace
     Public ProjectOrigAppVer As Object
     Public ProjectPathNamePrev As Object
     Public ProtectionMode As Object
-    Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -2700,9 +1875,6 @@ End Namespace
     Public Function UnitPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Update_INI_LastFiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Update_LastFileOnMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -2726,9 +1898,6 @@ End Namespace
     Public Function WorkspacePrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Write_INI_Lastfiles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function WriteCustomUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -2739,17 +1908,6 @@ End Namespace
   Public Enum DifferenceMethodEnum
     DifferenceMethodExplicit
   End Enum
-  Public Class DynamicArray
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddElement(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumElements As Object
-  End Class
   Public Enum DynamicPropertyEnum
     Density
   End Enum
@@ -2811,81 +1969,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Module FATHOM_GUI_Mod
-  End Module
   Public Enum FathomAppEnum
     App_FathomGWV1
     App_FathomV7
   End Enum
-  Public Class FileIO_Mod
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Class APIGetInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public ObjectInfo As Global.CodeBase.AutoT_APIGetInfo_ObjectInfo
-      Public ParamInfo As Global.CodeBase.AutoT_APIGetInfo_ParamInfo
-    End Class
-    Public Class APIObjectInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Index As Object
-      Public JctType As Object
-      Public Name As Object
-      Public ObjError As Object
-      Public Tag As Object
-      Public Type As Object
-    End Class
-    Public Class APIParameterInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public DataType As Object
-      Public ID As Object
-      Public Name As Object
-      Public ParamError As Object
-      Public TimeStep As Object
-      Public Units As Object
-      Public Value As Object
-    End Class
-    Public Class APISetInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public ChangeCodeEquivalentID As Object
-      Public ObjectInfo As Global.CodeBase.AutoT_APISetInfo_ObjectInfo
-      Public ParamInfo As Global.CodeBase.AutoT_APISetInfo_ParamInfo
-      Public ParamPreviousValue As Object
-      Public UserValue As Object
-    End Class
-    Public Class XMLStringWriter
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddFullElement(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function BeginElement(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function CloseAllOpenedElements(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function EndElement(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-  End Class
-  Public Module FileIOSharedMod
-    Public Enum DataTypeEnum
-      AutoSized_DT
-      GeneralInfo_DT
-      RunCompleteFlag
-      SpecialValve_DT
-      TransientExtrap_DT
-      TransientMessageList_DT
-    End Enum
-  End Module
   Public Enum FlowDirOptEnum
     eFlowIn
     eFlowOut
@@ -2894,35 +1981,6 @@ End Namespace
     Mass
     Volumetric
   End Enum
-  Public Enum FlowTypeEnum
-    abs_and_rel
-    abs_rel
-    CompRelative
-    Gravimetric
-    MassFlow
-    MASSFLOWTYPE
-    OutRelative
-    TYPE_MASSFLOW
-    TYPE_VELOCITY
-    TYPE_VOLFLOW
-    VolFlow
-    VOLFLOWTYPE
-    Volumetric
-  End Enum
-  Public Module Fluid_Mod
-    Public Function FindProjectFluidIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SteamCalcProp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum stmcalcPropEnum
-      stmcalcDensity
-      stmcalcPressure
-      stmcalcSaturatedLiquid
-      stmcalcTemperature
-    End Enum
-  End Module
   Public Enum FluidDatabaseEnum
     ChemPack_Gas
     ChemPak_Frozen
@@ -2964,338 +2022,22 @@ End Namespace
     gendebugModelRun
     gendebugStatup
   End Enum
-  Public Module GenericFunctions
-  End Module
-  Public Enum GetSpecialOutputFlagsEnum
-    NaO_WPNotDefined
-  End Enum
   Public Enum gKTypeEnum
     gCVKv
     gRelKCalc
     gRelKMinor
     gRelKv
   End Enum
-  Public Module GlobalConstants
-    Public CHEMPAKTYPE As Object
-    Public CONSTANTCONDITION As Object
-    Public DEBUGDIRECTORY As Object
-    Public FIXEDMIXTURE As Object
-    Public HEAT_EXCHANGER_TYPE As Object
-    Public MIXTURE_VISCOSITY As Object
-    Public PHYSICALPROPERTIESONLY As Object
-    Public SINGLEPHASEINDEX As Object
-  End Module
-  Public Module GlobalDeclarations
-    Public AllJctTypeObj As Global.CodeBase.JunctionCommon
-    Public DebugTokens As Object
-    Public eMultiScenDisplay As Global.CodeBase.AutoT_GlobalDeclarations_eMultiScenDisplay
-    Public EnableMisaVoFeatures As Object
-    Public enumJoinVarType As Global.CodeBase.AutoT_GlobalDeclarations_enumJoinVarType
-    Public EventType1 As Object
-    Public EventType2 As Object
-    Public EXE_Mode As Object
-    Public FORMGraph As Global.CodeBase.Graph_UC
+  Partial Public Module GlobalDeclarations
     Public FORMMDI As Global.CodeBase.AutoT_FORMMDI
     Public FORMMenus As Global.CodeBase.AutoT_FORMMenus
     Public Function FORMOutput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public FORMSizingPanel As Global.CodeBase.AutoT_GlobalDeclarations_FORMSizingPanel
-    Public FORMSolutionProgress As Global.CodeBase.SolutionProgress_Form
     Public FORMVisual As Global.CodeBase.AutoT_FORMVisual
     Public FORMWorkspace As Global.CodeBase.AutoT_FORMWorkspace
     Public GSCManager As Global.CodeBase.AutoT_GSCManager
-    Public Function IsAutomatedSizingUsedAny(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public iTrue As Object
-    Public JctHeatExch() As Global.CodeBase.AutoT_GlobalDeclarations_JctHeatExch
-    Public JctObj As Global.CodeBase.AutoTC_JctObj
-    Public JctPump() As Global.CodeBase.AutoT_JctPump
-    Public LanguageObj As Object
-    Public MaxJctIndex As Object
-    Public MaxPipeIndex As Object
-    Public MessageManager As Global.CodeBase.AutoT_GlobalDeclarations_MessageManager
-    Public OutputType As Global.CodeBase.AutoT_GlobalDeclarations_OutputType
-    Public PipeObj As Global.CodeBase.AutoTC_PipeObj
-    Public PrintFontBold As Object
-    Public PrintFontItalic As Object
-    Public PrintFontName As Object
-    Public PrintFontSize As Object
     Public sizingPreferences As Global.CodeBase.AutoT_GlobalDeclarations_sizingPreferences
-    Public SolverTimeElapsed As New Global.System.Diagnostics.Stopwatch
-    Public SSLEnabled As Object
-    Public SystemCurveValveStateChangesAllowed As Object
-    Public TransientDataSpeed As Object
-    Public TransientSpecialCondition As Global.CodeBase.AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public TransOutFile As New Global.CodeBase.TransientOutputFile
-    Public USBNetworkIdleTimeMin As Object
-    Public UseNewGraphCopyMethod As Object
-    Public wqControlStatus As Global.CodeBase.AutoT_GlobalDeclarations_wqControlStatus
-    Public Enum alternateLossMethodEnum
-      alternateLossMethod3K
-      alternateLossMethodEquivLength_English
-      alternateLossMethodEquivLength_Metric
-      alternateLossMethodNone
-    End Enum
-    Public Enum analysisTypeEnum
-      analysisTypeSteady
-      analysisTypeTransientXTS
-    End Enum
-    Public Enum appNumbers
-      appNumberCurrent
-    End Enum
-    Public Enum CompTypeEnum
-      compCheckValve
-      compControlValve
-      compHeatExchanger
-      compPRV
-      compPump
-      compReservoir
-      compSystemValve
-      compTCV
-    End Enum
-    Public Enum CtrlExceedEnum
-      Above
-      Below
-      None
-    End Enum
-    Public Enum curvefitEnum
-      curvefitRawData
-    End Enum
-    Public Enum CurveFitTypeEnum
-      Polynomial
-    End Enum
-    Public Enum datadefstatusEnum
-      datadefstatusDefined
-      datadefstatusUndefined
-    End Enum
-    Public Enum diaChangeEnum
-      diaInput
-      diaSolverReduced
-    End Enum
-    Public Enum EventParameterTypeEnum
-      Events
-    End Enum
-    Public Enum flowtypeEnum
-      flowtypeWater_CFS
-    End Enum
-    Public Class GlobalArrays_VB
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Class GlobalSubs_VB
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-    Public Enum GraphProfileEnum
-      AutoStubNone
-    End Enum
-    Public Enum gscAccessEnum
-      gscAccessUse
-    End Enum
-    Public Enum jctstatusEnum
-      jctstatusOpen
-      jctstatusClosed
-      jctstatusInadequate
-      jctnormal = jctstatusOpen
-    End Enum
-    Public Enum juncEnum
-      juncBACKFLOW_VALVE
-      juncCHECK_VALVE
-      juncCONTROL_VALVE
-      juncELBOW
-      juncFILL
-      juncFILTER
-      juncFLOWKNOWN
-      juncHeatExch
-      juncInvalid
-      juncNATURAL_CIRCULATION1
-      juncNO_CONNECT
-      juncOrifice
-      juncPIPE_SINGLE
-      juncPIPE_WYE
-      juncPRESSURE_BOUNDARY_CONDITION
-      juncPressureBoundary
-      juncRELIEF_VALVE
-      juncSPRAY
-      juncSTRAINER
-      juncSURGE_FEEDTANK
-      juncTEE_SINGLE
-      juncThreeWayValve
-      juncValve
-      juncVenturi
-      juncXCONN
-      juncXCONN3
-      juncXCONN4
-    End Enum
-    Public Enum JunctionTypeEnum
-      AutoStubNone
-    End Enum
-    Public Enum LangGroupEnum
-      langgroupGENERAL
-      langgroupGRAPH_INFO
-      langgroupJCT_STATUS
-      langgroupJCT_TYPE
-      langgroupOVERALL_VALUES
-      langgroupPUMP_INFO
-      langgroupVALVE_INFO
-    End Enum
-    Public Enum LiqLevelEnum
-      LiqLevelInitial
-    End Enum
-    Public Enum ModelSaveFlagEnum
-      modelNotSavedEraseOutputRequired
-    End Enum
-    Public Enum MultiScenErrorEnum
-      multiscenerrorNone
-      multiscenerrorNoOutputFile
-      multiscenerrorXTSDeltaTime
-      multiscenerrorXTSFrequency
-      multiscenerrorXTSStartTime
-      multiscenerrorXTSSteps
-    End Enum
-    Public Enum optConstraintSpecEnum
-      optConstSpecUserSpecified
-    End Enum
-    Public Enum optlevelEnum
-      optlevelNone
-    End Enum
-    Public Enum optobjCostTypeEnum
-      optobjCostTypeFlowVolume
-      optobjCostTypeInnerSurface
-      optobjCostTypeInstallation
-      optobjCostTypeMaintenance
-      optobjCostTypeMaterial
-      optobjCostTypeOperation
-      optobjCostTypePipeFluidWeight
-      optobjCostTypePipeWeight
-    End Enum
-    Public Enum paramValEnum
-      AutoStubNone
-    End Enum
-    Public Enum paramValGradelineEnum
-      EGLAnimateOutfile
-      EGLAnimateSolver
-      EGLDesignAlertMax
-      EGLDesignAlertMin
-      EGLMax
-      EGLMin
-      EGLSteadyState
-      Elevation
-      HGLAnimateOutfile
-      HGLAnimateSolver
-      HGLDesignAlertMax
-      HGLDesignAlertMin
-      HGLMax
-      HGLMin
-      HGLSteadyState
-      None
-    End Enum
-    Public Enum PD_FlowrateTypeEnum
-      PDFlowrate
-      PDSpeed
-    End Enum
-    Public Enum PORSourceTypeEnum
-      API610
-      HI963_High
-      HI963_Low
-      HI963_Medium
-      HI963_VeryHigh
-      Undefined
-      UserSpecified
-    End Enum
-    Public Enum PressureAmbientLocationEnum
-      UseElevation
-      UsePipeIndex
-    End Enum
-    Public Enum pressuretypeEnum
-      pressuretypeNPSH
-    End Enum
-    Public Enum pumpcategoryEnum
-      BLEED
-      StandardTurbine
-      Turbine
-    End Enum
-    Public Enum PumpCatEnum
-      Centrifugal
-      CentrifugalInterstageBleed
-      PositiveDisplacement
-    End Enum
-    Public Enum PumpCtrlTypeEnum
-      None
-    End Enum
-    Public Enum PumpDataEnum
-      FixedCompressionRatio
-      FixedFlow
-      FixedHead
-      HeadRise
-      PumpCurve
-      RatedFlow
-    End Enum
-    Public Class pumptakeoffConfig
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Shared DownStreamOfTakeoff As Object
-      Public Shared UpstreamOfTakeoff As Object
-    End Class
-    Public Enum PumpTypeEnum
-      Curve
-      FixedCompressionRatio
-      FixedHeadRise
-      FixedPressure
-      FlowRate
-      MassFlowRate
-    End Enum
-    Public Enum refdensityEnum
-      NoCorrection
-      UserSpecified
-      WaterAtSTP
-    End Enum
-    Public Enum refInletConditionsEnum
-      ISO
-      UserSpecified
-    End Enum
-    Public Enum sepTypeEnum
-      SepTypeComma
-    End Enum
-    Public Enum slurryderateimpellerlinkEnum
-      onatPump
-    End Enum
-    Public Enum slurryeffderatingtypeEnum
-      seUserDerating
-    End Enum
-    Public Enum slurrymodeEnum
-      slurrymodeJalbelia
-      slurrymodeSettling
-    End Enum
-    Public Enum solverValueTypeEnum
-      solverValueTypeGSC
-      solverValueTypeXTS
-    End Enum
-    Public Enum SubmergedPumpSurfaceTypeEnum
-      SurfaceConditions
-    End Enum
-    Public Enum TimeTypeEnum
-      ATEventTime1Only
-      ATEventTime1or2
-    End Enum
-    Public Enum TransientModelEnum
-      SpeedRamp
-      SpeedTimeCurve
-    End Enum
-    Public Enum TransObjTypeEnum
-      TransObjTypeHex
-      TransObjTypeJct
-      TransObjTypePipe
-      TransObjTypePump
-      TransObjTypeTank
-      TransObjTypeValve
-    End Enum
-    Public Enum valveSourceEnum
-      valveSourceEquivLength
-      valveSourceHandbook
-    End Enum
   End Module
   Public Enum globalmultEnum
     globalmultPipeMaterial
@@ -3390,9 +2132,6 @@ End Namespace
     Public Function ClearOptions(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function Convert_To_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
     Public cu As Object
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
@@ -3422,9 +2161,6 @@ End Namespace
     End Function
     Public HeadCapacityFlowType As Global.CodeBase.AutoT_GraphData_Form_HeadCapacityFlowType
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Incr(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function InitializeComponent(ParamArray autoArgs() As Object) As Object
@@ -3492,9 +2228,6 @@ End Namespace
       Return Nothing
     End Function
     Public ShowSolutionsGraph As Object
-    Public Function Sort_Integer_Array(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public spTypeConditionNumber As Global.CodeBase.AutoT_GraphData_Form_spTypeConditionNumber
     Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -3642,26 +2375,7 @@ End Namespace
     Public Function ShowLinkPipesInColor(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function ToLowerAFT(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Module
-  Public Enum GraphProfileEnum
-    GraphProfileEGL
-    GraphProfileElevation
-    GraphProfileFrictionFactor
-    GraphProfileHGL
-    GraphProfileMassFlowrate
-    GraphProfilePressureStagnation
-    GraphProfilePressureStatic
-    GraphProfileResidenceTime
-    GraphProfileReynoldsNumber
-    GraphProfileTemperature
-    GraphProfileTemperatureOuterSurf
-    GraphProfileTemperatureWall
-    GraphProfileVelocity
-    GraphProfileVolumetricFlowrate
-  End Enum
   Public Class GraphTiler_UC
     Inherits Global.System.Windows.Forms.UserControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3761,10 +2475,6 @@ End Namespace
   Public Enum GridTagControlEnum
     ctrPipeHT
   End Enum
-  Public Enum gscAccessEnum
-    gscAccessUnavailable
-    gscAccessUse
-  End Enum
   Public Enum GSCTypeEnum
     SetHeadPressure
     SetRotationalSpeed
@@ -3791,22 +2501,10 @@ End Namespace
     HexMassflowOverall
     HexVolumeflowOverall
   End Enum
-  Partial Module HelpSource
-    Public AFTHelp() As Global.CodeBase.AutoT_HelpSource_AFTHelp
-    Partial Class RENVEVIAHelpClass
-      Public Function DeleteFile(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-  End Module
   Public Enum HexSumOutputEnum
     HexSumHexType
     HexSumName
     HexSumThermalLink
-  End Enum
-  Public Enum IconsEnum
-    Critical
-    Exclamation
   End Enum
   Public Enum impellerRatingEnum
     ratio
@@ -3840,9 +2538,6 @@ End Namespace
   End Enum
   Partial Class IntelliquipSearch_Form
     Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_to_SSU(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public CPipePos As Global.CodeBase.AutoT_IntelliquipSearch_Form_CPipePos
@@ -3910,111 +2605,17 @@ End Namespace
     JctTypeTeeWye
     JctTypeWye
   End Enum
-  Public Module Junction_Mod
-    Public Function ConvertExitValueToPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EquivLengthLossTypeText_Elbows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EquivLengthLossTypeText_Tees(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EquivLengthLossTypeText_Valves(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FlowParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Get_PDAccHead_C_Text(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Get_PDAccHead_K_Text(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNthPipeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadJctsIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum JunctionElement_JctTypeEnum
     ResAnalysis
   End Enum
   Public Enum JunctionEnum
     TANK
   End Enum
-  Public Enum JunctionTypeEnum
-    HEAT_EXCHANGER_JUNC
-    HeatExchanger
-    jct3WayValve
-    jctAxialFan
-    jctBndry
-    jctCheckValve
-    jctControlValve
-    jctDebrisMixer
-    jctDebrisSink
-    jctDiverge
-    jctFireBallAuto
-    jctFireBallManual
-    jctFlowKnown
-    jctGenComp
-    jctHeatEx
-    jctMerge
-    jctOrfManual
-    jctPipeEntrance
-    jctPipeExit
-    jctPoolFire
-    jctPressureKnown
-    jctPump
-    jctRelief
-    jctScreen
-    jctSolidsSep
-    jctSpray
-    jctTank
-    jctValve
-    jctVenturi
-    Pump
-    Tank
-    Weir
-  End Enum
   Public Enum JunctionTypesEnum
     TankType
   End Enum
   Public Enum KnownParametersEnum
     Pressure
-  End Enum
-  Public Enum LangGroupEnum
-    langgroupCONSTRAINTS
-    langgroupCOST_INFO
-    langgroupGENERAL
-    langgroupGRAPH_INFO
-    langgroupHEX_INFO
-    langgroupJCT_STATUS
-    langgroupJCT_TYPE
-    langgroupMENUS
-    langgroupOPTIMIZATION
-    langgroupOVERALL_VALUES
-    langgroupPIPE_SPECS
-    langgroupPUMP_INFO
-    langgroupSOLUTION_INFO
-    langgroupSPECIAL_VALVE_INFO
-    langgroupSTARTUP_CONTROL
-    langgroupSYSTEM_PROPERTIES
-    langgroupTANK_INFO
-    langgroupVALVE_INFO
-  End Enum
-  Public Class languageNames
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Enum LiqLevelEnum
-    LiqLevelHydro
-    LiqLevelInitial
   End Enum
   Public Enum lossModelEnum
     lossModelCraneSmthBend
@@ -4029,12 +2630,6 @@ End Namespace
     lossModelPolynomial
     lossModelSpecific
   End Enum
-  Public Module MathFunctions
-  End Module
-  Public Module MathR
-  End Module
-  Public Module MathUtility
-  End Module
   Public Enum MaxEfficiencyEnum
     NoCorrection
     UserSpecifiedFlow
@@ -4053,30 +2648,6 @@ End Namespace
     PumpNoEffCurve
     PumpNoEffCurveNoNominalEffData
     PumpPropOutsideValidRangeViscCorrection
-  End Enum
-  Public Module ModelFileRead_Mod
-    Public Function GetIntegerData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSingleData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStringData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NewFileClose(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
-  Public Enum ModelLoadErrorEnum
-    FluidsHaveBeenUpdated
-    FluidUpdateInBaseScenario
-    NoErrors
-  End Enum
-  Public Enum ModelSaveFlagEnum
-    modelIsSaved
-    modelNotSavedDoNotEraseOutput
-    modelNotSavedEraseOutputRequired
   End Enum
   Public Enum ModelStatusEnum
     DeadEnd
@@ -4138,26 +2709,9 @@ End Namespace
     OptimizationUseGSC
     OptimizationUseOptimize
   End Enum
-  Public Enum optlevelEnum
-    FixedSize
-    optlevelCostReportOnly
-    optlevelDependentDesignCase
-    optlevelDiscrete
-    optlevelNone
-  End Enum
   Public Enum optobjCategoryEnum
     optobjCatEngineering
     optobjCatMonetary
-  End Enum
-  Public Enum optobjCostTypeEnum
-    optobjCostTypeFlowVolume
-    optobjCostTypeInnerSurface
-    optobjCostTypeInstallation
-    optobjCostTypeMaintenance
-    optobjCostTypeMaterial
-    optobjCostTypeOperation
-    optobjCostTypePipeFluidWeight
-    optobjCostTypePipeWeight
   End Enum
   Public Class Output_Form
     Inherits Global.System.Windows.Forms.Form
@@ -4240,7 +2794,6 @@ End Namespace
     Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public NumDatabases As Object
   End Module
   Public Enum OutputGrid_SummaryGridList_Enum
@@ -4282,17 +2835,6 @@ End Namespace
     massflow
     volumetricflow
   End Enum
-  Public Enum paramValEnum
-    paramValAnimateOutfile
-    paramValAnimateSolver
-    paramValDesignAlertMax
-    paramValDesignAlertMin
-    paramValMax
-    paramValMaxMin
-    paramValMin
-    paramValSteadyState
-    paramValTime
-  End Enum
   Public Enum PDPumpFlowRateTypeEnum
     PeriodicDetailed
     PeriodicSimple
@@ -4301,21 +2843,6 @@ End Namespace
   Public Enum pfaAccessEnum
     pfaAccessUse
   End Enum
-  Public Module Pipe_Mod
-    Public Function AddnlLossExist(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EventParameterType(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetRoughText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadPipesIntoList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public pipeListLoadType As Global.CodeBase.AutoT_pipeListLoadType
-  End Module
   Public Enum PipeOutputTypeEnum
     ptypePSpecCondStatus
   End Enum
@@ -4329,21 +2856,9 @@ End Namespace
     cEntering
     cLeaving
   End Enum
-  Public Enum PreferredUnitsArrayENUM
-    ColFT
-  End Enum
-  Public Enum PressureAmbientLocationEnum
-    UseElevation
-    UsePipeIndex
-  End Enum
   Public Enum PressureEqnTypeEnum
     Head
     Pressure
-  End Enum
-  Public Enum PressureTypeEnum
-    AbsolutePressure
-    TYPE_HGL
-    TYPE_PRESSURE
   End Enum
   Public Enum PresType_Enum
     Head
@@ -4377,48 +2892,11 @@ End Namespace
   Public Enum ProblemTypeFlowEnum
     psigpm
   End Enum
-  Public Module Pump_Mod
-    Public Function CalcCHSolids(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Convert_to_CStoke(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPumpModelText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpCtrlState(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpTypeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
-  Public Enum PumpCategoryEnum
-    BoosterPump
-    GeneratorMode
-    pumptypePOVariableSpeed
-    Turbine
-  End Enum
-  Public Enum PumpCatEnum
-    AutoStubNone
-  End Enum
   Public Enum PumpClsCategoryEnum
     pumpcategoryPumpAsTurbine
   End Enum
   Public Enum PumpControlEnum
     None
-  End Enum
-  Public Enum PumpCtrlTypeEnum
-    DPressureCtrlPmp
-    NoControl
-    PumpCtrlTypeHeadDischarge
-    PumpCtrlTypeHeadSuction
-    PumpCtrlTypeMassFlow
-    PumpCtrlTypePressureDischarge
-    PumpCtrlTypePressureSuction
-    PumpCtrlTypeVolFlow
-    SPressureCtrlPmp
   End Enum
   Public Enum PumpGroupEnum
     ParallelLoad
@@ -4450,38 +2928,6 @@ End Namespace
     timeInitiationStart
     TimeInitiationTwoSequential
   End Enum
-  Public Enum PumpTypeEnum
-    ApplyCurve
-    Centrifugal
-    ConstantCompressionRatio
-    ConstantEfficiency
-    ConstantFlow
-    ConstantHeadRise
-    ConstantPressureRise
-    eCentrifugal
-    eLowSpecificSpeed
-    ePositiveDisplacement
-    FlowControlVFD
-    FlowControlWOVFD
-    GenericPumpType
-    HeadControlVFD
-    None
-    NotSubmerged
-    PositiveDisp
-    PressureControlVFD
-    PumpTypeCurve
-    PumpTypeFixedHeadRise
-    pumptypeFixedMassFlow
-    pumptypeFixedPressureRatio
-    PumpTypeFixedPressureRise
-    pumptypeFixedVolFlow
-    PumpTypeMassFlow
-    PumpTypeVolFlow
-    RatedPump
-    Turbine
-    VariableSpeedPumpBySpecificCurve
-    VFD
-  End Enum
   Public Enum PWSurgeEnum
     pwSSCentBoosterCurve
     pwSSCentControlCurve
@@ -4492,17 +2938,8 @@ End Namespace
   Public Enum QLEnteredInTermsOfEnum
     pressureEntered
   End Enum
-  Public Enum refdensityEnum
-    NoCorrection
-    UserSpecified
-    WaterAtSTP
-  End Enum
   Public Enum ReferencePressureEnum
     GaugePressures
-  End Enum
-  Public Enum refInletConditionsEnum
-    ISO
-    UserSpecified
   End Enum
   Public Enum RefPressureLocationEnum
     DownStream
@@ -4566,14 +3003,6 @@ End Namespace
     DISCRETE_SENSITIVITY
     NO_SENSITIVITY
     STEP_SENSITIVITY
-  End Enum
-  Public Enum sepTypeEnum
-    sepCharComma
-    sepCharSpace
-    septypeColon
-    SepTypeComma
-    sepTypeTab
-    SPACE_SEP
   End Enum
   Public Enum ShowButtonsEnum
     Always
@@ -4689,13 +3118,6 @@ End Namespace
   Public Enum SlurryDerateMethodEnum
     BahadoriPercentFines
   End Enum
-  Public Enum SlurryEffDeratingTypeEnum
-    SameAsHead
-  End Enum
-  Public Enum slurrymodeEnum
-    slurrymodeNone
-    slurrymodeSettling
-  End Enum
   Public Enum slurrymodulesAccessEnum
     slurrymodulesDisable
     slurrymodulesSettling
@@ -4784,10 +3206,6 @@ End Namespace
     statusCutSegment
     statusReductionExpansion
   End Enum
-  Public Enum solverValueTypeEnum
-    solverValueTypeAll
-    solverValueTypeGSC
-  End Enum
   Public Enum SpeccondEnum
     SpecCondIgnore
     SpecCondNone
@@ -4813,15 +3231,6 @@ End Namespace
   End Enum
   Public Enum SpecialJctsEnum
     SPEC_NO_DATA
-  End Enum
-  Public Enum SpecialOutputFlagsEnum
-    ReportValue
-  End Enum
-  Public Enum SpecialOutputTypesEnum
-    OutputTypeClosed
-    OutputTypeClosedOrOpen
-    OutputTypeMerge
-    OutputTypeSpecificFailed
   End Enum
   Public Enum spvTransientEventParameterEnum
     BurstDiameter
@@ -4860,20 +3269,11 @@ End Namespace
   End Enum
   Partial Class StartupControl_Form
     Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
-    Public INI_FileName As Object
-    Public INIFileNotFound As Object
-    Public Function LastFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadUnitTypeIntoTreeview(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public NumRecentFluids As Object
-    Public Function Read_INI_UnitPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
-    Public RENVEVIAJunctionImages As Global.CodeBase.AutoT_StartupControl_Form_RENVEVIAJunctionImages
     Public Function SetShowGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -4881,21 +3281,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function UpdateViewSettings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_Language(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_OutputPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_ParamPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_UnitPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Write_INI_WorkspacePref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -4916,11 +3301,6 @@ End Namespace
     stmcalcThermalConductivity
     stmcalcViscosity
   End Enum
-  Public Enum SubmergedPumpSurfaceTypeEnum
-    Head
-    Pressure
-    SurfaceConditions
-  End Enum
   Public Enum systemdataModelTypeEnum
     systemdataModelTypeSteadyGlobalProps
     systemdataModelTypeSteadyVariableProps
@@ -4936,26 +3316,6 @@ End Namespace
     tanktransientSpecifiedLevel
     tanktransientSpecifiedMaxGasPressure
   End Enum
-  Public Module TeeWye_Mod
-    Public Function A_Tee(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function KsPrime(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MillerTeeBranchFlow(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TeeConvergeBranchRoundData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TeeConvergeStraightRoundData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TeeDivergeRoundData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum TemperatureEnthalpyOptionEnum
     Absolute
   End Enum
@@ -5004,21 +3364,6 @@ End Namespace
     transJctOutAllPStagIn
     transJctOutAllPStaticIn
   End Enum
-  Public Enum TransObjTypeEnum
-    TransObjTypeAddLossCostReport
-    TransObjTypeGoal
-    TransObjTypeHex
-    TransObjTypeJct
-    TransObjTypeJctCostReport
-    TransObjTypeOptPipe
-    TransObjTypePipe
-    TransObjTypePipeCostReport
-    TransobjTypePump
-    TransObjTypeSlurry
-    TransobjTypeTank
-    TransObjTypeValve
-    TransObjTypeVariable
-  End Enum
   Public Enum TransWrkHisOutTypeEnum
     TransWrkHisOutPipeByTransientFileOutput
     TransWrkHisOutPipeFirstLast
@@ -5030,157 +3375,7 @@ End Namespace
     None
     Swamee_Fast_Method
   End Enum
-  Public Enum UnitCommonLevelEnum
-    unitcommonlevelCommon
-  End Enum
-  Public Class UnitFamily_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Enum UnitFamilyEnum
-    DensitySpGravityUnitFamily
-    DiameterUnitFamily
-    ElevationUnitFamily
-    MassFlowUnitFamily
-    MoneyFamily
-    PercentUnitFamily
-    PressureHeadUnitFamily
-    TemperatureUnitFamily
-    VolumetricFlowUnitFamily
-  End Enum
-  Public Class Units_Mod
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function AddIndustryUnitTypes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_Btu_p_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_from_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_From_USDollars(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Btu_p_hr_ft_R(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Btu_p_lbm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Btu_p_s_ft(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_CFS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_Feet(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_to_FPS(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_hrs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_lbm_ft3(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_lbm_s(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Convert_To_seconds(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ConvertPressure(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ConvertTemperature(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared eDisplayUnitsCodes As Global.CodeBase.AutoT_Units_Mod_eDisplayUnitsCodes
-    Public Shared Function FilterUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetConversionFactor(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetCustomDisplayUnit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetUnitIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function GetUnitStyleText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Load_PressureAbsolute_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ReadCustomUnitCSV(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function ResetUnitSystem(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared UnitFamily As Global.CodeBase.AutoTC_Units_Mod_UnitFamily
-    Public Enum unitcommonlevelEnum
-      unitcommonlevelCommon
-      unitcommonlevelComplete
-    End Enum
-    Public Enum unitsystemEnum
-      unitsystemBoth
-      unitsystemEnglish
-      unitsystemSI
-    End Enum
-  End Class
-  Public Enum UnitsEnum
-    unitsCost
-  End Enum
-  Public Enum UnitsTypeEnum
-    timeType
-  End Enum
-  Public Enum unitsystemEnum
-    unitsystemBoth
-    unitsystemEnglish
-    unitsystemSI
-  End Enum
-  Public Enum UnitTypesEnum
-    unitsTIME
-    utDim1D
-    utDim2D
-    utDim3D
-    utTemp
-  End Enum
   Partial Module USBKey_Mod
-    Public Function IsPrevAppRunning(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Module
   Public Enum UseTankVolumeDataEnum
     DontUseTVTable
@@ -5198,11 +3393,6 @@ End Namespace
     LossLooking
     ValveLossCvValve
     ValveLossLinear
-  End Enum
-  Public Enum valveSourceEnum
-    valveSourceDarby3K
-    valveSourceEquivLength
-    valveSourceHandbook
   End Enum
   Public Enum ValveStateEnum
     Normal
@@ -5254,8 +3444,6 @@ End Namespace
       paramGroupValveTransient
     End Enum
   End Class
-  Public Module Water_Quality_Mod
-  End Module
   Public Enum WindowFormEnum
     diagramVisual
     diagramWorkspace
@@ -5269,24 +3457,6 @@ End Namespace
       Selected
     End Enum
   End Class
-  Public Module Workspace_Mod
-    Public Function ClearModelObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsSettlingSlurryMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function JctIndexFromTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JunctionImages As Global.CodeBase.AutoT_Workspace_Mod_JunctionImages
-    Public Function PipeIndexFromTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SlurryMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
 Namespace AnalysisSetup
   Partial Class FluidPropertiesData
     Public ASME_Database As Object
