@@ -714,18 +714,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_AutoT_ParameterData_UnitIndustries_Count
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1772,51 +1760,6 @@ End Namespace
   Public Class AutoT_AutoT_GraphDataMultiPump_Form_GetPumps_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_GradelineGroups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item)
-      End Set
-    End Property
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_ProfileGroups_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item_Item)
-      End Set
-    End Property
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item)
-      End Set
-    End Property
   End Class
   Public Class AutoT_AutoT_JctControlValve_JControlValve
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3608,172 +3551,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoT_GraphTransient_AnimationPlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_GradelineFlowPaths
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item)
-      End Set
-    End Property
-    Public Function AddJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GroupName As Object
-    Public NumPipes As Object
-    Public PipeIndexCommon As Object
-    Public PipeIndexFirst As Object
-    Public PipeIndexLast As Object
-    Public PipeTagCommon As Object
-    Public PipeTagFirst As Object
-    Public PipeTagLast As Object
-    Public Function ReverseObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selected As Object
-  End Class
-  Public Class AutoT_GraphTransient_GradelineGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineGroups_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineGroups_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_GraphTransient_GradelinePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_GraphTransient_PipeNumComputeSec
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_ProfileGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_ProfileGroups_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_ProfileGroups_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_GraphTransient_ProfilePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoJcts
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoPipes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoPipeTransWHOutType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoTransientInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Frequency As Object
-    Public NumberOfTimeSteps As Object
-    Public StartTimeSeconds As Object
-    Public StopTimeSeconds As Object
-    Public TimeStepSeconds As Object
-    Public XTSFlag As Object
   End Class
   Public Class AutoT_GSCManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6158,59 +5935,6 @@ End Namespace
     End Property
     Public Item() As Global.CodeBase.AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
   End Class
-  Public Class AutoTC_GraphTransient_GradelinePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphTransient_GradelinePlots
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphTransient_GradelinePlots)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_GraphTransient_ProfilePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphTransient_ProfilePlots
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphTransient_ProfilePlots)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_GraphTransient_TransOutInfoTransientInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphTransient_TransOutInfoTransientInfo
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphTransient_TransOutInfoTransientInfo)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoTC_JctObj
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -7691,28 +7415,6 @@ End Namespace
     eFlowIn
     eFlowOut
   End Enum
-  Public Class FlowPath
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GroupName As Object
-    Public NumPipes As Object
-    Public PipeIndexCommon As Object
-    Public PipeIndexFirst As Object
-    Public PipeIndexLast As Object
-    Public PipeTagCommon As Object
-    Public PipeTagFirst As Object
-    Public PipeTagLast As Object
-    Public Function ReverseObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selected As Object
-  End Class
   Public Enum FlowType_Enum
     Mass
     Volumetric
@@ -7900,9 +7602,6 @@ End Namespace
   End Class
   Public Module GenericFunctions
   End Module
-  Public Enum GetSpecialOutputFlagsEnum
-    NaO_WPNotDefined
-  End Enum
   Public Enum gKTypeEnum
     gCVKv
     gRelKCalc
@@ -8031,9 +7730,6 @@ End Namespace
       Public Sub New(ParamArray autoArgs() As Object)
       End Sub
     End Class
-    Public Enum GraphProfileEnum
-      AutoStubNone
-    End Enum
     Public Enum gscAccessEnum
       gscAccessUse
     End Enum
@@ -8087,14 +7783,6 @@ End Namespace
     Public Enum ModelSaveFlagEnum
       modelNotSavedEraseOutputRequired
     End Enum
-    Public Enum MultiScenErrorEnum
-      multiscenerrorNone
-      multiscenerrorNoOutputFile
-      multiscenerrorXTSDeltaTime
-      multiscenerrorXTSFrequency
-      multiscenerrorXTSStartTime
-      multiscenerrorXTSSteps
-    End Enum
     Public Enum optConstraintSpecEnum
       optConstSpecUserSpecified
     End Enum
@@ -8110,27 +7798,6 @@ End Namespace
       optobjCostTypeOperation
       optobjCostTypePipeFluidWeight
       optobjCostTypePipeWeight
-    End Enum
-    Public Enum paramValEnum
-      AutoStubNone
-    End Enum
-    Public Enum paramValGradelineEnum
-      EGLAnimateOutfile
-      EGLAnimateSolver
-      EGLDesignAlertMax
-      EGLDesignAlertMin
-      EGLMax
-      EGLMin
-      EGLSteadyState
-      Elevation
-      HGLAnimateOutfile
-      HGLAnimateSolver
-      HGLDesignAlertMax
-      HGLDesignAlertMin
-      HGLMax
-      HGLMin
-      HGLSteadyState
-      None
     End Enum
     Public Enum PD_FlowrateTypeEnum
       PDFlowrate
@@ -8601,118 +8268,12 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Enum GraphProfileEnum
-    GraphProfileEGL
-    GraphProfileElevation
-    GraphProfileFrictionFactor
-    GraphProfileHGL
-    GraphProfileMassFlowrate
-    GraphProfilePressureStagnation
-    GraphProfilePressureStatic
-    GraphProfileResidenceTime
-    GraphProfileReynoldsNumber
-    GraphProfileTemperature
-    GraphProfileTemperatureOuterSurf
-    GraphProfileTemperatureWall
-    GraphProfileVelocity
-    GraphProfileVolumetricFlowrate
-  End Enum
   Public Class GraphTiler_UC
     Inherits Global.System.Windows.Forms.UserControl
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public GraphsAndChildren As Global.CodeBase.AutoT_GraphTiler_UC_GraphsAndChildren
   End Class
-  Public Class GraphTransient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function AddGradelineFlowPath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddProfileFlowPath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AnimationPlots As Global.CodeBase.AutoT_GraphTransient_AnimationPlots
-    Public Function ClearGradelineFlowPaths(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearProfileFlowPaths(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetMaxPointsInAnyGradelineFlowPath As Object
-    Public Function GetMaxPointsInAnyProfileFlowPath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GradelineFlowPathIndexForPlot As Object
-    Public GradelineFlowPaths() As Global.CodeBase.AutoT_GraphTransient_GradelineFlowPaths
-    Public Function GradelineGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GradelineParameterForPlot As Object
-    Public GradeLinePlotMaxDesignAlert As Object
-    Public GradeLinePlotMinDesignAlert As Object
-    Public GradelinePlots As Global.CodeBase.AutoTC_GraphTransient_GradelinePlots
-    Public Function LoadChartGR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadChartGRY2(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumGradelineFlowPaths As Object
-    Public NumGradelinePlots As Object
-    Public NumGradelinePoints As Object
-    Public NumProfileFlowPaths As Object
-    Public NumProfilePlots As Object
-    Public NumProfilePoints As Object
-    Public NumStaticPlots As Object
-    Public PipeNumComputeSec As Global.CodeBase.AutoT_GraphTransient_PipeNumComputeSec
-    Public Function PlotProfile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProfileFlowPathIndexForPlot As Object
-    Public ProfileFlowPaths() As Global.CodeBase.FlowPath
-    Public Function ProfileGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProfilePlotMaxDesignAlert As Object
-    Public ProfilePlotMinDesignAlert As Object
-    Public ProfilePlots As Global.CodeBase.AutoTC_GraphTransient_ProfilePlots
-    Public Function SetupGradelineOffsets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupGraph(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupProfileOffsets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SkipData As Object
-    Public TransOutInfoJcts As Global.CodeBase.AutoT_GraphTransient_TransOutInfoJcts
-    Public TransOutInfoPipes As Global.CodeBase.AutoT_GraphTransient_TransOutInfoPipes
-    Public TransOutInfoPipeTransWHOutType As Global.CodeBase.AutoT_GraphTransient_TransOutInfoPipeTransWHOutType
-    Public TransOutInfoTransientInfo As Global.CodeBase.AutoTC_GraphTransient_TransOutInfoTransientInfo
-    Public Class TransientInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Frequency As Object
-      Public NumberOfTimeSteps As Object
-      Public StartTimeSeconds As Object
-      Public StopTimeSeconds As Object
-      Public TimeStepSeconds As Object
-      Public XTSFlag As Object
-    End Class
-  End Class
-  Public Enum GraphTypeEnum
-    FileType
-    GraphType
-  End Enum
   Public Enum GridTagControlEnum
     ctrPipeHT
   End Enum
@@ -8871,11 +8432,6 @@ End Namespace
     Public TemperatureRiseR As Object
     Public TotalNumTubes As Object
   End Class
-  Public Enum HeatExchSumDataOutputEnum
-    HexHeatTransfer
-    HexMassflowOverall
-    HexVolumeflowOverall
-  End Enum
   Partial Module HelpSource
     Public AFTHelp() As Global.CodeBase.AutoT_HelpSource_AFTHelp
     Partial Class RENVEVIAHelpClass
@@ -8884,11 +8440,6 @@ End Namespace
       End Function
     End Class
   End Module
-  Public Enum HexSumOutputEnum
-    HexSumHexType
-    HexSumName
-    HexSumThermalLink
-  End Enum
   Public Class HT
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -8993,13 +8544,6 @@ End Namespace
     JCTYPE_CONTROL_VALVE
     JCTYPE_RELIEF_VALVE
     JCTYPE_VALVE
-  End Enum
-  Public Enum JctOutputFieldsListEnum
-    JctFlowOut
-    JctMassFlowOut
-  End Enum
-  Public Enum JctOutputTypeEnum
-    jtypeJSpecCondStatus
   End Enum
   Public Enum JctSolutionStatusEnum
     Q_SecStObj1_Lft_Solved_Rgt_Given_T_SecStObj1_Lft_Solved_Rgt_Given
@@ -9757,23 +9301,6 @@ End Namespace
       XTS
     End Enum
   End Class
-  Public Enum MultiScenarioDisplayEnum
-    AllScenarios
-  End Enum
-  Public Enum MultiScenarioDisplayTypeEnum
-    MultiScenDisplayNone
-  End Enum
-  Partial Class MultiScenarioOutput
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Enum MultiScenDisplayEnum
-    MSDisplayRowGrouped
-  End Enum
-  Public Enum MultiScenDisplayTypeEnum
-    AllScenarios
-  End Enum
   Public Enum NFPAmodeEnum
     NFPAmodeExhaustive
     NFPAmodeIgnore
@@ -10053,52 +9580,12 @@ End Namespace
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans
   End Enum
-  Public Enum OutputItemsEnum
-    optAmbTemp
-    optElevation
-    optElevationTank
-    optElevationTankJ
-    optHTCoeff
-    optHTCoeffImp
-    optID
-    optLength
-  End Enum
   Public Enum OutputReportForm_TypeEnum
     Dlg
-  End Enum
-  Public Enum OutputValueEnum
-    optCoating
-    optDiameter
-    optMaterial
-    optRawValues
-  End Enum
-  Public Enum OutputVariablesEnum
-    JUNC_BULKMODULUS
-    JUNC_DENSITY
-    JUNC_PRESSURE
-    JUNC_SOUNDSPEED
-    JUNC_STATICTEMPERATURE
-    JUNC_VELOCITY
-    PIPE_MASSFLOWRATE
-    PIPE_STATICTRANSDENSITY
-    PIPE_TRANSIENTFROUDENUMBER
-    PIPE_TRANSIENTVELOCITY
-    PIPE_VOLUMEFLOWRATE
   End Enum
   Public Enum ParameterDataColIdxEnum
     massflow
     volumetricflow
-  End Enum
-  Public Enum paramValEnum
-    paramValAnimateOutfile
-    paramValAnimateSolver
-    paramValDesignAlertMax
-    paramValDesignAlertMin
-    paramValMax
-    paramValMaxMin
-    paramValMin
-    paramValSteadyState
-    paramValTime
   End Enum
   Public Enum PDPumpFlowRateTypeEnum
     PeriodicDetailed
@@ -10478,9 +9965,6 @@ End Namespace
   End Enum
   Public Enum PipeGeometriesEnum
     geomRectangNonCylinder
-  End Enum
-  Public Enum PipeOutputTypeEnum
-    ptypePSpecCondStatus
   End Enum
   Public Enum PipeRoughTypeEnum
     Absolute
@@ -12484,15 +11968,6 @@ End Namespace
   End Enum
   Public Enum SpecialJctsEnum
     SPEC_NO_DATA
-  End Enum
-  Public Enum SpecialOutputFlagsEnum
-    ReportValue
-  End Enum
-  Public Enum SpecialOutputTypesEnum
-    OutputTypeClosed
-    OutputTypeClosedOrOpen
-    OutputTypeMerge
-    OutputTypeSpecificFailed
   End Enum
   Public Class Spray
     Public Sub New(ParamArray autoArgs() As Object)

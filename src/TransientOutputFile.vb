@@ -520,7 +520,7 @@ Public Class TransientOutputFile
     End Function
 
     ''' <summary>A stored base value in the given units (pressures from psia, temperatures from the base temperature).</summary>
-    Private Shared Function ToUnits(ByVal Value As Double, ByVal UnitType As Integer, ByVal Units As String) As Double
+    Friend Shared Function ToUnits(ByVal Value As Double, ByVal UnitType As Integer, ByVal Units As String) As Double
         If String.IsNullOrEmpty(Units) OrElse Units = "None" OrElse UnitType < 0 Then Return Value
         If Value <= GetSpecialOutputFlags(0, True) Then Return Value
         Select Case UnitType
