@@ -64,7 +64,7 @@ Partial Friend Class GraphData_Form
                         ' for flow direction; every other case uses its defaults.
                         If FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH Then
                             If Opt_ProfileAnimateOutput.Checked Then
-                                FindFlowPath(PipeTagsList, PipeTagsListTemp, JctTagsList, ErrorMessage, DirectionIsNeeded:=True)
+                                FindFlowPath(PipeTagsList, PipeTagsListTemp, JctTagsList, ErrorMessage, True)
                             Else
                                 FindFlowPath(PipeTagsList, PipeTagsListTemp, JctTagsList, ErrorMessage)
                             End If

@@ -853,7 +853,7 @@ Cleanup_and_Exit:
                     'keep the tags out of the list text
                     StTxt = SystemJctData(JctCount).ListString.Substring(0, SystemJctData(JctCount).ListString.LastIndexOf(" ("))
                 Else
-                    StTxt = SystemJctData(JctCount).ListString()
+                    StTxt = SystemJctData(JctCount).ListString
                 End If
                 .AFTListAdd(StTxt, SystemJctData(JctCount).Number)
             Next

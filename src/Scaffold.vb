@@ -8016,7 +8016,6 @@ End Namespace
       Return Nothing
     End Function
     Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
-    Public cu As Object
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
     Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8047,9 +8046,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function Incr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitializeComponent(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ItemIsInList(ParamArray autoArgs() As Object) As Object
