@@ -7,6 +7,8 @@ Public Class OutputParameter
 
     Public ID As Integer
     Public ObjType As Integer
+    ''' <summary>For a junction parameter: 0 any junction type, n only type n, -n every type but n.</summary>
+    Public JctType As Integer
     ''' <summary>Negative: hidden; 0: available but not shown; 1 or more: shown.</summary>
     Public DisplayStatus As Integer
     Public AppDefault As Integer

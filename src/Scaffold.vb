@@ -2263,11 +2263,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputCtrlName As Object
-  End Class
   Public Class AutoT_AutoTC_JctObj_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2521,12 +2516,6 @@ End Namespace
     Public DownJct As Object
     Public JctDeltaUnits As Object
     Public UpJct As Object
-  End Class
-  Public Class AutoT_ComponentData_JctTransGraphOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputCtrlName As Object
-    Public UnitType As Object
   End Class
   Public Class AutoT_ComponentData_JunctionType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3422,28 +3411,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_GraphData_Form_AccessType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public aReadOnly As Object
-  End Class
-  Public Class AutoT_GraphData_Form_CopyJunctionCallType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public copySystemCurve As Object
-  End Class
   Public Class AutoT_GraphData_Form_eUnitsType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_FormGraphCancel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function DisplayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DisplayStatusCancel As Object
   End Class
   Public Class AutoT_GraphData_Form_FormGraphGuide
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3452,78 +3423,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_GraphData_Form_GetOutputVarIndexNum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jout_Pi_HTotal As Object
-    Public jout_Pi_PStatic As Object
-    Public jout_Po_HTotal As Object
-    Public jout_Po_PStatic As Object
-    Public jout_Qj As Object
-    Public jout_Qm_AtJct As Object
-  End Class
-  Public Class AutoT_GraphData_Form_HeadCapacityFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public headflow_rho_normalized As Object
-  End Class
-  Public Class AutoT_GraphData_Form_JctDataType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jctFlowControl As Object
-    Public jctMultiConsPump As Object
-    Public jctSinkorSource As Object
-  End Class
-  Public Class AutoT_GraphData_Form_JctTransGraphOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayStatus As Object
-    Public JctType As Object
-  End Class
-  Public Class AutoT_GraphData_Form_PipeOutputs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flow_avg_this_step As Object
-    Public press_diff_avg_this_step As Object
-    Public transient_head As Object
-    Public velocity As Object
-  End Class
-  Public Class AutoT_GraphData_Form_PropertyCodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Jct_VolumeFlowInLink_Code As Object
-    Public Jct_WtFlowInLink_Code As Object
-  End Class
-  Public Class AutoT_GraphData_Form_PumpSummaryOutputs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public transient_NPSHa As Object
-  End Class
-  Public Class AutoT_GraphData_Form_RENVEVIAFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flow_cfs As Object
-    Public flow_lbm_s As Object
-  End Class
-  Public Class AutoT_GraphData_Form_ScenarioOutputType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Distributed As Object
-  End Class
-  Public Class AutoT_GraphData_Form_spTypeConditionNumber
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public spTypeCond_SystemCurve As Object
-  End Class
   Public Class AutoT_GraphData_Form_UOM
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Time As Object
-  End Class
-  Public Class AutoT_GraphData_Form_VariablePropertyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PropOFF As Object
   End Class
   Public Class AutoT_GraphDataMultiGraph_Form_clParameter
     Public Sub New(ParamArray autoArgs() As Object)
@@ -5923,18 +5826,6 @@ End Namespace
     End Property
     Public Length As Object
   End Class
-  Public Class AutoTC_GraphData_Form_JctTransGraphOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphData_Form_JctTransGraphOutputParams
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphData_Form_JctTransGraphOutputParams)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
-  End Class
   Public Class AutoTC_JctObj
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6520,7 +6411,7 @@ End Namespace
     Public Shared HexTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public Shared JctDeltas() As Global.CodeBase.AutoT_ComponentData_JctDeltas
     Public Shared JctOutputParams() As Global.CodeBase.OutputParameter
-    Public Shared JctTransGraphOutputParams() As Global.CodeBase.AutoT_ComponentData_JctTransGraphOutputParams
+    Public Shared JctTransGraphOutputParams() As Global.CodeBase.OutputParameter = {}
     Public Shared JctTransOutputParams() As Global.CodeBase.OutputParameter
     Public Shared JunctionType As Global.CodeBase.AutoT_ComponentData_JunctionType
     Public Shared Function JunctionTypeText(ParamArray autoArgs() As Object) As Object
@@ -8002,7 +7893,6 @@ End Namespace
     End Class
   End Class
   Partial Class GraphData_Form
-    Public AccessType As Global.CodeBase.AutoT_GraphData_Form_AccessType
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8015,7 +7905,6 @@ End Namespace
     Public Function Convert_To_seconds(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
     Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8026,7 +7915,6 @@ End Namespace
     Public Function FlowParameterText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public FormGraphCancel As Global.CodeBase.AutoT_GraphData_Form_FormGraphCancel
     Public FormGraphGuide As Global.CodeBase.AutoT_GraphData_Form_FormGraphGuide
     Public Function GetBleedPumpCurves(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8037,11 +7925,9 @@ End Namespace
     Public Function GetOptionGD(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public GetOutputVarIndexNum As Global.CodeBase.AutoT_GraphData_Form_GetOutputVarIndexNum
     Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public HeadCapacityFlowType As Global.CodeBase.AutoT_GraphData_Form_HeadCapacityFlowType
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8051,8 +7937,6 @@ End Namespace
     Public Function ItemIsInList(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public JctDataType As Global.CodeBase.AutoT_GraphData_Form_JctDataType
-    Public JctTransGraphOutputParams As Global.CodeBase.AutoTC_GraphData_Form_JctTransGraphOutputParams
     Public Function ListSelect(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8092,28 +7976,21 @@ End Namespace
     Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PipeOutputs As Global.CodeBase.AutoT_GraphData_Form_PipeOutputs
     Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PropertyCodes As Global.CodeBase.AutoT_GraphData_Form_PropertyCodes
     Public Function PumpConfigurationEfficiencyDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function PumpConfigurationHeadDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public PumpSummaryOutputs As Global.CodeBase.AutoT_GraphData_Form_PumpSummaryOutputs
-    Public RENVEVIAFlowType As Global.CodeBase.AutoT_GraphData_Form_RENVEVIAFlowType
-    Public ScenarioOutputType As Global.CodeBase.AutoT_GraphData_Form_ScenarioOutputType
     Public Function SetPumpTitles(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ShowSolutionsGraph As Object
     Public Function Sort_Integer_Array(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public spTypeConditionNumber As Global.CodeBase.AutoT_GraphData_Form_spTypeConditionNumber
     Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8124,7 +8001,6 @@ End Namespace
       Return Nothing
     End Function
     Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
-    Public VariablePropertyType As Global.CodeBase.AutoT_GraphData_Form_VariablePropertyType
   End Class
   Public Class GraphDataMultiGraph_Form
     Inherits Global.System.Windows.Forms.Form
