@@ -7893,16 +7893,13 @@ End Namespace
     End Class
   End Class
   Partial Class GraphData_Form
-    Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckListSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearOptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Convert_To_seconds(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function Load_PressureAbsolute_Units(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
@@ -7912,9 +7909,6 @@ End Namespace
     Public Function FindTreeNodeByText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function FlowParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FormGraphGuide As Global.CodeBase.AutoT_GraphData_Form_FormGraphGuide
     Public Function GetBleedPumpCurves(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -7922,22 +7916,10 @@ End Namespace
     Public Function GetIntegerListDupesRemoved(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetOptionGD(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Incr(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ItemIsInList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ListSelect(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function Load_Force_Units(ParamArray autoArgs() As Object) As Object
@@ -7950,9 +7932,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function Load_MassFlowRate_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_PressureAbsolute_Units(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function Load_PressureDifferential_Units(ParamArray autoArgs() As Object) As Object
@@ -7970,31 +7949,10 @@ End Namespace
     Public Function Load_VolumetricFlowRate_Units(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function LoadPipesIntoListDisabled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpConfigurationEfficiencyDataAreSame(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpConfigurationHeadDataAreSame(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPumpTitles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function Sort_Integer_Array(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StoreListSelections(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ToHTMLTable(ParamArray autoArgs() As Object) As Object
