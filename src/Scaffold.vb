@@ -8034,34 +8034,10 @@ End Namespace
     End Enum
   End Class
   Partial Module Graphics
-    Public Function AllArrayValuesSame(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CalcConstraintValue_Fathom(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CompareArrays(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawArc(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawLine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillPie(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillRectangle(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function FormatObjLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FromImage(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function GetPipeThickness(ParamArray autoArgs() As Object) As Object
@@ -8070,25 +8046,13 @@ End Namespace
     Public Function GetVisualLabelStrings(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function IsCheckBoxChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function LoadVRAnnotations(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function LoadVRLabCtrls(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function MeasureString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function PlaceVRLegendTextOnDiagram(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResetClip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetClip(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ShowLinkPipesInColor(ParamArray autoArgs() As Object) As Object
