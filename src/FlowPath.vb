@@ -1,92 +1,76 @@
 ''' <summary>
-''' A path of pipes and the junctions between them, in the order a profile or gradeline graph
-''' draws them, with the pipe that the graph lines the paths of several groups up on.
+''' A flow path for a profile graph: pipes and junctions by number in flow order, with the
+''' first, last and shared (common with another path) pipes.
 ''' </summary>
 Public Class FlowPath
-
-    Private ReadOnly PipeTags As New List(Of Integer)
-    Private ReadOnly JctTags As New List(Of Integer)
     Public GroupName As String = ""
     Public Selected As Boolean
-    ''' <summary>The pipe (an end pipe) that starts at distance zero when paths are drawn together.</summary>
     Public PipeTagCommon As Integer
+    Private ReadOnly mvarPipeTags As New List(Of Integer)
+    Private ReadOnly mvarJctTags As New List(Of Integer)
 
-    Public Sub AddPipe(ByVal PipeTag As Integer)
-        PipeTags.Add(PipeTag)
+    Public Sub AddPipe(ByVal Tag As Integer)
+        mvarPipeTags.Add(Tag)
     End Sub
-
-    Public Sub AddJct(ByVal JctTag As Integer)
-        JctTags.Add(JctTag)
+    Public Sub AddJct(ByVal Tag As Integer)
+        mvarJctTags.Add(Tag)
     End Sub
-
     Public Sub Clear()
-        PipeTags.Clear()
-        JctTags.Clear()
+        mvarPipeTags.Clear()
+        mvarJctTags.Clear()
         GroupName = ""
         PipeTagCommon = 0
     End Sub
-
-    ''' <summary>Turns the path around: the last pipe and junction come first.</summary>
-    Public Sub ReverseObjects()
-        PipeTags.Reverse()
-        JctTags.Reverse()
-    End Sub
-
-    ''' <summary>The number of the path's Index-th pipe (from 1), in drawing order.</summary>
+    ''' <summary>The number of the path's Index-th pipe (from 1), in flow order.</summary>
     Default Public ReadOnly Property PipeTag(ByVal Index As Integer) As Integer
         Get
-            Return PipeTags(Index - 1)
+            Return mvarPipeTags(Index - 1)
         End Get
     End Property
-
     ''' <summary>The number of the Index-th junction (from 1) at the ends of the pipes.</summary>
     Public ReadOnly Property JctTag(ByVal Index As Integer) As Integer
         Get
-            Return JctTags(Index - 1)
+            Return mvarJctTags(Index - 1)
         End Get
     End Property
-
     Public ReadOnly Property NumJcts As Integer
         Get
-            Return JctTags.Count
+            Return mvarJctTags.Count
         End Get
     End Property
-
     Public ReadOnly Property NumPipes As Integer
         Get
-            Return PipeTags.Count
+            Return mvarPipeTags.Count
         End Get
     End Property
-
     Public ReadOnly Property PipeTagFirst As Integer
         Get
-            Return If(PipeTags.Count > 0, PipeTags(0), 0)
+            Return If(mvarPipeTags.Count > 0, mvarPipeTags(0), 0)
         End Get
     End Property
-
     Public ReadOnly Property PipeTagLast As Integer
         Get
-            Return If(PipeTags.Count > 0, PipeTags(PipeTags.Count - 1), 0)
+            Return If(mvarPipeTags.Count > 0, mvarPipeTags(mvarPipeTags.Count - 1), 0)
         End Get
     End Property
-
-    ''' <summary>The model index of the first pipe; 0 when the model has no pipe of that number.</summary>
     Public ReadOnly Property PipeIndexFirst As Integer
         Get
-            Return PipeIndexFromTag(PipeTagFirst)
+            Return Workspace_Mod.PipeIndexFromTag(PipeTagFirst)
         End Get
     End Property
-
     Public ReadOnly Property PipeIndexLast As Integer
         Get
-            Return PipeIndexFromTag(PipeTagLast)
+            Return Workspace_Mod.PipeIndexFromTag(PipeTagLast)
         End Get
     End Property
-
     Public ReadOnly Property PipeIndexCommon As Integer
         Get
-            Return PipeIndexFromTag(PipeTagCommon)
+            Return If(PipeTagCommon > 0, Workspace_Mod.PipeIndexFromTag(PipeTagCommon), 0)
         End Get
     End Property
-
+    ''' <summary>Turns the path round: the last pipe and junction become the first.</summary>
+    Public Sub ReverseObjects()
+        mvarPipeTags.Reverse()
+        mvarJctTags.Reverse()
+    End Sub
 End Class
