@@ -3157,9 +3157,6 @@ End Namespace
     Public Function FormatObjLabel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetPipeThickness(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetVisualLabelStrings(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -3170,9 +3167,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function PlaceVRLegendTextOnDiagram(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowLinkPipesInColor(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ToLowerAFT(ParamArray autoArgs() As Object) As Object
