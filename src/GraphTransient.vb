@@ -153,7 +153,7 @@ Public Class GraphTransient
     Private Function PipeLength(ByVal Tag As Integer) As Double
         Dim Index As Integer = PipeIndexFromTag(Tag)
         If Index <= 0 Then Return 0
-        Return PipeObj(Index).LengthTotalFeet * GetConversionFactor(UnitTypeEnum.Length, UnitFamily(UnitTypeEnum.Length).BaseUnit, XUnits)
+        Return PipeObj(Index).LengthTotalFeet / Units_Mod.Convert_To_Feet(XUnits)
     End Function
 
     ''' <summary>
