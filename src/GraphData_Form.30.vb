@@ -499,6 +499,7 @@ Partial Class GraphData_Form
             ' Count-only callers need NumGradelinePlots only.
             If CalcNumPlotsOnly = True Then Exit Sub
 
+            .GraphGrTransObj.PlotGradeline(GlobalDeclarations.TransOutFile.GetNearestTimeStepInFile(ComponentData.TransientControl.StartTimeSeconds), True, Nothing)
             SetDefaultLegend(ErrorFlag)
 
         End With

@@ -173,34 +173,87 @@ Public Class GraphTransient
             For Each Group As Integer In ProfileGroups
                 If Group < 0 OrElse Group >= ProfileFlowPaths.Length Then Continue For
                 For j As Integer = 1 To ProfilePlots.Count - 1
-                    Dim Kind As paramValEnum = ProfilePlots(j)
-                    Dim IsTimeStep As Boolean = (Kind = paramValEnum.paramValAnimateOutfile OrElse Kind = paramValEnum.paramValAnimateSolver)
-                    Dim S As Series
-                    If NewSeries Then
-                        S = FORMGraph.GraphSeriesSwiftNew()
-                        If Axis = 1 Then DirectCast(S.View, SwiftPlotSeriesView).AxisY = FORMGraph.GraphAxisY2AddSwift
-                        FORMGraph.GRA_Data.Series.Add(S)
-                        If IsTimeStep Then AnimationPlots.Add(S)
-                    ElseIf IsTimeStep AndAlso Animated < AnimationPlots.Count Then
-                        S = AnimationPlots(Animated)
-                        Animated += 1
-                        S.Points.Clear()
-                    Else
-                        Continue For
-                    End If
-                    For Each Pt As PointF In ProfilePoints(ProfileFlowPaths(Group), Group, Parameter, Axis, Kind, TimeStep, DA)
-                        FORMGraph.GraphSeriesAddPoint(S, Pt.X, Pt.Y, True)
-                    Next
+                    Dim Kind As PlotKind
+                    Select Case ProfilePlots(j)
+                        Case paramValEnum.paramValMax : Kind = PlotKind.Max
+                        Case paramValEnum.paramValMin : Kind = PlotKind.Min
+                        Case paramValEnum.paramValDesignAlertMax : Kind = PlotKind.DesignAlertMax
+                        Case paramValEnum.paramValDesignAlertMin : Kind = PlotKind.DesignAlertMin
+                        Case paramValEnum.paramValSteadyState : Kind = PlotKind.FirstRecord
+                        Case Else : Kind = PlotKind.TimeStep
+                    End Select
+                    AddPathSeries(ProfileFlowPaths(Group), Offset(ProfileOffsets, Group), Parameter, Axis, Kind, TimeStep, NewSeries, Animated, DA)
                 Next
             Next
         Next
     End Sub
 
+    ''' <summary>
+    ''' Draws the gradeline plots from the open output file: for each path in GradelineGroups and
+    ''' each plot after the first entry of GradelinePlots (EGL, HGL or elevation; max, min, steady
+    ''' state, TimeStep or a design alert), one series along the path, as PlotProfile does.
+    ''' </summary>
+    Public Sub PlotGradeline(ByVal TimeStep As Integer, ByVal NewSeries As Boolean, ByRef DA() As String)
+        Dim Animated As Integer = 0
+        For Each Group As Integer In GradelineGroups
+            If Group < 0 OrElse Group >= GradelineFlowPaths.Length Then Continue For
+            For j As Integer = 1 To GradelinePlots.Count - 1
+                Dim Name As String = GradelinePlots(j).ToString
+                Dim Parameter As GraphProfileEnum = If(Name.StartsWith("EGL"), GraphProfileEnum.GraphProfileEGL, If(Name.StartsWith("HGL"), GraphProfileEnum.GraphProfileHGL, GraphProfileEnum.GraphProfileElevation))
+                Dim Kind As PlotKind = PlotKind.FirstRecord
+                If Name.EndsWith("DesignAlertMax") Then
+                    Kind = PlotKind.DesignAlertMax
+                ElseIf Name.EndsWith("DesignAlertMin") Then
+                    Kind = PlotKind.DesignAlertMin
+                ElseIf Name.EndsWith("Max") Then
+                    Kind = PlotKind.Max
+                ElseIf Name.EndsWith("Min") Then
+                    Kind = PlotKind.Min
+                ElseIf Name.Contains("Animate") Then
+                    Kind = PlotKind.TimeStep
+                End If
+                AddPathSeries(GradelineFlowPaths(Group), Offset(GradelineOffsets, Group), Parameter, 0, Kind, TimeStep, NewSeries, Animated, DA)
+            Next
+        Next
+    End Sub
+
+    Private Enum PlotKind
+        Max
+        Min
+        FirstRecord
+        TimeStep
+        DesignAlertMax
+        DesignAlertMin
+    End Enum
+
+    Private Shared Function Offset(ByVal Offsets As Dictionary(Of Integer, Double), ByVal Group As Integer) As Double
+        If Offsets.ContainsKey(Group) Then Return Offsets(Group)
+        Return 0
+    End Function
+
+    ''' <summary>Adds the series of one plot of a path to the graph, or redraws the next time step series.</summary>
+    Private Sub AddPathSeries(ByVal Path As FlowPath, ByVal Start As Double, ByVal Parameter As Integer, ByVal Axis As Integer, ByVal Kind As PlotKind, ByVal TimeStep As Integer, ByVal NewSeries As Boolean, ByRef Animated As Integer, ByRef DA() As String)
+        Dim S As Series
+        If NewSeries Then
+            S = FORMGraph.GraphSeriesSwiftNew()
+            If Axis = 1 Then DirectCast(S.View, SwiftPlotSeriesView).AxisY = FORMGraph.GraphAxisY2AddSwift
+            FORMGraph.GRA_Data.Series.Add(S)
+            If Kind = PlotKind.TimeStep Then AnimationPlots.Add(S)
+        ElseIf Kind = PlotKind.TimeStep AndAlso Animated < AnimationPlots.Count Then
+            S = AnimationPlots(Animated)
+            Animated += 1
+            S.Points.Clear()
+        Else
+            Exit Sub
+        End If
+        For Each Pt As PointF In PathPoints(Path, Start, Parameter, Axis, Kind, TimeStep, DA)
+            FORMGraph.GraphSeriesAddPoint(S, Pt.X, Pt.Y, True)
+        Next
+    End Sub
+
     ''' <summary>The points of one plot of a path: each pipe's inlet value at its start and outlet value at its end.</summary>
-    Private Function ProfilePoints(ByVal Path As FlowPath, ByVal Group As Integer, ByVal Parameter As Integer, ByVal Axis As Integer, ByVal Kind As paramValEnum, ByVal TimeStep As Integer, ByRef DA() As String) As List(Of PointF)
+    Private Function PathPoints(ByVal Path As FlowPath, ByVal Distance As Double, ByVal Parameter As Integer, ByVal Axis As Integer, ByVal Kind As PlotKind, ByVal TimeStep As Integer, ByRef DA() As String) As List(Of PointF)
         Dim Points As New List(Of PointF)
-        Dim Distance As Double = 0
-        If ProfileOffsets.ContainsKey(Group) Then Distance = ProfileOffsets(Group)
         Dim Units As String = AxisUnits(Axis)
         Dim InletID As Integer = Graphics.PipeProfileParameters(Parameter).InletPipeOutputType
         Dim OutletID As Integer = Graphics.PipeProfileParameters(Parameter).OutletPipeOutputType
@@ -212,12 +265,12 @@ Public Class GraphTransient
             Dim FileIndex As Integer = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, Tag, 0)
             Dim ValueIn, ValueOut As Double
             Select Case Kind
-                Case paramValEnum.paramValMax, paramValEnum.paramValMin
-                    Dim Flag As MaxMinEnum = If(Kind = paramValEnum.paramValMax, MaxMinEnum.MaxFlag, MaxMinEnum.MinFlag)
+                Case PlotKind.Max, PlotKind.Min
+                    Dim Flag As MaxMinEnum = If(Kind = PlotKind.Max, MaxMinEnum.MaxFlag, MaxMinEnum.MinFlag)
                     ValueIn = TransOutFile.GetMaxMinValue(TransObjTypeEnum.TransObjTypePipe, FileIndex, InletID, Flag, True, 0, -1, -1, 0, Units, True)
                     ValueOut = TransOutFile.GetMaxMinValue(TransObjTypeEnum.TransObjTypePipe, FileIndex, OutletID, Flag, True, 0, -1, -1, 0, Units, True)
-                Case paramValEnum.paramValDesignAlertMax, paramValEnum.paramValDesignAlertMin
-                    Dim Flag As MaxMinEnum = If(Kind = paramValEnum.paramValDesignAlertMax, MaxMinEnum.MaxFlag, MaxMinEnum.MinFlag)
+                Case PlotKind.DesignAlertMax, PlotKind.DesignAlertMin
+                    Dim Flag As MaxMinEnum = If(Kind = PlotKind.DesignAlertMax, MaxMinEnum.MaxFlag, MaxMinEnum.MinFlag)
                     Dim Limit As Double, Description As String = ""
                     Dim PipeIndex As Integer = PipeIndexFromTag(Tag)
                     If PipeIndex <= 0 OrElse Not PipeObj(PipeIndex).DesignAlertExists_FathomArrow(Parameter, Flag, Limit, Description) Then Continue For
@@ -226,7 +279,7 @@ Public Class GraphTransient
                     Dim Slot As Integer = Axis * 2 + If(Flag = MaxMinEnum.MaxFlag, 0, 1)
                     If DA IsNot Nothing AndAlso Slot < DA.Length AndAlso DA(Slot) = "" Then DA(Slot) = Description
                 Case Else
-                    Dim FromStep As Integer = If(Kind = paramValEnum.paramValSteadyState, 0, TimeStep)
+                    Dim FromStep As Integer = If(Kind = PlotKind.FirstRecord, 0, TimeStep)
                     ValueIn = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, FileIndex, InletID, 0, FromStep, Units, True, 0)
                     ValueOut = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, FileIndex, OutletID, 1, FromStep, Units, True, 0)
             End Select
