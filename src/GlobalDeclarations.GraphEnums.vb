@@ -19,6 +19,12 @@ Partial Module GlobalDeclarations
         GraphProfileTemperatureOuterSurf = 13
     End Enum
 
+    ''' <summary>A pipe parameter of the transient graphs and the animation, by its profile parameter index (GraphProfileEnum).</summary>
+    Public Enum transFilePipeEnum As Integer
+        transFilePipeElevation = GraphProfileEnum.GraphProfileElevation
+        transFilePipePressureStatic = GraphProfileEnum.GraphProfilePressureStatic
+    End Enum
+
     ''' <summary>The plots of a profile graph (GraphTransient.ProfilePlots) and the animation of a graph.</summary>
     Public Enum paramValEnum As Integer
         paramValMaxMin = 0

@@ -4328,10 +4328,6 @@ End Namespace
     cFixedTemp
     cTransferHeat
   End Enum
-  Public Enum transFilePipeEnum
-    transFilePipeElevation
-    transFilePipePressureStatic
-  End Enum
   Public Enum TransientModelTypeEnum
     DecoupledFromGSC
   End Enum
