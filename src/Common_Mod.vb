@@ -185,19 +185,5 @@ Public Enum IconsEnum
     Information = MessageBoxIcon.Information
 End Enum
 
-'//** Codes of GetSpecialOutputFlags with a name
-Public Enum SpecialOutputTypesEnum
-    OutputTypeClosed = 5
-    OutputTypeClosedOrOpen = 6
-    OutputTypeMerge = 7
-    OutputTypeSpecificFailed = 8
-End Enum
 
-Public Enum GetSpecialOutputFlagsEnum
-    NaO_WPNotDefined = 9
-End Enum
 
-Public Enum SpecialOutputFlagsEnum
-    ReportFlag
-    ReportValue
-End Enum

@@ -15,6 +15,29 @@ Public Class FlowPath
     Public Sub AddJct(ByVal Tag As Integer)
         mvarJctTags.Add(Tag)
     End Sub
+    Public Sub Clear()
+        mvarPipeTags.Clear()
+        mvarJctTags.Clear()
+        GroupName = ""
+        PipeTagCommon = 0
+    End Sub
+    ''' <summary>The number of the path's Index-th pipe (from 1), in flow order.</summary>
+    Default Public ReadOnly Property PipeTag(ByVal Index As Integer) As Integer
+        Get
+            Return mvarPipeTags(Index - 1)
+        End Get
+    End Property
+    ''' <summary>The number of the Index-th junction (from 1) at the ends of the pipes.</summary>
+    Public ReadOnly Property JctTag(ByVal Index As Integer) As Integer
+        Get
+            Return mvarJctTags(Index - 1)
+        End Get
+    End Property
+    Public ReadOnly Property NumJcts As Integer
+        Get
+            Return mvarJctTags.Count
+        End Get
+    End Property
     Public ReadOnly Property NumPipes As Integer
         Get
             Return mvarPipeTags.Count

@@ -171,22 +171,6 @@ Partial Public Module GlobalDeclarations
         OutRelative
     End Enum
 
-    Public Enum GraphProfileEnum
-        GraphProfileHGL
-        GraphProfileEGL
-        GraphProfilePressureStatic
-        GraphProfilePressureStagnation
-        GraphProfileVolumetricFlowrate
-        GraphProfileMassFlowrate
-        GraphProfileVelocity
-        GraphProfileTemperature
-        GraphProfileElevation
-        GraphProfileReynoldsNumber
-        GraphProfileFrictionFactor
-        GraphProfileResidenceTime
-        GraphProfileTemperatureWall
-        GraphProfileTemperatureOuterSurf
-    End Enum
 
     Public Enum gscAccessEnum
         gscAccessUnavailable
@@ -297,14 +281,6 @@ Partial Public Module GlobalDeclarations
         modelNotSavedEraseOutputRequired
     End Enum
 
-    Public Enum MultiScenErrorEnum
-        multiscenerrorNone
-        multiscenerrorNoOutputFile
-        multiscenerrorXTSStartTime
-        multiscenerrorXTSDeltaTime
-        multiscenerrorXTSSteps
-        multiscenerrorXTSFrequency
-    End Enum
 
     Public Enum optConstraintSpecEnum
         optConstSpecUserSpecified
@@ -329,36 +305,7 @@ Partial Public Module GlobalDeclarations
         optobjCostTypeFlowVolume
     End Enum
 
-    Public Enum paramValEnum
-        paramValSteadyState
-        paramValMax
-        paramValMin
-        paramValMaxMin
-        paramValTime
-        paramValAnimateOutfile
-        paramValAnimateSolver
-        paramValDesignAlertMax
-        paramValDesignAlertMin
-    End Enum
 
-    Public Enum paramValGradelineEnum
-        None
-        HGLSteadyState
-        HGLMax
-        HGLMin
-        HGLAnimateOutfile
-        HGLAnimateSolver
-        HGLDesignAlertMax
-        HGLDesignAlertMin
-        EGLSteadyState
-        EGLMax
-        EGLMin
-        EGLAnimateOutfile
-        EGLAnimateSolver
-        EGLDesignAlertMax
-        EGLDesignAlertMin
-        Elevation
-    End Enum
 
     ' PD_FlowrateType 1 and 2 are entered as percent speed (Pump.19).
     Public Enum PD_FlowrateTypeEnum

@@ -250,18 +250,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -508,43 +496,6 @@ End Namespace
     End Sub
     Public Nodes As Global.CodeBase.AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
   End Class
-  Public Class AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item)
-      End Set
-    End Property
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item_Item)
-      End Set
-    End Property
-  End Class
-  Public Class AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item_Item)
-      End Set
-    End Property
-  End Class
   Public Class AutoT_AutoT_JctControlValve_JControlValve
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -587,11 +538,6 @@ End Namespace
     End Sub
     Public Status As Object
     Public UnitSystem As Object
-  End Class
-  Public Class AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputCtrlName As Object
   End Class
   Public Class AutoT_DiagramTreeModule_FormSizingSummary
     Public Sub New(ParamArray autoArgs() As Object)
@@ -893,28 +839,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_GraphData_Form_AccessType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public aReadOnly As Object
-  End Class
-  Public Class AutoT_GraphData_Form_CopyJunctionCallType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public copySystemCurve As Object
-  End Class
   Public Class AutoT_GraphData_Form_eUnitsType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_FormGraphCancel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function DisplayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DisplayStatusCancel As Object
   End Class
   Public Class AutoT_GraphData_Form_FormGraphGuide
     Public Sub New(ParamArray autoArgs() As Object)
@@ -923,78 +851,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_GraphData_Form_GetOutputVarIndexNum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jout_Pi_HTotal As Object
-    Public jout_Pi_PStatic As Object
-    Public jout_Po_HTotal As Object
-    Public jout_Po_PStatic As Object
-    Public jout_Qj As Object
-    Public jout_Qm_AtJct As Object
-  End Class
-  Public Class AutoT_GraphData_Form_HeadCapacityFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public headflow_rho_normalized As Object
-  End Class
-  Public Class AutoT_GraphData_Form_JctDataType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public jctFlowControl As Object
-    Public jctMultiConsPump As Object
-    Public jctSinkorSource As Object
-  End Class
-  Public Class AutoT_GraphData_Form_JctTransGraphOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayStatus As Object
-    Public JctType As Object
-  End Class
-  Public Class AutoT_GraphData_Form_PipeOutputs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flow_avg_this_step As Object
-    Public press_diff_avg_this_step As Object
-    Public transient_head As Object
-    Public velocity As Object
-  End Class
-  Public Class AutoT_GraphData_Form_PropertyCodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Jct_VolumeFlowInLink_Code As Object
-    Public Jct_WtFlowInLink_Code As Object
-  End Class
-  Public Class AutoT_GraphData_Form_PumpSummaryOutputs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public transient_NPSHa As Object
-  End Class
-  Public Class AutoT_GraphData_Form_RENVEVIAFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public flow_cfs As Object
-    Public flow_lbm_s As Object
-  End Class
-  Public Class AutoT_GraphData_Form_ScenarioOutputType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Distributed As Object
-  End Class
-  Public Class AutoT_GraphData_Form_spTypeConditionNumber
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public spTypeCond_SystemCurve As Object
-  End Class
   Public Class AutoT_GraphData_Form_UOM
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Time As Object
-  End Class
-  Public Class AutoT_GraphData_Form_VariablePropertyType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PropOFF As Object
   End Class
   Public Class AutoT_GraphDataMultiGraph_Form_clParameter
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1022,136 +882,6 @@ End Namespace
       Return Nothing
     End Function
     Public Count As Object
-  End Class
-  Public Class AutoT_GraphTransient_AnimationPlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_GradelineFlowPaths
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item)
-      End Set
-    End Property
-    Public Function AddJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GroupName As Object
-    Public NumPipes As Object
-    Public PipeIndexCommon As Object
-    Public PipeIndexFirst As Object
-    Public PipeIndexLast As Object
-    Public PipeTagCommon As Object
-    Public PipeTagFirst As Object
-    Public PipeTagLast As Object
-    Public Function ReverseObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selected As Object
-  End Class
-  Public Class AutoT_GraphTransient_GradelinePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_GraphTransient_PipeNumComputeSec
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_ProfilePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoJcts
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoPipes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipes_Item)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsKey(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Remove(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoPipeTransWHOutType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphTransient_TransOutInfoPipeTransWHOutType_Item)
-      End Set
-    End Property
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphTransient_TransOutInfoTransientInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Frequency As Object
-    Public NumberOfTimeSteps As Object
-    Public StartTimeSeconds As Object
-    Public StopTimeSeconds As Object
-    Public TimeStepSeconds As Object
-    Public XTSFlag As Object
   End Class
   Public Class AutoT_GSCManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1511,71 +1241,6 @@ End Namespace
     End Function
     Public Count As Object
     Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoTC_GraphData_Form_JctTransGraphOutputParams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphData_Form_JctTransGraphOutputParams
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphData_Form_JctTransGraphOutputParams)
-      End Set
-    End Property
-    Public Item() As Global.CodeBase.AutoT_AutoTC_GraphData_Form_JctTransGraphOutputParams_Item
-  End Class
-  Public Class AutoTC_GraphTransient_GradelinePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphTransient_GradelinePlots
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphTransient_GradelinePlots)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_GraphTransient_ProfilePlots
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphTransient_ProfilePlots
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphTransient_ProfilePlots)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoTC_GraphTransient_TransOutInfoTransientInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_GraphTransient_TransOutInfoTransientInfo
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_GraphTransient_TransOutInfoTransientInfo)
-      End Set
-    End Property
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -2122,18 +1787,9 @@ End Namespace
     End Class
   End Class
   Partial Class GraphData_Form
-    Public AccessType As Global.CodeBase.AutoT_GraphData_Form_AccessType
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function CheckListSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearOptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
-    Public cu As Object
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
     Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -2141,10 +1797,6 @@ End Namespace
     Public Function FindTreeNodeByText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function FlowParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FormGraphCancel As Global.CodeBase.AutoT_GraphData_Form_FormGraphCancel
     Public FormGraphGuide As Global.CodeBase.AutoT_GraphData_Form_FormGraphGuide
     Public Function GetBleedPumpCurves(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -2152,26 +1804,10 @@ End Namespace
     Public Function GetIntegerListDupesRemoved(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetOptionGD(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetOutputVarIndexNum As Global.CodeBase.AutoT_GraphData_Form_GetOutputVarIndexNum
     Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public HeadCapacityFlowType As Global.CodeBase.AutoT_GraphData_Form_HeadCapacityFlowType
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitializeComponent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ItemIsInList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctDataType As Global.CodeBase.AutoT_GraphData_Form_JctDataType
-    Public JctTransGraphOutputParams As Global.CodeBase.AutoTC_GraphData_Form_JctTransGraphOutputParams
-    Public Function ListSelect(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function Load_Force_Units(ParamArray autoArgs() As Object) As Object
@@ -2204,42 +1840,13 @@ End Namespace
     Public Function Load_VolumetricFlowRate_Units(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function LoadPipesIntoListDisabled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PipeOutputs As Global.CodeBase.AutoT_GraphData_Form_PipeOutputs
-    Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PropertyCodes As Global.CodeBase.AutoT_GraphData_Form_PropertyCodes
-    Public Function PumpConfigurationEfficiencyDataAreSame(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PumpConfigurationHeadDataAreSame(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PumpSummaryOutputs As Global.CodeBase.AutoT_GraphData_Form_PumpSummaryOutputs
-    Public RENVEVIAFlowType As Global.CodeBase.AutoT_GraphData_Form_RENVEVIAFlowType
-    Public ScenarioOutputType As Global.CodeBase.AutoT_GraphData_Form_ScenarioOutputType
-    Public Function SetPumpTitles(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowSolutionsGraph As Object
-    Public spTypeConditionNumber As Global.CodeBase.AutoT_GraphData_Form_spTypeConditionNumber
     Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StoreListSelections(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function ToHTMLTable(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
-    Public VariablePropertyType As Global.CodeBase.AutoT_GraphData_Form_VariablePropertyType
   End Class
   Public Class GraphDataMultiGraph_Form
     Inherits Global.System.Windows.Forms.Form
@@ -2315,43 +1922,13 @@ End Namespace
     End Enum
   End Class
   Partial Module Graphics
-    Public Function AllArrayValuesSame(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function CalcConstraintValue_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CompareArrays(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawArc(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DrawLine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillPie(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FillRectangle(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function FormatObjLabel(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function FromImage(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPipeThickness(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function GetVisualLabelStrings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsCheckBoxChecked(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function LoadVRAnnotations(ParamArray autoArgs() As Object) As Object
@@ -2360,19 +1937,7 @@ End Namespace
     Public Function LoadVRLabCtrls(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function MeasureString(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function PlaceVRLegendTextOnDiagram(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResetClip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetClip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ShowLinkPipesInColor(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Module
@@ -2382,96 +1947,6 @@ End Namespace
     End Sub
     Public GraphsAndChildren As Global.CodeBase.AutoT_GraphTiler_UC_GraphsAndChildren
   End Class
-  Public Class GraphTransient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function AddGradelineFlowPath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddProfileFlowPath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AnimationPlots As Global.CodeBase.AutoT_GraphTransient_AnimationPlots
-    Public Function ClearGradelineFlowPaths(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearProfileFlowPaths(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetMaxPointsInAnyGradelineFlowPath As Object
-    Public Function GetMaxPointsInAnyProfileFlowPath(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GradelineFlowPathIndexForPlot As Object
-    Public GradelineFlowPaths() As Global.CodeBase.AutoT_GraphTransient_GradelineFlowPaths
-    Public Function GradelineGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GradelineParameterForPlot As Object
-    Public GradeLinePlotMaxDesignAlert As Object
-    Public GradeLinePlotMinDesignAlert As Object
-    Public GradelinePlots As Global.CodeBase.AutoTC_GraphTransient_GradelinePlots
-    Public Function LoadChartGR(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadChartGRY2(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumGradelineFlowPaths As Object
-    Public NumGradelinePlots As Object
-    Public NumGradelinePoints As Object
-    Public NumProfileFlowPaths As Object
-    Public NumProfilePlots As Object
-    Public NumProfilePoints As Object
-    Public NumStaticPlots As Object
-    Public PipeNumComputeSec As Global.CodeBase.AutoT_GraphTransient_PipeNumComputeSec
-    Public Function PlotProfile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProfileFlowPathIndexForPlot As Object
-    Public ProfileFlowPaths() As Global.CodeBase.FlowPath
-    Public Function ProfileGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProfilePlotMaxDesignAlert As Object
-    Public ProfilePlotMinDesignAlert As Object
-    Public ProfilePlots As Global.CodeBase.AutoTC_GraphTransient_ProfilePlots
-    Public Function SetupGradelineOffsets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupGraph(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupProfileOffsets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SkipData As Object
-    Public TransOutInfoJcts As Global.CodeBase.AutoT_GraphTransient_TransOutInfoJcts
-    Public TransOutInfoPipes As Global.CodeBase.AutoT_GraphTransient_TransOutInfoPipes
-    Public TransOutInfoPipeTransWHOutType As Global.CodeBase.AutoT_GraphTransient_TransOutInfoPipeTransWHOutType
-    Public TransOutInfoTransientInfo As Global.CodeBase.AutoTC_GraphTransient_TransOutInfoTransientInfo
-    Public Class TransientInfo
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Frequency As Object
-      Public NumberOfTimeSteps As Object
-      Public StartTimeSeconds As Object
-      Public StopTimeSeconds As Object
-      Public TimeStepSeconds As Object
-      Public XTSFlag As Object
-    End Class
-  End Class
-  Public Enum GraphTypeEnum
-    FileType
-    GraphType
-  End Enum
   Public Enum GridTagControlEnum
     ctrPipeHT
   End Enum
@@ -2495,16 +1970,6 @@ End Namespace
     gJctPerValvOpen_pct
     gOrificeArea_ft2
     gOrificeDiameter_ft
-  End Enum
-  Public Enum HeatExchSumDataOutputEnum
-    HexHeatTransfer
-    HexMassflowOverall
-    HexVolumeflowOverall
-  End Enum
-  Public Enum HexSumOutputEnum
-    HexSumHexType
-    HexSumName
-    HexSumThermalLink
   End Enum
   Public Enum impellerRatingEnum
     ratio
@@ -2565,13 +2030,6 @@ End Namespace
     JCTYPE_CONTROL_VALVE
     JCTYPE_RELIEF_VALVE
     JCTYPE_VALVE
-  End Enum
-  Public Enum JctOutputFieldsListEnum
-    JctFlowOut
-    JctMassFlowOut
-  End Enum
-  Public Enum JctOutputTypeEnum
-    jtypeJSpecCondStatus
   End Enum
   Public Enum JctSpecCondEnum
     jctCondCheckValveBack
@@ -2661,23 +2119,6 @@ End Namespace
     RestrictedUserAccessXTS
     Stagnant
     XTSAreBoundaryFlow
-  End Enum
-  Public Enum MultiScenarioDisplayEnum
-    AllScenarios
-  End Enum
-  Public Enum MultiScenarioDisplayTypeEnum
-    MultiScenDisplayNone
-  End Enum
-  Partial Class MultiScenarioOutput
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Enum MultiScenDisplayEnum
-    MSDisplayRowGrouped
-  End Enum
-  Public Enum MultiScenDisplayTypeEnum
-    AllScenarios
   End Enum
   Public Enum NFPAmodeEnum
     NFPAmodeExhaustive
@@ -2799,37 +2240,8 @@ End Namespace
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans
   End Enum
-  Public Enum OutputItemsEnum
-    optAmbTemp
-    optElevation
-    optElevationTank
-    optElevationTankJ
-    optHTCoeff
-    optHTCoeffImp
-    optID
-    optLength
-  End Enum
   Public Enum OutputReportForm_TypeEnum
     Dlg
-  End Enum
-  Public Enum OutputValueEnum
-    optCoating
-    optDiameter
-    optMaterial
-    optRawValues
-  End Enum
-  Public Enum OutputVariablesEnum
-    JUNC_BULKMODULUS
-    JUNC_DENSITY
-    JUNC_PRESSURE
-    JUNC_SOUNDSPEED
-    JUNC_STATICTEMPERATURE
-    JUNC_VELOCITY
-    PIPE_MASSFLOWRATE
-    PIPE_STATICTRANSDENSITY
-    PIPE_TRANSIENTFROUDENUMBER
-    PIPE_TRANSIENTVELOCITY
-    PIPE_VOLUMEFLOWRATE
   End Enum
   Public Enum ParameterDataColIdxEnum
     massflow
@@ -2842,9 +2254,6 @@ End Namespace
   End Enum
   Public Enum pfaAccessEnum
     pfaAccessUse
-  End Enum
-  Public Enum PipeOutputTypeEnum
-    ptypePSpecCondStatus
   End Enum
   Public Enum PipeRoughTypeEnum
     Absolute
@@ -3352,10 +2761,6 @@ End Namespace
   Public Enum TransferHeat_Enum
     cFixedTemp
     cTransferHeat
-  End Enum
-  Public Enum transFilePipeEnum
-    transFilePipeElevation
-    transFilePipePressureStatic
   End Enum
   Public Enum TransientModelTypeEnum
     DecoupledFromGSC
