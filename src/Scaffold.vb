@@ -1166,11 +1166,6 @@ End Namespace
     Public ShowTextBox As Object
     Public Text As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowActivate As Object
-  End Class
   Public Class AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_DefaultLayer
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1218,21 +1213,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMMDI_Font_FontFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMMDI_GraphList_lst_Current
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SelectedNode As Object
   End Class
   Public Class AutoT_AutoT_AutoT_FORMOutput_LST_EventMessagesByJct_Items
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1593,110 +1573,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Replace(,) As Global.CodeBase.AutoT_AutoT_AutoT_Dialog_Mod_PrintPageConfigs_BoxMiddleText_Replace
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_Application_Help
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HelpNamespace As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogColor
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Color As Object
-    Public FullOpen As Object
-    Public Function ShowDialog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogOpen
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FileName As Object
-    Public SafeFileName As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogSave
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FileName As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_DockLayer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GetDocument() As Global.CodeBase.AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
-    Public TabbedView1 As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_Font
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FontFamily As Global.CodeBase.AutoT_AutoT_AutoT_FORMMDI_Font_FontFamily
-    Public SizeInPoints As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_GraphList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BatchExport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BatchMultiScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BatchMultiScenarioGraphName As Object
-    Public Function GraphProcessEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphProcessStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public lst_Current As Global.CodeBase.AutoT_AutoT_AutoT_FORMMDI_GraphList_lst_Current
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_ScenarioMgrControl1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function FindScenarioNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function initialize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadScenarioTreeView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_tb_DeveloperAPI
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_TIM_AutoSave
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Edit_Copy
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Optimization_ColorLinks
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Pressed As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Options_CustomizeGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Tools_SizingLockCurrent
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_View_SelectGraphData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
   End Class
   Public Class AutoT_AutoT_FORMOutput_BTN_TimeStep_BackOne
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4140,11 +4016,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_Dialog_Mod_AutoSaveObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSaveStarted As Object
-  End Class
   Public Class AutoT_Dialog_Mod_Bookmarks
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -4242,93 +4113,6 @@ End Namespace
     Public Function SetupPrintFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_FORMMDI
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ActiveContentChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AnalysisType As Object
-    Public Application_Help As Global.CodeBase.AutoT_AutoT_FORMMDI_Application_Help
-    Public APS_ANS_SizingMode As Object
-    Public BackColor As Object
-    Public Function ChangePipeDrawMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CMDialogColor As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogColor
-    Public CMDialogFont As Object
-    Public CMDialogOpen As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogOpen
-    Public CMDialogPrint As Object
-    Public CMDialogSave As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogSave
-    Public costcalcMode As Object
-    Public Function DeactivateHelperForms(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayAlerts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function displayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DockLayer As Global.CodeBase.AutoT_AutoT_FORMMDI_DockLayer
-    Public Font As Global.CodeBase.AutoT_AutoT_FORMMDI_Font
-    Public GraphList As Global.CodeBase.AutoT_AutoT_FORMMDI_GraphList
-    Public gscAccess As Object
-    Public Icon As Object
-    Public MDIBackColor As Object
-    Public Function MNU_AnalysisRun(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_FileNew(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_FileSave(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpOverview(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpQuickStartGuide(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpWebLatestRelease(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpWebSubscriptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_ViewExtended(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ModelReady As Object
-    Public NFPAMode As Object
-    Public pfaAccess As Object
-    Public PrimaryWindowActive As Object
-    Public ScenarioMgrControl1 As Global.CodeBase.AutoT_AutoT_FORMMDI_ScenarioMgrControl1
-    Public Function SetActiveForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetAppEnabled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SlurryModulesAccess As Object
-    Public tb_DeveloperAPI As Global.CodeBase.AutoT_AutoT_FORMMDI_tb_DeveloperAPI
-    Public TIM_AutoSave As Global.CodeBase.AutoT_AutoT_FORMMDI_TIM_AutoSave
-    Public TopMost As Object
-    Public ts_File As Object
-    Public ts_Main As Object
-    Public tsb_Common As Object
-  End Class
-  Public Class AutoT_FORMMenus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public APS_ANS_SizingMode As Object
-    Public tb_Edit_Copy As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Edit_Copy
-    Public tb_Optimization_ColorLinks As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Optimization_ColorLinks
-    Public tb_Options_CustomizeGraph As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Options_CustomizeGraph
-    Public tb_Tools_SizingLockCurrent As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Tools_SizingLockCurrent
-    Public tb_View_SelectGraphData As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_View_SelectGraphData
   End Class
   Public Class AutoT_FORMOutput
     Inherits Global.System.Windows.Forms.Form
@@ -13050,7 +12834,7 @@ End Namespace
     Public Function ArrangeWorkspaceToolbox(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public AutoSaveObj As Global.CodeBase.AutoT_Dialog_Mod_AutoSaveObj
+    Public AutoSaveObj As Global.CodeBase.AutoSave
     Public Function BackupModelFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -13564,9 +13348,6 @@ End Namespace
     FormVR
     FormWorkspace
   End Enum
-  Public Module FORMMDIControls
-    Public Enabled As Object
-  End Module
   Public Enum FourQuadTypeEnum
     DynamicPump
   End Enum
@@ -13681,8 +13462,8 @@ End Namespace
     Public EventType2 As Object
     Public EXE_Mode As Object
     Public FORMGraph As Global.CodeBase.Graph_UC
-    Public FORMMDI As Global.CodeBase.AutoT_FORMMDI
-    Public FORMMenus As Global.CodeBase.AutoT_FORMMenus
+    Public FORMMDI As Global.CodeBase.MDI_Form
+    Public FORMMenus As Global.CodeBase.Menus_Form
     Public Function FORMOutput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -18230,12 +18011,6 @@ End Namespace
   Public Enum ScenarioIndexEnum
     ShowMultiScenarioData
   End Enum
-  Public Class ScenarioMgr_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormUsage As Object
-  End Class
   Public Class Scenarios_Cls
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
