@@ -39,17 +39,133 @@ Module Start_Mod
     End Sub
 
     ''' <summary>
-    ''' Start everything behind the licence check: set the program's globals up for an empty project,
-    ''' show the start-up window, then run the main window until the program closes.
+    ''' Start everything behind the licence check: set the program's globals and windows up, show
+    ''' the start-up window unless the preferences turn it off, act on its choice, then run the main
+    ''' window until the program closes and write the preferences back.
     ''' </summary>
     Friend Sub StartProgram()
 
-        InitializeProjectObjects()
+        SetupProgram()
 
-        Dim StartupForm As New StartupControl_Form
-        StartupForm.ShowDialog()
+        Dim ExitType As StartupControl_Form.FormExitOptions = StartupControl_Form.FormExitOptions.startupWorkspace
+        Dim FileName As String = ""
+        Dim Options As New StartupControl_Form.FastTrackFlags
+        If GeneralPref.ShowStartUpWindow Then
+            Using StartupForm As New StartupControl_Form
+                StartupForm.ShowDialog()
+                ExitType = StartupForm.FormExitType
+                FileName = StartupForm.FileToOpen
+                Options = StartupForm.FastTrackOptions
+                If StartupForm.DoNotShow Then GeneralPref.ShowStartUpWindow = False
+            End Using
+        End If
 
+        OpenMainWindow(ExitType, FileName, Options)
         System.Windows.Forms.Application.Run(FORMMDI)
+        EndProgram()
+
+    End Sub
+
+    ''' <summary>
+    ''' The globals of an empty project: the preferences from the INI file, the main window and its
+    ''' primary windows, and the auto-save counter.
+    ''' </summary>
+    Friend Sub SetupProgram()
+
+        Dim INIErrorCount As Integer
+        CheckINIFile(INIErrorCount)
+
+        FORMMenus = New Menus_Form
+        FORMWorkspace = New Workspace_Form
+        FORMInput = New Input_Form
+        FORMOutput = New Output_Form
+        FORMGraph = New Graph_UC
+        FormGraphTabber = New GraphTabber_Form
+        FORMVisual = New Visual_Form
+        GlobalDeclarations.FORMSizingPanel = New SizingConfigPanel_Form
+        FORMMDI = New MDI_Form
+
+        InitializeProjectObjects()
+        ProjectName = "Untitled"
+
+        AutoSaveObj = New AutoSave
+        If GeneralPref.AutoSaveMinutes > 0 Then
+            AutoSaveObj.NumMinuesToAutoSave = GeneralPref.AutoSaveMinutes
+            AutoSaveObj.StartAutoSave()
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows the main window with what the start-up window chose: an empty workspace, the model
+    ''' file FileName, or a new model built from the fast-track options.
+    ''' </summary>
+    Friend Sub OpenMainWindow(ByVal ExitType As StartupControl_Form.FormExitOptions, ByVal FileName As String,
+                              ByVal Options As StartupControl_Form.FastTrackFlags)
+
+        FORMMDI.Show()
+        Select Case ExitType
+            Case StartupControl_Form.FormExitOptions.startupOpenModel
+                If FileName <> "" Then
+                    ProjectName = FileName
+                    OpenNamedBuildFile()
+                End If
+            Case StartupControl_Form.FormExitOptions.startupFastTrackModel
+                BuildFastTrackModel(Options)
+        End Select
+        SetWindowCaptions()
+
+    End Sub
+
+    ''' <summary>
+    ''' A new empty model with the fast-track choices: the modules to use, the unit system, the
+    ''' working fluid with its pressure and temperature, and heat transfer.
+    ''' </summary>
+    Friend Sub BuildFastTrackModel(ByVal Options As StartupControl_Form.FastTrackFlags)
+
+        With Options
+            XTSEnabled = .UseXTS
+            GSCEnabled = .UseGSC
+            SSLEnabled = .UseSSL
+            APSEnabled = .UseAPS
+            ANSEnabled = .UseANS
+            If .UsePFA Then FORMMDI.pfaAccess = pfaAccessEnum.pfaAccessUse
+
+            ParameterData.UnitSystem = .UnitType
+            ParameterData.SIDefault = .MetricDefaults
+            If .SetUnitDefault Then
+                ChangeOutputControl(False, False, False, 0, False)
+                Write_INI_OutputPref()
+            End If
+
+            If .WorkingFluidOption > 0 Then
+                SystemData.NumberOfProjectFluids = 1
+                SystemData.ProjectFluid(1).FluidName = .WorkingFluidName
+                SystemData.DatabaseSource = .WorkingFluidDB
+                SystemData.Pressure = .FluidPressure
+                SystemData.PressureUnits = .FluidPressureUnits
+                SystemData.Temperature = .FluidTemperature
+                SystemData.TemperatureUnits = .FluidTemperatureUnits
+            End If
+            If .ModelHeatTransfer Then SystemData.VariableProperties = FathomEnums.VariableProperties.AsLoaded
+        End With
+
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+        FORMMDI.SetActiveForm(FORMWorkspace)
+
+    End Sub
+
+    ''' <summary>On the way out: the preferences are written back to the INI file.</summary>
+    Friend Sub EndProgram()
+
+        AutoSaveObj.StopAutoSave()
+        Write_INI_GeneralPref()
+        Write_INI_WorkspacePref()
+        Write_INI_ParamPref()
+        Write_INI_OutputPref()
+        Write_INI_UnitPref()
+        Write_INI_Language()
+        Write_INI_Lastfiles()
 
     End Sub
 

@@ -100,7 +100,7 @@ Partial Friend Class StartupControl_Form
                 'Set DB based upon track recent array
                 If RecentFluidIndex > 0 Then
                     .WorkingFluidDB = RecentFluidList(RecentFluidIndex).FluidDBType
-                    .WorkingFluidName = CMB_RecentFluids.SelectedIndex.ToString
+                    .WorkingFluidName = CMB_RecentFluids.Text
                     .WorkingFluidIndex = RecentFluidIndex
                 Else
                     ' A recent fluid was chosen but none is selected, so this gives the same
