@@ -620,16 +620,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document_DefaultLayer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function MoveAfter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MoveBefore(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_AutoT_DetailedTeeCheck_Form_JctTeeWye_JTeeWye_DiagramArrangementMode
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -749,36 +739,6 @@ End Namespace
     Public SCLabelText As Object
     Public Text As Object
     Public TextColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_AFTBackgroundImage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DefaultLayer As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document_DefaultLayer
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Selection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CopyArray As Object
   End Class
   Public Class AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1633,58 +1593,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_DiagramWS
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTBackgroundImage As Global.CodeBase.AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_AFTBackgroundImage
-    Public Function AFTClear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTGridLineColor As Object
-    Public AFTPipeDrawStyle As Object
-    Public Function AFTSelectAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackgroundImage As Object
-    Public Document As Global.CodeBase.AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document
-    Public Font As Object
-    Public GridCellSize As Object
-    Public GridCellSizeHeight As Object
-    Public GridCellSizeWidth As Object
-    Public GridLineColor As Object
-    Public GridLineDashPattern As Object
-    Public GridLineDashStyle As Object
-    Public GridLineWidth As Object
-    Public GridMajorLineColor As Object
-    Public GridMajorLineDashPattern As Object
-    Public GridMajorLineDashStyle As Object
-    Public GridMajorLineFrequency As Object
-    Public GridMajorLineWidth As Object
-    Public GridStyle As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selection As Global.CodeBase.AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Selection
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_LockImage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Width As Object
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_TimerRightMouseDown
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function [Stop](ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_UndefinedObjectsForm1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LoadListBoxes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3309,36 +3217,6 @@ End Namespace
       Return Nothing
     End Function
     Public WindowState As Object
-    Public Zoom As Object
-  End Class
-  Public Class AutoT_FORMWorkspace
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllBW As Object
-    Public Function ClearLastView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DiagramWS As Global.CodeBase.AutoT_AutoT_FORMWorkspace_DiagramWS
-    Public LockImage As Global.CodeBase.AutoT_AutoT_FORMWorkspace_LockImage
-    Public printbackgroundpicture As Object
-    Public PrintGrid As Object
-    Public Function Refresh(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveLastWorkspaceView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowLockState As Object
-    Public TimerRightMouseDown As Global.CodeBase.AutoT_AutoT_FORMWorkspace_TimerRightMouseDown
-    Public ToolTipPropertiesShown As Object
-    Public UndefinedObjectsForm1 As Global.CodeBase.AutoT_AutoT_FORMWorkspace_UndefinedObjectsForm1
-    Public UndoFlag As Object
-    Public Function UpdateSelectionCount(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public WorkspaceJctIndex As Object
-    Public WorkspacePipeIndex As Object
     Public Zoom As Object
   End Class
   Public Class AutoT_GeneralPref
@@ -8375,7 +8253,7 @@ End Namespace
     Public FORMSizingPanel As Global.CodeBase.AutoT_GlobalDeclarations_FORMSizingPanel
     Public FORMSolutionProgress As Global.CodeBase.SolutionProgress_Form
     Public FORMVisual As Global.CodeBase.AutoT_FORMVisual
-    Public FORMWorkspace As Global.CodeBase.AutoT_FORMWorkspace
+    Public FORMWorkspace As Global.CodeBase.Workspace_Form
     Public GSCManager As Global.CodeBase.AutoT_GSCManager
     Public HT As Global.CodeBase.AutoT_GlobalDeclarations_HT
     Public Function IsAutomatedSizingUsedAny(ParamArray autoArgs() As Object) As Object
@@ -14495,15 +14373,6 @@ End Namespace
     diagramVisual
     diagramWorkspace
   End Enum
-  Public Class Workspace_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum ShowLockStateEnum
-      All
-      Selected
-    End Enum
-  End Class
   Public Module Workspace_Mod
     Public Function ClearModelObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
