@@ -603,23 +603,6 @@ End Namespace
     Public ShowTextBox As Object
     Public Text As Object
   End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_DefaultLayer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function MoveAfter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MoveBefore(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_UndoManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_AutoT_DetailedTeeCheck_Form_JctTeeWye_JTeeWye_DiagramArrangementMode
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -709,36 +692,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_FORMOutput_ViewResultsQueue_Count
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMVisual_DiagramVR_AFTBackgroundImage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-    Public Image As Object
-    Public Width As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DefaultLayer As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_DefaultLayer
-    Public UndoManager As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_UndoManager
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMVisual_LBL_ObjText_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SCLabelColor As Object
-    Public SCLabelText As Object
-    Public Text As Object
-    Public TextColor As Object
   End Class
   Public Class AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1546,53 +1499,6 @@ End Namespace
     Public Function Dequeue(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_DiagramVR
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTBackgroundImage As Global.CodeBase.AutoT_AutoT_AutoT_FORMVisual_DiagramVR_AFTBackgroundImage
-    Public AFTGridLineColor As Object
-    Public AFTPipeDrawStyle As Object
-    Public BackgroundImage As Object
-    Public Function CreateGraphics(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Document As Global.CodeBase.AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document
-    Public GridCellSize As Object
-    Public GridCellSizeHeight As Object
-    Public GridCellSizeWidth As Object
-    Public GridLineColor As Object
-    Public GridLineDashPattern As Object
-    Public GridLineDashStyle As Object
-    Public GridLineWidth As Object
-    Public GridMajorLineColor As Object
-    Public GridMajorLineDashPattern As Object
-    Public GridMajorLineDashStyle As Object
-    Public GridMajorLineFrequency As Object
-    Public GridMajorLineWidth As Object
-    Public GridStyle As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_LBL_ObjText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_FORMVisual_LBL_ObjText_Item
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_PIC_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Left As Object
-    Public Printable As Object
-    Public Top As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_PIC_TimeStep
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
   End Class
   Public Class AutoT_AutoT_GlobalDeclarations_FORMSizingPanel_BTN_Lock
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3179,45 +3085,6 @@ End Namespace
     Public TREE_Warnings As Global.CodeBase.AutoT_AutoT_FORMOutput_TREE_Warnings
     Public ViewResultsQueue As Object
     Public WarningLevel As Object
-  End Class
-  Public Class AutoT_FORMVisual
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllBW As Object
-    Public Function ClearAnnotationIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ContentExists As Object
-    Public Function CurrentStep(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DiagramVR As Global.CodeBase.AutoT_AutoT_FORMVisual_DiagramVR
-    Public Function DisablePipeAnimation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EnablePipeAnimation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function getAnnotationIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LBL_ObjText As Global.CodeBase.AutoT_AutoT_FORMVisual_LBL_ObjText
-    Public LBL_Title As Global.CodeBase.GoRENVEVIAText
-    Public MaxImageControlIndex As Object
-    Public PIC_Legend As Global.CodeBase.AutoT_AutoT_FORMVisual_PIC_Legend
-    Public PIC_TimeStep As Global.CodeBase.AutoT_AutoT_FORMVisual_PIC_TimeStep
-    Public PrintBackgroundPicture As Object
-    Public PrintGrid As Object
-    Public ReadyToUpdate As Object
-    Public Function SetupSlider(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateLabelLocations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public WindowState As Object
-    Public Zoom As Object
   End Class
   Public Class AutoT_GeneralPref
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8252,7 +8119,7 @@ End Namespace
     End Function
     Public FORMSizingPanel As Global.CodeBase.AutoT_GlobalDeclarations_FORMSizingPanel
     Public FORMSolutionProgress As Global.CodeBase.SolutionProgress_Form
-    Public FORMVisual As Global.CodeBase.AutoT_FORMVisual
+    Public FORMVisual As Global.CodeBase.Visual_Form
     Public FORMWorkspace As Global.CodeBase.Workspace_Form
     Public GSCManager As Global.CodeBase.AutoT_GSCManager
     Public HT As Global.CodeBase.AutoT_GlobalDeclarations_HT
