@@ -40,87 +40,6 @@ Namespace Global.ASCEND.Common
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
-  Public Class NewtonianOrNonNewtonian
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Newtonian As Object
-  End Class
-  Public Class VariableProperty
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Specified As Object
-  End Class
-  Public Class DatabaseObject
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared CustomJctType As Object
-  End Class
-  Public Class ExeSourceState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared fathomdemosourcestate As Object
-    Public Shared idesourcestate As Object
-    Public Shared Notdemosourcestate As Object
-  End Class
-  Public Class LabelSuffix
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OptimizeCost As Object
-    Public Shared OptimizeDiam As Object
-  End Class
-  Public Class CGraphGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayName As Object
-    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class PumpFlowType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class PumpPowerUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared BY As Object
-    Public Shared hp As Object
-  End Class
-  Public Class PumpPressUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared feet As Object
-    Public Shared psi As Object
-  End Class
-  Public Class RelationalOperators
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared EqualTo As Object
-    Public Shared GreaterThanOrEqual As Object
-    Public Shared LessThanOrEqual As Object
-    Public Shared StrictlyGreaterThan As Object
-    Public Shared StrictlyLessThan As Object
-  End Class
   Public Enum ActionTypeEnum
     atInsert
     atIntersection
@@ -338,7 +257,7 @@ End Namespace
     Public Function DisplaySaveFileDialog(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ExcelExportMgr As Global.CodeBase.AutoT_ExcelExportMgr
+    Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
     Public Function FileExists(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -372,8 +291,6 @@ End Namespace
     Public GraphicsChange As Object
     Public GSCEnabled As Object
     Public HERSCHEL_BULKLEY As Object
-    Public HexSumOutputParams() As Global.CodeBase.OutputParameter
-    Public HexTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -388,9 +305,7 @@ End Namespace
     End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
     Public JctDeltas() As Global.CodeBase.AutoT_JctDeltas
-    Public JctOutputParams As Global.CodeBase.AutoTC_JctOutputParams
     Public JctTagRegister As Global.CodeBase.AutoT_JctTagRegister
-    Public JctTransOutputParams() As Global.CodeBase.OutputParameter
     Public Function JunctionTypeText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -414,13 +329,9 @@ End Namespace
     End Function
     Public OutputData As Global.CodeBase.AutoT_OutputData
     Public OutputFilePathName As Object
-    Public OutputNotesMgr As Global.CodeBase.AutoT_OutputNotesMgr
+    Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
     Public ParameterData As Object
-    Public PipeHTOutputParams() As Global.CodeBase.OutputParameter
-    Public PipeOptOutputParams() As Global.CodeBase.OutputParameter
-    Public PipeOutputParams As Global.CodeBase.AutoTC_PipeOutputParams
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public PipeTransOutputParams() As Global.CodeBase.OutputParameter
     Public PrevAppVersion As Object
     Public Function PrintReport(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -429,8 +340,6 @@ End Namespace
     Public ProjectPathName As Object
     Public PulsePakMode As Object
     Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
-    Public PumpSumOutputParams() As Global.CodeBase.OutputParameter
-    Public PumpTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public RawDataManager As Global.CodeBase.AutoTC_RawDataManager
     Public Function RemoveNotesCRLF(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -446,8 +355,6 @@ End Namespace
       Return Nothing
     End Function
     Public SizingPrefs As Global.CodeBase.AutoT_SizingPrefs
-    Public SlurryOutputParams() As Global.CodeBase.OutputParameter
-    Public SlurryTransOutputParams() As Global.CodeBase.OutputParameter
     Public SolutionData As Global.CodeBase.AutoT_SolutionData
     Public Solver3 As Global.CodeBase.AutoT_Solver3
     Public Function StripAvg(ParamArray autoArgs() As Object) As Object
@@ -460,8 +367,6 @@ End Namespace
       Return Nothing
     End Function
     Public SystemData As Global.CodeBase.AutoT_SystemData
-    Public TankSumOutputParams() As Global.CodeBase.OutputParameter
-    Public TankTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public TransientControl As Global.CodeBase.AutoT_TransientControl
     Public TransientEventMultiConditionList As Global.CodeBase.AutoT_TransientEventMultiConditionList
@@ -479,8 +384,6 @@ End Namespace
     Public Function UpdateTimeLabelTooltip(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ValveSumOutputParams() As Global.CodeBase.OutputParameter
-    Public ValveTransSumOutputParams() As Global.CodeBase.OutputParameter
     Public ViewerVersion As Object
     Public WkspGroups As Global.CodeBase.AutoTC_WkspGroups
     Public WorkspacePref As Global.CodeBase.AutoT_WorkspacePref
@@ -692,11 +595,6 @@ End Namespace
   Public Class AutoT_AutoT_AutoT_FORMOutput_ViewResultsQueue_Count
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GetProperties As Object
   End Class
   Public Class AutoT_AutoT_AutoT_Graph_UC_GraphGraphset_Format_FormatChildList
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1516,20 +1414,6 @@ End Namespace
     Public SNPOrientBottom As Object
     Public SNPOrientTop As Object
   End Class
-  Public Class AutoT_AutoT_Graph_Cls_Format_FormatChildList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Count As Object
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_Graph_Cls_Format_FormatChildList_Item
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_List2_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_Cls_Parameters_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
   Public Class AutoT_AutoT_Graph_UC_GetGraphs_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1681,155 +1565,10 @@ End Namespace
     End Function
     Public Count As Object
   End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AbsoluteAndRelative As Object
-    Public AbsoluteOrRelative As Object
-    Public Pressure As Object
-    Public Relative As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_TriState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Automatic As Object
-  End Class
-  Public Class AutoT_AutoT_Output_Mod_FathomEnums_VariableProperties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AsLoaded As Object
-    Public FluidCallBackfromRENVEVIAMethods As Object
-    Public FluidCallbackFromRENVEVIAModule As Object
-    Public PowerCallbackFromRENVEVIAPowerLibrary As Object
-  End Class
   Public Class AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public HeadingPipe As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderCostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderForceSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderHexSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderHexTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderJctTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeInternal
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeOpt
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPipeTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPumpSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderPumpTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderSlurryTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderTankSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderTankTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderValveSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_AutoT_OutputData_DisplayOrderValveTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
   End Class
   Public Class AutoT_AutoT_ParameterData_DefaultElevationUnits
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1849,25 +1588,6 @@ End Namespace
   Public Class AutoT_AutoT_Pipe_Cls_HTResistance_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_PrintFormatProps_ParentForm_Name
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Substring(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_PrintInfo_TabPage_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AFTListBox
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AFTListBox)
-      End Set
-    End Property
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_Pump_clsPump_optControlTypeEnum
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2919,22 +2639,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_ExcelExportMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ExecuteExcelExport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ExportBatchRun(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllExcelExportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllExcelExportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Fluid_CPMixture
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3164,128 +2868,6 @@ End Namespace
     End Sub
     Public STATUS_CLOSED As Object
   End Class
-  Public Class AutoT_Graph_Cls_Format
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormatChildList As Global.CodeBase.AutoT_AutoT_Graph_Cls_Format_FormatChildList
-    Public GetProperties As Object
-  End Class
-  Public Class AutoT_Graph_Cls_List1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_Cls_List2
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_Cls_List2_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_Cls_List2_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_List3
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_Cls_Multiparams
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_MultiPumps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Parameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_Cls_Parameters_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_Cls_Parameters_Item)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_Cls_Scenarios
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_FormGraphCancel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function DisplayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DisplayStatusCancel As Object
-  End Class
-  Public Class AutoT_Graph_GraphIcons
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Images(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Graph_UC_ErrorMessages
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3418,21 +3000,6 @@ End Namespace
     End Sub
     Public aReadOnly As Object
   End Class
-  Public Class AutoT_GraphData_Form_AFTAnimationUsingOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimateUsingRawSolverData As Object
-    Public AnimateUsingReducedOutput As Object
-    Public NoAnimation As Object
-  End Class
-  Public Class AutoT_GraphData_Form_AFTMaxMinOptions
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public MaxAndMin As Object
-    Public MaxOnly As Object
-    Public MinOnly As Object
-    Public NoMaxMin As Object
-  End Class
   Public Class AutoT_GraphData_Form_CopyJunctionCallType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3442,11 +3009,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_faParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public paramSeparator As Object
   End Class
   Public Class AutoT_GraphData_Form_FormGraphCancel
     Public Sub New(ParamArray autoArgs() As Object)
@@ -3491,12 +3053,6 @@ End Namespace
     Public DisplayStatus As Object
     Public JctType As Object
   End Class
-  Public Class AutoT_GraphData_Form_OutputComponentType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public compTypeJct As Object
-    Public compTypePipe As Object
-  End Class
   Public Class AutoT_GraphData_Form_PipeOutputs
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -3505,25 +3061,11 @@ End Namespace
     Public transient_head As Object
     Public velocity As Object
   End Class
-  Public Class AutoT_GraphData_Form_profileMaxMin
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public both As Object
-    Public max As Object
-    Public min As Object
-  End Class
   Public Class AutoT_GraphData_Form_PropertyCodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Jct_VolumeFlowInLink_Code As Object
     Public Jct_WtFlowInLink_Code As Object
-  End Class
-  Public Class AutoT_GraphData_Form_pumpCurveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PumpCurveTypeAOR As Object
-    Public PumpCurveTypeAORPOR As Object
-    Public PumpCurveTypePOR As Object
   End Class
   Public Class AutoT_GraphData_Form_PumpSummaryOutputs
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4046,155 +3588,10 @@ End Namespace
     Public OptIterIsFunctionCall As Object
     Public PanelLockStatus As Object
   End Class
-  Public Class AutoT_Output_Mod_CompDisplayType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cDisplayDefault As Object
-    Public cDisplayHidden As Object
-  End Class
-  Public Class AutoT_Output_Mod_CompResultType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cArea As Object
-    Public cCpAvg As Object
-    Public cDensityAvg As Object
-    Public cDesignFactor As Object
-    Public cDesignFactorFitting As Object
-    Public cDesignFactorHeatXfer As Object
-    Public cDiamHydraulic As Object
-    Public cEffectiveHW As Object
-    Public cEGLAvg As Object
-    Public cElevInlet As Object
-    Public cElevOutlet As Object
-    Public cEquivLength As Object
-    Public cFf As Object
-    Public cFlowEnergyInlet As Object
-    Public cFlowEnergyOutlet As Object
-    Public cFluid As Object
-    Public cGradeStagInlet As Object
-    Public cGradeStagOutlet As Object
-    Public cGradeStaticInlet As Object
-    Public cGradeStaticOutlet As Object
-    Public cHDynamic As Object
-    Public cHeadGrad As Object
-    Public cHeatArea As Object
-    Public cHeatCoefConv As Object
-    Public cHeatCoefConvExt As Object
-    Public cHeatCoefConvOverall As Object
-    Public cHGLAvg As Object
-    Public cHLossTot As Object
-    Public cHTModel As Object
-    Public cId As Object
-    Public cJunc2Side As Object
-    Public cKAvg As Object
-    Public cKfTotal As Object
-    Public cKtot As Object
-    Public cKtotTot As Object
-    Public cLength As Object
-    Public cMassFluidContained As Object
-    Public cMaterial As Object
-    Public cMaxPressureInstant As Object
-    Public cMFRate As Object
-    Public cMFRateAcc As Object
-    Public cMinPressureInstant As Object
-    Public cModStatus As Object
-    Public cPAmbientInlet As Object
-    Public cPAmbientOutlet As Object
-    Public cPDynamic As Object
-    Public cPGradFrictionWall As Object
-    Public cPGradGrav As Object
-    Public cPGradStagTot As Object
-    Public cPipeSize As Object
-    Public cPipeSizeOriginal As Object
-    Public cPLossComp As Object
-    Public cPLossFric As Object
-    Public cPLossFricTot As Object
-    Public cPLossGrav As Object
-    Public cPLossStagTot As Object
-    Public cPLossTot As Object
-    Public cPrNumber As Object
-    Public cPStagAvg As Object
-    Public cPStagInlet As Object
-    Public cPStagOutlet As Object
-    Public cPStaticAvg As Object
-    Public cPStaticInlet As Object
-    Public cPStaticMax As Object
-    Public cPStaticMin As Object
-    Public cPStaticOutlet As Object
-    Public cPvMarginMin As Object
-    Public cPvMin As Object
-    Public cQHeatFlux As Object
-    Public cQHeatRate As Object
-    Public cReNumber As Object
-    Public cReNumberCritical As Object
-    Public cResidenceTime As Object
-    Public cResistanceTot As Object
-    Public cResistanceWall As Object
-    Public cRoughness As Object
-    Public cScaleFactor As Object
-    Public cSoluCondition As Object
-    Public cSoluStatus As Object
-    Public cStatus As Object
-    Public cSubmergenceInlet As Object
-    Public cSubmergenceInletDistance As Object
-    Public cSubmergenceInletMargin As Object
-    Public cSubmergenceOutlet As Object
-    Public cSubmergenceOutletDistance As Object
-    Public cSubmergenceOutletMargin As Object
-    Public cTAmbient As Object
-    Public cTLoss As Object
-    Public cTStagnationAvg As Object
-    Public cTStagnationInlet As Object
-    Public cTStagnationOutlet As Object
-    Public cTStaticOuterSurfAvg As Object
-    Public cTStaticOuterSurfInlet As Object
-    Public cTStaticOuterSurfOutlet As Object
-    Public cTWallAvg As Object
-    Public cTWallInlet As Object
-    Public cTWallOutlet As Object
-    Public [cType] As Object
-    Public cTypeOriginal As Object
-    Public cVaAvg As Object
-    Public cVelocity As Object
-    Public cVFRate As Object
-    Public cVFRateAcc As Object
-    Public cViscosityAvg As Object
-    Public cVolumeFluidContained As Object
-    Public cXTSCost As Object
-    Public cXTSCostOriginal As Object
-  End Class
-  Public Class AutoT_Output_Mod_FathomEnums
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Solution_Convergence_Tolerance_Type As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_Solution_Convergence_Tolerance_Type
-    Public TriState As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_TriState
-    Public VariableProperties As Global.CodeBase.AutoT_AutoT_Output_Mod_FathomEnums_VariableProperties
-  End Class
-  Public Class AutoT_Output_Mod_FormWindow
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ModelData As Object
-    Public Output As Object
-  End Class
   Public Class AutoT_Output_Mod_Language
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public OutputParamHeadingEnum As Global.CodeBase.AutoT_AutoT_Output_Mod_Language_OutputParamHeadingEnum
-  End Class
-  Public Class AutoT_Output_Mod_OutputGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public cInputForId As Object
-    Public cOutputCosts10 As Object
-    Public cOutputCosts11 As Object
-    Public cOutputDimension As Object
-    Public cOutputEnergy As Object
-    Public cOutputFlowRates As Object
-    Public cOutputHeatFlow As Object
-    Public cOutputPressures As Object
-    Public cOutputProperties As Object
-    Public cOutputSizing As Object
-    Public cOutputTemp As Object
   End Class
   Public Class AutoT_OutputData
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4204,25 +3601,25 @@ End Namespace
     Public DesignAlertReverseColors As Object
     Public DetailedOptControls As Object
     Public Digits As Object
-    Public DisplayOrderCostReport() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderCostReport
-    Public DisplayOrderForceSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderForceSum
-    Public DisplayOrderHexSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderHexSum
-    Public DisplayOrderHexTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderHexTrans
-    Public DisplayOrderJct() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderJct
-    Public DisplayOrderJctTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderJctTrans
-    Public DisplayOrderPipe() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipe
-    Public DisplayOrderPipeHT() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeHT
-    Public DisplayOrderPipeInternal() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeInternal
-    Public DisplayOrderPipeOpt() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeOpt
-    Public DisplayOrderPipeTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPipeTrans
-    Public DisplayOrderPumpSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPumpSum
-    Public DisplayOrderPumpTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderPumpTrans
-    Public DisplayOrderSlurry() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderSlurry
-    Public DisplayOrderSlurryTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderSlurryTrans
-    Public DisplayOrderTankSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderTankSum
-    Public DisplayOrderTankTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderTankTrans
-    Public DisplayOrderValveSum() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderValveSum
-    Public DisplayOrderValveTrans() As Global.CodeBase.AutoT_AutoT_OutputData_DisplayOrderValveTrans
+    Public DisplayOrderCostReport() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderForceSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderHexSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderHexTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderJct() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderJctTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipe() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeHT() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeInternal() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeOpt() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPipeTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPumpSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderPumpTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderSlurry() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderSlurryTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderTankSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderTankTrans() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderValveSum() As Global.CodeBase.OutputDisplayStruct
+    Public DisplayOrderValveTrans() As Global.CodeBase.OutputDisplayStruct
     Public DontShowZeroCost As Object
     Public GroupPipeCosts As Object
     Public HighlightOpt As Object
@@ -4262,132 +3659,6 @@ End Namespace
     Public Title As String
     Public UnitStyle As Object
     Public WrapHeaders As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderCostReport
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderHexSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderHexTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderJct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderJctTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeHT
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeOpt
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPipeTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPumpSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderPumpTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderSlurry
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderSlurryTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderTankSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderTankTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderValveSum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputData_DisplayOrderValveTrans
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
-  Public Class AutoT_OutputNotesMgr
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReadAllOutputNoteData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function RefreshOutputGridNotes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllOutputNoteData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_ParameterData
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4500,37 +3771,6 @@ End Namespace
     Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_PrintFormatProps_General
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_Junction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_ParentForm
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Global.CodeBase.AutoT_AutoT_PrintFormatProps_ParentForm_Name
-  End Class
-  Public Class AutoT_PrintFormatProps_Pipe
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintFormatProps_Special
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Values As Object
-  End Class
-  Public Class AutoT_PrintInfo_TabPage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_PrintInfo_TabPage_Controls
-    Public Text As Object
   End Class
   Public Class AutoT_Pump_clsPump
     Public Sub New(ParamArray autoArgs() As Object)
@@ -6265,27 +5505,6 @@ End Namespace
     End Property
     Public Length As Object
   End Class
-  Public Class AutoTC_Graph_Cls_List1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_Graph_Cls_List1
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_Graph_Cls_List1)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
   Public Class AutoTC_GraphData_Form_JctTransGraphOutputParams
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6526,41 +5745,6 @@ End Namespace
   Public Enum CBoolEnum
     cTrue
   End Enum
-  Public Class CGraphSetFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ApplyProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoScaleX As Object
-    Public AutoScaleY As Object
-    Public AutoScaleY2 As Object
-    Public FormatChildList As Global.CodeBase.AutoTC_CGraphSetFormat_FormatChildList
-    Public Function GetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphFormatIndex As Object
-    Public KeepHeader As Object
-    Public KeepX As Object
-    Public KeepY As Object
-    Public KeepY2 As Object
-    Public NewXParm As Object
-    Public NewXUnits As Object
-    Public NewY2Parm As Object
-    Public NewY2Units As Object
-    Public NewYParm As Object
-    Public NewYUnits As Object
-    Public PrevGraphType As Object
-    Public PrevXParm As Object
-    Public PrevXUnits As Object
-    Public PrevY2Parm As Object
-    Public PrevY2Units As Object
-    Public PrevYParm As Object
-    Public PrevYUnits As Object
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum ChangeCodeEnum
     chngAddValue
     chngSetEqualTo
@@ -6955,7 +6139,7 @@ End Namespace
       Return Nothing
     End Function
     Public Shared cLossType As Global.CodeBase.AutoT_ComponentData_cLossType
-    Public Shared CostReportOutputParams As Object
+    Public Shared CostReportOutputParams() As Global.CodeBase.OutputParameter
     Public Shared cRVType As Global.CodeBase.AutoT_ComponentData_cRVType
     Public Shared cValueSource As Global.CodeBase.AutoT_ComponentData_cValueSource
     Public Shared DatabaseObj() As Global.CodeBase.AutoT_ComponentData_DatabaseObj
@@ -7003,7 +6187,7 @@ End Namespace
     End Function
     Public Shared ParameterData As Object
     Public Shared PipeCostDatabase As Global.CodeBase.AutoT_ComponentData_PipeCostDatabase
-    Public Shared PipeHTOutputParams As Object
+    Public Shared PipeHTOutputParams() As Global.CodeBase.OutputParameter
     Public Shared PipeMaterialList() As Global.CodeBase.AutoT_ComponentData_PipeMaterialList
     Public Shared PipeOptOutputParams() As Global.CodeBase.OutputParameter
     Public Shared PipeOutputParams() As Global.CodeBase.OutputParameter
@@ -7092,25 +6276,23 @@ End Namespace
       Public Shared DesignAlertBackColor As Object
       Public Shared DesignAlertReverseColors As Object
       Public Shared Digits As Object
-      Public Shared DisplayOrderCostReport() As Global.CodeBase.AutoT_OutputData_DisplayOrderCostReport
-      Public Shared DisplayOrderHexSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderHexSum
-      Public Shared DisplayOrderHexTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderHexTrans
-      Public Shared DisplayOrderJct() As Global.CodeBase.AutoT_OutputData_DisplayOrderJct
-      Public Shared DisplayOrderJctTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderJctTrans
-      Public Shared Function DisplayOrderPipe(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Shared DisplayOrderPipeHT() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeHT
-      Public Shared DisplayOrderPipeOpt() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeOpt
-      Public Shared DisplayOrderPipeTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderPipeTrans
-      Public Shared DisplayOrderPumpSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderPumpSum
-      Public Shared DisplayOrderPumpTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderPumpTrans
-      Public Shared DisplayOrderSlurry() As Global.CodeBase.AutoT_OutputData_DisplayOrderSlurry
-      Public Shared DisplayOrderSlurryTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderSlurryTrans
-      Public Shared DisplayOrderTankSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderTankSum
-      Public Shared DisplayOrderTankTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderTankTrans
-      Public Shared DisplayOrderValveSum() As Global.CodeBase.AutoT_OutputData_DisplayOrderValveSum
-      Public Shared DisplayOrderValveTrans() As Global.CodeBase.AutoT_OutputData_DisplayOrderValveTrans
+      Public Shared DisplayOrderCostReport() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderHexSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderHexTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderJct() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderJctTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipe() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipeHT() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipeOpt() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPipeTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPumpSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderPumpTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderSlurry() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderSlurryTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderTankSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderTankTrans() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderValveSum() As Global.CodeBase.OutputDisplayStruct
+      Public Shared DisplayOrderValveTrans() As Global.CodeBase.OutputDisplayStruct
       Public Shared IsThereOutput As Object
       Public Shared MultiScenDisplay As Object
       Public Shared NFPAGroupName As Object
@@ -7137,12 +6319,6 @@ End Namespace
       Public Shared ShowResultsDiagCol As Object
       Public Shared TimeFormat As Object
       Public Shared WrapHeaders As Object
-    End Class
-    Public Class OutputDisplayStruct
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public OutputDisplayUnits As Object
-      Public ParamID As Object
     End Class
     Public Enum PipeDrawModeEnum
       Isometric
@@ -7407,10 +6583,10 @@ End Namespace
     Public Shared curvefittypeXYInterpolation As Object
   End Class
   Partial Class CustomizeIcon_Form
-    Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
+    Public JunctionImages As Global.CodeBase.AutoT_CustomizeIcon_Form_JunctionImages
   End Class
   Public Class CVFailedCause
     Public Sub New(ParamArray autoArgs() As Object)
@@ -7562,19 +6738,6 @@ End Namespace
     Public FormSizingSummary As Global.CodeBase.AutoT_DiagramTreeModule_FormSizingSummary
   End Module
   Partial Module Dialog_Mod
-    Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
-    Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public AFTAppNameVer As Object
     Public AFTFiles As Global.CodeBase.AutoT_Dialog_Mod_AFTFiles
     Public AllowGeneralScenarioGroups As Object
@@ -7587,6 +6750,7 @@ End Namespace
       Return Nothing
     End Function
     Public AutoSaveObj As Global.CodeBase.AutoSave
+    Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
     Public Function ConvertMercuryTitanPipeMaterialsOnRangeSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -7602,6 +6766,15 @@ End Namespace
     End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
+    Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
     Public Function MakeAllPreferredUnitsAvailable(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -7629,6 +6802,9 @@ End Namespace
     Public ProjectOrigAppVer As Object
     Public ProjectPathNamePrev As Object
     Public ProtectionMode As Object
+    Public Function ReadAllEvents(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
     Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -7774,9 +6950,6 @@ End Namespace
   Public Enum ExceedAtObjEnum
     ExceedAtObj_DS
     ExceedAtObj_US
-  End Enum
-  Public Enum ExportEnum
-    pdf
   End Enum
   Partial Class ExtendedOptions_Form
     Public Function IsMetricDefaultUnits(ParamArray autoArgs() As Object) As Object
@@ -8146,7 +7319,7 @@ End Namespace
     Public SystemCurveValveStateChangesAllowed As Object
     Public TransientDataSpeed As Object
     Public TransientSpecialCondition As Global.CodeBase.AutoT_GlobalDeclarations_TransientSpecialCondition
-    Public TransOutFile As Global.CodeBase.TransientOutputFile
+    Public TransOutFile As New Global.CodeBase.TransientOutputFile
     Public USBNetworkIdleTimeMin As Object
     Public UseNewGraphCopyMethod As Object
     Public wqControlStatus As Global.CodeBase.AutoT_GlobalDeclarations_wqControlStatus
@@ -8371,9 +7544,6 @@ End Namespace
       Public PumpStationPipingdP As Global.CodeBase.RawDataSet
       Public SystemdH As Object
     End Class
-    Public Enum pumpsumOutputEnum
-      AutoStubNone
-    End Enum
     Public Class pumptakeoffConfig
       Public Sub New(ParamArray autoArgs() As Object)
       End Sub
@@ -8410,9 +7580,6 @@ End Namespace
       slurrymodeJalbelia
       slurrymodeSettling
     End Enum
-    Public Enum SlurryOutputEnum
-      AutoStubNone
-    End Enum
     Public Enum solverValueTypeEnum
       solverValueTypeGSC
       solverValueTypeXTS
@@ -8444,91 +7611,6 @@ End Namespace
   Public Enum globalmultEnum
     globalmultPipeMaterial
   End Enum
-  Public Class Graph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared FormGraphCancel As Global.CodeBase.AutoT_Graph_FormGraphCancel
-    Public Shared GraphIcons As Global.CodeBase.AutoT_Graph_GraphIcons
-    Public Shared GraphIconsloaded As Object
-    Public Shared Function SetGraphForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Class AORPORProcessor
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddPump(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function Clear(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function FinalizePoints(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function FinalizeSeries(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function ProcessPoints(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Enum PumpSpeedEnum
-        FullSpeed
-        MinSpeed
-        None
-      End Enum
-    End Class
-  End Class
-  Public Class Graph_Cls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowValveStateChanges As Object
-    Public AnalysisType As Object
-    Public AutoRun As Object
-    Public ComponentsFilter As Object
-    Public Converted As Object
-    Public CurveType As Object
-    Public DataPointPerCurve As Object
-    Public FlowRateAuto As Object
-    Public FlowRateEnd As Object
-    Public FlowRateStart As Object
-    Public FlowType As Object
-    Public Format As Global.CodeBase.AutoT_Graph_Cls_Format
-    Public GenerationMethod As Object
-    Public Function GetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GraphType As Object
-    Public List1 As Global.CodeBase.AutoTC_Graph_Cls_List1
-    Public List2 As Global.CodeBase.AutoT_Graph_Cls_List2
-    Public List3 As Global.CodeBase.AutoT_Graph_Cls_List3
-    Public Multiparams As Global.CodeBase.AutoT_Graph_Cls_Multiparams
-    Public MultiPumps As Global.CodeBase.AutoT_Graph_Cls_MultiPumps
-    Public ParameterFilter As Object
-    Public Parameters As Global.CodeBase.AutoT_Graph_Cls_Parameters
-    Public PathType As Object
-    Public PORAOR As Object
-    Public PressureType As Object
-    Public Shared Function ReadAllGraphSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphSets(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Scenarios As Global.CodeBase.AutoT_Graph_Cls_Scenarios
-    Public SearchMethod As Object
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowAllCompositeCombinations As Object
-    Public ShowAnimationUsing As Object
-    Public ShowDesignAlerts As Object
-    Public ShowEfficiencyCurve As Object
-    Public ShowIndividualPumpCurves As Object
-    Public ShowMaxMin As Object
-    Public ShowSteadyState As Object
-    Public XUnits As Object
-    Public YUnits As Object
-  End Class
   Public Class Graph_UC
     Inherits Global.System.Windows.Forms.UserControl
     Public Sub New(ParamArray autoArgs() As Object)
@@ -8610,8 +7692,6 @@ End Namespace
   End Class
   Partial Class GraphData_Form
     Public AccessType As Global.CodeBase.AutoT_GraphData_Form_AccessType
-    Public AFTAnimationUsingOptions As Global.CodeBase.AutoT_GraphData_Form_AFTAnimationUsingOptions
-    Public AFTMaxMinOptions As Global.CodeBase.AutoT_GraphData_Form_AFTMaxMinOptions
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8627,7 +7707,6 @@ End Namespace
     Public CopyJunctionCallType As Global.CodeBase.AutoT_GraphData_Form_CopyJunctionCallType
     Public cu As Object
     Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
-    Public faParameter As Global.CodeBase.AutoT_GraphData_Form_faParameter
     Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -8652,10 +7731,6 @@ End Namespace
     Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public GraphHighlightcolor As Object
-    Public GraphHighlightcolorEdit As Object
-    Public GraphHighlightcolorEditNew As Object
-    Public GraphMaxTotalPoints As Object
     Public HeadCapacityFlowType As Global.CodeBase.AutoT_GraphData_Form_HeadCapacityFlowType
     Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8707,16 +7782,13 @@ End Namespace
     Public Function LoadPipesIntoListDisabled(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MaxAllowedJcts As Object
     Public Function NumberOfSelectedItemsInGrid(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public OutputComponentType As Global.CodeBase.AutoT_GraphData_Form_OutputComponentType
     Public PipeOutputs As Global.CodeBase.AutoT_GraphData_Form_PipeOutputs
     Public Function PressureParameterText(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public profileMaxMin As Global.CodeBase.AutoT_GraphData_Form_profileMaxMin
     Public PropertyCodes As Global.CodeBase.AutoT_GraphData_Form_PropertyCodes
     Public Function PumpConfigurationEfficiencyDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -8724,7 +7796,6 @@ End Namespace
     Public Function PumpConfigurationHeadDataAreSame(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public pumpCurveType As Global.CodeBase.AutoT_GraphData_Form_pumpCurveType
     Public PumpSummaryOutputs As Global.CodeBase.AutoT_GraphData_Form_PumpSummaryOutputs
     Public RENVEVIAFlowType As Global.CodeBase.AutoT_GraphData_Form_RENVEVIAFlowType
     Public ScenarioOutputType As Global.CodeBase.AutoT_GraphData_Form_ScenarioOutputType
@@ -8886,62 +7957,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class GraphMultiParms
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormatIndex As Object
-    Public Y1 As Object
-    Public Y1DesignAlerts As Object
-    Public Y1Maximum As Object
-    Public Y1Minimum As Object
-    Public Y1Show As Object
-    Public Y1SteadyState As Object
-    Public Y1Units As Object
-    Public Y1UnitsDisplay As Object
-    Public Y2 As Object
-    Public Y2DesignAlerts As Object
-    Public Y2Maximum As Object
-    Public Y2Minimum As Object
-    Public Y2Show As Object
-    Public Y2SteadyState As Object
-    Public Y2Units As Object
-    Public Y2UnitsDisplay As Object
-  End Class
-  Public Class GraphMultiPump
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public index As Object
-    Public show As Object
-    Public showAOR As Object
-    Public showCatalog As Object
-    Public showCorrected As Object
-    Public showCorrection As Object
-    Public showFull As Object
-    Public ShowMin As Object
-    Public showPOR As Object
-    Public Tag As Object
-  End Class
-  Public Class GraphMultiPumps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Object
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Object)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ContainsTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.GraphMultiPump
-  End Class
   Public Enum GraphProfileEnum
     GraphProfileEGL
     GraphProfileElevation
@@ -9294,9 +8309,6 @@ End Namespace
     End Function
   End Class
   Partial Class IntelliquipSearch_Form
-    Public Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -9305,6 +8317,9 @@ End Namespace
     End Function
     Public CPipePos As Global.CodeBase.AutoT_IntelliquipSearch_Form_CPipePos
     Public Function GetDir(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -9339,76 +8354,6 @@ End Namespace
     JctFlowOut
     JctMassFlowOut
   End Enum
-  Public Class JctOutputParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OUT_JCT_CONC_MASS As Object
-    Public Shared OUT_JCT_CONC_MOLE As Object
-    Public Shared OUT_JCT_CONC_VOL As Object
-    Public Shared OUT_JCT_DH As Object
-    Public Shared OUT_JCT_DHO As Object
-    Public Shared OUT_JCT_DP As Object
-    Public Shared OUT_JCT_DPF As Object
-    Public Shared OUT_JCT_DPG As Object
-    Public Shared OUT_JCT_DPO As Object
-    Public Shared OUT_JCT_DSGNFCT As Object
-    Public Shared OUT_JCT_DTO As Object
-    Public Shared OUT_JCT_EGL_IN As Object
-    Public Shared OUT_JCT_EGL_OUT As Object
-    Public Shared OUT_JCT_ELEV_IN As Object
-    Public Shared OUT_JCT_ELEV_OUT As Object
-    Public Shared OUT_JCT_EQIV_LEN As Object
-    Public Shared OUT_JCT_H_IN As Object
-    Public Shared OUT_JCT_H_OUT As Object
-    Public Shared OUT_JCT_H_REST As Object
-    Public Shared OUT_JCT_HEAT_RATE As Object
-    Public Shared OUT_JCT_HGL_IN As Object
-    Public Shared OUT_JCT_HGL_OUT As Object
-    Public Shared OUT_JCT_HO_IN As Object
-    Public Shared OUT_JCT_HO_OUT As Object
-    Public Shared OUT_JCT_K As Object
-    Public Shared OUT_JCT_M_THRU As Object
-    Public Shared OUT_JCT_M_THRU_ACC As Object
-    Public Shared OUT_JCT_MACH_REST As Object
-    Public Shared OUT_JCT_MASS_FLOW As Object
-    Public Shared OUT_JCT_MASS_FLOW_ACC As Object
-    Public Shared OUT_JCT_MODEL_STATUS As Object
-    Public Shared OUT_JCT_NAME As Object
-    Public Shared OUT_JCT_OPT_COST As Object
-    Public Shared OUT_JCT_OPT_CUSTNAME As Object
-    Public Shared OUT_JCT_OPT_LINK As Object
-    Public Shared OUT_JCT_P_IN As Object
-    Public Shared OUT_JCT_P_OUT As Object
-    Public Shared OUT_JCT_P_REST As Object
-    Public Shared OUT_JCT_PAMBIENT_IN As Object
-    Public Shared OUT_JCT_PAMBIENT_OUT As Object
-    Public Shared OUT_JCT_PIPE As Object
-    Public Shared OUT_JCT_PO_IN As Object
-    Public Shared OUT_JCT_PO_OUT As Object
-    Public Shared OUT_JCT_Q_THRU As Object
-    Public Shared OUT_JCT_Q_THRU_ACC As Object
-    Public Shared OUT_JCT_RHO_REST As Object
-    Public Shared OUT_JCT_S_IN As Object
-    Public Shared OUT_JCT_S_OUT As Object
-    Public Shared OUT_JCT_SHO As Object
-    Public Shared OUT_JCT_SO_IN As Object
-    Public Shared OUT_JCT_SO_OUT As Object
-    Public Shared OUT_JCT_SOLUTION_STATUS As Object
-    Public Shared OUT_JCT_SONIC As Object
-    Public Shared OUT_JCT_SPECIAL_COND As Object
-    Public Shared OUT_JCT_STATE As Object
-    Public Shared OUT_JCT_STATUS As Object
-    Public Shared OUT_JCT_SUB_TYPE As Object
-    Public Shared OUT_JCT_T_IN As Object
-    Public Shared OUT_JCT_T_OUT As Object
-    Public Shared OUT_JCT_T_REST As Object
-    Public Shared OUT_JCT_TO_IN As Object
-    Public Shared OUT_JCT_TO_OUT As Object
-    Public Shared OUT_JCT_TYPE As Object
-    Public Shared OUT_JCT_V_REST As Object
-    Public Shared OUT_JCT_VOL_FLOW As Object
-    Public Shared OUT_JCT_VOL_FLOW_ACC As Object
-  End Class
   Public Enum JctOutputTypeEnum
     jtypeJSpecCondStatus
   End Enum
@@ -10455,308 +9400,12 @@ End Namespace
     End Enum
   End Class
   Partial Module Output_Mod
-    Public AFTStandardFluid As Object
-    Public atkfOriginal As Object
-    Public BayerLiquor As Object
-    Public BPm As Object
-    Public BPT0 As Object
-    Public Function CalcSteamCalcTempLimits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Carreau_Yassuda As Object
-    Public ccfittingsCOMPONENT As Object
-    Public ccjunctionkfactor As Object
-    Public ccjunctionpolynomialCOMPONENT As Object
-    Public ccjunctionspecialCOMPONENT As Object
-    Public ChempakFluids As Object
-    Public ChempakMixtureFluid As Object
-    Public cHtSumIDPipe As Object
-    Public cHtSumKIns1InletPipe As Object
-    Public cHtSumKIns1OutletPipe As Object
-    Public cHtSumKIns2InletPipe As Object
-    Public cHtSumKIns2OutletPipe As Object
-    Public cHtSumKIns3InletPipe As Object
-    Public cHtSumKIns3OutletPipe As Object
-    Public cHtSumQPipe As Object
-    Public cHtSumQPPipe As Object
-    Public cHtSumTAmbientPipe As Object
-    Public cHtSumTFluidInletPipe As Object
-    Public cHtSumTFluidOutletPipe As Object
-    Public cHtSumTIns1InnerInletPipe As Object
-    Public cHtSumTIns1InnerOutletPipe As Object
-    Public cHtSumTIns1OuterInletPipe As Object
-    Public cHtSumTIns1OuterOutletPipe As Object
-    Public cHtSumTIns2InnerInletPipe As Object
-    Public cHtSumTIns2InnerOutletPipe As Object
-    Public cHtSumTIns2OuterInletPipe As Object
-    Public cHtSumTIns2OuterOutletPipe As Object
-    Public cHtSumTIns3InnerInletPipe As Object
-    Public cHtSumTIns3InnerOutletPipe As Object
-    Public cHtSumTIns3OuterInletPipe As Object
-    Public cHtSumTIns3OuterOutletPipe As Object
-    Public cHtSumTStagnationFluidInletPipe As Object
-    Public cHtSumTStagnationFluidOutletPipe As Object
-    Public cHtSumTWallInnerInletPipe As Object
-    Public cHtSumTWallInnerOutletPipe As Object
-    Public cHtSumTWallOuterInletPipe As Object
-    Public cHtSumTWallOuterOutletPipe As Object
-    Public CompDisplayType As Global.CodeBase.AutoT_Output_Mod_CompDisplayType
-    Public CompResultType As Global.CodeBase.AutoT_Output_Mod_CompResultType
-    Public ConstantFluidProperty As Object
-    Public cOpSizeArea As Object
-    Public cOpSizeCommonSizeGroup As Object
-    Public cOpSizeContHeight As Object
-    Public cOpSizeContHydDiameter As Object
-    Public cOpSizeContWidth As Object
-    Public cOpSizeCost As Object
-    Public cOpSizeCostOriginal As Object
-    Public cOpSizeDiameter As Object
-    Public cOpSizeHeight As Object
-    Public cOpSizeId As Object
-    Public cOpSizeMaterial As Object
-    Public cOpSizeNomSize As Object
-    Public cOpSizeNomSizeOriginal As Object
-    Public cOpSizeNumDiscreteDiamFromCont As Object
-    Public cOpSizeNumDiscreteHeightFromCont As Object
-    Public cOpSizeNumDiscreteWidthFromCont As Object
-    Public cOpSizeSchedule As Object
-    Public cOpSizeScheduleOriginal As Object
-    Public cOpSizeWidth As Object
-    Public Function CostReportOutputParams(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DEMO_2 As Object
-    Public FathomEnums As Global.CodeBase.AutoT_Output_Mod_FathomEnums
-    Public FluidLibrary As Object
-    Public ForceSumOutputParams() As Global.CodeBase.OutputParameter
-    Public FormWindow As Global.CodeBase.AutoT_Output_Mod_FormWindow
-    Public FractionBasedOnMass As Object
-    Public FractionBasedOnMole As Object
-    Public Function GetDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HBK As Object
-    Public HBn As Object
-    Public HighAccuracy As Object
-    Public Function IsUnitsCurrentlyAvaiable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public kcorrectATKF As Object
-    Public kcorrectNone As Object
-    Public kcorrectPipeFriction As Object
-    Public langgroupGENERAL As Object
-    Public langgroupSYSTEM_PROPERTIES As Object
-    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public MultiFluidHeatTransfer As Object
-    Public Function Non_vbCrLf_String(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NormalAccuracy As Object
+    Public Language As Global.CodeBase.AutoT_Output_Mod_Language
     Public NumDatabases As Object
-    Public NumJctDeltas As Object
-    Public OpCostRAreaTot As Object
-    Public OpCostRMassPlusFldTot As Object
-    Public OpCostRMassTot As Object
-    Public OpCostRObjectName As Object
-    Public OpCostRObjectType As Object
-    Public OpCostROp As Object
-    Public OpCostRTotDowntime As Object
-    Public OpCostRTotInstall As Object
-    Public OpCostRTotMaint As Object
-    Public OpCostRTotMat As Object
-    Public OpCostRTotNRecur As Object
-    Public OpCostRTotRecur As Object
-    Public OpCostRTotTot As Object
-    Public OpCostRVolTot As Object
-    Public OpHexSumDH As Object
-    Public OpHexSumDPStag As Object
-    Public OpHexSumDTLoss As Object
-    Public OpHexSumHRateIn As Object
-    Public OpHexSumHRateInAcc As Object
-    Public OpHexSumHXLMTD As Object
-    Public OpHexSumHXThermalLink As Object
-    Public OpHexSumIdJunc As Object
-    Public OpHexSumMFrate As Object
-    Public OpHexSumMFrateAcc As Object
-    Public OpHexSumTStagInlet As Object
-    Public OpHexSumTStagInletSecondary As Object
-    Public OpHexSumTStagOutlet As Object
-    Public OpHexSumTStagOutletSecondary As Object
-    Public OpHexSumTypeModel As Object
-    Public OpHexSumVFrate As Object
-    Public OpHexSumVFrateAcc As Object
-    Public OpPumpSumAccelHeadTot As Object
-    Public OpPumpSumBEP As Object
-    Public OpPumpSumCE As Object
-    Public OpPumpSumCH As Object
-    Public OpPumpSumCQ As Object
-    Public OpPumpSumEfficiencyMotor As Object
-    Public OpPumpSumEfficiencyOverall As Object
-    Public OpPumpSumEfficiencyPump As Object
-    Public OpPumpSumEfficiencyVFD As Object
-    Public OpPumpSumEnergyCost As Object
-    Public OpPumpSumHeadRise As Object
-    Public OpPumpSumIdealPowerAcc As Object
-    Public OpPumpSumIdPump As Object
-    Public OpPumpSumImpellerInfo As Object
-    Public OpPumpSumMassFlowRate As Object
-    Public OpPumpSumMassFlowRateAcc As Object
-    Public OpPumpSumModelType As Object
-    Public OpPumpSumNPSHA As Object
-    Public OpPumpSumNPSHMargin As Object
-    Public OpPumpSumNPSHProportion As Object
-    Public OpPumpSumNPSHR As Object
-    Public OpPumpSumNumPumps As Object
-    Public OpPumpSumOverallPowerAcc As Object
-    Public OpPumpSumPercentBEP As Object
-    Public OpPumpSumPowerIdeal As Object
-    Public OpPumpSumPowerMotor As Object
-    Public OpPumpSumPowerMotorAcc As Object
-    Public OpPumpSumPowerOverall As Object
-    Public OpPumpSumPowerShaft As Object
-    Public OpPumpSumPowerShaftAcc As Object
-    Public OpPumpSumPressureRiseStagnation As Object
-    Public OpPumpSumPStagDischarge As Object
-    Public OpPumpSumPStagSuction As Object
-    Public OpPumpSumPStaticDischarge As Object
-    Public OpPumpSumPStaticSuction As Object
-    Public OpPumpSumRFBEP As Object
-    Public OpPumpSumRFDiameter As Object
-    Public OpPumpSumRFSpeed As Object
-    Public OpPumpSumRFTotal As Object
-    Public OpPumpSumRotSpeedR As Object
-    Public OpPumpSumSpeed As Object
-    Public OpPumpSumVolumetricFlowRate As Object
-    Public OpPumpSumVolumetricFlowRateAcc As Object
-    Public OpSlurryChw As Object
-    Public OpSlurryConcentrationMass As Object
-    Public OpSlurryConcentrationVolumetric As Object
-    Public OpSlurryd50 As Object
-    Public OpSlurryd85 As Object
-    Public OpSlurryDeliveredSolids As Object
-    Public OpSlurryDensityFluid As Object
-    Public OpSlurryDensitySlurry As Object
-    Public OpSlurryDensitySolid As Object
-    Public OpSlurryDPFluid As Object
-    Public OpSlurryDPSlurry As Object
-    Public OpSlurryDPTot As Object
-    Public OpSlurryFFluid As Object
-    Public OpSlurryFSlurry As Object
-    Public OpSlurryIDPipe As Object
-    Public OpSlurryIm As Object
-    Public OpSlurryIm_MinusIw_ As Object
-    Public OpSlurryIm_MinusIw_Sm_MinusSw As Object
-    Public OpSlurryImMin As Object
-    Public OpSlurryIw As Object
-    Public OpSlurryJm As Object
-    Public OpSlurryJoStd As Object
-    Public OpSlurryM As Object
-    Public OpSlurryMFlowMinIm As Object
-    Public OpSlurryMFlowStd As Object
-    Public OpSlurryMFRate As Object
-    Public OpSlurryMFRateLiquid As Object
-    Public OpSlurryMFRateSolid As Object
-    Public OpSlurryPipeAngle As Object
-    Public OpSlurryRe As Object
-    Public OpSlurrySEC As Object
-    Public OpSlurryV50 As Object
-    Public OpSlurryVelocity As Object
-    Public OpSlurryVFRateLiquid As Object
-    Public OpSlurryVFRateMinIm As Object
-    Public OpSlurryVFRateSlurry As Object
-    Public OpSlurryVFRateSolid As Object
-    Public OpSlurryVFRateStd As Object
-    Public OpSlurryViscosityFluid As Object
-    Public OpSlurryViscositySlurry As Object
-    Public OpSlurryVMinIm As Object
-    Public OpSlurryVmOverVs As Object
-    Public OpSlurryVmOverVsSettling As Object
-    Public OpSlurryVoStd As Object
-    Public OpSlurryVs As Object
-    Public OpSlurryVsSettling As Object
-    Public OpSlurryVt As Object
-    Public OpTankSumIdjunc As Object
-    Public OpTankSumLiqElevation As Object
-    Public OpTankSumLiqHeight As Object
-    Public OpTankSumMassLiq As Object
-    Public OpTankSumMFlowAcc As Object
-    Public OpTankSumMFlowNet As Object
-    Public OpTankSumPresSurface As Object
-    Public OpTankSumType As Object
-    Public OpTankSumVFlowAcc As Object
-    Public OpTankSumVFlowNet As Object
-    Public OpTankSumVolumeGas As Object
-    Public OpTankSumVolumeLiq As Object
-    Public OpValveSumCV As Object
-    Public OpValveSumDH As Object
-    Public OpValveSumDPStag As Object
-    Public OpValveSumEquivOriAreaSI As Object
-    Public OpValveSumEquivOriDiamSI As Object
-    Public OpValveSumFlowArea As Object
-    Public OpValveSumIDValv As Object
-    Public OpValveSumKV As Object
-    Public OpValveSumKVV As Object
-    Public OpValveSumMFrate As Object
-    Public OpValveSumMFrateAcc As Object
-    Public OpValveSumOpenPercentage As Object
-    Public OpValveSumPStaticInlet As Object
-    Public OpValveSumPStaticOutlet As Object
-    Public OpValveSumValveState As Object
-    Public OpValveSumValveType As Object
-    Public OpValveSumVFRate As Object
-    Public OpValveSumVFrateAcc As Object
-    Public OutputGroup As Global.CodeBase.AutoT_Output_Mod_OutputGroup
-    Public PipeInternalParams As Object
-    Public pipeNewtonian As Object
-    Public pipestockbh As Object
-    Public pipestocksmall As Object
-    Public pressuretemp As Object
-    Public Refprop7Mix As Object
-    Public Refprop7NoMix As Object
-    Public Function SetControlBorders(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGeneralToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetJctGridToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetPipeGridToTab(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetTabStopsInListBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public slurrymodeSettling As Object
-    Public SSCorrSafetyFactor As Object
-    Public SSPulpConsistency As Object
-    Public steam97 As Object
-    Public Substance_1 As Object
-    Public substancial As Object
-    Public temppressure As Object
-    Public temppressurevapor As Object
-    Public Function ToUpperRENVEVIA(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public VariableFluidProperty As Object
-    Public VariableTempFluidProperty As Object
-    Public Yieldstress As Object
-    Public Enum OutputGroupEnum
-      FixedCosts
-      UserDefinedPerItemCostPerHour
-    End Enum
   End Module
-  Public Class OutputDisplayStruct
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GridColumn As Object
-    Public OutputDisplayUnits As Object
-    Public ParamID As Object
-  End Class
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans
   End Enum
@@ -10770,39 +9419,6 @@ End Namespace
     optID
     optLength
   End Enum
-  Public Class OutputParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AppDefault As Object
-    Public ArchiveTransient As Object
-    Public CanBeSorted As Object
-    Public Description As Object
-    Public DescriptionTextENGLISH As Object
-    Public DisplayStatus As Object
-    Public HeaderNoUnits As Object
-    Public Function HeaderText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HeaderText3Lines(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public HeaderTextENGLISH As Object
-    Public ID As Object
-    Public InputType As Object
-    Public ObjType As Object
-    Public OutputCtrlName As Object
-    Public OutputCtrlNameENGLISH As Object
-    Public OutputGroup As Object
-    Public Selected As Object
-    Public Function SetHeaderText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TextOnlyOutput As Object
-    Public UnitType As Object
-    Public UsesUnits As Object
-    Public VRText As Object
-    Public VRTextENGLISH As Object
-  End Class
   Public Enum OutputReportForm_TypeEnum
     Dlg
   End Enum
@@ -11219,177 +9835,6 @@ End Namespace
   Public Enum PipeGeometriesEnum
     geomRectangNonCylinder
   End Enum
-  Public Class PipeOutputParameters
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared OUT_PIPE_A_AVG As Object
-    Public Shared OUT_PIPE_A_IN As Object
-    Public Shared OUT_PIPE_A_OUT As Object
-    Public Shared OUT_PIPE_ADJ_RESISTANCE As Object
-    Public Shared OUT_PIPE_AREA As Object
-    Public Shared OUT_PIPE_COMMUNICATION_TIME As Object
-    Public Shared OUT_PIPE_CONC_MASS As Object
-    Public Shared OUT_PIPE_CONC_MOLE As Object
-    Public Shared OUT_PIPE_CONC_VOL As Object
-    Public Shared OUT_PIPE_CP_AVG As Object
-    Public Shared OUT_PIPE_CP_IN As Object
-    Public Shared OUT_PIPE_CP_OUT As Object
-    Public Shared OUT_PIPE_D As Object
-    Public Shared OUT_PIPE_DENTHO As Object
-    Public Shared OUT_PIPE_DEPTH_IN As Object
-    Public Shared OUT_PIPE_DEPTH_OUT As Object
-    Public Shared OUT_PIPE_DH As Object
-    Public Shared OUT_PIPE_DHFDX As Object
-    Public Shared OUT_PIPE_DP As Object
-    Public Shared OUT_PIPE_DPA As Object
-    Public Shared OUT_PIPE_DPC As Object
-    Public Shared OUT_PIPE_DPF As Object
-    Public Shared OUT_PIPE_DPFC As Object
-    Public Shared OUT_PIPE_DPFDX As Object
-    Public Shared OUT_PIPE_DPG As Object
-    Public Shared OUT_PIPE_DPGDX As Object
-    Public Shared OUT_PIPE_DPO As Object
-    Public Shared OUT_PIPE_DPODX As Object
-    Public Shared OUT_PIPE_DSGNFCT As Object
-    Public Shared OUT_PIPE_DSGNFCT_HT As Object
-    Public Shared OUT_PIPE_DSGNFCT_LOSS As Object
-    Public Shared OUT_PIPE_DSO As Object
-    Public Shared OUT_PIPE_DT As Object
-    Public Shared OUT_PIPE_DTO As Object
-    Public Shared OUT_PIPE_E_IN As Object
-    Public Shared OUT_PIPE_E_OUT As Object
-    Public Shared OUT_PIPE_EFF_HAZEN_WILLIAMS As Object
-    Public Shared OUT_PIPE_EGL_AVG As Object
-    Public Shared OUT_PIPE_EGL_IN As Object
-    Public Shared OUT_PIPE_EGL_OUT As Object
-    Public Shared OUT_PIPE_ELEV_IN As Object
-    Public Shared OUT_PIPE_ELEV_OUT As Object
-    Public Shared OUT_PIPE_ENTH_AVG As Object
-    Public Shared OUT_PIPE_ENTH_IN As Object
-    Public Shared OUT_PIPE_ENTH_OUT As Object
-    Public Shared OUT_PIPE_ENTHO_AVG As Object
-    Public Shared OUT_PIPE_ENTHO_IN As Object
-    Public Shared OUT_PIPE_ENTHO_OUT As Object
-    Public Shared OUT_PIPE_EPS As Object
-    Public Shared OUT_PIPE_EQIV_LEN As Object
-    Public Shared OUT_PIPE_FF As Object
-    Public Shared OUT_PIPE_FLUID As Object
-    Public Shared OUT_PIPE_FLUID_VOL As Object
-    Public Shared OUT_PIPE_GAMMA_AVG As Object
-    Public Shared OUT_PIPE_GAMMA_IN As Object
-    Public Shared OUT_PIPE_GAMMA_OUT As Object
-    Public Shared OUT_PIPE_HCONV_INT As Object
-    Public Shared OUT_PIPE_HDYN As Object
-    Public Shared OUT_PIPE_HEDSTROM_NUMBER As Object
-    Public Shared OUT_PIPE_HGL_AVG As Object
-    Public Shared OUT_PIPE_HGL_IN As Object
-    Public Shared OUT_PIPE_HGL_OUT As Object
-    Public Shared OUT_PIPE_HTAREA As Object
-    Public Shared OUT_PIPE_HTMODEL As Object
-    Public Shared OUT_PIPE_JCT As Object
-    Public Shared OUT_PIPE_KC As Object
-    Public Shared OUT_PIPE_KF As Object
-    Public Shared OUT_PIPE_KT_AVG As Object
-    Public Shared OUT_PIPE_KT_IN As Object
-    Public Shared OUT_PIPE_KT_OUT As Object
-    Public Shared OUT_PIPE_KTOTAL As Object
-    Public Shared OUT_PIPE_L As Object
-    Public Shared OUT_PIPE_MACH_AVG As Object
-    Public Shared OUT_PIPE_MACH_IN As Object
-    Public Shared OUT_PIPE_MACH_OUT As Object
-    Public Shared OUT_PIPE_MAT As Object
-    Public Shared OUT_PIPE_MDOT As Object
-    Public Shared OUT_PIPE_MDOT_ACC As Object
-    Public Shared OUT_PIPE_MODEL_STATUS As Object
-    Public Shared OUT_PIPE_MU_AVG As Object
-    Public Shared OUT_PIPE_MU_IN As Object
-    Public Shared OUT_PIPE_MU_OUT As Object
-    Public Shared OUT_PIPE_NAME As Object
-    Public Shared OUT_PIPE_OPT_AREA_DEAD As Object
-    Public Shared OUT_PIPE_OPT_COST As Object
-    Public Shared OUT_PIPE_OPT_D_DEAD As Object
-    Public Shared OUT_PIPE_OPT_LINK_DEAD As Object
-    Public Shared OUT_PIPE_OPT_MAT_DEAD As Object
-    Public Shared OUT_PIPE_OPT_SCH_DEAD As Object
-    Public Shared OUT_PIPE_OPT_SIZE_DEAD As Object
-    Public Shared OUT_PIPE_P_AVG As Object
-    Public Shared OUT_PIPE_P_IN As Object
-    Public Shared OUT_PIPE_P_OUT As Object
-    Public Shared OUT_PIPE_PAMBIENT_IN As Object
-    Public Shared OUT_PIPE_PAMBIENT_OUT As Object
-    Public Shared OUT_PIPE_PDYN As Object
-    Public Shared OUT_PIPE_PMAX As Object
-    Public Shared OUT_PIPE_PMAX_GAGE As Object
-    Public Shared OUT_PIPE_PMIN As Object
-    Public Shared OUT_PIPE_PMIN_GAGE As Object
-    Public Shared OUT_PIPE_PO_AVG As Object
-    Public Shared OUT_PIPE_PO_IN As Object
-    Public Shared OUT_PIPE_PO_OUT As Object
-    Public Shared OUT_PIPE_PR_AVG As Object
-    Public Shared OUT_PIPE_PR_IN As Object
-    Public Shared OUT_PIPE_PR_OUT As Object
-    Public Shared OUT_PIPE_Q_ACC As Object
-    Public Shared OUT_PIPE_Q_AVG As Object
-    Public Shared OUT_PIPE_Q_IN As Object
-    Public Shared OUT_PIPE_Q_OUT As Object
-    Public Shared OUT_PIPE_QFLUX As Object
-    Public Shared OUT_PIPE_QRATE As Object
-    Public Shared OUT_PIPE_R_WALL As Object
-    Public Shared OUT_PIPE_RESIDENCE As Object
-    Public Shared OUT_PIPE_RHO_AVG As Object
-    Public Shared OUT_PIPE_RHO_IN As Object
-    Public Shared OUT_PIPE_RHO_O_AVG As Object
-    Public Shared OUT_PIPE_RHO_O_IN As Object
-    Public Shared OUT_PIPE_RHO_O_OUT As Object
-    Public Shared OUT_PIPE_RHO_OUT As Object
-    Public Shared OUT_PIPE_RN_AVG As Object
-    Public Shared OUT_PIPE_RN_IN As Object
-    Public Shared OUT_PIPE_RN_OUT As Object
-    Public Shared OUT_PIPE_S_AVG As Object
-    Public Shared OUT_PIPE_S_IN As Object
-    Public Shared OUT_PIPE_S_OUT As Object
-    Public Shared OUT_PIPE_SCALE_FACTOR As Object
-    Public Shared OUT_PIPE_SCH As Object
-    Public Shared OUT_PIPE_SIZE As Object
-    Public Shared OUT_PIPE_SOLUTION_STATUS As Object
-    Public Shared OUT_PIPE_SPECIAL_COND As Object
-    Public Shared OUT_PIPE_STATUS As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_IN As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_IN_MARGIN As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_OUT As Object
-    Public Shared OUT_PIPE_SUBMERGENCE_OUT_MARGIN As Object
-    Public Shared OUT_PIPE_SV_AVG As Object
-    Public Shared OUT_PIPE_SV_IN As Object
-    Public Shared OUT_PIPE_SV_OUT As Object
-    Public Shared OUT_PIPE_T_AVG As Object
-    Public Shared OUT_PIPE_T_IN As Object
-    Public Shared OUT_PIPE_T_OUT As Object
-    Public Shared OUT_PIPE_TAMB As Object
-    Public Shared OUT_PIPE_TO_AVG As Object
-    Public Shared OUT_PIPE_TO_IN As Object
-    Public Shared OUT_PIPE_TO_OUT As Object
-    Public Shared OUT_PIPE_TOUTERSURF_AVG As Object
-    Public Shared OUT_PIPE_TOUTERSURF_IN As Object
-    Public Shared OUT_PIPE_TOUTERSURF_OUT As Object
-    Public Shared OUT_PIPE_TSAT_IN As Object
-    Public Shared OUT_PIPE_TSAT_OUT As Object
-    Public Shared OUT_PIPE_TSUPHEAT_IN As Object
-    Public Shared OUT_PIPE_TSUPHEAT_OUT As Object
-    Public Shared OUT_PIPE_TWALL_AVG As Object
-    Public Shared OUT_PIPE_TWALL_IN As Object
-    Public Shared OUT_PIPE_TWALL_OUT As Object
-    Public Shared OUT_PIPE_U_TOT As Object
-    Public Shared OUT_PIPE_V_AVG As Object
-    Public Shared OUT_PIPE_V_IN As Object
-    Public Shared OUT_PIPE_V_OUT As Object
-    Public Shared OUT_PIPE_VISC_MODEL As Object
-    Public Shared OUT_PIPE_VP As Object
-    Public Shared OUT_PIPE_VP_MARGIN_MIN As Object
-    Public Shared OUT_PIPE_WAVESPEED As Object
-    Public Shared OUT_PIPE_Z_AVG As Object
-    Public Shared OUT_PIPE_Z_IN As Object
-    Public Shared OUT_PIPE_Z_OUT As Object
-  End Class
   Public Enum PipeOutputTypeEnum
     ptypePSpecCondStatus
   End Enum
@@ -11459,31 +9904,6 @@ End Namespace
     Public PrintGrid As Object
     Public PrintHiddenObjects As Object
     Public PrintSelectedObjects As Object
-  End Class
-  Public Module Printer_Mod
-    Public Enum ExportEnum
-      none
-    End Enum
-  End Module
-  Public Class PrintFormatProps
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Font As Object
-    Public General As Global.CodeBase.AutoT_PrintFormatProps_General
-    Public Junction As Global.CodeBase.AutoT_PrintFormatProps_Junction
-    Public ParentForm As Global.CodeBase.AutoT_PrintFormatProps_ParentForm
-    Public Pipe As Global.CodeBase.AutoT_PrintFormatProps_Pipe
-    Public PrintModelDataExtra As Object
-    Public PrintSectionNewPage As Object
-    Public Special As Global.CodeBase.AutoT_PrintFormatProps_Special
-  End Class
-  Public Class PrintInfo
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Selected As Object
-    Public Show As Object
-    Public TabPage As Global.CodeBase.AutoT_PrintInfo_TabPage
-    Public Text As Object
   End Class
   Public Enum ProblemTypeFlowEnum
     psigpm
@@ -11812,51 +10232,6 @@ End Namespace
     Public OperatingHeadFeet As Object
     Public OperatingNPSHAFeet As Object
   End Class
-  Public Enum pumpsumOutputEnum
-    pumpsumBEP
-    pumpsumCE
-    pumpsumCH
-    pumpsumCQ
-    pumpsumDH
-    pumpsumDP
-    pumpsumEnergyCost
-    pumpsumIdealPower
-    pumpsumIdealPowerAcc
-    pumpsumImpellerInfo
-    pumpsumMassFlow
-    pumpsumMassFlowAcc
-    pumpsumModel
-    pumpsumMotorEff
-    pumpsumMotorPower
-    pumpsumMotorPowerAcc
-    pumpsumName
-    pumpsumNPSHA
-    pumpsumNPSHMarginAbsolute
-    pumpsumNPSHMarginRatio
-    pumpsumNPSHR
-    pumpsumNumPumps
-    pumpsumOverallEff
-    pumpsumOverallPower
-    pumpsumOverallPowerAcc
-    pumpsumPctBEP
-    pumpsumPDAccHead
-    pumpsumPStagIn
-    pumpsumPStagOut
-    pumpsumPStaticIn
-    pumpsumPStaticOut
-    pumpsumPumpEff
-    pumpsumRFd
-    pumpsumRFq
-    pumpsumRFr
-    pumpsumRFt
-    pumpsumShaftPower
-    pumpsumShaftPowerAcc
-    pumpsumSpeed
-    pumpsumSteadyCurveType
-    pumpsumVFDEff
-    pumpsumVolumeFlow
-    pumpsumVolumeFlowAcc
-  End Enum
   Public Enum PumpTransientAbsoluteTimeEnum
     TimeInitiationAbsoluteTime
     TimeInitiationDualCyclic
@@ -12368,62 +10743,6 @@ End Namespace
   Public Enum slurrymodulesAccessEnum
     slurrymodulesDisable
     slurrymodulesSettling
-  End Enum
-  Public Enum SlurryOutputEnum
-    AccumulatedSolidsMass
-    AzimuthOfPipe_Beta
-    BetaAngle
-    CriticalDepositionVelocity
-    CriticalDepositionVelocityAtImEqualsIw
-    CriticalH_F__LD_at_ImEqualsIw
-    CriticalH_L__D
-    CriticalMassFlowRate_at_ImEqualsIw
-    CriticalQ_ft3Sec_at_ImEqualsIw
-    DensityOfSlurryMixture
-    DynamicViscosity_Poise
-    EquivSettlingVelDiamSphere
-    EquivSettlingVelDiamSpheremm
-    FractionSolids
-    FractionSolidsMassBased
-    FrictionCoeffiencet_mu
-    FrictionFactorWallliquid_fw
-    HeadGradientDifference_im_if
-    HeadGradientLiquid_if
-    HeadGradientMixture_im
-    HeadGradientMixture_jm
-    HeadLoss_if_Length
-    HeadLoss_jm_Length
-    HydraulicGradeLine_p2ft
-    LiquidFrictionFactor_fm
-    MassFlowRate_Q
-    MassFlowRateLiquid_Q
-    MassFlowRateSolids_Q
-    MinimumDepositionMassFlowRate
-    MinimumDepositionVelocity_qcft3sec
-    Model_ID
-    Model_LiquidReynoldsNumber
-    particlediam_d50
-    particlediam_d85
-    PressureDrop_dp
-    ReynoldsNumberHorizontal_Rew
-    SettlingVelocity_V50
-    SettlingVelocity_Vsm50
-    slurryoutMdotSolids
-    slurryoutName
-    slurryoutQSolids
-    slurryoutRe
-    SpecificGravitySlurryFlow
-    SpecificGravitySlurryMixture
-    SSLVel_Vss
-    TerminalSettlingVelocity_Vt50
-    Velocity_V
-    Velocity_V1
-    Velocity_V2
-    VelocityRatio_V_Vss
-    ViscosityCarrierPureFluid_Cp
-    VolumetricFlowRate_Q
-    VolumetricFlowRateLiquid_Q
-    VolumetricFlowRateSolids_Q
   End Enum
   Public Enum SlurryPumpDeRatingOptionEnum
     cUserSelectedHeadFlowEfficiency_ConstantFSU
@@ -13771,75 +12090,6 @@ End Namespace
   Public Enum TransientModelTypeEnum
     DecoupledFromGSC
   End Enum
-  Public Class TransientOutputFile
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CheckMultiScenFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CloseAndDeleteFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CloseFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CreateAndOpenFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FileIsOpen As Object
-    Public Function GetFrequencyForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetMaxMinValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNearestTimeStepInFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetNumberOfTimeSteps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetObjIndexFromTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetPipeInputValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetRangeValues(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSingleValue(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStartTimeSecondsForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetStopTimeSecondsForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTimeStepSecondsForData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctTagTable As Object
-    Public Function OpenFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PipeTagTable As Object
-    Public ScenarioIndexForFile As Object
-    Public Function UpdateTankOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteCostReportData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteCurrentOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public XTSFlag As Object
-    Public Enum PipeInputDataEnum
-      pipeinputNumLenSegs
-    End Enum
-  End Class
   Public Enum transJctOutEnum
     transJctOutAllPStagIn
     transJctOutAllPStaticIn
@@ -14258,254 +12508,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class PumpState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared normal As Object
-  End Class
-  Public Class ClosedType_EnumList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared FullOpen As Object
-    Public Shared NeverFail As Object
-  End Class
-  Public Class PressureDischargeType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Differential As Object
-    Public Shared HGL_difference As Object
-  End Class
-  Public Class PumpTypes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared eTraditional As Object
-  End Class
-  Public Class MultiScenDisplayModes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared msNone As Object
-  End Class
-  Public Class PipeParamIndices
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared PIPE_CPI_BUILDING As Object
-    Public Shared PIPE_CPI_SLURRY_COMPOSITION As Object
-    Public Shared PIPE_CPI_TOTAL_RESUSPENDED_MASS As Object
-    Public Shared PIPE_FIRST_ELEMENT_ID As Object
-    Public Shared PIPE_LAST_ELEMENT_ID As Object
-    Public Shared PIPE_USER_BASE_POINT_ID As Object
-  End Class
-  Public Class TConstantDensity
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cConstant As Object
-  End Class
-  Public Class TControlValveControlType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cPressureSet As Object
-  End Class
-  Public Class TControlValveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cCheckValve As Object
-    Public Shared cControlValve As Object
-    Public Shared cInverseControlValve As Object
-    Public Shared cPressureRegulating As Object
-  End Class
-  Public Class TCVState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cNormallyClosed As Object
-  End Class
-  Public Class THEXCurveFitOption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cEquation As Object
-    Public Shared cTable As Object
-  End Class
-  Public Class THexType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cCalc_Flow As Object
-    Public Shared cCurveFitHeat As Object
-    Public Shared cInputHeatRate As Object
-    Public Shared cInputPrimaryTwo As Object
-    Public Shared cInputPrimaryTwo_old As Object
-    Public Shared cInputTubeTwo As Object
-    Public Shared cInputTubeTwoNG As Object
-    Public Shared cInputZetaCalcArea As Object
-    Public Shared cInputZetaEnterArea As Object
-  End Class
-  Public Class TIndependantVariableType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cConstant As Object
-  End Class
-  Public Class TJunctionModelStatus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cCheckAndActivate As Object
-    Public Shared cCheckIfActive As Object
-    Public Shared cInActive As Object
-  End Class
-  Public Class TJunctionType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cAirOrVapor As Object
-    Public Shared cAndValve As Object
-    Public Shared cBranch As Object
-    Public Shared cButterflyValve As Object
-    Public Shared cChokedFlow As Object
-    Public Shared cControlValve As Object
-    Public Shared cDeadEndJct As Object
-    Public Shared cFloodLevel As Object
-    Public Shared cFlowAndPressureKnown As Object
-    Public Shared cFlowKnown As Object
-    Public Shared cHalonTank As Object
-    Public Shared cHeatExchanger As Object
-    Public Shared cJetPump As Object
-    Public Shared cJT_Junction As Object
-    Public Shared cJunction3Way As Object
-    Public Shared cNullJct As Object
-    Public Shared cOrifice As Object
-    Public Shared cPressureKnown As Object
-    Public Shared cPressureRegulator As Object
-    Public Shared cPump As Object
-    Public Shared cReliefValve As Object
-    Public Shared cSelfControllingValve As Object
-    Public Shared cSpecialCondition As Object
-    Public Shared cSprayHeader As Object
-    Public Shared cSteamLeak As Object
-    Public Shared cTank As Object
-    Public Shared cValve As Object
-    Public Shared cWeir As Object
-  End Class
-  Public Class TPumpCategory
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cSubmergedPump As Object
-  End Class
-  Public Class TPumpExceededAction
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cShutDownPump As Object
-  End Class
-  Public Class TPumpMaxEfficiencyOption
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cNoMaxEfficiencyFlow As Object
-  End Class
-  Public Class TPumpType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cHeadInFeet As Object
-    Public Shared cHeadInFeetLbftPerLbm As Object
-    Public Shared cHeadInPSID As Object
-    Public Shared cVariableFlowHead As Object
-    Public Shared cVariableFlowStaticHead As Object
-  End Class
-  Public Class TReliefValveCrackPressureType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cAbs As Object
-    Public Shared cGage As Object
-  End Class
-  Public Class TReliefValveState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cInactive As Object
-  End Class
-  Public Class TReliefValveType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cVacuumBreaker As Object
-  End Class
-  Public Class TSpecialJctCondition
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cOneWay As Object
-  End Class
-  Public Class TVariableProperties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared cNone As Object
-  End Class
-  Public Class AssignedPressure
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BalanceEnergy As Object
-    Public LastPressure As Object
-    Public Pressure As Object
-    Public PressureSolver As Object
-    Public PressureSteady As Object
-    Public Stagnation As Object
-    Public Temperature As Object
-    Public TemperatureSolver As Object
-    Public TemperatureUnits As Object
-    Public TransientExists As Object
-  End Class
-  Public Class Tank
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllPipesSameDepth As Object
-    Public BalanceEnergy As Object
-    Public BottomTankElevationFt As Object
-    Public Density As Object
-    Public DensityUnits As Object
-    Public FiniteTankThermodynamics As Object
-    Public Shared FiniteTankThermodynamicType As Global.CodeBase.AutoT_Tank_FiniteTankThermodynamicType
-    Public Function HydroPressAtPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public InitialTankVolumeSolver As Object
-    Public IsReferencePressure As Object
-    Public KnownInitialConditions As Object
-    Public KnownParametersInitially As Object
-    Public LastGasVolumeFt3 As Object
-    Public LastLiquidOverflowed As Object
-    Public LastLiquidVolumeFt3 As Object
-    Public LevelChangeNew As Object
-    Public LevelChangeOld As Object
-    Public LiquidElevationFt As Object
-    Public LiquidElevationNewFt As Object
-    Public LiquidElevationOldFt As Object
-    Public LiquidElevationSteady As Object
-    Public LiquidElevationUnits As Object
-    Public LiquidHeightFt As Object
-    Public Function PipeDepth(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeDepthFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PipeElevFt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public PolytropicConstant As Object
-    Public PressureMaxSolver As Object
-    Public PressureMinSolver As Object
-    Public SurfacePressure As Object
-    Public SurfacePressureSolver As Object
-    Public SurfacePressureSolverPreviousTime As Object
-    Public SurfacePressureSteady As Object
-    Public TankAreaFt2 As Object
-    Public TankDensity As Object
-    Public TankHeightFt As Object
-    Public TankType As Object
-    Public TankVolumeData As Global.CodeBase.AutoT_Tank_TankVolumeData
-    Public Temperature As Object
-    Public TemperatureSolver As Object
-    Public TemperatureUnits As Object
-    Public TransientModel As Object
-    Public TransientVolume As Object
-    Public UpdateDensityWithTemperature As Object
-    Public Function UpdatePipeDepthData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UsePipeElevation As Object
-    Public UseTankVolumeData As Object
-  End Class
 Namespace AnalysisSetup
   Partial Class FluidPropertiesData
     Public ASME_Database As Object
@@ -14815,3 +12817,333 @@ Namespace Global.ThermoClass
   Friend Class AutoStubNsPlaceholder
   End Class
 End Namespace
+
+  Public Class NewtonianOrNonNewtonian
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Newtonian As Object
+  End Class
+  Public Class VariableProperty
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Specified As Object
+  End Class
+  Public Class DatabaseObject
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared CustomJctType As Object
+  End Class
+  Public Class ExeSourceState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared fathomdemosourcestate As Object
+    Public Shared idesourcestate As Object
+    Public Shared Notdemosourcestate As Object
+  End Class
+  Public Class LabelSuffix
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared OptimizeCost As Object
+    Public Shared OptimizeDiam As Object
+  End Class
+  Public Class CGraphGroup
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public DisplayName As Object
+    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+  End Class
+  Public Class CurrentGraphFormat
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+  End Class
+  Public Class CurrentGraphGroups
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+  End Class
+  Public Class PumpFlowType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+  End Class
+  Public Class PumpPowerUnits
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared BY As Object
+    Public Shared hp As Object
+  End Class
+  Public Class PumpPressUnits
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared feet As Object
+    Public Shared psi As Object
+  End Class
+  Public Class RelationalOperators
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared EqualTo As Object
+    Public Shared GreaterThanOrEqual As Object
+    Public Shared LessThanOrEqual As Object
+    Public Shared StrictlyGreaterThan As Object
+    Public Shared StrictlyLessThan As Object
+  End Class
+  Public Class PumpState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared normal As Object
+  End Class
+  Public Class ClosedType_EnumList
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared FullOpen As Object
+    Public Shared NeverFail As Object
+  End Class
+  Public Class PressureDischargeType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared Differential As Object
+    Public Shared HGL_difference As Object
+  End Class
+  Public Class PumpTypes
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared eTraditional As Object
+  End Class
+  Public Class MultiScenDisplayModes
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared msNone As Object
+  End Class
+  Public Class PipeParamIndices
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared PIPE_CPI_BUILDING As Object
+    Public Shared PIPE_CPI_SLURRY_COMPOSITION As Object
+    Public Shared PIPE_CPI_TOTAL_RESUSPENDED_MASS As Object
+    Public Shared PIPE_FIRST_ELEMENT_ID As Object
+    Public Shared PIPE_LAST_ELEMENT_ID As Object
+    Public Shared PIPE_USER_BASE_POINT_ID As Object
+  End Class
+  Public Class TConstantDensity
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cConstant As Object
+  End Class
+  Public Class TControlValveControlType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cPressureSet As Object
+  End Class
+  Public Class TControlValveType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cCheckValve As Object
+    Public Shared cControlValve As Object
+    Public Shared cInverseControlValve As Object
+    Public Shared cPressureRegulating As Object
+  End Class
+  Public Class TCVState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cNormallyClosed As Object
+  End Class
+  Public Class THEXCurveFitOption
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cEquation As Object
+    Public Shared cTable As Object
+  End Class
+  Public Class THexType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cCalc_Flow As Object
+    Public Shared cCurveFitHeat As Object
+    Public Shared cInputHeatRate As Object
+    Public Shared cInputPrimaryTwo As Object
+    Public Shared cInputPrimaryTwo_old As Object
+    Public Shared cInputTubeTwo As Object
+    Public Shared cInputTubeTwoNG As Object
+    Public Shared cInputZetaCalcArea As Object
+    Public Shared cInputZetaEnterArea As Object
+  End Class
+  Public Class TIndependantVariableType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cConstant As Object
+  End Class
+  Public Class TJunctionModelStatus
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cCheckAndActivate As Object
+    Public Shared cCheckIfActive As Object
+    Public Shared cInActive As Object
+  End Class
+  Public Class TJunctionType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cAirOrVapor As Object
+    Public Shared cAndValve As Object
+    Public Shared cBranch As Object
+    Public Shared cButterflyValve As Object
+    Public Shared cChokedFlow As Object
+    Public Shared cControlValve As Object
+    Public Shared cDeadEndJct As Object
+    Public Shared cFloodLevel As Object
+    Public Shared cFlowAndPressureKnown As Object
+    Public Shared cFlowKnown As Object
+    Public Shared cHalonTank As Object
+    Public Shared cHeatExchanger As Object
+    Public Shared cJetPump As Object
+    Public Shared cJT_Junction As Object
+    Public Shared cJunction3Way As Object
+    Public Shared cNullJct As Object
+    Public Shared cOrifice As Object
+    Public Shared cPressureKnown As Object
+    Public Shared cPressureRegulator As Object
+    Public Shared cPump As Object
+    Public Shared cReliefValve As Object
+    Public Shared cSelfControllingValve As Object
+    Public Shared cSpecialCondition As Object
+    Public Shared cSprayHeader As Object
+    Public Shared cSteamLeak As Object
+    Public Shared cTank As Object
+    Public Shared cValve As Object
+    Public Shared cWeir As Object
+  End Class
+  Public Class TPumpCategory
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cSubmergedPump As Object
+  End Class
+  Public Class TPumpExceededAction
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cShutDownPump As Object
+  End Class
+  Public Class TPumpMaxEfficiencyOption
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cNoMaxEfficiencyFlow As Object
+  End Class
+  Public Class TPumpType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cHeadInFeet As Object
+    Public Shared cHeadInFeetLbftPerLbm As Object
+    Public Shared cHeadInPSID As Object
+    Public Shared cVariableFlowHead As Object
+    Public Shared cVariableFlowStaticHead As Object
+  End Class
+  Public Class TReliefValveCrackPressureType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cAbs As Object
+    Public Shared cGage As Object
+  End Class
+  Public Class TReliefValveState
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cInactive As Object
+  End Class
+  Public Class TReliefValveType
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cVacuumBreaker As Object
+  End Class
+  Public Class TSpecialJctCondition
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cOneWay As Object
+  End Class
+  Public Class TVariableProperties
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public Shared cNone As Object
+  End Class
+  Public Class AssignedPressure
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public BalanceEnergy As Object
+    Public LastPressure As Object
+    Public Pressure As Object
+    Public PressureSolver As Object
+    Public PressureSteady As Object
+    Public Stagnation As Object
+    Public Temperature As Object
+    Public TemperatureSolver As Object
+    Public TemperatureUnits As Object
+    Public TransientExists As Object
+  End Class
+  Public Class Tank
+    Public Sub New(ParamArray autoArgs() As Object)
+    End Sub
+    Public AllPipesSameDepth As Object
+    Public BalanceEnergy As Object
+    Public BottomTankElevationFt As Object
+    Public Density As Object
+    Public DensityUnits As Object
+    Public FiniteTankThermodynamics As Object
+    Public Shared FiniteTankThermodynamicType As Global.CodeBase.AutoT_Tank_FiniteTankThermodynamicType
+    Public Function HydroPressAtPipe(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public InitialTankVolumeSolver As Object
+    Public IsReferencePressure As Object
+    Public KnownInitialConditions As Object
+    Public KnownParametersInitially As Object
+    Public LastGasVolumeFt3 As Object
+    Public LastLiquidOverflowed As Object
+    Public LastLiquidVolumeFt3 As Object
+    Public LevelChangeNew As Object
+    Public LevelChangeOld As Object
+    Public LiquidElevationFt As Object
+    Public LiquidElevationNewFt As Object
+    Public LiquidElevationOldFt As Object
+    Public LiquidElevationSteady As Object
+    Public LiquidElevationUnits As Object
+    Public LiquidHeightFt As Object
+    Public Function PipeDepth(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function PipeDepthFt(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public Function PipeElevFt(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public PolytropicConstant As Object
+    Public PressureMaxSolver As Object
+    Public PressureMinSolver As Object
+    Public SurfacePressure As Object
+    Public SurfacePressureSolver As Object
+    Public SurfacePressureSolverPreviousTime As Object
+    Public SurfacePressureSteady As Object
+    Public TankAreaFt2 As Object
+    Public TankDensity As Object
+    Public TankHeightFt As Object
+    Public TankType As Object
+    Public TankVolumeData As Global.CodeBase.AutoT_Tank_TankVolumeData
+    Public Temperature As Object
+    Public TemperatureSolver As Object
+    Public TemperatureUnits As Object
+    Public TransientModel As Object
+    Public TransientVolume As Object
+    Public UpdateDensityWithTemperature As Object
+    Public Function UpdatePipeDepthData(ParamArray autoArgs() As Object) As Object
+      Return Nothing
+    End Function
+    Public UsePipeElevation As Object
+    Public UseTankVolumeData As Object
+  End Class
