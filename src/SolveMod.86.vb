@@ -399,7 +399,7 @@ NextCol:
                         If Row = 0 Then
                             .Tag = FORMOutput.GridTagJct
                         Else
-                            .Tag = FORMOutput(Row)
+                            .Tag = ToSTR(Row)
                         End If
                         .ColData(0) = 0
                         If Row = 0 Then
