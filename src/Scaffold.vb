@@ -271,7 +271,7 @@ End Namespace
       Return Nothing
     End Function
     Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
-    Public FORMInput As Global.CodeBase.AutoT_FORMInput
+    Public FORMInput As Global.CodeBase.Input_Form
     Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
     Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1980,15 +1980,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ClearGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FORMInput
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PrintFormat As Object
-    Public Function SetupPrintFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -5926,9 +5917,6 @@ End Namespace
       Return Nothing
     End Function
     Public DBJUNCTIONSTATE As Object
-    Public Function FormInputFillData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
     Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
