@@ -45,11 +45,11 @@ Friend Class GraphList_UC
     End Sub
 
     Private Function GenerateGraph(ByVal Node As TreeNode) As Boolean
-        Dim Definition As String = TryCast(Node.Tag, String)
-        If String.IsNullOrEmpty(Definition) Then Return False
+        Dim Graphset As Graph_Cls = TryCast(Node.Tag, Graph_Cls)
+        If Graphset Is Nothing Then Return False
         Using GraphForm As New GraphData_Form
             GraphForm.Init()
-            GraphForm.GraphParamsLoad(Definition)
+            GraphForm.GraphParamsLoad(Graphset.GetProperties())
             Return CBool(GraphForm.Generate(True))
         End Using
     End Function

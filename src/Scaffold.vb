@@ -270,7 +270,7 @@ End Namespace
     Public Function FindHeading(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
+    Public FormGraphTabber As Global.CodeBase.GraphTabber_Form
     Public FORMInput As Global.CodeBase.Input_Form
     Public GeneralPref As Global.CodeBase.AutoT_GeneralPref
     Public Function GetBooleanData(ParamArray autoArgs() As Object) As Object
@@ -742,36 +742,6 @@ End Namespace
     End Sub
     Public SNPOrientBottom As Object
     Public SNPOrientTop As Object
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GetGraphs_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GRA_Data_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphGrTransObj_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_pnlMultiGraph_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoT_AutoT_GraphDataMultiGraph_Form_clParameter_OptionsColumn
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1976,13 +1946,6 @@ End Namespace
     End Sub
     Public NumDataPoints As Object
   End Class
-  Public Class AutoT_FormGraphTabber
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ClearGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_GeneralPref
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -2060,133 +2023,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public STATUS_CLOSED As Object
-  End Class
-  Public Class AutoT_Graph_UC_ErrorMessages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_GetGraphs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_UC_GetGraphs_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_UC_GetGraphs_Item)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphFormatIndexes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_GraphGraphset
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ChangedFormat As Object
-    Public Format As Global.CodeBase.CGraphSetFormat
-    Public GetProperties As Object
-    Public GraphType As Object
-    Public Name As Object
-    Public OriginalFormat As Object
-    Public Scenarios As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_GraphGrTransObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGrTransObj_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGrTransObj_Item)
-      End Set
-    End Property
-    Public Function AddJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function AddPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GroupName As Object
-    Public Function JctTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumJcts As Object
-    Public NumPipes As Object
-    Public PipeIndexCommon As Object
-    Public PipeIndexFirst As Object
-    Public PipeIndexLast As Object
-    Public PipeTagCommon As Object
-    Public PipeTagFirst As Object
-    Public PipeTagLast As Object
-    Public Function ReverseObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_lblError
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_Graph_UC_MSPRecords
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_PipeAxisXIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_pnlMultiGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_Graph_UC_pnlMultiGraph_Controls
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Graph_UC_ScenarioIDXsExisting
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_GraphData_Form_AccessType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2306,17 +2142,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Nodes As Global.CodeBase.AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-  End Class
-  Public Class AutoT_GraphTiler_UC_GraphsAndChildren
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoT_GraphTransient_AnimationPlots
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4540,17 +4365,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoTC_AutoT_Graph_UC_GRA_Data_Series
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_UC_GRA_Data_Series
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_UC_GRA_Data_Series)
-      End Set
-    End Property
-  End Class
   Public Class AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -6762,85 +6576,6 @@ End Namespace
   Public Enum globalmultEnum
     globalmultPipeMaterial
   End Enum
-  Public Class Graph_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimationMode As Object
-    Public AnimationType As Object
-    Public AnimtaionTimeUnits As Object
-    Public Function clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public docGraphTiler As Global.CodeBase.GraphTiler_UC
-    Public docTabMain As Object
-    Public EqualXDataPoints As Object
-    Public ErrorMessages As Global.CodeBase.AutoT_Graph_UC_ErrorMessages
-    Public Function FormatSeriesLine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatStackedGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Generated As Object
-    Public GenerationDetails As Object
-    Public GetGraphs As Global.CodeBase.AutoT_Graph_UC_GetGraphs
-    Public GRA_Data As Global.DevExpress.XtraCharts.ChartControl
-    Public GraphAxisX As Global.DevExpress.XtraCharts.Axis2D
-    Public GraphAxisY As Global.DevExpress.XtraCharts.Axis2D
-    Public GraphAxisY2 As Global.DevExpress.XtraCharts.Axis2D
-    Public GraphAxisY2AddSwift As Object
-    Public GraphExists As Object
-    Public GraphFormatIndexes As Global.CodeBase.AutoT_Graph_UC_GraphFormatIndexes
-    Public GraphGraphset As Global.CodeBase.AutoT_Graph_UC_GraphGraphset
-    Public GraphGrTransObj As Global.CodeBase.GraphTransient
-    Public GraphHeader As Object
-    Public GraphHeaderNoTime As Object
-    Public Function GraphPropertiesChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphReset(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphSeriesAddPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphSeriesSwiftNew(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphTitleGetParm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphTitleGetUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public lblError As Global.CodeBase.AutoT_Graph_UC_lblError
-    Public MSPRecords As Global.CodeBase.AutoT_Graph_UC_MSPRecords
-    Public PipeAxisXIndex As Global.CodeBase.AutoT_Graph_UC_PipeAxisXIndex
-    Public PlotType As Object
-    Public pnlMultiGraph As Global.CodeBase.AutoT_Graph_UC_pnlMultiGraph
-    Public Function ResetJunctionSeries(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResizeMe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RunningSolverForSystemCurve As Object
-    Public ScenarioIDXsExisting As Global.CodeBase.AutoT_Graph_UC_ScenarioIDXsExisting
-    Public Function ShowData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ZoomStackedGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum GraphAreaEnum
-      Graph
-    End Enum
-    Public Class SeriesAndPointIndex
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-  End Class
   Partial Class GraphData_Form
     Public AccessType As Global.CodeBase.AutoT_GraphData_Form_AccessType
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
@@ -7124,12 +6859,6 @@ End Namespace
     GraphProfileVelocity
     GraphProfileVolumetricFlowrate
   End Enum
-  Public Class GraphTiler_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GraphsAndChildren As Global.CodeBase.AutoT_GraphTiler_UC_GraphsAndChildren
-  End Class
   Public Class GraphTransient
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
