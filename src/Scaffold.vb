@@ -333,9 +333,6 @@ End Namespace
     Public ParameterData As Object
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
     Public PrevAppVersion As Object
-    Public Function PrintReport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public ProjectName As String
     Public ProjectPathName As Object
     Public PulsePakMode As Object
@@ -8697,17 +8694,6 @@ End Namespace
     VISUAL_REPORT_WINDOW
     WORKSPACE_WINDOW
   End Enum
-  Public Class Print_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Monochrome As Object
-    Public Shared PrimaryWindow As Object
-    Public PrintBackgroundPicture As Object
-    Public PrintGrid As Object
-    Public PrintHiddenObjects As Object
-    Public PrintSelectedObjects As Object
-  End Class
   Public Enum ProblemTypeFlowEnum
     psigpm
   End Enum

@@ -1,0 +1,75 @@
+Imports System.Drawing.Printing
+
+''' <summary>Printing of the window that Print_Form.PrimaryWindow names.</summary>
+Partial Module Dialog_Mod
+
+    ''' <summary>
+    ''' Prints the window Print_Form.PrimaryWindow names with the settings of Print_Form, which is
+    ''' shown first unless this is a batch run: the workspace or visual report diagram, the graph,
+    ''' or the sections of the model data or output report. ExportAs picks the page configuration.
+    ''' </summary>
+    Friend Sub PrintReport(Optional ByVal ExportAs As Printer_Mod.ExportEnum = Printer_Mod.ExportEnum.none)
+        If Not BatchMode AndAlso Print_Form.ShowDialog(FORMMDI) <> DialogResult.OK Then Exit Sub
+        Select Case Print_Form.PrimaryWindow
+            Case 1
+                PrintDiagram(FORMWorkspace.DiagramWS, ExportAs)
+            Case 5
+                PrintDiagram(FORMVisual.DiagramVR, ExportAs)
+            Case 4
+                PrintGraph()
+            Case 2
+                PrintTextReport(Nothing, FORMInput.PrintFormat, ExportAs)
+            Case Else
+                FORMOutput.SetupPrintFormatting()
+                If FORMOutput.PrintFormat.PrintModelDataExtra Then
+                    FORMInput.SetupPrintFormatting()
+                    PrintTextReport(FORMInput.PrintFormat, FORMOutput.PrintFormat, ExportAs)
+                Else
+                    PrintTextReport(Nothing, FORMOutput.PrintFormat, ExportAs)
+                End If
+        End Select
+    End Sub
+
+    ''' <summary>Prints a diagram on the pages of ExportAs, leaving the grid out unless Print_Form asks for it.</summary>
+    Private Sub PrintDiagram(ByVal Diagram As AFTDiagram, ByVal ExportAs As Printer_Mod.ExportEnum)
+        Dim GridStyle As Northwoods.Go.GoViewGridStyle = Diagram.GridStyle
+        If Not Print_Form.PrintGrid Then Diagram.GridStyle = Northwoods.Go.GoViewGridStyle.None
+        Try
+            Diagram.AFTCustomPagePrinting = False
+            Diagram.AFTPageConfiguration = PrintPageConfigs(ExportAs).Clone()
+            Diagram.Print()
+        Finally
+            Diagram.GridStyle = GridStyle
+        End Try
+    End Sub
+
+    ''' <summary>The text sections of a report, each model data section first when ModelData is given.</summary>
+    Private Sub PrintTextReport(ByVal ModelData As PrintFormatProps, ByVal Report As PrintFormatProps, ByVal ExportAs As Printer_Mod.ExportEnum)
+        Dim Pages As New AFTDiagram
+        Dim YHeader As Single = 10
+        Pages.AFTCustomPagePrinting = True
+        Pages.AFTCustomPrintSectionNewPage = Report.PrintSectionNewPage
+        For Each Format As PrintFormatProps In {ModelData, Report}
+            If Format Is Nothing Then Continue For
+            SetContent(Format.General, Pages, YHeader, Report.Font)
+            SetContent(Format.Pipe, Pages, YHeader, Report.Font)
+            SetContent(Format.Junction, Pages, YHeader, Report.Font)
+        Next
+        Pages.AFTPageConfiguration = PrintPageConfigs(ExportAs).Clone()
+        Pages.Print()
+    End Sub
+
+    ''' <summary>Prints the graph of the graph results window on one page.</summary>
+    Private Sub PrintGraph()
+        Using Picture As New Bitmap(Math.Max(1, FORMGraph.Width), Math.Max(1, FORMGraph.Height)), Page As New PrintDocument
+            FORMGraph.DrawToBitmap(Picture, New Rectangle(Point.Empty, Picture.Size))
+            Page.DefaultPageSettings.Landscape = PrintPageConfigs(Printer_Mod.ExportEnum.none).Landscape
+            AddHandler Page.PrintPage, Sub(sender As Object, e As PrintPageEventArgs)
+                                           Dim Scale As Single = Math.Min(e.MarginBounds.Width / Picture.Width, e.MarginBounds.Height / Picture.Height)
+                                           e.Graphics.DrawImage(Picture, e.MarginBounds.Left, e.MarginBounds.Top, Picture.Width * Scale, Picture.Height * Scale)
+                                       End Sub
+            Page.Print()
+        End Using
+    End Sub
+
+End Module
