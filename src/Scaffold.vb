@@ -9011,16 +9011,6 @@ End Namespace
   Public Enum PumpStatusEnum
     PUMP_CLOSED
   End Enum
-  Public Class PumpSuggestForm
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CMB_BasisPump As Object
-    Public OperatingDensity As Object
-    Public OperatingFlowCFS As Object
-    Public OperatingHeadFeet As Object
-    Public OperatingNPSHAFeet As Object
-  End Class
   Public Enum PumpTransientAbsoluteTimeEnum
     TimeInitiationAbsoluteTime
     TimeInitiationDualCyclic
