@@ -11230,39 +11230,6 @@ End Namespace
     VC_HI_99676
     VC_None
   End Enum
-  Public Class VisualReportControl_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function GetOutputParamGroupFromGroupNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum DesignRequirementTypeEnum
-      DesReqsJcts
-      DesReqsPipes
-      DesReqsPmps
-      DesReqsValves
-    End Enum
-    Public Enum OutputParamGroupEnum
-      paramGroupForces
-      paramGroupHexSmry
-      paramGroupHexTransient
-      paramGroupJct
-      paramGroupJctTransient
-      paramGroupPipe
-      paramGroupPipeHT
-      paramGroupPipeSizing
-      paramGroupPipeTransient
-      paramGroupPmpSmry
-      paramGroupPmpTransient
-      paramGroupSlurry
-      paramGroupSlurryTransient
-      paramGroupTankSmry
-      paramGroupTankTransient
-      paramGroupValveSmry
-      paramGroupValveTransient
-    End Enum
-  End Class
   Public Module Water_Quality_Mod
   End Module
   Public Enum WindowFormEnum
