@@ -524,13 +524,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_AutoT_GraphTransient_PipeNumComputeSec_Item_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -739,25 +732,6 @@ End Namespace
     End Sub
     Public SNPOrientBottom As Object
     Public SNPOrientTop As Object
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiGraph_Form_clParameter_OptionsColumn
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FixedWidth As Object
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiGraph_Form_ParametersAndUnits_Tables
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Rows As Object
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Nodes As Global.CodeBase.AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiPump_Form_GetPumps_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_GraphTransient_GradelineFlowPaths_Item
     Public Sub New(ParamArray autoArgs() As Object)
@@ -2123,22 +2097,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public PropOFF As Object
-  End Class
-  Public Class AutoT_GraphDataMultiGraph_Form_clParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OptionsColumn As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_clParameter_OptionsColumn
-    Public Width As Object
-  End Class
-  Public Class AutoT_GraphDataMultiGraph_Form_ParametersAndUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tables() As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_ParametersAndUnits_Tables
-  End Class
-  Public Class AutoT_GraphDataMultiGraph_Form_tvw_Params
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Nodes As Global.CodeBase.AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
   End Class
   Public Class AutoT_GraphTransient_AnimationPlots
     Public Sub New(ParamArray autoArgs() As Object)
@@ -4359,24 +4317,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function WriteUsedLosses(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -6701,79 +6641,6 @@ End Namespace
     End Function
     Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
     Public VariablePropertyType As Global.CodeBase.AutoT_GraphData_Form_VariablePropertyType
-  End Class
-  Public Class GraphDataMultiGraph_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTDefaultParameter As Object
-    Public AFTShowDesignAlerts As Object
-    Public AFTShowMaximum As Object
-    Public AFTShowMinimum As Object
-    Public AFTShowSteadyState As Object
-    Public Function CheckUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public clParameter As Global.CodeBase.AutoT_GraphDataMultiGraph_Form_clParameter
-    Public Function GetGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetGraphsForDisplay As Object
-    Public Function GraphDatMultiGraph_Load(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ParametersAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ParametersAndUnits As Global.CodeBase.AutoT_GraphDataMultiGraph_Form_ParametersAndUnits
-    Public Function ParametersClear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIANeedsChecks As Object
-    Public Function ResizeTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TreeNodeSetData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public tvw_Params As Global.CodeBase.AutoT_GraphDataMultiGraph_Form_tvw_Params
-    Public Function UnitsAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnitsClear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ValidateMe As Object
-  End Class
-  Public Class GraphDataMultiPump_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddPumps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetCompositeItem As Object
-    Public GetPumps(,) As Global.CodeBase.GraphMultiPumps
-    Public Function loadPumps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResizeTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedPumpTag As Object
-    Public SelectMultiple As Object
-    Public Function SetCompositeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ValidateMe As Object
-    Public Enum GetPumpsEnum
-      All
-      Checked
-      Selected
-    End Enum
   End Class
   Partial Module Graphics
     Public Function AllArrayValuesSame(ParamArray autoArgs() As Object) As Object

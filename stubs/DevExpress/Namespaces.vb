@@ -261,10 +261,6 @@ Namespace DevExpress.XtraSpreadsheet.Utils
     Public NotInheritable Class NamespaceMarker
     End Class
 End Namespace
-Namespace DevExpress.XtraTreeList.Columns
-    Public NotInheritable Class NamespaceMarker
-    End Class
-End Namespace
 Namespace DevExpress.XtraTreeList.Data
     Public NotInheritable Class NamespaceMarker
     End Class

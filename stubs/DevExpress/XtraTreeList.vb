@@ -10,6 +10,11 @@ Namespace DevExpress.XtraTreeList
         Inherits TreeView
 
         Public Shadows ReadOnly Property Nodes As New TreeListNodes(MyBase.Nodes)
+        Public ReadOnly Property Columns As New Columns.TreeListColumnCollection
+
+        Public Sub ClearNodes()
+            MyBase.Nodes.Clear()
+        End Sub
 
         ''' <summary>Adds a node holding the given column values under parentNode (Nothing: at the top).</summary>
         Public Function AppendNode(nodeData As Object, parentNode As TreeListNode) As TreeListNode
@@ -35,6 +40,14 @@ Namespace DevExpress.XtraTreeList.Nodes
 
         Friend Sub New(inner As TreeNodeCollection)
             Me.inner = inner
+        End Sub
+
+        Public Sub Clear()
+            inner.Clear()
+        End Sub
+
+        Public Sub RemoveAt(index As Integer)
+            inner.RemoveAt(index)
         End Sub
 
         Public ReadOnly Property Count As Integer
@@ -74,10 +87,43 @@ Namespace DevExpress.XtraTreeList.Nodes
             If Equals(column, 0) Then Text = If(value Is Nothing, "", value.ToString)
         End Sub
 
+        Public Function GetValue(column As Object) As Object
+            Dim value As Object = Nothing
+            values.TryGetValue(column, value)
+            Return value
+        End Function
+
         Public Function GetDisplayText(column As Object) As String
             Dim value As Object = Nothing
             If values.TryGetValue(column, value) AndAlso value IsNot Nothing Then Return value.ToString
             Return ""
+        End Function
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraTreeList.Columns
+
+    Public Class OptionsColumn
+        Public Property FixedWidth As Boolean
+    End Class
+
+    ''' <summary>A column of a tree list; a node keeps its value for the column under the column object.</summary>
+    Public Class TreeListColumn
+        Public Property Caption As String = ""
+        Public Property FieldName As String = ""
+        Public Property Visible As Boolean
+        Public Property Width As Integer = 75
+        Public ReadOnly Property OptionsColumn As New OptionsColumn
+    End Class
+
+    Public Class TreeListColumnCollection
+        Inherits ObjectModel.Collection(Of TreeListColumn)
+
+        Public Overloads Function Add() As TreeListColumn
+            Dim Column As New TreeListColumn
+            MyBase.Add(Column)
+            Return Column
         End Function
     End Class
 
