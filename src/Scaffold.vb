@@ -3168,23 +3168,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SizingCostDatabase_UC_PNL_ModifyDB
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_SizingCostDatabase_UC_SPL
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SplitPosition As Object
-  End Class
-  Public Class AutoT_SizingDesignRequirements_UC_GRD_DesignRequirements
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function FinishEditing(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SizingPrefs
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -9269,14 +9252,6 @@ End Namespace
     Always
     Never
   End Enum
-  Public Class SizingCandidateSets_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum sizingColorsEnum
     sizingColorCostOnly
     sizingColorNotSized
@@ -9292,77 +9267,6 @@ End Namespace
       Return Nothing
     End Function
     Public UndoRedoManager As Global.CodeBase.AutoT_SizingConfigPanel_Form_UndoRedoManager
-  End Class
-  Public Class SizingCostAssignments_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ControlRefresh(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Redo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Undo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingCostDatabase_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MinimizeModifyGrid As Object
-    Public noObjsFlag As Object
-    Public PNL_ModifyDB As Global.CodeBase.AutoT_SizingCostDatabase_UC_PNL_ModifyDB
-    Public pnlClickFlag As Object
-    Public SPL As Global.CodeBase.AutoT_SizingCostDatabase_UC_SPL
-  End Class
-  Public Class SizingDependentDesignCase_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class SizingDesignRequirements_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GRD_DesignRequirements As Global.CodeBase.AutoT_SizingDesignRequirements_UC_GRD_DesignRequirements
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingMethod_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingObjective_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupFormForSizingModeNetwork(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupFormForSizingModeNoSizing(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingSummary_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Enum slrSlurryTypeEnum
     slurrytypeSimple

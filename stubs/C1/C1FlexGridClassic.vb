@@ -12,6 +12,11 @@ Namespace C1.Win.C1FlexGrid
     Public Class C1FlexGridBase
         Inherits DataGridView
 
+        ''' <summary>Ends the edit of the current cell, keeping what was typed.</summary>
+        Public Sub FinishEditing()
+            EndEdit()
+        End Sub
+
         Private ReadOnly mRows As New List(Of Row)
         Private ReadOnly mColumns As New List(Of Column)
         Private mFixedRows As Integer = 1

@@ -1,0 +1,18 @@
+''' <summary>The summary view of the sizing panel: the sizing setup in short.</summary>
+Public Class SizingSummary_UC
+    Inherits UserControl
+
+    Friend LST_Summary As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
+
+    Public Sub New()
+        Name = "SizingSummaryUC"
+        Controls.Add(LST_Summary)
+        With LST_Summary.Items
+            .Add("Sizing Level: " & ToSTR(OptimizationData.OptimizeLevel))
+            .Add("Objective: " & If(OptimizationData.ObjectiveCategory = optobjCategoryEnum.optobjCatMonetary, "Monetary", "Engineering"))
+            .Add("Method: " & GetOptimizationMethodText(OptimizationData.Method, False))
+            .Add("Objective Cost Types: " & ToSTR(OptimizationData.NumObjectiveCostTypes))
+        End With
+    End Sub
+
+End Class
