@@ -33,6 +33,7 @@ Partial Class MDI_Form
         AddMenuItem(ts_View, "&Sizing Panel", Sub() SetActiveForm(GlobalDeclarations.FORMSizingPanel))
         ts_View.ItemLinks.Add(FORMMenus.tb_View_SelectGraphData).BeginGroup = True
         AddMenuItem(ts_View, "Visual Report Control...", Sub() ShowWindow(New VisualReportControl_Form))
+        AddMenuItem(ts_Analysis, "Analysis &Setup...", Sub() ShowWindow(New AnalysisSetup_Form))
         AddMenuItem(ts_Analysis, "&Run Model", AddressOf MNU_AnalysisRun, True)
         AddMenuItem(ts_Tools, "&Scenario Manager...", Sub() ShowWindow(New ScenarioMgr_Form))
         AddMenuItem(ts_Tools, "&Design Alert Manager...", Sub() ShowWindow(New DesignAlertMgr_Form))
@@ -45,6 +46,7 @@ Partial Class MDI_Form
         ts_Tools.ItemLinks.Add(FORMMenus.tb_Tools_SizingLockCurrent)
         ts_Tools.ItemLinks.Add(FORMMenus.tb_Optimization_ColorLinks)
         ts_Tools.ItemLinks.Add(tb_DeveloperAPI).BeginGroup = True
+        AddMenuItem(ts_Options, "&User Options...", Sub() ShowWindow(New UserOptions_Form))
         ts_Options.ItemLinks.Add(FORMMenus.tb_Options_CustomizeGraph)
         AddMenuItem(ts_Options, "Extended Model Data", Sub() MNU_ViewExtended(Not ViewExtended))
         AddMenuItem(ts_Help, "&Help Contents", Sub() RENVEVIAHelp(HelpEnum.Home).OpenHelpFile())
