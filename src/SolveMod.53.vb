@@ -217,7 +217,7 @@ Partial Module SolveMod
                         ' divided by density and by the square of the reduced solver area, so
                         ' RToPipe is a resistance per flow squared.
                         RToPipe = (f_factor(PipeNum, FlowinPipe, -1.0#, False, -1.0F, True, -1.0F) * (PipeObj(PipeNum).LengthTotalFeet + PipeObj(PipeNum).PipeTotalEquivLengthFeet) / PipeObj(PipeNum).IDFeet(GlobalDeclarations.diaChangeEnum.diaSolverReduced) + _
-                          GetPipeKFactor(PipeNum, -1.2201901E+20F)) * 0.5 * 0.0069444438888889 / (32.17404 * PipeObj(PipeNum).rho * PipeObj(PipeNum).Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) ^ 2) * NomRatio
+                          GetPipeKFactor(PipeNum, -1.2201901E+20F)) * 0.5 * 0.0069444438888889 / (32.17404 * PipeObj(PipeNum).rho * PipeObj(PipeNum).Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) ^ 2)
                     Else
                         RToPipe = PipeObj(PipeNum).OutputRPipe
                     End If
@@ -315,7 +315,7 @@ Partial Module SolveMod
         Else
             PreferredFlowUnitFactor = Convert_from_lbm_s(ParameterData.PreferredUnits(5), -1)
         End If
-        PreferredFlowUnitsAbbr = GetPreferredFlowUnits(ParameterData.FlowType)
+        PreferredFlowUnitsAbbr = ComponentData.GetPreferredFlowUnits(ParameterData.FlowType)
 
         For PipeNum = 1 To MaxPipeIndex
             With PipeObj(PipeNum)
@@ -334,7 +334,7 @@ Partial Module SolveMod
         ' PreferredFlowUnitFactor is reused here as the length factor for head. It is only read in
         ' the head branch below, and only when PressureType is 0.
         If ParameterData.PressureType = 0 Then PreferredFlowUnitFactor = Convert_From_Feet(ParameterData.PreferredUnits(0))
-        PreferredPressureUnitsAbbr = GetPreferredPressureUnits(ParameterData.PressureType, False)
+        PreferredPressureUnitsAbbr = ComponentData.GetPreferredPressureUnits(ParameterData.PressureType, False)
 
         For JctNum = 1 To MaxJctIndex
             With JctObj(JctNum)
