@@ -107,7 +107,8 @@ Module Start_Mod
         Select Case ExitType
             Case StartupControl_Form.FormExitOptions.startupOpenModel
                 If FileName <> "" Then
-                    ProjectName = FileName
+                    ProjectPathName = FileName
+                    ProjectName = IO.Path.GetFileName(FileName)
                     OpenNamedBuildFile()
                 End If
             Case StartupControl_Form.FormExitOptions.startupFastTrackModel
