@@ -108,7 +108,7 @@ Module Start_Mod
             Case StartupControl_Form.FormExitOptions.startupOpenModel
                 If FileName <> "" Then
                     ProjectPathName = FileName
-                    ProjectName = IO.Path.GetFileName(FileName)
+                    ProjectName = FileName.Substring(FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
                     OpenNamedBuildFile()
                 End If
             Case StartupControl_Form.FormExitOptions.startupFastTrackModel
