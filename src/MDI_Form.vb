@@ -28,6 +28,7 @@ Public Class MDI_Form
         AddToolBar(barDockControlTop, ts_Main)
         AddToolBar(barDockControlCommon, tsb_Common)
         Text = AFTAppName
+        Application_Help.HelpNamespace = BuildFilePath(AFTAppName & ".chm", 1, 0)
     End Sub
 
     ''' <summary>Takes the primary windows of the globals in as MDI children and shows the workspace.</summary>
@@ -112,7 +113,7 @@ Public Class MDI_Form
     ''' <summary>The developer API: the local control service is open while the button is down.</summary>
     Private Sub tb_DeveloperAPI_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_DeveloperAPI.ItemClick
         If tb_DeveloperAPI.Checked Then
-            AFTAPI.HostOpen()
+            If Not AFTAPI.HostOpen() Then tb_DeveloperAPI.Checked = False
         Else
             AFTAPI.HostClose()
         End If
