@@ -8,7 +8,7 @@ Imports Northwoods.Go
 ''' one under another down the pages (printed text sections); AFTCustomPrintSectionNewPage starts
 ''' each object on a new page.
 ''' </summary>
-Public Class AFTDiagram
+Partial Public Class AFTDiagram
     Inherits GoView
 
     Public Enum AFTPipeDrawStyleEnum
