@@ -91,8 +91,8 @@ End Namespace
       Return Nothing
     End Function
     Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
-    Public FormGraphTabber As Global.CodeBase.AutoT_FormGraphTabber
-    Public FORMInput As Global.CodeBase.AutoT_FORMInput
+    Public FormGraphTabber As Global.CodeBase.GraphTabber_Form
+    Public FORMInput As Global.CodeBase.Input_Form
     Public Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -110,9 +110,6 @@ End Namespace
     Public Links As Object
     Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public Function PrintReport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
@@ -132,123 +129,9 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllowActivate As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_DefaultLayer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function MoveAfter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MoveBefore(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_UndoManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document_DefaultLayer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function MoveAfter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MoveBefore(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Properties As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument_Properties
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMMDI_Font_FontFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Name As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMMDI_GraphList_lst_Current
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SelectedNode As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMVisual_DiagramVR_AFTBackgroundImage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Height As Object
-    Public Image As Object
-    Public Width As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DefaultLayer As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_DefaultLayer
-    Public UndoManager As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document_UndoManager
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMVisual_LBL_ObjText_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SCLabelColor As Object
-    Public SCLabelText As Object
-    Public Text As Object
-    Public TextColor As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_AFTBackgroundImage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DefaultLayer As Global.CodeBase.AutoT_AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document_DefaultLayer
-  End Class
-  Public Class AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Selection
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CopyArray As Object
-  End Class
-  Public Class AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
     Public Sub New(ParamArray autoArgs() As Object)
@@ -261,240 +144,11 @@ End Namespace
       End Set
     End Property
   End Class
-  Public Class AutoT_AutoT_FORMMDI_Application_Help
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public HelpNamespace As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_CMDialogColor
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Color As Object
-    Public FullOpen As Object
-    Public Function ShowDialog(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_DockLayer
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GetDocument() As Global.CodeBase.AutoT_AutoT_AutoT_FORMMDI_DockLayer_GetDocument
-    Public TabbedView1 As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_Font
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FontFamily As Global.CodeBase.AutoT_AutoT_AutoT_FORMMDI_Font_FontFamily
-    Public SizeInPoints As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_GraphList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BatchExport(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function BatchMultiScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BatchMultiScenarioGraphName As Object
-    Public Function GraphProcessEnd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphProcessStart(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public lst_Current As Global.CodeBase.AutoT_AutoT_AutoT_FORMMDI_GraphList_lst_Current
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_ScenarioMgrControl1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function FindScenarioNode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function initialize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadScenarioTreeView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_tb_DeveloperAPI
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Checked As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMDI_TIM_AutoSave
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Edit_Copy
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Optimization_ColorLinks
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Pressed As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Options_CustomizeGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_Tools_SizingLockCurrent
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Image As Object
-    Public Text As Object
-  End Class
-  Public Class AutoT_AutoT_FORMMenus_tb_View_SelectGraphData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_DiagramVR
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTBackgroundImage As Global.CodeBase.AutoT_AutoT_AutoT_FORMVisual_DiagramVR_AFTBackgroundImage
-    Public AFTGridLineColor As Object
-    Public AFTPipeDrawStyle As Object
-    Public BackgroundImage As Object
-    Public Function CreateGraphics(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Document As Global.CodeBase.AutoT_AutoT_AutoT_FORMVisual_DiagramVR_Document
-    Public GridCellSize As Object
-    Public GridCellSizeHeight As Object
-    Public GridCellSizeWidth As Object
-    Public GridLineColor As Object
-    Public GridLineDashPattern As Object
-    Public GridLineDashStyle As Object
-    Public GridLineWidth As Object
-    Public GridMajorLineColor As Object
-    Public GridMajorLineDashPattern As Object
-    Public GridMajorLineDashStyle As Object
-    Public GridMajorLineFrequency As Object
-    Public GridMajorLineWidth As Object
-    Public GridStyle As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_LBL_ObjText
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Item() As Global.CodeBase.AutoT_AutoT_AutoT_FORMVisual_LBL_ObjText_Item
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_PIC_Legend
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Left As Object
-    Public Printable As Object
-    Public Top As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMVisual_PIC_TimeStep
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_DiagramWS
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTBackgroundImage As Global.CodeBase.AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_AFTBackgroundImage
-    Public Function AFTClear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AFTGridLineColor As Object
-    Public AFTPipeDrawStyle As Object
-    Public Function AFTSelectAll(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BackgroundImage As Object
-    Public Document As Global.CodeBase.AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Document
-    Public Font As Object
-    Public GridCellSize As Object
-    Public GridCellSizeHeight As Object
-    Public GridCellSizeWidth As Object
-    Public GridLineColor As Object
-    Public GridLineDashPattern As Object
-    Public GridLineDashStyle As Object
-    Public GridLineWidth As Object
-    Public GridMajorLineColor As Object
-    Public GridMajorLineDashPattern As Object
-    Public GridMajorLineDashStyle As Object
-    Public GridMajorLineFrequency As Object
-    Public GridMajorLineWidth As Object
-    Public GridStyle As Object
-    Public Function Invalidate(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Selection As Global.CodeBase.AutoT_AutoT_AutoT_FORMWorkspace_DiagramWS_Selection
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_LockImage
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Width As Object
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_TimerRightMouseDown
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function [Stop](ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_FORMWorkspace_UndefinedObjectsForm1
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LoadListBoxes(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public SNPOrientBottom As Object
     Public SNPOrientTop As Object
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GetGraphs_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Contains(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_Graph_UC_pnlMultiGraph_Controls
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiGraph_Form_clParameter_OptionsColumn
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FixedWidth As Object
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiGraph_Form_ParametersAndUnits_Tables
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Rows As Object
-  End Class
-  Public Class AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Nodes As Global.CodeBase.AutoT_AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes_Nodes
   End Class
   Public Class AutoT_AutoT_JctControlValve_JControlValve
     Public Sub New(ParamArray autoArgs() As Object)
@@ -509,19 +163,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function LBL_Check_OptControl_DoubleClick(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_AutoT_SolutionProgress_Form_LST_Message_Items
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Count(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -544,11 +185,6 @@ End Namespace
     End Sub
     Public BuildTreeData As Global.CodeBase.AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
   End Class
-  Public Class AutoT_Dialog_Mod_AutoSaveObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AutoSaveStarted As Object
-  End Class
   Public Class AutoT_Dialog_Mod_Bookmarks
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -570,274 +206,10 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_FormGraphTabber
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ClearGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FORMInput
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public PrintFormat As Object
-    Public Function SetupPrintFormatting(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_FORMMDI
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ActiveContentChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AnalysisType As Object
-    Public Application_Help As Global.CodeBase.AutoT_AutoT_FORMMDI_Application_Help
-    Public APS_ANS_SizingMode As Object
-    Public BackColor As Object
-    Public Function ChangePipeDrawMode(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CMDialogColor As Global.CodeBase.AutoT_AutoT_FORMMDI_CMDialogColor
-    Public CMDialogFont As Object
-    Public CMDialogOpen As New System.Windows.Forms.OpenFileDialog
-    Public CMDialogPrint As Object
-    Public CMDialogSave As New System.Windows.Forms.SaveFileDialog
-    Public costcalcMode As Object
-    Public Function DeactivateHelperForms(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DisplayAlerts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function displayStatus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DockLayer As Global.CodeBase.AutoT_AutoT_FORMMDI_DockLayer
-    Public Font As Global.CodeBase.AutoT_AutoT_FORMMDI_Font
-    Public GraphList As Global.CodeBase.AutoT_AutoT_FORMMDI_GraphList
-    Public gscAccess As Object
-    Public Icon As Object
-    Public MDIBackColor As Object
-    Public Function MNU_AnalysisRun(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_FileNew(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_FileSave(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpOverview(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpQuickStartGuide(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpWebLatestRelease(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_HelpWebSubscriptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MNU_ViewExtended(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ModelReady As Object
-    Public NFPAMode As Object
-    Public pfaAccess As Object
-    Public PrimaryWindowActive As Object
-    Public ScenarioMgrControl1 As Global.CodeBase.AutoT_AutoT_FORMMDI_ScenarioMgrControl1
-    Public Function SetActiveForm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetAppEnabled(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SlurryModulesAccess As Object
-    Public tb_DeveloperAPI As Global.CodeBase.AutoT_AutoT_FORMMDI_tb_DeveloperAPI
-    Public TIM_AutoSave As Global.CodeBase.AutoT_AutoT_FORMMDI_TIM_AutoSave
-    Public TopMost As Object
-    Public ts_File As Object
-    Public ts_Main As Object
-    Public tsb_Common As Object
-  End Class
-  Public Class AutoT_FORMMenus
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public APS_ANS_SizingMode As Object
-    Public tb_Edit_Copy As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Edit_Copy
-    Public tb_Optimization_ColorLinks As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Optimization_ColorLinks
-    Public tb_Options_CustomizeGraph As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Options_CustomizeGraph
-    Public tb_Tools_SizingLockCurrent As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_Tools_SizingLockCurrent
-    Public tb_View_SelectGraphData As Global.CodeBase.AutoT_AutoT_FORMMenus_tb_View_SelectGraphData
-  End Class
-  Public Class AutoT_FORMVisual
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllBW As Object
-    Public Function ClearAnnotationIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ContentExists As Object
-    Public Function CurrentStep(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DiagramVR As Global.CodeBase.AutoT_AutoT_FORMVisual_DiagramVR
-    Public Function DisablePipeAnimation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function EnablePipeAnimation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function getAnnotationIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LBL_ObjText As Global.CodeBase.AutoT_AutoT_FORMVisual_LBL_ObjText
-    Public LBL_Title As Global.CodeBase.GoRENVEVIAText
-    Public MaxImageControlIndex As Object
-    Public PIC_Legend As Global.CodeBase.AutoT_AutoT_FORMVisual_PIC_Legend
-    Public PIC_TimeStep As Global.CodeBase.AutoT_AutoT_FORMVisual_PIC_TimeStep
-    Public PrintBackgroundPicture As Object
-    Public PrintGrid As Object
-    Public ReadyToUpdate As Object
-    Public Function SetupSlider(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateLabelLocations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public WindowState As Object
-    Public Zoom As Object
-  End Class
-  Public Class AutoT_FORMWorkspace
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AllBW As Object
-    Public Function ClearLastView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public DiagramWS As Global.CodeBase.AutoT_AutoT_FORMWorkspace_DiagramWS
-    Public LockImage As Global.CodeBase.AutoT_AutoT_FORMWorkspace_LockImage
-    Public printbackgroundpicture As Object
-    Public PrintGrid As Object
-    Public Function Refresh(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveLastWorkspaceView(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowLockState As Object
-    Public TimerRightMouseDown As Global.CodeBase.AutoT_AutoT_FORMWorkspace_TimerRightMouseDown
-    Public ToolTipPropertiesShown As Object
-    Public UndefinedObjectsForm1 As Global.CodeBase.AutoT_AutoT_FORMWorkspace_UndefinedObjectsForm1
-    Public UndoFlag As Object
-    Public Function UpdateSelectionCount(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public WorkspaceJctIndex As Object
-    Public WorkspacePipeIndex As Object
-    Public Zoom As Object
-  End Class
   Public Class AutoT_GlobalDeclarations_sizingPreferences
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
-  End Class
-  Public Class AutoT_Graph_UC_ErrorMessages
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_GetGraphs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_Graph_UC_GetGraphs_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_Graph_UC_GetGraphs_Item)
-      End Set
-    End Property
-    Public Count As Object
-  End Class
-  Public Class AutoT_Graph_UC_GraphFormatIndexes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function Item(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_GraphGraphset
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ChangedFormat As Object
-    Public Format As Global.CodeBase.CGraphSetFormat
-    Public GetProperties As Object
-    Public GraphType As Object
-    Public Name As Object
-    Public OriginalFormat As Object
-    Public Scenarios As Global.CodeBase.AutoT_AutoT_Graph_UC_GraphGraphset_Scenarios
-    Public Function SetProperties(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_lblError
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_Graph_UC_MSPRecords
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_PipeAxisXIndex
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Graph_UC_pnlMultiGraph
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Controls As Global.CodeBase.AutoT_AutoT_Graph_UC_pnlMultiGraph_Controls
-    Public Visible As Object
-  End Class
-  Public Class AutoT_Graph_UC_ScenarioIDXsExisting
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddRange(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Class AutoT_GraphData_Form_eUnitsType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -855,33 +227,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Time As Object
-  End Class
-  Public Class AutoT_GraphDataMultiGraph_Form_clParameter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public OptionsColumn As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_clParameter_OptionsColumn
-    Public Width As Object
-  End Class
-  Public Class AutoT_GraphDataMultiGraph_Form_ParametersAndUnits
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Tables() As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_ParametersAndUnits_Tables
-  End Class
-  Public Class AutoT_GraphDataMultiGraph_Form_tvw_Params
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Nodes As Global.CodeBase.AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-  End Class
-  Public Class AutoT_GraphTiler_UC_GraphsAndChildren
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Count As Object
   End Class
   Public Class AutoT_GSCManager
     Public Sub New(ParamArray autoArgs() As Object)
@@ -1003,180 +348,6 @@ End Namespace
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_SizingCostDatabase_UC_PNL_ModifyDB
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_SizingCostDatabase_UC_SPL
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SplitPosition As Object
-  End Class
-  Public Class AutoT_SizingDesignRequirements_UC_GRD_DesignRequirements
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function FinishEditing(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SolutionProgress_Form_BTN_Pause
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_BTN_ViewGraphs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_BTN_ViewOutput
-    Inherits Global.System.Windows.Forms.Button
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_BTN_ViewVisualResults
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_MaxIter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_Optimization
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_OptMethod
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_OptMethodHeader
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_OptObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-    Public Visible As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_OptObjHeader
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Visible As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_PercentComplete
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LBL_Relaxation
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_LST_Message
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Items As Global.CodeBase.AutoT_AutoT_SolutionProgress_Form_LST_Message_Items
-    Public TopIndex As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_PRG_Transient
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function Update(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Value As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TIM_Auto
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enabled As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_BestCost
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Concentration_Out_Abs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Concentration_Out_Rel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Cost
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Opt_Iter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_P_Iter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_P_Out_Abs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_P_Out_Rel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Q_Iter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Q_Out_Abs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Q_Out_Rel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_TH_Iter
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_TH_Out_Abs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_TH_Out_Rel
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
-  Public Class AutoT_SolutionProgress_Form_TXT_Time
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Text As Object
-  End Class
   Public Class AutoT_StartupControl_Form_FluidListType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1225,24 +396,6 @@ End Namespace
       Return Nothing
     End Function
     Public UnitType() As Global.CodeBase.AutoT_AutoT_Units_Mod_UnitFamily_UnitType
-  End Class
-  Public Class AutoTC_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_GraphDataMultiGraph_Form_tvw_Params_Nodes)
-      End Set
-    End Property
-    Public Function GetEnumerator() As Global.System.Collections.IEnumerator
-      Return Nothing
-    End Function
-    Public Count As Object
-    Public Function RemoveAt(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Class
   Public Enum BaseAreaTypeEnum
     baseareaDownstream
@@ -1459,7 +612,7 @@ End Namespace
     Public Function ArrangeWorkspaceToolbox(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public AutoSaveObj As Global.CodeBase.AutoT_Dialog_Mod_AutoSaveObj
+    Public AutoSaveObj As Global.CodeBase.AutoSave
     Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
     Public Function ConvertMercuryTitanPipeMaterialsOnRangeSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1471,9 +624,6 @@ End Namespace
       Return Nothing
     End Function
     Public DBJUNCTIONSTATE As Object
-    Public Function FormInputFillData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
     Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
     Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
@@ -1675,9 +825,6 @@ End Namespace
     StanmixMixture
     Steam
   End Enum
-  Public Module FORMMDIControls
-    Public Enabled As Object
-  End Module
   Public Enum FourQuadTypeEnum
     DynamicPump
   End Enum
@@ -1694,98 +841,17 @@ End Namespace
     gRelKv
   End Enum
   Partial Public Module GlobalDeclarations
-    Public FORMMDI As Global.CodeBase.AutoT_FORMMDI
-    Public FORMMenus As Global.CodeBase.AutoT_FORMMenus
-    Public Function FORMOutput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FORMVisual As Global.CodeBase.AutoT_FORMVisual
-    Public FORMWorkspace As Global.CodeBase.AutoT_FORMWorkspace
+    Public FORMMDI As Global.CodeBase.MDI_Form
+    Public FORMMenus As Global.CodeBase.Menus_Form
+    Public FORMVisual As Global.CodeBase.Visual_Form
+    Public FORMWorkspace As Global.CodeBase.Workspace_Form
     Public GSCManager As Global.CodeBase.AutoT_GSCManager
     Public sizingPreferences As Global.CodeBase.AutoT_GlobalDeclarations_sizingPreferences
+    Public FORMOutput As Global.CodeBase.Output_Form
   End Module
   Public Enum globalmultEnum
     globalmultPipeMaterial
   End Enum
-  Public Class Graph_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AnimationMode As Object
-    Public AnimationType As Object
-    Public AnimtaionTimeUnits As Object
-    Public Function clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public docGraphTiler As Global.CodeBase.GraphTiler_UC
-    Public docTabMain As Object
-    Public EqualXDataPoints As Object
-    Public ErrorMessages As Global.CodeBase.AutoT_Graph_UC_ErrorMessages
-    Public Function FormatSeriesLine(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatStackedGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Generated As Object
-    Public GenerationDetails As Object
-    Public GetGraphs As Global.CodeBase.AutoT_Graph_UC_GetGraphs
-    Public GRA_Data As Global.DevExpress.XtraCharts.ChartControl
-    Public GraphAxisX As Global.DevExpress.XtraCharts.Axis2D
-    Public GraphAxisY As Global.DevExpress.XtraCharts.Axis2D
-    Public GraphAxisY2 As Global.DevExpress.XtraCharts.Axis2D
-    Public GraphAxisY2AddSwift As Object
-    Public GraphExists As Object
-    Public GraphFormatIndexes As Global.CodeBase.AutoT_Graph_UC_GraphFormatIndexes
-    Public GraphGraphset As Global.CodeBase.AutoT_Graph_UC_GraphGraphset
-    Public GraphGrTransObj As Global.CodeBase.GraphTransient
-    Public GraphHeader As Object
-    Public GraphHeaderNoTime As Object
-    Public Function GraphPropertiesChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphReset(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphSeriesAddPoint(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphSeriesSwiftNew(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphTitleGetParm(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GraphTitleGetUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public lblError As Global.CodeBase.AutoT_Graph_UC_lblError
-    Public MSPRecords As Global.CodeBase.AutoT_Graph_UC_MSPRecords
-    Public PipeAxisXIndex As Global.CodeBase.AutoT_Graph_UC_PipeAxisXIndex
-    Public PlotType As Object
-    Public pnlMultiGraph As Global.CodeBase.AutoT_Graph_UC_pnlMultiGraph
-    Public Function ResetJunctionSeries(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResizeMe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RunningSolverForSystemCurve As Object
-    Public ScenarioIDXsExisting As Global.CodeBase.AutoT_Graph_UC_ScenarioIDXsExisting
-    Public Function ShowData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ZoomStackedGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum GraphAreaEnum
-      Graph
-    End Enum
-    Public Class SeriesAndPointIndex
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-    End Class
-  End Class
   Partial Class GraphData_Form
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1848,79 +914,6 @@ End Namespace
     End Function
     Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
   End Class
-  Public Class GraphDataMultiGraph_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTDefaultParameter As Object
-    Public AFTShowDesignAlerts As Object
-    Public AFTShowMaximum As Object
-    Public AFTShowMinimum As Object
-    Public AFTShowSteadyState As Object
-    Public Function CheckUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public clParameter As Global.CodeBase.AutoT_GraphDataMultiGraph_Form_clParameter
-    Public Function GetGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetGraphsForDisplay As Object
-    Public Function GraphDatMultiGraph_Load(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ParametersAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ParametersAndUnits As Global.CodeBase.AutoT_GraphDataMultiGraph_Form_ParametersAndUnits
-    Public Function ParametersClear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIANeedsChecks As Object
-    Public Function ResizeTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetGraphs(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TreeNodeSetData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public tvw_Params As Global.CodeBase.AutoT_GraphDataMultiGraph_Form_tvw_Params
-    Public Function UnitsAdd(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnitsClear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ValidateMe As Object
-  End Class
-  Public Class GraphDataMultiPump_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function AddPumps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public GetCompositeItem As Object
-    Public GetPumps(,) As Global.CodeBase.GraphMultiPumps
-    Public Function loadPumps(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ResizeTree(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SelectedPumpTag As Object
-    Public SelectMultiple As Object
-    Public Function SetCompositeText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ValidateMe As Object
-    Public Enum GetPumpsEnum
-      All
-      Checked
-      Selected
-    End Enum
-  End Class
   Partial Module Graphics
     Public Function CalcConstraintValue_Fathom(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -1941,12 +934,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class GraphTiler_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GraphsAndChildren As Global.CodeBase.AutoT_GraphTiler_UC_GraphsAndChildren
-  End Class
   Public Enum GridTagControlEnum
     ctrPipeHT
   End Enum
@@ -2154,83 +1141,6 @@ End Namespace
     optobjCatEngineering
     optobjCatMonetary
   End Enum
-  Public Class Output_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Class SummaryGrid
-      Public Sub New(ParamArray autoArgs() As Object)
-      End Sub
-      Public Function AddItem(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function AutoSizeCol(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function AutoSizeCols(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Cell As Object
-      Public CellBackColor As Object
-      Public Function Clear(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Clip As Object
-      Public Col As Object
-      Public ColData As Object
-      Public Cols As Object
-      Public ColSel As Object
-      Public ColWidth As Object
-      Public Dock As Object
-      Public Function DrawTopBorder(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Editable As Object
-      Public Enabled As Object
-      Public Function InitAFTGrid(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function InitCellDataStructForRow(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function InitRENVEVIAGrid(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public IsSubtotal As Object
-      Public LeftCol As Object
-      Public OutlineBar As Object
-      Public OutlineCol As Object
-      Public Row As Object
-      Public RowData As Object
-      Public Rows As Object
-      Public RowSel As Object
-      Public Function [Select](ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public ShowButtons As Object
-      Public Function SuspendLayout(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Tag As Object
-      Public Text As Object
-      Public TextMatrix As Object
-      Public TopRow As Object
-      Public Visible As Object
-    End Class
-    Public Enum summarygridEnum
-      summarygridHex
-      summarygridHexTrans
-      summarygridPump
-      summarygridPumpTrans
-      summarygridTank
-      summarygridTankTrans
-      summarygridValve
-      summarygridValveTrans
-    End Enum
-    Public Enum SumTabEnum
-      tabSUMMARY_PUMP
-    End Enum
-  End Class
   Partial Module Output_Mod
     Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -2287,17 +1197,6 @@ End Namespace
     VISUAL_REPORT_WINDOW
     WORKSPACE_WINDOW
   End Enum
-  Public Class Print_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Monochrome As Object
-    Public Shared PrimaryWindow As Object
-    Public PrintBackgroundPicture As Object
-    Public PrintGrid As Object
-    Public PrintHiddenObjects As Object
-    Public PrintSelectedObjects As Object
-  End Class
   Public Enum ProblemTypeFlowEnum
     psigpm
   End Enum
@@ -2321,16 +1220,6 @@ End Namespace
   Public Enum PumpStatusEnum
     PUMP_CLOSED
   End Enum
-  Public Class PumpSuggestForm
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CMB_BasisPump As Object
-    Public OperatingDensity As Object
-    Public OperatingFlowCFS As Object
-    Public OperatingHeadFeet As Object
-    Public OperatingNPSHAFeet As Object
-  End Class
   Public Enum PumpTransientAbsoluteTimeEnum
     TimeInitiationAbsoluteTime
     TimeInitiationDualCyclic
@@ -2393,12 +1282,6 @@ End Namespace
   Public Enum ScenarioIndexEnum
     ShowMultiScenarioData
   End Enum
-  Public Class ScenarioMgr_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FormUsage As Object
-  End Class
   Public Enum ScreenLossCalcTypeEnum
     BlockedFraction
   End Enum
@@ -2417,14 +1300,6 @@ End Namespace
     Always
     Never
   End Enum
-  Public Class SizingCandidateSets_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum sizingColorsEnum
     sizingColorCostOnly
     sizingColorNotSized
@@ -2440,77 +1315,6 @@ End Namespace
       Return Nothing
     End Function
     Public UndoRedoManager As Global.CodeBase.AutoT_SizingConfigPanel_Form_UndoRedoManager
-  End Class
-  Public Class SizingCostAssignments_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ControlRefresh(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Redo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Undo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingCostDatabase_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MinimizeModifyGrid As Object
-    Public noObjsFlag As Object
-    Public PNL_ModifyDB As Global.CodeBase.AutoT_SizingCostDatabase_UC_PNL_ModifyDB
-    Public pnlClickFlag As Object
-    Public SPL As Global.CodeBase.AutoT_SizingCostDatabase_UC_SPL
-  End Class
-  Public Class SizingDependentDesignCase_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class SizingDesignRequirements_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public GRD_DesignRequirements As Global.CodeBase.AutoT_SizingDesignRequirements_UC_GRD_DesignRequirements
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingMethod_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingObjective_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LockStatusChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupFormForSizingModeNetwork(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupFormForSizingModeNoSizing(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class SizingSummary_UC
-    Inherits Global.System.Windows.Forms.UserControl
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Enum slrSlurryTypeEnum
     slurrytypeSimple
@@ -2539,60 +1343,6 @@ End Namespace
     solidsourceNone
     solidsourceUser
   End Enum
-  Public Class SolutionProgress_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ActiveFrm As Object
-    Public Function APICancel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public BTN_Pause As Global.CodeBase.AutoT_SolutionProgress_Form_BTN_Pause
-    Public BTN_ViewGraphs As Global.CodeBase.AutoT_SolutionProgress_Form_BTN_ViewGraphs
-    Public BTN_ViewOutput As Global.CodeBase.AutoT_SolutionProgress_Form_BTN_ViewOutput
-    Public BTN_ViewVisualResults As Global.CodeBase.AutoT_SolutionProgress_Form_BTN_ViewVisualResults
-    Public Cancelled As Object
-    Public LBL_Flow As Object
-    Public LBL_MaxIter As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_MaxIter
-    Public LBL_Optimization As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_Optimization
-    Public LBL_OptMethod As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_OptMethod
-    Public LBL_OptMethodHeader As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_OptMethodHeader
-    Public LBL_OptObj As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_OptObj
-    Public LBL_OptObjHeader As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_OptObjHeader
-    Public LBL_PercentComplete As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_PercentComplete
-    Public LBL_Pressure As Object
-    Public LBL_Relaxation As Global.CodeBase.AutoT_SolutionProgress_Form_LBL_Relaxation
-    Public LBL_TemperatureEnthalpy As Object
-    Public LST_Message As Global.CodeBase.AutoT_SolutionProgress_Form_LST_Message
-    Public Minimized As Object
-    Public Paused As Object
-    Public PRG_Transient As Global.CodeBase.AutoT_SolutionProgress_Form_PRG_Transient
-    Public SolutionFormStatus As Object
-    Public Function StartTimer(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public TIM_Auto As Global.CodeBase.AutoT_SolutionProgress_Form_TIM_Auto
-    Public TXT_BestCost As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_BestCost
-    Public TXT_Concentration_Out_Abs As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Concentration_Out_Abs
-    Public TXT_Concentration_Out_Rel As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Concentration_Out_Rel
-    Public TXT_Cost As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Cost
-    Public TXT_Opt_Iter As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Opt_Iter
-    Public TXT_P_Iter As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_P_Iter
-    Public TXT_P_Out_Abs As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_P_Out_Abs
-    Public TXT_P_Out_Rel As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_P_Out_Rel
-    Public TXT_Q_Iter As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Q_Iter
-    Public TXT_Q_Out_Abs As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Q_Out_Abs
-    Public TXT_Q_Out_Rel As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Q_Out_Rel
-    Public TXT_TH_Iter As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_TH_Iter
-    Public TXT_TH_Out_Abs As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_TH_Out_Abs
-    Public TXT_TH_Out_Rel As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_TH_Out_Rel
-    Public TXT_Time As Global.CodeBase.AutoT_SolutionProgress_Form_TXT_Time
-    Public UseTimer As Object
-    Public Enum solutionformEnum
-      solutionformDone
-      solutionformRunning
-    End Enum
-  End Class
   Public Enum SolutionStageEnum
     SolutionComplete
     SolverInitialized
@@ -2816,52 +1566,10 @@ End Namespace
   Public Enum VariablePropertyEnum
     propertyConstant
   End Enum
-  Public Class VisualReportControl_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function GetOutputParamGroupFromGroupNumber(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Enum DesignRequirementTypeEnum
-      DesReqsJcts
-      DesReqsPipes
-      DesReqsPmps
-      DesReqsValves
-    End Enum
-    Public Enum OutputParamGroupEnum
-      paramGroupForces
-      paramGroupHexSmry
-      paramGroupHexTransient
-      paramGroupJct
-      paramGroupJctTransient
-      paramGroupPipe
-      paramGroupPipeHT
-      paramGroupPipeSizing
-      paramGroupPipeTransient
-      paramGroupPmpSmry
-      paramGroupPmpTransient
-      paramGroupSlurry
-      paramGroupSlurryTransient
-      paramGroupTankSmry
-      paramGroupTankTransient
-      paramGroupValveSmry
-      paramGroupValveTransient
-    End Enum
-  End Class
   Public Enum WindowFormEnum
     diagramVisual
     diagramWorkspace
   End Enum
-  Public Class Workspace_Form
-    Inherits Global.System.Windows.Forms.Form
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Enum ShowLockStateEnum
-      All
-      Selected
-    End Enum
-  End Class
 Namespace AnalysisSetup
   Partial Class FluidPropertiesData
     Public ASME_Database As Object
