@@ -16,6 +16,18 @@ Public Class AFTGrid
     Public Property OwnerFormName As String = ""
 
     ''' <summary>
+    ''' True while a table is filled in bulk: the grid is not redrawn until it is set back to False.
+    ''' </summary>
+    Public Property SupressDrawing As Boolean
+        Get
+            Return Redraw = RedrawSettings.flexRDNone
+        End Get
+        Set(value As Boolean)
+            Redraw = If(value, RedrawSettings.flexRDNone, RedrawSettings.flexRDDirect)
+        End Set
+    End Property
+
+    ''' <summary>
     ''' Sets the grid up for an output table of OwnerForm: one fixed row and column, and, where
     ''' ReadOnlyTable, no editing.
     ''' </summary>

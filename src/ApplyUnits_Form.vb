@@ -11,7 +11,7 @@ Friend Class ApplyUnits_Form
     Friend Sub LoadPreferredUnits()
         LST_Units.BindStart()
         For i As Integer = 0 To Units_Mod.UnitFamily.GetUpperBound(0)
-            LST_Units.AFTListAdd(CStr(Units_Mod.UnitFamily(i).Name) & " (" & CStr(ComponentData.ParameterData.PreferredUnits(i)) & ")", i)
+            LST_Units.AFTListAdd(CStr(Units_Mod.UnitFamily(i).FamilyName) & " (" & CStr(ComponentData.ParameterData.PreferredUnits(i)) & ")", i)
         Next i
         LST_Units.BindEnd()
         CheckAll(True)

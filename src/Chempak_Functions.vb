@@ -79,7 +79,7 @@ Public Module Chempak_Functions
     ''' <summary>After a run: warns when Chempak properties were asked for outside their data range.</summary>
     Friend Sub CheckChempakPropertyRange()
         If Chempak.RangeErrorCount = 0 Then Exit Sub
-        GlobalDeclarations.MessageManager.addMessage(MessageMgr.messageTypeEnum.ChempakPipeTempBelowSaturation, New String() {Chempak.RangeErrorCount.ToString()}, -1)
+        GlobalDeclarations.MessageManager.addMessage(MessageMgr.messageTypeEnum.ChempakPipeTempBelowSaturation, New List(Of String) From {Chempak.RangeErrorCount.ToString()}, -1)
     End Sub
 
     ''' <summary>Alias of a pure fluid: the alias of the project fluid of that name, else the name.</summary>

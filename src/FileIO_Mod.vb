@@ -5,28 +5,36 @@ Imports System.Text
 Public Module FileIO_Mod
 
     ''' <summary>
-    ''' Reads the transient event lists from the loaded [EVENT LISTS] section:
-    ''' "NumberOfSimpleEvents= n", then "Simple Event i= key,data"; "NumberOfMultiConditionEvents= m",
-    ''' then "MultiCondition Event i= key,operator,event key;event key...". ErrLocation names a
-    ''' line that is missing.
+    ''' Reads the transient event lists from the loaded [EVENT LISTS] section that SaveAllEvents
+    ''' writes. ErrLocation is cleared, or names a line that is missing.
     ''' </summary>
     Public Sub ReadAllEvents(ByVal FileNum As Integer, ByRef ErrLocation As String)
         Dim Found As Integer
         Dim Line As String = ""
+        ErrLocation = ""
         TransientEventSimpleList.Clear()
         TransientEventMultiConditionList.Clear()
         GetInputLine("NumberOfSimpleEvents", Found, Line, ErrLocation)
         Dim Count As Integer = If(Found > 0, CInteger(Line), 0)
         For i As Integer = 1 To Count
             GetInputLine("Simple Event " & i, Found, Line, ErrLocation)
-            If Found = 0 Then
+            Dim F() As String = Line.Split(","c)
+            If Found = 0 OrElse F.Length < 9 Then
                 ErrLocation = "Simple Event " & i
                 Continue For
             End If
-            Dim Cut As Integer = Line.IndexOf(","c)
-            Dim SimpleEvent As New TransientEventSimple
-            SimpleEvent.Data = If(Cut < 0, "", Line.Substring(Cut + 1))
-            TransientEventSimpleList(If(Cut < 0, Line, Line.Substring(0, Cut)).Trim) = SimpleEvent
+            Dim SimpleEvent As New TransientEventSimple With {.Name = F(0).Trim}
+            With SimpleEvent.Data
+                .EventParameter = CInteger(F(1))
+                .EventOperator = CInteger(F(2))
+                .EventValue = CSingle(CDecimalRead(F(3)))
+                .EventValueUnits = F(4)
+                .EventFirstObjectIndex = CInteger(F(5))
+                If F(6) <> "" Then .EventFirstLocation = CInteger(F(6))
+                .EventSecondObjectIndex = CInteger(F(7))
+                If F(8) <> "" Then .EventSecondLocation = CInteger(F(8))
+            End With
+            TransientEventSimpleList(SimpleEvent.Name) = SimpleEvent
         Next i
         GetInputLine("NumberOfMultiConditionEvents", Found, Line, ErrLocation)
         Count = If(Found > 0, CInteger(Line), 0)
@@ -37,11 +45,39 @@ Public Module FileIO_Mod
                 ErrLocation = "MultiCondition Event " & i
                 Continue For
             End If
-            Dim MultiEvent As New TransientEventMultiCondition
+            Dim MultiEvent As New TransientEventMultiCondition With {.Name = F(0).Trim}
             MultiEvent.Oper = CInteger(F(1))
             MultiEvent.Events = New List(Of String)(F(2).Split({";"c}, StringSplitOptions.RemoveEmptyEntries))
-            TransientEventMultiConditionList(F(0).Trim) = MultiEvent
+            TransientEventMultiConditionList(MultiEvent.Name) = MultiEvent
         Next i
+    End Sub
+
+    ''' <summary>
+    ''' Writes the [EVENT LISTS] section: "NumberOfSimpleEvents= n", then "Simple Event i= name,
+    ''' parameter,operator,value,units,first object,first location,second object,second location"
+    ''' (an empty location is none); "NumberOfMultiConditionEvents= m", then "MultiCondition Event
+    ''' i= name,operator,event name;event name...".
+    ''' </summary>
+    Public Sub SaveAllEvents(ByVal S As IO.StreamWriter)
+        Dim i As Integer
+        S.WriteLine()
+        S.WriteLine("[EVENT LISTS]")
+        S.WriteLine("NumberOfSimpleEvents= " & TransientEventSimpleList.Count.ToString)
+        For Each SimpleEvent In TransientEventSimpleList
+            i += 1
+            With SimpleEvent.Value.Data
+                S.WriteLine("Simple Event " & i.ToString & "= " & String.Join(",", SimpleEvent.Key, .EventParameter, .EventOperator,
+                            CDecimalWrite(ToSTR(.EventValue)), .EventValueUnits, .EventFirstObjectIndex, .EventFirstLocation,
+                            .EventSecondObjectIndex, .EventSecondLocation))
+            End With
+        Next
+        S.WriteLine("NumberOfMultiConditionEvents= " & TransientEventMultiConditionList.Count.ToString)
+        i = 0
+        For Each MultiEvent In TransientEventMultiConditionList
+            i += 1
+            S.WriteLine("MultiCondition Event " & i.ToString & "= " & MultiEvent.Key & "," & MultiEvent.Value.Oper.ToString & "," &
+                        String.Join(";", MultiEvent.Value.Events))
+        Next
     End Sub
 
     '//** The API's records

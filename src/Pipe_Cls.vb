@@ -602,7 +602,7 @@ Public Class Pipe_Cls
     Public Property HeatTransferModel As Integer = HT.Adiabatic
     Public AmbientTemperature As Single
     Public AmbientTemperatureUnits As String = "deg. F"
-    Public AmbientFluid As Integer
+    Friend AmbientFluid As Fluid
     Public AmbientFluidName As String = "None"
     Public AmbientFluidDB As Integer
     Public AmbientFluidID As Integer

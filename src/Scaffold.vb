@@ -129,21 +129,6 @@ End Namespace
       Return Nothing
     End Function
   End Module
-  Public Class AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Default Public Property AutoItem(ByVal autoI1 As Object, Optional ByVal autoI2 As Object = Nothing, Optional ByVal autoI3 As Object = Nothing) As Global.CodeBase.AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item
-      Get
-        Return Nothing
-      End Get
-      Set(ByVal autoV As Global.CodeBase.AutoT_AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData_Item)
-      End Set
-    End Property
-  End Class
   Public Class AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -179,11 +164,6 @@ End Namespace
     End Sub
     Public Status As Object
     Public UnitSystem As Object
-  End Class
-  Public Class AutoT_DiagramTreeModule_FormSizingSummary
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BuildTreeData As Global.CodeBase.AutoT_AutoT_DiagramTreeModule_FormSizingSummary_BuildTreeData
   End Class
   Public Class AutoT_Dialog_Mod_Bookmarks
     Public Sub New(ParamArray autoArgs() As Object)
@@ -338,13 +318,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_UndoRedoManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ClearUndoList(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -598,9 +571,6 @@ End Namespace
   Public Enum DeviceOperateEnum
     DeviceOperateSpray
   End Enum
-  Public Module DiagramTreeModule
-    Public FormSizingSummary As Global.CodeBase.AutoT_DiagramTreeModule_FormSizingSummary
-  End Module
   Partial Module Dialog_Mod
     Public AFTAppNameVer As Object
     Public AllowGeneralScenarioGroups As Object
@@ -655,9 +625,6 @@ End Namespace
     End Function
     Public RENVEVIAAppNameVer As Object
     Public Function ResetLinksFromCustomSizeGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllEvents(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function SaveCVOptParameters(ParamArray autoArgs() As Object) As Object
@@ -1307,14 +1274,10 @@ End Namespace
   End Enum
   Partial Class SizingConfigPanel_Form
     Public FormChecklist As Global.CodeBase.AutoT_SizingConfigPanel_Form_FormChecklist
-    Public Function LoadUndoRedoMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public PrimaryWindowTools As Global.CodeBase.AutoT_SizingConfigPanel_Form_PrimaryWindowTools
     Public Function SetOptControlStatus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public UndoRedoManager As Global.CodeBase.AutoT_SizingConfigPanel_Form_UndoRedoManager
   End Class
   Public Enum slrSlurryTypeEnum
     slurrytypeSimple

@@ -13,6 +13,12 @@ Public Class SizingSummary_UC
             .Add("Method: " & GetOptimizationMethodText(OptimizationData.Method, False))
             .Add("Objective Cost Types: " & ToSTR(OptimizationData.NumObjectiveCostTypes))
         End With
+        DiagramTreeModule.FormSizingSummary = Me
     End Sub
+
+    ''' <summary>The summary as text, a line each (CR LF between lines), for the output files.</summary>
+    Friend Function BuildTreeData() As String
+        Return String.Join(vbCrLf, LST_Summary.Items.Cast(Of Object).Select(Function(Item) Item.ToString))
+    End Function
 
 End Class

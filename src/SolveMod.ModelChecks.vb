@@ -114,8 +114,8 @@ Partial Module SolveMod
 #Region "After a run"
     ''' <summary>Notes a disabled global flow or energy balance in the messages.</summary>
     Friend Sub CheckDisabledBalance()
-        If Not ComponentData.SolutionData.FlowBalance Then MessageManager.addMessage(MessageMgr.messageTypeEnum.FlowBalanceDisabled, New String() {}, -1)
-        If IsHeatTransferModeled() AndAlso Not ComponentData.SolutionData.EnergyBalance Then MessageManager.addMessage(MessageMgr.messageTypeEnum.EnergyBalanceDisabled, New String() {}, -1)
+        If Not ComponentData.SolutionData.FlowBalance Then MessageManager.addMessage(MessageMgr.messageTypeEnum.FlowBalanceDisabled, New List(Of String), -1)
+        If IsHeatTransferModeled() AndAlso Not ComponentData.SolutionData.EnergyBalance Then MessageManager.addMessage(MessageMgr.messageTypeEnum.EnergyBalanceDisabled, New List(Of String), -1)
     End Sub
 
     ''' <summary>
@@ -126,7 +126,7 @@ Partial Module SolveMod
         For p As Integer = 1 To MaxPipeIndex
             With PipeObj(p)
                 If .PipeTotalEquivLengthFeet > 0 AndAlso .IDFeet(diaChangeEnum.diaSolver) * 12 > 24 Then
-                    MessageManager.addMessage(MessageMgr.messageTypeEnum.PipeOutNFPAEquivLenTableRange, New String() {.NumberAndName(False, 1, True)}, .Number)
+                    MessageManager.addMessage(MessageMgr.messageTypeEnum.PipeOutNFPAEquivLenTableRange, New List(Of String) From {.NumberAndName(False, 1, True)}, .Number)
                 End If
             End With
         Next
@@ -141,14 +141,14 @@ Partial Module SolveMod
         Dim dt As Double = TransientControl.TimeStepSeconds
         If dt <= 0 Then Exit Sub
         If (TransientControl.StopTimeSeconds - TransientControl.StartTimeSeconds) / dt < 10 Then
-            MessageManager.addMessage(MessageMgr.messageTypeEnum.ImpVacValveRunWithShorterTimeStepAndPipeSections, New String() {}, -1)
+            MessageManager.addMessage(MessageMgr.messageTypeEnum.ImpVacValveRunWithShorterTimeStepAndPipeSections, New List(Of String), -1)
         End If
     End Sub
 
     ''' <summary>Pressure-based (head) outputs are not meaningful with variable density: noted once.</summary>
     Friend Sub CheckVariableDensityUse()
         If SystemData.ConstantDensity = ConstantPropEnum.VariableProp AndAlso ParameterData.PressureType = 0 Then
-            MessageManager.addMessage(MessageMgr.messageTypeEnum.NotMeaningfulInVariableDensity, New String() {}, -1)
+            MessageManager.addMessage(MessageMgr.messageTypeEnum.NotMeaningfulInVariableDensity, New List(Of String), -1)
         End If
     End Sub
 
@@ -159,7 +159,7 @@ Partial Module SolveMod
                 Dim vdep As Double = Solver3.CalcSSLVs(p)
                 If vdep <= 0 OrElse .rho <= 0 Then Continue For
                 Dim v As Double = Math.Abs(.OutputFlowPipe) / (.rho * .Area(diaChangeEnum.diaSolverReduced)) * 0.3048
-                If v < vdep Then MessageManager.addMessage(MessageMgr.messageTypeEnum.PipeNegFlow, New String() {.NumberAndName(False, 1, True)}, .Number)
+                If v < vdep Then MessageManager.addMessage(MessageMgr.messageTypeEnum.PipeNegFlow, New List(Of String) From {.NumberAndName(False, 1, True)}, .Number)
             End With
         Next
     End Sub
@@ -174,10 +174,10 @@ Partial Module SolveMod
             With JctObj(j).JPump
                 If .ViscosityCorrection = ViscTypeENUM.VC_None Then Continue For
                 If .PumpCH < 0.95 OrElse .PumpCQ < 0.95 Then
-                    MessageManager.addMessage(MessageMgr.messageTypeEnum.PumpAffectedByVisc, New String() {JctObj(j).NumberAndName(False, 1, True)}, JctObj(j).Number)
+                    MessageManager.addMessage(MessageMgr.messageTypeEnum.PumpAffectedByVisc, New List(Of String) From {JctObj(j).NumberAndName(False, 1, True)}, JctObj(j).Number)
                 End If
                 If .PumpCE > 0 AndAlso .PumpCE < 0.2 Then
-                    MessageManager.addMessage(MessageMgr.messageTypeEnum.PumpPropOutsideValidRangeViscCorrection, New String() {JctObj(j).NumberAndName(False, 1, True)}, JctObj(j).Number)
+                    MessageManager.addMessage(MessageMgr.messageTypeEnum.PumpPropOutsideValidRangeViscCorrection, New List(Of String) From {JctObj(j).NumberAndName(False, 1, True)}, JctObj(j).Number)
                 End If
             End With
         Next

@@ -160,9 +160,9 @@ Partial Module SolveMod
         For k As Integer = 0 To DesignPipes.Count - 1
             Dim d As Double = DesignValues(k)
             If DesignVariableIsDiscrete(k + 1) Then d = NearestSize(DesignPipes(k), d)
-            PipeObj(DesignPipes(k)).IDFeet(diaChangeEnum.diaSolver) = d
+            PipeObj(DesignPipes(k)).ContinuousDiaFt = d : PipeObj(DesignPipes(k)).UpdateOptimizedParams()
             For p As Integer = 1 To MaxPipeIndex
-                If PipeObj(p).LinkData = PipeObj(DesignPipes(k)).Number Then PipeObj(p).IDFeet(diaChangeEnum.diaSolver) = d
+                If PipeObj(p).LinkData = PipeObj(DesignPipes(k)).Number Then PipeObj(p).ContinuousDiaFt = d : PipeObj(p).UpdateOptimizedParams()
             Next
         Next
     End Sub

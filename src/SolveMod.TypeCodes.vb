@@ -540,4 +540,30 @@ Partial Module SolveMod
     Friend Const ZERO_INTEGER As Integer = 0
 #End Region
 
+    ''' <summary>
+    ''' The heat exchanger summary columns GetHexSumOutputVars reads: the OpHexSum* numbers of
+    ''' Output_Mod where a column has one, and numbers above them for the values no column shows.
+    ''' </summary>
+    Friend Enum OutputType
+        outputTypeFlow = OpHexSumVFrate
+        outputTypeMassFlow = OpHexSumMFrate
+        outputTypeDeltaStatic = OpHexSumDPStag
+        outputTypeDeltaElev = OpHexSumDH
+        outputTypeDeltaT = OpHexSumDTLoss
+        outputTypeInStagTemp = OpHexSumTStagInlet
+        outputTypeOutStagTemp = OpHexSumTStagOutlet
+        outputTypeHeatFlow = OpHexSumHRateIn
+        outputTypeInAccVolFlow = OpHexSumVFrateAcc
+        outputTypeInAccMassFlow = OpHexSumMFrateAcc
+        outputTypeInAccEnergy = OpHexSumHRateInAcc
+        outputTypeInSecondTemp = OpHexSumTStagInletSecondary
+        outputTypeOutSecondTemp = OpHexSumTStagOutletSecondary
+        outputTypeDeltaTLMTD = OpHexSumHXLMTD
+        outputTypeLength = 18
+        outputTypeDeltaT2
+        outputTypeInTemp
+        outputTypeOutTemp
+        outputTypeVelocity
+    End Enum
+
 End Module

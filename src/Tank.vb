@@ -38,7 +38,8 @@ Public Class Tank
     Public LiquidElevation As Single
     Public LiquidElevationUnits As String = "feet"
     Public LiquidElevationSteady As Double
-    Public BottomElevation As Single
+    Public TankElevationBottom As Single
+    Public TankElevationBottomUnits As String = "feet"
     Public TankHeight As Single
     Public TankArea As Single
     Public TankAreaUnits As String = "feet2"
@@ -82,7 +83,7 @@ Public Class Tank
 
     Public ReadOnly Property BottomTankElevationFt As Double
         Get
-            Return BottomElevation * Units_Mod.Convert_To_Feet(LiquidElevationUnits)
+            Return TankElevationBottom * Units_Mod.Convert_To_Feet(TankElevationBottomUnits)
         End Get
     End Property
     Public ReadOnly Property TankHeightFt As Double

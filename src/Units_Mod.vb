@@ -316,8 +316,8 @@ Public Module Units_Mod
         Return 1.0# / ToBase(UnitType, UnitName)
     End Function
 
-    Public Function Convert_To_Feet(ByVal Units As String) As Double
-        Return If(FindUnit(UnitTypeEnum.utDiameter, Units) IsNot Nothing And FindUnit(UnitTypeEnum.utHead, Units) Is Nothing, ToBase(UnitTypeEnum.utDiameter, Units), ToBase(UnitTypeEnum.utHead, Units))
+    Public Function Convert_To_Feet(ByVal Units As String) As Single
+        Return CSng(If(FindUnit(UnitTypeEnum.utDiameter, Units) IsNot Nothing And FindUnit(UnitTypeEnum.utHead, Units) Is Nothing, ToBase(UnitTypeEnum.utDiameter, Units), ToBase(UnitTypeEnum.utHead, Units)))
     End Function
     Public Function Convert_From_Feet(ByVal Units As String) As Double
         Return 1.0# / Convert_To_Feet(Units)

@@ -838,6 +838,10 @@ Namespace C1.Win.C1FlexGrid.Classic
             ColWidth(col) = width
         End Sub
 
+        Public Sub set_TextMatrix(row As Integer, col As Integer, value As String)
+            TextMatrix(row, col) = value
+        End Sub
+
         Public Shadows Sub set_ColAlignment(col As Integer, align As TextAlignEnum)
             ColAlignment(col) = CType(align, AlignmentSettings)
         End Sub

@@ -171,13 +171,24 @@ Namespace DevExpress.XtraCharts
         End Function
 
         Public Sub ExportToImage(fileName As String, format As ImageFormat)
-            Using bmp As New Bitmap(Math.Max(Width, 1), Math.Max(Height, 1))
-                Using g As Graphics = Graphics.FromImage(bmp)
-                    Draw(g, New Rectangle(0, 0, bmp.Width, bmp.Height))
-                End Using
+            Using bmp As Bitmap = DrawToBitmap()
                 bmp.Save(fileName, format)
             End Using
         End Sub
+
+        Public Sub ExportToImage(stream As IO.Stream, format As ImageFormat)
+            Using bmp As Bitmap = DrawToBitmap()
+                bmp.Save(stream, format)
+            End Using
+        End Sub
+
+        Private Overloads Function DrawToBitmap() As Bitmap
+            Dim bmp As New Bitmap(Math.Max(Width, 1), Math.Max(Height, 1))
+            Using g As Graphics = Graphics.FromImage(bmp)
+                Draw(g, New Rectangle(0, 0, bmp.Width, bmp.Height))
+            End Using
+            Return bmp
+        End Function
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
