@@ -17,8 +17,8 @@ Public Class WindowsTests
             Assert.True(FORMMDI.ModelReady)
             Assert.Equal(PrimaryWindowEnum.WORKSPACE_WINDOW, FORMMDI.PrimaryWindowActive)
             Assert.True(XTSEnabled)
-            Assert.Equal(2, CInt(ParameterData.UnitSystem))
-            Assert.Equal("ASME '97 Water", CStr(SystemData.ProjectFluid(1).FluidName))
+            Assert.Equal(2, CInt(ComponentData.ParameterData.UnitSystem))
+            Assert.Equal("ASME '97 Water", CStr(ComponentData.SystemData.ProjectFluid(1).FluidName))
             Assert.Equal(ModelSaveFlagEnum.modelIsSaved, ModelSavedFlag)
         Finally
             FORMMDI.Close()
