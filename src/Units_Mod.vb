@@ -93,7 +93,7 @@ Public Module Units_Mod
 7;deg. R;1;0;1;;
 7;deg. F;1;459.67;1;CE;
 7;deg. C;1.8;491.67;2;CS;
-7;K;1.8;0;2;C;
+7;deg. K;1.8;0;2;C;
 #8;Density;lbm/ft3
 8;lbm/ft3;1;0;1;CE;
 8;lbm/in3;1728;0;1;;
@@ -197,7 +197,7 @@ Public Module Units_Mod
 25;deg. R;1;0;1;;
 25;deg. F;1;0;1;CE;
 25;deg. C;1.8;0;2;CS;
-25;K;1.8;0;2;;
+25;deg. K;1.8;0;2;;
 #26;Volume;feet3
 26;feet3;1;0;1;CE;
 26;inches3;0.000578703703703704;0;1;;
