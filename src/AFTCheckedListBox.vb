@@ -58,8 +58,9 @@ Public Class AFTCheckedListBox
 
     Public Sub AFTListChangeNameText(ByVal Index As Integer, ByVal NewName As String)
         Dim Checked As Boolean = GetItemChecked(Index)
+        Dim Item As Object = Items(Index)
         AFTListRename(Items, Index, NewName)
-        SetItemChecked(Index, Checked)
+        SetItemChecked(Items.IndexOf(Item), Checked)
     End Sub
 
     ''' <summary>

@@ -18,7 +18,7 @@ Public Class AFTHSLColor
     ''' The RGB colour; the hue wraps round past 240.
     ''' </summary>
     Public Shared Widening Operator CType(ByVal HSL As AFTHSLColor) As Color
-        Dim h As Double = ((HSL.Hue Mod 240) + 240) Mod 240 / 240
+        Dim h As Double = (((HSL.Hue Mod 240) + 240) Mod 240) / 240
         Dim s As Double = Math.Max(0, Math.Min(240, HSL.Saturation)) / 240
         Dim l As Double = Math.Max(0, Math.Min(240, HSL.Luminosity)) / 240
         If s = 0 Then Return Color.FromArgb(CInt(l * 255), CInt(l * 255), CInt(l * 255))
