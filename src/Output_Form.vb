@@ -221,7 +221,7 @@ Public Class Output_Form
     Friend Sub tb_ZoomGlobalTrack_ValueChanged(sender As Object, e As EventArgs) Handles tb_ZoomGlobalTrack.ValueChanged
         Dim Size As Single = 8.25! * tb_ZoomGlobalTrack.Value / 100.0!
         For Each Grid As AFTGrid In AllGrids()
-            Grid.Font = New Font(Grid.Font.FontFamily, Size)
+            If Grid IsNot Nothing Then Grid.Font = New Font(Grid.Font.FontFamily, Size)
         Next
     End Sub
 

@@ -125,11 +125,12 @@ Module Start_Mod
     Friend Sub BuildFastTrackModel(ByVal Options As StartupControl_Form.FastTrackFlags)
 
         With Options
-            XTSEnabled = .UseXTS
-            GSCEnabled = .UseGSC
-            SSLEnabled = .UseSSL
-            APSEnabled = .UseAPS
-            ANSEnabled = .UseANS
+            ' A module is turned on only with its licence found on the key.
+            XTSEnabled = .UseXTS And XTSTotkenState = copyproStateEnum.copyproStateFound
+            GSCEnabled = .UseGSC And GSCTotkenState = copyproStateEnum.copyproStateFound
+            SSLEnabled = .UseSSL And SSLTotkenState = copyproStateEnum.copyproStateFound
+            APSEnabled = .UseAPS And APSTotkenState = copyproStateEnum.copyproStateFound
+            ANSEnabled = .UseANS And ANSTotkenState = copyproStateEnum.copyproStateFound
             If .UsePFA Then FORMMDI.pfaAccess = pfaAccessEnum.pfaAccessUse
 
             ParameterData.UnitSystem = .UnitType
@@ -140,8 +141,10 @@ Module Start_Mod
             End If
 
             If .WorkingFluidOption > 0 Then
+                Dim WorkingFluid As New Fluid
+                If .WorkingFluidOption = 1 Then WorkingFluid.SetAsASMEWater() Else WorkingFluid.FluidName = .WorkingFluidName
+                SystemData.ProjectFluid = {Nothing, WorkingFluid}
                 SystemData.NumberOfProjectFluids = 1
-                SystemData.ProjectFluid(1).FluidName = .WorkingFluidName
                 SystemData.DatabaseSource = .WorkingFluidDB
                 SystemData.Pressure = .FluidPressure
                 SystemData.PressureUnits = .FluidPressureUnits

@@ -3,7 +3,8 @@ Imports System.Windows.Forms
 Public Class WindowsTests
 
     ' Issue 11 / job 4: behind the licence check the start sets the program up and opens the main
-    ' window on the start-up window's choice; a fast-track model takes its modules, units and fluid.
+    ' window on the start-up window's choice; a fast-track model takes its units and fluid, and a module
+    ' only with its licence.
     <Fact>
     Public Sub FastTrackModelOpensInTheMainWindow()
         SetupProgram()
@@ -16,7 +17,7 @@ Public Class WindowsTests
             Assert.True(FORMMDI.Visible)
             Assert.True(FORMMDI.ModelReady)
             Assert.Equal(PrimaryWindowEnum.WORKSPACE_WINDOW, FORMMDI.PrimaryWindowActive)
-            Assert.True(XTSEnabled)
+            Assert.False(XTSEnabled) ' no key: the module stays off
             Assert.Equal(2, CInt(ComponentData.ParameterData.UnitSystem))
             Assert.Equal("ASME '97 Water", CStr(ComponentData.SystemData.ProjectFluid(1).FluidName))
             Assert.Equal(ModelSaveFlagEnum.modelIsSaved, ModelSavedFlag)
