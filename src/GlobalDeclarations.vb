@@ -14,7 +14,7 @@ Partial Public Module GlobalDeclarations
     Public JctPump() As JunctionCommon
     Public JctHeatExch() As JunctionCommon
     Friend MessageManager As MessageMgr
-    Public TransOutFile As TransientOutputFile
+    Public TransOutFile As New TransientOutputFile
     Public TransientEventSimpleList As New Dictionary(Of String, TransientEventSimple)
     Public TransientEventMultiConditionList As New Dictionary(Of String, TransientEventMultiCondition)
     Public LanguageObj As New Language
