@@ -33,10 +33,13 @@ Public Module CommonControls
         Return Frm.DialogResult = DialogResult.Cancel
     End Function
 
-    ''' <summary>Enables or disables the controls in Container (and Container itself, and the controls nested deeper when asked).</summary>
+    ''' <summary>
+    ''' Enables or disables Container with the controls in it (only those with ChildrenOnly), and
+    ''' the controls nested deeper when asked. The windows test Container.Enabled afterwards.
+    ''' </summary>
     Public Sub EnableControlsInContainer(ByVal Frm As Form, ByVal Container As Control, ByVal Enable As Boolean,
-                                         ByVal IncludeContainer As Boolean, ByVal Nested As Boolean)
-        If IncludeContainer Then Container.Enabled = Enable
+                                         ByVal ChildrenOnly As Boolean, ByVal Nested As Boolean)
+        If Not ChildrenOnly Then Container.Enabled = Enable
         For Each Ctl As Control In Container.Controls
             Ctl.Enabled = Enable
             If Nested Then EnableControlsInContainer(Frm, Ctl, Enable, False, True)

@@ -27,8 +27,10 @@ Public Class DesignAlertGroup
         Return Params(Index - 1)
     End Function
 
-    ''' <summary>Adds a limit and returns its index.</summary>
+    ''' <summary>Adds a limit and returns its index; a limit already there (same parameter and min/max) gives minus its index.</summary>
     Public Function AddDAParameter(ByVal Parameter As Integer, ByVal MinMax As Integer, ByVal Value As Double, ByVal Units As String) As Integer
+        Dim Existing As Integer = Params.FindIndex(Function(p) p.Parameter = Parameter AndAlso p.MinMax = MinMax)
+        If Existing >= 0 Then Return -(Existing + 1)
         Params.Add(New DesignAlert With {.Parameter = Parameter, .MinMax = MinMax, .Value = Value, .Units = Units})
         Return Params.Count
     End Function
@@ -62,20 +64,24 @@ Public Class DesignAlertGroup
         Return JctObj(ObjIndex).Number
     End Function
 
-    ''' <summary>Copies Source; with CopyObjects the object list too, with CopyID the set ID too.</summary>
-    Public Sub CopyMeFrom(ByVal Source As DesignAlertGroup, ByVal CopyObjects As Boolean, ByVal CopyID As Boolean)
-        DASetName = Source.DASetName : DASetObjType = Source.DASetObjType : ActionType = Source.ActionType
+    ''' <summary>
+    ''' Copies Source's limits and objects; with DataOnly the name, object type and action stay
+    ''' (the alert window sets them from its controls), with CopyID the set ID is copied too.
+    ''' </summary>
+    Public Sub CopyMeFrom(ByVal Source As DesignAlertGroup, ByVal DataOnly As Boolean, ByVal CopyID As Boolean)
+        If Not DataOnly Then DASetName = Source.DASetName : DASetObjType = Source.DASetObjType : ActionType = Source.ActionType
         Params = Source.Params.Select(Function(p) New DesignAlert With {.Parameter = p.Parameter, .MinMax = p.MinMax, .Value = p.Value, .Units = p.Units}).ToList
-        If CopyObjects Then ObjectTags = New List(Of Integer)(Source.ObjectTags)
+        ObjectTags = New List(Of Integer)(Source.ObjectTags)
         If CopyID Then SetID = Source.SetID
     End Sub
 
     ''' <summary>Lists the set's limits in List (a list box); Selected is the index to select.</summary>
     Public Sub FillDAParamListBox(ByVal List As Object, ByVal Selected As Integer)
-        List.Items.Clear()
-        For Each P As DesignAlert In Params
-            List.Items.Add(P.GetDisplayString)
+        List.BindStart()
+        For i As Integer = 1 To Params.Count
+            List.AFTListAdd(Params(i - 1).GetDisplayString, i)
         Next
+        List.BindEnd()
         If Selected > 0 AndAlso Selected <= Params.Count Then List.SelectedIndex = Selected - 1
     End Sub
 

@@ -109,14 +109,17 @@ Public Class DesignAlertMgr_Cls
         VecParamID = AlertParam
     End Sub
 
-    ''' <summary>Shows the sets as nodes with their limits below; SelectIndex (1..n) is selected.</summary>
+    ''' <summary>
+    ''' Shows the sets as nodes with their limits below; SelectIndex (1..n) is selected. A set's
+    ''' node has the key "da" and its index, a limit's node "da" index "-" limit index.
+    ''' </summary>
     Public Sub FillDesignAlertTreeView(ByVal Tree As TreeView, ByVal SelectIndex As Integer)
         Tree.Nodes.Clear()
         For i As Integer = 1 To mvarSets.Count
-            Dim Node As TreeNode = Tree.Nodes.Add(mvarSets(i - 1).DASetName)
-            Node.Tag = i
-            For Each P As DesignAlert In mvarSets(i - 1).Params
-                Node.Nodes.Add(P.GetDisplayString)
+            Dim Node As TreeNode = Tree.Nodes.Add("da" & i, mvarSets(i - 1).DASetName)
+            Node.Tag = Node.Name
+            For j As Integer = 1 To mvarSets(i - 1).Params.Count
+                Node.Nodes.Add("da" & i & "-" & j, mvarSets(i - 1).Params(j - 1).GetDisplayString).Tag = "da" & i & "-" & j
             Next
             If i = SelectIndex Then Tree.SelectedNode = Node
         Next
@@ -126,17 +129,16 @@ Public Class DesignAlertMgr_Cls
         mvarSets = New List(Of DesignAlertGroup)
         For Each S As DesignAlertGroup In Source.mvarSets
             Dim Copy As New DesignAlertGroup
-            Copy.CopyMeFrom(S, True, True)
+            Copy.CopyMeFrom(S, False, True)
             mvarSets.Add(Copy)
         Next
         mvarNextID = Source.mvarNextID
     End Sub
 
-    Public Sub SaveAllDesignAlerts(ByVal S As IO.StreamWriter, ByVal WriteHeading As Boolean)
-        If WriteHeading Then
-            S.WriteLine()
-            S.WriteLine("[DESIGN ALERTS]")
-        End If
+    ''' <summary>Writes the sets under [DESIGN ALERTS]; in a model file (InModelFile) a blank line parts it from the section before.</summary>
+    Public Sub SaveAllDesignAlerts(ByVal S As IO.StreamWriter, ByVal InModelFile As Boolean)
+        If InModelFile Then S.WriteLine()
+        S.WriteLine("[DESIGN ALERTS]")
         S.WriteLine("NumberOfDesignAlerts =" & mvarSets.Count.ToString)
         For i As Integer = 1 To mvarSets.Count
             S.WriteLine("DesignAlert " & i.ToString & " =" & mvarSets(i - 1).BuildData())

@@ -23,13 +23,22 @@ Public Module Junction_Mod
         Return ConvertPressure(HeadFeet, "feet", "", JctObj(JctIndex).rho)
     End Function
 
+    '//** Load types of LoadJctsIntoList: all junctions, or the junction type of a summary
+    Public Const LoadJctsAll_j As Integer = 0
+    Public Const LoadJctsTank As Integer = JunctionCommon.JunctionType.Tank
+    Public Const LoadJctsValveResults_j As Integer = JunctionCommon.JunctionType.Valve
+    Public Const LoadJctsHeatExch_j As Integer = JunctionCommon.JunctionType.HeatExchanger
+    Public Const LoadJctsPumpPnts_j As Integer = JunctionCommon.JunctionType.Pump
+
     ''' <summary>
     ''' Adds junctions of type JType (0 all) to a list control as "number and name" items valued
-    ''' by junction number, ordered by number. SelectNumber selects that junction's item.
+    ''' by junction number, ordered by number when SortByNumber. ClearList starts a new list; the
+    ''' callers load several types into one list by clearing only on the first call.
+    ''' SelectNumber selects that junction's item.
     ''' </summary>
     Public Sub LoadJctsIntoList(ByVal List As Object, ByVal JType As Integer, ByVal SelectedOnly As Boolean, ByVal SelectNumber As Integer,
-                                ByVal TransientOutputOnly As Boolean, ByVal NumbersOnly As Boolean, ByVal SortByNumber As Boolean,
-                                ByVal ClearList As Boolean)
+                                ByVal TransientOutputOnly As Boolean, ByVal NumbersOnly As Boolean, ByVal ClearList As Boolean,
+                                ByVal SortByNumber As Boolean)
         If ClearList Then List.AFTList.Clear()
         Dim Order() As Integer = Nothing
         If SortByNumber Then

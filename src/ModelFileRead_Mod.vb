@@ -72,8 +72,9 @@ Public Module ModelFileRead_Mod
         End With
     End Function
 
+    ''' <summary>A file's first line may begin with the byte-order mark that a Unicode writer puts there.</summary>
     Private Function IsHeading(ByVal Line As String, ByVal Heading As String) As Boolean
-        Return String.Equals(Line.Trim, Heading.Trim, StringComparison.OrdinalIgnoreCase)
+        Return String.Equals(Line.Trim.TrimStart(ChrW(&HFEFF)), Heading.Trim, StringComparison.OrdinalIgnoreCase)
     End Function
 
     ''' <summary>
@@ -176,6 +177,27 @@ Public Module ModelFileRead_Mod
             End If
         Loop
         If ShowErrors Then ShowMessage("Can't find " & Heading & " heading", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+    End Sub
+
+    ''' <summary>
+    ''' NEWLoadHeadingData for a file opened with FileOpen: loads the lines of section Heading for
+    ''' GetInputLine, from the line after Heading (or from the current line when FromCurrentLine)
+    ''' up to the next heading. HeadingLine is 1 when the section was found, otherwise 0.
+    ''' </summary>
+    Public Sub LoadHeadingData(ByVal FileNum As Integer, ByVal Heading As String, ByRef HeadingLine As Integer,
+                               Optional ByVal FromCurrentLine As Boolean = False, Optional ByVal ShowErrors As Boolean = False)
+        Dim ErrFlag As Integer
+        LoadedSection.Clear()
+        LoadedHeading = Heading
+        HeadingLine = 0
+        If Not FromCurrentLine Then FindHeading(FileNum, Heading, ErrFlag, False, ShowErrors)
+        If ErrFlag <> 0 Then Exit Sub
+        HeadingLine = 1
+        Do While Not EOF(FileNum)
+            Dim Line As String = LineInput(FileNum)
+            If Line.TrimStart.StartsWith("[") Then Exit Do
+            If Line.Trim <> "" Then LoadedSection.Add(Line)
+        Loop
     End Sub
 
     '//** Fields of a data line

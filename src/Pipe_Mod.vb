@@ -47,11 +47,13 @@ Public Module Pipe_Mod
 
     ''' <summary>
     ''' Adds the pipes (all, or those selected on the workspace, or those that keep transient
-    ''' output) to a list control as "number and name" items valued by pipe number.
+    ''' output) to a list control as "number and name" items valued by pipe number. The list is
+    ''' loaded afresh each time (the callers reload it on every change); AllStations, the
+    ''' gradeline lists' choice of all stations, does not change its rows.
     ''' </summary>
     Public Sub LoadPipesIntoList(ByVal List As Object, ByVal SelectedOnly As Boolean, ByVal TransientOutputOnly As Boolean,
-                                 ByVal ClearList As Boolean, ByVal LoadType As pipeListLoadType)
-        If ClearList Then List.AFTList.Clear()
+                                 ByVal AllStations As Boolean, ByVal LoadType As pipeListLoadType)
+        List.AFTList.Clear()
         Dim Sorted() As Integer = Nothing
         CommonSort.SortedObjects(ComponentData.objtypesEnum.objtypePipe, CommonSort.sortsetEnum.sortsetAll, MaxPipeIndex, Sorted)
         For k As Integer = 1 To MaxPipeIndex

@@ -543,16 +543,6 @@ End Namespace
   Public Enum DerateMethodEnum
     UserSpecifiedCHCQCE
   End Enum
-  Partial Class DesignAlertMgr_Form
-    Public Function LoadHeadingData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public LoadJctsAll_j As Object
-    Public LoadJctsHeatExch_j As Object
-    Public LoadJctsPumpPnts_j As Object
-    Public LoadJctsTank As Object
-    Public LoadJctsValveResults_j As Object
-  End Class
   Partial Class DetailedTeeCheck_Form
     Public Function ChangeWorkspaceCenter(ParamArray autoArgs() As Object) As Object
       Return Nothing
