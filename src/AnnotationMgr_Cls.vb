@@ -177,7 +177,7 @@ Friend Class AnnotationMgr_Cls
             If .OwnerForm = ActiveFormIndex Or .ShowOnVR Then
 
                 'Does my current Scenario fall into the checked area.
-                If Not .IsScenarioChecked(ActiveFormIndex, ScenarioMgr.CurrentPathName) Then
+                If Not .IsAnnotationInScenario(ActiveFormIndex, ScenarioMgr.CurrentPathName) Then
                     IsVisible = False
                 ElseIf Not .ShowText And Not .ShowTextBox Then
                     IsVisible = False
@@ -422,7 +422,7 @@ Friend Class AnnotationMgr_Cls
                 If mvarAnnotate(i).ShowInAllScenarios Then
                     Count += 1
                     SaveAnnotation.Add(mvarAnnotate(i))
-                ElseIf mvarAnnotate(i).IsScenarioChecked(e_ModelViews.WKSP, ScenarioFullPath) And Not IncludeChildren Then
+                ElseIf mvarAnnotate(i).IsAnnotationInScenario(e_ModelViews.WKSP, ScenarioFullPath) And Not IncludeChildren Then
                     Count += 1
                     SaveAnnotation.Add(mvarAnnotate(i))
                 ElseIf IncludeChildren Then

@@ -38,6 +38,8 @@ Partial Public Module GlobalDeclarations
     Public UseNewGraphCopyMethod As Boolean = True
     Public SystemCurveValveStateChangesAllowed As Boolean
     Public GraphicsChange As Boolean
+    ''' <summary>A new annotation is shown in the current scenario only, not in all of them.</summary>
+    Public ShowAnnotationsInCurrentScenario As Boolean
     Public SolverTimeElapsed As New Stopwatch
 
     '//** Application and project

@@ -67,12 +67,6 @@ End Namespace
     AnimationModeStop
     AnimationModeTerminate
   End Enum
-  Partial Class Annotation
-    Public Function IsScenarioChecked(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ShowAnnotationsInCurrentScenario As Object
-  End Class
   Public Enum aps_ans_sizingmodeEnum
     aps_ans_sizingmodeNetwork
   End Enum

@@ -80,4 +80,42 @@ Public Class FormsTests
         Assert.Equal(1, ComponentData.DesignAlertMgr.DesignAlertSet(1).NumDesignAlertParams)
     End Sub
 
+    ' Job 38: annotations go through the model file's [ANNOTATIONS] section and come back; the
+    ' manager window hides the checked ones and takes them out of the current scenario.
+    <Fact>
+    Public Sub AnnotationsRoundTripAndManagerHidesAndRemovesFromScenario()
+        SmallModel()
+        Dim Mgr As AnnotationMgr_Cls = ComponentData.AnnotationMgr
+        Mgr.ClearAllAnnotations()
+        Dim A As Annotation = Mgr.CreateNew(New AFTView_Annotation)
+        A.Text = "Pump room, east" : A.X1 = 10 : A.Y1 = 20 : A.ShowInAllScenarios = False : A.AddScenario("Base Scenario")
+        Mgr.CreateNew(New AFTView_Annotation).Text = "Main valve"
+        Dim FileName As String = Path.Combine(Path.GetTempPath, "annotations.txt")
+        Using W As New StreamWriter(FileName)
+            Mgr.SaveAllAnnotations(W, 0, False)
+        End Using
+        Dim FileNum As Integer = 0
+        NewFileOpen(FileNum, FileName)
+        NEWLoadHeadingData(FileNum, "[ANNOTATIONS]", 0)
+        Mgr.ReadAllAnnotations(FileNum, "", appNumbers.appNumberCurrent, 12)
+        NewFileClose(FileNum)
+        Assert.Equal(2, Mgr.NumAnnotations)
+        Assert.Equal("Pump room, east", Mgr.Annotation(1).Text)
+        Assert.Equal(10.0!, Mgr.Annotation(1).X1)
+        Assert.Equal("Base Scenario", Mgr.Annotation(1).ScenarioPathName(1))
+        Assert.True(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, "Base Scenario"))
+        Assert.False(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, "Other"))
+        Using F As New AnnotationMgr_Form
+            F.Show()
+            Assert.Equal("Main valve", F.GRD_Annotations.TextMatrix(2, 7))
+            F.BTN_Select_All.PerformClick()
+            F.BTN_Hide.PerformClick()
+            Assert.Equal(-1, Mgr.Annotation(2).Hidden)
+            F.GRD_Annotations.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, 1, 0, 1, 0) = C1.Win.C1FlexGrid.Classic.CellCheckedSettings.flexChecked
+            AnswerNextDialog("Yes")
+            F.BTN_RemoveScenario.PerformClick()
+        End Using
+        Assert.Equal(0, Mgr.Annotation(1).NumScenariosShown)
+    End Sub
+
 End Class
