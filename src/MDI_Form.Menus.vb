@@ -150,6 +150,7 @@ Partial Class MDI_Form
                 IconForm.IconJctType = .JctType
                 IconForm.IconIdx = CStr(.IconIndex)
                 IconForm.IconRotation = .IconRotation
+                IconForm.LoadIcons()
                 If IconForm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 .IconIndex = IconForm.IconIdx
                 .IconRotation = IconForm.IconRotation

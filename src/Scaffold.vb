@@ -109,7 +109,6 @@ End Namespace
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public Function UpdateTimeFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -337,22 +336,6 @@ End Namespace
     Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
     Public TemperatureUnits As Object
   End Class
-  Public Class AutoT_ToolboxData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTDefaultColor As Object
-    Public AFTDefaultIcon As Object
-    Public AFTDefaultRotation As Object
-    Public Position As Object
-    Public RevertDefaultColor As Object
-    Public RevertDefaultIcon As Object
-    Public RevertDefaultRotation As Object
-    Public ShowShortcutButton As Object
-    Public ShowShortcutLabel As Object
-    Public UserDefaultColor As Object
-    Public UserDefaultIcon As Object
-    Public UserDefaultRotation As Object
-  End Class
   Public Class AutoT_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -508,11 +491,6 @@ End Namespace
   Public Enum costcalcmodeEnum
     costcalcPumpEnergy
   End Enum
-  Partial Class CustomizeIcon_Form
-    Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum cvoverrideFunctionEnum
     cvoverrideFunctionHighFlow
     cvoverrideFunctionHighOutletPressure

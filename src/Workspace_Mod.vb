@@ -3,6 +3,21 @@ Public Module Workspace_Mod
 
     Public JunctionImages As New JunctionImages_Cls
 
+    ''' <summary>
+    ''' The picture of icon IconNumber of junction type JctType (the resource "jct" type "_"
+    ''' number), turned by Rotation and drawn in IconColor unless that is empty; a toolbar icon is
+    ''' 16 pixels square. Nothing when the type has no such icon.
+    ''' </summary>
+    Public Function GetJunctionIcon(ByVal JctType As Integer, ByVal IconNumber As Integer, ByVal Rotation As RotateFlipType,
+                                    ByVal IconColor As Color, ByVal ForToolbar As Boolean) As Image
+        Dim Art As Image = TryCast(My.Resources.ResourceManager.GetObject("jct" & JctType & "_" & IconNumber), Image)
+        If Art Is Nothing Then Return Nothing
+        Dim Icon As Image = If(ForToolbar, New Bitmap(Art, 16, 16), New Bitmap(Art))
+        Icon.RotateFlip(Rotation)
+        If Not IconColor.IsEmpty Then Icon = JunctionImages.ReplaceColor(Icon, IconColor)
+        Return Icon
+    End Function
+
     ''' <summary>The index of the junction with number Tag; 0 when there is none.</summary>
     Public Function JctIndexFromTag(ByVal Tag As Integer) As Integer
         For i As Integer = 1 To MaxJctIndex
@@ -43,9 +58,9 @@ End Module
 ''' <summary>Helpers for the junction icons and pictures of the workspace.</summary>
 Public Class JunctionImages_Cls
 
-    ''' <summary>The next rotation of an icon, in quarter turns (degrees 0, 90, 180, 270).</summary>
-    Public Function GetNextRotation(ByVal JctType As Integer, ByVal IconIndex As Integer, ByVal Rotation As Integer) As Integer
-        Return (Rotation + 90) Mod 360
+    ''' <summary>The next rotation of an icon: a quarter turn on (none, 90, 180, 270 and back to none).</summary>
+    Public Function GetNextRotation(ByVal JctType As Integer, ByVal IconIndex As Integer, ByVal Rotation As RotateFlipType) As RotateFlipType
+        Return CType((CInt(Rotation) + 1) Mod 4, RotateFlipType)
     End Function
 
     ''' <summary>Black or white, whichever reads better on BackColor.</summary>

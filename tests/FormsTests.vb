@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports System.Drawing
 
 Public Class FormsTests
 
@@ -116,6 +117,27 @@ Public Class FormsTests
             F.BTN_RemoveScenario.PerformClick()
         End Using
         Assert.Equal(0, Mgr.Annotation(1).NumScenariosShown)
+    End Sub
+
+    ' Job 39: the icon window shows the junction type's icons, turns the icon a quarter at a time,
+    ' takes the program's defaults and returns OK with the choice.
+    <Fact>
+    Public Sub JunctionIconCustomized()
+        ToolboxData(17).AFTDefaultRotation = RotateFlipType.Rotate270FlipNone
+        Using F As New CustomizeIcon_Form With {.IconJctType = 17, .IconIdx = "1"}
+            F.LoadIcons()
+            F.Show()
+            Assert.Equal(1, F.ts_Icons.Items.Count)
+            Assert.True(CType(F.ts_Icons.Items(0), ToolStripButton).Checked)
+            F.tbRotate.PerformClick()
+            F.tbRotate.PerformClick()
+            Assert.Equal(RotateFlipType.Rotate180FlipNone, F.IconRotation)
+            F.tbApp.PerformClick()
+            Assert.Equal(RotateFlipType.Rotate270FlipNone, F.IconRotation)
+            F.Button1.PerformClick()
+            Assert.Equal(DialogResult.OK, F.DialogResult)
+        End Using
+        ToolboxData(17).AFTDefaultRotation = RotateFlipType.RotateNoneFlipNone
     End Sub
 
 End Class
