@@ -217,8 +217,24 @@ Public Module CommonControls
     End Sub
 
     ''' <summary>Fits the columns from Col to their contents with Padding pixels to spare.</summary>
-    Public Sub SizeGridGeneric(ByVal Grid As Object, ByVal Padding As Integer, ByVal Col As Integer, ByVal IncludeFixed As Boolean, ByVal FixedOnly As Boolean)
-        Grid.AutoSizeCols(Col, Grid.Cols.Count - 1, Padding)
+    Public Sub SizeGridGeneric(ByVal Grid As C1FlexGridClassic, ByVal Padding As Integer, ByVal Col As Integer, ByVal IncludeFixed As Boolean, ByVal FixedOnly As Boolean)
+        Grid.AutoSize(Col, Grid.Cols - 1)
+        For c As Integer = Col To Grid.Cols - 1
+            Grid.ColWidth(c) += Padding
+        Next c
+    End Sub
+
+    ''' <summary>
+    ''' Checks every row's check box (Mode -1), none (0) or turns each over (1); the check boxes
+    ''' are in column 1 when CheckBoxColumn1, otherwise in column 0.
+    ''' </summary>
+    Public Sub GridSelect(ByVal Mode As Integer, ByVal Grid As C1FlexGridClassic, ByVal CheckBoxColumn1 As Boolean)
+        Dim Col As Integer = If(CheckBoxColumn1, 1, 0)
+        For Row As Integer = Grid.FixedRows To Grid.Rows - 1
+            Dim Checked As Boolean = Grid.Cell(CellPropertySettings.flexcpChecked, Row, Col) = CellCheckedSettings.flexChecked
+            If Mode = 1 Then Checked = Not Checked Else Checked = (Mode = -1)
+            Grid.Cell(CellPropertySettings.flexcpChecked, Row, Col) = If(Checked, CellCheckedSettings.flexChecked, CellCheckedSettings.flexUnchecked)
+        Next Row
     End Sub
 
     '//** Check box grids of the global edit windows: column 1 a check box and the name, column 2 the value; RowData the item ID

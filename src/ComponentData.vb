@@ -295,11 +295,14 @@ Partial Friend Class ComponentData
             End With
         Next
         NumberOfComponentTypes = New Integer(40) {}
+        Dim Tees As New List(Of JunctionCommon) From {Nothing}
         For J As Integer = 1 To MaxJctIndex
             JctObj(J).JctIndex = J
             JctObj(J).ConnectPipes()
             If JctObj(J).JctType >= 0 AndAlso JctObj(J).JctType <= 40 Then NumberOfComponentTypes(JctObj(J).JctType) += 1
+            If JctObj(J).JctType = JunctionCommon.JunctionType.TeeWye Then Tees.Add(JctObj(J))
         Next
+        JctTeeWye = Tees.ToArray
         If ShowMessages AndAlso Unconnected.Count > 0 Then
             MsgBox("These pipes are not connected at both ends: " & String.Join(", ", Unconnected), MsgBoxStyle.Exclamation)
         End If

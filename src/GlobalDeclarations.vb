@@ -13,6 +13,8 @@ Partial Public Module GlobalDeclarations
     Public AllJctTypeObj As JunctionCommon
     Public JctPump() As JunctionCommon
     Public JctHeatExch() As JunctionCommon
+    ''' <summary>The tees and wyes of the model, from 1 (ComponentData.AutoConnectAll gathers them).</summary>
+    Public JctTeeWye() As JunctionCommon
     Friend MessageManager As MessageMgr
     Public TransOutFile As New TransientOutputFile
     Public TransientEventSimpleList As New Dictionary(Of String, TransientEventSimple)

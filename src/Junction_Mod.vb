@@ -60,6 +60,40 @@ Public Module Junction_Mod
         Next k
     End Sub
 
+    ''' <summary>
+    ''' The arrangement of a tee's three pipes that fits the workspace. Each pipe points out of the
+    ''' junction to one side (0 top, 1 right, 2 bottom, 3 left) by its vertex next to the junction.
+    ''' The branch c is the pipe beside the straight run a-b; unturned, a is left, b right and c
+    ''' below, and Rotation (0 to 3 quarter turns clockwise) turns c to its side. The run keeps its
+    ''' pipe order, and Flipped tells that a lies right of the turned tee. Arrangement(1 to 3) are
+    ''' the signed pipe numbers a, b, c; NumArranged is 3, or 0 when no tee shape fits the pipes.
+    ''' </summary>
+    Public Sub DetermineAutoArrangement(ByVal JctIndex As Integer, ByRef Arrangement() As Integer, ByRef Rotation As Integer,
+                                        ByRef Flipped As Boolean, ByRef NumArranged As Integer)
+        NumArranged = 0
+        Dim Side(3) As Integer
+        With JctObj(JctIndex)
+            If .NumberOfPipes <> 3 Then Exit Sub
+            For k As Integer = 1 To 3
+                Dim P As Pipe_Cls = PipeObj(Math.Abs(.PipeIndex(k)))
+                If P.NumVerticies < 2 Then Exit Sub
+                Dim V As Integer = If(P.UpstreamJctIndex = JctIndex, 2, P.NumVerticies - 1)
+                Dim DX As Single = P.Xwksp(V) - .CenterX, DY As Single = P.Ywksp(V) - .CenterY
+                If DX = 0 AndAlso DY = 0 Then Exit Sub
+                Side(k) = If(Math.Abs(DX) >= Math.Abs(DY), If(DX > 0, 1, 3), If(DY > 0, 2, 0))
+            Next k
+            For C As Integer = 3 To 1 Step -1
+                Dim A As Integer = If(C = 1, 2, 1), B As Integer = If(C = 3, 2, 3)
+                If (Side(A) + 2) Mod 4 <> Side(B) OrElse Side(C) = Side(A) OrElse Side(C) = Side(B) Then Continue For
+                Rotation = (Side(C) + 2) Mod 4
+                Flipped = Side(A) <> (Rotation + 3) Mod 4
+                Arrangement(1) = .PipeNumber(A) : Arrangement(2) = .PipeNumber(B) : Arrangement(3) = .PipeNumber(C)
+                NumArranged = 3
+                Exit Sub
+            Next C
+        End With
+    End Sub
+
     '//** Texts
 
     ''' <summary>The flow parameter of a flow type (0 volumetric, 1 mass); Form 1 is the short form.</summary>

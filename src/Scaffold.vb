@@ -515,21 +515,6 @@ End Namespace
   Public Enum DerateMethodEnum
     UserSpecifiedCHCQCE
   End Enum
-  Partial Class DetailedTeeCheck_Form
-    Public Function ChangeWorkspaceCenter(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function DetermineAutoArrangement(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GridSelect(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctTeeWye() As Global.CodeBase.JunctionCommon
-    Public Function SelectObjectGraphics(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum DeviceOperateEnum
     DeviceOperateSpray
   End Enum

@@ -34,6 +34,36 @@ Public Module Workspace_Mod
         Return 0
     End Function
 
+    ''' <summary>Selects junction JctIndex on the workspace, after clearing the selection unless AddToSelection.</summary>
+    Public Sub SelectObjectGraphics(ByVal JctIndex As Integer, ByVal AddToSelection As Boolean)
+        With FORMWorkspace.DiagramWS
+            If Not AddToSelection Then
+                .Selection.Clear()
+                For P As Integer = 1 To MaxPipeIndex : PipeObj(P).Selected = False : Next
+                For J As Integer = 1 To MaxJctIndex : JctObj(J).Selected = False : Next
+            End If
+            JctObj(JctIndex).Selected = True
+            For Each Item As Northwoods.Go.GoObject In .Document
+                If TypeOf Item Is AFTView_Junction AndAlso CType(Item, AFTView_Junction).AFTJunction Is JctObj(JctIndex) Then .Selection.Add(Item)
+            Next
+        End With
+    End Sub
+
+    ''' <summary>Moves the workspace view so that the middle of the selected (or all) pipes and junctions is in its centre.</summary>
+    Public Sub ChangeWorkspaceCenter(ByVal Which As ObjSelectEnum)
+        Dim Points As New List(Of PointF)
+        For P As Integer = 1 To MaxPipeIndex
+            If Which = ObjSelectEnum.ObjSelectAll OrElse PipeObj(P).Selected Then Points.Add(New PointF(PipeObj(P).XCenter, PipeObj(P).YCenter))
+        Next
+        For J As Integer = 1 To MaxJctIndex
+            If Which = ObjSelectEnum.ObjSelectAll OrElse JctObj(J).Selected Then Points.Add(New PointF(JctObj(J).CenterX, JctObj(J).CenterY))
+        Next
+        If Points.Count = 0 Then Exit Sub
+        With FORMWorkspace.DiagramWS
+            .AutoScrollOffset = New Point(CInt(Points.Average(Function(Pt) Pt.X) - .Width / 2), CInt(Points.Average(Function(Pt) Pt.Y) - .Height / 2))
+        End With
+    End Sub
+
     ''' <summary>Removes every pipe and junction of the model.</summary>
     Public Sub ClearModelObjects()
         MaxPipeIndex = 0

@@ -140,4 +140,54 @@ Public Class FormsTests
         ToolboxData(17).AFTDefaultRotation = RotateFlipType.RotateNoneFlipNone
     End Sub
 
+    ' A tee J2 at (100, 100) with pipe 1 coming in from the left, pipe 2 leaving downwards (to Y2)
+    ' and pipe 3 leaving to the right.
+    Private Shared Sub TeeModel(ByVal Y2 As Single)
+        Dim At As PointF() = {Nothing, New PointF(0, 100), New PointF(100, 100), New PointF(100, Y2), New PointF(200, 100)}
+        JctObj = New JunctionCommon(4) {}
+        For i As Integer = 1 To 4
+            JctObj(i) = New JunctionCommon With {.Number = i, .CenterX = At(i).X, .CenterY = At(i).Y}
+            JctObj(i).InitializeJctType(If(i = 2, JunctionCommon.JunctionType.TeeWye, JunctionCommon.JunctionType.Tank))
+        Next i
+        PipeObj = New Pipe_Cls(3) {}
+        For Each P In {(1, 1, 2), (2, 2, 3), (3, 2, 4)}
+            PipeObj(P.Item1) = New Pipe_Cls With {.Number = P.Item1, .UpstreamJctLabel = P.Item2, .DownstreamJctLabel = P.Item3}
+            PipeObj(P.Item1).SetVertex(1, At(P.Item2).X, At(P.Item2).Y)
+            PipeObj(P.Item1).SetVertex(2, At(P.Item3).X, At(P.Item3).Y)
+        Next P
+        MaxPipeIndex = 3 : MaxJctIndex = 4
+        ComponentData.AutoConnectAll(True, False)
+    End Sub
+
+    ' Job 40: Arrange puts the tee's pipes in the order the workspace shows (run a-b, branch c)
+    ' and OK writes that order, with the turn and flip, to the junction.
+    <Fact>
+    Public Sub DetailedTeeCheckArrangesTheTee()
+        SetupProgram()
+        TeeModel(200)
+        Assert.Equal({1, -2, -3}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
+        Using F As New DetailedTeeCheck_Form
+            F.Show()
+            Assert.Equal("1,2,3", F.GRD_Tees.TextMatrix(1, 3))
+            F.BTN_Tees_Arrange.PerformClick()
+            Assert.Equal("1,3,2", F.GRD_Tees.TextMatrix(1, 3))
+            F.BTN_OK.PerformClick()
+        End Using
+        Assert.Equal({1, -3, -2}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
+        Assert.Equal(0, JctObj(2).JTeeWye.Rotation)
+        Assert.False(JctObj(2).JTeeWye.DiagramFlipped)
+
+        ' With the branch above, the tee is turned half round, so the run reads from the right.
+        TeeModel(0)
+        Dim Arrangement(3) As Integer, Rotation As Integer, Flipped As Boolean, Count As Integer
+        DetermineAutoArrangement(2, Arrangement, Rotation, Flipped, Count)
+        Assert.Equal(3, Count)
+        Assert.Equal(2, Rotation)
+        Assert.True(Flipped)
+        ' Three pipes with no straight run make no tee.
+        PipeObj(3).SetVertex(2, 100, 0)
+        DetermineAutoArrangement(2, Arrangement, Rotation, Flipped, Count)
+        Assert.Equal(0, Count)
+    End Sub
+
 End Class

@@ -43,7 +43,7 @@ Namespace C1.Win.C1FlexGrid
             RowHeadersVisible = False
             MultiSelect = True
             BackgroundColor = SystemColors.Window
-            Styles = New CellStyleCollection
+            Styles = New CellStyleCollection(Me)
             Rows = 50
             Cols = 10
         End Sub

@@ -61,10 +61,15 @@ Namespace C1.Win.C1FlexGrid
 
     Public Class CellStyleCollection
         Private ReadOnly mStyles As New Dictionary(Of String, CellStyle)(StringComparer.OrdinalIgnoreCase)
+        Private ReadOnly mGrid As Control
 
-        ''' <summary>A new style under the name, replacing one of the same name.</summary>
+        Friend Sub New(grid As Control)
+            mGrid = grid
+        End Sub
+
+        ''' <summary>A new style under the name, replacing one of the same name; it starts with the grid's font.</summary>
         Public Function Add(name As String) As CellStyle
-            Dim style As New CellStyle
+            Dim style As New CellStyle With {.Font = mGrid.Font}
             mStyles(name) = style
             Return style
         End Function
