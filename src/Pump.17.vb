@@ -503,7 +503,7 @@ Partial Friend Class Pump
                 Select Case PressureType
                     Case 1
                         NPHSR_P = ConvertPressure(NPSHR_ft, PressureUnits, "psid", -1)
-                        NPSHR_ft = NPHSR_P / (RHO * LocalG * 0.0002158399718807119)
+                        NPSHR_ft = NPHSR_P / (RHO * LocalG * 0.0002158399718807119 * 32.17404)
                 End Select
             End With
         End If

@@ -190,4 +190,34 @@ Public Class FormsTests
         Assert.Equal(0, Count)
     End Sub
 
+    ' Job 41: a pump junction's curves go through the model file's junction line and come back; a
+    ' curve given as pressure is read as head of the fluid, the NPSH curve as the head curve.
+    <Fact>
+    Public Sub PumpCurvesRoundTripAndReadAsHead()
+        Dim J As New JunctionCommon With {.Number = 5}
+        J.InitializeJctType(JunctionCommon.JunctionType.Pump)
+        J.Name = "Booster"
+        With J.JPump
+            .PressureType = 1 : .PressureUnits = "psid"
+            .AddPumpConfig()
+            With .PumpConfig(1)
+                .CurveFitType = 1 : .NumCurveFitConsts = 3
+                .CurveFitConstant(0) = 50 : .CurveFitConstant(2) = -0.02!
+                .NPSHCurveFitType = 1 : .NumNPSHCurveFitConsts = 2
+                .NPSHCurveFitConstant(0) = 2 : .NPSHCurveFitConstant(1) = 0.05! : .NumEffCurveFitConsts = 0
+            End With
+        End With
+        Dim Line As String = J.BuildData()
+        Dim K As New JunctionCommon, IPos As Integer = 1, Err As Integer
+        K.ParseData(Line, IPos, 0, Err)
+        Assert.Equal(Line, K.BuildData())
+        With K.JPump
+            Assert.Equal(-0.02!, .PumpConfig(1).CurveFitConstant(2))
+            ' 50 - 0.02 x 10^2 = 48 psid of water (62.375 lbm/ft3) is 48 x 144 / 62.375 ft.
+            Assert.Equal(48 * 144 / 62.375, .CalcHeadRise(1, 10.0), 2)
+            ' 2 + 0.05 x 10 = 2.5 psid.
+            Assert.Equal(2.5 * 144 / 62.375, .CalcNPSHR(1, 10.0, 62.375!), 2)
+        End With
+    End Sub
+
 End Class
