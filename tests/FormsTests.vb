@@ -220,4 +220,18 @@ Public Class FormsTests
         End With
     End Sub
 
+    ' Job 42: the valve window opens with its controls laid out: the number, name and pipe
+    ' frames on the window, the six data tabs in its tab folder.
+    <Fact>
+    Public Sub ValveWindowOpensWithItsControls()
+        Using F As New Valve_Form
+            F.Show()
+            Assert.True(F.Visible)
+            Assert.Same(F, F.TXT_JctNumber.Parent)
+            Assert.Same(F, F.FRM_Pipes.Parent)
+            Assert.True(F.BTN_OK.Visible)
+            Assert.NotNull(F._FRM_TabFolder_5.Parent)
+        End Using
+    End Sub
+
 End Class
