@@ -29,6 +29,11 @@ Public Module CommonControls
         Next
     End Sub
 
+    ''' <summary>Gives a dialog the title bar's control box (with its close button), or takes it away.</summary>
+    Public Sub AddOrRemoveControlBox(ByVal Frm As Form, ByVal Show As Boolean)
+        Frm.ControlBox = Show
+    End Sub
+
     Public Function FormWasCancelled(ByVal Frm As Form) As Boolean
         Return Frm.DialogResult = DialogResult.Cancel
     End Function

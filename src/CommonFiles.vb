@@ -20,6 +20,13 @@ Public Module CommonFiles
         Return Path.Combine(Folder, If(FileName, ""))
     End Function
 
+    ''' <summary>The folder of FileName (the current folder when it names none), ending in a separator when WithSeparator.</summary>
+    Public Function GetDir(ByVal FileName As String, ByVal WithSeparator As Boolean) As String
+        Dim Folder As String = If(String.IsNullOrEmpty(FileName), "", Path.GetDirectoryName(Path.GetFullPath(FileName)))
+        If Folder = "" Then Folder = Environment.CurrentDirectory
+        Return If(WithSeparator, Folder.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar, Folder)
+    End Function
+
     Public Function FileExists(ByVal FileName As String) As Boolean
         Return Not String.IsNullOrEmpty(FileName) AndAlso File.Exists(FileName)
     End Function

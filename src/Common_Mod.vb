@@ -137,6 +137,8 @@ Public Module Common_Mod
         Try
             Dim Info As New ProcessStartInfo(Path, Arguments)
             Info.UseShellExecute = True
+            ' On Linux a link goes to the desktop's opener, which Mono's shell execute does not reach.
+            If Path.Contains("://") AndAlso Environment.OSVersion.Platform = PlatformID.Unix Then Info = New ProcessStartInfo("xdg-open", """" & Path & """") With {.UseShellExecute = False}
             Info.WindowStyle = CType(WindowStyle, ProcessWindowStyle)
             Dim Proc As Process = Process.Start(Info)
             If WaitForExit AndAlso Proc IsNot Nothing Then Proc.WaitForExit()

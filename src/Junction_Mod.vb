@@ -23,6 +23,11 @@ Public Module Junction_Mod
         Return ConvertPressure(HeadFeet, "feet", "", JctObj(JctIndex).rho)
     End Function
 
+    ''' <summary>Positions in a junction's pipe list: the pipe that comes to the junction (a pump's suction pipe).</summary>
+    Public Enum CPipePos
+        ToJct = 1
+    End Enum
+
     '//** Load types of LoadJctsIntoList: all junctions, or the junction type of a summary
     Public Const LoadJctsAll_j As Integer = 0
     Public Const LoadJctsTank As Integer = JunctionCommon.JunctionType.Tank

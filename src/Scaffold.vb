@@ -253,11 +253,6 @@ End Namespace
     End Function
     Public VariableObj() As Global.CodeBase.GSCVariable
   End Class
-  Public Class AutoT_IntelliquipSearch_Form_CPipePos
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public ToJct As Object
-  End Class
   Public Class AutoT_JctControlValve
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -693,11 +688,6 @@ End Namespace
     ExceedAtObj_DS
     ExceedAtObj_US
   End Enum
-  Partial Class ExtendedOptions_Form
-    Public Function IsMetricDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum FathomAppEnum
     App_FathomGWV1
     App_FathomV7
@@ -902,18 +892,6 @@ End Namespace
     StatusIV
     TypeOptIV
   End Enum
-  Partial Class IntelliquipSearch_Form
-    Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public CPipePos As Global.CodeBase.AutoT_IntelliquipSearch_Form_CPipePos
-    Public Function GetDir(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsEnglishDefaultUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum JctIconStyleEnum
     jcticonstyleClassic
   End Enum

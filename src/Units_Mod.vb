@@ -500,6 +500,10 @@ Public Module Units_Mod
         End With
     End Function
 
+    Public Function IsMetricDefaultUnits() As Boolean
+        Return Not IsEnglishDefaultUnits()
+    End Function
+
     ''' <summary>
     ''' Changes the unit system: only its units are offered (both systems offer all), and every
     ''' preferred unit becomes the system's default (the SI default when SIDefault).

@@ -234,4 +234,53 @@ Public Class FormsTests
         End Using
     End Sub
 
+    ' LaunchApp hands a link to the desktop's opener (xdg-open); here one that writes the link to a file.
+    Private Shared ReadOnly OpenedLinks As String = LinkOpenerStandIn()
+
+    Private Shared Function LinkOpenerStandIn() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath, "link-opener")
+        Directory.CreateDirectory(Folder)
+        Dim Opener As String = Path.Combine(Folder, "xdg-open"), Log As String = Path.Combine(Folder, "opened.txt")
+        File.WriteAllText(Opener, "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & Log & "'" & vbLf)
+        Process.Start("chmod", "+x " & Opener).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", Folder & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Log
+    End Function
+
+    ' The link the last call of Act opened.
+    Private Shared Function LinkOpenedBy(ByVal Act As Action) As String
+        File.Delete(OpenedLinks)
+        Act()
+        For i As Integer = 1 To 100
+            If File.Exists(OpenedLinks) AndAlso File.ReadAllText(OpenedLinks).EndsWith(vbLf) Then Return File.ReadAllText(OpenedLinks).Trim
+            Threading.Thread.Sleep(50)
+        Next i
+        Return ""
+    End Function
+
+    ' Job 43: the pump search sends the operating point, in the units picked, to the pump search
+    ' site; or it picks downloaded files for the caller.
+    <Fact>
+    Public Sub IntelliquipSearchSendsTheOperatingPoint()
+        SetupProgram()
+        Using Suggest As New PumpSuggestForm With {.OperatingFlowCFS = 1, .OperatingHeadFeet = 100, .OperatingDensity = 62.4}, F As New IntelliquipSearch_Form With {.LocalParentFormPumpSuggest = Suggest}
+            F.Show()
+            Change_ComboBox_ListIndex(F.CMB_VolumetricFlow, "gal/min", False, False, False)
+            Change_ComboBox_ListIndex(F.CMB_Head, "meters", False, False, False)
+            Dim Link As String = LinkOpenedBy(Sub() F.BTN_Search.PerformClick())
+            Assert.StartsWith("https://pumpsearch.example/iq.aspx?", Link)
+            Assert.Contains("&flowRated=448.8&unitsFlow=15", Link)
+            Assert.Contains("&headRated=30.48&unitsHead=3", Link)
+            Assert.Contains("&hz=60", Link)
+
+            Dim Downloaded As String = Path.Combine(Path.GetTempPath, "pump.iqx")
+            File.WriteAllText(Downloaded, "<pump/>")
+            F.OPT_IQDataSource_PreviouslyDownloaded.Checked = True
+            AnswerNextDialog(Downloaded)
+            F.btn_FileOpen.PerformClick()
+            Assert.Equal(DialogResult.OK, F.DialogResult)
+            Assert.Equal(Downloaded, F.FileInfos.Single.FullName)
+        End Using
+    End Sub
+
 End Class
