@@ -1458,29 +1458,6 @@ End Namespace
     diagramVisual
     diagramWorkspace
   End Enum
-Namespace AnalysisSetup
-  Partial Class FluidPropertiesData
-    Public ASME_Database As Object
-    Public BLACK_OIL As Object
-    Public ChemPak_SI As Object
-    Public ChemPak_Unit As Object
-    Public constantDensityOnly As Object
-    Public constantProps As Object
-    Public Gamma_User As Object
-    Public NEWTONIAN As Object
-    Public PAPER_STOCK_DUFFY As Object
-    Public PAPER_STOCK_HELLER As Object
-    Public POWER_LAW As Object
-    Public REFPROP_SI As Object
-    Public REFPROP_Unit As Object
-    Public SCALE_UP As Object
-    Public StandardAcc As Object
-    Public TelneZa_Database As Object
-    Public USER_VISCOSITY As Object
-    Public varWithEnergyBalance As Object
-    Public varWithEnergyBalanceFluidMix As Object
-  End Class
-End Namespace
 Namespace My
   Friend Class AutoStubNsPlaceholder
   End Class

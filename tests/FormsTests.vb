@@ -283,4 +283,32 @@ Public Class FormsTests
         End Using
     End Sub
 
+    ' Job 44: an Analysis Setup section works on its own copy: a change shows as a difference and in
+    ' the section's status, and reaches the model's data only through the transfer.
+    <Fact>
+    Public Sub AnalysisSetupSectionsCompareAndTransfer()
+        ComponentData.SystemData = New ComponentData.SystemProperties
+        ComponentData.SystemData.LoadDefaults()
+        Dim Before As New AnalysisSetup.FluidPropertiesData, Fluid As New AnalysisSetup.FluidPropertiesData
+        Fluid.LocalFluidData.ViscosityData.wa = AnalysisSetup.FluidPropertiesData.POWER_LAW
+        Assert.Equal(AnalysisSetup.Status.Undefined, Fluid.Status(AnalysisSetup.Section.ViscosityModel))
+        Fluid.LocalFluidData.ViscosityData.Ja = 2 : Fluid.LocalFluidData.ViscosityData.Ka = 0.5!
+        Assert.Equal(AnalysisSetup.Status.OptionalUserDefined, Fluid.Status(AnalysisSetup.Section.ViscosityModel))
+        Assert.False(Fluid.IsEquivalentTo(Before, AnalysisSetup.Section.ViscosityModel))
+        Assert.True(Fluid.IsEquivalentTo(Before, AnalysisSetup.Section.HeatTransfer))
+        Assert.Contains("Viscosity Model: Newtonian -> Power Law", Fluid.GetMyDifferencesListRelativeTo(Before).ToString)
+        Assert.Equal(0, ComponentData.SystemData.ViscosityData.wa)
+        Fluid.TransferDataToExternalObjects()
+        Assert.Equal(AnalysisSetup.FluidPropertiesData.POWER_LAW, ComponentData.SystemData.ViscosityData.wa)
+
+        Dim Environment As New AnalysisSetup.EnvironmentalPropertiesData
+        Environment.ci.AmbientPressure = -1
+        Assert.Equal(AnalysisSetup.Status.Undefined, Environment.Status)
+        Environment.ci.AmbientPressure = 0.9!
+        Assert.False(Environment.IsEquivalentTo(New AnalysisSetup.EnvironmentalPropertiesData))
+        Environment.TransferDataToExternalObjects()
+        Assert.Equal(0.9!, ComponentData.SystemData.AmbientPressure)
+        Assert.Equal(AnalysisSetup.FluidPropertiesData.POWER_LAW, ComponentData.SystemData.ViscosityData.wa)
+    End Sub
+
 End Class

@@ -14,7 +14,7 @@ Friend Class EnvironmentalPropertiesData
         ci.CopyMeFrom(SystemData, Section.EnvironmentalProperties)
     End Sub
 
-    Friend ci As SystemProperties
+    Friend ci As New SystemProperties
 
     ''' <summary>
     ''' SubSection is ignored and the whole environmental section is always copied. If the input is

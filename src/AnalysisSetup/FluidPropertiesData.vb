@@ -9,7 +9,7 @@ Friend Class FluidPropertiesData
     Inherits DataSection
 
     'Copies of the component's data.
-    Friend LocalFluidData As ComponentData.SystemProperties
+    Friend LocalFluidData As New ComponentData.SystemProperties
 
     '=====================================================================
     'Purpose: Initialize the local data.
