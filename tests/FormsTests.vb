@@ -311,4 +311,27 @@ Public Class FormsTests
         Assert.Equal(AnalysisSetup.FluidPropertiesData.POWER_LAW, ComponentData.SystemData.ViscosityData.wa)
     End Sub
 
+    ' Job 45: the extended options show the model's loss method, and the method chosen reaches the
+    ' model through the setup's transfer; leaving 3-K asks first.
+    <Fact>
+    Public Sub ExtendedLossModelOptionChosen()
+        SmallModel()
+        ComponentData.SystemData.AltLossFactorMethod = alternateLossMethodEnum.alternateLossMethodNone
+        Using F As New ExtendedOptions_Form(New AnalysisSetup.MiscData)
+            F.Show()
+            Assert.True(F.OPT_LossModel_Traditional.Checked)
+            F.OPT_LossModel_Darby3K.Checked = True
+            F.TransferData()
+            F.LossModelData.TransferDataToExternalObjects()
+        End Using
+        Assert.Equal(alternateLossMethodEnum.alternateLossMethod3K, CType(ComponentData.SystemData.AltLossFactorMethod, alternateLossMethodEnum))
+        Using F As New ExtendedOptions_Form(New AnalysisSetup.MiscData)
+            F.Show()
+            Assert.True(F.OPT_LossModel_Darby3K.Checked)
+            AnswerNextDialog("No")
+            F.OPT_LossModel_Traditional.Checked = True
+            Assert.True(F.OPT_LossModel_Darby3K.Checked)
+        End Using
+    End Sub
+
 End Class
