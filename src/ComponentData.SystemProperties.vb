@@ -46,8 +46,10 @@ Partial Friend Class ComponentData
         Public InterpolationAccuracy As Integer
         Public FractionUnitsType As Integer
         Public ViscosityData As New ViscosityModelData
-        Public KCorrectForNonnewtonian As Boolean
-        Public KCorrectForNonnewtonianJctsUsed As Boolean
+        ''' <summary>Bits 1 to 4: the non-Newtonian corrections go to pipe losses, junction K, special losses, polynomials.</summary>
+        Public KCorrectForNonnewtonian As Integer
+        ''' <summary>Bit n: the corrections apply to junctions of type n.</summary>
+        Public KCorrectForNonnewtonianJctsUsed As Integer
         Public KCorrectForNonnewtonianMethod As Integer
         Public ATKFMethod As Integer
         Public UseATKFInTurbulent As Boolean

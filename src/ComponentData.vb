@@ -392,6 +392,14 @@ Partial Friend Class ComponentData
         LocalSysData = New SystemProperties
         LocalSysData.LoadDefaults()
     End Sub
+    ''' <summary>The program's default junction types (bits 1 to 29) for the non-Newtonian corrections: all of them.</summary>
+    Public Shared Function GetNonNewtonianJctApplyDefault() As Integer
+        Dim Types As Long
+        For JctType As Integer = 1 To 29
+            PutBit(1, JctType, Types)
+        Next JctType
+        Return CInt(Types)
+    End Function
     Public Shared Sub LoadParamPrefDefaults()
         ParameterData = New ParameterData_Cls
     End Sub

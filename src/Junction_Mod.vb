@@ -28,6 +28,11 @@ Public Module Junction_Mod
         ToJct = 1
     End Enum
 
+    ''' <summary>True when this application models junctions of type JctType (the types of JunctionCommon.JunctionType).</summary>
+    Public Function IsJctTypeValidForApp(ByVal JctType As Integer) As Boolean
+        Return [Enum].IsDefined(GetType(JunctionCommon.JunctionType), JctType)
+    End Function
+
     '//** Load types of LoadJctsIntoList: all junctions, or the junction type of a summary
     Public Const LoadJctsAll_j As Integer = 0
     Public Const LoadJctsTank As Integer = JunctionCommon.JunctionType.Tank

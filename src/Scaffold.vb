@@ -70,11 +70,6 @@ End Namespace
   Public Enum aps_ans_sizingmodeEnum
     aps_ans_sizingmodeNetwork
   End Enum
-  Partial Class AS_LaminarNewtonianCorrectionsUC
-    Public Function GetNonNewtonianJctApplyDefault(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Module AutoStub_Globals
     Public AppVersion As Object
     Public Caption As Object
@@ -94,9 +89,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function IsAnalysisSetupSectionValidForApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsJctTypeValidForApp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve

@@ -9,7 +9,7 @@ Public Class FormsTests
         Dim T As New Timer With {.Interval = 50}
         AddHandler T.Tick, Sub()
                                For Each F As Form In Application.OpenForms
-                                   If F.GetType.Assembly IsNot GetType(Form).Assembly Then Continue For
+                                   If F.GetType.Assembly IsNot GetType(Form).Assembly OrElse Not F.Modal Then Continue For
                                    Dim Buttons = AllControls(F).OfType(Of Button)()
                                    Dim Names = AllControls(F).OfType(Of ComboBox)().Where(Function(C) C.GetType Is GetType(ComboBox) AndAlso C.DropDownStyle = ComboBoxStyle.DropDown)
                                    T.Stop()
@@ -332,6 +332,39 @@ Public Class FormsTests
             F.OPT_LossModel_Traditional.Checked = True
             Assert.True(F.OPT_LossModel_Darby3K.Checked)
         End Using
+    End Sub
+
+    ' Job 46: the program's default laminar/non-Newtonian corrections go into the model's data,
+    ' and saved as the user's default they come back from the INI file.
+    <Fact>
+    Public Sub NonNewtonianCorrectionsDefaults()
+        SetupProgram()
+        ComponentData.SystemData = New ComponentData.SystemProperties
+        ComponentData.SystemData.LoadDefaults()
+        Using Host As New Form, UC As New AS_LaminarNewtonianCorrectionsUC(New AnalysisSetup.FluidPropertiesData)
+            Host.Controls.Add(UC)
+            Host.Show()
+            Assert.True(UC.OPT_Fittings_None.Checked)
+            UC.BTN_NonNewtonianAppDefault.PerformClick()
+            UC.TransferATKFInfo()
+            AnswerNextDialog("Yes")
+            UC.BTN_SetAsDefault.PerformClick()
+        End Using
+        With ComponentData.SystemData
+            Assert.Equal(ComponentData.kcorrectTypeEnum.kcorrectATKF, CType(.KCorrectForNonnewtonianMethod, ComponentData.kcorrectTypeEnum))
+            Assert.Equal(30, .KCorrectForNonnewtonian) ' bits 1 to 4
+            Assert.Equal(1, GetBit(JunctionCommon.JunctionType.TeeWye, .KCorrectForNonnewtonianJctsUsed))
+            .KCorrectForNonnewtonianMethod = ComponentData.kcorrectTypeEnum.kcorrectNone : .KCorrectForNonnewtonian = 0
+        End With
+        Using Host As New Form, UC As New AS_LaminarNewtonianCorrectionsUC(New AnalysisSetup.FluidPropertiesData)
+            Host.Controls.Add(UC)
+            Host.Show()
+            Assert.True(UC.OPT_Fittings_None.Checked)
+            UC.BTN_UserDefault.PerformClick()
+            Assert.True(UC.OPT_Fittings_EqLen.Checked)
+            Assert.True(UC.CHK_NonNewtonianCorrectionToLosses_JctPolynomial.Checked)
+        End Using
+        Assert.Equal(0, ComponentData.SystemData.KCorrectForNonnewtonian)
     End Sub
 
 End Class
