@@ -88,8 +88,9 @@ Public Class FormsTests
         SmallModel()
         Dim Mgr As AnnotationMgr_Cls = ComponentData.AnnotationMgr
         Mgr.ClearAllAnnotations()
+        ComponentData.ScenarioMgr = New Scenarios_Cls
         Dim A As Annotation = Mgr.CreateNew(New AFTView_Annotation)
-        A.Text = "Pump room, east" : A.X1 = 10 : A.Y1 = 20 : A.ShowInAllScenarios = False : A.AddScenario("Base Scenario")
+        A.Text = "Pump room, east" : A.X1 = 10 : A.Y1 = 20 : A.ShowInAllScenarios = False : A.AddScenario(ComponentData.ScenarioMgr.CurrentPathName)
         Mgr.CreateNew(New AFTView_Annotation).Text = "Main valve"
         Dim FileName As String = Path.Combine(Path.GetTempPath, "annotations.txt")
         Using W As New StreamWriter(FileName)
@@ -103,8 +104,8 @@ Public Class FormsTests
         Assert.Equal(2, Mgr.NumAnnotations)
         Assert.Equal("Pump room, east", Mgr.Annotation(1).Text)
         Assert.Equal(10.0!, Mgr.Annotation(1).X1)
-        Assert.Equal("Base Scenario", Mgr.Annotation(1).ScenarioPathName(1))
-        Assert.True(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, "Base Scenario"))
+        Assert.Equal(ComponentData.ScenarioMgr.CurrentPathName, Mgr.Annotation(1).ScenarioPathName(1))
+        Assert.True(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, ComponentData.ScenarioMgr.CurrentPathName))
         Assert.False(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, "Other"))
         Using F As New AnnotationMgr_Form
             F.Show()
