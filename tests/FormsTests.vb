@@ -368,4 +368,30 @@ Public Class FormsTests
         Assert.Equal(0, ComponentData.SystemData.KCorrectForNonnewtonian)
     End Sub
 
+    ' Job 47: User Options shows the general preferences; OK keeps the changes and writes them to
+    ' the INI file.
+    <Fact>
+    Public Sub UserOptionsGeneralShow()
+        SetupProgram()
+        ComponentData.GeneralPref.ConfirmClearOutput = True
+        ComponentData.GeneralPref.SaveLastScenario = -1
+        Using F As New UserOptions_Form
+            F.Show()
+            Dim UC As OptionsGenShow_UC = F.Controls.OfType(Of OptionsGenShow_UC).Single
+            Assert.True(UC.CHK_Confirm.Checked)
+            Assert.True(UC.CHK_SaveLastScenario.Checked)
+            UC.CHK_SaveLastScenario.Checked = False
+            Assert.False(UC.CHK_ShowOpenPrompt.Enabled)
+            UC.CHK_Confirm.Checked = False
+            CType(F.AcceptButton, Button).PerformClick()
+            Assert.Equal(DialogResult.OK, F.DialogResult)
+        End Using
+        Assert.False(CBool(ComponentData.GeneralPref.SaveLastScenario))
+        Assert.False(ComponentData.GeneralPref.ConfirmClearOutput)
+        ComponentData.GeneralPref.ConfirmClearOutput = True
+        Dim ErrorCount As Integer
+        CheckINIFile(ErrorCount)
+        Assert.False(ComponentData.GeneralPref.ConfirmClearOutput)
+    End Sub
+
 End Class
