@@ -73,12 +73,6 @@ End Namespace
   Public Module AutoStub_Globals
     Public AppVersion As Object
     Public Caption As Object
-    Public Function Darby3KLossTypeValues_Elbows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Darby3KLossTypeValues_Valves(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
     Public FormGraphTabber As Global.CodeBase.GraphTabber_Form
     Public FORMInput As Global.CodeBase.Input_Form

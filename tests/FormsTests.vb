@@ -394,4 +394,30 @@ Public Class FormsTests
         Assert.False(ComponentData.GeneralPref.ConfirmClearOutput)
     End Sub
 
+    ' Job 48: a fitting's loss goes through the fittings section's line and comes back (a Darby 3-K
+    ' elbow with its three constants); a K in multiples of f_T is read at the pipe size; a slurry
+    ' solid keeps its data through its text.
+    <Fact>
+    Public Sub FittingLossesAndSolidsRoundTrip()
+        Dim Elbow As New FittingLossItem With {.ID = 3, .Source = FittingLossItem.addlossSourceEnum.addlossSourceDarby3K,
+            .Category = FittingLossItem.addlossCatEnum.addlossCatElbow, .AddLossType = "Elbow, 90", .AddLossSubType = "r/D=1.5",
+            .AddLossGeometryValue = 1, .Name = "Long radius", .Reference = "Darby", .LossModelType = lossModelEnum.lossModelDarby3K}
+        Dim Copy As New FittingLossItem, IPos As Integer = 1
+        Copy.ParseData(Elbow.BuildData(), IPos)
+        Assert.Equal("Elbow, 90", Copy.AddLossType)
+        Assert.Equal({800.0!, 0.071!, 4.2!}, {Copy.LossValue, Copy.LossValue2, Copy.LossValue3})
+        Assert.Equal(1.5!, Copy.R_D)
+        Dim Valve As New FittingLossItem With {.LossModelType = lossModelEnum.lossModelKdivfT, .LossValue = 340}
+        ' 6 in. clean steel: f_T = 0.25 / log10(0.0018 / (3.7 x 6))^2 = 0.01494
+        Assert.Equal(340 * 0.01494, Valve.CalcLossForItem(-1, 0.5!), 2)
+
+        Dim Sand As New Solid With {.SolidName = "Fine sand", .DensityCurveFitType = 1, .DensityUnits = "kg/m3"}
+        Sand.NumDensityCurveFitConstants = 1
+        Sand.DensityConstant(0) = 2650
+        Dim SandCopy As New Solid
+        SandCopy.CopyMeFrom(Sand)
+        Assert.Equal(Sand.BuildSolidsString(), SandCopy.BuildSolidsString())
+        Assert.Equal(2650.0!, SandCopy.DensityConstant(0))
+    End Sub
+
 End Class
