@@ -420,4 +420,47 @@ Public Class FormsTests
         Assert.Equal(2650.0!, SandCopy.DensityConstant(0))
     End Sub
 
+    ' Job 49: raw data sets and their references go through the model file's sections and come
+    ' back; the messages of a run go through the scenario archive's lines and come back.
+    <Fact>
+    Public Sub RawDataSetsAndMessagesRoundTrip()
+        SetupProgram()
+        Dim Mgr As New RawDataSetMgr
+        ComponentData.RawDataManager = Mgr
+        Dim SetNum As Integer = Mgr.CreateRawDataSet("PumpCurve1")
+        Mgr.RawDataSet(SetNum).AddXYData(0, 100, 1, 0, False)
+        Mgr.RawDataSet(SetNum).AddXYData(50, 80, 1, 0, False)
+        Mgr.AddRawDataReference("PumpCurve1", 4, 1, 2)
+        Mgr.CreateRawDataSet("Unused")
+        Dim FileName As String = Path.Combine(Path.GetTempPath, "rawdata.txt")
+        Using W As New StreamWriter(FileName)
+            Mgr.WriteAllRawDataSets(W)
+            Mgr.WriteAllRawDataReferences(W, False)
+        End Using
+        Dim Back As New RawDataSetMgr, FileNum As Integer = 0
+        ComponentData.RawDataManager = Back
+        NewFileOpen(FileNum, FileName)
+        Back.ReadAllRawDataSets(FileNum)
+        Back.ReadRawDataReferences(FileNum)
+        NewFileClose(FileNum)
+        Assert.Equal(1, Back.NumRawDataSets)
+        Dim Found As Integer = Back.GetDataSetIndex("PumpCurve1")
+        Assert.Equal(2, Back.RawDataSet(Found).NumDataPoints)
+        Assert.True(Back.IsObjectReferenced("PumpCurve1", 4))
+
+        ComponentData.ScenarioMgr = New Scenarios_Cls
+        Dim Messages As New MessageMgr
+        Messages.addMessage(MessageMgr.messageTypeEnum.PipeNegFlow, New List(Of String) From {"P3"}, 3)
+        Messages.addMessage(MessageMgr.messageTypeEnum.PumpZeroFlowSteadySt, New List(Of String) From {"J2 | Booster"}, 2, True)
+        Dim Archive As New List(Of String)
+        Messages.saveMsgs(Archive)
+        Dim Loaded As New MessageMgr
+        Loaded.loadMsgs(Archive)
+        Dim Again As New List(Of String)
+        Loaded.saveMsgs(Again)
+        Assert.Equal(Archive, Again)
+        Assert.Equal(2, Archive.Count)
+        Assert.Equal(Messages.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution), Loaded.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution))
+    End Sub
+
 End Class
