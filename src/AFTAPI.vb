@@ -126,7 +126,11 @@ Module AFTAPI
             mb.HttpGetEnabled = True
             AFTControlServiceHost = New ServiceHost(GetType(AFTAPIService), {ServerAddress})
             ' Exported metadata uses WS-Policy 1.5.
-            mb.MetadataExporter.PolicyVersion = System.ServiceModel.Description.PolicyVersion.Policy15
+            Try
+                SetPolicyVersion(mb)
+            Catch ex As MissingMethodException
+                ' A runtime without the setting (Mono's WCF) exports with its default policy.
+            End Try
             AFTControlServiceHost.Description.Behaviors.Add(mb)
             Dim id = WindowsIdentity.GetCurrent()
             Dim principal = New WindowsPrincipal(id)
@@ -149,6 +153,10 @@ Module AFTAPI
             Return False
         End Try
     End Function
+
+    Private Sub SetPolicyVersion(ByVal mb As Description.ServiceMetadataBehavior)
+        mb.MetadataExporter.PolicyVersion = System.ServiceModel.Description.PolicyVersion.Policy15
+    End Sub
 
     ''' <summary>
     ''' Does nothing if HostOpen never ran. Close errors are swallowed so shutdown carries on.

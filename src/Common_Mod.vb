@@ -132,6 +132,29 @@ Public Module Common_Mod
         Return Process.GetProcessesByName(Current.ProcessName).Length > 1
     End Function
 
+    ''' <summary>
+    ''' Applies a change of the Change command or the API to Current: set it equal to NewValue, add
+    ''' NewValue, or change it by NewValue percent.
+    ''' </summary>
+    Friend Sub ChangeSingleValue(ByVal ChangeCode As ChangeCodeEnum, ByVal NewValue As Single, ByRef Current As Single, ByRef ErrorCode As ChangeObjErrorEnum)
+        Select Case ChangeCode
+            Case ChangeCodeEnum.chngSetEqualTo
+                Current = NewValue
+            Case ChangeCodeEnum.chngAddValue
+                Current += NewValue
+            Case ChangeCodeEnum.chngChangeByPercent
+                Current *= 1 + NewValue / 100
+            Case Else
+                ErrorCode = ChangeObjErrorEnum.chngerrParamValueInvalid
+        End Select
+    End Sub
+
+    Friend Sub ChangeIntegerValue(ByVal ChangeCode As ChangeCodeEnum, ByVal NewValue As Integer, ByRef Current As Integer, ByRef ErrorCode As ChangeObjErrorEnum)
+        Dim s As Single = Current
+        ChangeSingleValue(ChangeCode, NewValue, s, ErrorCode)
+        Current = CInt(s)
+    End Sub
+
     ''' <summary>Opens a program, document or web address. False when it cannot be started.</summary>
     Public Function LaunchApp(ByVal Path As String, ByVal WindowStyle As Integer, ByVal WaitForExit As Boolean, ByVal Arguments As String) As Boolean
         Try

@@ -415,44 +415,61 @@ Partial Friend Class ComponentData
 #End Region
 
 #Region "API"
-    ''' <summary>True when parameter ParamID exists for objects of type ObjType (and junction type JctTypeNum for junctions).</summary>
+    ''' <summary>
+    ''' True when the API parameter ParamID (AFTAPI.GetParameters or SetParameters) exists for an
+    ''' object of type ObjType (AFTAPI.ObjectType): a pipe's length and flows; any junction's net
+    ''' flow, a pump's speed and an assigned pressure junction's pressure.
+    ''' </summary>
     Public Shared Function ObjectAndParameterCompatible(ByVal ParamID As Integer, ByVal ObjType As Integer, ByVal JctTypeNum As Integer) As Boolean
-        If ParamID <= 0 Then Return False
-        If ObjType = objtypesEnum.objtypePipe Then Return ParamID <= 9
-        If ObjType = objtypesEnum.objtypeJct Then Return ParamID <= 6 AndAlso JctTypeNum > 0
+        If ObjType = AFTAPI.ObjectType.Pipe Then
+            Return ParamID = AFTAPI.GetParameters.PipeLength OrElse ParamID = AFTAPI.SetParameters.PipeLength OrElse
+                   ParamID = AFTAPI.GetParameters.VolumetricFlowrate OrElse ParamID = AFTAPI.GetParameters.MassFlowrate
+        End If
+        If ObjType <> AFTAPI.ObjectType.Junction Then Return False
+        Select Case ParamID
+            Case AFTAPI.GetParameters.MassFlowRateNetAtJunction : Return True
+            Case AFTAPI.GetParameters.PumpSpeed, AFTAPI.SetParameters.PumpSpeed : Return JctTypeNum = JunctionCommon.JunctionType.Pump
+            Case AFTAPI.GetParameters.PressureKnownPressureSet, AFTAPI.SetParameters.PressureKnownPressureSet : Return JctTypeNum = JunctionCommon.JunctionType.AssignedPressure
+        End Select
         Return False
     End Function
 
     ''' <summary>
-    ''' Reads the parameter the API asks for from the object (ObjInfo.Index of ObjInfo.Type) into
-    ''' ParamInfo.Value as text, when Compatible says the object has it.
+    ''' Fills ParamInfo with the API parameter it names, read from the object of ObjInfo (its
+    ''' name, data type, value and units; the change routines take the same ID), when Compatible
+    ''' says the object has it. Flows are those of the last run, in lbm/sec and ft3/sec.
     ''' </summary>
-    Public Shared Sub APIMapAndGetParameterData(ByVal ParamInfo As Object, ByVal ObjInfo As Object, ByVal Compatible As Boolean)
-        If Not Compatible Then ParamInfo.Value = "" : Exit Sub
-        Dim Index As Integer = CInt(ObjInfo.Index)
-        If CInt(ObjInfo.Type) = objtypesEnum.objtypePipe Then
-            With PipeObj(Index)
-                Select Case CInt(ParamInfo.ID)
-                    Case 1 : ParamInfo.Value = .Name
-                    Case 2 : ParamInfo.Value = ToSTR(.LengthInput) & " " & .LengthUnits
-                    Case 3 : ParamInfo.Value = ToSTR(.IDInput) & " " & .IDUnits
-                    Case 4 : ParamInfo.Value = ToSTR(.Roughness) & " " & .RoughnessUnits
-                    Case 5 : ParamInfo.Value = ToSTR(.Losses)
-                    Case 6 : ParamInfo.Value = .SpecialCondition.ToString
-                    Case 7 : ParamInfo.Value = ToSTR(.DesignFactorFriction)
-                    Case 8 : ParamInfo.Value = .NumParallelPipes.ToString
-                    Case 9 : ParamInfo.Value = ToSTR(.InitialFlow) & " " & .InitialFlowUnits
+    Public Shared Sub APIMapAndGetParameterData(ByVal ParamInfo As FileIO_Mod.APIParameterInfo, ByVal ObjInfo As FileIO_Mod.APIObjectInfo, ByVal Compatible As Boolean)
+        If Not Compatible Then
+            ParamInfo.ParamError = "The parameter does not exist for this object"
+            Exit Sub
+        End If
+        ParamInfo.ChangeParamEquivalentID = ParamInfo.ID
+        ParamInfo.DataType = "Single"
+        If ObjInfo.Type = AFTAPI.ObjectType.Pipe Then
+            With PipeObj(ObjInfo.Index)
+                Select Case ParamInfo.ID
+                    Case AFTAPI.GetParameters.PipeLength, AFTAPI.SetParameters.PipeLength
+                        ParamInfo.Name = "Length" : ParamInfo.Value = ToSTR(.LengthInput) : ParamInfo.Units = .LengthUnits
+                    Case AFTAPI.GetParameters.VolumetricFlowrate
+                        ParamInfo.Name = "Volumetric Flow Rate" : ParamInfo.Value = ToSTR(If(.rho > 0, .OutputFlowPipe / .rho, 0)) : ParamInfo.Units = "ft3/sec"
+                    Case AFTAPI.GetParameters.MassFlowrate
+                        ParamInfo.Name = "Mass Flow Rate" : ParamInfo.Value = ToSTR(.OutputFlowPipe) : ParamInfo.Units = "lbm/sec"
                 End Select
             End With
         Else
-            With JctObj(Index)
-                Select Case CInt(ParamInfo.ID)
-                    Case 1 : ParamInfo.Value = .Name
-                    Case 2 : ParamInfo.Value = ToSTR(.Elevation) & " " & .ElevationUnits
-                    Case 3 : ParamInfo.Value = .SpecialCondition.ToString
-                    Case 4 : ParamInfo.Value = ToSTR(.DesignFactor)
-                    Case 5 : ParamInfo.Value = If(TypeOf .SpecificJunctionType Is JctTypeBase, ToSTR(CType(.SpecificJunctionType, JctTypeBase).LossValue), "")
-                    Case 6 : ParamInfo.Value = ToSTR(.InitialPressure) & " " & .InitialPressureUnits
+            With JctObj(ObjInfo.Index)
+                Select Case ParamInfo.ID
+                    Case AFTAPI.GetParameters.MassFlowRateNetAtJunction
+                        Dim NetFlow As Double
+                        For k As Integer = 1 To .NumberOfPipes
+                            NetFlow += Math.Sign(.PipeIndexSigned(k)) * PipeObj(Math.Abs(.PipeIndexSigned(k))).OutputFlowPipe
+                        Next k
+                        ParamInfo.Name = "Net Mass Flow Rate" : ParamInfo.Value = ToSTR(NetFlow) : ParamInfo.Units = "lbm/sec"
+                    Case AFTAPI.GetParameters.PumpSpeed, AFTAPI.SetParameters.PumpSpeed
+                        ParamInfo.Name = "Speed" : ParamInfo.Value = ToSTR(.JPump.Speed * 100) : ParamInfo.Units = "Percent"
+                    Case AFTAPI.GetParameters.PressureKnownPressureSet, AFTAPI.SetParameters.PressureKnownPressureSet
+                        ParamInfo.Name = "Pressure" : ParamInfo.Value = ToSTR(.JPresKnown.Pressure) : ParamInfo.Units = .JPresKnown.PressureUnits
                 End Select
             End With
         End If

@@ -960,18 +960,29 @@ Public Class JunctionCommon
         End If
     End Sub
 
-    ''' <summary>Sets one input parameter from the API (see the cases); units come as text.</summary>
-    Public Sub ChangeJctParams(ByVal ParamID As Integer, ByVal UnitsCode As Object, ByVal NumValue As Object, ByVal TextValue As Object, ByVal BoolValue As Object, ByVal SetInfo As Object)
-        Dim Units As String = If(UnitsCode Is Nothing, "", CStr(UnitsCode))
+    ''' <summary>
+    ''' Changes an input parameter from the API (ParamID the AFTAPI.SetParameters member) by
+    ''' ChangeCode (set, add, percent): a pump's speed (in percent) through the pump's change
+    ''' routine, an assigned pressure. SetInfo takes the value before and after, or the error.
+    ''' </summary>
+    Friend Sub ChangeJctParams(ByVal ParamID As Integer, ByVal ChangeCode As ChangeCodeEnum, ByVal NumValue As Object, ByVal TextValue As Object, ByVal BoolValue As Object, ByVal SetInfo As FileIO_Mod.APISetInfo)
+        Dim ErrorCode As ChangeObjErrorEnum = ChangeObjErrorEnum.chngerrNone
         Select Case ParamID
-            Case 1 : Name = CStr(TextValue)
-            Case 2 : Elevation = CSng(Val(NumValue)) : If UnitsExist(Units) Then ElevationUnits = Units
-            Case 3 : SpecialCondition = CInt(Val(NumValue))
-            Case 4 : DesignFactor = CSng(Val(NumValue))
-            Case 5
-                If TypeData IsNot Nothing Then TypeData.LossValue = CSng(Val(NumValue))
-            Case 6 : InitialPressure = CSng(Val(NumValue)) : If UnitsExist(Units) Then InitialPressureUnits = Units
+            Case AFTAPI.SetParameters.PumpSpeed
+                ErrorCode = JPump.ChangeJctSpecificParams(ChangeParamsEnum.prmJctPumpSpeed, ChangeCode, CSng(Val(NumValue)), 0, "", SetInfo)
+                If ErrorCode = ChangeObjErrorEnum.chngerrNone Then SetInfo.ParamInfo.Value = ToSTR(JPump.Speed * 100)
+            Case AFTAPI.SetParameters.PressureKnownPressureSet
+                Dim Pressure As Single = JPresKnown.Pressure
+                SetInfo.ParamPreviousValue = Pressure
+                ChangeSingleValue(ChangeCode, CSng(Val(NumValue)), Pressure, ErrorCode)
+                If ErrorCode = ChangeObjErrorEnum.chngerrNone Then
+                    JPresKnown.Pressure = Pressure
+                    SetInfo.ParamInfo.Value = ToSTR(Pressure)
+                End If
+            Case Else
+                ErrorCode = ChangeObjErrorEnum.chngerrInvalidParamID
         End Select
+        If ErrorCode <> ChangeObjErrorEnum.chngerrNone Then SetInfo.ParamInfo.ParamError = "The value cannot be set: " & ErrorCode.ToString
     End Sub
 
     ''' <summary>

@@ -879,21 +879,24 @@ Public Class Pipe_Cls
 
 #Region "API"
     ''' <summary>
-    ''' Sets one input parameter from the API: ParamID names the field (see the cases), UnitsCode
-    ''' the units text where the value has units. Values come in as text or numbers.
+    ''' Changes an input parameter from the API (ParamID the AFTAPI.SetParameters member) by
+    ''' ChangeCode (set, add, percent); SetInfo takes the value before and after, or the error.
     ''' </summary>
-    Public Sub ChangePipeParams(ByVal ParamID As Integer, ByVal UnitsCode As Object, ByVal NumValue As Object, ByVal TextValue As Object, ByVal BoolValue As Object, ByVal SetInfo As Object)
-        Dim Units As String = If(UnitsCode Is Nothing, "", CStr(UnitsCode))
+    Friend Sub ChangePipeParams(ByVal ParamID As Integer, ByVal ChangeCode As ChangeCodeEnum, ByVal NumValue As Object, ByVal TextValue As Object, ByVal BoolValue As Object, ByVal SetInfo As FileIO_Mod.APISetInfo)
+        Dim ErrorCode As ChangeObjErrorEnum = ChangeObjErrorEnum.chngerrNone
         Select Case ParamID
-            Case 1 : Name = CStr(TextValue)
-            Case 2 : SetLength(CSng(Val(NumValue)), If(UnitsExist(Units), Units, LengthUnits))
-            Case 3 : IDInput = CSng(Val(NumValue)) : If UnitsExist(Units) Then IDUnits = Units
-            Case 4 : Roughness = CSng(Val(NumValue)) : If UnitsExist(Units) Then RoughnessUnits = Units
-            Case 5 : Losses = CSng(Val(NumValue))
-            Case 6 : SpecialCondition = CInt(Val(NumValue))
-            Case 7 : DesignFactorFriction = CSng(Val(NumValue))
-            Case 8 : NumParallelPipes = Math.Max(1, CInt(Val(NumValue)))
-            Case 9 : InitialFlow = CSng(Val(NumValue)) : If UnitsExist(Units) Then InitialFlowUnits = Units
+            Case AFTAPI.SetParameters.PipeLength
+                Dim Length As Single = LengthInput
+                SetInfo.ParamPreviousValue = Length
+                ChangeSingleValue(ChangeCode, CSng(Val(NumValue)), Length, ErrorCode)
+                If ErrorCode = ChangeObjErrorEnum.chngerrNone AndAlso Length > 0 Then
+                    SetLength(Length, LengthUnits)
+                    SetInfo.ParamInfo.Value = ToSTR(LengthInput)
+                Else
+                    SetInfo.ParamInfo.ParamError = "The length must be above 0"
+                End If
+            Case Else
+                SetInfo.ParamInfo.ParamError = "The parameter cannot be set for a pipe"
         End Select
     End Sub
 #End Region

@@ -36,24 +36,6 @@ Partial Friend Class Pump
         Return False
     End Function
 
-    ''' <summary>Applies a change code to Current (set, add); other codes are not valid for the value.</summary>
-    Friend Sub ChangeSingleValue(ByVal ChangeCode As ChangeCodeEnum, ByVal NewValue As Single, ByRef Current As Single, ByRef ErrorCode As ChangeObjErrorEnum)
-        Select Case ChangeCode
-            Case ChangeCodeEnum.chngSetEqualTo
-                Current = NewValue
-            Case ChangeCodeEnum.chngAddValue
-                Current += NewValue
-            Case Else
-                ErrorCode = ChangeObjErrorEnum.chngerrParamValueInvalid
-        End Select
-    End Sub
-
-    Friend Sub ChangeIntegerValue(ByVal ChangeCode As ChangeCodeEnum, ByVal NewValue As Integer, ByRef Current As Integer, ByRef ErrorCode As ChangeObjErrorEnum)
-        Dim s As Single = Current
-        ChangeSingleValue(ChangeCode, NewValue, s, ErrorCode)
-        Current = CInt(s)
-    End Sub
-
     ''' <summary>
     ''' Sorts Values descending over 1 to Count and moves the paired integers with them.
     ''' </summary>

@@ -41,16 +41,6 @@ End Namespace
     atIntersection
     atScenarioNewID
   End Enum
-  Partial Module AFTAPI
-    Partial Class AFTAPIService
-      Public Function MapAPIChangeTypeToChangeCodeEnum(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-      Public Function ObjectAndParameterCompatible(ParamArray autoArgs() As Object) As Object
-        Return Nothing
-      End Function
-    End Class
-  End Module
   Public Enum AirCorrectionEnum
     InputValues
   End Enum
@@ -345,16 +335,6 @@ End Namespace
   End Enum
   Public Enum CBoolEnum
     cTrue
-  End Enum
-  Public Enum ChangeCodeEnum
-    chngAddValue
-    chngSetEqualTo
-  End Enum
-  Public Enum ChangeObjErrorEnum
-    chngerrInvalidParamID
-    chngerrNone
-    chngerrParamConflict
-    chngerrParamValueInvalid
   End Enum
   Public Enum ChangeParamsEnum
     prmJctPumpChkVlvDeltaHeadReopen

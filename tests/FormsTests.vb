@@ -463,4 +463,33 @@ Public Class FormsTests
         Assert.Equal(Messages.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution), Loaded.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution))
     End Sub
 
+    ' Job 50: the control API sets and reads a pipe's or junction's value by its number (equal, add,
+    ' percent) and answers errors for a missing object or a parameter the object has not; its
+    ' host opens for an administrator only.
+    <Fact>
+    Public Sub ControlApiSetsAndGetsValuesByTag()
+        SmallModel()
+        PipeObj(2).Number = 7 : PipeObj(2).SetLength(100, "feet")
+        JctObj(3).InitializeJctType(JunctionCommon.JunctionType.AssignedPressure)
+        JctObj(3).JPresKnown.Pressure = 20 : JctObj(3).JPresKnown.PressureUnits = "psia"
+        ComponentData.AutoConnectAll(True, False)
+        Dim Service As New AFTAPI.AFTAPIService
+        Dim Reply As String = Service.AFTAPISetFloatValue(AFTAPI.ObjectType.Pipe, 7, AFTAPI.SetParameters.PipeLength, AFTAPI.SetType.AddTo, 50)
+        Assert.Contains(">100</previousValue>", Reply)
+        Assert.Contains("<error>None</error>", Reply)
+        Assert.Equal(150.0!, PipeObj(2).LengthInput)
+        Reply = Service.AFTAPIGetValue(AFTAPI.ObjectType.Pipe, 7, AFTAPI.GetParameters.PipeLength)
+        Assert.Contains(">150</value>", Reply)
+        Assert.Contains("<units>feet</units>", Reply)
+        Service.AFTAPISetDoubleValue(AFTAPI.ObjectType.Junction, 3, AFTAPI.SetParameters.PressureKnownPressureSet, AFTAPI.SetType.ChangeByPercentage, 10)
+        Assert.Equal(22.0!, JctObj(3).JPresKnown.Pressure, 3)
+        Assert.Contains("<error>No Pipe with the given tag exists</error>", Service.AFTAPIGetValue(AFTAPI.ObjectType.Pipe, 99, AFTAPI.GetParameters.PipeLength))
+        Assert.Contains("<error>The parameter does not exist for this object</error>", Service.AFTAPISetIntValue(AFTAPI.ObjectType.Junction, 3, AFTAPI.SetParameters.PumpSpeed, AFTAPI.SetType.SetEqualTo, 90))
+
+        Dim Administrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+        If Not Administrator Then AnswerNextDialog("OK")
+        Assert.Equal(Administrator, AFTAPI.HostOpen())
+        AFTAPI.HostClose()
+    End Sub
+
 End Class
