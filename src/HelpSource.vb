@@ -616,10 +616,12 @@ Module HelpSource
         ZeroLengthConnectorRestrictions
         SupersonicFlow
         JoinPipesForm
+        ' The names callers pass for no help topic; each keeps its own value, as every value is a
+        ' key of the help dictionary.
         None = -1
-        NoHelp = -1
-        helpNone = -1
         UseDefault = -2
+        NoHelp = -3
+        helpNone = -4
     End Enum
 
 

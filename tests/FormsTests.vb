@@ -492,4 +492,23 @@ Public Class FormsTests
         AFTAPI.HostClose()
     End Sub
 
+    ' Job 51: the help topics come from HelpLinks.xml beside the program; offline, a topic opens the
+    ' PDF manual at its named destination, and what fails is written to HelpFileDebug.txt.
+    <Fact>
+    Public Sub ContextHelpFromHelpLinks()
+        ' The program reads the file beside the running program (here the test runner), so it is named.
+        Dim Help As New HelpSource.RENVEVIAHelpClass
+        Help.Clear()
+        Help.XMLHelpPath = Path.Combine(Path.GetDirectoryName(GetType(FormsTests).Assembly.Location), "HelpLinks.xml")
+        Help.SetUpRENVEVIAHelpObject()
+        Assert.EndsWith("Annotations.htm", Help(HelpSource.HelpEnum.Annotations).URL)
+        Assert.Equal("Annotations", Help(HelpSource.HelpEnum.Annotations).PDFLink)
+        Assert.StartsWith("https://docs.example/helpdocs/", Help(HelpSource.HelpEnum.Scenario_Manager).URL)
+        Dim Log As String = BuildFilePath("HelpFileDebug.txt", 1, 0)
+        Help.OfflineMode = True
+        AnswerNextDialog("OK")
+        Help(HelpSource.HelpEnum.Annotations).OpenHelpFile()
+        Assert.Contains("Launching acrobat to the named destination (Annotations) for the enum (Annotations) failed.", File.ReadAllText(Log))
+    End Sub
+
 End Class
