@@ -125,10 +125,9 @@ Public Class Graph_UC
         End Select
     End Sub
 
-    ''' <summary>A new empty line series on the graph.</summary>
+    ''' <summary>A new empty line series; the caller adds it to the graph once its points are in.</summary>
     Friend Function GraphSeriesSwiftNew() As Series
         Dim Curve As New Series("Series " & (GRA_Data.Series.Count + 1))
-        GRA_Data.Series.Add(Curve)
         Return Curve
     End Function
 
