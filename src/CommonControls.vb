@@ -245,4 +245,56 @@ Public Module CommonControls
         Return True
     End Function
 
+    ''' <summary>Keeps which rows of a check box grid are checked in column Col (by row; SkipHeader leaves row 0 out) and how many.</summary>
+    Public Sub StoreGridSelections(ByVal Grid As C1FlexGridClassic, ByVal Col As Integer, ByRef NumSelected As Integer, ByRef SelectedObjects() As Boolean, ByVal SkipHeader As Boolean)
+        ReDim SelectedObjects(Math.Max(Grid.Rows - 1, 0))
+        NumSelected = 0
+        For r As Integer = If(SkipHeader, 1, 0) To Grid.Rows - 1
+            SelectedObjects(r) = CInt(Grid.Cell(CellPropertySettings.flexcpChecked, r, Col)) = CellCheckedSettings.flexChecked
+            If SelectedObjects(r) Then NumSelected += 1
+        Next r
+    End Sub
+
+    ''' <summary>True when the checked rows of the grid differ from those kept by StoreGridSelections.</summary>
+    Public Function CheckGridSelectionChanged(ByVal Grid As C1FlexGridClassic, ByVal Col As Integer, ByVal NumSelected As Integer, ByVal SelectedObjects() As Boolean, ByVal SkipHeader As Boolean) As Boolean
+        Dim Now As Integer = 0
+        Dim Current() As Boolean = Nothing
+        StoreGridSelections(Grid, Col, Now, Current, SkipHeader)
+        If Now <> NumSelected OrElse SelectedObjects Is Nothing OrElse Current.Length <> SelectedObjects.Length Then Return True
+        For r As Integer = 0 To Current.Length - 1
+            If Current(r) <> SelectedObjects(r) Then Return True
+        Next r
+        Return False
+    End Function
+
+    ''' <summary>Hides the rows below the header whose check box in column Col is not checked (Hide), or shows every row.</summary>
+    Public Sub HideGridUncheckedRows(ByVal Grid As C1FlexGridClassic, ByVal Col As Integer, ByVal Hide As Boolean)
+        For r As Integer = 1 To Grid.Rows - 1
+            Grid.RowHidden(r) = Hide AndAlso CInt(Grid.Cell(CellPropertySettings.flexcpChecked, r, Col)) <> CellCheckedSettings.flexChecked
+        Next r
+    End Sub
+
+    '//** Trees
+
+    ''' <summary>The first node of the tree (depth first) whose tag, as text, is Tag; Nothing when none is.</summary>
+    Public Function FindTreeNodebyTag(ByVal Tree As TreeView, ByVal Tag As String, ByVal MatchCase As Boolean) As TreeNode
+        Dim Compare As StringComparison = If(MatchCase, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+        Return FindTreeNode(Tree.Nodes, Function(N) N.Tag IsNot Nothing AndAlso String.Equals(N.Tag.ToString, Tag, Compare))
+    End Function
+
+    ''' <summary>The first node of the tree (depth first) whose text is Text; Nothing when none is.</summary>
+    Public Function FindTreeNodeByText(ByVal Tree As TreeView, ByVal Text As String) As TreeNode
+        Return FindTreeNode(Tree.Nodes, Function(N) N.Text = Text)
+    End Function
+
+    Private Function FindTreeNode(ByVal Nodes As TreeNodeCollection, ByVal Match As Func(Of TreeNode, Boolean)) As TreeNode
+        For Each Node As TreeNode In Nodes
+            If Match(Node) Then Return Node
+            Dim Found As TreeNode = FindTreeNode(Node.Nodes, Match)
+            If Found IsNot Nothing Then Return Found
+        Next
+        Return Nothing
+    End Function
+
 End Module
+

@@ -172,6 +172,29 @@ Public Module Common_Mod
         Return Value.Length
     End Function
 
+    '//** Lists and tables
+
+    ''' <summary>The integers of List in their order, each once.</summary>
+    Public Function GetIntegerListDupesRemoved(ByVal List As List(Of Integer)) As List(Of Integer)
+        Return List.Distinct().ToList()
+    End Function
+
+    ''' <summary>
+    ''' An HTML table of Rows, one TR a row and one TD a cell, with the border, the table's own
+    ''' attributes and each cell's attributes.
+    ''' </summary>
+    Public Function ToHTMLTable(ByVal Rows As List(Of String()), ByVal Border As String, ByVal TableAttributes As String, ByVal CellAttributes As String) As String
+        Dim Html As New System.Text.StringBuilder("<TABLE border=""" & Border & """" & TableAttributes & ">")
+        For Each Row As String() In Rows
+            Html.Append("<TR>")
+            For Each Cell As String In Row
+                Html.Append("<TD" & CellAttributes & ">" & Cell & "</TD>")
+            Next
+            Html.Append("</TR>")
+        Next
+        Return Html.Append("</TABLE>").ToString()
+    End Function
+
 End Module
 
 Public Enum ButtonsEnum

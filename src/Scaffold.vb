@@ -191,23 +191,6 @@ End Namespace
     End Sub
     Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
   End Class
-  Public Class AutoT_GraphData_Form_eUnitsType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_FormGraphGuide
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function HideTooltips(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphData_Form_UOM
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Time As Object
-  End Class
   Public Class AutoT_GSCManager
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -820,87 +803,10 @@ End Namespace
     globalmultPipeMaterial
   End Enum
   Partial Class GraphData_Form
-    Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
-    Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindTreeNodeByText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FormGraphGuide As Global.CodeBase.AutoT_GraphData_Form_FormGraphGuide
     Public Function GetBleedPumpCurves(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetIntegerListDupesRemoved(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Force_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_HeadGradient_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Length_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_MassFlowRate_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_PressureAbsolute_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_PressureDifferential_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_SEC_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Time_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Velocity_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_VolumetricFlowRate_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToHTMLTable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
   End Class
-  Partial Module Graphics
-    Public Function CalcConstraintValue_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatObjLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetVisualLabelStrings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadVRAnnotations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadVRLabCtrls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PlaceVRLegendTextOnDiagram(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Public Enum GridTagControlEnum
     ctrPipeHT
   End Enum
@@ -1108,12 +1014,6 @@ End Namespace
     optobjCatEngineering
     optobjCatMonetary
   End Enum
-  Partial Module Output_Mod
-    Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDatabases As Object
-  End Module
   Public Enum OutputGrid_SummaryGridList_Enum
     TankTrans
   End Enum
@@ -1693,34 +1593,6 @@ End Namespace
     Public Shared OptimizeCost As Object
     Public Shared OptimizeDiam As Object
   End Class
-  Public Class CGraphGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayName As Object
-    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class PumpFlowType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -1736,15 +1608,6 @@ End Namespace
     End Sub
     Public Shared feet As Object
     Public Shared psi As Object
-  End Class
-  Public Class RelationalOperators
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared EqualTo As Object
-    Public Shared GreaterThanOrEqual As Object
-    Public Shared LessThanOrEqual As Object
-    Public Shared StrictlyGreaterThan As Object
-    Public Shared StrictlyLessThan As Object
   End Class
   Public Class PumpState
     Public Sub New(ParamArray autoArgs() As Object)

@@ -221,6 +221,10 @@ Public Module Units_Mod
 31;Btu/lbm;1;0;1;CE;
 31;kJ/kg;0.429922613938997;0;2;CS;
 31;J/kg;0.000429922613938997;0;2;;
+#29;Force;lbf
+29;lbf;1;0;1;CE;
+29;N;0.224808943099711;0;2;CS;
+29;kN;224.808943099711;0;2;C;
 #32;Moment of Inertia;lbm-ft2
 32;lbm-ft2;1;0;1;CE;
 32;lbm-in2;0.00694444444444444;0;1;;
@@ -605,6 +609,55 @@ Public Module Units_Mod
         Next
     End Sub
 
+    ''' <summary>Fill a unit list box with the offered units of one kind.</summary>
+    Public Sub Load_Length_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utHead)
+    End Sub
+
+    Public Sub Load_Time_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utTime)
+    End Sub
+
+    Public Sub Load_Force_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utForce)
+    End Sub
+
+    Public Sub Load_HeadGradient_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utHeadGradient)
+    End Sub
+
+    Public Sub Load_MassFlowRate_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utMassFlow)
+    End Sub
+
+    Public Sub Load_PressureDifferential_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utPressureDrop)
+    End Sub
+
+    ''' <summary>Specific energy consumption units (energy per mass).</summary>
+    Public Sub Load_SEC_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utSpecificEnergy)
+    End Sub
+
+    Public Sub Load_Velocity_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utVelocity)
+    End Sub
+
+    Public Sub Load_VolumetricFlowRate_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utFlow)
+    End Sub
+
+    ''' <summary>
+    ''' The factor and offset that turn a temperature in the base unit (deg. R) into Units:
+    ''' value = base * Factor + Offset.
+    ''' </summary>
+    Public Sub GetTemperatureConversionConstants(ByVal Units As String, ByRef Factor As Single, ByRef Offset As Single)
+        Dim Unit As UnitFamily_Cls.UnitInfo = FindUnit(UnitTypeEnum.utTemperature, Units)
+        If Unit Is Nothing Then Factor = 1 : Offset = 0 : Exit Sub
+        Factor = CSng(1 / Unit.Factor)
+        Offset = CSng(-Unit.Offset / Unit.Factor)
+    End Sub
+
 End Module
 
 ''' <summary>The unit type codes: the index of a family in Units_Mod.UnitFamily and of ParameterData.PreferredUnits.</summary>
@@ -645,6 +698,7 @@ Public Enum UnitTypeEnum
     utVolume = 26
     utHeadGradient = 27
     utPressureGradient = 28
+    utForce = 29
     utFlowAcc = 4
     utMassFlowAcc = 5
     utSpecificEnergy = 31
@@ -670,6 +724,15 @@ Public Enum UnitTypesEnum
     utDim3D = UnitTypeEnum.utVolume
     utTemp = UnitTypeEnum.utTemperature
     unitsTIME = UnitTypeEnum.utTime
+End Enum
+
+''' <summary>The unit kinds by the names of the graph window.</summary>
+Public Enum eUnitsType
+    eTimeUnits = UnitTypeEnum.utTime
+End Enum
+
+Public Enum UOM
+    Time = UnitTypeEnum.utTime
 End Enum
 
 Public Enum UnitsTypeEnum
