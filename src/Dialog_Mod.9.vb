@@ -132,8 +132,8 @@ Partial Module Dialog_Mod
         Dim i As Long
 
         With List1
-            For i = 0 To .AFTList.Count
-                Print(FileNum, .AFTList(CInt(i)))
+            For i = 0 To .AFTList.Count - 1
+                PrintLine(FileNum, .AFTList(CInt(i)).ToString)
             Next
             Print(FileNum, "")
 

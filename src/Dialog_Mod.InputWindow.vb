@@ -34,6 +34,8 @@ Partial Module Dialog_Mod
                 If JctObj(I) Is Nothing Then Continue For
                 .GRD_JunctionData.AddItem(vbTab & ToSTR(JctObj(I).Number) & vbTab & JctObj(I).Name)
             Next
+            ' As the output window does once it is filled, the tables become the sections to print or save.
+            .SetupPrintFormatting()
         End With
         WorkspaceChangeFlag = False
     End Sub

@@ -1056,14 +1056,6 @@ End Namespace
   Public Enum PrimaryReportWindowEnum
     OutputReportRBPrint
   End Enum
-  Public Enum PrimaryWindowEnum
-    GRAPH_RESULTS_WINDOW
-    MODEL_DATA_WINDOW
-    OUTPUT_WINDOW
-    SIZING_WINDOW
-    VISUAL_REPORT_WINDOW
-    WORKSPACE_WINDOW
-  End Enum
   Public Enum ProblemTypeFlowEnum
     psigpm
   End Enum
