@@ -5,7 +5,8 @@
 ''' </summary>
 Partial Module Dialog_Mod
 
-    Friend PrintPageConfigs(5) As AFTPageConfiguration
+    ''' <summary>The page of each kind (1 to 5), the default page until a model file gives its own.</summary>
+    Friend PrintPageConfigs() As AFTPageConfiguration = Enumerable.Range(0, 6).Select(Function(i) If(i = 0, Nothing, New AFTPageConfiguration)).ToArray()
 
     ''' <summary>
     ''' Gives every kind its default page; without Defaults only the missing ones get it.

@@ -1,3 +1,4 @@
+Imports C1.Win.C1FlexGrid.Classic
 Imports System.Drawing.Printing
 
 ''' <summary>Printing of the window that Print_Form.PrimaryWindow names.</summary>
@@ -71,5 +72,62 @@ Partial Module Dialog_Mod
             Page.Print()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Adds the chosen sections to the pages, one text line an object from YHeader down: the
+    ''' section's title, then the lines of its table (a list's items, a grid's rows in columns, a
+    ''' tree's nodes), then a blank line.
+    ''' </summary>
+    Friend Sub SetContent(ByVal Sections As Dictionary(Of String, PrintInfo), ByVal Pages As AFTDiagram, ByRef YHeader As Single, ByVal TextFont As Font)
+        For Each Section As PrintInfo In Sections.Values
+            If Not (Section.Selected AndAlso Section.Show) OrElse Section.TabPage Is Nothing OrElse Section.TabPage.Controls.Count = 0 Then Continue For
+            Dim Lines As New List(Of String) From {"*** " & Section.Text & " ***", ""}
+            Dim Content As Control = Section.TabPage.Controls(0)
+            If TypeOf Content Is ListBox Then
+                For Each Item As Object In DirectCast(Content, ListBox).Items
+                    Lines.Add(Item.ToString)
+                Next
+            ElseIf TypeOf Content Is C1FlexGridClassic Then
+                Lines.AddRange(GridLines(DirectCast(Content, C1FlexGridClassic)))
+            ElseIf TypeOf Content Is DevExpress.XtraTreeList.TreeList Then
+                For Each Node As DevExpress.XtraTreeList.Nodes.TreeListNode In DirectCast(Content, DevExpress.XtraTreeList.TreeList).Nodes
+                    Lines.Add(Node.GetDisplayText(0))
+                Next
+            Else
+                Lines.Add(Content.Text)
+            End If
+            Lines.Add("")
+            For i As Integer = 0 To Lines.Count - 1
+                Dim Text As New Northwoods.Go.GoText With {.Font = TextFont, .Text = If(Lines(i) = "", " ", Lines(i))}
+                Text.Location = New PointF(0, YHeader)
+                Pages.Document.Add(Text)
+                If i = 0 Then Pages.AFTSectionStarts.Add(Text)
+                YHeader += Text.Height
+            Next
+        Next
+    End Sub
+
+    ''' <summary>The rows of a grid as text, each shown column as wide as its widest cell.</summary>
+    Private Function GridLines(ByVal Grid As C1FlexGridClassic) As List(Of String)
+        Dim Widths(Grid.Cols - 1) As Integer
+        For c As Integer = 0 To Grid.Cols - 1
+            For r As Integer = 0 To Grid.Rows - 1
+                Widths(c) = Math.Max(Widths(c), CellText(Grid, r, c).Length)
+            Next
+        Next
+        Dim Lines As New List(Of String)
+        For r As Integer = 0 To Grid.Rows - 1
+            Dim Row As New System.Text.StringBuilder
+            For c As Integer = 0 To Grid.Cols - 1
+                If Widths(c) > 0 Then Row.Append(CellText(Grid, r, c).PadRight(Widths(c) + 2))
+            Next
+            Lines.Add(Row.ToString.TrimEnd)
+        Next
+        Return Lines
+    End Function
+
+    Private Function CellText(ByVal Grid As C1FlexGridClassic, ByVal Row As Integer, ByVal Col As Integer) As String
+        Return If(Grid.TextMatrix(Row, Col), "").Replace(vbCrLf, " ").Trim
+    End Function
 
 End Module

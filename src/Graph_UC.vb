@@ -28,7 +28,7 @@ Public Class Graph_UC
 
     Private Shared ReadOnly SeriesColors As Color() = {Color.Blue, Color.Red, Color.Green, Color.DarkOrange, Color.Purple, Color.Teal, Color.Brown, Color.Magenta, Color.Olive, Color.Black}
 
-    Friend WithEvents GRA_Data As New ChartControl With {.Dock = DockStyle.Fill}
+    Friend WithEvents GRA_Data As New AFTGraph With {.Dock = DockStyle.Fill}
     Friend pnlMultiGraph As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True, .Visible = False}
     Friend lblError As New Label With {.Dock = DockStyle.Bottom, .ForeColor = Color.Red, .AutoSize = True}
     Friend GraphHeader As New ChartTitle

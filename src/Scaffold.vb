@@ -628,9 +628,6 @@ End Namespace
     Public Function SaveWorkspaceSymbPref(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SetContent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetWindowCaptions(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function

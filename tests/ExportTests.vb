@@ -1,0 +1,107 @@
+Imports System.IO
+Imports System.Windows.Forms
+
+Public Class ExportTests
+
+    ''' <summary>
+    ''' The program started behind its licence check with a new model of water, a tank and an
+    ''' assigned pressure joined by pipe 1 "Main", its model data window filled.
+    ''' </summary>
+    Friend Shared Sub OpenModel()
+        SetupProgram()
+        OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {
+            .UnitType = 1, .WorkingFluidOption = 1, .FluidTemperature = 70, .FluidTemperatureUnits = "deg. F", .FluidPressure = 1, .FluidPressureUnits = "atm"})
+        Dim P As New Pipe_Cls With {.Number = 1, .Name = "Main", .UpstreamJctLabel = 1, .DownstreamJctLabel = 2, .IDInput = 6, .IDUnits = "inches"}
+        P.SetLength(1000, "feet") : P.SetVertex(1, 10, 20) : P.SetVertex(2, 300, 20)
+        Dim J1 As New JunctionCommon With {.Number = 1, .Name = "Supply"} : J1.InitializeJctType(JunctionCommon.JunctionType.Tank)
+        Dim J2 As New JunctionCommon With {.Number = 2, .Name = "Outlet"} : J2.InitializeJctType(JunctionCommon.JunctionType.AssignedPressure)
+        PipeObj = {Nothing, P} : JctObj = {Nothing, J1, J2}
+        MaxPipeIndex = 1 : MaxJctIndex = 2
+        ComponentData.AutoConnectAll(True, False)
+        FormInputFillData()
+    End Sub
+
+    ''' <summary>Answers the next modal window that opens, once it is shown.</summary>
+    Friend Shared Sub AnswerNextWindow(ByVal Answer As Action(Of Form))
+        Dim Ticker As New Timer With {.Interval = 100}
+        AddHandler Ticker.Tick, Sub()
+                                    Dim Window As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Modal AndAlso F.Visible)
+                                    If Window Is Nothing Then Exit Sub
+                                    Ticker.Dispose()
+                                    Answer(Window)
+                                End Sub
+        Ticker.Start()
+    End Sub
+
+    ''' <summary>Answers the next file dialog with FileName.</summary>
+    Friend Shared Sub AnswerFileDialog(ByVal FileName As String)
+        AnswerNextWindow(Sub(Dialog)
+                             Dim Items = Dialog.Controls.Cast(Of Control)
+                             Items.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                             Items.OfType(Of Button).First(Function(B) B.Text = "Save" OrElse B.Text = "Open").PerformClick()
+                         End Sub)
+    End Sub
+
+    Private Shared Function TempFile(ByVal Extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), "ExportTests_" & Guid.NewGuid.ToString("N") & Extension)
+    End Function
+
+    ' Job 26: with the model data window in front, Save As writes each of its tables as text
+    ' under its heading, the pipe table as the pipe input table, every list item on its own line.
+    <Fact>
+    Public Sub ModelDataSavedAsText()
+        Dim FileName As String = TempFile(".inp")
+        OpenModel()
+        Try
+            FORMMDI.SetActiveForm(FORMInput)
+            AnswerFileDialog(FileName)
+            SaveOutputFileAsDialog()
+            Dim Text As String = File.ReadAllText(FileName)
+            Assert.Contains("*** Pipe Input Table ***", Text)
+            Assert.Matches("(?m)^\s+1\s+Main\s*$", Text)
+            Assert.Matches("(?m)^Pipes: 1, Junctions: 2\r?$", Text)
+        Finally
+            FORMMDI.Close()
+            File.Delete(FileName)
+        End Try
+    End Sub
+
+    ' Job 27: the export writes the tables of the window in front as delimited text, texts quoted.
+    <Fact>
+    Public Sub ModelDataExportedAsDelimitedText()
+        Dim FileName As String = TempFile(".csv")
+        OpenModel()
+        Try
+            FORMMDI.SetActiveForm(FORMInput)
+            ExportOutput(FileName, ",", """")
+            Dim Lines() As String = File.ReadAllLines(FileName)
+            Assert.Contains("""Pipes: 1, Junctions: 2""", Lines)
+            Assert.Contains(",1,""Main""", Lines)
+            Assert.Contains(",2,""Outlet""", Lines)
+        Finally
+            FORMMDI.Close()
+            File.Delete(FileName)
+        End Try
+    End Sub
+
+    ' Job 28: the output is saved as a PDF of letter pages; each section starting on a new page
+    ' gives a page for each of the model data and output sections that have content.
+    <Fact>
+    Public Sub OutputSavedAsPdfPages()
+        Dim FileName As String = TempFile(".pdf")
+        OpenModel()
+        Try
+            FORMOutput.PrintFormat.PrintModelDataExtra = True
+            FORMOutput.PrintFormat.PrintSectionNewPage = True
+            SaveOutputPDFFile(FileName)
+            Dim Pdf As String = File.ReadAllText(FileName, Text.Encoding.ASCII)
+            Assert.StartsWith("%PDF", Pdf)
+            Assert.True(Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count >= 3)
+            Assert.Matches("/MediaBox\s*\[0 0 612 792\]", Pdf)
+        Finally
+            FORMMDI.Close()
+            File.Delete(FileName)
+        End Try
+    End Sub
+
+End Class
