@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.IO
 Imports System.Windows.Forms
 
@@ -94,13 +95,110 @@ Public Class ExportTests
             FORMOutput.PrintFormat.PrintModelDataExtra = True
             FORMOutput.PrintFormat.PrintSectionNewPage = True
             SaveOutputPDFFile(FileName)
-            Dim Pdf As String = File.ReadAllText(FileName, Text.Encoding.ASCII)
+            Dim Pdf As String = File.ReadAllText(FileName, System.Text.Encoding.ASCII)
             Assert.StartsWith("%PDF", Pdf)
-            Assert.True(Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count >= 3)
+            Assert.True(System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count >= 3)
             Assert.Matches("/MediaBox\s*\[0 0 612 792\]", Pdf)
         Finally
             FORMMDI.Close()
             File.Delete(FileName)
+        End Try
+    End Sub
+
+    ' Job 29: printing the workspace over two page columns (chosen in the print window's pages
+    ' dialog) doubles the print scale, so a diagram a page wide takes two pages across.
+    <Fact>
+    Public Sub WorkspacePrintSpreadsOverTheChosenPages()
+        Dim FileName As String = TempFile(".pdf")
+        OpenModel()
+        Try
+            PrintPageConfigsInitialize(True)
+            FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Supply", .Location = New PointF(10, 10)})
+            FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Outlet", .Location = New PointF(680, 10)})
+            AnswerNextWindow(Sub(PrintWindow)
+                                 AnswerNextWindow(Sub(Pages)
+                                                      CType(Pages, PrintPageColRow_Form).ComboBox1.SelectedIndex = 1
+                                                      CType(Pages, PrintPageColRow_Form).Button1.PerformClick()
+                                                  End Sub)
+                                 CType(PrintWindow, Print_Form).BTN_Pages.PerformClick()
+                                 CType(PrintWindow, Print_Form).BTN_Cancel.PerformClick()
+                             End Sub)
+            PrintWorkspaceDialog()
+            Assert.Equal(200.0!, PrintPageConfigs(Printer_Mod.ExportEnum.none).Scaling)
+
+            FORMWorkspace.DiagramWS.AFTPageConfiguration = PrintPageConfigs(Printer_Mod.ExportEnum.none).Clone()
+            FORMWorkspace.DiagramWS.AFTPageConfiguration.ExportAs = Printer_Mod.ExportEnum.pdf
+            FORMWorkspace.DiagramWS.AFTPageConfiguration.Filename = FileName
+            FORMWorkspace.DiagramWS.Print()
+            Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(FileName, System.Text.Encoding.ASCII), "/Type\s*/Page\b").Count)
+        Finally
+            FORMMDI.Close()
+            File.Delete(FileName)
+        End Try
+    End Sub
+
+    ' Job 30: copy puts the graph on the clipboard as a picture, and its data as lines of x and y.
+    <Fact>
+    Public Sub GraphAndItsDataCopiedToTheClipboard()
+        OpenModel()
+        Try
+            Dim Curve = FORMGraph.GraphSeriesSwiftNew()
+            FORMGraph.GraphSeriesAddPoint(Curve, 0, 10)
+            FORMGraph.GraphSeriesAddPoint(Curve, 100, 40)
+            FORMGraph.GRA_Data.Series.Add(Curve)
+            CopyGraph(FORMGraph.GRA_Data)
+            Assert.True(Clipboard.ContainsImage())
+            CopyGraphData(FORMGraph.GRA_Data)
+            Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, Clipboard.GetText().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Skip(1).ToArray)
+        Finally
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 35: the output control gives the pipe columns of the unit types chosen in the Apply
+    ' Units window the preferred units; the check of the output units resets a unit that is not
+    ' of its column's kind.
+    <Fact>
+    Public Sub PreferredUnitsAppliedToTheChosenOutputColumns()
+        OpenModel()
+        With ComponentData.ParameterData
+            Try
+                .PreferredUnits(UnitTypeEnum.utPressure) = "bar"
+                .PreferredUnits(UnitTypeEnum.utVelocity) = "meters/sec"
+                ComponentData.OutputData.DisplayOrderPipe = {Nothing,
+                    New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_P_IN, .OutputDisplayUnits = "psia"},
+                    New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_V_AVG, .OutputDisplayUnits = "feet/sec"}}
+                ComponentData.OutputData.NumPipeParamsUsed = 2
+                AnswerNextWindow(Sub(Window)
+                                     Dim Apply As ApplyUnits_Form = CType(Window, ApplyUnits_Form)
+                                     Apply.BTN_None.PerformClick()
+                                     Apply.LST_Units.SetItemChecked(UnitTypeEnum.utPressure, True)
+                                     Apply.BTN_OK.PerformClick()
+                                 End Sub)
+                Assert.True(ChangeOutputControl())
+                Assert.Equal({"bar", "feet/sec"}, ComponentData.OutputData.DisplayOrderPipe.Skip(1).Select(Function(D) D.OutputDisplayUnits).ToArray)
+
+                ComponentData.OutputData.DisplayOrderPipe(2).OutputDisplayUnits = "psia"
+                CheckOutputUnits()
+                Assert.Equal("meters/sec", ComponentData.OutputData.DisplayOrderPipe(2).OutputDisplayUnits)
+            Finally
+                .PreferredUnits(UnitTypeEnum.utPressure) = "psia"
+                .PreferredUnits(UnitTypeEnum.utVelocity) = "feet/sec"
+                ComponentData.OutputData.NumPipeParamsUsed = 0
+                FORMMDI.Close()
+            End Try
+        End With
+    End Sub
+
+    ' Job 36: a new model has no Excel export, so the export after a run writes nothing.
+    <Fact>
+    Public Sub NewModelHasNoExcelExport()
+        OpenModel()
+        Try
+            Assert.Empty(ExcelExportMgr.Exports)
+            Assert.Equal(0, ExcelExportMgr.ExecuteExcelExport(FORMMDI, True, True))
+        Finally
+            FORMMDI.Close()
         End Try
     End Sub
 
