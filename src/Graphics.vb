@@ -327,10 +327,10 @@ Partial Module Graphics
                     If BatchMode Then
                         ' In batch mode, missing points are written as 0; interactive copies leave
                         ' them blank.
-                        Return GraphBundle.UniqueSetToText(False, "0", 0, vbTab, vbCrLf)
+                        Return GraphBundle.UniqueSetToText(False, "0", 0, Separator, vbCrLf)
                     Else
                         'we could have used a blank substitution here ""
-                        Return GraphBundle.UniqueSetToText(True, "", 1, vbTab, vbCrLf)
+                        Return GraphBundle.UniqueSetToText(True, "", 1, Separator, vbCrLf)
                     End If
                 Else
 

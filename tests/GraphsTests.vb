@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Windows.Forms
 
 Public Class GraphsTests
 
@@ -56,4 +57,37 @@ Public Class GraphsTests
         End Using
     End Sub
 
+    ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
+    ' file (x in the first column) becomes one new series a column, and the graph saved as a
+    ' bitmap is a bitmap.
+    <Fact>
+    Public Sub GraphDataSavedAndImportedAndGraphSavedAsImage()
+        Dim Csv As String = Path.GetTempFileName() & ".csv", Txt As String = Path.GetTempFileName() & ".txt", Bmp As String = Path.GetTempFileName() & ".bmp"
+        ExportTests.OpenModel()
+        Try
+            Dim Curve = FORMGraph.GraphSeriesSwiftNew()
+            FORMGraph.GraphSeriesAddPoint(Curve, 0, 10)
+            FORMGraph.GraphSeriesAddPoint(Curve, 100, 40)
+            FORMGraph.GRA_Data.Series.Add(Curve)
+            ExportTests.AnswerFileDialog(Csv)
+            SaveGraphDataDialog(",")
+            Assert.Equal({"0,10", "100,40"}, File.ReadAllLines(Csv).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
+
+            File.WriteAllText(Txt, "0" & vbTab & "1.5" & vbTab & "2" & vbCrLf & "10" & vbTab & "3" & vbTab & "4")
+            ExportTests.AnswerFileDialog(Txt)
+            OpenGraphData()
+            Assert.Equal(3, FORMGraph.GRA_Data.Series.Count)
+            Assert.Equal({1.5, 3.0}, FORMGraph.GRA_Data.Series(1).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
+            Assert.Equal({2.0, 4.0}, FORMGraph.GRA_Data.Series(2).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
+
+            ExportTests.AnswerFileDialog(Bmp)
+            SaveGraphDialog()
+            Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Bmp), 0, 2))
+        Finally
+            FORMMDI.Close()
+            For Each F As String In {Csv, Txt, Bmp}
+                File.Delete(F)
+            Next
+        End Try
+    End Sub
 End Class
