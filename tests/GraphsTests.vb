@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.IO
 Imports System.Windows.Forms
 
@@ -90,4 +91,33 @@ Public Class GraphsTests
             Next
         End Try
     End Sub
+    ' Job 34: the visual report labels each pipe with its number, name and chosen results, colours
+    ' the label by the colour map (length 1000 feet is in the ">= 500" entry) and shows the legend.
+    <Fact>
+    Public Sub VisualReportLabelsColourMapAndLegend()
+        ExportTests.OpenModel()
+        Try
+            ResetVRSettings(VisualOutput)
+            With VisualOutput
+                .CurrentVRImage = 0
+                .NumPipeParams(0) = 1 : .PipeParameters(0, 1) = PipeOutputParameters.OUT_PIPE_L : .PipeUnits(0, 1) = "feet"
+                ReDim .VRColorMapValue(2, 2) : ReDim .VRColorMapOper(2, 2) : ReDim .VRColorMapColor(2, 2)
+                .VRColorMaps(0) = 2 : .VRColorMapParam(0) = PipeOutputParameters.OUT_PIPE_L : .VRColorMapUnits(0) = "feet"
+                .VRColorMapValue(0, 1) = 500 : .VRColorMapOper(0, 1) = RelationalOperators.StrictlyLessThan : .VRColorMapColor(0, 1) = ColorTranslator.ToOle(Color.Red)
+                .VRColorMapValue(0, 2) = 500 : .VRColorMapOper(0, 2) = RelationalOperators.GreaterThanOrEqual : .VRColorMapColor(0, 2) = ColorTranslator.ToOle(Color.Blue)
+                .VRColorMapOptions = 2 + 4 + 8
+            End With
+            DisplayVisualReport(True, -1, False)
+            Assert.Equal(3, FORMVisual.LBL_ObjText.Count)
+            Assert.Equal({"P1", "Main", "L= 1000 feet"}, FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).Text.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
+            Assert.Equal(Color.Blue.ToArgb, FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).TextColor.ToArgb)
+            Assert.StartsWith("J2", FORMVisual.LBL_ObjText(JctObj(2).VRIndex).Text)
+            Assert.True(FORMVisual.PIC_Legend.Visible)
+        Finally
+            ResetVRSettings(VisualOutput)
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
