@@ -295,7 +295,7 @@ Partial Friend Class ComponentData
         Public DefaultMaterial As String = ""
         Public UnitIndustries As New List(Of String)
         ''' <summary>Preferred units by unit type slot (0 head, 4 volumetric flow, 5 mass flow, 6 pressure, 7 temperature, 11 pressure drop, 20 cost, 24 time, 25 energy ...).</summary>
-        Public PreferredUnits() As String = New String(40) {}
+        Public PreferredUnits() As String = New String(43) {}
         Public LossType As Integer
         Public ElevationSpecified As Boolean
         Public DefaultElevation As Single
@@ -350,10 +350,10 @@ Partial Friend Class ComponentData
         End Property
         Private mvarScaleFlags As New Dictionary(Of Integer, Integer)
         Private Shared ReadOnly SectionHeaders() As String = {"", "[PIPES]", "[JUNCTIONS]", "[SYSTEM PROPERTIES]", "[SOLUTION CONTROL]",
-            "[OUTPUT CONTROL]", "[TOOLBOX PREFERENCES]", "[WORKSPACE PREFERENCES]", "[PARAMETER PREFERENCES]", "[MODEL DATA PREFERENCES]",
+            "[WORKSPACE PREFERENCES]", "[TOOLBOX PREFERENCES]", "[PARAMETER PREFERENCES]", "[UNIT PREFERENCES]", "[MODEL DATA PREFERENCES]",
             "[GENERAL PREFERENCES]", "[TRANSIENT CONTROL]", "[PIPE MATERIALS]", "[PIPE SIZING PARAMETERS]", "[CONTROL VALVE SIZING PARAMETERS]",
             "[PUMP SIZING PARAMETERS]", "[JUNCTION SIZING PARAMETERS]", "[DESIGN ALERTS]", "[GROUPS]", "[BOOKMARKS]", "[ANNOTATIONS]",
-            "[CUSTOM JUNCTION TYPES]", "[COST SETTINGS]", "[VISUAL REPORT]"}
+            "[GRAPH FORMAT]", "[COST SETTINGS]", "[PRINT PAGE CONFIG]"}
 
         ''' <summary>The model file heading of section FieldID; Short leaves out the brackets.</summary>
         Public Function GetDBSectionHeader(ByVal FieldID As Integer, ByVal ShortForm As Boolean) As String
@@ -430,6 +430,7 @@ Partial Friend Class ComponentData
         ''' <summary>Reads the bookmarks from the [BOOKMARKS] section of file FileNum.</summary>
         Public Sub ReadAllBookmarks(ByVal FileNum As Integer, ByRef ErrString As String)
             Names.Clear() : Views.Clear()
+            ErrString = ""
             Dim Count As Integer
             NEWLoadHeadingData(FileNum, "[BOOKMARKS]", Count, False, False, True)
             If Count <= 0 Then Exit Sub

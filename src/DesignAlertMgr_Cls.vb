@@ -146,6 +146,7 @@ Public Class DesignAlertMgr_Cls
     ''' <summary>Reads the sets of the [DESIGN ALERTS] section of file FileNum (LoadHeading: find and load the section first).</summary>
     Public Sub ReadAllDesignAlerts(ByVal FileNum As Integer, ByVal LoadHeading As Boolean, ByRef ErrString As String)
         Dim Count As Integer = 1, Found As Integer, Line As String = ""
+        ErrString = ""
         If LoadHeading Then NEWLoadHeadingData(FileNum, "[DESIGN ALERTS]", Count, False, False, True)
         If Count <= 0 Then Exit Sub
         mvarSets.Clear()

@@ -438,7 +438,7 @@ Partial Module Dialog_Mod
             FileClose(FileNum)
 
             System.Windows.Forms.Cursor.Current = Cursors.Default
-            msg = "When the file is saved it will be in " & RENVEVIAAppNameVer & " format. "
+            msg = "When the file is saved it will be in " & AFTAppNameVer & " format. "
             msg = msg & "Do you want to rename the file with .FTH extension?"
             mResult = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, , , MessageBoxDefaultButton.Button2)
             If mResult = DialogResult.Yes Then

@@ -33,7 +33,7 @@ Partial Module Dialog_Mod
         End If
 
         '--- Get File Save information
-        UserResponse = DisplaySaveFileDialog("Create " & AppNameVer & " Superfile", "Fathom Superfile (*.fsf)|*.fsf", ".fsf", "*.fsf")
+        UserResponse = DisplaySaveFileDialog("Create " & AFTAppNameVer & " Superfile", "Fathom Superfile (*.fsf)|*.fsf", ".fsf", "*.fsf")
         ' Cancel leaves without writing anything.
         If UserResponse = DialogResult.Cancel Then
             Exit Sub

@@ -8,4 +8,10 @@ Partial Module GlobalDeclarations
         protectmodeELicense
     End Enum
 
+    '//** The running licence, set by the start once the check found it, and written to model files
+    Friend ProtectionMode As protectmodeEnum
+    Friend AppKeyType As aftHASPKeyType
+    Friend AppLicenseNum As Integer
+    Friend AppProtectionID As String = ""
+
 End Module

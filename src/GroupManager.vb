@@ -64,6 +64,7 @@ Public Class GroupManager
     ''' <summary>Reads the groups of the [GROUPS] section of file FileNum in place of the present ones.</summary>
     Public Sub ReadAllGroups(ByVal FileNum As Integer, ByRef ErrString As String)
         Dim Count As Integer, Found As Integer, Line As String = ""
+        ErrString = ""
         NEWLoadHeadingData(FileNum, "[GROUPS]", Count, False, False, True)
         If Count <= 0 Then Exit Sub
         mvarGroups.Clear()

@@ -899,6 +899,20 @@ Public Class Pipe_Cls
 #End Region
 
 #Region "Model file data"
+    Private ReadOnly mvarMDParams As New List(Of Integer)
+
+    ''' <summary>The model-data parameters shown for pipes, as a comma list (GeneralPipeDataObj).</summary>
+    Public Function BuildMDParams() As String
+        Return String.Join(",", mvarMDParams)
+    End Function
+    ''' <summary>Takes the model-data parameters from a list BuildMDParams wrote.</summary>
+    Public Sub ReadMDParams(ByVal ParamList As String)
+        mvarMDParams.Clear()
+        For Each Param As String In ParamList.Split(","c)
+            If Param.Trim <> "" Then mvarMDParams.Add(CInteger(Param))
+        Next
+    End Sub
+
     ''' <summary>
     ''' The pipe's input data as one line of the model file: fields separated by commas, text
     ''' fields passed through RemoveFluidComma. ParseData reads the fields in the same order.

@@ -82,7 +82,6 @@ End Namespace
     End Function
   End Class
   Public Module AutoStub_Globals
-    Public AppVersion As Object
     Public Caption As Object
     Public Function Darby3KLossTypeValues_Elbows(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -96,13 +95,7 @@ End Namespace
     Public Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function IsAnalysisSetupSectionValidForApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsJctTypeValidForApp(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
@@ -115,7 +108,6 @@ End Namespace
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
     Public Function UpdateTimeFormatting(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -165,24 +157,10 @@ End Namespace
     Public Status As Object
     Public UnitSystem As Object
   End Class
-  Public Class AutoT_Dialog_Mod_Bookmarks
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SaveAllBookmarks(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Dialog_Mod_FormOverview
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ZoomToFit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Dialog_Mod_GeneralPipeDataObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BuildMDParams(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -342,22 +320,6 @@ End Namespace
     Public PressureUnits As Object
     Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
     Public TemperatureUnits As Object
-  End Class
-  Public Class AutoT_ToolboxData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTDefaultColor As Object
-    Public AFTDefaultIcon As Object
-    Public AFTDefaultRotation As Object
-    Public Position As Object
-    Public RevertDefaultColor As Object
-    Public RevertDefaultIcon As Object
-    Public RevertDefaultRotation As Object
-    Public ShowShortcutButton As Object
-    Public ShowShortcutLabel As Object
-    Public UserDefaultColor As Object
-    Public UserDefaultIcon As Object
-    Public UserDefaultRotation As Object
   End Class
   Public Class AutoT_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
@@ -572,18 +534,6 @@ End Namespace
     DeviceOperateSpray
   End Enum
   Partial Module Dialog_Mod
-    Public AFTAppNameVer As Object
-    Public AllowGeneralScenarioGroups As Object
-    Public AppKeyType As Object
-    Public AppLicenseNum As Object
-    Public AppName As Object
-    Public AppNameVer As Object
-    Public AppProtectionID As Object
-    Public Function ArrangeWorkspaceToolbox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoSaveObj As Global.CodeBase.AutoSave
-    Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
     Public Function ConvertMercuryTitanPipeMaterialsOnRangeSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -595,35 +545,10 @@ End Namespace
     End Function
     Public DBJUNCTIONSTATE As Object
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
-    Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
-    Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MakeAllPreferredUnitsAvailable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MaxAllowedPipes As Object
-    Public Function MDPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public NumberOfProjectPumpLists As Object
-    Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProjectDir As Object
-    Public ProjectOrigAppVer As Object
-    Public ProjectPathNamePrev As Object
-    Public ProtectionMode As Object
     Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public RENVEVIAAppNameVer As Object
     Public Function ResetLinksFromCustomSizeGroups(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -639,22 +564,7 @@ End Namespace
     Public Function SavePumpOptParameters(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SaveWorkspacePref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveWorkspaceSymbPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetContent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetWindowCaptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToolboxPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnitPrefRead(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
     Public Function Update_LastFileOnMenus(ParamArray autoArgs() As Object) As Object
@@ -670,20 +580,6 @@ End Namespace
       Return Nothing
     End Function
     Public Function UpdateWorkspaceLabels(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UseURLHelpLinks As Object
-    Public WorkspaceChangeFlag As Object
-    Public Function WorkspaceFlowSymbolRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WorkspacePrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteCustomUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteUnitConfig(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Module

@@ -3,6 +3,13 @@
 ''' </summary>
 Module Version
 
+    ''' <summary>This program's assembly version (also when another program, such as a test runner, loaded it).</summary>
+    Private ReadOnly Property ProgramVersion As System.Version
+        Get
+            Return GetType(Version).Assembly.GetName.Version
+        End Get
+    End Property
+
     ''' <summary>
     ''' The version as a number such as 5.2. With no argument (or "") it is the running version.
     ''' Otherwise VersionString is a version code: the two-digit application number followed by
@@ -11,7 +18,7 @@ Module Version
     ''' </summary>
     Friend Function GetAppVersion(Optional ByVal VersionString As String = "") As Single
         If String.IsNullOrEmpty(VersionString) Then
-            With My.Application.Info.Version
+            With ProgramVersion
                 Return CSng(.Major + .Minor / 10)
             End With
         End If
@@ -20,8 +27,18 @@ Module Version
     End Function
 
     ''' <summary>
+    ''' The running program's version code (GetAppVersion reads it back), written to model files as
+    ''' "Version=" and used for the key's profile.
+    ''' </summary>
+    Friend ReadOnly Property AppVersion As String
+        Get
+            Return GetAppNumber("").ToString("00") & CInt(GetAppVersion() * 10).ToString("000")
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Version texts: 0 the full line (name, version, build and date), 1 "Version 5.2", 4 the build
-    ''' date, 5 the application name, 6 the name with the major version, 8 the build number, 9 the
+    ''' date, 5 the application's full name, 6 the name with the major version, 8 the build number, 9 the
     ''' version number alone. Other indexes give "".
     ''' </summary>
     Friend Function GetAppVersionString(ByVal Index As Integer) As String
@@ -36,11 +53,12 @@ Module Version
                 Return IO.File.GetLastWriteTime(Reflection.Assembly.GetExecutingAssembly.Location).ToString("MMMM d, yyyy",
                     Globalization.CultureInfo.InvariantCulture)
             Case 5
-                Return AFTAppName
+                ' The full name that model-file headers and the open filters carry.
+                Return "AFT " & AFTAppName
             Case 6
-                Return AFTAppName & " " & My.Application.Info.Version.Major
+                Return AFTAppName & " " & ProgramVersion.Major
             Case 8
-                Return My.Application.Info.Version.Build.ToString
+                Return ProgramVersion.Build.ToString
             Case 9
                 Return VersionText
             Case Else

@@ -29,6 +29,55 @@ Public Module Workspace_Mod
         ReDim JctHeatExch(0)
     End Sub
 
+    ''' <summary>
+    ''' The toolbox of the workspace, by junction type (1 to 29): every junction type of this
+    ''' application in use, in the order of its number.
+    ''' </summary>
+    Public ToolboxData() As ToolboxData_Cls = DefaultToolbox()
+
+    Private Function DefaultToolbox() As ToolboxData_Cls()
+        Dim Tools(29) As ToolboxData_Cls
+        Dim Position As Integer
+        For i As Integer = 1 To 29
+            Tools(i) = New ToolboxData_Cls
+            If IsJctTypeValidForApp(i) Then
+                Position += 1
+                Tools(i).Position = Position
+            End If
+        Next i
+        Return Tools
+    End Function
+
+    ''' <summary>True for the junction types this application offers (JunctionCommon.JunctionType).</summary>
+    Public Function IsJctTypeValidForApp(ByVal JctType As Integer) As Boolean
+        Return [Enum].IsDefined(GetType(JunctionCommon.JunctionType), JctType)
+    End Function
+
+    ''' <summary>
+    ''' The project data of a new, empty model: the analysis setup, a base scenario, and empty
+    ''' groups, alerts, annotations, bookmarks, raw data, user losses and
+    ''' print pages. The file name, the
+    ''' preferences and the modules in use stay as they are.
+    ''' </summary>
+    Public Sub InitializeProjectObjects()
+        With ComponentData.SystemData
+            .LoadDefaults()
+        End With
+        ComponentData.SolutionData = New ComponentData.SolutionData_Cls
+        ComponentData.TransientControl = New ComponentData.TransientControl_Cls
+        ComponentData.OutputData.OutputReference = ""
+        ComponentData.ScenarioMgr = New Scenarios_Cls
+        ComponentData.WkspGroups.Clear()
+        ComponentData.DesignAlertMgr = New DesignAlertMgr_Cls
+        ComponentData.AnnotationMgr = New AnnotationMgr_Cls
+        ComponentData.Bookmarks = New ComponentData.Bookmarks_Cls
+        ComponentData.RawDataManager = New RawDataSetMgr
+        ComponentData.AddLossMgr = New AddLossMgr_Cls
+        AllJctTypeObj = New JunctionCommon
+        PrintPageConfigsInitialize(True)
+        ProjectOrigAppVer = AppVersion
+    End Sub
+
     ''' <summary>The slurry mode of the model: settling slurry while the settling slurry module is in use.</summary>
     Public Function SlurryMode() As GlobalDeclarations.slurrymodeEnum
         Return If(SSLEnabled, GlobalDeclarations.slurrymodeEnum.slurrymodeSettling, GlobalDeclarations.slurrymodeEnum.slurrymodeNone)
