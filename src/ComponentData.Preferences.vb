@@ -293,7 +293,7 @@ Partial Friend Class ComponentData
         Public SIDefault As Boolean
         Public UnitFilter As Integer
         Public DefaultMaterial As String = ""
-        Public UnitIndustries As New List(Of String)
+        Public UnitIndustries As New List(Of Integer)
         ''' <summary>Preferred units by unit type slot (0 head, 4 volumetric flow, 5 mass flow, 6 pressure, 7 temperature, 11 pressure drop, 20 cost, 24 time, 25 energy ...).</summary>
         Public PreferredUnits() As String = New String(43) {}
         Public LossType As Integer

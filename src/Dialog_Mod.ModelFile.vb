@@ -51,6 +51,50 @@ Partial Module Dialog_Mod
             If(ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved, "", " *")
     End Sub
 
+    ''' <summary>
+    ''' FileName cut to MaxLength characters for showing: its start up to the first folder, "...",
+    ''' and as much of its end as fits.
+    ''' </summary>
+    Friend Function TrimFileName(ByVal FileName As String, ByVal MaxLength As Integer) As String
+        If FileName Is Nothing OrElse FileName.Length <= MaxLength Then Return FileName
+        Dim Head As String = FileName.Substring(0, FileName.IndexOfAny({"\"c, "/"c}, FileName.IndexOfAny({"\"c, "/"c}) + 1) + 1)
+        If Head.Length + 3 >= MaxLength Then Head = ""
+        Return Head & "..." & FileName.Substring(FileName.Length - (MaxLength - Head.Length - 3))
+    End Function
+
+    Private ReadOnly RecentFileLinks As New List(Of DevExpress.XtraBars.BarItemLink)
+
+    ''' <summary>The recent models at the end of the File menu; choosing one opens it.</summary>
+    Friend Sub Update_LastFileOnMenus()
+        For Each Link As DevExpress.XtraBars.BarItemLink In RecentFileLinks
+            FORMMDI.ts_File.ItemLinks.Remove(Link)
+        Next
+        RecentFileLinks.Clear()
+        For i As Integer = 1 To NumLastFiles
+            If String.IsNullOrEmpty(LastFile(i)) Then Continue For
+            Dim FileName As String = LastFile(i)
+            Dim Item As New AFTBarButtonItem With {.Caption = "&" & ToSTR(i) & " " & TrimFileName(FileName, 60)}
+            AddHandler Item.ItemClick, Sub() FORMMDI.MNU_FileOpenRecent(FileName)
+            RecentFileLinks.Add(FORMMDI.ts_File.ItemLinks.Add(Item))
+        Next i
+        If RecentFileLinks.Count > 0 Then RecentFileLinks(0).BeginGroup = True
+    End Sub
+
+    ''' <summary>The edit commands for the primary window in front: copying is for output and graphs.</summary>
+    Friend Sub UpdateEditMenus()
+        FORMMenus.tb_Edit_Copy.Enabled = FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.OUTPUT_WINDOW OrElse FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW
+    End Sub
+
+    ''' <summary>The workspace labels take the workspace font of the preferences.</summary>
+    Friend Sub UpdateWorkspaceLabelFonts()
+        FORMWorkspace.DiagramWS.Font = ComponentData.WorkspacePref.WkspFont
+    End Sub
+
+    ''' <summary>Draws the workspace labels again (Mode 0: of every pipe and junction).</summary>
+    Friend Sub UpdateWorkspaceLabels(ByVal Mode As Integer)
+        FORMWorkspace.DiagramWS.Invalidate()
+    End Sub
+
     '//** Workspace preferences and symbols
 
     Friend Sub SaveWorkspacePref(ByVal StreamWriter As StreamWriter)
@@ -266,7 +310,7 @@ Partial Module Dialog_Mod
             .UnitIndustries.Clear()
             If Not String.IsNullOrEmpty(Value) Then
                 For Each Industry As String In Value.Split(","c)
-                    If Industry.Trim <> "" Then .UnitIndustries.Add(Industry.Trim)
+                    If Industry.Trim <> "" Then .UnitIndustries.Add(CInteger(Industry))
                 Next
             End If
             Value = SectionValue("Preferred Units")

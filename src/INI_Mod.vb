@@ -14,6 +14,22 @@ Public Module INI_Mod
     Public Const NumLastFiles As Integer = 8
     ''' <summary>The recently opened models, newest first, from index 1.</summary>
     Public LastFile(NumLastFiles) As String
+    ''' <summary>A working fluid used lately, offered again by the start-up window.</summary>
+    Public Class RecentFluid
+        Public FluidDBType As Integer
+        Public Name As String = ""
+        Public Pressure As Single
+        Public PressureUnits As String = ""
+        Public Temperature As Single
+        Public TemperatureUnits As String = ""
+        ''' <summary>2 when the model with this fluid modelled heat transfer, else 1.</summary>
+        Public ModelHT As Integer
+    End Class
+
+    Public Const MaxRecentFluids As Integer = 5
+    ''' <summary>The recent working fluids, newest first, from index 1 to NumRecentFluids.</summary>
+    Public RecentFluidList(MaxRecentFluids) As RecentFluid
+    Public NumRecentFluids As Integer
     ''' <summary>True when CheckINIFile found no INI file (the first start).</summary>
     Public INIFileNotFound As Boolean
 
@@ -176,6 +192,16 @@ Public Module INI_Mod
                     Dim Name As String = Nothing
                     LastFile(i) = If(Files.TryGetValue("File" & i, Name), Name, "")
                 Next i
+                Dim Fluids As Dictionary(Of String, String) = GetSection("RECENT FLUIDS")
+                NumRecentFluids = 0
+                Dim Text As String = Nothing
+                Do While NumRecentFluids < MaxRecentFluids AndAlso Fluids.TryGetValue("Fluid" & (NumRecentFluids + 1), Text)
+                    Dim F() As String = Text.Split("|"c)
+                    If F.Length < 7 Then Exit Do
+                    NumRecentFluids += 1
+                    RecentFluidList(NumRecentFluids) = New RecentFluid With {.FluidDBType = CInt(F(0)), .Name = F(1),
+                        .Pressure = CSingle(F(2), True), .PressureUnits = F(3), .Temperature = CSingle(F(4), True), .TemperatureUnits = F(5), .ModelHT = CInt(F(6))}
+                Loop
             End If
         Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
             ShowMessage("The preferences file " & INI_FileName & " cannot be written: " & ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -285,6 +311,31 @@ Public Module INI_Mod
             Keys("File" & i) = If(LastFile(i), "")
         Next i
         WriteSection("LAST FILES", Keys)
+    End Sub
+
+    ''' <summary>
+    ''' Puts the working fluid of the open model first in the recent fluids (once, by library and
+    ''' name), the others moving down, and writes them to the INI file.
+    ''' </summary>
+    Public Sub UpdateRecentFluidList()
+        Dim Data As ComponentData.SystemProperties = ComponentData.SystemData
+        If Data.NumberOfProjectFluids < 1 OrElse Data.ProjectFluid(1) Is Nothing Then Exit Sub
+        Dim Current As New RecentFluid With {.FluidDBType = Data.DatabaseSource, .Name = Data.ProjectFluid(1).FluidName,
+            .Pressure = Data.Pressure, .PressureUnits = Data.PressureUnits, .Temperature = Data.Temperature, .TemperatureUnits = Data.TemperatureUnits,
+            .ModelHT = If(Data.VariableProperties <> 0, 2, 1)}
+        Dim Fluids As New List(Of RecentFluid) From {Current}
+        For i As Integer = 1 To NumRecentFluids
+            If RecentFluidList(i).FluidDBType <> Current.FluidDBType OrElse RecentFluidList(i).Name <> Current.Name Then Fluids.Add(RecentFluidList(i))
+        Next i
+        NumRecentFluids = Math.Min(Fluids.Count, MaxRecentFluids)
+        Dim Keys As New Dictionary(Of String, String)
+        For i As Integer = 1 To NumRecentFluids
+            RecentFluidList(i) = Fluids(i - 1)
+            With RecentFluidList(i)
+                Keys("Fluid" & i) = String.Join("|", {ToText(.FluidDBType), .Name, ToText(.Pressure), .PressureUnits, ToText(.Temperature), .TemperatureUnits, ToText(.ModelHT)})
+            End With
+        Next i
+        WriteSection("RECENT FLUIDS", Keys)
     End Sub
 
 End Module

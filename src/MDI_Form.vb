@@ -65,7 +65,7 @@ Public Class MDI_Form
         Dim Which As Integer = DockLayer.WindowOf(Window)
         If Which < 0 Then Exit Sub
         PrimaryWindowActive = CType(Which, PrimaryWindowEnum)
-        FORMMenus.tb_Edit_Copy.Enabled = PrimaryWindowActive = PrimaryWindowEnum.OUTPUT_WINDOW OrElse PrimaryWindowActive = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW
+        UpdateEditMenus()
     End Sub
 
     Private Sub MDI_Form_MdiChildActivate(sender As Object, e As EventArgs) Handles Me.MdiChildActivate

@@ -78,11 +78,14 @@ Public Module Optimization_Mod
     Public PipeConstraints As New DesignRequirementMgr
     Public JctConstraints As New DesignRequirementMgr
     Public CVConstraints As New DesignRequirementMgr
+    Public PumpConstraints As New DesignRequirementMgr
     Public NumberOfProjectPipeSizeRanges As Integer
     Public NumberOfProjectCVLists As Integer
     Public NumberOfProjectJctLists As Integer
+    Public NumberOfProjectPumpLists As Integer
     Private ReadOnly CVLists As New List(Of String)
     Private ReadOnly JctLists As New List(Of String)
+    Private ReadOnly PumpLists As New List(Of String)
 
 #Region "Texts"
     Private ReadOnly CostTypeNames() As String = {"", "Pipe Material", "Pipe Installation", "Fittings", "Junction", "Energy", "Maintenance", "Total"}
@@ -149,8 +152,8 @@ Public Module Optimization_Mod
 
 #Region "Reading sizing lists from a model file"
     Private Function ReadValueLine(ByVal FileNum As Integer) As String
-        If EOF(FileNum) Then Return ""
-        Dim line As String = LineInput(FileNum)
+        If NewEOF(FileNum) Then Return ""
+        Dim line As String = NewLineInput(FileNum)
         Dim eq As Integer = line.IndexOf("="c)
         Return If(eq >= 0, line.Substring(eq + 1).Trim(), line.Trim())
     End Function
@@ -201,6 +204,75 @@ Public Module Optimization_Mod
         For i As Integer = 1 To NumberOfProjectJctLists
             JctLists.Add(ReadValueLine(FileNum))
         Next
+    End Sub
+
+    Public Sub ReadPumpListsFromFile(ByVal FileNum As Integer)
+        PumpLists.Clear()
+        Integer.TryParse(ReadValueLine(FileNum), NumberOfProjectPumpLists)
+        For i As Integer = 1 To NumberOfProjectPumpLists
+            PumpLists.Add(ReadValueLine(FileNum))
+        Next
+    End Sub
+#End Region
+
+#Region "Writing sizing lists to a model file"
+    ''' <summary>The constraint sets FirstSet to LastSet of Constraints under Heading, as ReadConstraintSetsFromFile reads them.</summary>
+    Private Sub SaveConstraintSets(ByVal S As IO.StreamWriter, ByVal Heading As String, ByVal Constraints As DesignRequirementMgr, ByVal FirstSet As Integer, ByVal LastSet As Integer)
+        S.WriteLine(" ")
+        S.WriteLine(Heading)
+        S.WriteLine("Number Constraint Sets= " & Math.Max(0, LastSet - FirstSet + 1).ToString)
+        For i As Integer = FirstSet To LastSet
+            With Constraints.ConstraintSet(i)
+                Dim Line As String = RemoveFluidComma(.SetName, "", True) & "," & .Types.Count.ToString
+                For k As Integer = 1 To .Types.Count
+                    Line &= "," & .ConstraintType(k).ToString & "," & CDecimalWrite(ToSTR(.ConstraintValue(k))) & "," & .ConstraintUnits(k) & "," & .ConstraintUnitType(k).ToString
+                Next
+                S.WriteLine(Line)
+            End With
+        Next
+    End Sub
+
+    ''' <summary>A count line, then one line per list, under Heading.</summary>
+    Private Sub SaveLists(ByVal S As IO.StreamWriter, ByVal Heading As String, ByVal Lists As List(Of String))
+        S.WriteLine(" ")
+        S.WriteLine(Heading)
+        S.WriteLine("Number Lists= " & Lists.Count.ToString)
+        For i As Integer = 1 To Lists.Count
+            S.WriteLine("List " & i.ToString & "= " & Lists(i - 1))
+        Next
+    End Sub
+
+    ''' <summary>Pipe size ranges FirstRange to LastRange and pipe constraint sets FirstSet to LastSet.</summary>
+    Public Sub SavePipeOptParameters(ByVal S As IO.StreamWriter, ByVal FirstRange As Integer, ByVal LastRange As Integer, ByVal FirstSet As Integer, ByVal LastSet As Integer)
+        S.WriteLine(" ")
+        S.WriteLine("[PIPE SIZE RANGES]")
+        S.WriteLine("Number Size Ranges= " & Math.Max(0, LastRange - FirstRange + 1).ToString)
+        For r As Integer = FirstRange To LastRange
+            With SolveMod.PipeSizeRange(r)
+                S.WriteLine("Name= " & .Name)
+                S.WriteLine("Material= " & .Material)
+                S.WriteLine("Number Sizes= " & .NumDiscreteSizes.ToString)
+                For k As Integer = 1 To .NumDiscreteSizes
+                    S.WriteLine("Size " & k.ToString & "= " & .DiscreteSizeList(k).MSize & "," & .DiscreteSizeList(k).MType & "," & .DiscreteSizeList(k).TrueDiameter.ToString("R", Globalization.CultureInfo.InvariantCulture))
+                Next
+            End With
+        Next
+        SaveConstraintSets(S, "[PIPE CONSTRAINT SETS]", PipeConstraints, FirstSet, LastSet)
+    End Sub
+
+    Public Sub SaveCVOptParameters(ByVal S As IO.StreamWriter)
+        SaveLists(S, "[CONTROL VALVE LISTS]", CVLists)
+        SaveConstraintSets(S, "[CONTROL VALVE CONSTRAINT SETS]", CVConstraints, 1, CVConstraints.NumConstraintSets)
+    End Sub
+
+    Public Sub SavePumpOptParameters(ByVal S As IO.StreamWriter)
+        SaveLists(S, "[PUMP LISTS]", PumpLists)
+        SaveConstraintSets(S, "[PUMP CONSTRAINT SETS]", PumpConstraints, 1, PumpConstraints.NumConstraintSets)
+    End Sub
+
+    Public Sub SaveJctOptParameters(ByVal S As IO.StreamWriter)
+        SaveLists(S, "[JUNCTION LISTS]", JctLists)
+        SaveConstraintSets(S, "[JUNCTION CONSTRAINT SETS]", JctConstraints, 1, JctConstraints.NumConstraintSets)
     End Sub
 #End Region
 

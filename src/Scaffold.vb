@@ -103,7 +103,6 @@ End Namespace
     Public Links As Object
     Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
     Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
     Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
     Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -142,14 +141,6 @@ End Namespace
     Public Function LBL_Check_OptControl_DoubleClick(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
   End Class
   Public Class AutoT_AutoT_Units_Mod_UnitFamily_UnitType
     Public Sub New(ParamArray autoArgs() As Object)
@@ -298,28 +289,6 @@ End Namespace
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_StartupControl_Form_FluidListType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BY As Object
-    Public CP4 As Object
-    Public CP7 As Object
-    Public REFPROPBENSON As Object
-    Public REFPROPSTD As Object
-    Public SCT As Object
-    Public XTS As Object
-  End Class
-  Public Class AutoT_StartupControl_Form_RecentFluidList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FluidDBType As Object
-    Public ModelHT As Object
-    Public Name As Object
-    Public Pressure As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
-    Public PressureUnits As Object
-    Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
-    Public TemperatureUnits As Object
   End Class
   Public Class AutoT_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
@@ -545,41 +514,10 @@ End Namespace
     End Function
     Public DBJUNCTIONSTATE As Object
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
-    Public NumberOfProjectPumpLists As Object
-    Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function ResetLinksFromCustomSizeGroups(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SaveCVOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveJctOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SavePipeOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SavePumpOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetContent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Update_LastFileOnMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateEditMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateRecentFluidList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateWorkspaceLabelFonts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateWorkspaceLabels(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Module
@@ -1285,23 +1223,6 @@ End Namespace
   Public Enum StagnationEnum
     Stagnation
   End Enum
-  Partial Class StartupControl_Form
-    Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
-    Public Function LoadUnitTypeIntoTreeview(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumRecentFluids As Object
-    Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
-    Public Function SetShowGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TrimFileName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateViewSettings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Enum StateModelEnum
     StateModelIdealGas
     StateModelPengRobinson
@@ -1575,13 +1496,6 @@ End Namespace
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Shared CustomJctType As Object
-  End Class
-  Public Class ExeSourceState
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared fathomdemosourcestate As Object
-    Public Shared idesourcestate As Object
-    Public Shared Notdemosourcestate As Object
   End Class
   Public Class LabelSuffix
     Public Sub New(ParamArray autoArgs() As Object)

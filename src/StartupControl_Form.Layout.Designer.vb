@@ -174,22 +174,27 @@ Partial Class StartupControl_Form
         LLBL_File1.SetBounds(14, 34, 261, 20)
         LLBL_File1.Text = "File 1"
         LLBL_File1.AutoSize = False
+        LLBL_File1.Visible = False
         LLBL_File2.Name = "LLBL_File2"
         LLBL_File2.SetBounds(14, 58, 261, 20)
         LLBL_File2.Text = "File 2"
         LLBL_File2.AutoSize = False
+        LLBL_File2.Visible = False
         LLBL_File3.Name = "LLBL_File3"
         LLBL_File3.SetBounds(14, 82, 261, 20)
         LLBL_File3.Text = "File 3"
         LLBL_File3.AutoSize = False
+        LLBL_File3.Visible = False
         LLBL_File4.Name = "LLBL_File4"
         LLBL_File4.SetBounds(14, 106, 261, 20)
         LLBL_File4.Text = "File 4"
         LLBL_File4.AutoSize = False
+        LLBL_File4.Visible = False
         LLBL_File5.Name = "LLBL_File5"
         LLBL_File5.SetBounds(14, 130, 261, 20)
         LLBL_File5.Text = "File 5"
         LLBL_File5.AutoSize = False
+        LLBL_File5.Visible = False
         LBL_OtherFilesHeader.Name = "LBL_OtherFilesHeader"
         LBL_OtherFilesHeader.SetBounds(10, 170, 265, 18)
         BTN_BrowseToFile.Name = "BTN_BrowseToFile"

@@ -68,7 +68,7 @@ Partial Friend Class StartupControl_Form
     ''' The list is declared without New, so it stays Nothing until it is created. Add, Count or a
     ''' For Each over it before that throws NullReferenceException.
     ''' </summary>
-    Private SaveUnitIndustries As List(Of Integer)
+    Private SaveUnitIndustries As New List(Of Integer)
     ''' <summary>
     ''' An Integer field starts at 0. Code comparing against a previous option therefore sees 0
     ''' until the first assignment, so 0 should not also be used as a real option value.

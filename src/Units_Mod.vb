@@ -23,7 +23,8 @@ Public Module Units_Mod
         unitsCodeTime = UnitTypeEnum.utTime
     End Enum
 
-    ' type;name;factor to base;offset;system (0 both, 1 English, 2 SI);C common, E English default, S SI default;industry
+    ' type;name;factor to base;offset;system (0 both, 1 English, 2 SI);C common, E English default, S SI default;industry code (0 petroleum,
+    ' 1 civil, 2 pipeline, 3 ducting, 4 slurry, 5 compressed air: ParameterData.UnitIndustries)
     Private Const UnitTable As String = "
 #0;Length;feet
 0;feet;1;0;1;CE;
@@ -55,12 +56,12 @@ Public Module Units_Mod
 4;gal/min;0.00222800925925926;0;1;CE;
 4;gal/hr;3.71334876543210E-05;0;1;;
 4;gal/day;1.54722865226337E-06;0;1;;
-4;Mgal/day;1.54722865226337;0;1;;Water
-4;barrels/day;6.49836033950617E-05;0;1;;Petroleum
+4;Mgal/day;1.54722865226337;0;1;;1
+4;barrels/day;6.49836033950617E-05;0;1;;0
 4;m3/sec;35.3146667214886;0;2;C;
 4;m3/min;0.588577778691477;0;2;;
 4;m3/hr;0.00980962964485795;0;2;CS;
-4;m3/day;0.000408734568535748;0;2;;Water
+4;m3/day;0.000408734568535748;0;2;;1
 4;liter/sec;0.0353146667214886;0;2;C;
 4;liter/min;0.000588577778691477;0;2;;
 4;liter/hr;9.80962964485795E-06;0;2;;
@@ -68,11 +69,11 @@ Public Module Units_Mod
 5;lbm/sec;1;0;1;CE;
 5;lbm/min;0.0166666666666667;0;1;;
 5;lbm/hr;0.000277777777777778;0;1;C;
-5;ton/hr;0.555555555555556;0;1;;Mining
+5;ton/hr;0.555555555555556;0;1;;4
 5;kg/sec;2.20462262184878;0;2;CS;
 5;kg/min;0.0367437103641463;0;2;;
 5;kg/hr;0.000612395172735772;0;2;C;
-5;tonne/hr;0.612395172735772;0;2;;Mining
+5;tonne/hr;0.612395172735772;0;2;;4
 #6;Pressure;psia
 6;psia;1;0;1;CE;
 6;psig;1;14.6959487755134;1;C;
@@ -202,7 +203,7 @@ Public Module Units_Mod
 26;feet3;1;0;1;CE;
 26;inches3;0.000578703703703704;0;1;;
 26;gallons;0.133680555555556;0;1;C;
-26;barrels;5.61458333333333;0;1;;Petroleum
+26;barrels;5.61458333333333;0;1;;0
 26;meters3;35.3146667214886;0;2;CS;
 26;liters;0.0353146667214886;0;2;C;
 #27;Head Gradient;feet/feet

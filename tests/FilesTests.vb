@@ -15,14 +15,32 @@ Friend NotInheritable Class DialogAnswerer
         Tick.Start()
     End Sub
 
+    ''' <summary>A file dialog gets this name typed in and is accepted.</summary>
+    Friend FileName As String
+
     Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
         For Each Window As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not Window.Modal Then Continue For
+            Dim NameBox As ComboBox = FindControls(Window).OfType(Of ComboBox).FirstOrDefault(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown)
+            If FileName IsNot Nothing AndAlso NameBox IsNot Nothing AndAlso Window.AcceptButton IsNot Nothing Then
+                NameBox.Text = FileName
+                Window.AcceptButton.PerformClick()
+                Continue For
+            End If
             Dim Message As Reflection.FieldInfo = Window.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Texts.Add(If(Message Is Nothing, Window.Text, CStr(Message.GetValue(Window))))
             Window.DialogResult = Answer
         Next
     End Sub
+
+    Private Shared Iterator Function FindControls(ByVal Parent As Control) As IEnumerable(Of Control)
+        For Each Child As Control In Parent.Controls
+            Yield Child
+            For Each Inner As Control In FindControls(Child)
+                Yield Inner
+            Next
+        Next
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Tick.Dispose()
@@ -57,29 +75,29 @@ Public Class FilesTests
         ComponentData.AutoConnectAll(True, False)
     End Sub
 
-    ' Jobs 13/14: a model saved with SaveBuildFile and opened again is the same model: its pipes,
-    ' junctions, connections and data, and the project's sections.
+    ' Jobs 13/14/15: an untitled model saved through Save As (its name typed in the save dialog)
+    ' becomes the project and the first recent file, its lock is taken, and the model opened again
+    ' through the open dialog is the same model: its pipes, junctions, connections and data.
     <Fact>
     Public Sub SavedModelOpensAsTheSameModel()
-        BuildSmallModel()
-        Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(Folder)
+        Dim Saved As String = SaveSmallModel()
         Try
-            ProjectPathName = Path.Combine(Folder, "Small.fth")
-            ProjectName = "Small.fth"
             Dim PipeLines() As String = {PipeObj(1).BuildData, PipeObj(2).BuildData}
-            Using Answers As New DialogAnswerer
-                SaveBuildFile(0, 0, True, False)
-                Assert.True(ModelFileSaveSuccessful())
+            Assert.True(ModelFileSaveSuccessful())
+            Assert.Equal(Saved, LastFile(1))
+            Assert.Contains("Small.fth", FORMMDI.Text)
+            Assert.EndsWith(".102116104", ProjectPathNameLocked(Saved))
+            Assert.Contains("User: ", File.ReadAllText(ProjectPathNameLocked(Saved)))
+            Assert.StartsWith("AFT FATHOM VERSION", File.ReadLines(Saved).First)
 
-                FORMMDI.MNU_FileNew()
-                Assert.Equal(0, MaxPipeIndex)
-                ProjectPathName = Path.Combine(Folder, "Small.fth")
-                ProjectName = "Small.fth"
-                OpenNamedBuildFile()
+            FORMMDI.MNU_FileNew()
+            Assert.Equal(0, MaxPipeIndex)
+            Using Answers As New DialogAnswerer With {.FileName = Saved}
+                OpenProjectDialog()
                 Assert.Empty(Answers.Texts)
             End Using
 
+            Assert.Equal(Saved, ProjectPathName)
             Assert.Equal(2, MaxPipeIndex)
             Assert.Equal(3, MaxJctIndex)
             Assert.Equal(PipeLines, {PipeObj(1).BuildData, PipeObj(2).BuildData})
@@ -93,7 +111,67 @@ Public Class FilesTests
             Assert.Equal(2, JctObj(3).PipeIndexSigned(1))
         Finally
             FORMMDI.Close()
-            Directory.Delete(Folder, True)
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' The small model saved through Save As in a new folder; returns the file's path.
+    Private Shared Function SaveSmallModel() As String
+        BuildSmallModel()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Folder)
+        ProjectName = "Untitled"
+        Using Answers As New DialogAnswerer With {.FileName = Path.Combine(Folder, "Small.fth")}
+            FORMMDI.MNU_FileSave()
+        End Using
+        Return ProjectPathName
+    End Function
+
+    ' Jobs 1/2: the start-up window lists the recent models that still exist and the recent
+    ' fluids; a recent model's link closes it to open that model, which the start then opens.
+    <Fact>
+    Public Sub StartupWindowOpensARecentModel()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            LastFile(1) = Path.Combine(Path.GetDirectoryName(Saved), "Gone.fth")
+            LastFile(2) = Saved
+            For i As Integer = 3 To NumLastFiles : LastFile(i) = "" : Next
+            INIFileNotFound = False
+            FORMMDI.MNU_FileNew()
+            Using Start As New StartupControl_Form
+                Start.Show()
+                Assert.Equal(TrimFileName(Saved, 60), Start.LLBL_File1.Text)
+                Assert.False(Start.LLBL_File2.Visible)
+                Assert.Equal(Fluid.ASMEWaterName, RecentFluidList(1).Name)
+                Assert.Equal(NumRecentFluids, Start.CMB_RecentFluids.Items.Count)
+                Assert.Contains(GetAppVersionString(1), Start.LBL_VerAndDate.Text)
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Start.LLBL_File1, {New LinkLabelLinkClickedEventArgs(Start.LLBL_File1.Links(0))})
+                Assert.Equal(DialogResult.OK, Start.DialogResult)
+                Assert.Equal(StartupControl_Form.FormExitOptions.startupOpenModel, Start.FormExitType)
+                OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
+            End Using
+            Assert.Equal(2, MaxPipeIndex)
+            Assert.Equal(Saved, ProjectPathName)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 3: browsing from the start-up window takes the model chosen in the open dialog.
+    <Fact>
+    Public Sub StartupWindowBrowsesToAModel()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            Using Start As New StartupControl_Form, Answers As New DialogAnswerer With {.FileName = Saved}
+                Start.Show()
+                Start.BTN_BrowseToFile.PerformClick()
+                Assert.Equal(Saved, Start.FileToOpen)
+                Assert.Equal(StartupControl_Form.FormExitOptions.startupOpenModel, Start.FormExitType)
+            End Using
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
         End Try
     End Sub
 
