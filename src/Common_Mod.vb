@@ -138,7 +138,13 @@ Public Module Common_Mod
             Dim Info As New ProcessStartInfo(Path, Arguments)
             Info.UseShellExecute = True
             Info.WindowStyle = CType(WindowStyle, ProcessWindowStyle)
-            Dim Proc As Process = Process.Start(Info)
+            Dim Proc As Process
+            Try
+                Proc = Process.Start(Info)
+            Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
+                ' Here the desktop's opener opens web addresses and documents.
+                Proc = Process.Start(New ProcessStartInfo("xdg-open", """" & Path & """") With {.UseShellExecute = False})
+            End Try
             If WaitForExit AndAlso Proc IsNot Nothing Then Proc.WaitForExit()
             Return True
         Catch ex As Exception

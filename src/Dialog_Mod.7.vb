@@ -33,6 +33,8 @@ Partial Module Dialog_Mod
         End If
 
         '--- Get File Save information
+        ' Err tells of a failure of the dialog below only when no earlier error is left in it.
+        Err.Clear()
         UserResponse = DisplaySaveFileDialog("Create " & AFTAppNameVer & " Superfile", "Fathom Superfile (*.fsf)|*.fsf", ".fsf", "*.fsf")
         ' Cancel leaves without writing anything.
         If UserResponse = DialogResult.Cancel Then

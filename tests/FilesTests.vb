@@ -175,4 +175,176 @@ Public Class FilesTests
         End Try
     End Sub
 
+    ' Opens FileName the way the start opens a model it was given.
+    Private Shared Function OpenModel(ByVal FileName As String) As List(Of String)
+        Using Answers As New DialogAnswerer(DialogResult.No)
+            ProjectPathName = FileName
+            ProjectName = Path.GetFileName(FileName)
+            OpenNamedBuildFile()
+            Return Answers.Texts
+        End Using
+    End Function
+
+    ' Jobs 5/13/16: the open refuses a file that needs a module with no licence (the module stays
+    ' off and nothing is loaded), a file saved in Demo Option 2, and a superfile, which Save
+    ' Superfile writes as its one header line.
+    <Fact>
+    Public Sub OpenRefusesWhatItMayNotLoad()
+        Dim Saved As String = SaveSmallModel()
+        Dim Text As String = File.ReadAllText(Saved)
+        Try
+            File.WriteAllText(Saved, Text.Replace("XTS Use= 0", "XTS Use= -1"))
+            Assert.Contains("No license is available for the XTS module.", OpenModel(Saved))
+            Assert.False(XTSEnabled)
+            Assert.Equal(0, MaxPipeIndex)
+
+            File.WriteAllText(Saved, Text.Replace("[SCENARIO MANAGER]", "[SCENARIO  MANAGER]"))
+            Assert.Contains(OpenModel(Saved), Function(Message) Message.Contains("Cannot open file created in the Fathom Demo."))
+            Assert.Equal(0, MaxPipeIndex)
+
+            Dim Superfile As String = Path.ChangeExtension(Saved, ".fsf")
+            Using Answers As New DialogAnswerer With {.FileName = Superfile}
+                SaveSuperfile()
+            End Using
+            Assert.Equal("FATHOM " & GetAppVersion().ToString("0") & " SUPERFILE", File.ReadAllText(Superfile).Trim)
+            Assert.Contains("Input file is a Superfile.", OpenModel(Superfile))
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 17: a file of another application is converted on opening once the user agrees; in
+    ' PulsePak mode a file not marked for it asks first, and No leaves the model empty.
+    <Fact>
+    Public Sub OtherFilesAreConvertedOrRefusedOnOpening()
+        Dim Saved As String = SaveSmallModel()
+        Dim Text As String = File.ReadAllText(Saved)
+        Try
+            File.WriteAllText(Saved, Text.Replace("AFT FATHOM VERSION", "AFT ARROW VERSION"))
+            Dim Texts As List(Of String)
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                ProjectPathName = Saved
+                OpenNamedBuildFile()
+                Texts = Answers.Texts
+            End Using
+            Assert.Contains(Texts, Function(Message) Message.StartsWith("You are trying to open an Arrow 13.0 file in Fathom."))
+            Assert.Equal(2, MaxPipeIndex)
+
+            File.WriteAllText(Saved, Text)
+            PulsePakMode = True
+            Try
+                Assert.Contains(OpenModel(Saved), Function(Message) Message.StartsWith("You are opening a file into PulsePak"))
+            Finally
+                PulsePakMode = False
+            End Try
+            Assert.Equal(0, MaxPipeIndex)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 15: a model locked by another user is not opened while the user keeps the lock (the
+    ' default choice); the lock's details are offered.
+    <Fact>
+    Public Sub ALockedModelIsNotOpened()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            FORMMDI.MNU_FileNew()
+            ProjectPathNamePrev = ""
+            File.WriteAllText(ProjectPathNameLocked(Saved), "     Date: 1/1/2020" & vbCrLf & "     User: OTHER\someone" & vbCrLf)
+            Dim Texts As List(Of String)
+            Using Answers As New DialogAnswerer
+                ProjectPathName = Saved
+                OpenNamedBuildFile()
+                Texts = Answers.Texts
+            End Using
+            Assert.Contains("Model File Locked By Another User", Texts)
+            Assert.Equal(0, MaxPipeIndex)
+            Assert.Equal("Untitled", ProjectName)
+            Assert.Contains("someone", File.ReadAllText(ProjectPathNameLocked(Saved)))
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 12: auto-save saves the model once the set number of minutes has passed, not before.
+    <Fact>
+    Public Sub AutoSaveSavesAtTheInterval()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            File.Delete(Saved)
+            AutoSaveObj.NumMinuesToAutoSave = 2
+            AutoSaveObj.StartAutoSave()
+            Assert.True(FORMMDI.TIM_AutoSave.Enabled)
+            AutoSaveObj.Increment()
+            Assert.False(File.Exists(Saved))
+            AutoSaveObj.Increment()
+            Assert.True(ModelFileSaveSuccessful(Saved))
+            Assert.False(AutoSaveObj.AutoSaveStarted)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Jobs 6/7: the preferences panel of the start-up window applies and remembers its settings in
+    ' the INI file; a custom unit-name list read from a CSV file renames its units.
+    <Fact>
+    Public Sub StartupPreferencesAreRemembered()
+        SetupProgram()
+        Dim Names As String = Path.GetTempFileName
+        Try
+            File.WriteAllText(Names, "4,gal/min,gpm" & vbCrLf)
+            Using Start As New StartupControl_Form, Answers As New DialogAnswerer With {.FileName = Names}
+                Start.Show()
+                Start.BTN_Modify.PerformClick()
+                Start.CHK_ShowGrid.Checked = Not ComponentData.WorkspacePref.ShowGrid
+                Dim ShowGrid As Boolean = Start.CHK_ShowGrid.Checked
+                Start.BTN_LoadUnitCSV.PerformClick()
+                Start.BTN_RememberPreferences.PerformClick()
+                Assert.Equal(ShowGrid, ComponentData.WorkspacePref.ShowGrid)
+                Assert.Equal(If(ShowGrid, Northwoods.Go.GoViewGridStyle.Line, Northwoods.Go.GoViewGridStyle.None), FORMWorkspace.DiagramWS.GridStyle)
+                Assert.Contains("ShowGrid=" & ShowGrid.ToString, File.ReadAllText(INI_FileName))
+            End Using
+            Assert.Equal("gpm", GetCustomDisplayUnit(4, "gal/min"))
+        Finally
+            UnitFamily(4).UnitType(UnitFamily(4).GetCustomIndex("gal/min")).CustomName = ""
+            File.Delete(Names)
+            FORMMDI.Dispose()
+        End Try
+    End Sub
+
+    ' Job 8: a resource link of the start-up window opens its web page through the system's
+    ' opener (here a script that only records the address it is given).
+    <Fact>
+    Public Sub StartupLinksOpenTheirPages()
+        SetupProgram()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Dim Opened As String = Path.Combine(Folder, "opened.txt")
+        Dim OldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Try
+            File.WriteAllText(Path.Combine(Folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & Opened & vbLf)
+            Diagnostics.Process.Start("chmod", "+x " & Path.Combine(Folder, "xdg-open")).WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", Folder & ":" & OldPath)
+            Using Start As New StartupControl_Form
+                Start.Show()
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Start.LLBL_OnlineTutorials, {New LinkLabelLinkClickedEventArgs(Start.LLBL_OnlineTutorials.Links(0))})
+            End Using
+            Dim Waited As New Stopwatch
+            Waited.Start()
+            Do Until File.Exists(Opened) OrElse Waited.ElapsedMilliseconds > 5000
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Equal("https://www.vendor.example/learning-center/video-tutorials", File.ReadAllText(Opened).Trim)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", OldPath)
+            Directory.Delete(Folder, True)
+            FORMMDI.Dispose()
+        End Try
+    End Sub
+
 End Class
