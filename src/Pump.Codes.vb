@@ -409,6 +409,7 @@ Partial Friend Class Pump
         End Enum
         Friend Enum SlurryDerateMethodEnum
             SlurryDerateHRWallingford = 1
+            BahadoriPercentFines = 4
         End Enum
         Friend Enum TransientModelStatusEnum
             transientmodelNone = 0

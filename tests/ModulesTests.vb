@@ -115,7 +115,7 @@ Public Class ModulesTests
             Dim S As String = "", P As String = "", SFlag As Integer, PFlag As Integer
             ModelFileRead_Mod.GetStringData(Scenario, SPos, 0, S, SFlag, True)
             ModelFileRead_Mod.GetStringData(Parent, PPos, 0, P, PFlag, True)
-            CommonStrings.CompareDataString(ActionTypeEnum.atIntersection, Merged, S, P, Source, RecordSource, SFlag, PFlag, 0)
+            CommonStrings.CompareDataString(Pump.ActionTypeEnum.atIntersection, Merged, S, P, Source, RecordSource, SFlag, PFlag, 0)
         Next i
         Assert.Equal("1,7,3", Merged)
         Assert.Equal(datasourceEnum.datasourceScenario, RecordSource)

@@ -33,6 +33,7 @@ Namespace C1.Win.C1FlexGrid
         WithFocus = 0
         Always = 1
         WhenEditing = 2
+        Never = 3
     End Enum
 
     Public Enum ShowSortPositionEnum

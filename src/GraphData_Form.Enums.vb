@@ -1,0 +1,32 @@
+''' <summary>The enums that the graph data window names without qualifier.</summary>
+Partial Class GraphData_Form
+    Public Enum ComponentClassEnum
+        ComponentClassIdJctPump = 0
+    End Enum
+    Public Enum FlowType_Enum
+        Volumetric = 0
+        Mass = 1
+    End Enum
+    Public Enum JctType_Enum
+        Flow = 0
+        Pres = 1
+        Pump = 2
+        Sprays = 3
+        Tank = 4
+    End Enum
+    Public Enum ParameterDataColIdxEnum
+        massflow = 0
+        volumetricflow = 1
+    End Enum
+    Public Enum PresType_Enum
+        Pressure = 0
+        Head = 1
+    End Enum
+    Public Enum PumpControlEnum
+        None = 0
+    End Enum
+    Public Enum transJctOutEnum
+        transJctOutAllPStagIn = 0
+        transJctOutAllPStaticIn = 1
+    End Enum
+End Class

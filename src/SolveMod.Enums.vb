@@ -1,0 +1,491 @@
+''' <summary>
+''' The enums that the solver's files name without qualifier. Where the code compares a member
+''' with a number or uses it as an index, the member has that value; the others count from 0.
+''' </summary>
+Partial Module SolveMod
+    Public Enum AirCorrectionEnum
+        InputValues = 1
+    End Enum
+    Public Enum BaseAreaTypeEnum
+        baseareaDownstream = 1
+    End Enum
+    Public Enum BatchRunTypeEnum
+        AutomaticVariation = 0
+        ProjectFileList = 1
+        SelectedScenarios = 2
+    End Enum
+    Public Enum BooleanEnum
+        eTrue = 1
+        isTrue = -1
+    End Enum
+    Public Enum CalculationTypeEnum
+        RELATIVEVALUE = 1
+    End Enum
+    Public Enum CBoolEnum
+        cTrue = -1
+    End Enum
+    Public Enum CheckValveStateEnum
+        Normal = 0
+    End Enum
+    Public Enum ClosStatEnum
+        CLOSCODE_NONE = 0
+        CLOSCODE_USER = 1
+        CLOSCODE_JUNC = 2
+        CLOSCODE_PUMP = 3
+        CLOSCODE_FAILED = 4
+        CLOSCODE_FAILED_OPEN = 5
+        CLOSCODE_INDETERMINENT = 6
+    End Enum
+    Public Enum ComboPosEnum
+        ComboOnStart = 0
+    End Enum
+    Public Enum ComponentDefinitionTypeEnum
+        ValveType = 8
+        ControlValveType = 9
+        CheckValveType = 10
+        HeatExchType = 15
+        PumpType = 17
+        ReliefValveType = 21
+        ThreeWayValveType = 27
+    End Enum
+    Public Enum ComponentTypeEnum
+        Branch = 0
+        CheckValve = 1
+        CompTypeJunctionPump = 2
+        Manifold = 3
+        Meter = 4
+        PhantomJct = 5
+        PressJct = 6
+        Pump = 7
+        ReliefValveJct = 8
+        Tank = 9
+    End Enum
+    Public Enum ComponentTypesEnum
+        PlantComponentTank = 2
+    End Enum
+    Public Enum CompPropNumEnum
+        AreaSqFt = 0
+        MoneySingle = 1
+    End Enum
+    Public Enum ConditionSolverEnum
+        NA = 0
+        StartSolveClosed = 1
+        JctOpen = 2
+        PipeOpen = 3
+        ClosedDownStream = 4
+        CloseCommonPipe = 5
+        CloseToFixedSysCurve = 6
+        NormalCutOff = 7
+    End Enum
+    Public Enum ConstantPropEnum
+        VariableProp = 0
+    End Enum
+    Public Enum ControlValveTypeEnum
+        CV_PRV = 0
+        RuptureDisk = 1
+        Sharp_edged_orifice = 2
+        Standard = 3
+    End Enum
+    Public Enum CorrelationEnum
+        Churchil_and_Berstein = 0
+        ChurchillChu_horizontal = 1
+        ChurchillChu_Vertical = 2
+        Gnielski = 3
+        Sieder_and_Tate = 4
+    End Enum
+    Public Enum cvoverrideFunctionEnum
+        cvoverrideFunctionHighFlow = 0
+        cvoverrideFunctionHighOutletPressure = 1
+        cvoverrideFunctionInletPressure = 2
+        cvoverrideFunctionLowInletPressure = 3
+        cvoverrideFunctionOutletPressure = 4
+    End Enum
+    Public Enum cvoverrideStateEnum
+        cvoverrideStateNormal = 0
+        cvoverrideStateOverrideActive = 1
+    End Enum
+    Public Enum DeviceOperateEnum
+        DeviceOperateSpray = 1
+    End Enum
+    Public Enum DifferenceMethodEnum
+        DifferenceMethodExplicit = 0
+    End Enum
+    Public Enum effectiveorfareaSourceEnum
+        API526 = 0
+    End Enum
+    Public Enum EndPointEnum
+        EndPointTwo = 2
+    End Enum
+    Public Enum EnergyRateFlowUnits_Enum
+        cCFS = 0
+        cLbm_s = 1
+    End Enum
+    Public Enum ExceedAtObjEnum
+        ExceedAtObj_US = 0
+        ExceedAtObj_DS = 1
+    End Enum
+    Public Enum FathomAppEnum
+        App_FathomGWV1 = 0
+        App_FathomV7 = 1
+    End Enum
+    Public Enum FlowDirOptEnum
+        eFlowIn = 0
+        eFlowOut = 1
+    End Enum
+    Public Enum gendebugEnum
+        gendebugInterCancel = 0
+        gendebugMatLib = 1
+        gendebugModelRun = 2
+        gendebugStatup = 3
+    End Enum
+    Public Enum gKTypeEnum
+        gCVKv = 0
+        gRelKCalc = 1
+        gRelKMinor = 2
+        gRelKv = 3
+    End Enum
+    Public Enum globalmultEnum
+        globalmultPipeMaterial = 0
+    End Enum
+    Public Enum gTagTypeEnum
+        gJctAvalvArea_ft2 = 0
+        gJctDeltaH_ft = 1
+        gJctDeltaP_psia = 2
+        gJctFlow_cfs = 3
+        gJctFlow_lbs = 4
+        gJctInPress_psi = 5
+        gJctLossCoeff_Cv = 6
+        gJctLossCoeff_Cv2 = 7
+        gJctLossCoeff_K = 8
+        gJctOutFlowAcc_cf = 9
+        gJctOutFlowAcc_lb = 10
+        gJctOutPress_psi = 11
+        gJctPerValvOpen_pct = 12
+        gOrificeArea_ft2 = 13
+        gOrificeDiameter_ft = 14
+    End Enum
+    Public Enum InputVariablesEnum
+        DiaOptIV = 0
+        FlowPipeIV = 1
+        FluidNameIV = 2
+        HTModelIV = 3
+        JunctionsIV = 4
+        LabelIV = 5
+        MaterialIV = 6
+        MaterialTypeIV = 7
+        RoughnessPipeIV = 8
+        SizeIV = 9
+        StatusIV = 10
+        TypeOptIV = 11
+    End Enum
+    Public Enum JctModelStatusEnum
+        FLOWPIPECLOSED = 0
+        FULLYCLOSED = 1
+        JMS_MODEL_COMPLETED = 2
+        JMS_MODEL_CV_LESS_1 = 3
+        MODEL = 4
+        TANKCLOSED = 5
+    End Enum
+    Public Enum JctObjectTypeEnum
+        JCTYPE_3WAY_VALVE = 0
+        JCTYPE_CHECK_VALVE = 1
+        JCTYPE_CONTROL_VALVE = 2
+        JCTYPE_RELIEF_VALVE = 3
+        JCTYPE_VALVE = 4
+    End Enum
+    Public Enum JctSpecCondEnum
+        scjctClosed = 1
+        scjctPrValveClosePos = 3
+        scjctPrValveCloseNeg = 4
+        jctCondCheckValveBack = 5
+    End Enum
+    Public Enum JctTeeWyeLossTypeEnum
+        JctTeeWyeLossTypeLocal = 0
+    End Enum
+    Public Enum Jet_Pump_Enum
+        cGaugePressure = 0
+        cHead = 1
+    End Enum
+    Public Enum Jet_Pump_Flow_Enum
+        Volume = 0
+        Mass = 1
+    End Enum
+    Public Enum JTypeEnum
+        JctTypeInternalBC = 0
+        JctTypeJctEqn = 1
+        JctTypePATB = 2
+        JctTypeTauChoice = 3
+        JctTypeTeeWye = 4
+        JctTypeWye = 5
+    End Enum
+    Public Enum JunctionElement_JctTypeEnum
+        ResAnalysis = 0
+    End Enum
+    Public Enum JunctionEnum
+        TANK = 0
+    End Enum
+    Public Enum KnownParametersEnum
+        Pressure = 1
+    End Enum
+    Public Enum MenuOptionsEnum
+        MENUOPTION_VIEW = 0
+    End Enum
+    Public Enum ModelStatusEnum
+        DeadEnd = 0
+        DeadEndClosure = 1
+        HeatTransferXTS = 2
+        ModelClosed = 3
+        ModelClosedXTS = 4
+        ModelOpen = 5
+        Other = 6
+        PumpPumpInterupt = 7
+        RestrictedUserAccessXTS = 8
+        Stagnant = 9
+        XTSAreBoundaryFlow = 10
+    End Enum
+    Public Enum NotSavedTFEnum
+        NoFalse = 0
+    End Enum
+    Public Enum OptimizationCostEnum
+        optCostNone = 0
+    End Enum
+    Public Enum OptimizationLevelEnum
+        optStage2 = 2
+        OPTIMIZE_DISCRETE_SIZING = 4
+        DYNAMIC_COST_REPORT = 5
+    End Enum
+    Public Enum OptimizationStatusEnum
+        i0NotPerformed = 0
+    End Enum
+    Public Enum OutputGrid_SummaryGridList_Enum
+        TankTrans = 0
+    End Enum
+    Public Enum OutputReportForm_TypeEnum
+        Dlg = 0
+    End Enum
+    Public Enum PipeRoughTypeEnum
+        Absolute = 0
+    End Enum
+    Public Enum PipeSpecCondEnum
+        scpipeClosed = 1
+    End Enum
+    Public Enum Position_Enum
+        cEntering = 0
+        cLeaving = 1
+    End Enum
+    Public Enum PressureEqnTypeEnum
+        Pressure = 0
+        Head = 1
+    End Enum
+    Public Enum primaryCurveLinkEnum
+        VFD = 0
+    End Enum
+    Public Enum PrimaryReportWindowEnum
+        OutputReportRBPrint = 0
+    End Enum
+    Public Enum ProblemTypeFlowEnum
+        psigpm = 0
+    End Enum
+    Public Enum PumpClsCategoryEnum
+        pumpcategoryPumpAsTurbine = 0
+    End Enum
+    Public Enum PumpGroupEnum
+        ParallelLoad = 0
+    End Enum
+    Public Enum PumpStatusEnum
+        PUMP_CLOSED = 0
+    End Enum
+    Public Enum QLEnteredInTermsOfEnum
+        pressureEntered = 0
+    End Enum
+    Public Enum ReferencePressureEnum
+        GaugePressures = 0
+    End Enum
+    Public Enum RefPressureLocationEnum
+        DownStream = 0
+    End Enum
+    Public Enum RelaxationTypeEnum
+        AUTORELAX = 0
+    End Enum
+    Public Enum reliefvalvelosstypeofeqnEnum
+        reliefvalvelosstypeofeqn_Istvan = 0
+        reliefvalvelosstypeofeqn_Manufacturers_KV_FULL_OPEN = 1
+    End Enum
+    Public Enum reliefValveSetpointEnum
+        reliefValveSetpointHead = 0
+        reliefValveSetpointPressure = 1
+    End Enum
+    Public Enum ReliefValveStateEnum
+        ReliefValveLeaving = 0
+        open = 1
+    End Enum
+    Public Enum ReliefValveTypeEnum
+        nearZeroCv = 0
+        ReliefValveType_On_Flowing_Leg = 1
+        ReliefValveType_On_Nonexistent_Leg = 2
+        ReliefValveType_On_NonFlowing_Leg = 3
+        reliefValveTypeAgainstFlow = 4
+        reliefValveTypeBackAgainstFlow = 5
+        reliefValveTypeReverseEffective = 6
+        valveCheck = 7
+        valveNormal = 8
+    End Enum
+    Public Enum rootEnum
+        rootNone = 0
+    End Enum
+    Public Enum roughnessEnum
+        roughnessChen = 0
+        roughnessCommercialSteelTurbulentOnly = 1
+    End Enum
+    Public Enum scaletableEnum
+        scaletableCv = 0
+        scaletablePower = 1
+    End Enum
+    Public Enum ScenarioIndexEnum
+        ShowMultiScenarioData = 1
+    End Enum
+    Public Enum ScreenLossCalcTypeEnum
+        BlockedFraction = 0
+    End Enum
+    Public Enum SelObjEnum
+        SelObjBoth = 0
+        SelObjPipe = 1
+        SelObjJct = 2
+    End Enum
+    Public Enum SensitivityLevelEnum
+        COSTONLY_SENSITIVITY = 0
+        DISCRETE_SENSITIVITY = 1
+        NO_SENSITIVITY = 2
+        STEP_SENSITIVITY = 3
+    End Enum
+    Public Enum SlurryDerateEnum
+        None = 0
+        FixedUserDefined = 3
+    End Enum
+    Public Enum SlurryPumpDeRatingOptionEnum
+        cUserSelectedHeadFlowEfficiency_ConstantFSU = 3
+    End Enum
+    Public Enum SolutionStageEnum
+        SolverInitialized = 0
+        SolverRunning = 1
+        SolutionComplete = 2
+    End Enum
+    Public Enum SolutionStatusEnum
+        JctSolutionFailure = 0
+        JctSolved = 1
+        JctSolvedNothingSet = 2
+        JctSolvedT1_PipeIsolatedSolvedAllOtherCases = 3
+        JctSolvedT2_PipeIsolatedSolvedAllOtherCases = 4
+        PipeIsolatedRunHasStagnantRef = 5
+        PipeSolved = 6
+    End Enum
+    Public Enum SolveOKEnum
+        SolOK = 0
+    End Enum
+    Public Enum SolverStatusEnum
+        statusAbort3 = 0
+        statusCutSegment = 1
+        statusReductionExpansion = 2
+    End Enum
+    Public Enum SpecialCondEnum
+        JctNormalCutOff = 0
+    End Enum
+    Public Enum SpecialConditionsEnum
+        specialconditionNONE = 0
+        specialconditionCLOSED = 1
+        specialconditionOPEN = 2
+    End Enum
+    Public Enum SpecialJctsEnum
+        SPEC_NO_DATA = 0
+    End Enum
+    Public Enum systemdataModelTypeEnum
+        systemdataModelTypeSteadyGlobalProps = 0
+        systemdataModelTypeSteadyVariableProps = 1
+        systemdataModelTypeTransient = 2
+    End Enum
+    Public Enum TankPressureParamInitiallyEnum
+        KNOWN_LIQ_ELEV = 0
+        KNOWN_PRESSURE = 1
+    End Enum
+    Public Enum TankTransientModelEnum
+        tanktransientCalculateLevel = 0
+        tanktransientSpecifiedGasPressure = 1
+        tanktransientSpecifiedLevel = 2
+        tanktransientSpecifiedMaxGasPressure = 3
+    End Enum
+    Public Enum TemperatureEnthalpyOptionEnum
+        Absolute = 0
+    End Enum
+    Public Enum TemperatureUnitEnum
+        Fahrenheit = 0
+        Celsius = 1
+        Rankine = 2
+        Kelvin = 3
+    End Enum
+    Public Enum TemperatureUnitsEnum
+        DegF = 0
+        DegC = 1
+        DegR = 2
+        DegK = 3
+    End Enum
+    Public Enum ThermalEffTypeEnum
+        Air = 0
+        ConstantHeatSupplied = 1
+        ConstantPercentMechanicalEnergyDeliveredToWater = 2
+        SeaWater = 3
+        User = 4
+    End Enum
+    Public Enum TimeFormatEnum
+        tfHHMM = 0
+        tfHHMMNumDays = 1
+        tfNumDays = 2
+    End Enum
+    Public Enum TraceTypeEnum
+        Flux = 0
+    End Enum
+    Public Enum TransferHeat_Enum
+        cFixedTemp = 0
+        cTransferHeat = 1
+    End Enum
+    Public Enum TVSimpleTypeEnum
+        None = 0
+        Haaland_Newton = 1
+        Haaland_Fast_Method = 2
+        Swamee_Fast_Method = 3
+        ModifiedSwamee_Fast_Method = 4
+    End Enum
+    Public Enum UseTankVolumeDataEnum
+        DontUseTVTable = 0
+    End Enum
+    Public Enum ValveConditionEnum
+        NormalCondition = 0
+        ClosedCondition = 1
+        PowerFailureCondition = 2
+    End Enum
+    Public Enum ValveControlTypeEnum
+        piezometric = 0
+    End Enum
+    Public Enum ValveLossTypeEnum
+        LossCurve = 0
+        LossLooking = 1
+        ValveLossCvValve = 2
+        ValveLossLinear = 3
+    End Enum
+    Public Enum ValveStateEnum
+        Normal = 0
+    End Enum
+    Public Enum ValveTypeEnum
+        BoundarPressureMimicking = 0
+        CONTROL_INLINE_MANUAL = 1
+        PipeMimicking = 2
+        SPRAY = 3
+        TwoWayMimicking = 4
+        ValveInLine = 5
+    End Enum
+    Public Enum VariablePropertiesTypeEnum
+        VariablePropertiesToggleOn = 1
+    End Enum
+    Public Enum VariablePropertyEnum
+        propertyConstant = 0
+    End Enum
+End Module
