@@ -35,6 +35,9 @@ Partial Public Module GlobalDeclarations
     Public Enum costcalcmodeEnum
         costcalcPumpEnergy = 0
     End Enum
+    Public Enum DatabaseObject
+        CustomJctType = 0
+    End Enum
     Public Enum datasourceEnum
         datasourceParent = 0
         datasourceScenario = 1
@@ -77,6 +80,11 @@ Partial Public Module GlobalDeclarations
         eventValvePercentOpen = 26
         eventVelocity = 27
         eventVolFlow = 28
+    End Enum
+    Public Enum ExeSourceState
+        Notdemosourcestate = 1
+        fathomdemosourcestate = 2
+        idesourcestate = 3
     End Enum
     Public Enum FluidDatabaseEnum
         ChemPack_Gas = 0
@@ -173,6 +181,13 @@ Partial Public Module GlobalDeclarations
         NoVariableImpeller = 0
         ConstantSpeedVariableImpeller = 1
         VariableSpeedVariableImpeller = 2
+    End Enum
+    Public Enum RelationalOperators
+        StrictlyLessThan = 0
+        LessThanOrEqual = 1
+        EqualTo = 2
+        GreaterThanOrEqual = 3
+        StrictlyGreaterThan = 4
     End Enum
     Public Enum sizingColorsEnum
         sizingColorCostOnly = 0

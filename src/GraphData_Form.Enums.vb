@@ -1,5 +1,9 @@
 ''' <summary>The enums that the graph data window names without qualifier.</summary>
 Partial Class GraphData_Form
+    Public Enum ClosedType_EnumList
+        FullOpen = 0
+        NeverFail = 1
+    End Enum
     Public Enum ComponentClassEnum
         ComponentClassIdJctPump = 0
     End Enum
@@ -18,12 +22,19 @@ Partial Class GraphData_Form
         massflow = 0
         volumetricflow = 1
     End Enum
+    Public Enum PressureDischargeType
+        Differential = 0
+        HGL_difference = 1
+    End Enum
     Public Enum PresType_Enum
         Pressure = 0
         Head = 1
     End Enum
     Public Enum PumpControlEnum
         None = 0
+    End Enum
+    Public Enum PumpTypes
+        eTraditional = 0
     End Enum
     Public Enum transJctOutEnum
         transJctOutAllPStagIn = 0

@@ -64,6 +64,10 @@ Partial Friend Class Pump
         ratio = 1
         size = 2
     End Enum
+    Public Enum LabelSuffix
+        OptimizeDiam = 1
+        OptimizeCost = 2
+    End Enum
     Public Enum MaxEfficiencyEnum
         NoCorrection = 0
         UserSpecifiedFlow = 1
@@ -73,6 +77,14 @@ Partial Friend Class Pump
         Steady = 0
         PeriodicSimple = 1
         PeriodicDetailed = 2
+    End Enum
+    Public Enum PumpPowerUnits
+        BY = 0
+        hp = 1
+    End Enum
+    Public Enum PumpPressUnits
+        feet = 0
+        psi = 1
     End Enum
     Public Enum PumpStagnationConditionEnum
         Stagnation = 0

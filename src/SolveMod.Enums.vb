@@ -243,6 +243,12 @@ Partial Module SolveMod
         Stagnant = 9
         XTSAreBoundaryFlow = 10
     End Enum
+    Public Enum MultiScenDisplayModes
+        msNone = 0
+    End Enum
+    Public Enum NewtonianOrNonNewtonian
+        Newtonian = 0
+    End Enum
     Public Enum NotSavedTFEnum
         NoFalse = 0
     End Enum
@@ -262,6 +268,14 @@ Partial Module SolveMod
     End Enum
     Public Enum OutputReportForm_TypeEnum
         Dlg = 0
+    End Enum
+    Public Enum PipeParamIndices
+        PIPE_FIRST_ELEMENT_ID = 1001
+        PIPE_LAST_ELEMENT_ID = 1002
+        PIPE_CPI_TOTAL_RESUSPENDED_MASS = 1003
+        PIPE_CPI_SLURRY_COMPOSITION = 1004
+        PIPE_CPI_BUILDING = 1005
+        PIPE_USER_BASE_POINT_ID = 1006
     End Enum
     Public Enum PipeRoughTypeEnum
         Absolute = 0
@@ -291,6 +305,9 @@ Partial Module SolveMod
     End Enum
     Public Enum PumpGroupEnum
         ParallelLoad = 0
+    End Enum
+    Public Enum PumpState
+        normal = 0
     End Enum
     Public Enum PumpStatusEnum
         PUMP_CLOSED = 0
@@ -413,6 +430,21 @@ Partial Module SolveMod
         tanktransientSpecifiedLevel = 2
         tanktransientSpecifiedMaxGasPressure = 3
     End Enum
+    Public Enum TConstantDensity
+        cConstant = -1
+    End Enum
+    Public Enum TControlValveControlType
+        cPressureSet = 3
+    End Enum
+    Public Enum TControlValveType
+        cControlValve = 0
+        cPressureRegulating = 1
+        cInverseControlValve = 2
+        cCheckValve = 3
+    End Enum
+    Public Enum TCVState
+        cNormallyClosed = 2
+    End Enum
     Public Enum TemperatureEnthalpyOptionEnum
         Absolute = 0
     End Enum
@@ -435,10 +467,79 @@ Partial Module SolveMod
         SeaWater = 3
         User = 4
     End Enum
+    Public Enum THEXCurveFitOption
+        cEquation = 0
+        cTable = 1
+    End Enum
+    Public Enum THexType
+        cInputHeatRate = 0
+        cCalc_Flow = 1
+        cInputPrimaryTwo = 2
+        cInputTubeTwo = 3
+        cInputTubeTwoNG = 4
+        cCurveFitHeat = 5
+        cInputZetaCalcArea = 6
+        cInputZetaEnterArea = 7
+        cInputPrimaryTwo_old = 8
+    End Enum
     Public Enum TimeFormatEnum
         tfHHMM = 0
         tfHHMMNumDays = 1
         tfNumDays = 2
+    End Enum
+    Public Enum TIndependantVariableType
+        cConstant = 0
+    End Enum
+    Public Enum TJunctionModelStatus
+        cInActive = 5
+        cCheckIfActive = 6
+        cCheckAndActivate = 7
+    End Enum
+    Public Enum TJunctionType
+        cBranch = 1
+        cTank = 2
+        cFlowKnown = 3
+        cPressureKnown = 4
+        cValve = 8
+        cControlValve = 9
+        cDeadEndJct = 11
+        cOrifice = 12
+        cHeatExchanger = 15
+        cSprayHeader = 16
+        cPump = 17
+        cJetPump = 18
+        cReliefValve = 21
+        cPressureRegulator = 26
+        cJunction3Way = 27
+        cWeir = 28
+        cChokedFlow = 30
+        cFlowAndPressureKnown = 31
+        cSteamLeak = 32
+        cSpecialCondition = 33
+        cHalonTank = 34
+        cFloodLevel = 35
+        cNullJct = 36
+        cAirOrVapor = 37
+        cAndValve = 38
+        cJT_Junction = 39
+        cSelfControllingValve = 40
+        cButterflyValve = 41
+    End Enum
+    Public Enum TPumpCategory
+        cSubmergedPump = 8
+    End Enum
+    Public Enum TPumpExceededAction
+        cShutDownPump = 3
+    End Enum
+    Public Enum TPumpMaxEfficiencyOption
+        cNoMaxEfficiencyFlow = 0
+    End Enum
+    Public Enum TPumpType
+        cVariableFlowHead = 0
+        cVariableFlowStaticHead = 1
+        cHeadInFeet = 2
+        cHeadInPSID = 3
+        cHeadInFeetLbftPerLbm = 4
     End Enum
     Public Enum TraceTypeEnum
         Flux = 0
@@ -446,6 +547,22 @@ Partial Module SolveMod
     Public Enum TransferHeat_Enum
         cFixedTemp = 0
         cTransferHeat = 1
+    End Enum
+    Public Enum TReliefValveCrackPressureType
+        cGage = 0
+        cAbs = 1
+    End Enum
+    Public Enum TReliefValveState
+        cInactive = 0
+    End Enum
+    Public Enum TReliefValveType
+        cVacuumBreaker = 2
+    End Enum
+    Public Enum TSpecialJctCondition
+        cOneWay = 5
+    End Enum
+    Public Enum TVariableProperties
+        cNone = 0
     End Enum
     Public Enum TVSimpleTypeEnum
         None = 0
@@ -484,6 +601,9 @@ Partial Module SolveMod
     End Enum
     Public Enum VariablePropertiesTypeEnum
         VariablePropertiesToggleOn = 1
+    End Enum
+    Public Enum VariableProperty
+        Specified = 0
     End Enum
     Public Enum VariablePropertyEnum
         propertyConstant = 0
