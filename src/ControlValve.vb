@@ -61,6 +61,17 @@ Public Class ControlValve
     End Enum
 
     ''' <summary>
+    ''' Starts a new review of the valve against the present solution: the failure found before is
+    ''' cleared, so that the solver's state check decides it anew; a failure it finds dates from
+    ''' ReviewTime (seconds).
+    ''' </summary>
+    Public Sub ReviewValveCondition(ByVal ReviewTime As Double)
+        ValveFailed = False
+        SolverFailureState = CVFailedCause.CVFailedNone
+        ValveFailureTime = ReviewTime
+    End Sub
+
+    ''' <summary>
     ''' K of the fully open valve referred to the inlet pipe: FullOpenLoss is a Cv (gpm/psi^0.5)
     ''' unless LossType says K; K = 891 d^4 / Cv^2 with d in inches. VelFullOpen returns the inlet
     ''' pipe's velocity (ft/s) at its present flow.

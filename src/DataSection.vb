@@ -25,4 +25,9 @@ Friend MustInherit Class DataSection
         Return InputName & ": " & OtherValue & " -> " & MyValue
     End Function
 
+    ''' <summary>True for the sections of the Analysis Setup this program has (those of Section).</summary>
+    Friend Shared Function IsAnalysisSetupSectionValidForApp(ByVal SubSection As AnalysisSetup.Section) As Boolean
+        Return [Enum].IsDefined(GetType(AnalysisSetup.Section), SubSection)
+    End Function
+
 End Class

@@ -13,11 +13,41 @@ Partial Public Module GlobalDeclarations
     Public AllJctTypeObj As JunctionCommon
     Public JctPump() As JunctionCommon
     Public JctHeatExch() As JunctionCommon
+    Public JctControlValve() As JunctionCommon
     Friend MessageManager As MessageMgr
     Public TransOutFile As New TransientOutputFile
     Public TransientEventSimpleList As New Dictionary(Of String, TransientEventSimple)
     Public TransientEventMultiConditionList As New Dictionary(Of String, TransientEventMultiCondition)
     Public LanguageObj As New Language
+    Public PumpConstraints As New DesignRequirementMgr
+    Public OutputNotesMgr As New OutputNotesManager
+    Public ExcelExportMgr As New ExcelExportManager
+    Friend JctTagRegister As New TagRegister_Cls(ComponentData.objtypesEnum.objtypeJct)
+    Friend PipeTagRegister As New TagRegister_Cls(ComponentData.objtypesEnum.objtypePipe)
+    Friend SelectedObjs As New SelectedObjects_Cls
+    ''' <summary>The toolbox setup of each junction type, 1 to 29.</summary>
+    Public ToolboxData(29) As ToolboxDataType
+
+    ''' <summary>
+    ''' The toolbox setup of one junction type: its place among the tools (above 0 among the tools
+    ''' shown, below 0 among those set aside, 0 not listed), the icon, rotation and colour the user
+    ''' chose, those to revert to and the program's own, and whether the shortcut buttons show
+    ''' their button and label.
+    ''' </summary>
+    Public Structure ToolboxDataType
+        Public Position As Integer
+        Public UserDefaultIcon As Integer
+        Public UserDefaultRotation As Integer
+        Public UserDefaultColor As Color
+        Public RevertDefaultIcon As Integer
+        Public RevertDefaultRotation As Integer
+        Public RevertDefaultColor As Color
+        Public AFTDefaultIcon As Integer
+        Public AFTDefaultRotation As Integer
+        Public AFTDefaultColor As Color
+        Public ShowShortcutButton As Boolean
+        Public ShowShortcutLabel As Boolean
+    End Structure
 
     '//** Program mode, licence and module switches
     Public EXE_Mode As Boolean = True
@@ -44,6 +74,8 @@ Partial Public Module GlobalDeclarations
     Public AFTAppName As String = GetAppNameFromNumber(GetAppNumber(""))
     Public RENVEVIAAppName As String = AFTAppName
     Public PrevAppVersion As String = ""
+    ''' <summary>The version code of the running program as model files store it: the two-digit application number and three version digits, e.g. "01052" for version 5.2.</summary>
+    Public AppVersion As String = CInt(appNumbers.appNumberCurrent).ToString("00") & CInt(GetAppVersion() * 10).ToString("000")
     Public ProjectName As String = ""
     Public ProjectPathName As String = ""
     Public OutputFilePathName As String = ""
@@ -57,9 +89,25 @@ Partial Public Module GlobalDeclarations
     Public PrintFontItalic As Boolean
 
     '//** Windows with a fixed class
+    Public FORMMDI As MDI_Form
+    Public FORMMenus As Menus_Form
+    Public FORMWorkspace As Workspace_Form
+    Public FORMInput As Input_Form
+    Public FORMOutput As Output_Form
+    Public FORMVisual As Visual_Form
+    Public FormGraphTabber As GraphTabber_Form
     Public FORMGraph As Graph_UC
     Public FORMSolutionProgress As SolutionProgress_Form
     Friend FORMSizingPanel As SizingConfigPanel_Form
+
+    ''' <summary>The sizing window's preferences that its files name by type.</summary>
+    Public Class sizingPreferences
+        ''' <summary>Where the sizing navigation panel stands (ComponentData.SizingPrefs.SNPOrientation).</summary>
+        Public Enum SNPOrientationEnum
+            SNPOrientTop = 0
+            SNPOrientBottom = 1
+        End Enum
+    End Class
 
     '//** Indices into a pump's event parameters and transient data sets
     Public Const EventType1 As Integer = 0

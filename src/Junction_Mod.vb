@@ -110,4 +110,42 @@ Public Module Junction_Mod
         Return Texts(Index)
     End Function
 
+    ''' <summary>
+    ''' The Darby 3-K constants (K1, Ki, Kd) of elbows and bends, by the table row LossType: 0-8 the 90
+    ''' deg. elbows (threaded standard and long radius; flanged or welded r/D 1, 2, 4 and 6; mitered
+    ''' with 1, 2 and 3 welds), 9-12 the 45 deg. elbows (threaded standard, long radius, mitered with
+    ''' 1 and 2 welds) and 13-15 the 180 deg. bends (threaded close return, flanged, all with r/D
+    ''' 1.5). Any other row gives three zeros (16 is the user's own constants).
+    ''' </summary>
+    Public Sub Darby3KLossTypeValues_Elbows(ByVal LossType As Integer, ByRef K1 As Single, ByRef Ki As Single, ByRef Kd As Single)
+        Darby3KRow(LossType, {800, 800, 800, 800, 800, 800, 1000, 800, 800, 500, 500, 500, 500, 1000, 1000, 1000},
+                   {0.14, 0.071, 0.091, 0.056, 0.066, 0.075, 0.27, 0.068, 0.035, 0.071, 0.052, 0.086, 0.052, 0.23, 0.12, 0.1},
+                   {4, 4.2, 4, 3.9, 3.9, 4.2, 4, 4.1, 4.2, 4.2, 4, 4, 4, 4, 4, 4}, K1, Ki, Kd)
+    End Sub
+
+    ''' <summary>
+    ''' The Darby 3-K constants of valves by the table row LossType: 0 angle valve 45 deg., 1 angle
+    ''' valve 90 deg., 2 globe valve, 3-5 plug valve (branch flow, straight through, three-way flow
+    ''' through), 6 gate valve, 7 ball valve, 8 diaphragm (dam type), 9 swing check and 10 lift check
+    ''' valve. Any other row gives three zeros (11 is the user's own constants).
+    ''' </summary>
+    Public Sub Darby3KLossTypeValues_Valves(ByVal LossType As Integer, ByRef K1 As Single, ByRef Ki As Single, ByRef Kd As Single)
+        Darby3KRow(LossType, {950, 1000, 1500, 500, 300, 300, 300, 300, 1000, 1500, 2000},
+                   {0.25, 0.69, 1.7, 0.41, 0.084, 0.14, 0.037, 0.017, 0.69, 0.46, 2.85},
+                   {4, 4, 3.6, 4, 3.9, 4, 3.9, 3.5, 4.9, 4, 3.8}, K1, Ki, Kd)
+    End Sub
+
+    Private Sub Darby3KRow(ByVal Row As Integer, ByVal K1s() As Single, ByVal Kis() As Single, ByVal Kds() As Single, ByRef K1 As Single, ByRef Ki As Single, ByRef Kd As Single)
+        If Row < 0 OrElse Row > K1s.GetUpperBound(0) Then
+            K1 = 0 : Ki = 0 : Kd = 0
+        Else
+            K1 = K1s(Row) : Ki = Kis(Row) : Kd = Kds(Row)
+        End If
+    End Sub
+
+    ''' <summary>True for the junction type numbers this program has (those of JunctionCommon.JunctionType).</summary>
+    Public Function IsJctTypeValidForApp(ByVal JctType As Integer) As Boolean
+        Return [Enum].IsDefined(GetType(JunctionCommon.JunctionType), JctType)
+    End Function
+
 End Module

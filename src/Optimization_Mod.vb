@@ -254,4 +254,12 @@ Public Module Optimization_Mod
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' True when the full cost data (pipe and junction cost libraries, installed and operating costs)
+    ''' are shown: the sizing module is licensed. Without it only pump energy costs are calculated.
+    ''' </summary>
+    Public Function ShowFullCostInfo() As Boolean
+        Return AnsEnabled
+    End Function
+
 End Module

@@ -23,69 +23,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Public Module AutoStub_Globals
-    Public AppVersion As Object
-    Public Caption As Object
-    Public Function Darby3KLossTypeValues_Elbows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Darby3KLossTypeValues_Valves(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ExcelExportMgr As New Global.CodeBase.ExcelExportManager
-    Public FormGraphTabber As Global.CodeBase.GraphTabber_Form
-    Public FORMInput As Global.CodeBase.Input_Form
-    Public Function GetDifferenceStringForInput(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitializeProjectObjects(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsAnalysisSetupSectionValidForApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsJctTypeValidForApp(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public JctControlValve() As Global.CodeBase.AutoT_JctControlValve
-    Public JctTagRegister As Global.CodeBase.AutoT_JctTagRegister
-    Public Links As Object
-    Public OutputNotesMgr As New Global.CodeBase.OutputNotesManager
-    Public PipeTagRegister As Global.CodeBase.AutoT_PipeTagRegister
-    Public PumpConstraints As Global.CodeBase.DesignRequirementMgr
-    Public SelectedObjs As Global.CodeBase.AutoT_SelectedObjs
-    Public Function ShowFullCostInfo(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ToolboxData() As Global.CodeBase.AutoT_ToolboxData
-    Public Function UpdateTimeFormatting(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateTimeIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateTimeLabelSize(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateTimeLabelTooltip(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
-  Public Class AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SNPOrientBottom As Object
-    Public SNPOrientTop As Object
-  End Class
-  Public Class AutoT_AutoT_JctControlValve_JControlValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ReviewValveCondition(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public SolverFailureState As Object
-    Public ValveType As Object
-  End Class
   Public Class AutoT_AutoT_SizingConfigPanel_Form_FormChecklist_CheckListUC_OnForm
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -128,11 +65,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_GlobalDeclarations_sizingPreferences
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public SNPOrientationEnum As Global.CodeBase.AutoT_AutoT_GlobalDeclarations_sizingPreferences_SNPOrientationEnum
-  End Class
   Public Class AutoT_GraphData_Form_eUnitsType
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -150,6 +82,9 @@ Option Infer On
     End Sub
     Public Time As Object
   End Class
+  Partial Public Module GlobalDeclarations
+    Public GSCManager As Global.CodeBase.AutoT_GSCManager
+  End Module
   Public Class AutoT_GSCManager
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -207,50 +142,6 @@ Option Infer On
     End Sub
     Public ToJct As Object
   End Class
-  Public Class AutoT_JctControlValve
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public JControlValve As Global.CodeBase.AutoT_AutoT_JctControlValve_JControlValve
-    Public JctClosedBy As Object
-    Public JctIndex As Object
-    Public Number As Object
-    Public SpecialCondition As Object
-  End Class
-  Public Class AutoT_JctTagRegister
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CleanUpDeletedTags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_PipeTagRegister
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CleanUpDeletedTags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsTagInCurrentScenario(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SelectedObjs
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function GetSelectedJct(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetSelectedPipe(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumSelectedJcts As Object
-    Public NumSelectedPipes As Object
-    Public Function RemoveSelectedAnnotation(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_SizingConfigPanel_Form_FormChecklist
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -284,22 +175,6 @@ Option Infer On
     Public PressureUnits As Object
     Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
     Public TemperatureUnits As Object
-  End Class
-  Public Class AutoT_ToolboxData
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public AFTDefaultColor As Object
-    Public AFTDefaultIcon As Object
-    Public AFTDefaultRotation As Object
-    Public Position As Object
-    Public RevertDefaultColor As Object
-    Public RevertDefaultIcon As Object
-    Public RevertDefaultRotation As Object
-    Public ShowShortcutButton As Object
-    Public ShowShortcutLabel As Object
-    Public UserDefaultColor As Object
-    Public UserDefaultIcon As Object
-    Public UserDefaultRotation As Object
   End Class
   Public Class AutoT_Units_Mod_UnitFamily
     Public Sub New(ParamArray autoArgs() As Object)
@@ -463,15 +338,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Partial Public Module GlobalDeclarations
-    Public FORMMDI As Global.CodeBase.MDI_Form
-    Public FORMMenus As Global.CodeBase.Menus_Form
-    Public FORMVisual As Global.CodeBase.Visual_Form
-    Public FORMWorkspace As Global.CodeBase.Workspace_Form
-    Public GSCManager As Global.CodeBase.AutoT_GSCManager
-    Public sizingPreferences As Global.CodeBase.AutoT_GlobalDeclarations_sizingPreferences
-    Public FORMOutput As Global.CodeBase.Output_Form
-  End Module
   Partial Class GraphData_Form
     Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
       Return Nothing

@@ -483,9 +483,9 @@ Partial Module SolveMod
         cInputPrimaryTwo_old = 8
     End Enum
     Public Enum TimeFormatEnum
-        tfHHMM = 0
-        tfHHMMNumDays = 1
-        tfNumDays = 2
+        tfHHMM = 1
+        tfHHMMNumDays = 2
+        tfNumDays = 3
     End Enum
     Public Enum TIndependantVariableType
         cConstant = 0

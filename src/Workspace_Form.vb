@@ -72,6 +72,11 @@ Public Class Workspace_Form
         UpdateSelectionCount(True, False)
     End Sub
 
+    ''' <summary>A selection made with the mouse is the one that the selection commands work on.</summary>
+    Private Sub DiagramWS_MouseUp(sender As Object, e As MouseEventArgs) Handles DiagramWS.MouseUp
+        SelectedObjs.SetFrom(DiagramWS.Selection)
+    End Sub
+
     ''' <summary>Coming back to the workspace shows the view that was kept.</summary>
     Private Sub Workspace_Form_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         Zoom = LastZoom

@@ -27,6 +27,33 @@ Public Module Workspace_Mod
         ReDim JctObj(0)
         ReDim JctPump(0)
         ReDim JctHeatExch(0)
+        ReDim JctControlValve(0)
+    End Sub
+
+    ''' <summary>
+    ''' The objects of a new, empty project: its system, solution, output and transient settings,
+    ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the run's messages,
+    ''' notes, pump constraints, transient events and the workspace selection. The preferences
+    ''' read from the INI file stay as they are.
+    ''' </summary>
+    Public Sub InitializeProjectObjects()
+        ComponentData.SystemData = New SystemProperties
+        ComponentData.SolutionData = New SolutionData_Cls
+        ComponentData.OutputData = New OutputData_Cls
+        ComponentData.TransientControl = New TransientControl_Cls
+        ComponentData.ScenarioMgr = New Scenarios_Cls
+        ComponentData.WkspGroups = New GroupManager
+        ComponentData.DesignAlertMgr = New DesignAlertMgr_Cls
+        ComponentData.RawDataManager = New RawDataSetMgr
+        ComponentData.AddLossMgr = New AddLossMgr_Cls
+        ComponentData.AnnotationMgr = New AnnotationMgr_Cls
+        ComponentData.Bookmarks = New Bookmarks_Cls
+        MessageManager = New MessageMgr
+        OutputNotesMgr = New OutputNotesManager
+        PumpConstraints = New DesignRequirementMgr
+        SelectedObjs = New SelectedObjects_Cls
+        TransientEventSimpleList.Clear()
+        TransientEventMultiConditionList.Clear()
     End Sub
 
     ''' <summary>The slurry mode of the model: settling slurry while the settling slurry module is in use.</summary>
