@@ -38,12 +38,6 @@ Option Infer On
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
   End Class
-  Public Class AutoT_AutoT_Units_Mod_UnitFamily_UnitType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Status As Object
-    Public UnitSystem As Object
-  End Class
   Public Class AutoT_Dialog_Mod_Bookmarks
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -175,17 +169,6 @@ Option Infer On
     Public PressureUnits As Object
     Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
     Public TemperatureUnits As Object
-  End Class
-  Public Class AutoT_Units_Mod_UnitFamily
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function CopyMeFrom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetCustomIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UnitType() As Global.CodeBase.AutoT_AutoT_Units_Mod_UnitFamily_UnitType
   End Class
   Partial Class CustomizeIcon_Form
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
