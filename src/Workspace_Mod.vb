@@ -32,8 +32,9 @@ Public Module Workspace_Mod
 
     ''' <summary>
     ''' The objects of a new, empty project: its system, solution, output and transient settings,
-    ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the run's messages,
-    ''' notes, pump constraints, transient events and the workspace selection. The preferences
+    ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the junction that
+    ''' carries every junction type's data, the tag registers, the run's messages, notes, pump
+    ''' constraints, transient events and the workspace selection. The preferences
     ''' read from the INI file stay as they are.
     ''' </summary>
     Public Sub InitializeProjectObjects()
@@ -48,6 +49,9 @@ Public Module Workspace_Mod
         ComponentData.AddLossMgr = New AddLossMgr_Cls
         ComponentData.AnnotationMgr = New AnnotationMgr_Cls
         ComponentData.Bookmarks = New Bookmarks_Cls
+        AllJctTypeObj = New JunctionCommon
+        JctTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypeJct)
+        PipeTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypePipe)
         MessageManager = New MessageMgr
         OutputNotesMgr = New OutputNotesManager
         PumpConstraints = New DesignRequirementMgr
