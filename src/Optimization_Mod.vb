@@ -78,7 +78,6 @@ Public Module Optimization_Mod
     Public PipeConstraints As New DesignRequirementMgr
     Public JctConstraints As New DesignRequirementMgr
     Public CVConstraints As New DesignRequirementMgr
-    Public PumpConstraints As New DesignRequirementMgr
     Public NumberOfProjectPipeSizeRanges As Integer
     Public NumberOfProjectCVLists As Integer
     Public NumberOfProjectJctLists As Integer
@@ -325,5 +324,13 @@ Public Module Optimization_Mod
         Next
     End Sub
 #End Region
+
+    ''' <summary>
+    ''' True when the full cost data (pipe and junction cost libraries, installed and operating costs)
+    ''' are shown: the sizing module is licensed. Without it only pump energy costs are calculated.
+    ''' </summary>
+    Public Function ShowFullCostInfo() As Boolean
+        Return AnsEnabled
+    End Function
 
 End Module

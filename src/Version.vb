@@ -27,16 +27,6 @@ Module Version
     End Function
 
     ''' <summary>
-    ''' The running program's version code (GetAppVersion reads it back), written to model files as
-    ''' "Version=" and used for the key's profile.
-    ''' </summary>
-    Friend ReadOnly Property AppVersion As String
-        Get
-            Return GetAppNumber("").ToString("00") & CInt(GetAppVersion() * 10).ToString("000")
-        End Get
-    End Property
-
-    ''' <summary>
     ''' Version texts: 0 the full line (name, version, build and date), 1 "Version 5.2", 4 the build
     ''' date, 5 the application's full name, 6 the name with the major version, 8 the build number, 9 the
     ''' version number alone. Other indexes give "".

@@ -27,53 +27,38 @@ Public Module Workspace_Mod
         ReDim JctObj(0)
         ReDim JctPump(0)
         ReDim JctHeatExch(0)
+        ReDim JctControlValve(0)
     End Sub
 
     ''' <summary>
-    ''' The toolbox of the workspace, by junction type (1 to 29): every junction type of this
-    ''' application in use, in the order of its number.
-    ''' </summary>
-    Public ToolboxData() As ToolboxData_Cls = DefaultToolbox()
-
-    Private Function DefaultToolbox() As ToolboxData_Cls()
-        Dim Tools(29) As ToolboxData_Cls
-        Dim Position As Integer
-        For i As Integer = 1 To 29
-            Tools(i) = New ToolboxData_Cls
-            If IsJctTypeValidForApp(i) Then
-                Position += 1
-                Tools(i).Position = Position
-            End If
-        Next i
-        Return Tools
-    End Function
-
-    ''' <summary>True for the junction types this application offers (JunctionCommon.JunctionType).</summary>
-    Public Function IsJctTypeValidForApp(ByVal JctType As Integer) As Boolean
-        Return [Enum].IsDefined(GetType(JunctionCommon.JunctionType), JctType)
-    End Function
-
-    ''' <summary>
-    ''' The project data of a new, empty model: the analysis setup, a base scenario, and empty
-    ''' groups, alerts, annotations, bookmarks, raw data, user losses and
-    ''' print pages. The file name, the
-    ''' preferences and the modules in use stay as they are.
+    ''' The objects of a new, empty project: its system, solution, output and transient settings,
+    ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the junction that
+    ''' carries every junction type's data, the tag registers, the run's messages, notes, pump
+    ''' constraints, transient events, the workspace selection, the print pages and the model's
+    ''' original version. The preferences
+    ''' read from the INI file stay as they are.
     ''' </summary>
     Public Sub InitializeProjectObjects()
-        With ComponentData.SystemData
-            .LoadDefaults()
-        End With
-        ComponentData.SolutionData = New ComponentData.SolutionData_Cls
-        ComponentData.TransientControl = New ComponentData.TransientControl_Cls
-        ComponentData.OutputData.OutputReference = ""
+        ComponentData.SystemData = New SystemProperties
+        ComponentData.SolutionData = New SolutionData_Cls
+        ComponentData.OutputData = New OutputData_Cls
+        ComponentData.TransientControl = New TransientControl_Cls
         ComponentData.ScenarioMgr = New Scenarios_Cls
-        ComponentData.WkspGroups.Clear()
+        ComponentData.WkspGroups = New GroupManager
         ComponentData.DesignAlertMgr = New DesignAlertMgr_Cls
-        ComponentData.AnnotationMgr = New AnnotationMgr_Cls
-        ComponentData.Bookmarks = New ComponentData.Bookmarks_Cls
         ComponentData.RawDataManager = New RawDataSetMgr
         ComponentData.AddLossMgr = New AddLossMgr_Cls
+        ComponentData.AnnotationMgr = New AnnotationMgr_Cls
+        ComponentData.Bookmarks = New Bookmarks_Cls
         AllJctTypeObj = New JunctionCommon
+        JctTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypeJct)
+        PipeTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypePipe)
+        MessageManager = New MessageMgr
+        OutputNotesMgr = New OutputNotesManager
+        PumpConstraints = New DesignRequirementMgr
+        SelectedObjs = New SelectedObjects_Cls
+        TransientEventSimpleList.Clear()
+        TransientEventMultiConditionList.Clear()
         PrintPageConfigsInitialize(True)
         ProjectOrigAppVer = AppVersion
     End Sub
