@@ -25,6 +25,8 @@ Partial Module Dialog_Mod
     Friend MaxAllowedPipes As Integer = Integer.MaxValue
     ''' <summary>Help opens web pages (HelpSource) rather than the help file when True.</summary>
     Friend UseURLHelpLinks As Boolean
+    ''' <summary>The cost library (DatabaseObj) whose section headings the model file uses.</summary>
+    Private Const DBJUNCTIONSTATE As Integer = 1
     ''' <summary>Saves the model every few minutes (FORMMDI.TIM_AutoSave).</summary>
     Friend AutoSaveObj As AutoSave
     ''' <summary>The model-data parameters shown for pipes (its MD parameters).</summary>

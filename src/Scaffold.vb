@@ -163,7 +163,6 @@ Option Infer On
     Public Function CreateMaximumCostGroupsFromMercury(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public DBJUNCTIONSTATE As Object
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
     Public Function ResetLinksFromCustomSizeGroups(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -287,8 +286,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Partial Module USBKey_Mod
-  End Module
 Namespace AnalysisSetup
   Partial Class FluidPropertiesData
     Public ASME_Database As Object

@@ -117,7 +117,7 @@ Partial Friend Class StartupControl_Form
                 .WorkingFluidIndex = 0
             End If
 
-            If UnitsExist(FastTrackOptions.WorkingFluidName) Then
+            If .WorkingFluidOption > 0 Then
 
 
                 ' Pressure is required only while its box is enabled; recent fluids of DB type 1

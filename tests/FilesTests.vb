@@ -347,4 +347,34 @@ Public Class FilesTests
         End Try
     End Sub
 
+    ' Jobs 4/5: asking for a module on the start-up window checks its licence, and with no key the
+    ' box clears; Build Model hands the fluid, its pressure and temperature to the start, which
+    ' builds the new model with them and without the module.
+    <Fact>
+    Public Sub StartupWindowBuildsAFastTrackModel()
+        SetupProgram()
+        Try
+            XTSTotkenState = copyproStateEnum.copyproStateUnknown
+            Using Start As New StartupControl_Form
+                Start.Show()
+                Start.CHK_XTS.Checked = True
+                Assert.False(Start.CHK_XTS.Checked)
+                Assert.Contains("No license available", Start.LBL_XTS.Text)
+                Start.OPT_Water.Checked = True
+                Start.TXT_Pressure.Text = "2"
+                Start.TXT_Temperature.Text = "50"
+                Start.BTN_BuildModel.PerformClick()
+                Assert.Equal(DialogResult.OK, Start.DialogResult)
+                Assert.Equal(StartupControl_Form.FormExitOptions.startupFastTrackModel, Start.FormExitType)
+                OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
+            End Using
+            Assert.False(XTSEnabled)
+            Assert.Equal(Fluid.ASMEWaterName, ComponentData.SystemData.ProjectFluid(1).FluidName)
+            Assert.Equal(2.0!, ComponentData.SystemData.Pressure)
+            Assert.Equal(50.0!, ComponentData.SystemData.Temperature)
+        Finally
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
