@@ -114,5 +114,59 @@ Partial Friend Class ComponentData
                 End If
             Next
         End Sub
+
+        ''' <summary>The fields of Obj that a model-file line carries (numbers, text and flags), in their declared order.</summary>
+        Private Shared Function FileFields(ByVal Obj As Object) As IEnumerable(Of Reflection.FieldInfo)
+            Return Obj.GetType.GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).
+                Where(Function(F) F.FieldType.IsPrimitive OrElse F.FieldType Is GetType(String)).OrderBy(Function(F) F.MetadataToken)
+        End Function
+
+        Friend Shared Sub AppendFields(ByVal Obj As Object, ByVal Parts As List(Of String))
+            For Each F As Reflection.FieldInfo In FileFields(Obj)
+                Dim Value As Object = F.GetValue(Obj)
+                If F.FieldType Is GetType(String) Then
+                    Parts.Add(RemoveFluidComma(CStr(Value), "", False))
+                ElseIf F.FieldType Is GetType(Boolean) Then
+                    Parts.Add(If(CBool(Value), "1", "0"))
+                Else
+                    Parts.Add(CDecimalWrite(ToSTR(Value)))
+                End If
+            Next
+        End Sub
+
+        Friend Shared Sub ReadFields(ByVal Obj As Object, ByVal Parts As Queue(Of String))
+            For Each F As Reflection.FieldInfo In FileFields(Obj)
+                If Parts.Count = 0 Then Exit Sub
+                Dim Text As String = Parts.Dequeue
+                If F.FieldType Is GetType(String) Then
+                    F.SetValue(Obj, AddFluidComma(Text, False))
+                ElseIf F.FieldType Is GetType(Boolean) Then
+                    F.SetValue(Obj, Text <> "0")
+                Else
+                    F.SetValue(Obj, Convert.ChangeType(CDouble(Text, True), F.FieldType))
+                End If
+            Next
+        End Sub
+
+        ''' <summary>The system data as one model-file line: its fields, then each project fluid's.</summary>
+        Public Function BuildData() As String
+            Dim Parts As New List(Of String)
+            AppendFields(Me, Parts)
+            For i As Integer = 1 To NumberOfProjectFluids
+                ProjectFluid(i).AppendData(Parts)
+            Next i
+            Return String.Join(",", Parts)
+        End Function
+
+        ''' <summary>Takes the system data from a line BuildData wrote.</summary>
+        Public Sub ParseData(ByVal Line As String)
+            Dim Parts As New Queue(Of String)(Line.Split(","c))
+            ReadFields(Me, Parts)
+            ProjectFluid = New Fluid(NumberOfProjectFluids) {}
+            For i As Integer = 1 To NumberOfProjectFluids
+                ProjectFluid(i) = New Fluid
+                ProjectFluid(i).ReadData(Parts)
+            Next i
+        End Sub
     End Class
 End Class

@@ -297,4 +297,29 @@ Friend Class Fluid
         mvarConst = New Dictionary(Of String, Double())(Source.mvarConst)
         CPMixture = CType(Source.CPMixture.Clone, MixtureComponent())
     End Sub
+
+    ''' <summary>Adds the fluid's fields and property constants to the fields of a model-file line.</summary>
+    Friend Sub AppendData(ByVal Parts As List(Of String))
+        ComponentData.SystemProperties.AppendFields(Me, Parts)
+        Parts.Add(mvarConst.Count.ToString)
+        For Each Item As KeyValuePair(Of String, Double()) In mvarConst
+            Parts.Add(Item.Key)
+            Parts.Add(Item.Value.Length.ToString)
+            Parts.AddRange(Item.Value.Select(Function(Value) CDecimalWrite(ToSTR(Value))))
+        Next
+    End Sub
+
+    ''' <summary>Takes the fluid's fields and property constants from a model-file line, as AppendData wrote them.</summary>
+    Friend Sub ReadData(ByVal Parts As Queue(Of String))
+        ComponentData.SystemProperties.ReadFields(Me, Parts)
+        mvarConst.Clear()
+        For k As Integer = 1 To If(Parts.Count > 0, CInteger(Parts.Dequeue), 0)
+            Dim PropertyName As String = Parts.Dequeue
+            Dim Constants(CInteger(Parts.Dequeue) - 1) As Double
+            For i As Integer = 0 To Constants.GetUpperBound(0)
+                Constants(i) = CDouble(Parts.Dequeue, True)
+            Next i
+            mvarConst(PropertyName) = Constants
+        Next k
+    End Sub
 End Class

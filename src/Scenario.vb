@@ -16,6 +16,8 @@ Friend Class Scenario
     Public CostSettingsConverted As Boolean
     Friend PipeData As New List(Of String)
     Friend JctData As New List(Of String)
+    ''' <summary>The scenario's system data (its fluids and conditions), as SystemProperties.BuildData writes it.</summary>
+    Friend SystemDataLine As String = ""
     Friend Groups As GroupManager
     Friend Archive As New List(Of String)
     Friend MsgArchive As New List(Of String)
@@ -146,6 +148,7 @@ Friend Class Scenario
         For J As Integer = 1 To MaxJctIndex
             JctData.Add(JctObj(J).BuildData())
         Next
+        SystemDataLine = ComponentData.SystemData.BuildData()
         UpdateCurrentScenarioGroups(False)
         If MarkSaved Then ScenarioDataSavedFlag = True
     End Sub

@@ -148,6 +148,10 @@ Friend Class Scenarios_Cls
         Next
         MaxPipeIndex = S.PipeData.Count
         MaxJctIndex = S.JctData.Count
+        If S.SystemDataLine <> "" Then
+            ComponentData.SystemData = New ComponentData.SystemProperties
+            ComponentData.SystemData.ParseData(S.SystemDataLine)
+        End If
         ComponentData.AutoConnectAll(True, False)
         S.ResetGroupManagerToScenario(ComponentData.WkspGroups, True)
         CurrentNumber = Index
@@ -192,6 +196,8 @@ Friend Class Scenarios_Cls
         ErrString = ""
     End Sub
 
+    Private Const SystemDataKey As String = "System Properties="
+
     ''' <summary>Reads every scenario's [SCENARIO n] section. Returns 0, or -1 when a section is missing.</summary>
     Public Function ReadAllScenarios(ByVal FileNum As Integer, ByVal AppNum As Integer, ByVal ConvFromVer As Single) As Integer
         For i As Integer = 1 To NumScenarios
@@ -202,6 +208,8 @@ Friend Class Scenarios_Cls
                 .PipeData.Clear() : .JctData.Clear()
                 ReadObjectLines(FileNum, "Pipes", .PipeData)
                 ReadObjectLines(FileNum, "Junctions", .JctData)
+                Dim Line As String = NewLineInput(FileNum)
+                If Line.StartsWith(SystemDataKey) Then .SystemDataLine = Line.Substring(SystemDataKey.Length).Trim
             End With
         Next
         Return 0
@@ -260,6 +268,7 @@ Friend Class Scenarios_Cls
             For Each Line As String In Sc.PipeData : S.WriteLine(Line) : Next
             S.WriteLine("Junctions= " & Sc.JctData.Count.ToString)
             For Each Line As String In Sc.JctData : S.WriteLine(Line) : Next
+            S.WriteLine(SystemDataKey & " " & Sc.SystemDataLine)
         Next
     End Sub
 

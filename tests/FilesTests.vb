@@ -77,7 +77,8 @@ Public Class FilesTests
 
     ' Jobs 13/14/15: an untitled model saved through Save As (its name typed in the save dialog)
     ' becomes the project and the first recent file, its lock is taken, and the model opened again
-    ' through the open dialog is the same model: its pipes, junctions, connections and data.
+    ' through the open dialog is the same model: its pipes, junctions, connections and data, and its
+    ' fluid and conditions.
     <Fact>
     Public Sub SavedModelOpensAsTheSameModel()
         Dim Saved As String = SaveSmallModel()
@@ -109,6 +110,9 @@ Public Class FilesTests
             Assert.Equal(4.2!, JctObj(2).JValve.LossValue)
             Assert.Equal(2, PipeObj(2).UpstreamJctIndex)
             Assert.Equal(2, JctObj(3).PipeIndexSigned(1))
+            Assert.Equal(Fluid.ASMEWaterName, ComponentData.SystemData.ProjectFluid(1).FluidName)
+            Assert.Equal(70.0!, ComponentData.SystemData.Temperature)
+            Assert.Equal("deg. F", ComponentData.SystemData.TemperatureUnits)
         Finally
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)
