@@ -7,15 +7,6 @@ Option Strict Off
 ''' </summary>
 Partial Module Graphics
 
-    ''' <summary>The comparisons of a colour map entry, in the order the colour map tests them.</summary>
-    Public Enum RelationalOperators
-        StrictlyLessThan
-        LessThanOrEqual
-        EqualTo
-        GreaterThanOrEqual
-        StrictlyGreaterThan
-    End Enum
-
     ''' <summary>
     ''' A result label for every pipe (VRIndex 0 on) and then every junction. The first
     ''' VisualOutput.MaxVRImages labels can be dragged; the rest stay where they are put.

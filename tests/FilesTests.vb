@@ -1,0 +1,384 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the modal windows (message boxes, dialogs) that a path opens while it is in use: each
+''' is closed with Answer, and its text is kept in Texts.
+''' </summary>
+Friend NotInheritable Class DialogAnswerer
+    Implements IDisposable
+    Private WithEvents Tick As New Timer With {.Interval = 50}
+    Private ReadOnly Answer As DialogResult
+    Friend ReadOnly Texts As New List(Of String)
+
+    Friend Sub New(Optional ByVal Answer As DialogResult = DialogResult.OK)
+        Me.Answer = Answer
+        Tick.Start()
+    End Sub
+
+    ''' <summary>A file dialog gets this name typed in and is accepted.</summary>
+    Friend FileName As String
+
+    Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
+        For Each Window As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not Window.Modal Then Continue For
+            Dim NameBox As ComboBox = FindControls(Window).OfType(Of ComboBox).FirstOrDefault(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown)
+            If FileName IsNot Nothing AndAlso NameBox IsNot Nothing AndAlso Window.AcceptButton IsNot Nothing Then
+                NameBox.Text = FileName
+                Window.AcceptButton.PerformClick()
+                Continue For
+            End If
+            Dim Message As Reflection.FieldInfo = Window.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Texts.Add(If(Message Is Nothing, Window.Text, CStr(Message.GetValue(Window))))
+            Window.DialogResult = Answer
+        Next
+    End Sub
+
+    Private Shared Iterator Function FindControls(ByVal Parent As Control) As IEnumerable(Of Control)
+        For Each Child As Control In Parent.Controls
+            Yield Child
+            For Each Inner As Control In FindControls(Child)
+                Yield Inner
+            Next
+        Next
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tick.Dispose()
+    End Sub
+End Class
+
+Public Class FilesTests
+
+    ' A small model in a new fast-track project: a tank, a valve and an assigned pressure joined by
+    ' two pipes, numbered and connected the way the workspace and the scenario loader do it.
+    Private Shared Sub BuildSmallModel()
+        SetupProgram()
+        Dim Options As New StartupControl_Form.FastTrackFlags With {.UnitType = 0, .WorkingFluidOption = 1, .WorkingFluidDB = 4,
+            .WorkingFluidName = "ASME '97 Water", .FluidTemperature = 70, .FluidTemperatureUnits = "deg. F",
+            .FluidPressure = 1, .FluidPressureUnits = "atm"}
+        OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", Options)
+        Dim Types() As Integer = {0, JunctionCommon.JunctionType.Tank, JunctionCommon.JunctionType.Valve, JunctionCommon.JunctionType.AssignedPressure}
+        ReDim JctObj(3)
+        For i As Integer = 1 To 3
+            JctObj(i) = New JunctionCommon With {.Number = i, .JctIndex = i, .Elevation = 10.0! * i, .ElevationUnits = "feet"}
+            JctObj(i).InitializeJctType(Types(i))
+            JctObj(i).Name = "J" & i.ToString
+        Next
+        JctObj(2).JValve.LossValue = 4.2!
+        ReDim PipeObj(2)
+        For i As Integer = 1 To 2
+            PipeObj(i) = New Pipe_Cls With {.Number = i, .Name = "Line, " & i.ToString, .UpstreamJctLabel = i, .DownstreamJctLabel = i + 1,
+                .IDInput = 4.0! + i, .IDUnits = "inches", .Roughness = 0.0018, .RoughnessUnits = "inches"}
+            PipeObj(i).SetLength(100 * i, "feet")
+        Next
+        MaxJctIndex = 3 : MaxPipeIndex = 2
+        ComponentData.AutoConnectAll(True, False)
+    End Sub
+
+    ' Jobs 13/14/15: an untitled model saved through Save As (its name typed in the save dialog)
+    ' becomes the project and the first recent file, its lock is taken, and the model opened again
+    ' through the open dialog is the same model: its pipes, junctions, connections and data, and its
+    ' fluid and conditions.
+    <Fact>
+    Public Sub SavedModelOpensAsTheSameModel()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            Dim PipeLines() As String = {PipeObj(1).BuildData, PipeObj(2).BuildData}
+            Assert.True(ModelFileSaveSuccessful())
+            Assert.Equal(Saved, LastFile(1))
+            Assert.Contains("Small.fth", FORMMDI.Text)
+            Assert.EndsWith(".102116104", ProjectPathNameLocked(Saved))
+            Assert.Contains("User: ", File.ReadAllText(ProjectPathNameLocked(Saved)))
+            Assert.StartsWith("AFT FATHOM VERSION", File.ReadLines(Saved).First)
+
+            FORMMDI.MNU_FileNew()
+            Assert.Equal(0, MaxPipeIndex)
+            Using Answers As New DialogAnswerer With {.FileName = Saved}
+                OpenProjectDialog()
+                Assert.Empty(Answers.Texts)
+            End Using
+
+            Assert.Equal(Saved, ProjectPathName)
+            Assert.Equal(2, MaxPipeIndex)
+            Assert.Equal(3, MaxJctIndex)
+            Assert.Equal(PipeLines, {PipeObj(1).BuildData, PipeObj(2).BuildData})
+            For i As Integer = 1 To 3
+                Assert.Equal("J" & i.ToString, JctObj(i).Name)
+                Assert.Equal(10.0! * i, JctObj(i).Elevation)
+            Next
+            Assert.Equal(JunctionCommon.JunctionType.Valve, CType(JctObj(2).JctType, JunctionCommon.JunctionType))
+            Assert.Equal(4.2!, JctObj(2).JValve.LossValue)
+            Assert.Equal(2, PipeObj(2).UpstreamJctIndex)
+            Assert.Equal(2, JctObj(3).PipeIndexSigned(1))
+            Assert.Equal(Fluid.ASMEWaterName, ComponentData.SystemData.ProjectFluid(1).FluidName)
+            Assert.Equal(70.0!, ComponentData.SystemData.Temperature)
+            Assert.Equal("deg. F", ComponentData.SystemData.TemperatureUnits)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' The small model saved through Save As in a new folder; returns the file's path.
+    Private Shared Function SaveSmallModel() As String
+        BuildSmallModel()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Folder)
+        ProjectName = "Untitled"
+        Using Answers As New DialogAnswerer With {.FileName = Path.Combine(Folder, "Small.fth")}
+            FORMMDI.MNU_FileSave()
+        End Using
+        Return ProjectPathName
+    End Function
+
+    ' Jobs 1/2: the start-up window lists the recent models that still exist and the recent
+    ' fluids; a recent model's link closes it to open that model, which the start then opens.
+    <Fact>
+    Public Sub StartupWindowOpensARecentModel()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            LastFile(1) = Path.Combine(Path.GetDirectoryName(Saved), "Gone.fth")
+            LastFile(2) = Saved
+            For i As Integer = 3 To NumLastFiles : LastFile(i) = "" : Next
+            INIFileNotFound = False
+            FORMMDI.MNU_FileNew()
+            Using Start As New StartupControl_Form
+                Start.Show()
+                Assert.Equal(TrimFileName(Saved, 60), Start.LLBL_File1.Text)
+                Assert.False(Start.LLBL_File2.Visible)
+                Assert.Equal(Fluid.ASMEWaterName, RecentFluidList(1).Name)
+                Assert.Equal(NumRecentFluids, Start.CMB_RecentFluids.Items.Count)
+                Assert.Contains(GetAppVersionString(1), Start.LBL_VerAndDate.Text)
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Start.LLBL_File1, {New LinkLabelLinkClickedEventArgs(Start.LLBL_File1.Links(0))})
+                Assert.Equal(DialogResult.OK, Start.DialogResult)
+                Assert.Equal(StartupControl_Form.FormExitOptions.startupOpenModel, Start.FormExitType)
+                OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
+            End Using
+            Assert.Equal(2, MaxPipeIndex)
+            Assert.Equal(Saved, ProjectPathName)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 3: browsing from the start-up window takes the model chosen in the open dialog.
+    <Fact>
+    Public Sub StartupWindowBrowsesToAModel()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            Using Start As New StartupControl_Form, Answers As New DialogAnswerer With {.FileName = Saved}
+                Start.Show()
+                Start.BTN_BrowseToFile.PerformClick()
+                Assert.Equal(Saved, Start.FileToOpen)
+                Assert.Equal(StartupControl_Form.FormExitOptions.startupOpenModel, Start.FormExitType)
+            End Using
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Opens FileName the way the start opens a model it was given.
+    Private Shared Function OpenModel(ByVal FileName As String) As List(Of String)
+        Using Answers As New DialogAnswerer(DialogResult.No)
+            ProjectPathName = FileName
+            ProjectName = Path.GetFileName(FileName)
+            OpenNamedBuildFile()
+            Return Answers.Texts
+        End Using
+    End Function
+
+    ' Jobs 5/13/16: the open refuses a file that needs a module with no licence (the module stays
+    ' off and nothing is loaded), a file saved in Demo Option 2, and a superfile, which Save
+    ' Superfile writes as its one header line.
+    <Fact>
+    Public Sub OpenRefusesWhatItMayNotLoad()
+        Dim Saved As String = SaveSmallModel()
+        Dim Text As String = File.ReadAllText(Saved)
+        Try
+            File.WriteAllText(Saved, Text.Replace("XTS Use= 0", "XTS Use= -1"))
+            Assert.Contains("No license is available for the XTS module.", OpenModel(Saved))
+            Assert.False(XTSEnabled)
+            Assert.Equal(0, MaxPipeIndex)
+
+            File.WriteAllText(Saved, Text.Replace("[SCENARIO MANAGER]", "[SCENARIO  MANAGER]"))
+            Assert.Contains(OpenModel(Saved), Function(Message) Message.Contains("Cannot open file created in the Fathom Demo."))
+            Assert.Equal(0, MaxPipeIndex)
+
+            Dim Superfile As String = Path.ChangeExtension(Saved, ".fsf")
+            Using Answers As New DialogAnswerer With {.FileName = Superfile}
+                SaveSuperfile()
+            End Using
+            Assert.Equal("FATHOM " & GetAppVersion().ToString("0") & " SUPERFILE", File.ReadAllText(Superfile).Trim)
+            Assert.Contains("Input file is a Superfile.", OpenModel(Superfile))
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 17: a file of another application is converted on opening once the user agrees; in
+    ' PulsePak mode a file not marked for it asks first, and No leaves the model empty.
+    <Fact>
+    Public Sub OtherFilesAreConvertedOrRefusedOnOpening()
+        Dim Saved As String = SaveSmallModel()
+        Dim Text As String = File.ReadAllText(Saved)
+        Try
+            File.WriteAllText(Saved, Text.Replace("AFT FATHOM VERSION", "AFT ARROW VERSION"))
+            Dim Texts As List(Of String)
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                ProjectPathName = Saved
+                OpenNamedBuildFile()
+                Texts = Answers.Texts
+            End Using
+            Assert.Contains(Texts, Function(Message) Message.StartsWith("You are trying to open an Arrow 13.0 file in Fathom."))
+            Assert.Equal(2, MaxPipeIndex)
+
+            File.WriteAllText(Saved, Text)
+            PulsePakMode = True
+            Try
+                Assert.Contains(OpenModel(Saved), Function(Message) Message.StartsWith("You are opening a file into PulsePak"))
+            Finally
+                PulsePakMode = False
+            End Try
+            Assert.Equal(0, MaxPipeIndex)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 15: a model locked by another user is not opened while the user keeps the lock (the
+    ' default choice); the lock's details are offered.
+    <Fact>
+    Public Sub ALockedModelIsNotOpened()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            FORMMDI.MNU_FileNew()
+            ProjectPathNamePrev = ""
+            File.WriteAllText(ProjectPathNameLocked(Saved), "     Date: 1/1/2020" & vbCrLf & "     User: OTHER\someone" & vbCrLf)
+            Dim Texts As List(Of String)
+            Using Answers As New DialogAnswerer
+                ProjectPathName = Saved
+                OpenNamedBuildFile()
+                Texts = Answers.Texts
+            End Using
+            Assert.Contains("Model File Locked By Another User", Texts)
+            Assert.Equal(0, MaxPipeIndex)
+            Assert.Equal("Untitled", ProjectName)
+            Assert.Contains("someone", File.ReadAllText(ProjectPathNameLocked(Saved)))
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Job 12: auto-save saves the model once the set number of minutes has passed, not before.
+    <Fact>
+    Public Sub AutoSaveSavesAtTheInterval()
+        Dim Saved As String = SaveSmallModel()
+        Try
+            File.Delete(Saved)
+            AutoSaveObj.NumMinuesToAutoSave = 2
+            AutoSaveObj.StartAutoSave()
+            Assert.True(FORMMDI.TIM_AutoSave.Enabled)
+            AutoSaveObj.Increment()
+            Assert.False(File.Exists(Saved))
+            AutoSaveObj.Increment()
+            Assert.True(ModelFileSaveSuccessful(Saved))
+            Assert.False(AutoSaveObj.AutoSaveStarted)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' Jobs 6/7: the preferences panel of the start-up window applies and remembers its settings in
+    ' the INI file; a custom unit-name list read from a CSV file renames its units.
+    <Fact>
+    Public Sub StartupPreferencesAreRemembered()
+        SetupProgram()
+        Dim Names As String = Path.GetTempFileName
+        Try
+            File.WriteAllText(Names, "4,gal/min,gpm" & vbCrLf)
+            Using Start As New StartupControl_Form, Answers As New DialogAnswerer With {.FileName = Names}
+                Start.Show()
+                Start.BTN_Modify.PerformClick()
+                Start.CHK_ShowGrid.Checked = Not ComponentData.WorkspacePref.ShowGrid
+                Dim ShowGrid As Boolean = Start.CHK_ShowGrid.Checked
+                Start.BTN_LoadUnitCSV.PerformClick()
+                Start.BTN_RememberPreferences.PerformClick()
+                Assert.Equal(ShowGrid, ComponentData.WorkspacePref.ShowGrid)
+                Assert.Equal(If(ShowGrid, Northwoods.Go.GoViewGridStyle.Line, Northwoods.Go.GoViewGridStyle.None), FORMWorkspace.DiagramWS.GridStyle)
+                Assert.Contains("ShowGrid=" & ShowGrid.ToString, File.ReadAllText(INI_FileName))
+            End Using
+            Assert.Equal("gpm", GetCustomDisplayUnit(4, "gal/min"))
+        Finally
+            UnitFamily(4).UnitType(UnitFamily(4).GetCustomIndex("gal/min")).CustomName = ""
+            File.Delete(Names)
+            FORMMDI.Dispose()
+        End Try
+    End Sub
+
+    ' Job 8: a resource link of the start-up window opens its web page through the system's
+    ' opener (here a script that only records the address it is given).
+    <Fact>
+    Public Sub StartupLinksOpenTheirPages()
+        SetupProgram()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Dim Opened As String = Path.Combine(Folder, "opened.txt")
+        Dim OldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Try
+            File.WriteAllText(Path.Combine(Folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & Opened & vbLf)
+            Diagnostics.Process.Start("chmod", "+x " & Path.Combine(Folder, "xdg-open")).WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", Folder & ":" & OldPath)
+            Using Start As New StartupControl_Form
+                Start.Show()
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Start.LLBL_OnlineTutorials, {New LinkLabelLinkClickedEventArgs(Start.LLBL_OnlineTutorials.Links(0))})
+            End Using
+            Dim Waited As New Stopwatch
+            Waited.Start()
+            Do Until File.Exists(Opened) OrElse Waited.ElapsedMilliseconds > 5000
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Equal("https://www.vendor.example/learning-center/video-tutorials", File.ReadAllText(Opened).Trim)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", OldPath)
+            Directory.Delete(Folder, True)
+            FORMMDI.Dispose()
+        End Try
+    End Sub
+
+    ' Jobs 4/5: asking for a module on the start-up window checks its licence, and with no key the
+    ' box clears; Build Model hands the fluid, its pressure and temperature to the start, which
+    ' builds the new model with them and without the module.
+    <Fact>
+    Public Sub StartupWindowBuildsAFastTrackModel()
+        SetupProgram()
+        Try
+            XTSTotkenState = copyproStateEnum.copyproStateUnknown
+            Using Start As New StartupControl_Form
+                Start.Show()
+                Start.CHK_XTS.Checked = True
+                Assert.False(Start.CHK_XTS.Checked)
+                Assert.Contains("No license available", Start.LBL_XTS.Text)
+                Start.OPT_Water.Checked = True
+                Start.TXT_Pressure.Text = "2"
+                Start.TXT_Temperature.Text = "50"
+                Start.BTN_BuildModel.PerformClick()
+                Assert.Equal(DialogResult.OK, Start.DialogResult)
+                Assert.Equal(StartupControl_Form.FormExitOptions.startupFastTrackModel, Start.FormExitType)
+                OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
+            End Using
+            Assert.False(XTSEnabled)
+            Assert.Equal(Fluid.ASMEWaterName, ComponentData.SystemData.ProjectFluid(1).FluidName)
+            Assert.Equal(2.0!, ComponentData.SystemData.Pressure)
+            Assert.Equal(50.0!, ComponentData.SystemData.Temperature)
+        Finally
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+End Class
