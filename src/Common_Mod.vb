@@ -163,7 +163,13 @@ Public Module Common_Mod
             ' On Linux a link goes to the desktop's opener, which Mono's shell execute does not reach.
             If Path.Contains("://") AndAlso Environment.OSVersion.Platform = PlatformID.Unix Then Info = New ProcessStartInfo("xdg-open", """" & Path & """") With {.UseShellExecute = False}
             Info.WindowStyle = CType(WindowStyle, ProcessWindowStyle)
-            Dim Proc As Process = Process.Start(Info)
+            Dim Proc As Process
+            Try
+                Proc = Process.Start(Info)
+            Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
+                ' Here the desktop's opener opens web addresses and documents.
+                Proc = Process.Start(New ProcessStartInfo("xdg-open", """" & Path & """") With {.UseShellExecute = False})
+            End Try
             If WaitForExit AndAlso Proc IsNot Nothing Then Proc.WaitForExit()
             Return True
         Catch ex As Exception
@@ -195,6 +201,29 @@ Public Module Common_Mod
         If Value.Length > Size - 1 Then Value = Value.Substring(0, Math.Max(Size - 1, 0))
         ReturnedString.Clear().Append(Value)
         Return Value.Length
+    End Function
+
+    '//** Lists and tables
+
+    ''' <summary>The integers of List in their order, each once.</summary>
+    Public Function GetIntegerListDupesRemoved(ByVal List As List(Of Integer)) As List(Of Integer)
+        Return List.Distinct().ToList()
+    End Function
+
+    ''' <summary>
+    ''' An HTML table of Rows, one TR a row and one TD a cell, with the border, the table's own
+    ''' attributes and each cell's attributes.
+    ''' </summary>
+    Public Function ToHTMLTable(ByVal Rows As List(Of String()), ByVal Border As String, ByVal TableAttributes As String, ByVal CellAttributes As String) As String
+        Dim Html As New System.Text.StringBuilder("<TABLE border=""" & Border & """" & TableAttributes & ">")
+        For Each Row As String() In Rows
+            Html.Append("<TR>")
+            For Each Cell As String In Row
+                Html.Append("<TD" & CellAttributes & ">" & Cell & "</TD>")
+            Next
+            Html.Append("</TR>")
+        Next
+        Return Html.Append("</TABLE>").ToString()
     End Function
 
 End Module

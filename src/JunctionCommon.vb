@@ -969,7 +969,7 @@ Public Class JunctionCommon
         Dim ErrorCode As ChangeObjErrorEnum = ChangeObjErrorEnum.chngerrNone
         Select Case ParamID
             Case AFTAPI.SetParameters.PumpSpeed
-                ErrorCode = JPump.ChangeJctSpecificParams(ChangeParamsEnum.prmJctPumpSpeed, ChangeCode, CSng(Val(NumValue)), 0, "", SetInfo)
+                ErrorCode = JPump.ChangeJctSpecificParams(Pump.ChangeParamsEnum.prmJctPumpSpeed, ChangeCode, CSng(Val(NumValue)), 0, "", SetInfo)
                 If ErrorCode = ChangeObjErrorEnum.chngerrNone Then SetInfo.ParamInfo.Value = ToSTR(JPump.Speed * 100)
             Case AFTAPI.SetParameters.PressureKnownPressureSet
                 Dim Pressure As Single = JPresKnown.Pressure

@@ -23,7 +23,8 @@ Public Module Units_Mod
         unitsCodeTime = UnitTypeEnum.utTime
     End Enum
 
-    ' type;name;factor to base;offset;system (0 both, 1 English, 2 SI);C common, E English default, S SI default;industry
+    ' type;name;factor to base;offset;system (0 both, 1 English, 2 SI);C common, E English default, S SI default;industry code (0 petroleum,
+    ' 1 civil, 2 pipeline, 3 ducting, 4 slurry, 5 compressed air: ParameterData.UnitIndustries)
     Private Const UnitTable As String = "
 #0;Length;feet
 0;feet;1;0;1;CE;
@@ -55,12 +56,12 @@ Public Module Units_Mod
 4;gal/min;0.00222800925925926;0;1;CE;
 4;gal/hr;3.71334876543210E-05;0;1;;
 4;gal/day;1.54722865226337E-06;0;1;;
-4;Mgal/day;1.54722865226337;0;1;;Water
-4;barrels/day;6.49836033950617E-05;0;1;;Petroleum
+4;Mgal/day;1.54722865226337;0;1;;1
+4;barrels/day;6.49836033950617E-05;0;1;;0
 4;m3/sec;35.3146667214886;0;2;C;
 4;m3/min;0.588577778691477;0;2;;
 4;m3/hr;0.00980962964485795;0;2;CS;
-4;m3/day;0.000408734568535748;0;2;;Water
+4;m3/day;0.000408734568535748;0;2;;1
 4;liter/sec;0.0353146667214886;0;2;C;
 4;liter/min;0.000588577778691477;0;2;;
 4;liter/hr;9.80962964485795E-06;0;2;;
@@ -68,11 +69,11 @@ Public Module Units_Mod
 5;lbm/sec;1;0;1;CE;
 5;lbm/min;0.0166666666666667;0;1;;
 5;lbm/hr;0.000277777777777778;0;1;C;
-5;ton/hr;0.555555555555556;0;1;;Mining
+5;ton/hr;0.555555555555556;0;1;;4
 5;kg/sec;2.20462262184878;0;2;CS;
 5;kg/min;0.0367437103641463;0;2;;
 5;kg/hr;0.000612395172735772;0;2;C;
-5;tonne/hr;0.612395172735772;0;2;;Mining
+5;tonne/hr;0.612395172735772;0;2;;4
 #6;Pressure;psia
 6;psia;1;0;1;CE;
 6;psig;1;14.6959487755134;1;C;
@@ -202,7 +203,7 @@ Public Module Units_Mod
 26;feet3;1;0;1;CE;
 26;inches3;0.000578703703703704;0;1;;
 26;gallons;0.133680555555556;0;1;C;
-26;barrels;5.61458333333333;0;1;;Petroleum
+26;barrels;5.61458333333333;0;1;;0
 26;meters3;35.3146667214886;0;2;CS;
 26;liters;0.0353146667214886;0;2;C;
 #27;Head Gradient;feet/feet
@@ -221,6 +222,10 @@ Public Module Units_Mod
 31;Btu/lbm;1;0;1;CE;
 31;kJ/kg;0.429922613938997;0;2;CS;
 31;J/kg;0.000429922613938997;0;2;;
+#29;Force;lbf
+29;lbf;1;0;1;CE;
+29;N;0.224808943099711;0;2;CS;
+29;kN;224.808943099711;0;2;C;
 #32;Moment of Inertia;lbm-ft2
 32;lbm-ft2;1;0;1;CE;
 32;lbm-in2;0.00694444444444444;0;1;;
@@ -609,6 +614,55 @@ Public Module Units_Mod
         Next
     End Sub
 
+    ''' <summary>Fill a unit list box with the offered units of one kind.</summary>
+    Public Sub Load_Length_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utHead)
+    End Sub
+
+    Public Sub Load_Time_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utTime)
+    End Sub
+
+    Public Sub Load_Force_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utForce)
+    End Sub
+
+    Public Sub Load_HeadGradient_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utHeadGradient)
+    End Sub
+
+    Public Sub Load_MassFlowRate_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utMassFlow)
+    End Sub
+
+    Public Sub Load_PressureDifferential_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utPressureDrop)
+    End Sub
+
+    ''' <summary>Specific energy consumption units (energy per mass).</summary>
+    Public Sub Load_SEC_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utSpecificEnergy)
+    End Sub
+
+    Public Sub Load_Velocity_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utVelocity)
+    End Sub
+
+    Public Sub Load_VolumetricFlowRate_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, UnitTypeEnum.utFlow)
+    End Sub
+
+    ''' <summary>
+    ''' The factor and offset that turn a temperature in the base unit (deg. R) into Units:
+    ''' value = base * Factor + Offset.
+    ''' </summary>
+    Public Sub GetTemperatureConversionConstants(ByVal Units As String, ByRef Factor As Single, ByRef Offset As Single)
+        Dim Unit As UnitFamily_Cls.UnitInfo = FindUnit(UnitTypeEnum.utTemperature, Units)
+        If Unit Is Nothing Then Factor = 1 : Offset = 0 : Exit Sub
+        Factor = CSng(1 / Unit.Factor)
+        Offset = CSng(-Unit.Offset / Unit.Factor)
+    End Sub
+
 End Module
 
 ''' <summary>The unit type codes: the index of a family in Units_Mod.UnitFamily and of ParameterData.PreferredUnits.</summary>
@@ -649,6 +703,7 @@ Public Enum UnitTypeEnum
     utVolume = 26
     utHeadGradient = 27
     utPressureGradient = 28
+    utForce = 29
     utFlowAcc = 4
     utMassFlowAcc = 5
     utSpecificEnergy = 31
@@ -674,6 +729,15 @@ Public Enum UnitTypesEnum
     utDim3D = UnitTypeEnum.utVolume
     utTemp = UnitTypeEnum.utTemperature
     unitsTIME = UnitTypeEnum.utTime
+End Enum
+
+''' <summary>The unit kinds by the names of the graph window.</summary>
+Public Enum eUnitsType
+    eTimeUnits = UnitTypeEnum.utTime
+End Enum
+
+Public Enum UOM
+    Time = UnitTypeEnum.utTime
 End Enum
 
 Public Enum UnitsTypeEnum
