@@ -87,7 +87,6 @@ Module Start_Mod
         GlobalDeclarations.FORMSizingPanel = New SizingConfigPanel_Form
         FORMMDI = New MDI_Form
 
-        SetUpOutputParamObjects()
         InitializeProjectObjects()
         ProjectName = "Untitled"
 
