@@ -24,8 +24,8 @@ Partial Friend Class ComponentData
         Public MaxIterBetweenFlowChangeLowering As Integer = 500
         Public MatrixMethod As Integer
         Public KeepHistory As Boolean
-        Public FlowBalance As Boolean
-        Public EnergyBalance As Boolean
+        Public FlowBalance As Boolean = True
+        Public EnergyBalance As Boolean = True
         Public NumHEXThermSections As Integer = 1
         Public NumPipeThermSections As Integer = 1
         Public UseExhaustivePressureTolerance As Boolean

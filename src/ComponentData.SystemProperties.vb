@@ -62,7 +62,7 @@ Partial Friend Class ComponentData
         Public AmbientPressureTable As New RawDataSet
         Public AmbientPressSubZeroDensity As Single
         Public AmbientPressSubZeroDensityUnits As String = "kg/m3"
-        Public Gravity As Single = 32.17404!
+        Public Gravity As Single = 1.0!
         Public ReTransLam As Single = 2300
         Public ReTransTurb As Single = 4000
 #End Region
@@ -89,7 +89,7 @@ Partial Friend Class ComponentData
             Temperature = 21.11111! : TemperatureUnits = "deg. C"
             Pressure = 1 : PressureUnits = "atm"
             AmbientPressure = 1 : AmbientPressureUnits = "atm"
-            Gravity = 32.17404! : ReTransLam = 2300 : ReTransTurb = 4000
+            Gravity = 1.0! : ReTransLam = 2300 : ReTransTurb = 4000
             ViscosityData = New ViscosityModelData
         End Sub
 

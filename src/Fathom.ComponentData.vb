@@ -72,7 +72,7 @@ Namespace Global.Fathom.ComponentData
     Public Class DataObjNumber
         Public Const AFTPressureRegulatorObjCode As Integer = 9
         Public Const MixedObjCode As Integer = 19
-        Public Const SpecialValveObjCode As Integer = 170
+        Public Const SpecialValveObjCode As Integer = 27 ' the three-way valve
     End Class
 
 End Namespace

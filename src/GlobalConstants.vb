@@ -1,8 +1,9 @@
 ''' <summary>Codes that the files compare against by name.</summary>
 Public Module GlobalConstants
 
-    '//** SystemData.VariableProperties: 0 constant fluid properties, 1 physical properties only
-    Public Const CONSTANTCONDITION As Integer = 0
+    '//** SystemData.VariableProperties: 1 physical properties only; 3 the multifluid heat transfer
+    '//** mode whose pipes take their fluids from fluid groups (SetupModelToRun, AssignMultiFluidIndices)
+    Public Const CONSTANTCONDITION As Integer = 3
     Public Const PHYSICALPROPERTIESONLY As Integer = 1
 
     '//** ProjectFluid().FluidType: 0 constant properties, 4 water and steam

@@ -15,11 +15,15 @@ Partial Module Output_Mod
             Automatic = 1
         End Enum
 
-        ''' <summary>Where the fluid properties come from while solving.</summary>
+        ''' <summary>
+        ''' SystemData.VariableProperties, where the fluid properties come from while solving: the
+        ''' constant (0) and variable (1) property models, and the heat transfer models with one
+        ''' (2) or several (3) fluids (Output_Mod.FluidReport's codes).
+        ''' </summary>
         Friend Enum VariableProperties As Integer
-            AsLoaded = 0
-            FluidCallBackfromRENVEVIAMethods = 1
-            FluidCallbackFromRENVEVIAModule = 2
+            FluidCallBackfromRENVEVIAMethods = 0
+            FluidCallbackFromRENVEVIAModule = 1
+            AsLoaded = 2
             PowerCallbackFromRENVEVIAPowerLibrary = 3
         End Enum
     End Class

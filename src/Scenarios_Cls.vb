@@ -16,7 +16,8 @@ Friend Class Scenarios_Cls
     Public ProcessingUnarchive As Boolean
     Public MSOutputDispCurrent As Boolean = True
     Public MSOutputNameFormat As Integer
-    Public MSOutputScenarioError() As Integer = {0}
+    ''' <summary>The error of each scenario shown in the output, from 1; slot 1 serves the current scenario alone too.</summary>
+    Public MSOutputScenarioError() As Integer = {0, 0}
     Private mvarSelected As New List(Of Integer)
     Private mvarBeingWritten As New List(Of Integer)
 
@@ -424,11 +425,11 @@ Friend Class Scenarios_Cls
 #Region "Multi-scenario output"
     Public Sub AddToSelectedScenarios(ByVal ScenarioIndex As Integer)
         If Not mvarSelected.Contains(ScenarioIndex) Then mvarSelected.Add(ScenarioIndex)
-        ReDim Preserve MSOutputScenarioError(mvarSelected.Count)
+        ReDim Preserve MSOutputScenarioError(Math.Max(1, mvarSelected.Count))
     End Sub
     Public Sub ClearSelectedScenarios()
         mvarSelected.Clear()
-        ReDim MSOutputScenarioError(0)
+        ReDim MSOutputScenarioError(1)
     End Sub
     Public ReadOnly Property NumberOfSelectedScenarios As Integer
         Get

@@ -5,10 +5,19 @@ Partial Module SolveMod
 
     ''' <summary>
     ''' With heat transfer modeled, each pipe's density and viscosity become the mean of the
-    ''' values at its two end junctions' pressure and temperature; otherwise they are unchanged.
+    ''' values at its two end junctions' pressure and temperature; otherwise each pipe takes its
+    ''' fluid's (fluid 1 unless properties vary by pipe) at the system conditions, in lbm/ft3 and
+    ''' lbm/ft-sec.
     ''' </summary>
     Friend Sub UpdatePipeFluidProperties()
-        If Not IsHeatTransferModeled() Then Exit Sub
+        If Not IsHeatTransferModeled() Then
+            For p As Integer = 1 To MaxPipeIndex
+                Dim F As Fluid = SystemData.ProjectFluid(If(SystemData.VariableProperties = 1, PipeObj(p).FluidIndex, 1))
+                PipeObj(p).rho = F.DensityPureFluid * 0.06242796548856326
+                PipeObj(p).mu = F.ViscosityPureFluid * 0.6719690688969898
+            Next
+            Exit Sub
+        End If
         For p As Integer = 1 To MaxPipeIndex
             Dim j1 As Integer = PipeObj(p).JctIndexAtPipeEnd(1)
             Dim j2 As Integer = PipeObj(p).JctIndexAtPipeEnd(2)

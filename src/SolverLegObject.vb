@@ -25,7 +25,8 @@ Public Class SolverLegObject
         legtypeComplexloopdependent = 11
         legtypeCOMPLEXLOOPTWOLOOPMASTER = 12
         legsubtypeLOOPTHROUGHTANK = 13
-        leg_Dam = 14
+        ' The leg between two pressures whose flow follows from them (CalcFlow_Fathom): the variable leg.
+        leg_Dam = legtypeVariable
         leg_Pump = 15
         leg_Orifice = 16
     End Enum
