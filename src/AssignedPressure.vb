@@ -16,6 +16,17 @@ Public Class AssignedPressure
     Public TemperatureUnits As String = ""
     Public TemperatureSolver As Double
 
+    ''' <summary>The solver's pressure (psia, as input) and temperature (deg. R; the system temperature when none is given) at the start of a run.</summary>
+    Public Sub SetupInitialSolverData()
+        PressureSolver = Pressure
+        PressureSteady = Pressure
+        If UnitsExist(TemperatureUnits) Then
+            TemperatureSolver = Units_Mod.ConvertTemperature(Temperature, TemperatureUnits, "")
+        Else
+            TemperatureSolver = Units_Mod.ConvertTemperature(SystemData.Temperature, SystemData.TemperatureUnits, "")
+        End If
+    End Sub
+
     Public Overrides Sub InitializeJctType(ByRef JctName As String, ByRef MaxNumPipes As Integer, ByRef SpcCond As Integer)
         MyBase.InitializeJctType(JctName, MaxNumPipes, SpcCond)
         BalanceEnergy = True

@@ -155,8 +155,9 @@ Public Module CommonControls
     '//** Tabs
 
     Public Sub RemoveTabFromTabStrip(ByVal Tabs As Object, ByVal TabName As String)
-        For i As Integer = Tabs.TabPages.Count - 1 To 0 Step -1
-            If Tabs.TabPages(i).Name = TabName Then Tabs.TabPages.RemoveAt(i)
+        Dim Pages As Object = Tabs.TabPages
+        For i As Integer = Pages.Count - 1 To 0 Step -1
+            If Pages(i).Name = TabName Then Pages.RemoveAt(i)
         Next i
     End Sub
 
@@ -191,31 +192,26 @@ Public Module CommonControls
     Public Sub SetGridCellColor(ByVal Grid As Object, ByVal BackColor As Color, ByVal Row1 As Integer, ByVal Col1 As Integer, Optional ByVal Row2 As Integer = -1, Optional ByVal Col2 As Integer = -1)
         If Row2 < 0 Then Row2 = Row1
         If Col2 < 0 Then Col2 = Col1
-        Grid.GetCellRange(Row1, Col1, Row2, Col2).StyleNew.BackColor = BackColor
+        Grid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, Row1, Col1, Row2, Col2) = BackColor
     End Sub
 
     ''' <summary>Shows a cell in the selection colours (On) or in the grid's own again.</summary>
     Public Sub SetGridCellColorInvert(ByVal Grid As Object, ByVal Invert As Boolean, ByVal Row As Integer, ByVal Col As Integer)
-        Dim Range As Object = Grid.GetCellRange(Row, Col)
-        If Invert Then
-            Range.StyleNew.BackColor = SystemColors.Highlight
-            Range.StyleNew.ForeColor = SystemColors.HighlightText
-        Else
-            Range.Style = Nothing
-        End If
+        Grid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, Row, Col) = If(Invert, SystemColors.Highlight, Color.Empty)
+        Grid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpForeColor, Row, Col) = If(Invert, SystemColors.HighlightText, Color.Empty)
     End Sub
 
     ''' <summary>Aligns NumCols columns from Col: TextAlign for the cells, FixedAlign for the fixed rows.</summary>
     Public Sub SetGridColAlignment(ByVal Grid As Object, ByVal TextAlign As Object, ByVal Col As Integer, ByVal NumCols As Integer, ByVal FixedAlign As Object)
         For c As Integer = Col To Col + Math.Max(NumCols, 1) - 1
-            Grid.Cols(c).TextAlign = TextAlign
-            Grid.Cols(c).TextAlignFixed = FixedAlign
+            Grid.ColAlignment(c) = TextAlign
+            Grid.FixedAlignment(c) = FixedAlign
         Next c
     End Sub
 
     ''' <summary>Fits the columns from Col to their contents with Padding pixels to spare.</summary>
     Public Sub SizeGridGeneric(ByVal Grid As Object, ByVal Padding As Integer, ByVal Col As Integer, ByVal IncludeFixed As Boolean, ByVal FixedOnly As Boolean)
-        Grid.AutoSizeCols(Col, Grid.Cols.Count - 1, Padding)
+        Grid.AutoSize(Col, Grid.Cols - 1)
     End Sub
 
     '//** Check box grids of the global edit windows: column 1 a check box and the name, column 2 the value; RowData the item ID

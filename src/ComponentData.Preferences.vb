@@ -2,9 +2,10 @@ Partial Friend Class ComponentData
 
     ''' <summary>Solution control: tolerances, relaxation, iteration limits and the property limits.</summary>
     Public Class SolutionData_Cls
-        Public FlowType As Integer
+        ' Convergence by 0 absolute, 1 relative change, 2 either, 3 both: relative by default
+        Public FlowType As Integer = 1
         Public FlowUnits As String = ""
-        Public PressureType As Integer
+        Public PressureType As Integer = 1
         Public PressureUnits As String = ""
         Public TemperatureEnthalpyType As Integer
         Public TemperatureEnthalpyUnits As String = ""

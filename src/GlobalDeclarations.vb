@@ -22,6 +22,7 @@ Partial Public Module GlobalDeclarations
     Public PumpConstraints As New DesignRequirementMgr
     Public OutputNotesMgr As New OutputNotesManager
     Public ExcelExportMgr As New ExcelExportManager
+    Friend GSCManager As New GSCManager_Cls
     Friend JctTagRegister As New TagRegister_Cls(ComponentData.objtypesEnum.objtypeJct)
     Friend PipeTagRegister As New TagRegister_Cls(ComponentData.objtypesEnum.objtypePipe)
     Friend SelectedObjs As New SelectedObjects_Cls
@@ -213,10 +214,11 @@ Partial Public Module GlobalDeclarations
         TYPE_VOLFLOW
         TYPE_MASSFLOW
         TYPE_VELOCITY
-        abs_and_rel
-        abs_rel
-        CompRelative
-        OutRelative
+        ' SolutionData.FlowType, how flow convergence is judged: absolute change, relative change, either, both
+        CompRelative = 0
+        OutRelative = 1
+        abs_rel = 2
+        abs_and_rel = 3
     End Enum
 
 
@@ -262,35 +264,36 @@ Partial Public Module GlobalDeclarations
         juncNATURAL_CIRCULATION1
     End Enum
 
+    ''' <summary>Junction types compared with JctType: the program's type numbers (JunctionCommon.JunctionType); the kinds it has no junction for lie above them.</summary>
     Public Enum JunctionTypeEnum
-        jctPipeEntrance
-        jctPipeExit
-        jctBndry
-        jctPressureKnown
-        jctFlowKnown
-        jctTank
-        jctPump
-        jctValve
-        jctCheckValve
-        jctControlValve
-        jct3WayValve
-        jctRelief
-        jctHeatEx
-        jctOrfManual
-        jctVenturi
-        jctSpray
-        jctScreen
-        jctMerge
-        jctDiverge
-        jctGenComp
-        jctAxialFan
-        jctSolidsSep
-        jctDebrisMixer
-        jctDebrisSink
-        jctFireBallAuto
-        jctFireBallManual
-        jctPoolFire
-        Weir
+        jctPipeEntrance = 101
+        jctPipeExit = 102
+        jctBndry = 1
+        jctPressureKnown = 4
+        jctFlowKnown = 3
+        jctTank = 2
+        jctPump = 17
+        jctValve = 8
+        jctCheckValve = 10
+        jctControlValve = 9
+        jct3WayValve = 27
+        jctRelief = 21
+        jctHeatEx = 15
+        jctOrfManual = 12
+        jctVenturi = 14
+        jctSpray = 16
+        jctScreen = 13
+        jctMerge = 103
+        jctDiverge = 104
+        jctGenComp = 19
+        jctAxialFan = 105
+        jctSolidsSep = 106
+        jctDebrisMixer = 107
+        jctDebrisSink = 108
+        jctFireBallAuto = 109
+        jctFireBallManual = 110
+        jctPoolFire = 111
+        Weir = 28
         Pump = jctPump
         Tank = jctTank
         HeatExchanger = jctHeatEx

@@ -525,6 +525,8 @@ Public Class JunctionCommon
         TransEventFlag = 0
         If ClearMessagesFlag Then ClearTransientMessages()
         mvarErrors.Clear()
+        If JctType = JunctionType.Tank Then JTank.SetupInitialSolverData()
+        If JctType = JunctionType.AssignedPressure Then JPresKnown.SetupInitialSolverData()
         If SolverType = analysisTypeEnum.analysisTypeTransientXTS Then
             OutputMassFlowAcc = 0 : OutputVolFlowAcc = 0 : OutputMassFlowThruAcc = 0 : OutputVolFlowThruAcc = 0
             SetupTransientData(True)

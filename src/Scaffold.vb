@@ -77,60 +77,7 @@ Option Infer On
     Public Time As Object
   End Class
   Partial Public Module GlobalDeclarations
-    Public GSCManager As Global.CodeBase.AutoT_GSCManager
   End Module
-  Public Class AutoT_GSCManager
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ActiveVariableIndex(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function CheckVariablesAndGoals(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ClearAllUnusedTags(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetVarIndexForJunction(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GoalObj(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function InitializeGoals(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function IsJctaGSCVariable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumAppliedGoals(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumAppliedUniqueVariables(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function NumAppliedVariables(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumGoals As Object
-    Public NumVariables As Object
-    Public Function ReadAllData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveAllData(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupBoundsSolver(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetupSolver(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateFinalValues(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public VariableObj() As Global.CodeBase.GSCVariable
-  End Class
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub

@@ -586,6 +586,12 @@ Partial Module SolveMod
         ' and the fluid property arrays, and the ATKF calculation method.
         '------------------------------------------------------------------------------------------
 
+        ' The first project fluid at the system conditions gives the model's default density and viscosity.
+        If SystemData.NumberOfProjectFluids > 0 Then
+            SystemData.Density = CSng(SystemData.ProjectFluid(1).DensityPureFluid) : SystemData.DensityUnits = "kg/m3"
+            SystemData.Viscosity = CSng(SystemData.ProjectFluid(1).ViscosityPureFluid) : SystemData.ViscosityUnits = "Pa-sec"
+        End If
+
         If DemoType = DemoTypeEnum.netpressure Then
             SystemData.Density = 10.0!
             SystemData.DensityUnits = "lbm/ft3"

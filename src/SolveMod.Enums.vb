@@ -164,19 +164,20 @@ Partial Module SolveMod
         gOrificeArea_ft2 = 13
         gOrificeDiameter_ft = 14
     End Enum
+    ''' <summary>The text-only pipe output parameters that GetPipeInputVars writes, by their pipe parameter IDs (Output_Mod.CompResultType).</summary>
     Public Enum InputVariablesEnum
-        DiaOptIV = 0
+        DiaOptIV = 169
         FlowPipeIV = 1
-        FluidNameIV = 2
-        HTModelIV = 3
-        JunctionsIV = 4
-        LabelIV = 5
-        MaterialIV = 6
-        MaterialTypeIV = 7
-        RoughnessPipeIV = 8
-        SizeIV = 9
-        StatusIV = 10
-        TypeOptIV = 11
+        FluidNameIV = 109
+        HTModelIV = 108
+        JunctionsIV = 110
+        LabelIV = 114
+        MaterialIV = 111
+        MaterialTypeIV = 113
+        RoughnessPipeIV = 105
+        SizeIV = 112
+        StatusIV = 115
+        TypeOptIV = 170
     End Enum
     Public Enum JctModelStatusEnum
         FLOWPIPECLOSED = 0
@@ -399,10 +400,11 @@ Partial Module SolveMod
     Public Enum SolveOKEnum
         SolOK = 0
     End Enum
+    ''' <summary>A pipe's SolutionStatus with part of its solution missing: all of it, the inlet end or the outlet end (SolveMod.10, .42).</summary>
     Public Enum SolverStatusEnum
-        statusAbort3 = 0
-        statusCutSegment = 1
-        statusReductionExpansion = 2
+        statusAbort3 = 8
+        statusCutSegment = 10
+        statusReductionExpansion = 9
     End Enum
     Public Enum SpecialCondEnum
         JctNormalCutOff = 0

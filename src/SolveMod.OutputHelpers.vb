@@ -93,7 +93,7 @@ Partial Module SolveMod
             If Grid.GridType = objtypesEnum.objtypePipe Then
                 For row As Integer = 1 To MaxPipeIndex
                     Dim p As Integer = RowToPipe(row)
-                    Grid.AddGridItem(p, p, PipeObj(p).Number, scenIndex, s, PipeObj(p).NumberAndName(False, 1, True), 0)
+                    Grid.AddGridItem(p, p, PipeObj(p).Number, scenIndex, s, PipeObj(p).Number.ToString, 0)
                 Next
             Else
                 Dim kind As Integer = -1
@@ -110,7 +110,7 @@ Partial Module SolveMod
                     ElseIf kind >= 0 AndAlso t <> kind Then
                         Continue For
                     End If
-                    Grid.AddGridItem(j, j, JctObj(j).Number, scenIndex, s, JctObj(j).NumberAndName(False, 1, True), t)
+                    Grid.AddGridItem(j, j, JctObj(j).Number, scenIndex, s, JctObj(j).Number.ToString, t)
                 Next
             End If
         Next

@@ -67,13 +67,15 @@ Module Start_Mod
     End Sub
 
     ''' <summary>
-    ''' The globals of an empty project: the preferences from the INI file, the main window and its
+    ''' The globals of an empty project: the preferences from the INI file, the output parameter
+    ''' catalogue, the main window and its
     ''' primary windows, and the auto-save counter.
     ''' </summary>
     Friend Sub SetupProgram()
 
         Dim INIErrorCount As Integer
         CheckINIFile(INIErrorCount)
+        SetUpOutputParamObjects()
 
         FORMMenus = New Menus_Form
         FORMWorkspace = New Workspace_Form

@@ -149,6 +149,24 @@ Public Class Tank
         Return TankDensity * Depth / 144.0
     End Function
 
+    ''' <summary>
+    ''' The solver's values at the start of a run: the surface pressure (psia, as input) and the
+    ''' liquid levels in feet, kept as the steady values, and the temperature in deg. R (the
+    ''' system temperature when the tank has none).
+    ''' </summary>
+    Public Sub SetupInitialSolverData()
+        SurfacePressureSolver = SurfacePressure
+        SurfacePressureSteady = SurfacePressure
+        SurfacePressureSolverPreviousTime = SurfacePressure
+        UpdatePipeDepthData(False)
+        LiquidElevationSteady = LiquidElevationFt(0)
+        If UnitsExist(TemperatureUnits) Then
+            TemperatureSolver = Units_Mod.ConvertTemperature(Temperature, TemperatureUnits, "")
+        Else
+            TemperatureSolver = Units_Mod.ConvertTemperature(SystemData.Temperature, SystemData.TemperatureUnits, "")
+        End If
+    End Sub
+
     ''' <summary>Refreshes the liquid levels in feet from the input, and whether every pipe sits at the same depth.</summary>
     Public Sub UpdatePipeDepthData(Optional ByVal UseSolverLevels As Boolean = False)
         If Not UseSolverLevels Then

@@ -31,8 +31,10 @@ Public Module Workspace_Mod
     End Sub
 
     ''' <summary>
-    ''' The objects of a new, empty project: its system, solution, output and transient settings,
-    ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the junction that
+    ''' The objects of a new, empty project: its system, solution, output (the default output
+    ''' columns) and transient settings,
+    ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the visual report
+    ''' settings, the junction that
     ''' carries every junction type's data, the tag registers, the run's messages, notes, pump
     ''' constraints, transient events and the workspace selection. The preferences
     ''' read from the INI file stay as they are.
@@ -41,6 +43,7 @@ Public Module Workspace_Mod
         ComponentData.SystemData = New SystemProperties
         ComponentData.SolutionData = New SolutionData_Cls
         ComponentData.OutputData = New OutputData_Cls
+        LoadOutputDisplayDefaults()
         ComponentData.TransientControl = New TransientControl_Cls
         ComponentData.ScenarioMgr = New Scenarios_Cls
         ComponentData.WkspGroups = New GroupManager
@@ -50,6 +53,7 @@ Public Module Workspace_Mod
         ComponentData.AnnotationMgr = New AnnotationMgr_Cls
         ComponentData.Bookmarks = New Bookmarks_Cls
         AllJctTypeObj = New JunctionCommon
+        ResetVRSettings(VisualOutput)
         JctTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypeJct)
         PipeTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypePipe)
         MessageManager = New MessageMgr

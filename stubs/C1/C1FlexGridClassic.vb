@@ -307,6 +307,9 @@ Namespace C1.Win.C1FlexGrid
                             Case Classic.CellPropertySettings.flexcpData : info.Data = value
                             Case Classic.CellPropertySettings.flexcpAlignment : info.Alignment = CInt(value)
                             Case Classic.CellPropertySettings.flexcpPictureAlignment : info.PictureAlignment = CInt(value)
+                            Case Classic.CellPropertySettings.flexcpBackColor : info.BackColor = CType(value, Color)
+                            Case Classic.CellPropertySettings.flexcpForeColor
+                                info.Style = New CellStyle With {.Font = If(info.Style Is Nothing, Nothing, info.Style.Font), .ForeColor = CType(value, Color)}
                         End Select
                     Next
                 Next

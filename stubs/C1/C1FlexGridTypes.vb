@@ -174,6 +174,8 @@ Namespace C1.Win.C1FlexGrid.Classic
         flexcpAlignment = 2
         flexcpPictureAlignment = 4
         flexcpChecked = 5
+        flexcpBackColor = 6
+        flexcpForeColor = 7
         flexcpData = 20
     End Enum
 

@@ -1,0 +1,92 @@
+Imports System.Windows.Forms
+
+Public Class RunTests
+
+    ' A reservoir with its liquid surface Level feet above the pipe, 14.7 psia on top.
+    Private Shared Function Reservoir(ByVal Number As Integer, ByVal Level As Single) As JunctionCommon
+        Dim J As New JunctionCommon With {.Number = Number, .Name = "Reservoir " & Number}
+        J.InitializeJctType(JunctionCommon.JunctionType.Tank)
+        J.JTank.LiquidElevation = Level
+        J.JTank.SurfacePressure = 14.7!
+        Return J
+    End Function
+
+    ' 1000 ft of 6 inch commercial steel (0.0018 inch roughness).
+    Private Shared Function SteelPipe(ByVal Number As Integer, ByVal Up As Integer, ByVal Down As Integer) As Pipe_Cls
+        Dim P As New Pipe_Cls With {.Number = Number, .Name = "Line", .UpstreamJctLabel = Up, .DownstreamJctLabel = Down,
+            .IDInput = 6, .IDUnits = "inches", .Roughness = 0.0018, .RoughnessUnits = "inches"}
+        P.SetLength(1000, "feet")
+        Return P
+    End Function
+
+    ' A new English-units model of ASME '97 water at 70 deg. F in the main window, with the given
+    ' junctions and pipes joined as a model file joins them, saved under a name so that a run
+    ' asks for none.
+    Private Shared Sub BuildModel(ByVal Jcts() As JunctionCommon, ByVal Pipes() As Pipe_Cls)
+        SetupProgram()
+        OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {
+            .UnitType = 1, .WorkingFluidOption = 1, .WorkingFluidName = "ASME '97 Water",
+            .FluidTemperature = 70, .FluidTemperatureUnits = "deg. F", .FluidPressure = 14.7, .FluidPressureUnits = "psia"})
+        JctObj = New JunctionCommon() {Nothing}.Concat(Jcts).ToArray
+        PipeObj = New Pipe_Cls() {Nothing}.Concat(Pipes).ToArray
+        MaxJctIndex = Jcts.Length : MaxPipeIndex = Pipes.Length
+        ComponentData.AutoConnectAll(True, False)
+        ProjectName = "RunTests.fth" : ProjectPathName = Path.Combine(Path.GetTempPath(), ProjectName)
+    End Sub
+
+    ' The main window's Run Model; once the run window offers the output, its Output button.
+    Private Shared Sub RunAndViewOutput()
+        Using Clicker As New Timer With {.Interval = 100}
+            AddHandler Clicker.Tick, Sub()
+                                         If FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then
+                                             FORMSolutionProgress.BTN_ViewOutput.PerformClick()
+                                         End If
+                                     End Sub
+            Clicker.Start()
+            FORMMDI.MNU_AnalysisRun()
+        End Using
+    End Sub
+
+    Private Shared Function GridRow(ByVal Grid As AFTGrid, ByVal Row As Integer) As Dictionary(Of String, String)
+        Dim Cells As New Dictionary(Of String, String)
+        For c As Integer = 0 To Grid.Cols - 1
+            Cells(Grid.TextMatrix(0, c)) = Grid.TextMatrix(Row, c)
+        Next
+        Return Cells
+    End Function
+
+    ' Jobs 18 and 21: two reservoirs, surfaces 100 and 50 ft above a 1000 ft, 6 inch steel pipe.
+    ' By hand: water at 70 deg. F, rho = 62.30 lbm/ft3, mu = 6.551E-4 lbm/ft-s; the 50 ft head
+    ' drives the flow, 50 ft = f (L/D) V^2/2g. Colebrook at eps/D = 0.0003 and Re = rho V D/mu
+    ' = 4.72E5 gives f = 0.01634, so V = 9.921 ft/s, Q = V A = 874.4 gal/min, and the
+    ' stagnation pressure drop f (L/D) rho V^2/2 = rho g 50 ft = 21.63 psid.
+    <Fact>
+    Public Sub SteadyRunMatchesDarcyWeisbach()
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.True(ComponentData.OutputData.IsThereOutput)
+
+            Dim Row As Dictionary(Of String, String) = GridRow(FORMOutput.GRD_PipeOutput, 1)
+            Assert.Equal("1", Row("Pipe"))
+            Assert.Equal("Line", Row("Name"))
+            Assert.Equal(874.4, CDbl(Row("Vol. Flow Rate (gal/min)")), 0.5)
+            Assert.Equal(9.921, CDbl(Row("Velocity (feet/sec)")), 0.005)
+            Assert.Equal(21.63, CDbl(Row("dP Stag. Total (psid)")), 2)
+            Assert.Equal(50.0, CDbl(Row("dH (feet)")), 2)
+            ' Inlet stagnation pressure: 14.7 psia plus 100 ft of water.
+            Assert.Equal(57.96, CDbl(Row("P Stag. In (psia)")), 2)
+
+            ' The flow the solver found meets Darcy-Weisbach with the pipe's own friction factor.
+            Dim V As Double = 874.4 / 448.831 / (Math.PI / 4 * 0.5 ^ 2)
+            Dim F As Double = f_factor(1, PipeObj(1).OutputFlowPipe, -1.0#, False, -1.0F, True, -1.0F)
+            Assert.Equal(0.01634, F, 4)
+            Assert.Equal(21.63, F * 1000 / 0.5 * 62.3 * V ^ 2 / 2 / 32.174 / 144, 1)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+End Class
