@@ -306,9 +306,10 @@ Partial Module SolveMod
                         JctDone(NextJctIndex) = True
                         If .JctType = 17 And PumpCtrlState(NextJctIndex) <= PumpStatusEnum.PUMP_CLOSED Then SolverLegObj(NumSolverLegObjs).IsAPumpInLeg = True  'pump is off
                         EncounteredEndPoint = JctAtLegEndPoint(NextJctIndex, IncludeClosed)
-                        ' A junction with a single pipe is a dead end, so the leg stops there even
-                        ' when JctAtLegEndPoint says otherwise.
-                        If EncounteredEndPoint = False Then If .NumberOfPipes = 1 Then EncounteredEndPoint = True
+                        ' A junction with a single pipe is a dead end, and one joining three or
+                        ' more is a branch whose pressure balances the legs that meet there, so the
+                        ' leg stops there even when JctAtLegEndPoint says otherwise.
+                        If EncounteredEndPoint = False Then If .NumberOfPipes <> 2 Then EncounteredEndPoint = True
                         If Not EncounteredEndPoint Then
                             NextPipeIndex = 0
                             ' Only the first unvisited pipe that is open, or any pipe when

@@ -75,17 +75,18 @@ Partial Module SolveMod
         sprinkler = 16
         pump = 17
         jetPump = 18
-        genComp = 20
+        genComp = 19
         reliefValve = 21
     End Enum
 
+    ''' <summary>JctType as the junction loss set-up (SetJctLossData) names it: the program's junction type numbers (area change 5, bend 6, tee 7, control valve 9 ...); the kinds it has no junction for lie above them.</summary>
     Friend Enum JunctionType
-        PipeJunction = 1
-        JctTypeBoundary = 1
+        PipeJunction = 6
+        JctTypeBoundary = 4
         TankJct = 2
         FlowJct = 3
-        SetAreaJct = 5
-        TeeBranch = 7
+        TeeBranch = 5
+        PipeSpecific = 7
         Valve = 8
         JctTypeCtrlValve = 9
         CheckValve = 10
@@ -96,11 +97,11 @@ Partial Module SolveMod
         Spray = 16
         PumpJct = 17
         JctTypePump = 17
-        GeneralJct = 20
+        GeneralJct = 19
         ReliefValve = 21
         NoSpecialLoss = 111
-        PipeSpecific = 112
-        Damper = 113
+        Damper = 9
+        SetAreaJct = 113
         SubmergedFlowOutlet = 114
         EquipmentJct = 115
         CombiningTeeJct = 116

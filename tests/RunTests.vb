@@ -89,4 +89,25 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' Job 18, the Newton iteration: reservoirs at 100, 50 and 20 ft joined by three such pipes at a
+    ' branch. By hand the branch head h balances the three Darcy-Weisbach flows: h = 52.07 ft
+    ' (37.23 psia), Q = 855.3 gal/min in from the first, 161.4 and 694.0 gal/min out to the others.
+    <Fact>
+    Public Sub BranchPressureBalancesThreeReservoirs()
+        Dim Branch As New JunctionCommon With {.Number = 4, .Name = "Branch"}
+        Branch.InitializeJctType(JunctionCommon.JunctionType.Branch)
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50), Reservoir(3, 20), Branch}, {SteelPipe(1, 1, 4), SteelPipe(2, 4, 2), SteelPipe(3, 4, 3)})
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(37.23, JctObj(4).OutputPressureStag, 2)
+            For Each Expected In {(1, 855.3), (2, 161.4), (3, 694.0)}
+                Assert.Equal(Expected.Item2, CDbl(GridRow(FORMOutput.GRD_PipeOutput, Expected.Item1)("Vol. Flow Rate (gal/min)")), 1.0)
+            Next
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
