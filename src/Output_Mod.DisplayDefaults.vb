@@ -25,7 +25,7 @@ Partial Module Output_Mod
         End With
     End Sub
 
-    ''' <summary>Fills Display (from 1) with the ranked parameters of Params and returns their number.</summary>
+    ''' <summary>Fills Display (from 1) with the ranked parameters of Params, marks them shown in Params and returns their number.</summary>
     Private Function DefaultDisplayOrder(ByVal Params() As OutputParameter, ByRef Display() As OutputDisplayStruct) As Integer
         Dim Ranked As List(Of OutputParameter) = (From P In Params
                                                   Where P IsNot Nothing AndAlso P.AppDefault > 0 AndAlso P.DisplayStatus <> CompDisplayType.cDisplayHidden
@@ -35,6 +35,7 @@ Partial Module Output_Mod
             Display(i).ParamID = Ranked(i - 1).ID
             Display(i).OutputDisplayUnits = If(Ranked(i - 1).UsesUnits, ParameterData.PreferredUnits(Ranked(i - 1).UnitType), "")
         Next
+        SetOutputParamDisplayStatus(Params, Params.Length - 1, Display, Ranked.Count)
         Return Ranked.Count
     End Function
 

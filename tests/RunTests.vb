@@ -34,12 +34,13 @@ Public Class RunTests
         ProjectName = "RunTests.fth" : ProjectPathName = Path.Combine(Path.GetTempPath(), ProjectName)
     End Sub
 
-    ' The main window's Run Model; once the run window offers the output, its Output button.
-    Private Shared Sub RunAndViewOutput()
+    ' The main window's Run Model; once the run window offers the output, its Output button (or
+    ' with Cancel its Cancel button).
+    Private Shared Sub RunAndViewOutput(Optional ByVal Cancel As Boolean = False)
         Using Clicker As New Timer With {.Interval = 100}
             AddHandler Clicker.Tick, Sub()
                                          If FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then
-                                             FORMSolutionProgress.BTN_ViewOutput.PerformClick()
+                                             If Cancel Then FORMSolutionProgress.BTN_Cancel.PerformClick() Else FORMSolutionProgress.BTN_ViewOutput.PerformClick()
                                          End If
                                      End Sub
             Clicker.Start()
@@ -106,6 +107,41 @@ Public Class RunTests
             Next
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 19: cancelling on the run window throws the run's results away and leaves the model as input.
+    <Fact>
+    Public Sub CancelledRunLeavesNoOutput()
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+        Try
+            RunAndViewOutput(Cancel:=True)
+            Assert.True(SolverCancelFlag)
+            Assert.False(ComponentData.OutputData.IsThereOutput)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 22: the output parameter catalogue. A new model shows the catalogue's default columns in
+    ' their order (Name, then volumetric flow rate, velocity ...), each in its preferred units, and
+    ' the list of shown pipe parameters leaves the text-only Name out.
+    <Fact>
+    Public Sub NewModelShowsTheCataloguesDefaultColumns()
+        SetupProgram()
+        Try
+            Dim Flow As Integer = Output_Mod.CompResultType.cVFRate
+            Assert.Equal(2, GetOutputParameterOrder(ComponentData.objtypesEnum.objtypePipe, Flow))
+            Assert.Equal(ComponentData.ParameterData.PreferredUnits(ComponentData.PipeOutputParams(Flow).UnitType),
+                         GetOutputUnitsForType(ComponentData.objtypesEnum.objtypePipe, Flow))
+            Using List As New AFTListBox
+                LoadOutputParametersIntoList(List, ComponentData.objtypesEnum.objtypePipe)
+                Assert.Equal(14, List.Items.Count)
+                Assert.Equal("Volumetric Flow Rate", List.Items(0).ToString)
+            End Using
+        Finally
             FORMMDI.Close()
         End Try
     End Sub
