@@ -566,7 +566,7 @@ Module Dialog_Mod
     Public Sub SaveProcessEnd(Optional ByVal SuppressCancelForm As Boolean = False)
 
         'End status blocker and allow mouse actions
-        formCancel.Cursor = System.Windows.Forms.Cursors.Default
+        If formCancel IsNot Nothing Then formCancel.Cursor = System.Windows.Forms.Cursors.Default
 
         'Enable the MDI form again
         FORMMDIControls.Enabled = True

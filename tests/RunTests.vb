@@ -147,3 +147,39 @@ Public Class RunTests
     End Sub
 
 End Class
+Public Class RunScratch
+    <Fact>
+    Public Sub Batch()
+        Dim M = GetType(RunTests).GetMethod("BuildModel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim R = GetType(RunTests).GetMethod("Reservoir", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim P = GetType(RunTests).GetMethod("SteelPipe", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        M.Invoke(Nothing, {New JunctionCommon() {R.Invoke(Nothing, {1, 100.0F}), R.Invoke(Nothing, {2, 50.0F})}, New Pipe_Cls() {P.Invoke(Nothing, {1, 1, 2})}})
+        Dim Status As String = ""
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub()
+                                        For Each F As Form In Application.OpenForms
+                                            If TypeOf F Is General_Info_Form AndAlso F.Visible Then
+                                                Status = String.Join("|", CType(F, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(o) o.ToString))
+                                                F.Close() : Exit For
+                                            End If
+                                        Next
+                                    End Sub
+            Closer.Start()
+            Try
+                ComponentData.ScenarioMgr.UpdateCurrentScenario(False)
+                BatchRunTypeSelected = BatchRunTypeEnum.SelectedScenarios
+                BatchFiles = {"", "Base Scenario"} : NumberOfBatchFiles = 1
+                FormBatchManager.CHK_File.Checked = True
+                SilentBatchRun = True
+                RunBatch()
+                Console.WriteLine("STATUS " & Status)
+                Console.WriteLine("ERR " & SolverError.ToString & " Q=" & PipeObj(1).OutputFlowPipe)
+                For Each f In IO.Directory.GetFiles(IO.Path.GetTempPath(), "RunTests*") : Console.WriteLine("FILE " & f) : Next
+            Finally
+                SilentBatchRun = False
+                ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+                FORMMDI.Close()
+            End Try
+        End Using
+    End Sub
+End Class
