@@ -33,7 +33,9 @@ Partial Module Dialog_Mod
         End If
 
         '--- Get File Save information
-        UserResponse = DisplaySaveFileDialog("Create " & AppNameVer & " Superfile", "Fathom Superfile (*.fsf)|*.fsf", ".fsf", "*.fsf")
+        ' Err tells of a failure of the dialog below only when no earlier error is left in it.
+        Err.Clear()
+        UserResponse = DisplaySaveFileDialog("Create " & AFTAppNameVer & " Superfile", "Fathom Superfile (*.fsf)|*.fsf", ".fsf", "*.fsf")
         ' Cancel leaves without writing anything.
         If UserResponse = DialogResult.Cancel Then
             Exit Sub

@@ -30,32 +30,10 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-  End Class
-  Public Class AutoT_Dialog_Mod_Bookmarks
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function SaveAllBookmarks(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Dialog_Mod_FormOverview
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ZoomToFit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_Dialog_Mod_GeneralPipeDataObj
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function BuildMDParams(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -76,8 +54,6 @@ Option Infer On
     End Sub
     Public Time As Object
   End Class
-  Partial Public Module GlobalDeclarations
-  End Module
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -94,28 +70,6 @@ Option Infer On
     Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-  End Class
-  Public Class AutoT_StartupControl_Form_FluidListType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public BY As Object
-    Public CP4 As Object
-    Public CP7 As Object
-    Public REFPROPBENSON As Object
-    Public REFPROPSTD As Object
-    Public SCT As Object
-    Public XTS As Object
-  End Class
-  Public Class AutoT_StartupControl_Form_RecentFluidList
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public FluidDBType As Object
-    Public ModelHT As Object
-    Public Name As Object
-    Public Pressure As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Pressure
-    Public PressureUnits As Object
-    Public Temperature As Global.CodeBase.AutoT_AutoT_StartupControl_Form_RecentFluidList_Temperature
-    Public TemperatureUnits As Object
   End Class
   Partial Class CustomizeIcon_Form
     Public Function GetJunctionIcon(ParamArray autoArgs() As Object) As Object
@@ -148,18 +102,6 @@ Option Infer On
     End Function
   End Class
   Partial Module Dialog_Mod
-    Public AFTAppNameVer As Object
-    Public AllowGeneralScenarioGroups As Object
-    Public AppKeyType As Object
-    Public AppLicenseNum As Object
-    Public AppName As Object
-    Public AppNameVer As Object
-    Public AppProtectionID As Object
-    Public Function ArrangeWorkspaceToolbox(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public AutoSaveObj As Global.CodeBase.AutoSave
-    Public Bookmarks As Global.CodeBase.AutoT_Dialog_Mod_Bookmarks
     Public Function ConvertMercuryTitanPipeMaterialsOnRangeSets(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
@@ -169,97 +111,11 @@ Option Infer On
     Public Function CreateMaximumCostGroupsFromMercury(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public DBJUNCTIONSTATE As Object
     Public FormOverview As Global.CodeBase.AutoT_Dialog_Mod_FormOverview
-    Public GeneralPipeDataObj As Global.CodeBase.AutoT_Dialog_Mod_GeneralPipeDataObj
-    Public Function LoadParamPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadUnitPrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadWorkspacePrefDefaults(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function MakeAllPreferredUnitsAvailable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public MaxAllowedPipes As Object
-    Public Function MDPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumberOfProjectPumpLists As Object
-    Public Function ParamPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public ProjectDir As Object
-    Public ProjectOrigAppVer As Object
-    Public ProjectPathNamePrev As Object
-    Public ProtectionMode As Object
-    Public Function ReadPumpListsFromFile(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public RENVEVIAAppNameVer As Object
     Public Function ResetLinksFromCustomSizeGroups(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SaveCVOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveJctOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SavePipeOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SavePumpOptParameters(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveWorkspacePref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SaveWorkspaceSymbPref(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
     Public Function SetContent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function SetWindowCaptions(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToolboxPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UnitPrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Update_LastFileOnMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateEditMenus(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateRecentFluidList(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateWorkspaceLabelFonts(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateWorkspaceLabels(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UseURLHelpLinks As Object
-    Public WorkspaceChangeFlag As Object
-    Public Function WorkspaceFlowSymbolRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WorkspacePrefRead(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteCustomUnits(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function WriteUnitConfig(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Module
@@ -375,25 +231,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Partial Class StartupControl_Form
-    Public FluidListType As Global.CodeBase.AutoT_StartupControl_Form_FluidListType
-    Public Function LoadUnitTypeIntoTreeview(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumRecentFluids As Object
-    Public RecentFluidList() As Global.CodeBase.AutoT_StartupControl_Form_RecentFluidList
-    Public Function SetShowGrid(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function TrimFileName(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function UpdateViewSettings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Partial Module USBKey_Mod
-  End Module
 Namespace AnalysisSetup
   Partial Class FluidPropertiesData
     Public ASME_Database As Object

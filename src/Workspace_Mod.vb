@@ -36,7 +36,8 @@ Public Module Workspace_Mod
     ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the visual report
     ''' settings, the junction that
     ''' carries every junction type's data, the tag registers, the run's messages, notes, pump
-    ''' constraints, transient events and the workspace selection. The preferences
+    ''' constraints, transient events, the workspace selection, the print pages and the model's
+    ''' original version. The preferences
     ''' read from the INI file stay as they are.
     ''' </summary>
     Public Sub InitializeProjectObjects()
@@ -62,6 +63,8 @@ Public Module Workspace_Mod
         SelectedObjs = New SelectedObjects_Cls
         TransientEventSimpleList.Clear()
         TransientEventMultiConditionList.Clear()
+        PrintPageConfigsInitialize(True)
+        ProjectOrigAppVer = AppVersion
     End Sub
 
     ''' <summary>The slurry mode of the model: settling slurry while the settling slurry module is in use.</summary>
