@@ -241,7 +241,7 @@ Partial Module Output_Mod
         Dim ExistingNames As List(Of String)
         Dim UseName As Boolean
 
-        InFileName = ""
+        InFileName = ProjectName
         FileStub = FileNameWithoutExtension(InFileName)
 
         ' Get existing file names
@@ -308,7 +308,7 @@ Partial Module Output_Mod
             End If
         End If
 
-        InFileName = ""
+        InFileName = ProjectName
         FileStub = FileNameWithoutExtension(InFileName)
 
         ' Candidates are numbered from 1 upward. The first stub not held by any scenario wins, and
@@ -659,7 +659,7 @@ Partial Module Output_Mod
         Dim InFileName As String
         Dim OutFileName As String
 
-        InFileName = ""
+        InFileName = ProjectName
         'Remove path
         InFileName = FileNameWithoutExtension(InFileName)
 

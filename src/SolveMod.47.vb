@@ -99,7 +99,7 @@ Partial Module SolveMod
       ' Err is cleared so that the Err.Number check below reflects only the named save.
       Err.Clear()
       DefaultExt = "dat"
-      NumChars = ProjectPathName.LastIndexOf("\")
+      NumChars = ProjectPathName.LastIndexOfAny({"\"c, "/"c})
       If NumChars <> -1 Then
         ' For example, "C:\proj\a.x" gives "C:\proj". With no backslash the directory is empty and
         ' the path starts with "\".
@@ -128,7 +128,7 @@ Partial Module SolveMod
 
     If BatchFlagSavePDFFile Then
       DefaultExt = "pdf"
-      NumChars = ProjectPathName.LastIndexOf("\")
+      NumChars = ProjectPathName.LastIndexOfAny({"\"c, "/"c})
       If NumChars <> -1 Then
         InitialDirectory = ProjectPathName.Substring(0, NumChars)
       Else

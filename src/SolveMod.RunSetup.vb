@@ -62,14 +62,15 @@ Partial Module SolveMod
         ProjectPathName = ""
     End Sub
 
-    ''' <summary>Opens the project file ProjectPathName (a batch run's next file) in place of the current one.</summary>
+    ''' <summary>Opens the model file ProjectName (a batch run's next file, with its path) in place of the current one.</summary>
     Friend Sub OldProject()
-        If String.IsNullOrEmpty(ProjectPathName) OrElse Not IO.File.Exists(ProjectPathName) Then
+        If String.IsNullOrEmpty(ProjectName) OrElse Not IO.File.Exists(ProjectName) Then
             BatchFileError = True
             Exit Sub
         End If
-        ScenarioMgr.CurrentPathName = ProjectPathName
-        ScenarioMgr.LoadNewScenario(ProjectPathName, False, False)
+        ProjectPathName = ProjectName
+        ProjectName = IO.Path.GetFileName(ProjectPathName)
+        OpenNamedBuildFile()
     End Sub
 #End Region
 

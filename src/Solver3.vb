@@ -24,19 +24,12 @@ Public Module Solver3
         If GeneralDebugFlag = gendebugEnum.gendebugModelRun Then WriteDebugLineToFile(Message)
     End Sub
 
-    Private ReadOnly BatchErrors As New List(Of String)
-
-    ''' <summary>Collects a batch run error for the batch log.</summary>
+    ''' <summary>Adds a line to the batch run's status messages (BatchErrorArray, from 1), which RunBatch shows at the end.</summary>
     Friend Sub AddStringToBatchErrorArray(ByVal ErrorText As String)
-        BatchErrors.Add(ErrorText)
-        BatchFileError = True
+        NumBatchErrorArray += 1
+        If BatchErrorArray Is Nothing OrElse BatchErrorArray.Length <= NumBatchErrorArray Then ReDim Preserve BatchErrorArray(NumBatchErrorArray)
+        BatchErrorArray(NumBatchErrorArray) = ErrorText
     End Sub
-
-    Friend ReadOnly Property BatchErrorList As List(Of String)
-        Get
-            Return BatchErrors
-        End Get
-    End Property
 
     ''' <summary>Text of a transient event of a junction: what happened, then the time after the first colon (where the output rewrites it).</summary>
     Friend Function BuildEventMessage(ByVal JctIndex As Integer, ByVal EventTime As Single, ByVal Description As String) As String

@@ -146,35 +146,36 @@ Public Class RunTests
         End Try
     End Sub
 
-End Class
-Public Class RunScratch
+    ' Job 20: a batch run of a list of model files opens each, runs it and writes its output
+    ' report beside it (<model>_F1.dat), and the status messages tell how the run went.
     <Fact>
-    Public Sub Batch()
-        Dim M = GetType(RunTests).GetMethod("BuildModel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        Dim R = GetType(RunTests).GetMethod("Reservoir", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        Dim P = GetType(RunTests).GetMethod("SteelPipe", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        M.Invoke(Nothing, {New JunctionCommon() {R.Invoke(Nothing, {1, 100.0F}), R.Invoke(Nothing, {2, 50.0F})}, New Pipe_Cls() {P.Invoke(Nothing, {1, 1, 2})}})
-        Dim Status As String = ""
-        Using Closer As New Timer With {.Interval = 200}
+    Public Sub BatchRunOfAModelFileWritesItsOutput()
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+        Dim Folder As String = Path.GetDirectoryName(ProjectPathName)
+        Dim Report As String = Path.Combine(Folder, "RunTests_F1.dat")
+        Dim Status As New List(Of String)
+        Using Closer As New Timer With {.Interval = 100}
             AddHandler Closer.Tick, Sub()
                                         For Each F As Form In Application.OpenForms
                                             If TypeOf F Is General_Info_Form AndAlso F.Visible Then
-                                                Status = String.Join("|", CType(F, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(o) o.ToString))
+                                                Status.AddRange(CType(F, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(o) o.ToString))
                                                 F.Close() : Exit For
                                             End If
                                         Next
                                     End Sub
-            Closer.Start()
             Try
-                ComponentData.ScenarioMgr.UpdateCurrentScenario(False)
-                BatchRunTypeSelected = BatchRunTypeEnum.SelectedScenarios
-                BatchFiles = {"", "Base Scenario"} : NumberOfBatchFiles = 1
+                File.Delete(Report)
+                SaveBuildFile(0, 0, True, False, False, Nothing)
+                ClearModelObjects() ' only the file holds the model now
+                Closer.Start()
+                BatchRunTypeSelected = BatchRunTypeEnum.ProjectFileList
+                BatchFiles = {"", ProjectPathName} : NumberOfBatchFiles = 1
                 FormBatchManager.CHK_File.Checked = True
                 SilentBatchRun = True
                 RunBatch()
-                Console.WriteLine("STATUS " & Status)
-                Console.WriteLine("ERR " & SolverError.ToString & " Q=" & PipeObj(1).OutputFlowPipe)
-                For Each f In IO.Directory.GetFiles(IO.Path.GetTempPath(), "RunTests*") : Console.WriteLine("FILE " & f) : Next
+                Assert.Contains("  - Run Completed Successfully", Status)
+                Assert.Equal("All batch runs completed without errors!", Status.Last)
+                Assert.True(File.Exists(Report))
             Finally
                 SilentBatchRun = False
                 ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
@@ -182,4 +183,5 @@ Public Class RunScratch
             End Try
         End Using
     End Sub
+
 End Class
