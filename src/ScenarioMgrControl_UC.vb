@@ -56,11 +56,16 @@ Friend Class ScenarioMgrControl_UC
         End Get
     End Property
 
-    ''' <summary>Loads the selected scenario unless it is the current one.</summary>
+    ''' <summary>
+    ''' Loads the selected scenario unless it is the current one (which keeps its edits), and shows
+    ''' its archived results when it has any.
+    ''' </summary>
     Friend Sub LoadSelectedScenario()
         Dim Number As Integer = SelectedScenario
         If Number = 0 OrElse Number = ScenarioMgr.CurrentNumber Then Exit Sub
-        ScenarioMgr.LoadNewScenario(ScenarioMgr.Scenario(Number).FullPath, False, False)
+        ScenarioMgr.SetScenario(ScenarioMgr.Scenario(Number).FullPath)
+        ClearOutputWindows(False, False)
+        If SetupSolverForUnarchive() = "" Then DisplayArchiveData()
         LoadScenarioTreeView(True)
     End Sub
 

@@ -123,12 +123,15 @@ Friend Class Scenarios_Cls
         Return LoadScenarioData(Index)
     End Function
 
-    ''' <summary>Loads the scenario at Path into the model without keeping the model now loaded; with KeepOutput the output stays.</summary>
+    ''' <summary>
+    ''' Loads the scenario at Path into the model without keeping the model now loaded; unless
+    ''' KeepOutput the output windows are cleared (each scenario keeps its own archived results).
+    ''' </summary>
     Public Function LoadNewScenario(ByVal Path As String, ByVal KeepOutput As Boolean, ByVal Quiet As Boolean) As String
         Dim Index As Integer = GetScenarioIndex(Path)
         If Index = 0 Then Return "Scenario " & Path & " was not found."
         Dim Err As String = LoadScenarioData(Index)
-        If String.IsNullOrEmpty(Err) AndAlso Not KeepOutput Then ClearCurrentArchive(False)
+        If String.IsNullOrEmpty(Err) AndAlso Not KeepOutput Then ClearOutputWindows(False, False)
         Return Err
     End Function
 

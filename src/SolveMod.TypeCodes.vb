@@ -178,7 +178,7 @@ Partial Module SolveMod
     Friend Enum GeneralComponentType
         JctCtrlVlv = 9
         Pump = 17
-        PosDisplacePump = 141
+        PosDisplacePump = 20 ' no junction type of its own (the pump, 17, holds them): its count stays 0
     End Enum
 
     Friend Class CComponent

@@ -184,4 +184,28 @@ Public Class RunTests
         End Using
     End Sub
 
+    ' Job 23: each scenario keeps the results of its run. A child scenario without results shows
+    ' none; back in the base scenario its archived results are shown again.
+    <Fact>
+    Public Sub ArchivedResultsComeBackWithTheirScenario()
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+        Try
+            RunAndViewOutput()
+            Dim Mgr As Scenarios_Cls = ComponentData.ScenarioMgr
+            Mgr.AddScenario("Child", 1)
+            FORMMDI.ScenarioMgrControl1.LoadScenarioTreeView(True)
+            FORMMDI.ScenarioMgrControl1.FindScenarioNode("Base Scenario\Child", True)
+            FORMMDI.ScenarioMgrControl1.LoadSelectedScenario()
+            Assert.False(ComponentData.OutputData.IsThereOutput)
+
+            FORMMDI.ScenarioMgrControl1.FindScenarioNode("Base Scenario", True)
+            FORMMDI.ScenarioMgrControl1.LoadSelectedScenario()
+            Assert.True(ComponentData.OutputData.IsThereOutput)
+            Assert.Equal(874.4, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
