@@ -208,4 +208,32 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' Job 24: the sizing assistant belongs to the automated sizing module. Without its licence a
+    ' pipe marked for sizing is not sized, and the assistant opens no window.
+    <Fact>
+    Public Sub SizingAssistantNeedsItsLicence()
+        Dim Line As Pipe_Cls = SteelPipe(1, 1, 2)
+        Line.OptimizeFlag = optlevelEnum.optlevelDiscrete
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {Line})
+        Dim Shown As Boolean
+        Using Closer As New Timer With {.Interval = 100}
+            AddHandler Closer.Tick, Sub()
+                                        For Each F As Form In Application.OpenForms
+                                            If TypeOf F Is General_Info_Form Then Shown = True : F.Close() : Exit For
+                                        Next
+                                    End Sub
+            Try
+                Closer.Start()
+                Assert.False(AnsEnabled)
+                Assert.False(IsAutomatedSizingUsedAny())
+                ShowOptimizationAssistant()
+                Application.DoEvents()
+                Assert.False(Shown)
+            Finally
+                ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+                FORMMDI.Close()
+            End Try
+        End Using
+    End Sub
+
 End Class
