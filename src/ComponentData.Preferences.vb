@@ -7,7 +7,7 @@ Partial Friend Class ComponentData
         Public FlowUnits As String = ""
         Public PressureType As Integer = 1
         Public PressureUnits As String = ""
-        Public TemperatureEnthalpyType As Integer
+        Public TemperatureEnthalpyType As Integer = 1
         Public TemperatureEnthalpyUnits As String = ""
         Public RelFlow As Single = 0.0001!
         Public RelPressure As Single = 0.0001!

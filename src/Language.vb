@@ -52,15 +52,18 @@ Public Class Language
         Common_Mod.ShowMessage("The new output language is used from now on. Windows already open keep their text until they are opened again.", ButtonsEnum.OKOnly, IconsEnum.Information)
     End Sub
 
-    ''' <summary>The phrase in the output language; %1 to %6 are replaced by the parameters.</summary>
+    ''' <summary>The phrase in the output language; %1 to %6, and the program's markers xxxx, yyyy and zzzz for the first three, are replaced by the parameters.</summary>
     Public Function GetLangString(ByVal Group As GlobalDeclarations.LangGroupEnum, ByVal Phrase As String,
                                   Optional ByVal P1 As String = "", Optional ByVal P2 As String = "", Optional ByVal P3 As String = "",
                                   Optional ByVal P4 As String = "", Optional ByVal P5 As String = "", Optional ByVal P6 As String = "") As String
         Dim Result As String = Nothing
         If Not Phrases.TryGetValue(CInt(Group) & "|" & Phrase, Result) Then Result = Phrase
         Dim Params() As String = {P1, P2, P3, P4, P5, P6}
+        Dim Markers() As String = {"xxxx", "yyyy", "zzzz"}
         For i As Integer = 0 To 5
-            If Params(i) <> "" Then Result = Result.Replace("%" & (i + 1), Params(i))
+            If Params(i) = "" Then Continue For
+            Result = Result.Replace("%" & (i + 1), Params(i))
+            If i < Markers.Length Then Result = Result.Replace(Markers(i), Params(i))
         Next
         Return Result
     End Function

@@ -2,10 +2,10 @@
 Partial Module Output_Mod
 
     Friend Class FathomEnums
-        ''' <summary>SolutionData.PressureType and FlowType: how convergence is judged.</summary>
+        ''' <summary>SolutionData.PressureType, FlowType and TemperatureEnthalpyType: convergence by absolute change, relative change, either (reported with "OR") or both ("AND").</summary>
         Friend Enum Solution_Convergence_Tolerance_Type As Integer
-            Relative = 0
-            Pressure = 1
+            Pressure = 0
+            Relative = 1
             AbsoluteAndRelative = 2
             AbsoluteOrRelative = 3
         End Enum

@@ -586,10 +586,11 @@ Partial Module SolveMod
         ' and the fluid property arrays, and the ATKF calculation method.
         '------------------------------------------------------------------------------------------
 
-        ' The first project fluid at the system conditions gives the model's default density and viscosity.
+        ' The first project fluid at the system conditions gives the model's default density, viscosity and vapor pressure.
         If SystemData.NumberOfProjectFluids > 0 Then
             SystemData.Density = CSng(SystemData.ProjectFluid(1).DensityPureFluid) : SystemData.DensityUnits = "kg/m3"
             SystemData.Viscosity = CSng(SystemData.ProjectFluid(1).ViscosityPureFluid) : SystemData.ViscosityUnits = "Pa-sec"
+            SystemData.VaporPressure = CSng(SystemData.ProjectFluid(1).GetVaporPressureValue(Units_Mod.ConvertTemperature(SystemData.Temperature, SystemData.TemperatureUnits, SystemData.ProjectFluid(1).TemperatureUnits))) : SystemData.VaporPressureUnits = SystemData.ProjectFluid(1).VaporPressureUnits
         End If
 
         If DemoType = DemoTypeEnum.netpressure Then

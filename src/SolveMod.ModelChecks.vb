@@ -147,7 +147,7 @@ Partial Module SolveMod
 
     ''' <summary>Pressure-based (head) outputs are not meaningful with variable density: noted once.</summary>
     Friend Sub CheckVariableDensityUse()
-        If SystemData.ConstantDensity = ConstantPropEnum.VariableProp AndAlso ParameterData.PressureType = 0 Then
+        If SystemData.VariableProperties > 0 AndAlso SystemData.ConstantDensity = ConstantPropEnum.VariableProp AndAlso ParameterData.PressureType = 0 Then
             MessageManager.addMessage(MessageMgr.messageTypeEnum.NotMeaningfulInVariableDensity, New List(Of String), -1)
         End If
     End Sub

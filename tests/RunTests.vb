@@ -25,7 +25,7 @@ Public Class RunTests
     Private Shared Sub BuildModel(ByVal Jcts() As JunctionCommon, ByVal Pipes() As Pipe_Cls)
         SetupProgram()
         OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {
-            .UnitType = 1, .WorkingFluidOption = 1, .WorkingFluidName = "ASME '97 Water",
+            .UnitType = 1, .WorkingFluidOption = 1, .WorkingFluidName = "ASME '97 Water", .WorkingFluidDB = FluidDatabaseEnum.StmH2O,
             .FluidTemperature = 70, .FluidTemperatureUnits = "deg. F", .FluidPressure = 14.7, .FluidPressureUnits = "psia"})
         JctObj = New JunctionCommon() {Nothing}.Concat(Jcts).ToArray
         PipeObj = New Pipe_Cls() {Nothing}.Concat(Pipes).ToArray
