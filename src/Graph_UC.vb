@@ -28,7 +28,7 @@ Public Class Graph_UC
 
     Private Shared ReadOnly SeriesColors As Color() = {Color.Blue, Color.Red, Color.Green, Color.DarkOrange, Color.Purple, Color.Teal, Color.Brown, Color.Magenta, Color.Olive, Color.Black}
 
-    Friend WithEvents GRA_Data As New ChartControl With {.Dock = DockStyle.Fill}
+    Friend WithEvents GRA_Data As New AFTGraph With {.Dock = DockStyle.Fill}
     Friend pnlMultiGraph As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True, .Visible = False}
     Friend lblError As New Label With {.Dock = DockStyle.Bottom, .ForeColor = Color.Red, .AutoSize = True}
     Friend GraphHeader As New ChartTitle
@@ -125,10 +125,9 @@ Public Class Graph_UC
         End Select
     End Sub
 
-    ''' <summary>A new empty line series on the graph.</summary>
+    ''' <summary>A new empty line series; the caller adds it to the graph once its points are in.</summary>
     Friend Function GraphSeriesSwiftNew() As Series
         Dim Curve As New Series("Series " & (GRA_Data.Series.Count + 1))
-        GRA_Data.Series.Add(Curve)
         Return Curve
     End Function
 

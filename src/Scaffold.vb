@@ -37,23 +37,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Public Class AutoT_GraphData_Form_eUnitsType
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public eTimeUnits As Object
-  End Class
-  Public Class AutoT_GraphData_Form_FormGraphGuide
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function HideTooltips(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_GraphData_Form_UOM
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Time As Object
-  End Class
   Public Class AutoT_IntelliquipSearch_Form_CPipePos
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
@@ -115,9 +98,6 @@ Option Infer On
     Public Function ResetLinksFromCustomSizeGroups(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function SetContent(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
   End Module
   Partial Class ExtendedOptions_Form
     Public Function IsMetricDefaultUnits(ParamArray autoArgs() As Object) As Object
@@ -125,87 +105,10 @@ Option Infer On
     End Function
   End Class
   Partial Class GraphData_Form
-    Public Function CheckGridSelectionChanged(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public eUnitsType As Global.CodeBase.AutoT_GraphData_Form_eUnitsType
-    Public Function FindTreeNodebyTag(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FindTreeNodeByText(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public FormGraphGuide As Global.CodeBase.AutoT_GraphData_Form_FormGraphGuide
     Public Function GetBleedPumpCurves(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
-    Public Function GetIntegerListDupesRemoved(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetTemperatureConversionConstants(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function HideGridUncheckedRows(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Force_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_HeadGradient_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Length_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_MassFlowRate_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_PressureAbsolute_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_PressureDifferential_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_SEC_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Time_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_Velocity_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function Load_VolumetricFlowRate_Units(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function StoreGridSelections(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function ToHTMLTable(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public UOM As Global.CodeBase.AutoT_GraphData_Form_UOM
   End Class
-  Partial Module Graphics
-    Public Function CalcConstraintValue_Fathom(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function FormatObjLabel(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function GetVisualLabelStrings(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadVRAnnotations(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function LoadVRLabCtrls(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Function PlaceVRLegendTextOnDiagram(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Module
   Partial Class IntelliquipSearch_Form
     Public Function AddOrRemoveControlBox(ParamArray autoArgs() As Object) As Object
       Return Nothing
@@ -218,12 +121,6 @@ Option Infer On
       Return Nothing
     End Function
   End Class
-  Partial Module Output_Mod
-    Public Function LoadUnitsInDictionary(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public NumDatabases As Object
-  End Module
   Partial Class SizingConfigPanel_Form
     Public FormChecklist As Global.CodeBase.AutoT_SizingConfigPanel_Form_FormChecklist
     Public PrimaryWindowTools As Global.CodeBase.AutoT_SizingConfigPanel_Form_PrimaryWindowTools
@@ -254,32 +151,3 @@ Namespace AnalysisSetup
     Public varWithEnergyBalanceFluidMix As Object
   End Class
 End Namespace
-
-  Public Class CGraphGroup
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public DisplayName As Object
-    Public Shared Function ReadAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function SaveAllGraphGroups(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphFormat
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Replace(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class CurrentGraphGroups
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Shared Function Add(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-    Public Shared Function Clear(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
