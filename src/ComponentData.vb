@@ -300,10 +300,16 @@ Partial Friend Class ComponentData
             JctObj(J).ConnectPipes()
             If JctObj(J).JctType >= 0 AndAlso JctObj(J).JctType <= 40 Then NumberOfComponentTypes(JctObj(J).JctType) += 1
         Next
+        ' The pumps, heat exchangers and control valves, each numbered from 1 as their counts are.
+        JctPump = JctsOfKind(17) : JctHeatExch = JctsOfKind(15) : JctControlValve = JctsOfKind(9)
         If ShowMessages AndAlso Unconnected.Count > 0 Then
             MsgBox("These pipes are not connected at both ends: " & String.Join(", ", Unconnected), MsgBoxStyle.Exclamation)
         End If
     End Sub
+
+    Private Shared Function JctsOfKind(ByVal JctType As Integer) As JunctionCommon()
+        Return New JunctionCommon() {Nothing}.Concat(JctObj.Skip(1).Take(MaxJctIndex).Where(Function(J) J.JctType = JctType)).ToArray()
+    End Function
 
     Private Shared Function JctIndexByNumber(ByVal Number As Integer) As Integer
         For J As Integer = 1 To MaxJctIndex

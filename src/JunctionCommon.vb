@@ -392,6 +392,9 @@ Public Class JunctionCommon
 
     ''' <summary>Rebuilds the pipe list from the pipes whose end labels name this junction.</summary>
     Public Sub ConnectPipes()
+        ' The type data learn the junction's place in the model too.
+        If JPump IsNot Nothing Then JPump.ParentJctIndex = JctIndex
+        If TypeData IsNot Nothing Then TypeData.ParentJctIndex = JctIndex
         NumberOfPipes = 0
         Array.Clear(mvarPipeIndex, 0, mvarPipeIndex.Length)
         For P As Integer = 1 To MaxPipeIndex
