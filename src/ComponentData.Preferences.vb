@@ -2,11 +2,12 @@ Partial Friend Class ComponentData
 
     ''' <summary>Solution control: tolerances, relaxation, iteration limits and the property limits.</summary>
     Public Class SolutionData_Cls
-        Public FlowType As Integer
+        ' Convergence by 0 absolute, 1 relative change, 2 either, 3 both: relative by default
+        Public FlowType As Integer = 1
         Public FlowUnits As String = ""
-        Public PressureType As Integer
+        Public PressureType As Integer = 1
         Public PressureUnits As String = ""
-        Public TemperatureEnthalpyType As Integer
+        Public TemperatureEnthalpyType As Integer = 1
         Public TemperatureEnthalpyUnits As String = ""
         Public RelFlow As Single = 0.0001!
         Public RelPressure As Single = 0.0001!
@@ -24,8 +25,8 @@ Partial Friend Class ComponentData
         Public MaxIterBetweenFlowChangeLowering As Integer = 500
         Public MatrixMethod As Integer
         Public KeepHistory As Boolean
-        Public FlowBalance As Boolean
-        Public EnergyBalance As Boolean
+        Public FlowBalance As Boolean = True
+        Public EnergyBalance As Boolean = True
         Public NumHEXThermSections As Integer = 1
         Public NumPipeThermSections As Integer = 1
         Public UseExhaustivePressureTolerance As Boolean

@@ -2,10 +2,10 @@
 Partial Module Output_Mod
 
     Friend Class FathomEnums
-        ''' <summary>SolutionData.PressureType and FlowType: how convergence is judged.</summary>
+        ''' <summary>SolutionData.PressureType, FlowType and TemperatureEnthalpyType: convergence by absolute change, relative change, either (reported with "OR") or both ("AND").</summary>
         Friend Enum Solution_Convergence_Tolerance_Type As Integer
-            Relative = 0
-            Pressure = 1
+            Pressure = 0
+            Relative = 1
             AbsoluteAndRelative = 2
             AbsoluteOrRelative = 3
         End Enum
@@ -15,11 +15,15 @@ Partial Module Output_Mod
             Automatic = 1
         End Enum
 
-        ''' <summary>Where the fluid properties come from while solving.</summary>
+        ''' <summary>
+        ''' SystemData.VariableProperties, where the fluid properties come from while solving: the
+        ''' constant (0) and variable (1) property models, and the heat transfer models with one
+        ''' (2) or several (3) fluids (Output_Mod.FluidReport's codes).
+        ''' </summary>
         Friend Enum VariableProperties As Integer
-            AsLoaded = 0
-            FluidCallBackfromRENVEVIAMethods = 1
-            FluidCallbackFromRENVEVIAModule = 2
+            FluidCallBackfromRENVEVIAMethods = 0
+            FluidCallbackFromRENVEVIAModule = 1
+            AsLoaded = 2
             PowerCallbackFromRENVEVIAPowerLibrary = 3
         End Enum
     End Class

@@ -16,7 +16,8 @@ Friend Class Scenarios_Cls
     Public ProcessingUnarchive As Boolean
     Public MSOutputDispCurrent As Boolean = True
     Public MSOutputNameFormat As Integer
-    Public MSOutputScenarioError() As Integer = {0}
+    ''' <summary>The error of each scenario shown in the output, from 1; slot 1 serves the current scenario alone too.</summary>
+    Public MSOutputScenarioError() As Integer = {0, 0}
     Private mvarSelected As New List(Of Integer)
     Private mvarBeingWritten As New List(Of Integer)
 
@@ -122,12 +123,15 @@ Friend Class Scenarios_Cls
         Return LoadScenarioData(Index)
     End Function
 
-    ''' <summary>Loads the scenario at Path into the model without keeping the model now loaded; with KeepOutput the output stays.</summary>
+    ''' <summary>
+    ''' Loads the scenario at Path into the model without keeping the model now loaded; unless
+    ''' KeepOutput the output windows are cleared (each scenario keeps its own archived results).
+    ''' </summary>
     Public Function LoadNewScenario(ByVal Path As String, ByVal KeepOutput As Boolean, ByVal Quiet As Boolean) As String
         Dim Index As Integer = GetScenarioIndex(Path)
         If Index = 0 Then Return "Scenario " & Path & " was not found."
         Dim Err As String = LoadScenarioData(Index)
-        If String.IsNullOrEmpty(Err) AndAlso Not KeepOutput Then ClearCurrentArchive(False)
+        If String.IsNullOrEmpty(Err) AndAlso Not KeepOutput Then ClearOutputWindows(False, False)
         Return Err
     End Function
 
@@ -433,11 +437,11 @@ Friend Class Scenarios_Cls
 #Region "Multi-scenario output"
     Public Sub AddToSelectedScenarios(ByVal ScenarioIndex As Integer)
         If Not mvarSelected.Contains(ScenarioIndex) Then mvarSelected.Add(ScenarioIndex)
-        ReDim Preserve MSOutputScenarioError(mvarSelected.Count)
+        ReDim Preserve MSOutputScenarioError(Math.Max(1, mvarSelected.Count))
     End Sub
     Public Sub ClearSelectedScenarios()
         mvarSelected.Clear()
-        ReDim MSOutputScenarioError(0)
+        ReDim MSOutputScenarioError(1)
     End Sub
     Public ReadOnly Property NumberOfSelectedScenarios As Integer
         Get
