@@ -530,6 +530,7 @@ Public Class JunctionCommon
         mvarErrors.Clear()
         If JctType = JunctionType.Tank Then JTank.SetupInitialSolverData()
         If JctType = JunctionType.AssignedPressure Then JPresKnown.SetupInitialSolverData()
+        If JctType = JunctionType.Pump Then JPump.SetupInitialSolverData(SolverType)
         If SolverType = analysisTypeEnum.analysisTypeTransientXTS Then
             OutputMassFlowAcc = 0 : OutputVolFlowAcc = 0 : OutputMassFlowThruAcc = 0 : OutputVolFlowThruAcc = 0
             SetupTransientData(True)

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Public Class RunTests
 
     ' A reservoir with its liquid surface Level feet above the pipe, 14.7 psia on top.
-    Private Shared Function Reservoir(ByVal Number As Integer, ByVal Level As Single) As JunctionCommon
+    Friend Shared Function Reservoir(ByVal Number As Integer, ByVal Level As Single) As JunctionCommon
         Dim J As New JunctionCommon With {.Number = Number, .Name = "Reservoir " & Number}
         J.InitializeJctType(JunctionCommon.JunctionType.Tank)
         J.JTank.LiquidElevation = Level
@@ -12,7 +12,7 @@ Public Class RunTests
     End Function
 
     ' 1000 ft of 6 inch commercial steel (0.0018 inch roughness).
-    Private Shared Function SteelPipe(ByVal Number As Integer, ByVal Up As Integer, ByVal Down As Integer) As Pipe_Cls
+    Friend Shared Function SteelPipe(ByVal Number As Integer, ByVal Up As Integer, ByVal Down As Integer) As Pipe_Cls
         Dim P As New Pipe_Cls With {.Number = Number, .Name = "Line", .UpstreamJctLabel = Up, .DownstreamJctLabel = Down,
             .IDInput = 6, .IDUnits = "inches", .Roughness = 0.0018, .RoughnessUnits = "inches"}
         P.SetLength(1000, "feet")
@@ -22,7 +22,7 @@ Public Class RunTests
     ' A new English-units model of ASME '97 water at 70 deg. F in the main window, with the given
     ' junctions and pipes joined as a model file joins them, saved under a name so that a run
     ' asks for none.
-    Private Shared Sub BuildModel(ByVal Jcts() As JunctionCommon, ByVal Pipes() As Pipe_Cls)
+    Friend Shared Sub BuildModel(ByVal Jcts() As JunctionCommon, ByVal Pipes() As Pipe_Cls)
         SetupProgram()
         OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {
             .UnitType = 1, .WorkingFluidOption = 1, .WorkingFluidName = "ASME '97 Water", .WorkingFluidDB = FluidDatabaseEnum.StmH2O,
@@ -36,7 +36,7 @@ Public Class RunTests
 
     ' The main window's Run Model; once the run window offers the output, its Output button (or
     ' with Cancel its Cancel button).
-    Private Shared Sub RunAndViewOutput(Optional ByVal Cancel As Boolean = False)
+    Friend Shared Sub RunAndViewOutput(Optional ByVal Cancel As Boolean = False)
         Using Clicker As New Timer With {.Interval = 100}
             AddHandler Clicker.Tick, Sub()
                                          If FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then
@@ -48,7 +48,7 @@ Public Class RunTests
         End Using
     End Sub
 
-    Private Shared Function GridRow(ByVal Grid As AFTGrid, ByVal Row As Integer) As Dictionary(Of String, String)
+    Friend Shared Function GridRow(ByVal Grid As AFTGrid, ByVal Row As Integer) As Dictionary(Of String, String)
         Dim Cells As New Dictionary(Of String, String)
         For c As Integer = 0 To Grid.Cols - 1
             Cells(Grid.TextMatrix(0, c)) = Grid.TextMatrix(Row, c)
