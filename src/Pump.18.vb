@@ -13,7 +13,7 @@ Partial Friend Class Pump
 
 #Region " Routines "
     ''' <summary>
-    ''' Collects the configs that share the current RPM, biggest impeller first, and fills their
+    ''' Collects the configs that share the current RPM, smallest impeller first, and fills their
     ''' unadjusted and adjusted curve data.
     ''' </summary>
     Public Sub SetupPumpCurveData()
@@ -72,9 +72,10 @@ NextJ:
         ReDim Preserve ImpellerDiaSave(NumImpellersAtRPM)
 
         If NumImpellersAtRPM > 1 Then
-            ' Sorts the config indexes along with the diameters, biggest impeller first, so the
-            ' current config may no longer be in slot 1.
+            ' Sorts the config indexes along with the diameters, smallest impeller first as the
+            ' curve lookups read them, so the current config may no longer be in slot 1.
             SortSingleArrayWithIntegerDescending(ImpellerDiaSave, mvarConfigsAtRPM, NumImpellersAtRPM)
+            Array.Reverse(ImpellerDiaSave, 1, NumImpellersAtRPM) : Array.Reverse(mvarConfigsAtRPM, 1, NumImpellersAtRPM)
         End If
 
         ReDim mvarPumpConfigUnadjusted(NumImpellersAtRPM)

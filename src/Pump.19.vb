@@ -107,7 +107,7 @@ Partial Friend Class Pump
                         End If
                     Else
                         i = 1
-                        Do Until ImpellerSizeSolver >= mvarPumpConfigAdjusted(i).ImpellerDiaSolver
+                        Do Until ImpellerSizeSolver < mvarPumpConfigAdjusted(i + 1).ImpellerDiaSolver
                             i += 1
                         Loop
                         locallowindex = i

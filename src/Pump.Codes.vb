@@ -367,7 +367,7 @@ Partial Friend Class Pump
             Pressure = 3
             StaticPressure = 4
             Power = 5
-            Speed = 6
+            Speed = 0
         End Enum
         Friend Enum PumpControlTypeEnum
             NoControllerPump = 0
@@ -394,7 +394,7 @@ Partial Friend Class Pump
             gscLoading = 5
         End Enum
         Friend Enum ImpellVarMethodEnum
-            ImpellerDiameter = 0
+            ImpellerDiameter = 2
             ImpellerRatio = 1
         End Enum
         Friend Enum OutputValueOptionsEnum

@@ -40,4 +40,38 @@ Public Class PumpTests
         End Try
     End Sub
 
+    ' Job 41, impeller sizes: configurations of 10, 12 and 8 inches at one speed, head
+    ' 150, 180 and 120 ft less 0.0001 Q^2, runout 1100, 1300 and 1000 gal/min. A 10 inch
+    ' impeller runs on the 10 inch curve itself, at the operating point above (653.9 gal/min).
+    ' An 11 inch one has the runout of its neighbours, 10 and 12 inch, scaled to 11 inches and
+    ' averaged: (1.1 x 1100 + 11/12 x 1300) / 2 = 1200.8 gal/min.
+    <Fact>
+    Public Sub ImpellerSizeReadsBetweenTheNeighbouringConfigurations()
+        Dim J As JunctionCommon = CurvePump(3, 150, -0.0001!)
+        With J.JPump
+            For Each Size In {(12, 180, 1300), (8, 120, 1000)}
+                .AddPumpConfig()
+                .PumpConfig(.NumConfigs).CurveFitType = 1 : .PumpConfig(.NumConfigs).NumCurveFitConsts = 3
+                .PumpConfig(.NumConfigs).CurveFitConstant(0) = Size.Item2 : .PumpConfig(.NumConfigs).CurveFitConstant(2) = -0.0001!
+                .PumpConfig(.NumConfigs).ImpellerDia = Size.Item1 : .PumpConfig(.NumConfigs).RunoutFlow = Size.Item3
+            Next
+            .PumpConfig(1).ImpellerDia = 10 : .PumpConfig(1).RunoutFlow = 1100
+            For c As Integer = 1 To 3
+                .PumpConfig(c).ImpellerDiaUnits = "inches" : .PumpConfig(c).RPM = 1770
+            Next
+            .ImpellerData = -10
+        End With
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), J}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(653.9, CDbl(RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+            JctObj(3).JPump.ImpellerSizeSolver = 11 / 12
+            Assert.Equal(1200.8, JctObj(3).JPump.GetEndOfCurveAdjusted(), 0.1)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
