@@ -189,8 +189,8 @@ Public Module CommonControls
     ''' <summary>The rows whose check box in column Col is checked.</summary>
     Public Function NumberOfSelectedItemsInGrid(ByVal Grid As Object, ByVal Col As Integer) As Integer
         Dim Count As Integer = 0
-        For r As Integer = Grid.Rows.Fixed To Grid.Rows.Count - 1
-            Dim Check As C1.Win.C1FlexGrid.CheckEnum = Grid.GetCellCheck(r, Col)
+        For r As Integer = Grid.FixedRows To Grid.Rows - 1
+            Dim Check As C1.Win.C1FlexGrid.CheckEnum = Grid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, r, Col)
             If Check = C1.Win.C1FlexGrid.CheckEnum.Checked Or Check = C1.Win.C1FlexGrid.CheckEnum.TSChecked Then Count += 1
         Next r
         Return Count

@@ -459,8 +459,9 @@ Partial Public Module GlobalDeclarations
         GenericPumpType
         RatedPump
         Turbine
-        NotSubmerged
-        VFD
+        ' Pump.SubmergedPump 0 is a pump that is not submerged.
+        NotSubmerged = 0
+        VFD = Turbine + 2
         FlowControlVFD
         FlowControlWOVFD
         HeadControlVFD

@@ -66,9 +66,14 @@ Public Class GraphDataMultiGraph_Form
         ParametersAndUnits.Tables(1).Rows.Add(Name, ID, UnitType)
     End Sub
 
-    ''' <summary>A graph whose parameter has no units yet gets the preferred units of the parameter's unit type.</summary>
+    ''' <summary>
+    ''' A graph with no parameter yet gets the default parameter, and one whose parameter has no
+    ''' units yet the preferred units of the parameter's unit type.
+    ''' </summary>
     Friend Sub CheckUnits()
         For Each Node As TreeListNode In tvw_Params.Nodes
+            Dim Graph As GraphMultiParms = CType(Node.Tag, GraphMultiParms)
+            If Graph.Y1 < 0 AndAlso AFTDefaultParameter >= 0 Then Graph.Y1 = AFTDefaultParameter : TreeNodeSetData(Node, Graph)
             If Node.GetDisplayText(clUnits) <> "" Then Continue For
             Dim UnitType As Integer = ParameterUnitType(CInt(If(Node.GetValue(clParameter), -1)))
             If UnitType >= 0 Then Node.SetValue(clUnits, ComponentData.ParameterData.PreferredUnits(UnitType))

@@ -5,7 +5,7 @@ Partial Class GraphData_Form
         NeverFail = 1
     End Enum
     Public Enum ComponentClassEnum
-        ComponentClassIdJctPump = 0
+        ComponentClassIdJctPump = 17
     End Enum
     Public Enum FlowType_Enum
         Volumetric = 0

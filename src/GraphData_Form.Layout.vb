@@ -469,6 +469,9 @@ Partial Friend Class GraphData_Form
         Me.mnu_Generate.Items.AddRange(New ToolStripItem() {Me.mnuGenerate, Me.mnuGenerateReset, Me.mnuSeparator, Me.mnuGenerateToCSVFile})
         Me.mnuMultiScenario.Items.AddRange(New ToolStripItem() {Me.mSelectScenario, Me.mCurrentScenarioOnly})
         Me.cmGroups.Items.AddRange(New ToolStripItem() {Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4})
+        Me.cmb_ProfilePathType.Items.AddRange({"Pipes", "Groups"})
+        Me.cmb_GradelinePathType.Items.AddRange({"Pipes", "Groups"})
+        Me.cmb_ProfileMaxMin.Items.AddRange({"None", "Maximum and Minimum"})
         Me.btn_Apply.SplitMenuStrip = Me.mnu_Generate
         Me.btn_ProfileScenario.SplitMenuStrip = Me.mnuMultiScenario
         Me.btn_TransientPipeScenarios.SplitMenuStrip = Me.mnuMultiScenario

@@ -5,7 +5,7 @@ Public Class GraphMultiPump
     Public show As Boolean = True
     Public showFull As Boolean = True
     Public ShowMin As Boolean
-    Public showCatalog As Boolean
+    Public showCatalog As Boolean = True
     Public showCorrected As Boolean
     Public showCorrection As Boolean
     Public showAOR As Boolean

@@ -174,11 +174,9 @@ Public Class Graph_UC
         GRA_Data.Invalidate()
     End Sub
 
-    ''' <summary>Empties the junction series (the series after the first), keeping their places.</summary>
+    ''' <summary>Redraws the series against the axes once a graph is made or its range fixed; their points stay.</summary>
     Friend Sub ResetJunctionSeries()
-        For I As Integer = 1 To GRA_Data.Series.Count - 1
-            GRA_Data.Series(I).Points.Clear()
-        Next
+        GRA_Data.Invalidate()
     End Sub
 
     ''' <summary>Shows the graph, or the first of its error messages in place of it; returns that message.</summary>

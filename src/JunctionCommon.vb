@@ -912,7 +912,7 @@ Public Class JunctionCommon
         CurveRefDensitySolver = Source.CurveRefDensitySolver
         mvarGSCVariableTypes = New List(Of Integer)(Source.mvarGSCVariableTypes)
         If Source.JctType = JunctionType.Pump AndAlso Source.JPump IsNot Nothing Then
-            Dim T As String = "", MP As Integer, SC As Integer, IPos As Integer = 0, Err As Integer = 0
+            Dim T As String = "", MP As Integer, SC As Integer, IPos As Integer = 2, Err As Integer = 0
             JPump = New Pump
             JPump.InitializeJctType(T, MP, SC)
             JPump.ParseJctTypeData(Source.JPump.BuildJctTypeData(False), IPos, 0, False, 99, Err)

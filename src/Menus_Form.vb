@@ -33,6 +33,7 @@ Public Class Menus_Form
     Private Sub tb_View_SelectGraphData_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles tb_View_SelectGraphData.ItemClick, tb_Options_CustomizeGraph.ItemClick
         Using GraphForm As New GraphData_Form
             GraphForm.Init()
+            GraphForm.ReInit()
             GraphForm.ShowDialog(FORMMDI)
         End Using
     End Sub

@@ -46,8 +46,9 @@ Public Module Pipe_Mod
     End Function
 
     ''' <summary>
-    ''' Adds the pipes (all, or those selected on the workspace, or those that keep transient
-    ''' output) to a list control as "number and name" items valued by pipe number. The list is
+    ''' Adds the pipes (all, or those selected on the workspace) to a list control as "number and
+    ''' name" items valued by pipe number; every pipe keeps transient output (TransientOutputType 0
+    ''' is output as the transient file says), so TransientOutputOnly leaves none out. The list is
     ''' loaded afresh each time (the callers reload it on every change); AllStations, the
     ''' gradeline lists' choice of all stations, does not change its rows.
     ''' </summary>
@@ -59,7 +60,6 @@ Public Module Pipe_Mod
         For k As Integer = 1 To MaxPipeIndex
             With PipeObj(Sorted(k))
                 If SelectedOnly And Not .Selected Then Continue For
-                If TransientOutputOnly And .TransientOutputType = 0 Then Continue For
                 If LoadType = pipeListLoadType.Open And Not String.IsNullOrEmpty(.PipeClosedBy) Then Continue For
                 List.AFTListAdd(.NumberAndName(True, 1, False), .Number)
             End With

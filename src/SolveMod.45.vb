@@ -764,6 +764,10 @@ ByRef IncludeClosed As Boolean) As Integer
                             JctAtLegEndPoint = NotAvailable
                         ElseIf JctIsFCV(jct) Then
                             JctAtLegEndPoint = NotAvailable
+                        ElseIf JctIsFlowPump(jct) Then
+                            ' A fixed-flow pump, like a flow control valve, sets the flow of the
+                            ' legs it ends (FindKnownFlowInLeg reads it at a leg's end).
+                            JctAtLegEndPoint = NotAvailable
                         End If
 
                 End Select

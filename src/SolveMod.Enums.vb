@@ -232,7 +232,8 @@ Partial Module SolveMod
         MENUOPTION_VIEW = 0
     End Enum
     Public Enum ModelStatusEnum
-        DeadEnd = 0
+        ' 0 is normal operation (ClsJunction.ModelStatusNormalOperation), not a dead end.
+        DeadEnd = 11
         DeadEndClosure = 1
         HeatTransferXTS = 2
         ModelClosed = 3
@@ -389,7 +390,8 @@ Partial Module SolveMod
         SolutionComplete = 2
     End Enum
     Public Enum SolutionStatusEnum
-        JctSolutionFailure = 0
+        ' 0 is solved, and the leg walk marks junctions up to 10 (SolveMod.57); a failure lies above.
+        JctSolutionFailure = 11
         JctSolved = 1
         JctSolvedNothingSet = 2
         JctSolvedT1_PipeIsolatedSolvedAllOtherCases = 3

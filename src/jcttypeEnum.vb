@@ -71,7 +71,8 @@ Public Enum jcttypeEnum
     fjPump = 17
     jcttypePump = 17
     jctPumpInlet = 17
-    jctPumpModel = 17
+    ' A pump model of its own is no junction type of this program: a pump (17) has the drop across it.
+    jctPumpModel = -1
     jcttypePressureDrivenPump = 17
     jctGeneralBAHR = 19
     ReliefValveJct = 21

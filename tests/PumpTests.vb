@@ -74,4 +74,80 @@ Public Class PumpTests
         End Try
     End Sub
 
+    ' The graph window after a run of the pump model above, as the menu opens it: the profile of
+    ' the pipes selected on the workspace, or the pump against the system.
+    Private Shared Function GraphWindowAfterRun() As GraphData_Form
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        RunTests.RunAndViewOutput()
+        PipeObj(1).Selected = True : PipeObj(2).Selected = True
+        Dim F As New GraphData_Form
+        F.Init()
+        F.ReInit()
+        F.Show(FORMMDI)
+        Return F
+    End Function
+
+    Private Shared Function Points(ByVal Index As Integer) As Double()()
+        Dim S As DevExpress.XtraCharts.Series = FORMGraph.GRA_Data.Series(Index)
+        Return Enumerable.Range(0, S.Points.Count).Select(Function(k) {S.Points(k).NumericalArgument, S.Points(k).Values(0)}).ToArray
+    End Function
+
+    ' Job 31: a profile of the static pressure (the default parameter) along both pipes at the
+    ' operating point above. By hand, each pipe loses 28.62 ft (12.38 psid) and the velocity head
+    ' is 0.37 psi: 14.7 psia + 50 ft of water - 0.37 = 35.96 psia in, 23.58 out of pipe 1; the
+    ' pump adds 46.40 psid, so 69.98 into pipe 2 and 57.60 (100 ft of water) out.
+    <Fact>
+    Public Sub ProfileGraphShowsThePressureAlongThePipes()
+        Try
+            Using F As GraphData_Form = GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                For k As Integer = 0 To F.chklst_ProfilePipes.Items.Count - 1
+                    F.chklst_ProfilePipes.SetItemChecked(k, True)
+                Next
+                F.mnuGenerate.PerformClick()
+            End Using
+            Dim Expected()() As Double = {New Double() {0, 35.96}, New Double() {1000, 23.58}, New Double() {1000, 69.98}, New Double() {2000, 57.6}}
+            Dim Actual()() As Double = Points(0)
+            Assert.Equal(4, Actual.Length)
+            For k As Integer = 0 To 3
+                Assert.Equal(Expected(k)(0), Actual(k)(0), 3)
+                Assert.Equal(Expected(k)(1), Actual(k)(1), 1)
+            Next
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 32: the pump against the system from 100 to 1000 gal/min, ten points. The system curve
+    ' solves the model with the pump set to each flow: the head it needs is 50 ft + 2 x 17.16 ft =
+    ' 84.32 ft at 500 gal/min (f = 0.01715, V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at
+    ' 900; the pump curve gives 150 - 0.0001 Q^2 = 125 ft at 500 gal/min.
+    <Fact>
+    Public Sub PumpAgainstSystemCurveByRepeatedSolves()
+        Try
+            Using F As GraphData_Form = GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_PvS
+                F.cmb_PvSXUnits.AFTListSetSelectedItem("gal/min", True)
+                F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
+                F.opt_PvSFlowRangeUser.Checked = True
+                F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
+                F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
+                F.mnuGenerate.PerformClick()
+            End Using
+            Assert.Equal("System", FORMGraph.GRA_Data.Series(0).LegendText)
+            Dim System()() As Double = Points(0), Pump()() As Double = Points(1)
+            Assert.Equal(500.0, System(4)(0), 3)
+            Assert.Equal(84.32, System(4)(1), 0.05)
+            Assert.Equal(155.73, System(8)(1), 0.05)
+            Assert.Equal(125.0, Pump(4)(1), 2)
+            ' The model is put back as it was: the pump runs on its curve again.
+            Assert.Equal(0, JctObj(3).JPump.PumpType)
+            Assert.Equal(1, JctObj(3).JPump.NumConfigs)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
