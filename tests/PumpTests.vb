@@ -150,4 +150,26 @@ Public Class PumpTests
         End Try
     End Sub
 
+    ' Job 30: with the pipe table in front and all its cells selected, Copy puts the table on the
+    ' clipboard as tab-separated lines, headers first, as a spreadsheet pastes them.
+    <Fact>
+    Public Sub OutputTableCopiedToClipboard()
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            With FORMOutput.GRD_PipeOutput
+                FORMOutput.ActiveControl = FORMOutput.GRD_PipeOutput
+                .Select(1, 1, .Rows - 1, .Cols - 1)
+            End With
+            OutputEditCopy()
+            Dim Lines() As String = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal(3, Lines.Length)
+            Assert.StartsWith("Pipe" & vbTab & "Name" & vbTab & "Vol. Flow Rate (gal/min)", Lines(0))
+            Assert.StartsWith("1" & vbTab & "Line" & vbTab & "653.9", Lines(1))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
