@@ -104,6 +104,7 @@ Partial Public Module GlobalDeclarations
     Public FORMGraph As Graph_UC
     Public FORMSolutionProgress As SolutionProgress_Form
     Friend FORMSizingPanel As SizingConfigPanel_Form
+    Public FormChecklist As Checklist_Form
 
     ''' <summary>The sizing window's preferences that its files name by type.</summary>
     Public Class sizingPreferences

@@ -2,29 +2,10 @@
 Option Strict Off
 Option Explicit On
 Option Infer On
-  Public Class AutoT_AutoT_SizingConfigPanel_Form_FormChecklist_CheckListUC_OnForm
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function LBL_Check_OptControl_DoubleClick(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
   Public Class AutoT_Dialog_Mod_FormOverview
     Public Sub New(ParamArray autoArgs() As Object)
     End Sub
     Public Function ZoomToFit(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_FormChecklist
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public CheckListUC_OnForm As Global.CodeBase.AutoT_AutoT_SizingConfigPanel_Form_FormChecklist_CheckListUC_OnForm
-  End Class
-  Public Class AutoT_SizingConfigPanel_Form_PrimaryWindowTools
-    Public Sub New(ParamArray autoArgs() As Object)
-    End Sub
-    Public Function ChangeMenus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class
@@ -45,13 +26,6 @@ Option Infer On
   End Module
   Partial Class GraphData_Form
     Public Function GetBleedPumpCurves(ParamArray autoArgs() As Object) As Object
-      Return Nothing
-    End Function
-  End Class
-  Partial Class SizingConfigPanel_Form
-    Public FormChecklist As Global.CodeBase.AutoT_SizingConfigPanel_Form_FormChecklist
-    Public PrimaryWindowTools As Global.CodeBase.AutoT_SizingConfigPanel_Form_PrimaryWindowTools
-    Public Function SetOptControlStatus(ParamArray autoArgs() As Object) As Object
       Return Nothing
     End Function
   End Class

@@ -230,6 +230,7 @@ Partial Module SolveMod
     End Enum
     Public Enum MenuOptionsEnum
         MENUOPTION_VIEW = 0
+        MENUOPTION_SIZING = 6
     End Enum
     Public Enum ModelStatusEnum
         DeadEnd = 0

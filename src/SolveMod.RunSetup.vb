@@ -134,14 +134,6 @@ Partial Module SolveMod
 #End Region
 
 #Region "After a run"
-    ''' <summary>Enables the menu window's controls once results can be viewed (MENUOPTION_VIEW).</summary>
-    Friend Sub ChangeMenus(ByVal MenuOption As MenuOptionsEnum)
-        Dim menus As Object = FORMMenus
-        For Each c As Control In menus.Controls
-            c.Enabled = (MenuOption = MenuOptionsEnum.MENUOPTION_VIEW) OrElse c.Enabled
-        Next
-    End Sub
-
     ''' <summary>The NFPA report table, a grid filled by OutputNFPAData.</summary>
     Friend NFPASpreadSheetControl As New DataGridView With {.ReadOnly = True, .AllowUserToAddRows = False, .RowHeadersVisible = False}
 

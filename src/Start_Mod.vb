@@ -85,6 +85,7 @@ Module Start_Mod
         FormGraphTabber = New GraphTabber_Form
         FORMVisual = New Visual_Form
         GlobalDeclarations.FORMSizingPanel = New SizingConfigPanel_Form
+        FormChecklist = New Checklist_Form
         FORMMDI = New MDI_Form
 
         InitializeProjectObjects()

@@ -68,6 +68,8 @@ Public Class RunTests
             RunAndViewOutput()
             Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
             Assert.True(ComponentData.OutputData.IsThereOutput)
+            ' With results to view, the graph commands work again (PrimaryWindowTools.ChangeMenus).
+            Assert.True(FORMMenus.tb_Options_CustomizeGraph.Enabled)
 
             Dim Row As Dictionary(Of String, String) = GridRow(FORMOutput.GRD_PipeOutput, 1)
             Assert.Equal("1", Row("Pipe"))
