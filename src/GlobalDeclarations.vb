@@ -105,6 +105,7 @@ Partial Public Module GlobalDeclarations
     Public FORMSolutionProgress As SolutionProgress_Form
     Friend FORMSizingPanel As SizingConfigPanel_Form
     Public FormChecklist As Checklist_Form
+    Public FormOverview As Overview_Form
 
     ''' <summary>The sizing window's preferences that its files name by type.</summary>
     Public Class sizingPreferences

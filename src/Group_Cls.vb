@@ -9,6 +9,8 @@ Public Class Group_Cls
         grouptypeMaxCostPumpMaterial = 1
         grouptypeMaxCostPumpInstall = 2
         grouptypeMaxCostPumpMaint = 3
+        ''' <summary>Sized pipes that take one common size: the first leads, the others are linked to it.</summary>
+        grouptypeCommonSize = 4
     End Enum
 
     Public GroupName As String = ""

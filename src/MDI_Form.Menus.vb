@@ -32,6 +32,7 @@ Partial Class MDI_Form
         AddMenuItem(ts_View, "&Visual Report", Sub() SetActiveForm(FORMVisual), True)
         AddMenuItem(ts_View, "&Sizing Panel", Sub() SetActiveForm(GlobalDeclarations.FORMSizingPanel))
         AddMenuItem(ts_View, "Check&list", Sub() FormChecklist.Show(Me))
+        AddMenuItem(ts_View, "O&verview", Sub() FormOverview.Show(Me))
         ts_View.ItemLinks.Add(FORMMenus.tb_View_SelectGraphData).BeginGroup = True
         AddMenuItem(ts_View, "Visual Report Control...", Sub() ShowWindow(New VisualReportControl_Form))
         AddMenuItem(ts_Analysis, "Analysis &Setup...", Sub() ShowWindow(New AnalysisSetup_Form))

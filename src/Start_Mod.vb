@@ -86,6 +86,7 @@ Module Start_Mod
         FORMVisual = New Visual_Form
         GlobalDeclarations.FORMSizingPanel = New SizingConfigPanel_Form
         FormChecklist = New Checklist_Form
+        FormOverview = New Overview_Form
         FORMMDI = New MDI_Form
 
         InitializeProjectObjects()
