@@ -39,6 +39,34 @@ Public Class LastTests
         BuildModel({Jct(1, JunctionCommon.JunctionType.Tank), Pumps(0), Pumps(1), Jct(4, JunctionCommon.JunctionType.Tank)}, {Pipe(1, 1, 2), Pipe(2, 2, 3), Pipe(3, 3, 4)})
     End Sub
 
+    ' Job 32, interstage bleed: pump J2 with its stages after the bleed in pump J3 and a design
+    ' flowrate of 20 gal/min. The shutoff curve is the rise of both pumps (100 psid at no flow), the
+    ' design point lies on it at 20 gal/min, and the reference system curve rises from nothing
+    ' through the design point with the square of the flow, its ends the system line's.
+    <Fact>
+    Public Sub BleedPumpCurvesFollowBothPumpsAndTheDesignFlow()
+        PumpLine()
+        Try
+            JctObj(2).JPump.DownstreamJctForTakeoffCalcs = 3
+            JctObj(2).JPump.DesignFlowHead = 20 : JctObj(2).JPump.DesignFlowHeadUnits = "gal/min"
+            For j As Integer = 2 To 3
+                JctObj(j).JPump.SetupInitialSolverData(analysisTypeEnum.analysisTypeSteady)
+            Next
+            Using F As New GraphData_Form
+                Dim Sets() As List(Of PointF) = F.GetBleedPumpCurves(2, 0, 40, 5, FlowTypeEnum.TYPE_VOLFLOW, "gal/min", PressureTypeEnum.TYPE_PRESSURE, "psid")
+                Assert.Equal({0!, 10, 20, 30, 40}, Sets(0).Select(Function(P) P.X))
+                Assert.Equal(100.0, Sets(0)(0).Y, 3)
+                Assert.Equal(Sets(0)(2), Sets(1).Single)
+                Assert.Equal(0.0, Sets(2)(0).Y, 6)
+                Assert.Equal(4 * Sets(1)(0).Y, Sets(2)(4).Y, 2)
+                Assert.Equal({Sets(2)(0), Sets(2)(4)}, Sets(3))
+            End Using
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Jobs 13/17, a model file of a sibling application: its linked pipes (P3 to P2 to P1) become one
     ' common size group led by P1 with the chain of links flattened, a stray link of an unsized
     ' pipe goes, its linked pumps become maximum cost groups for the pump's costs, and its range
