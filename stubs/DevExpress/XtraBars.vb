@@ -225,7 +225,16 @@ Namespace DevExpress.XtraBars
             MyBase.OnClick(link)
         End Sub
 
+        ''' <summary>The menu that drops down beside a DropDown-style button on a bar.</summary>
+        Public Property DropDownControl As PopupMenu
+
         Friend Overrides Function CreateStripItem(link As BarItemLink, asMenu As Boolean) As ToolStripItem
+            If ButtonStyle = BarButtonStyle.DropDown AndAlso DropDownControl IsNot Nothing AndAlso Not asMenu Then
+                Dim split As New ToolStripSplitButton(Caption, ImageOptions.Image) With {.Enabled = Enabled}
+                AddHandler split.ButtonClick, Sub() OnClick(link)
+                DropDownControl.ItemLinks.Render(split.DropDownItems, True)
+                Return split
+            End If
             Dim stripItem As ToolStripItem = MyBase.CreateStripItem(link, asMenu)
             If TypeOf stripItem Is ToolStripButton Then DirectCast(stripItem, ToolStripButton).Checked = downValue
             If TypeOf stripItem Is ToolStripMenuItem Then DirectCast(stripItem, ToolStripMenuItem).Checked = downValue
