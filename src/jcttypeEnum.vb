@@ -5,7 +5,8 @@
 ''' 14 venturi, 15 heat exchanger, 16 spray discharge, 17 pump, 18 jet pump, 19 general
 ''' component, 20 separator, 21 relief valve, 22 system curve, 23 spring, 24 volume balance,
 ''' 25 breaker valve, 26 pressure regulating valve, 27 three-way valve, 28 weir. The other names
-''' are the same numbers under the names other callers use.
+''' are the same numbers under the names other callers use; kinds the program does not have
+''' (a pump model, an overspeed trip valve, a pressure-driven pump) are negative and match no junction.
 ''' </summary>
 Public Enum jcttypeEnum
     Junction = 0
@@ -45,7 +46,7 @@ Public Enum jcttypeEnum
     jcttypeValve = 8
     jctOneWayValve = 8
     jctAlarmValve = 8
-    jctOverspeedTripValve = 8
+    jctOverspeedTripValve = -2
     ControlValveJct = 9
     ControlValveJctType = 9
     jcttypecontrolValve = 9
@@ -73,7 +74,7 @@ Public Enum jcttypeEnum
     jctPumpInlet = 17
     ' A pump model of its own is no junction type of this program: a pump (17) has the drop across it.
     jctPumpModel = -1
-    jcttypePressureDrivenPump = 17
+    jcttypePressureDrivenPump = -3
     jctGeneralBAHR = 19
     ReliefValveJct = 21
     jcttypeReliefValve = 21
