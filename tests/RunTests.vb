@@ -113,6 +113,26 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' Job 18 with a valve: the same reservoirs joined by two such pipes through a valve of K = 10.
+    ' By hand 50 ft = (f 2L/D + K) V^2/2g: f = 0.01694, V = 6.432 ft/s, Q = 566.8 gal/min, and the
+    ' valve takes K rho V^2/2 = 2.78 psid of it.
+    <Fact>
+    Public Sub ValveTakesItsLossOfTheHead()
+        Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
+        Valve.InitializeJctType(JunctionCommon.JunctionType.Valve)
+        Valve.JValve.LossValue = 10
+        BuildModel({Reservoir(1, 100), Valve, Reservoir(3, 50)}, {SteelPipe(1, 1, 2), SteelPipe(2, 2, 3)})
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(566.8, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 1.0)
+            Assert.Equal(2.78, DP_Jct(2), 2)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 19: cancelling on the run window throws the run's results away and leaves the model as input.
     <Fact>
     Public Sub CancelledRunLeavesNoOutput()
