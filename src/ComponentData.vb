@@ -167,7 +167,7 @@ Partial Friend Class ComponentData
         DimensionlessCv = 3
     End Enum
     Public Enum cLossType
-        ResistanceCurveData = 4
+        ResistanceCurveData = 3
     End Enum
     Public Enum cRVType
         Safety = 0

@@ -240,34 +240,37 @@ Partial Public Module GlobalDeclarations
         jctnormal = jctstatusOpen
     End Enum
 
+    ''' <summary>JctType as the junction resistances (RJct) name it: the program's junction type numbers, by the
+    ''' data each case reads (valve 8, orifice 12, the general component 19 ...; the pipe-specific K kinds 1, 2, 4, 24
+    ''' read the pipe ends' K); kinds the program does not have are negative and match no junction.</summary>
     Public Enum juncEnum
-        juncInvalid
-        juncPIPE_SINGLE
-        juncPIPE_WYE
-        juncTEE_SINGLE
-        juncXCONN
-        juncXCONN3
-        juncXCONN4
-        juncELBOW
-        juncNO_CONNECT
-        juncPRESSURE_BOUNDARY_CONDITION
-        juncPressureBoundary
-        juncFLOWKNOWN
-        juncFILL
-        juncSURGE_FEEDTANK
-        juncValve
-        juncCHECK_VALVE
-        juncBACKFLOW_VALVE
-        juncCONTROL_VALVE
-        juncRELIEF_VALVE
-        juncThreeWayValve
-        juncOrifice
-        juncVenturi
-        juncSPRAY
-        juncFILTER
-        juncSTRAINER
-        juncHeatExch
-        juncNATURAL_CIRCULATION1
+        juncInvalid = 0
+        juncPIPE_SINGLE = 1
+        juncPIPE_WYE = 2
+        juncTEE_SINGLE = 7
+        juncXCONN = -1
+        juncXCONN3 = -2
+        juncXCONN4 = -3
+        juncELBOW = 6
+        juncNO_CONNECT = 11
+        juncPRESSURE_BOUNDARY_CONDITION = 4
+        juncPressureBoundary = -4
+        juncFLOWKNOWN = 3
+        juncFILL = -5
+        juncSURGE_FEEDTANK = 19
+        juncValve = 8
+        juncCHECK_VALVE = 10
+        juncBACKFLOW_VALVE = 24
+        juncCONTROL_VALVE = 9
+        juncRELIEF_VALVE = 21
+        juncThreeWayValve = 27
+        juncOrifice = 12
+        juncVenturi = 14
+        juncSPRAY = 16
+        juncFILTER = 13
+        juncSTRAINER = -6
+        juncHeatExch = 15
+        juncNATURAL_CIRCULATION1 = -7
     End Enum
 
     ''' <summary>Junction types compared with JctType: the program's type numbers (JunctionCommon.JunctionType); the kinds it has no junction for lie above them.</summary>
@@ -553,10 +556,11 @@ Partial Public Module GlobalDeclarations
         DownStreamOfTakeoff
     End Enum
 
+    ''' <summary>A valve's ValveSource, as the valve window's options tag it (user 1 has no name here).</summary>
     Public Enum valveSourceEnum
-        valveSourceHandbook
-        valveSourceEquivLength
-        valveSourceDarby3K
+        valveSourceHandbook = 0
+        valveSourceEquivLength = 3
+        valveSourceDarby3K = 2
     End Enum
 
     ' A pump's TransientSpecialCondition: 1 ignores the transient data (Pump.4).

@@ -48,17 +48,18 @@ Partial Module SolveMod
         ReliefValveType = 21
         ThreeWayValveType = 27
     End Enum
+    ''' <summary>JctType as the fluid source set-up names it: the program's junction type numbers (the meter is the assigned flow, 3); kinds the program does not have are negative.</summary>
     Public Enum ComponentTypeEnum
-        Branch = 0
-        CheckValve = 1
-        CompTypeJunctionPump = 2
-        Manifold = 3
-        Meter = 4
-        PhantomJct = 5
-        PressJct = 6
-        Pump = 7
-        ReliefValveJct = 8
-        Tank = 9
+        Branch = 1
+        CheckValve = 10
+        CompTypeJunctionPump = 17
+        Manifold = -1
+        Meter = 3
+        PhantomJct = -2
+        PressJct = 4
+        Pump = 17
+        ReliefValveJct = 21
+        Tank = 2
     End Enum
     Public Enum ComponentTypesEnum
         PlantComponentTank = 2
@@ -138,11 +139,12 @@ Partial Module SolveMod
         gendebugModelRun = 2
         gendebugStatup = 3
     End Enum
+    ''' <summary>LossType codes read in the valve summaries: Kv 7, a relief valve's Cv 0 and K 1 (LossTypeENUM).</summary>
     Public Enum gKTypeEnum
-        gCVKv = 0
-        gRelKCalc = 1
-        gRelKMinor = 2
-        gRelKv = 3
+        gCVKv = 7
+        gRelKCalc = 0
+        gRelKMinor = 1
+        gRelKv = 7
     End Enum
     Public Enum globalmultEnum
         globalmultPipeMaterial = 0

@@ -158,7 +158,7 @@ Partial Module SolveMod
 
     Friend Enum JctType
         ePump = 17
-        eVolumeBalanceJoin = 19
+        eVolumeBalanceJoin = 24
     End Enum
 
     Friend Enum eComponentType
@@ -249,7 +249,7 @@ Partial Module SolveMod
     End Enum
 
     Friend Enum ModuleJct
-        ModLossNLF = 1
+        ModLossNLF = 3
         ModReliefValveTypeProRegulator = 0
         ModReliefValveTypeBackPressureRelief = 1
     End Enum

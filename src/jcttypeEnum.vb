@@ -6,7 +6,7 @@
 ''' component, 20 separator, 21 relief valve, 22 system curve, 23 spring, 24 volume balance,
 ''' 25 breaker valve, 26 pressure regulating valve, 27 three-way valve, 28 weir. The other names
 ''' are the same numbers under the names other callers use; kinds the program does not have
-''' (a pump model, an overspeed trip valve, a pressure-driven pump) are negative and match no junction.
+''' (a pump model, an overspeed trip valve, a pressure-driven pump, an NCV, a BAHR) are negative and match no junction.
 ''' </summary>
 Public Enum jcttypeEnum
     Junction = 0
@@ -56,7 +56,7 @@ Public Enum jcttypeEnum
     CheckValveJct = 10
     jcttypeCheckValve = 10
     fjCheckValve = 10
-    jctNCV = 10
+    jctNCV = -4
     DeadEndJct = 11
     jcttypeBlackHole = 11
     jcttypeOrifice = 12
@@ -75,7 +75,7 @@ Public Enum jcttypeEnum
     ' A pump model of its own is no junction type of this program: a pump (17) has the drop across it.
     jctPumpModel = -1
     jcttypePressureDrivenPump = -3
-    jctGeneralBAHR = 19
+    jctGeneralBAHR = -5
     ReliefValveJct = 21
     jcttypeReliefValve = 21
     jcttypePressureReliefValve = 21

@@ -115,13 +115,41 @@ Public Class RunTests
 
     ' Job 18 with a valve: the same reservoirs joined by two such pipes through a valve of K = 10.
     ' By hand 50 ft = (f 2L/D + K) V^2/2g: f = 0.01694, V = 6.432 ft/s, Q = 566.8 gal/min, and the
-    ' valve takes K rho V^2/2 = 2.78 psid of it.
+    ' valve takes K rho V^2/2 = 2.78 psid of it. Its loss given as the valve window's options give
+    ' it: K 10, Cv 339.7 (K = 891 d^4/Cv^2, d = 6 inches) or Kv 293.8 (0.865 Cv) are one loss.
     <Fact>
     Public Sub ValveTakesItsLossOfTheHead()
-        Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
-        Valve.InitializeJctType(JunctionCommon.JunctionType.Valve)
-        Valve.JValve.LossValue = 10
-        BuildModel({Reservoir(1, 100), Valve, Reservoir(3, 50)}, {SteelPipe(1, 1, 2), SteelPipe(2, 2, 3)})
+        Dim Losses As New List(Of (Integer, Single))
+        Using Window As New Valve_Form
+            Losses.Add((CInt(Window.OPT_Loss_KConstant.Tag), 10))
+            Losses.Add((CInt(Window.OPT_Loss_CvConstant.Tag), 339.7!))
+            Losses.Add((CInt(Window.OPT_Loss_KvConstant.Tag), 293.8!))
+        End Using
+        For Each Loss In Losses
+            Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
+            Valve.InitializeJctType(JunctionCommon.JunctionType.Valve)
+            Valve.JValve.LossType = Loss.Item1 : Valve.JValve.LossValue = Loss.Item2
+            TakesTheLossOfKEqualTen(Valve)
+        Next
+    End Sub
+
+    ' The valve's run with another junction of K = 10 in its place: an orifice, a bend, a screen, a
+    ' venturi, a heat exchanger, a general component or a check valve takes the same loss.
+    <Fact>
+    Public Sub SimpleLossJunctionsTakeTheirK()
+        For Each Kind In {JunctionCommon.JunctionType.Orifice, JunctionCommon.JunctionType.Bend, JunctionCommon.JunctionType.Screen, JunctionCommon.JunctionType.Venturi,
+                          JunctionCommon.JunctionType.HeatExchanger, JunctionCommon.JunctionType.GeneralComponent, JunctionCommon.JunctionType.CheckValve}
+            Dim J As New JunctionCommon With {.Number = 2, .Name = Kind.ToString}
+            J.InitializeJctType(Kind)
+            With CType(J.SpecificJunctionType, JctTypeBase)
+                .LossType = LossTypeENUM.lossK : .LossValue = 10
+            End With
+            TakesTheLossOfKEqualTen(J)
+        Next
+    End Sub
+
+    Private Shared Sub TakesTheLossOfKEqualTen(ByVal J As JunctionCommon)
+        BuildModel({Reservoir(1, 100), J, Reservoir(3, 50)}, {SteelPipe(1, 1, 2), SteelPipe(2, 2, 3)})
         Try
             RunAndViewOutput()
             Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
