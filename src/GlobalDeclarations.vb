@@ -455,8 +455,9 @@ Partial Public Module GlobalDeclarations
         ConstantPressureRise = FixedPressure
         ConstantCompressionRatio = FixedCompressionRatio
         ConstantEfficiency = 6
-        None
-        Centrifugal
+        ' No fixed model: the pump runs on its curve.
+        None = Curve
+        Centrifugal = 8
         PositiveDisp
         eCentrifugal
         eLowSpecificSpeed

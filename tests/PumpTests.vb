@@ -122,7 +122,8 @@ Public Class PumpTests
     ' Job 32: the pump against the system from 100 to 1000 gal/min, ten points. The system curve
     ' solves the model with the pump set to each flow: the head it needs is 50 ft + 2 x 17.16 ft =
     ' 84.32 ft at 500 gal/min (f = 0.01715, V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at
-    ' 900; the pump curve gives 150 - 0.0001 Q^2 = 125 ft at 500 gal/min.
+    ' 900; the pump, set to run at 90% of its speed, gives 0.9^2 x 150 - 0.0001 Q^2 = 96.5 ft at
+    ' 500 gal/min.
     <Fact>
     Public Sub PumpAgainstSystemCurveByRepeatedSolves()
         Try
@@ -132,6 +133,7 @@ Public Class PumpTests
                 F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
                 F.opt_PvSFlowRangeUser.Checked = True
                 F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
+                JctObj(3).JPump.Speed = 0.9!
                 F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
                 F.mnuGenerate.PerformClick()
             End Using
@@ -140,7 +142,7 @@ Public Class PumpTests
             Assert.Equal(500.0, System(4)(0), 3)
             Assert.Equal(84.32, System(4)(1), 0.05)
             Assert.Equal(155.73, System(8)(1), 0.05)
-            Assert.Equal(125.0, Pump(4)(1), 2)
+            Assert.Equal(96.5, Pump(4)(1), 2)
             ' The model is put back as it was: the pump runs on its curve again.
             Assert.Equal(0, JctObj(3).JPump.PumpType)
             Assert.Equal(1, JctObj(3).JPump.NumConfigs)
