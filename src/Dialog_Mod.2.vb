@@ -896,6 +896,7 @@ StartupSetup:
                     End If
                 End If
                 FORMMDI.displayStatus("Setting Up Workspace Objects")
+                SetupWorkspaceObjects()
                 If (PvCVersion = True) Then
                     'File is an older format so give option to save in new .fth format
                     Dim FileNumList As String

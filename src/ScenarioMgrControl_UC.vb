@@ -57,13 +57,14 @@ Friend Class ScenarioMgrControl_UC
     End Property
 
     ''' <summary>
-    ''' Loads the selected scenario unless it is the current one (which keeps its edits), and shows
-    ''' its archived results when it has any.
+    ''' Loads the selected scenario unless it is the current one (which keeps its edits), draws it
+    ''' on the workspace and shows its archived results when it has any.
     ''' </summary>
     Friend Sub LoadSelectedScenario()
         Dim Number As Integer = SelectedScenario
         If Number = 0 OrElse Number = ScenarioMgr.CurrentNumber Then Exit Sub
         ScenarioMgr.SetScenario(ScenarioMgr.Scenario(Number).FullPath)
+        SetupWorkspaceObjects()
         ClearOutputWindows(False, False)
         If SetupSolverForUnarchive() = "" Then DisplayArchiveData()
         LoadScenarioTreeView(True)

@@ -64,6 +64,43 @@ Public Module Workspace_Mod
         End With
     End Sub
 
+    ''' <summary>
+    ''' Puts the model's pipes and junctions on the workspace diagram in place of those there
+    ''' before: each junction a node (GoJunction) centred on its stored location, with its icon and
+    ''' its number and name as its label; each pipe a link (GoPipe) in its colour from its upstream
+    ''' junction's node through its bends to its downstream junction's node (a pipe end that joins
+    ''' no junction stays at the pipe's own end point).
+    ''' </summary>
+    Public Sub SetupWorkspaceObjects()
+        Dim Diagram As AFTDiagram = FORMWorkspace.DiagramWS
+        Diagram.Selection.Clear()
+        For Each Item As Northwoods.Go.GoObject In Diagram.Document.ToList()
+            If TypeOf Item Is AFTView_Pipe OrElse TypeOf Item Is AFTView_Junction Then Diagram.Document.Remove(Item)
+        Next
+        For J As Integer = 1 To MaxJctIndex
+            Dim Jct As JunctionCommon = JctObj(J)
+            Dim Icon As Image = GetJunctionIcon(Jct.JctType, Math.Max(Jct.IconIndex, 1), CType(CInt(Jct.IconRotation), RotateFlipType), Color.Empty, False)
+            Dim Size As SizeF = If(Icon Is Nothing, New SizeF(32, 32), Icon.Size)
+            Jct.GoJunction = New AFTView_Junction With {.AFTJunction = Jct, .Icon = Icon, .Text = Jct.NumberAndName(),
+                .Bounds = New RectangleF(Jct.CenterX - Size.Width / 2, Jct.CenterY - Size.Height / 2, Size.Width, Size.Height)}
+            Diagram.Document.Add(Jct.GoJunction)
+        Next J
+        For P As Integer = 1 To MaxPipeIndex
+            Dim Pipe As Pipe_Cls = PipeObj(P)
+            Pipe.GoPipe = New AFTView_Pipe With {.AFTPipe = Pipe, .PenColor = If(Pipe.PipeColor.IsEmpty, ComponentData.WorkspacePref.PipeColor, Pipe.PipeColor)}
+            For V As Integer = 1 To Math.Max(Pipe.NumVerticies, 2)
+                Dim JctAtEnd As Integer = If(V = 1, Pipe.UpstreamJctIndex, If(V >= Pipe.NumVerticies, Pipe.DownstreamJctIndex, 0))
+                If JctAtEnd > 0 Then
+                    Pipe.GoPipe.AddPoint(JctObj(JctAtEnd).CenterX, JctObj(JctAtEnd).CenterY)
+                Else
+                    Pipe.GoPipe.AddPoint(Pipe.Xwksp(V), Pipe.Ywksp(V))
+                End If
+            Next V
+            Diagram.Document.Add(Pipe.GoPipe)
+        Next P
+        Diagram.Invalidate()
+    End Sub
+
     ''' <summary>Removes every pipe and junction of the model.</summary>
     Public Sub ClearModelObjects()
         MaxPipeIndex = 0
