@@ -1,0 +1,175 @@
+Imports System.Windows.Forms
+
+Public Class PumpTests
+
+    ' A pump junction with one curve: head (feet) = H0 + H2 Q^2, Q in gal/min.
+    Friend Shared Function CurvePump(ByVal Number As Integer, ByVal H0 As Single, ByVal H2 As Single) As JunctionCommon
+        Dim J As New JunctionCommon With {.Number = Number, .Name = "Pump"}
+        J.InitializeJctType(JunctionCommon.JunctionType.Pump)
+        With J.JPump
+            .PressureType = 0 : .PressureUnits = "feet" : .FlowType = 0 : .FlowUnits = "gal/min"
+            .AddPumpConfig()
+            .CurrentConfig = 1
+            With .PumpConfig(1)
+                .CurveFitType = 1 : .NumCurveFitConsts = 3
+                .CurveFitConstant(0) = H0 : .CurveFitConstant(2) = H2
+            End With
+        End With
+        Return J
+    End Function
+
+    ' Jobs 18 and 41: a pump lifts water from a reservoir at 50 ft to one at 100 ft through two
+    ' 1000 ft, 6 inch steel pipes; its curve is H = 150 - 0.0001 Q^2 (feet, gal/min). By hand
+    ' (rho = 62.30 lbm/ft3, mu = 6.551E-4 lbm/ft-s, Colebrook) the curve meets the system
+    ' 50 ft + 2 f (L/D) V^2/2g at Q = 653.9 gal/min: V = 7.420 ft/s, f = 0.01673, 28.62 ft lost
+    ' in each pipe, a pump head of 107.24 ft = 46.40 psid.
+    <Fact>
+    Public Sub PumpRunsWhereItsCurveMeetsTheSystemCurve()
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Dim Suction As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
+            Dim Discharge As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 2)
+            Assert.Equal(653.9, CDbl(Suction("Vol. Flow Rate (gal/min)")), 0.5)
+            Assert.Equal(28.62, CDbl(Suction("dH (feet)")), 0.05)
+            Assert.Equal(46.4, CDbl(Discharge("P Stag. In (psia)")) - CDbl(Suction("P Stag. Out (psia)")), 0.05)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 41, impeller sizes: configurations of 10, 12 and 8 inches at one speed, head
+    ' 150, 180 and 120 ft less 0.0001 Q^2, runout 1100, 1300 and 1000 gal/min. A 10 inch
+    ' impeller runs on the 10 inch curve itself, at the operating point above (653.9 gal/min).
+    ' An 11 inch one has the runout of its neighbours, 10 and 12 inch, scaled to 11 inches and
+    ' averaged: (1.1 x 1100 + 11/12 x 1300) / 2 = 1200.8 gal/min.
+    <Fact>
+    Public Sub ImpellerSizeReadsBetweenTheNeighbouringConfigurations()
+        Dim J As JunctionCommon = CurvePump(3, 150, -0.0001!)
+        With J.JPump
+            For Each Size In {(12, 180, 1300), (8, 120, 1000)}
+                .AddPumpConfig()
+                .PumpConfig(.NumConfigs).CurveFitType = 1 : .PumpConfig(.NumConfigs).NumCurveFitConsts = 3
+                .PumpConfig(.NumConfigs).CurveFitConstant(0) = Size.Item2 : .PumpConfig(.NumConfigs).CurveFitConstant(2) = -0.0001!
+                .PumpConfig(.NumConfigs).ImpellerDia = Size.Item1 : .PumpConfig(.NumConfigs).RunoutFlow = Size.Item3
+            Next
+            .PumpConfig(1).ImpellerDia = 10 : .PumpConfig(1).RunoutFlow = 1100
+            For c As Integer = 1 To 3
+                .PumpConfig(c).ImpellerDiaUnits = "inches" : .PumpConfig(c).RPM = 1770
+            Next
+            .ImpellerData = -10
+        End With
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), J}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(653.9, CDbl(RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+            JctObj(3).JPump.ImpellerSizeSolver = 11 / 12
+            Assert.Equal(1200.8, JctObj(3).JPump.GetEndOfCurveAdjusted(), 0.1)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' The graph window after a run of the pump model above, as the menu opens it: the profile of
+    ' the pipes selected on the workspace, or the pump against the system.
+    Private Shared Function GraphWindowAfterRun() As GraphData_Form
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        RunTests.RunAndViewOutput()
+        PipeObj(1).Selected = True : PipeObj(2).Selected = True
+        Dim F As New GraphData_Form
+        F.Init()
+        F.ReInit()
+        F.Show(FORMMDI)
+        Return F
+    End Function
+
+    Private Shared Function Points(ByVal Index As Integer) As Double()()
+        Dim S As DevExpress.XtraCharts.Series = FORMGraph.GRA_Data.Series(Index)
+        Return Enumerable.Range(0, S.Points.Count).Select(Function(k) {S.Points(k).NumericalArgument, S.Points(k).Values(0)}).ToArray
+    End Function
+
+    ' Job 31: a profile of the static pressure (the default parameter) along both pipes at the
+    ' operating point above. By hand, each pipe loses 28.62 ft (12.38 psid) and the velocity head
+    ' is 0.37 psi: 14.7 psia + 50 ft of water - 0.37 = 35.96 psia in, 23.58 out of pipe 1; the
+    ' pump adds 46.40 psid, so 69.98 into pipe 2 and 57.60 (100 ft of water) out.
+    <Fact>
+    Public Sub ProfileGraphShowsThePressureAlongThePipes()
+        Try
+            Using F As GraphData_Form = GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                For k As Integer = 0 To F.chklst_ProfilePipes.Items.Count - 1
+                    F.chklst_ProfilePipes.SetItemChecked(k, True)
+                Next
+                F.mnuGenerate.PerformClick()
+            End Using
+            Dim Expected()() As Double = {New Double() {0, 35.96}, New Double() {1000, 23.58}, New Double() {1000, 69.98}, New Double() {2000, 57.6}}
+            Dim Actual()() As Double = Points(0)
+            Assert.Equal(4, Actual.Length)
+            For k As Integer = 0 To 3
+                Assert.Equal(Expected(k)(0), Actual(k)(0), 3)
+                Assert.Equal(Expected(k)(1), Actual(k)(1), 1)
+            Next
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 32: the pump against the system from 100 to 1000 gal/min, ten points. The system curve
+    ' solves the model with the pump set to each flow: the head it needs is 50 ft + 2 x 17.16 ft =
+    ' 84.32 ft at 500 gal/min (f = 0.01715, V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at
+    ' 900; the pump curve gives 150 - 0.0001 Q^2 = 125 ft at 500 gal/min.
+    <Fact>
+    Public Sub PumpAgainstSystemCurveByRepeatedSolves()
+        Try
+            Using F As GraphData_Form = GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_PvS
+                F.cmb_PvSXUnits.AFTListSetSelectedItem("gal/min", True)
+                F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
+                F.opt_PvSFlowRangeUser.Checked = True
+                F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
+                F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
+                F.mnuGenerate.PerformClick()
+            End Using
+            Assert.Equal("System", FORMGraph.GRA_Data.Series(0).LegendText)
+            Dim System()() As Double = Points(0), Pump()() As Double = Points(1)
+            Assert.Equal(500.0, System(4)(0), 3)
+            Assert.Equal(84.32, System(4)(1), 0.05)
+            Assert.Equal(155.73, System(8)(1), 0.05)
+            Assert.Equal(125.0, Pump(4)(1), 2)
+            ' The model is put back as it was: the pump runs on its curve again.
+            Assert.Equal(0, JctObj(3).JPump.PumpType)
+            Assert.Equal(1, JctObj(3).JPump.NumConfigs)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 30: with the pipe table in front and all its cells selected, Copy puts the table on the
+    ' clipboard as tab-separated lines, headers first, as a spreadsheet pastes them.
+    <Fact>
+    Public Sub OutputTableCopiedToClipboard()
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            With FORMOutput.GRD_PipeOutput
+                FORMOutput.ActiveControl = FORMOutput.GRD_PipeOutput
+                .Select(1, 1, .Rows - 1, .Cols - 1)
+            End With
+            OutputEditCopy()
+            Dim Lines() As String = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal(3, Lines.Length)
+            Assert.StartsWith("Pipe" & vbTab & "Name" & vbTab & "Vol. Flow Rate (gal/min)", Lines(0))
+            Assert.StartsWith("1" & vbTab & "Line" & vbTab & "653.9", Lines(1))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+End Class
