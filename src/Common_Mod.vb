@@ -184,20 +184,9 @@ Public Module Common_Mod
     Public Function GetPrivateProfileString(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String,
                                             ByVal ReturnedString As StringBuilder, ByVal Size As Integer, ByVal FileName As String) As Integer
         Dim Value As String = DefaultValue
-        If IO.File.Exists(FileName) Then
-            Dim InSection As Boolean = False
-            For Each Line As String In IO.File.ReadAllLines(FileName)
-                Dim T As String = Line.Trim
-                If T.StartsWith("[") And T.EndsWith("]") Then
-                    InSection = String.Equals(T.Substring(1, T.Length - 2).Trim, Section, StringComparison.OrdinalIgnoreCase)
-                ElseIf InSection And T.Contains("=") Then
-                    If String.Equals(T.Substring(0, T.IndexOf("=")).Trim, Key, StringComparison.OrdinalIgnoreCase) Then
-                        Value = T.Substring(T.IndexOf("=") + 1).Trim
-                        Exit For
-                    End If
-                End If
-            Next
-        End If
+        Dim Keys As Dictionary(Of String, String) = Nothing
+        Dim Found As String = Nothing
+        If INI_Mod.ReadINIFile(FileName).TryGetValue(Section, Keys) AndAlso Keys.TryGetValue(Key, Found) Then Value = Found
         If Value.Length > Size - 1 Then Value = Value.Substring(0, Math.Max(Size - 1, 0))
         ReturnedString.Clear().Append(Value)
         Return Value.Length

@@ -37,15 +37,6 @@ Public Module Fluid_Mod
     Private Const TTriple As Double = 273.16
     Private Const TCritical As Double = 647.096
 
-    Friend Function SaturationPressure(ByVal T As Double) As Double
-        T = Math.Min(T, TCritical)
-        Dim Th As Double = T + N(9) / (T - N(10))
-        Dim A As Double = Th * Th + N(1) * Th + N(2)
-        Dim B As Double = N(3) * Th * Th + N(4) * Th + N(5)
-        Dim C As Double = N(6) * Th * Th + N(7) * Th + N(8)
-        Return (2.0# * C / (-B + Math.Sqrt(B * B - 4.0# * A * C))) ^ 4
-    End Function
-
     Friend Function SaturationTemperature(ByVal P As Double) As Double
         Dim Bt As Double = P ^ 0.25
         Dim E As Double = Bt * Bt + N(3) * Bt + N(6)
@@ -123,7 +114,7 @@ Public Module Fluid_Mod
                                   ByVal FluidIndex As Integer) As Double
         Const PsiaPerMPa As Double = 145.037737730209
         If InProp1 = stmcalcPropEnum.stmcalcTemperature And InProp2 = stmcalcPropEnum.stmcalcSaturatedLiquid Then
-            Return SaturationPressure(Value1 * 5.0# / 9.0#) * PsiaPerMPa
+            Return Fluid.WaterSaturationPressureMPa(Value1 * 5.0# / 9.0#) * PsiaPerMPa
         End If
         Dim P As Double = Value1 / PsiaPerMPa
         If InProp2 = stmcalcPropEnum.stmcalcEnthalpy Then

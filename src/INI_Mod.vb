@@ -42,14 +42,19 @@ Public Module INI_Mod
     '//** The file as sections of keys
 
     Private Function ReadINI() As Dictionary(Of String, Dictionary(Of String, String))
+        Return ReadINIFile(INI_FileName)
+    End Function
+
+    ''' <summary>The sections of an INI file (names and keys in any case); none where there is no file.</summary>
+    Friend Function ReadINIFile(ByVal FileName As String) As Dictionary(Of String, Dictionary(Of String, String))
         Dim Sections As New Dictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
-        If Not File.Exists(INI_FileName) Then Return Sections
+        If Not File.Exists(FileName) Then Return Sections
         Dim Current As Dictionary(Of String, String) = Nothing
-        For Each Line As String In File.ReadAllLines(INI_FileName)
+        For Each Line As String In File.ReadAllLines(FileName)
             Dim T As String = Line.Trim
             If T.StartsWith("[") And T.EndsWith("]") Then
                 Current = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-                Sections(T.Substring(1, T.Length - 2)) = Current
+                Sections(T.Substring(1, T.Length - 2).Trim) = Current
             ElseIf Current IsNot Nothing AndAlso T.Contains("=") Then
                 Current(T.Substring(0, T.IndexOf("="c)).Trim) = T.Substring(T.IndexOf("="c) + 1).Trim
             End If
