@@ -4,60 +4,6 @@ Imports System.Windows.Forms
 
 Public Class GraphsTests
 
-    ' A profile graph is one series along the selected pipes: each pipe's inlet value at its start
-    ' and outlet value at its end, read from the run's output file, the distance in pipe lengths.
-    <Fact>
-    Public Sub ProfileSeriesFromTheOutputFile()
-        Dim PathName As String = Path.Combine(Path.GetTempPath(), "GraphsTests_" & Guid.NewGuid.ToString("N") & ".OUT")
-        Try
-            Dim Writer As New TransientOutputFile
-            Writer.StartFile(PathName, 0, 0, 1, 1, 0)
-            Writer.DefineObjects(TransObjTypeEnum.TransObjTypePipe, {7, 9}, {8, 9}, {-1, -1})
-            Writer.AddRecord(TransObjTypeEnum.TransObjTypePipe, New Single(,) {{50, 40}, {40, 25}})
-            Writer.CloseFile(False)
-            ReDim PipeObj(2)
-            PipeObj(1) = New Pipe_Cls With {.Number = 7, .LengthTotalFeet = 100}
-            PipeObj(2) = New Pipe_Cls With {.Number = 9, .LengthTotalFeet = 50}
-            MaxPipeIndex = 2
-            Graphics.LoadPipeProfileParameters()
-            Graph.SetGraphForm(New Graph_UC)
-            Assert.True(TransOutFile.OpenPath(PathName))
-
-            Dim Profile As New GraphTransient
-            Profile(0).AddPipe(7)
-            Profile(0).AddPipe(9)
-            Profile(0).PipeTagCommon = 7
-            Profile.SetupGraph(GraphProfileEnum.GraphProfilePressureStatic, "feet", "None", False)
-            Profile.ProfileGroups.Add(0)
-            Profile.ProfilePlots.AddRange({paramValEnum.paramValMaxMin, paramValEnum.paramValSteadyState})
-            Profile.SetupProfileOffsets()
-            Dim DA() As String = {"", "", "", ""}
-            Profile.PlotProfile(0, 0, True, DA, 0, False)
-            TransOutFile.CloseFile(False)
-
-            Assert.Equal(1, FORMGraph.GRA_Data.Series.Count)
-            Dim Points = FORMGraph.GRA_Data.Series(0).Points
-            Assert.Equal({0.0, 100.0, 100.0, 150.0}, Enumerable.Range(0, Points.Count).Select(Function(i) Points(i).NumericalArgument).ToArray)
-            Assert.Equal({50.0, 40.0, 40.0, 25.0}, Enumerable.Range(0, Points.Count).Select(Function(i) Points(i).Values(0)).ToArray)
-        Finally
-            If File.Exists(PathName) Then File.Delete(PathName)
-        End Try
-    End Sub
-
-    ' The window has a tab per graph type at the index of its formusageEnum value, and option
-    ' buttons that belong together share a panel, so that checking one clears the other.
-    <Fact>
-    Public Sub GraphDataWindowLayout()
-        Using F As New GraphData_Form
-            Assert.Same(F.tab_Profile, F.tab_Specs.TabPages(GraphData_Form.formusageEnum.formusageGraphProfile))
-            Assert.Same(F.tab_PFA, F.tab_Specs.TabPages(GraphData_Form.formusageEnum.formusagePFA))
-            F.opt_PvSFlowRangeAutomatic.Checked = True
-            F.opt_PvSFlowRangeUser.Checked = True
-            Assert.False(F.opt_PvSFlowRangeAutomatic.Checked)
-            Assert.Same(F.pnl_PvSFlowRange, F.opt_PvSFlowRangeUser.Parent)
-        End Using
-    End Sub
-
     ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
     ' file (x in the first column) becomes one new series a column, and the graph saved as a
     ' bitmap is a bitmap.

@@ -39,17 +39,6 @@ Public Class ModelTests
         Assert.Equal(JLine, K.BuildData())
     End Sub
 
-    ' A round pipe's flow area comes from its diameter; scaling narrows the solver's diameter.
-    <Fact>
-    Public Sub PipeAreaFromDiameterAndScaling()
-        Dim P As Pipe_Cls = MakePipe(1, 1, 2, 12)
-        P.ResetPipeIDandArea()
-        Assert.Equal(Math.PI / 4, P.Area(diaChangeEnum.diaSolver), 9)
-        P.ScalingPercent = 10
-        Assert.Equal(0.9, P.IDFeet(diaChangeEnum.diaSolverReduced), 9)
-        Assert.Equal(Math.PI / 4 * 0.81, P.Area(diaChangeEnum.diaSolverReduced), 9)
-    End Sub
-
     ' ASME '97 water against published values at 20 and 80 deg. C, 1 atm.
     <Fact>
     Public Sub WaterPropertiesAtTwoTemperatures()

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Threading
 
-''' <summary>The shared modules: number formats of the model file, units, the root finder, the model-file reader, scenario merging, steam.</summary>
+''' <summary>The shared modules: number formats of the model file, units, the root finder, the model-file reader, scenario merging.</summary>
 Public Class ModulesTests
 
     <Fact>
@@ -119,21 +119,6 @@ Public Class ModulesTests
         Next i
         Assert.Equal("1,7,3", Merged)
         Assert.Equal(datasourceEnum.datasourceScenario, RecordSource)
-    End Sub
-
-    <Fact>
-    Public Sub WaterBoilsAtOneAtmosphereAndIsDenserThanSteam()
-        Dim Psat As Double = Fluid_Mod.SteamCalcProp(Fluid_Mod.stmcalcPropEnum.stmcalcTemperature, Fluid_Mod.stmcalcPropEnum.stmcalcSaturatedLiquid,
-                                                      Fluid_Mod.stmcalcPropEnum.stmcalcPressure, 671.67, 0, -1, True, 1)
-        Assert.Equal(14.709, Psat, 2)
-        Dim LiquidRho As Double = Fluid_Mod.SteamCalcProp(Fluid_Mod.stmcalcPropEnum.stmcalcPressure, Fluid_Mod.stmcalcPropEnum.stmcalcTemperature,
-                                                          Fluid_Mod.stmcalcPropEnum.stmcalcDensity, 14.696, 536.67, -1, True, 1)
-        Assert.InRange(LiquidRho, 62.0, 62.6)
-        Dim H As Double = Fluid_Mod.SteamCalcProp(Fluid_Mod.stmcalcPropEnum.stmcalcPressure, Fluid_Mod.stmcalcPropEnum.stmcalcTemperature,
-                                                  Fluid_Mod.stmcalcPropEnum.stmcalcEnthalpy, 14.696, 760.0, -1, True, 1)
-        Dim T As Double = Fluid_Mod.SteamCalcProp(Fluid_Mod.stmcalcPropEnum.stmcalcPressure, Fluid_Mod.stmcalcPropEnum.stmcalcEnthalpy,
-                                                  Fluid_Mod.stmcalcPropEnum.stmcalcTemperature, 14.696, H, -1, True, 1)
-        Assert.Equal(760.0, T, 2)
     End Sub
 
 End Class

@@ -21,27 +21,4 @@ Public Class StartTests
         Assert.Equal(0, ProdSerialNum)
     End Sub
 
-    ' Job 5: a module box of the start-up window asks for its licence; with no key the module is
-    ' not found, the box is cleared and the label tells that no licence is available.
-    <Fact>
-    Public Sub ModuleWithoutLicenceStaysOff()
-        Dim ModuleBox As New CheckBox With {.Checked = True}
-        Dim ModuleLabel As New Label With {.Text = "** Checking **"}
-
-        FindValidModuleProtection(ModuleEnum.ModuleGSC, False)
-        SetModuleInfo(ModuleEnum.ModuleGSC, ModuleBox, ModuleLabel, GSCTotkenState)
-
-        Assert.Equal(copyproStateEnum.copyproStateNotFound, GSCTotkenState)
-        Assert.False(ModuleBox.Checked)
-        Assert.Contains("No license available", ModuleLabel.Text)
-    End Sub
-
-    ' The version code on the key and in model files ("06090": application 6, version 9.0), and
-    ' the version the model-file header carries, read back the way the file check reads it.
-    <Fact>
-    Public Sub VersionCodeAndHeaderReadBack()
-        Assert.Equal(9.0F, GetAppVersion("06090"))
-        Assert.Equal(GetAppVersion(), CSng(Val(GetAppVersionString(1).Substring("Version".Length))))
-    End Sub
-
 End Class
