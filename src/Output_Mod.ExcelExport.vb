@@ -11,6 +11,7 @@ Partial Module Output_Mod
     ''' name, as ExportControls names them) is in Names to FileName. Returns how many were written.
     ''' </summary>
     Friend Function ExportControlsToFile(ByVal FileName As String, ByVal Names As ICollection(Of String)) As Integer
+        FORMOutput.SetupPrintFormatting()
         Dim Tables As New ExportControls
         Tables.AddPrintformat(FORMOutput.PrintFormat)
         Tables.ReIndexControls(0)

@@ -190,15 +190,28 @@ Public Class ExportTests
         End With
     End Sub
 
-    ' Job 36: a new model has no Excel export, so the export after a run writes nothing.
+    ' Job 36: an Excel export defined in the model file writes the tables it names after a run
+    ' started from the output window: here the pipe table, with the run's flow (874.4 gal/min, as
+    ' RunTests.SteadyRunMatchesDarcyWeisbach works it out).
     <Fact>
-    Public Sub NewModelHasNoExcelExport()
-        OpenModel()
+    Public Sub ExcelExportOfTheModelFileWritesItsTablesAfterARun()
+        Dim FileName As String = TempFile(".csv")
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
         Try
-            Assert.Empty(ExcelExportMgr.Exports)
-            Assert.Equal(0, ExcelExportMgr.ExecuteExcelExport(FORMMDI, True, True))
+            SaveBuildFile(0, 0, True, False, False, Nothing)
+            File.WriteAllText(ProjectPathName, File.ReadAllText(ProjectPathName).Replace("[REFERENCE]",
+                "[EXCEL EXPORT DATA]" & vbCrLf & "NumberOfExcelExports =1" & vbCrLf & "ExcelExport 1 =" & FileName & "|O Pipes" & vbCrLf & vbCrLf & "[REFERENCE]"))
+            ClearModelObjects()
+            OpenNamedBuildFile()
+            FORMMDI.SetActiveForm(FORMOutput)
+            RunTests.RunAndViewOutput()
+            Dim Row As String = File.ReadAllLines(FileName).Single(Function(Line) Line.StartsWith("1,"))
+            Assert.StartsWith("1,""Line"",874.", Row)
         Finally
+            ExcelExportMgr.Exports.Clear()
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
+            File.Delete(FileName)
         End Try
     End Sub
 

@@ -250,14 +250,14 @@ Public Class FilesTests
     End Sub
 
     ' Job 15: a model locked by another user is not opened while the user keeps the lock (the
-    ' default choice); the lock's details are offered.
+    ' default choice); the lock's details, with the user who holds it, go to the clipboard.
     <Fact>
     Public Sub ALockedModelIsNotOpened()
         Dim Saved As String = SaveSmallModel()
         Try
             FORMMDI.MNU_FileNew()
             ProjectPathNamePrev = ""
-            File.WriteAllText(ProjectPathNameLocked(Saved), "     Date: 1/1/2020" & vbCrLf & "     User: OTHER\someone" & vbCrLf)
+            File.WriteAllText(ProjectPathNameLocked(Saved), "     Date: 1/1/2020" & vbCrLf & "     User: someone" & vbCrLf)
             Dim Texts As List(Of String)
             Using Answers As New DialogAnswerer
                 ProjectPathName = Saved
@@ -267,7 +267,7 @@ Public Class FilesTests
             Assert.Contains("Model File Locked By Another User", Texts)
             Assert.Equal(0, MaxPipeIndex)
             Assert.Equal("Untitled", ProjectName)
-            Assert.Contains("someone", File.ReadAllText(ProjectPathNameLocked(Saved)))
+            Assert.Contains("Changes made by someone will be lost", Clipboard.GetText())
         Finally
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)

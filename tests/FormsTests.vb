@@ -396,7 +396,7 @@ Public Class FormsTests
 
     ' Job 48: a fitting's loss goes through the fittings section's line and comes back (a Darby 3-K
     ' elbow with its three constants); a K in multiples of f_T is read at the pipe size; a slurry
-    ' solid keeps its data through its text.
+    ' solid's text is read back into its data.
     <Fact>
     Public Sub FittingLossesAndSolidsRoundTrip()
         Dim Elbow As New FittingLossItem With {.ID = 3, .Source = FittingLossItem.addlossSourceEnum.addlossSourceDarby3K,
@@ -414,10 +414,12 @@ Public Class FormsTests
         Dim Sand As New Solid With {.SolidName = "Fine sand", .DensityCurveFitType = 1, .DensityUnits = "kg/m3"}
         Sand.NumDensityCurveFitConstants = 1
         Sand.DensityConstant(0) = 2650
-        Dim SandCopy As New Solid
-        SandCopy.CopyMeFrom(Sand)
-        Assert.Equal(Sand.BuildSolidsString(), SandCopy.BuildSolidsString())
+        Dim SandCopy As New Solid, SPos As Integer = 1
+        SandCopy.ParseSolidsString(Sand.BuildSolidsString(), SPos)
+        Assert.Equal("Fine sand", SandCopy.SolidName)
+        Assert.Equal("kg/m3", SandCopy.DensityUnits)
         Assert.Equal(2650.0!, SandCopy.DensityConstant(0))
+        Assert.Equal(Sand.BuildSolidsString(), SandCopy.BuildSolidsString())
     End Sub
 
     ' Job 49: raw data sets and their references go through the model file's sections and come
