@@ -105,7 +105,7 @@ Partial Friend Class ComponentData
         UNITS_FAMILY_MONETARY_VALUE_CODE = 33
     End Enum
     Public Enum unitstyleEnum
-        AutoStubNone = 0
+        unitstyleNone = 0
         unitstyleUS = 1
     End Enum
     Public Enum UnitTypeEnum

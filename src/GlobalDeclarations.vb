@@ -408,7 +408,7 @@ Partial Public Module GlobalDeclarations
         Centrifugal
         PositiveDisplacement
         CentrifugalInterstageBleed
-        AutoStubNone
+        None
     End Enum
 
     Public Enum PumpCtrlTypeEnum

@@ -1,17 +1,17 @@
 ' Namespaces of ComponentOne's libraries that files import but take nothing from (Excel, reports, ribbon).
 Namespace C1.C1Excel
-    Friend Class AutoStubNsPlaceholder
+    Friend Class NamespaceMarker
     End Class
 End Namespace
 Namespace C1.C1Report
-    Friend Class AutoStubNsPlaceholder
+    Friend Class NamespaceMarker
     End Class
 End Namespace
 Namespace C1.Win.C1Report
-    Friend Class AutoStubNsPlaceholder
+    Friend Class NamespaceMarker
     End Class
 End Namespace
 Namespace C1.Win.C1Ribbon
-    Friend Class AutoStubNsPlaceholder
+    Friend Class NamespaceMarker
     End Class
 End Namespace
