@@ -324,10 +324,6 @@ Partial Module SolveMod
 
 #Region "  Code Scope: Private "
 
-    ''' <summary>
-    ''' ToppingJctIndex and SetToppingJctIndex share NumToppingJcts as their count and are read from
-    ''' index 1.
-    ''' </summary>
 
 
 

@@ -8,10 +8,6 @@ Imports DAO
 Partial Module SolveMod
 #Region "Declarations"
 
-    ''' <summary>
-    ''' These map a display row to an object index; the checks below walk rows 1 to the maximum, so
-    ''' their warnings come out in row order.
-    ''' </summary>
 
 
 #End Region
