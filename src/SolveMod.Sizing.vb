@@ -2,10 +2,10 @@ Option Explicit On
 
 ''' <summary>
 ''' Automated pipe sizing in the solver. The design variables are the inner diameters of the
-''' pipes marked for sizing (OptimizeFlag 4 or more, not linked). The objective is the pipe
-''' weight measure sum(L D^2) (a cost when the objective is monetary, a weight otherwise), plus
-''' a penalty for design requirements broken (PipeConstraints set 1: a positive constraint type
-''' is a maximum of that pipe output, a negative one a minimum). The optimizers work by reverse
+''' pipes marked for sizing (OptimizeFlag 4 or more, not linked). The objective is the model's
+''' total cost, each pipe's and junction's cost over all cost types (CostTypeAmount(0)), plus a
+''' penalty for design requirements broken (PipeConstraints set 1: a positive constraint type is
+''' a maximum of that pipe output, a negative one a minimum). The optimizers work by reverse
 ''' communication: each call proposes diameters, the caller solves, and the next call reads the
 ''' result; LoopCounter 0 ends the search.
 ''' </summary>
@@ -69,7 +69,6 @@ Partial Module SolveMod
     Private DesignValues As New List(Of Double)
     Private BestValues As New List(Of Double)
     Private BestObjective As Double = Double.MaxValue
-    Private InitialValues As New List(Of Double)
     Private FunctionCalls As Integer
     Private SearchIndex As Integer
     Private SearchStep As Double
@@ -175,21 +174,21 @@ Partial Module SolveMod
         UpdateDesignVariables()
     End Sub
 
-    ''' <summary>Keeps the starting design, to which a cancelled sizing run returns.</summary>
+    ''' <summary>Collects the sized pipes, if not yet done, when sizing starts.</summary>
     Friend Sub UpdateInitialRPRM()
         If DesignPipes.Count = 0 Then CollectDesignPipes()
-        InitialValues = New List(Of Double)(DesignValues)
     End Sub
 #End Region
 
 #Region "Objective and design requirements"
-    ''' <summary>The weight measure sum(L D^2) of the sized pipes (all pipes when none is sized).</summary>
+    ''' <summary>The model's total cost: each pipe's and junction's cost over all cost types, as the cost report and the original costs (SetOriginalObjCosts) take it.</summary>
     Friend Function DesignObjective() As Double
         Dim total As Double = 0
         For p As Integer = 1 To MaxPipeIndex
-            With PipeObj(p)
-                If DesignPipes.Count = 0 OrElse DesignPipes.Contains(p) Then total += .LengthTotalFeet * .IDFeet(diaChangeEnum.diaSolver) ^ 2
-            End With
+            total += PipeObj(p).CostTypeAmount(0)
+        Next
+        For j As Integer = 1 To MaxJctIndex
+            total += JctObj(j).CostTypeAmount(0)
         Next
         Return total
     End Function
@@ -237,8 +236,8 @@ Partial Module SolveMod
     End Function
 
     ''' <summary>
-    ''' Objective of the current solution: Kind 2 the objective itself, 3 with the penalty for
-    ''' broken requirements, other kinds the pipe weight measure; Scaled applies the scale factor.
+    ''' Objective of the current solution: the total cost, with Kind 3 times the penalty for
+    ''' broken requirements; Scaled applies the scale factor.
     ''' </summary>
     Friend Function GetObjectiveValue(ByVal Kind As Integer, ByVal Scaled As Boolean) As Double
         Optimization_Mod.UpdateObjectiveFunction(False)
@@ -532,7 +531,7 @@ Partial Module SolveMod
         Next
     End Sub
 
-    ''' <summary>Initial cost (weight measure) of the design before sizing.</summary>
+    ''' <summary>The model's total cost before sizing.</summary>
     Friend Function CalcInitalCostOnly() As Double
         Return DesignObjective()
     End Function
@@ -583,7 +582,7 @@ Partial Module SolveMod
 #End Region
 
 #Region "Sizing output and texts"
-    ''' <summary>The cost (weight measure) of the design before and after sizing, with the sized pipes' diameters.</summary>
+    ''' <summary>The total cost of the design before and after sizing, with the sized pipes' diameters.</summary>
     Friend Sub DisplayCostReport(ByVal PipeRows() As Integer, ByVal JctRows() As Integer)
         With FORMOutput.LST_GeneralOutput.Items
             .Add("Initial design objective = " & ToSTR(OriginalDesignInitalCost))
