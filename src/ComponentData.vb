@@ -79,12 +79,12 @@ Partial Friend Class ComponentData
         jctDeltaHn2_PipeSpecificDEP
     End Enum
     Public Enum JctInputEnum
-        JctInputTag = 0
-        JctInputType
-        JctInputStatus
-        JctInputJCTBETPIPES
-        JctInputOptimLevel
-        JctInputOPTLINKING
+        JctInputTag = 40
+        JctInputType = 37
+        JctInputStatus = 41
+        JctInputJCTBETPIPES = 39
+        JctInputOptimLevel = 42
+        JctInputOPTLINKING = 44
     End Enum
     Public Enum kcorrectTypeEnum
         kcorrectNone = 0

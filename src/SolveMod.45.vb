@@ -14,8 +14,10 @@ Partial Module SolveMod
         Dim IsControlledFlowPump As Boolean = False
         Dim IsControlledDischargeValve As Boolean = False
         Dim IsReliefVacuumEntering As Boolean = False
-        Const InletDynFactor As Integer = 0 'Multiphier to include inet dyn prs
-        Const OutletDynFactor As Integer = 0 'Multiphier to include outlet dyn press
+        ' Direction 1 and 2 ask for the static pressure at the inlet and the outlet, 3 and 4 for
+        ' the stagnation pressure there: the static one takes off the dynamic pressure.
+        Dim InletDynFactor As Integer = If(Direction = 1, 1, 0) 'Multiplier to include inlet dyn press
+        Dim OutletDynFactor As Integer = If(Direction = 2, 1, 0) 'Multiplier to include outlet dyn press
         Dim InletIncludesDyanmicPressure As Boolean = False
         Dim OutletIncludesDyanmicPressure As Boolean = False
 
@@ -114,9 +116,9 @@ Partial Module SolveMod
                             TempInletPress = .OutputPressureStag - DP_Jct(JctIndex)
                         End If
                     Else
-                        'Junction with valves as connecting pipes
-                        TempInletPress = .OutputPressureStag
-                        TempOutletPress = TempInletPress
+                        'Junction with valves as connecting pipes: the pressures at the pipe ends, across the valve's drop
+                        TempInletPress = Pipeobj(PipeIndexIn).OutputPressureStag(FindPipeEndpoint(PipeIndexIn, JctIndex))
+                        TempOutletPress = Pipeobj(PipeIndexOut).OutputPressureStag(FindPipeEndpoint(PipeIndexOut, JctIndex))
                         InletIncludesDyanmicPressure = True
                         OutletIncludesDyanmicPressure = True
                     End If
@@ -125,11 +127,12 @@ Partial Module SolveMod
                         If .PipeIndexSigned(1) < 0 Then
                             'Junction with pump as first leg
                             TempInletPress = DP_Jct(JctIndex)
-                            ' Only a DP_Jct above the CheckFlowPump flag is applied as a pump
-                            ' rise; below it the other side falls back to P_Exit.
+                            ' Only a DP_Jct above the CheckFlowPump flag is applied; below it the
+                            ' other side falls back to P_Exit. DP_Jct is the drop from inlet to
+                            ' outlet, so a pump's rise makes it negative.
                             If TempInletPress > GetSpecialOutputFlags(CheckFlowPump) Then
                                 'Check for flow pump
-                                TempInletPress = .OutputPressureStag + (TempInletPress * Math.Sign(.PipeIndexSigned(1) * Pipeobj(PipeIndexIn).OutputFlowPipe))
+                                TempInletPress = .OutputPressureStag - (TempInletPress * Math.Sign(.PipeIndexSigned(1) * Pipeobj(PipeIndexIn).OutputFlowPipe))
                                 TempOutletPress = .OutputPressureStag
                             Else
                                 TempInletPress = .OutputPressureStag
@@ -139,7 +142,7 @@ Partial Module SolveMod
                         Else
                             TempOutletPress = DP_Jct(JctIndex)
                             If TempOutletPress > GetSpecialOutputFlags(CheckFlowPump) Then
-                                TempOutletPress = .OutputPressureStag + (TempOutletPress * Math.Sign(.PipeIndexSigned(1) * Pipeobj(PipeIndexIn).OutputFlowPipe))
+                                TempOutletPress = .OutputPressureStag - (TempOutletPress * Math.Sign(.PipeIndexSigned(1) * Pipeobj(PipeIndexIn).OutputFlowPipe))
                                 TempInletPress = .OutputPressureStag
                             Else
                                 TempOutletPress = .OutputPressureStag
@@ -238,9 +241,8 @@ Partial Module SolveMod
                 TempInletPress = .OutputPressureStag
                 TempOutletPress = .OutputPressureStag
             End If
-            ' Any Direction other than Inlet, Outlet or AcrossJct leaves the function at its
-            ' default of 0.
-            If Direction = Inlet Then
+            ' Any Direction other than 1 to 4 or AcrossJct leaves the function at its default of 0.
+            If Direction = Inlet Or Direction = 3 Then
                 ' The status test is made before any value is returned, so out-of-balance, unknown
                 ' and at-PRV/RV junctions report OutletJctFlag in place of a pressure.
                 If (.SolutionStatus = clsJunction.jslOutOfBalance) Or _
@@ -249,9 +251,8 @@ Partial Module SolveMod
                     'For NaN checks
                     InOutJctPress = GetSpecialOutputFlags(OutletJctFlag)
                 Else
-                    ' InletDynFactor is 0, so the dynamic term subtracts nothing and the result
-                    ' equals TempInletPress; an inlet of 50 with a dynamic pressure of 3 still
-                    ' returns 50.
+                    ' For the static pressure (Direction 1) an inlet of 50 with a dynamic
+                    ' pressure of 3 returns 47; for the stagnation pressure it returns 50.
                     InOutJctPress = TempInletPress - (JctDynPress(JctIndex, Inlet, TempInletPress) * InletDynFactor)
                     ' These flags replace the value just computed; a controlled-flow pump reports
                     ' OutletJunction_InFlowPump here and OutletSingleJctFlow on the outlet side.
@@ -263,7 +264,7 @@ Partial Module SolveMod
                         InOutJctPress = GetSpecialOutputFlags(OutletSingleJctFlow)
                     End If
                 End If
-            ElseIf Direction = Outlet Then
+            ElseIf Direction = Outlet Or Direction = 4 Then
                 If (.SolutionStatus = clsJunction.jslOutOfBalance) Or _
                    (.SolutionStatus = clsJunction.jslUnknown) Or _
                    (.SolutionStatus = clsJunction.jslAtPRV_RV) Then

@@ -104,7 +104,7 @@ Partial Module SolveMod
         PumpSuctionPipe(JctIndex, p, pe)
         If p <= 0 Then Return 1.0!
         Dim mdot As Double = Math.Abs(PipeObj(p).OutputFlowPipe)
-        Dim needed As Double = InOutJctPress(JctIndex, Outlet) - InOutJctPress(JctIndex, Inlet)
+        Dim needed As Double = InOutJctPress(JctIndex, 4) - InOutJctPress(JctIndex, 3)
         With JctObj(JctIndex).JPump
             Dim lo As Double = 0.01, hi As Double = 2.0
             If needed <= 0 Then Return CSng(lo)

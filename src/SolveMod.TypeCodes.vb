@@ -439,10 +439,10 @@ Partial Module SolveMod
     Friend Const SlurryVMinFlag As Integer = 3
     Friend Const MissingMsg As Boolean = False
 
-    ' Direction of InOutJctPress / InOutJctTemp
+    ' Direction of InOutJctPress / InOutJctTemp (InOutJctPress: 1 and 2 static, 3 and 4 stagnation)
     Friend Const Inlet As Integer = 1
     Friend Const Outlet As Integer = 2
-    Friend Const AcrossJct As Integer = 3
+    Friend Const AcrossJct As Integer = 5
 
     ' JctAtLegEndPoint results
     Friend Const DefaultEmptyInteger As Integer = 0

@@ -113,6 +113,43 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' The junction table after that run names each junction in its Name column.
+    <Fact>
+    Public Sub JunctionTableNamesTheJunctions()
+        Dim Branch As New JunctionCommon With {.Number = 4, .Name = "Branch"}
+        Branch.InitializeJctType(JunctionCommon.JunctionType.Branch)
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50), Reservoir(3, 20), Branch}, {SteelPipe(1, 1, 4), SteelPipe(2, 4, 2), SteelPipe(3, 4, 3)})
+        Try
+            RunAndViewOutput()
+            Dim Names As IEnumerable(Of String) = Enumerable.Range(1, 4).Select(Function(r) GridRow(FORMOutput.GRDLST_JunctionOutput(0), r)("Name"))
+            Assert.Equal({"Reservoir 1", "Reservoir 2", "Reservoir 3", "Branch"}, Names)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' The junction table's pressures of the pump model (PumpTests): reservoir 1 gives 14.7 psia
+    ' plus 50 ft of water (36.33 psia) to its pipe, which loses 12.38 psid; the pump takes 23.95
+    ' psia and adds 46.40 psid, 70.35 psia. The static pressures are 0.37 psi (rho V^2/2 at
+    ' 7.420 ft/s) lower: 23.58 in, 69.98 out.
+    <Fact>
+    Public Sub JunctionTablePressuresAgreeWithThePipes()
+        BuildModel({Reservoir(1, 50), Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
+        Try
+            RunAndViewOutput()
+            Assert.Equal(36.33, CDbl(GridRow(FORMOutput.GRDLST_JunctionOutput(0), 1)("P Stag. Out (psia)")), 0.01)
+            Dim Pump As Dictionary(Of String, String) = GridRow(FORMOutput.GRDLST_JunctionOutput(0), 3)
+            Assert.Equal(23.58, CDbl(Pump("P Static In (psia)")), 0.05)
+            Assert.Equal(23.95, CDbl(Pump("P Stag. In (psia)")), 0.05)
+            Assert.Equal(69.98, CDbl(Pump("P Static Out (psia)")), 0.05)
+            Assert.Equal(70.35, CDbl(Pump("P Stag. Out (psia)")), 0.05)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 18 with a valve: the same reservoirs joined by two such pipes through a valve of K = 10.
     ' By hand 50 ft = (f 2L/D + K) V^2/2g: f = 0.01694, V = 6.432 ft/s, Q = 566.8 gal/min, and the
     ' valve takes K rho V^2/2 = 2.78 psid of it. Its loss given as the valve window's options give
