@@ -298,6 +298,11 @@ Namespace C1.Win.C1FlexGrid
             Set(value As Object)
                 If row2 < 0 Then row2 = row1
                 If col2 < 0 Then col2 = col1
+                ' Tab-separated text set on a range of several cells is spread over it as Clip spreads it.
+                If setting = Classic.CellPropertySettings.flexcpText AndAlso (row1 <> row2 OrElse col1 <> col2) AndAlso CStr(value).IndexOfAny({ControlChars.Tab, ControlChars.Cr}) >= 0 Then
+                    SetRangeText(Math.Min(row1, row2), Math.Min(col1, col2), Math.Max(row1, row2), Math.Max(col1, col2), CStr(value))
+                    Return
+                End If
                 For r As Integer = Math.Min(row1, row2) To Math.Max(row1, row2)
                     For c As Integer = Math.Min(col1, col2) To Math.Max(col1, col2)
                         Dim info As CellInfo = mRows(r).CellAt(c)
@@ -352,17 +357,21 @@ Namespace C1.Win.C1FlexGrid
                 Return sb.ToString()
             End Get
             Set(value As String)
-                Dim lines() As String = If(value, "").Replace(ControlChars.CrLf, ControlChars.Cr).Split(ControlChars.Cr)
-                Dim r0 As Integer = Math.Min(mRow, mRowSel), c0 As Integer = Math.Min(mCol, mColSel)
-                For i As Integer = 0 To Math.Min(lines.Length - 1, Math.Max(mRow, mRowSel) - r0)
-                    Dim parts() As String = lines(i).Split(ControlChars.Tab)
-                    For j As Integer = 0 To Math.Min(parts.Length - 1, Math.Max(mCol, mColSel) - c0)
-                        mRows(r0 + i).CellAt(c0 + j).Text = parts(j)
-                    Next
-                Next
-                Invalidate()
+                SetRangeText(Math.Min(mRow, mRowSel), Math.Min(mCol, mColSel), Math.Max(mRow, mRowSel), Math.Max(mCol, mColSel), value)
             End Set
         End Property
+
+        ''' <summary>Spreads text over a range: tabs between cells, carriage returns between rows.</summary>
+        Private Sub SetRangeText(r0 As Integer, c0 As Integer, r1 As Integer, c1 As Integer, value As String)
+            Dim lines() As String = If(value, "").Replace(ControlChars.CrLf, ControlChars.Cr).Split(ControlChars.Cr)
+            For i As Integer = 0 To Math.Min(lines.Length - 1, r1 - r0)
+                Dim parts() As String = lines(i).Split(ControlChars.Tab)
+                For j As Integer = 0 To Math.Min(parts.Length - 1, c1 - c0)
+                    mRows(r0 + i).CellAt(c0 + j).Text = parts(j)
+                Next
+            Next
+            Invalidate()
+        End Sub
 
         ''' <summary>Back colour of the cells of the selected range.</summary>
         Public Property CellBackColor As Color
