@@ -226,7 +226,8 @@ Partial Module Output_Mod
     Friend Const OpCostRMassTot As Integer = 22
     Friend Const OpCostRMassPlusFldTot As Integer = 23
 
-    ' Valve summary parameters (ValveSumOutputParams).
+    ' Valve summary parameters (ValveSumOutputParams). The callers ask for 9 (open fraction, as
+    ' JctModelTypeEnum.CtrlValve), 10 (flow area), 11 (state) and 12 (name) by number.
     Friend Const OpValveSumValveType As Integer = 1
     Friend Const OpValveSumVFRate As Integer = 2
     Friend Const OpValveSumMFrate As Integer = 3
@@ -235,12 +236,12 @@ Partial Module Output_Mod
     Friend Const OpValveSumPStaticInlet As Integer = 6
     Friend Const OpValveSumPStaticOutlet As Integer = 7
     Friend Const OpValveSumCV As Integer = 8
-    Friend Const OpValveSumKVV As Integer = 9
-    Friend Const OpValveSumKV As Integer = 10
-    Friend Const OpValveSumOpenPercentage As Integer = 11
-    Friend Const OpValveSumFlowArea As Integer = 12
-    Friend Const OpValveSumValveState As Integer = 13
-    Friend Const OpValveSumIDValv As Integer = 14
+    Friend Const OpValveSumKVV As Integer = 13
+    Friend Const OpValveSumKV As Integer = 14
+    Friend Const OpValveSumOpenPercentage As Integer = 9
+    Friend Const OpValveSumFlowArea As Integer = 10
+    Friend Const OpValveSumValveState As Integer = 11
+    Friend Const OpValveSumIDValv As Integer = 12
     Friend Const OpValveSumEquivOriAreaSI As Integer = 15
     Friend Const OpValveSumEquivOriDiamSI As Integer = 16
     Friend Const OpValveSumVFrateAcc As Integer = 17

@@ -149,22 +149,23 @@ Partial Module SolveMod
     Public Enum globalmultEnum
         globalmultPipeMaterial = 0
     End Enum
+    ''' <summary>The valve summary parameters that GetValveSumOutputVars gives, by their IDs (Output_Mod.OpValveSum*).</summary>
     Public Enum gTagTypeEnum
-        gJctAvalvArea_ft2 = 0
-        gJctDeltaH_ft = 1
-        gJctDeltaP_psia = 2
-        gJctFlow_cfs = 3
-        gJctFlow_lbs = 4
-        gJctInPress_psi = 5
-        gJctLossCoeff_Cv = 6
-        gJctLossCoeff_Cv2 = 7
-        gJctLossCoeff_K = 8
-        gJctOutFlowAcc_cf = 9
-        gJctOutFlowAcc_lb = 10
-        gJctOutPress_psi = 11
-        gJctPerValvOpen_pct = 12
-        gOrificeArea_ft2 = 13
-        gOrificeDiameter_ft = 14
+        gJctAvalvArea_ft2 = 10
+        gJctDeltaH_ft = 5
+        gJctDeltaP_psia = 4
+        gJctFlow_cfs = 2
+        gJctFlow_lbs = 3
+        gJctInPress_psi = 6
+        gJctLossCoeff_Cv = 8
+        gJctLossCoeff_Cv2 = 13
+        gJctLossCoeff_K = 14
+        gJctOutFlowAcc_cf = 17
+        gJctOutFlowAcc_lb = 18
+        gJctOutPress_psi = 7
+        gJctPerValvOpen_pct = 9
+        gOrificeArea_ft2 = 15
+        gOrificeDiameter_ft = 16
     End Enum
     ''' <summary>The text-only pipe output parameters that GetPipeInputVars writes, by their pipe parameter IDs (Output_Mod.CompResultType).</summary>
     Public Enum InputVariablesEnum
