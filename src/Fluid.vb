@@ -192,7 +192,7 @@ Friend Class Fluid
             Return GetViscosityValue(SystemTemperature, False) * Convert_To_lbm_p_sec_ft(ViscosityUnits) / 0.6719690688969898
         End Get
     End Property
-    Private ReadOnly Property SystemTemperature As Double
+    Friend ReadOnly Property SystemTemperature As Double
         Get
             With ComponentData.SystemData
                 If UnitsExist(.TemperatureUnits) Then Return Units_Mod.ConvertTemperature(.Temperature, .TemperatureUnits, TemperatureUnits)

@@ -31,9 +31,10 @@ Partial Friend Class PumpConfig
         AbsolutePressure = 1
     End Enum
 
+    ''' <summary>Pump.PowerType: 0 efficiency data (hydraulic), 1 power data given by the user (brake).</summary>
     Friend Enum ePowerType
-        Brake = 0
-        Hydraulic = 1
+        Brake = 1
+        Hydraulic = 0
     End Enum
 
     ''' <summary>True when Values holds a nonzero element from StartIndex to EndIndex (-1: to the upper bound).</summary>

@@ -7,7 +7,7 @@ Partial Module SolveMod
     ''' With heat transfer modeled, each pipe's density and viscosity become the mean of the
     ''' values at its two end junctions' pressure and temperature; otherwise each pipe takes its
     ''' fluid's (fluid 1 unless properties vary by pipe) at the system conditions, in lbm/ft3 and
-    ''' lbm/ft-sec.
+    ''' lbm/ft-sec, and its vapor pressure (psia) at both ends.
     ''' </summary>
     Friend Sub UpdatePipeFluidProperties()
         If Not IsHeatTransferModeled() Then
@@ -15,6 +15,8 @@ Partial Module SolveMod
                 Dim F As Fluid = SystemData.ProjectFluid(If(SystemData.VariableProperties = 1, PipeObj(p).FluidIndex, 1))
                 PipeObj(p).rho = F.DensityPureFluid * 0.06242796548856326
                 PipeObj(p).mu = F.ViscosityPureFluid * 0.6719690688969898
+                PipeObj(p).VP(1) = Units_Mod.ConvertPressure(F.GetVaporPressureValue(F.SystemTemperature), F.VaporPressureUnits, "", -1)
+                PipeObj(p).VP(2) = PipeObj(p).VP(1)
             Next
             Exit Sub
         End If

@@ -67,7 +67,8 @@ Partial Module SolveMod
             Else
                 flow = mdotPump / PipeObj(p).rho * Units_Mod.Convert_From_CFS(.FlowUnits)
             End If
-            Return .CalcNPSHR(.CurrentConfig, flow, CSng(PipeObj(p).rho), G)
+            ' The pump's LocalG is a ratio to standard gravity, G is in ft/s2.
+            Return .CalcNPSHR(.CurrentConfig, flow, CSng(PipeObj(p).rho), CSng(G / 32.17404))
         End With
     End Function
 

@@ -40,6 +40,69 @@ Public Class PumpTests
         End Try
     End Sub
 
+    ' The pump summary after a run of that model with a pump whose data are given as pressure:
+    ' dP = 65 - 4.33E-5 Q^2 psid, NPSH required 2.5 psid, efficiency 40 + 0.12 Q - 9.23E-5 Q^2
+    ' percent (Q gal/min). It runs at 654.5 gal/min, 46.45 psid, with 23.93 psia at its suction.
+    ' The row's values by their headers written on one line.
+    Private Shared Function PumpSummaryAfterRun() As Dictionary(Of String, String)
+        Dim J As New JunctionCommon With {.Number = 3, .Name = "Pump"}
+        J.InitializeJctType(JunctionCommon.JunctionType.Pump)
+        With J.JPump
+            .PressureType = 1 : .PressureUnits = "psid" : .FlowType = 0 : .FlowUnits = "gal/min"
+            .PowerType = 0 : .PowerUnits = "Percent"
+            .AddPumpConfig()
+            .CurrentConfig = 1
+            With .PumpConfig(1)
+                .CurveFitType = 1 : .NumCurveFitConsts = 3 : .CurveFitConstant(0) = 65 : .CurveFitConstant(2) = -0.0000433!
+                .NPSHCurveFitType = 1 : .NumNPSHCurveFitConsts = 1 : .NPSHCurveFitConstant(0) = 2.5
+                .EffCurveFitType = 1 : .NumEffCurveFitConsts = 3
+                .EffCurveFitConstant(0) = 40 : .EffCurveFitConstant(1) = 0.12 : .EffCurveFitConstant(2) = -0.0000923!
+                .UpdateCheckForDataExist()
+            End With
+        End With
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), J}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        RunTests.RunAndViewOutput()
+        Return RunTests.GridRow(FORMOutput.GRDLST_Summary(1), 1).ToDictionary(Function(c) String.Join(" ", c.Key.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)), Function(c) c.Value)
+    End Function
+
+    ' NPSH available: (23.93 - 0.363) psia above the vapor pressure of water at 70 deg. F is
+    ' 23.57 x 144 / 62.30 = 54.47 ft.
+    <Fact>
+    Public Sub NPSHAvailableTakesOffTheVaporPressure()
+        Try
+            Assert.Equal(54.47, CDbl(PumpSummaryAfterRun()("NPSHA (feet)")), 0.05)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' NPSH required: 2.5 psid of water is 2.5 x 144 / 62.30 = 5.778 ft.
+    <Fact>
+    Public Sub NPSHRequiredGivenAsPressureReadsAsHead()
+        Try
+            Assert.Equal(5.778, CDbl(PumpSummaryAfterRun()("NPSHR (feet)")), 0.005)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Efficiency at 654.5 gal/min: 40 + 78.54 - 39.54 = 79.00 %. The power it takes is the
+    ' hydraulic power over it, 46.45 psid x 144 x 1.4582 ft3/s = 9754 ft-lbf/s = 12.53 Btu/s,
+    ' over 0.79: 15.87 Btu/s.
+    <Fact>
+    Public Sub EfficiencyDataGiveEfficiencyAndPower()
+        Try
+            Dim Row As Dictionary(Of String, String) = PumpSummaryAfterRun()
+            Assert.Equal(79.0, CDbl(Row("Overall Efficiency (Percent)")), 0.05)
+            Assert.Equal(15.87, CDbl(Row("Overall Power (Btu/s)")), 0.02)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 41, impeller sizes: configurations of 10, 12 and 8 inches at one speed, head
     ' 150, 180 and 120 ft less 0.0001 Q^2, runout 1100, 1300 and 1000 gal/min. A 10 inch
     ' impeller runs on the 10 inch curve itself, at the operating point above (653.9 gal/min).
