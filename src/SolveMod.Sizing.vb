@@ -594,14 +594,34 @@ Partial Module SolveMod
         End With
     End Sub
 
+    ''' <summary>
+    ''' The Library Sources table of the pipes: each pipe of the output whose material comes from
+    ''' the pipe library, with that material, size and type; only the header row when none does.
+    ''' </summary>
     Friend Sub DisplayPipeDBSources(ByVal PipeRows() As Integer)
-        For r As Integer = 1 To PipeSizeRange.GetUpperBound(0)
-            If PipeSizeRange(r) IsNot Nothing Then FORMOutput.LST_GeneralOutput.Items.Add("Pipe size range " & PipeSizeRange(r).Name & ": " & PipeSizeRange(r).Material)
+        Dim Sources As New List(Of String())
+        For Each p As Integer In PipeRows
+            If p > 0 AndAlso p <= MaxPipeIndex AndAlso Not EmptyString(PipeObj(p).Material) Then
+                Sources.Add({ToSTR(PipeObj(p).Number), PipeObj(p).Name, PipeObj(p).Material, PipeObj(p).Size, PipeObj(p).MaterialType})
+            End If
         Next
+        FillDBSourceGrid(FORMOutput.GRD_PipeDBSource, {"Pipe", "Name", "Material", "Size", "Type"}, Sources)
     End Sub
 
+    ''' <summary>The Library Sources table of the junctions: no junction data names a library, so only the header row.</summary>
     Friend Sub DisplayJctDBSources(ByVal JctRows() As Integer)
-        FORMOutput.LST_GeneralOutput.Items.Add("Junction lists: " & ToSTR(NumberOfProjectJctLists) & ", control valve lists: " & ToSTR(NumberOfProjectCVLists))
+        FillDBSourceGrid(FORMOutput.GRD_JunctionDBSource, {"Jct", "Name", "Library"}, New List(Of String()))
+    End Sub
+
+    Private Sub FillDBSourceGrid(ByVal Grid As AFTGrid, ByVal Headers() As String, ByVal Sources As List(Of String()))
+        Grid.Rows = Sources.Count + 1
+        Grid.Cols = Headers.Length
+        For c As Integer = 0 To Headers.Length - 1
+            Grid.TextMatrix(0, c) = Headers(c)
+            For r As Integer = 1 To Sources.Count
+                Grid.TextMatrix(r, c) = Sources(r - 1)(c)
+            Next
+        Next
     End Sub
 
     ''' <summary>The sized pumps (junction type 17) in the general output.</summary>
