@@ -67,7 +67,8 @@ Partial Module SolveMod
             Else
                 flow = mdotPump / PipeObj(p).rho * Units_Mod.Convert_From_CFS(.FlowUnits)
             End If
-            Return .CalcNPSHR(.CurrentConfig, flow, CSng(PipeObj(p).rho), G)
+            ' The pump's LocalG is a ratio to standard gravity, G is in ft/s2.
+            Return .CalcNPSHR(.CurrentConfig, flow, CSng(PipeObj(p).rho), CSng(G / 32.17404))
         End With
     End Function
 
@@ -104,7 +105,7 @@ Partial Module SolveMod
         PumpSuctionPipe(JctIndex, p, pe)
         If p <= 0 Then Return 1.0!
         Dim mdot As Double = Math.Abs(PipeObj(p).OutputFlowPipe)
-        Dim needed As Double = InOutJctPress(JctIndex, Outlet) - InOutJctPress(JctIndex, Inlet)
+        Dim needed As Double = InOutJctPress(JctIndex, 4) - InOutJctPress(JctIndex, 3)
         With JctObj(JctIndex).JPump
             Dim lo As Double = 0.01, hi As Double = 2.0
             If needed <= 0 Then Return CSng(lo)
