@@ -25,8 +25,9 @@ Friend MustInherit Class DataSection
         Return InputName & ": " & OtherValue & " -> " & MyValue
     End Function
 
-    ''' <summary>True for the sections of the Analysis Setup this program has (those of Section).</summary>
+    ''' <summary>True for the sections of the Analysis Setup this program has (those of Section), the slurry ones only with the slurry module.</summary>
     Friend Shared Function IsAnalysisSetupSectionValidForApp(ByVal SubSection As AnalysisSetup.Section) As Boolean
+        If SubSection >= AnalysisSetup.Section.SSL_SlurryModel AndAlso SubSection <= AnalysisSetup.Section.SSL_SlurryDefinition AndAlso Not SSLEnabled Then Return False
         Return [Enum].IsDefined(GetType(AnalysisSetup.Section), SubSection)
     End Function
 

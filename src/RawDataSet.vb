@@ -153,6 +153,11 @@ Public Class RawDataSet
         Return Other.BuildDataSetData(False) <> BuildDataSetData(False)
     End Function
 
+    ''' <summary>Equal when Obj is a set with the same points, groups and units.</summary>
+    Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+        Return Not HasDataChanged(TryCast(Obj, RawDataSet))
+    End Function
+
     Public Sub CopyMeFrom(ByVal Source As RawDataSet)
         RefKey = Source.RefKey : XUnits = Source.XUnits : CurveType = Source.CurveType
         HeaderColumnNames = New List(Of String)(Source.HeaderColumnNames)

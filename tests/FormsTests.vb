@@ -291,6 +291,9 @@ Public Class FormsTests
         ComponentData.SystemData = New ComponentData.SystemProperties
         ComponentData.SystemData.LoadDefaults()
         Dim Before As New AnalysisSetup.FluidPropertiesData, Fluid As New AnalysisSetup.FluidPropertiesData
+        ' Untouched copies compare equal, their tables (ambient pressure, scale-up data) too.
+        Assert.True(Fluid.IsEquivalentTo(Before))
+        Assert.Equal("", New AnalysisSetup.EnvironmentalPropertiesData().GetMyDifferencesListRelativeTo(New AnalysisSetup.EnvironmentalPropertiesData).ToString)
         Fluid.LocalFluidData.ViscosityData.wa = AnalysisSetup.FluidPropertiesData.POWER_LAW
         Assert.Equal(AnalysisSetup.Status.Undefined, Fluid.Status(AnalysisSetup.Section.ViscosityModel))
         Fluid.LocalFluidData.ViscosityData.Ja = 2 : Fluid.LocalFluidData.ViscosityData.Ka = 0.5!

@@ -14,7 +14,7 @@ Friend Class CostData
 #Region " Friend Variables "
 
     Friend CostMode As costcalcmodeEnum
-    Friend cj As CostInfoType
+    Friend cj As New CostInfoType
 
 #End Region
 
