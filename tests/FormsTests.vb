@@ -315,6 +315,31 @@ Public Class FormsTests
         Assert.Equal(AnalysisSetup.FluidPropertiesData.POWER_LAW, ComponentData.SystemData.ViscosityData.wa)
     End Sub
 
+    ' Job 44 through Analysis Setup: the fluid page shows the model's temperature; Cancel leaves it,
+    ' OK takes 150 deg. F in, and the run then has water at 150 deg. F: 61.20 lbm/ft3 (IF97).
+    <Fact>
+    Public Sub AnalysisSetupFluidPageChangesTheRun()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        ComponentData.GeneralPref.NFPAAccessMode = NFPAmodeEnum.NFPAmodeOff ' OK takes it in; an NFPA run needs a group
+        Try
+            For Each Answer As String In {"Cancel", "OK"}
+                Using F As New AnalysisSetup_Form
+                    F.Show()
+                    Dim Temperature As Control = F.Controls.Find("Temperature", True).Single
+                    Assert.Equal("70", Temperature.Text)
+                    Temperature.Text = "150"
+                    DirectCast(If(Answer = "OK", F.AcceptButton, F.CancelButton), Button).PerformClick()
+                End Using
+            Next
+            Assert.Equal(150.0!, ComponentData.SystemData.Temperature)
+            RunTests.RunAndViewOutput()
+            Assert.Equal(61.2, ComponentData.SystemData.Density * Units_Mod.Convert_To_lbm_ft3(ComponentData.SystemData.DensityUnits), 2)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 45: the extended options show the model's loss method, and the method chosen reaches the
     ' model through the setup's transfer; leaving 3-K asks first.
     <Fact>
