@@ -7,7 +7,7 @@ Imports System.Text
 ''' The program's INI file beside the program: the user's preferences ([GENERAL PREFERENCES],
 ''' [WORKSPACE PREFERENCES], [PARAMETER PREFERENCES], [UNIT PREFERENCES], [OUTPUT PREFERENCES],
 ''' [LANGUAGE], [SYSTEM DATA PREFERENCES]) and the recently opened models ([LAST FILES]).
-''' A preference object is stored field by field as "Name=Value"; arrays as "a|b|c".
+''' A preference object is stored field by field as "Name=Value"; arrays as "a|b|c", a colour as its ARGB number.
 ''' </summary>
 Public Module INI_Mod
 
@@ -87,7 +87,7 @@ Public Module INI_Mod
 
     Private Function Storable(ByVal T As Type) As Boolean
         If T.IsArray Then T = T.GetElementType
-        Return T.IsPrimitive Or T.IsEnum Or T Is GetType(String) Or T Is GetType(Decimal)
+        Return T.IsPrimitive Or T.IsEnum Or T Is GetType(String) Or T Is GetType(Decimal) Or T Is GetType(Color)
     End Function
 
     Private Function ToText(ByVal Value As Object) As String
@@ -100,6 +100,7 @@ Public Module INI_Mod
             Return String.Join("|", Parts)
         End If
         If TypeOf Value Is [Enum] Then Return CInt(Value).ToString
+        If TypeOf Value Is Color Then Return DirectCast(Value, Color).ToArgb.ToString(CultureInfo.InvariantCulture)
         Return Convert.ToString(Value, CultureInfo.InvariantCulture)
     End Function
 
@@ -113,6 +114,7 @@ Public Module INI_Mod
             Return Result
         End If
         If T.IsEnum Then Return [Enum].ToObject(T, Integer.Parse(Text, CultureInfo.InvariantCulture))
+        If T Is GetType(Color) Then Return Color.FromArgb(Integer.Parse(Text, CultureInfo.InvariantCulture))
         Return Convert.ChangeType(Text, T, CultureInfo.InvariantCulture)
     End Function
 
