@@ -8,7 +8,8 @@ Imports System.ServiceModel.Description
 Module AFTAPI
     Public AFTControlServiceHost As ServiceHost
     ''' <summary>
-    ''' True only while a run started through AFTAPIStartRun is inside MNU_AnalysisRun.
+    ''' True only while a run started through AFTAPIStartRun is inside MNU_AnalysisRun; the run
+    ''' window then closes by itself once the run is done.
     ''' </summary>
     Friend APIRun As Boolean = False
     Public Enum ObjectType
@@ -315,6 +316,7 @@ Module AFTAPI
         ''' the Get and Set calls take.
         ''' </summary>
         Public Function AFTAPIGetAllObjects() As String Implements IAFTAPI.AFTAPIGetAllObjects
+            ReturnXML = New FileIO_Mod.XMLStringWriter
             ReturnXML.BeginElement("Result", True, Nothing)
             ReturnXML.AddFullElement("version", "1.0", Nothing)
             Dim cnt As Integer
@@ -339,6 +341,7 @@ Module AFTAPI
             Return ReturnXML.ToString
         End Function
         Public Function AFTAPIGetCurrentModelAndScenario() As String Implements IAFTAPI.AFTAPIGetCurrentModelAndScenario
+            ReturnXML = New FileIO_Mod.XMLStringWriter
             ReturnXML.BeginElement("Result", True, Nothing)
             ReturnXML.AddFullElement("version", "1.0", Nothing)
             ReturnXML.AddFullElement("modelFile", ProjectPathName, Nothing)

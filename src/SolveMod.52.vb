@@ -1162,9 +1162,10 @@ cleanup:
         'Start the timer to close the progress window
         If SolverError <> SolverErrorEnum.CANCEL_SOLVER Then
             ' The progress window closes by itself after 5 s in interactive runs that print or
-            ' write a file, and after 1 s in batch mode. A cancelled run leaves it open.
+            ' write a file or that the API started, and after 1 s in batch mode. A cancelled run
+            ' leaves it open.
             If BatchMode = False Then
-                If ComponentData.OutputData.OutputToPrinter = 1 Or ComponentData.OutputData.OutputToFile = 1 Then
+                If ComponentData.OutputData.OutputToPrinter = 1 Or ComponentData.OutputData.OutputToFile = 1 Or APIRun Then
                     FORMSolutionProgress.UseTimer = True
                     FORMSolutionProgress.StartTimer(5.0!)
                 End If

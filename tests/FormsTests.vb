@@ -513,11 +513,34 @@ Public Class FormsTests
         Assert.Equal(22.0!, JctObj(3).JPresKnown.Pressure, 3)
         Assert.Contains("<error>No Pipe with the given tag exists</error>", Service.AFTAPIGetValue(AFTAPI.ObjectType.Pipe, 99, AFTAPI.GetParameters.PipeLength))
         Assert.Contains("<error>The parameter does not exist for this object</error>", Service.AFTAPISetIntValue(AFTAPI.ObjectType.Junction, 3, AFTAPI.SetParameters.PumpSpeed, AFTAPI.SetType.SetEqualTo, 90))
+        ' The host keeps one service: each call answers with its own XML only.
+        Assert.Equal(Service.AFTAPIGetAllObjects, Service.AFTAPIGetAllObjects)
+        Assert.Equal(Service.AFTAPIGetCurrentModelAndScenario, Service.AFTAPIGetCurrentModelAndScenario)
 
         Dim Administrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
         If Not Administrator Then AnswerNextDialog("OK")
         Assert.Equal(Administrator, AFTAPI.HostOpen())
         AFTAPI.HostClose()
+    End Sub
+
+    ' Job 50: a run that the API starts ends without a click, so the caller can poll the status.
+    <Fact>
+    Public Sub ControlApiRunEndsByItself()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        ' Should the run window wait for a click, Cancel after 30 s fails the test instead of hanging it.
+        Using Guard As New Timer With {.Interval = 30000}
+            AddHandler Guard.Tick, Sub() FORMSolutionProgress.BTN_Cancel.PerformClick()
+            Guard.Start()
+            Try
+                Dim Service As New AFTAPI.AFTAPIService
+                Assert.Equal(AFTAPI.SolverStatus.NotRunningNoOutput, Service.AFTAPIModelRunStatus)
+                Assert.Equal(AFTAPI.ActionErrorEnum.NoErrors, Service.AFTAPIStartRun)
+                Assert.Equal(AFTAPI.SolverStatus.NotRunningOutputExists, Service.AFTAPIModelRunStatus)
+            Finally
+                ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+                FORMMDI.Close()
+            End Try
+        End Using
     End Sub
 
     ' Job 51: the help topics come from HelpLinks.xml beside the program; offline, a topic opens the
