@@ -305,7 +305,7 @@ Module HelpSource
                             _RENVEVIAHelp.WriteToHelpLog($"Launching acrobat to the named destination ({PDFLink}) for the enum ({_Enum.ToString}) failed.", ex)
                             ' The fallback opens the file with its associated program, at the
                             ' start of the document.
-                            System.Diagnostics.Process.Start(PDFPath)
+                            If Not LaunchApp(PDFPath, 1, False, "") Then _RENVEVIAHelp.WriteToHelpLog("Backup launch of pdf failed.")
 
                         Catch ex2 As Exception
 
@@ -319,7 +319,7 @@ Module HelpSource
                 Else
 
                     Try
-                        Process.Start(PDFPath)
+                        If Not LaunchApp(PDFPath, 1, False, "") Then _RENVEVIAHelp.WriteToHelpLog("Launching offline pdf failed.")
                     Catch ex As Exception
                         _RENVEVIAHelp.WriteToHelpLog("Launching offline pdf failed.", ex)
                     End Try
@@ -330,9 +330,8 @@ Module HelpSource
             Else
 
                 Try
-                    ' On .NET Framework, Process.Start goes through the shell by default, so the
-                    ' URL opens in the default browser.
-                    Process.Start(URL)
+                    ' LaunchApp hands the URL to the desktop's opener, so it opens in the default browser.
+                    If Not LaunchApp(URL, 1, False, "") Then _RENVEVIAHelp.WriteToHelpLog($"There was a problem launching the URL: {URL}")
                 Catch ex As Exception
                     _RENVEVIAHelp.WriteToHelpLog($"There was a problem launching the URL: {URL}", ex)
                 End Try

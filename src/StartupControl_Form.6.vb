@@ -693,7 +693,7 @@ wrong:
 
 	Private Sub lnkAlert_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkAlert.LinkClicked
 
-		Process.Start("https://www.vendor.example/products/automated-network-sizing")
+		LaunchApp("https://www.vendor.example/products/automated-network-sizing", 1, False, "")
 
 	End Sub
 

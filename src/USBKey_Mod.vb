@@ -3417,7 +3417,7 @@ Module USBKey_Mod
     ''' </summary>
     Private Sub BTN_Help_USB_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Try
-            System.Diagnostics.Process.Start("https://docs.northwind.example/documentation/USBKeyFAQs.htm")
+            LaunchApp("https://docs.northwind.example/documentation/USBKeyFAQs.htm", 1, False, "")
         Catch ex As Exception
         End Try
     End Sub
