@@ -291,6 +291,9 @@ Public Class FormsTests
         ComponentData.SystemData = New ComponentData.SystemProperties
         ComponentData.SystemData.LoadDefaults()
         Dim Before As New AnalysisSetup.FluidPropertiesData, Fluid As New AnalysisSetup.FluidPropertiesData
+        ' Untouched copies compare equal, their tables (ambient pressure, scale-up data) too.
+        Assert.True(Fluid.IsEquivalentTo(Before))
+        Assert.Equal("", New AnalysisSetup.EnvironmentalPropertiesData().GetMyDifferencesListRelativeTo(New AnalysisSetup.EnvironmentalPropertiesData).ToString)
         Fluid.LocalFluidData.ViscosityData.wa = AnalysisSetup.FluidPropertiesData.POWER_LAW
         Assert.Equal(AnalysisSetup.Status.Undefined, Fluid.Status(AnalysisSetup.Section.ViscosityModel))
         Fluid.LocalFluidData.ViscosityData.Ja = 2 : Fluid.LocalFluidData.ViscosityData.Ka = 0.5!
@@ -310,6 +313,31 @@ Public Class FormsTests
         Environment.TransferDataToExternalObjects()
         Assert.Equal(0.9!, ComponentData.SystemData.AmbientPressure)
         Assert.Equal(AnalysisSetup.FluidPropertiesData.POWER_LAW, ComponentData.SystemData.ViscosityData.wa)
+    End Sub
+
+    ' Job 44 through Analysis Setup: the fluid page shows the model's temperature; Cancel leaves it,
+    ' OK takes 150 deg. F in, and the run then has water at 150 deg. F: 61.20 lbm/ft3 (IF97).
+    <Fact>
+    Public Sub AnalysisSetupFluidPageChangesTheRun()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        ComponentData.GeneralPref.NFPAAccessMode = NFPAmodeEnum.NFPAmodeOff ' OK takes it in; an NFPA run needs a group
+        Try
+            For Each Answer As String In {"Cancel", "OK"}
+                Using F As New AnalysisSetup_Form
+                    F.Show()
+                    Dim Temperature As Control = F.Controls.Find("Temperature", True).Single
+                    Assert.Equal("70", Temperature.Text)
+                    Temperature.Text = "150"
+                    DirectCast(If(Answer = "OK", F.AcceptButton, F.CancelButton), Button).PerformClick()
+                End Using
+            Next
+            Assert.Equal(150.0!, ComponentData.SystemData.Temperature)
+            RunTests.RunAndViewOutput()
+            Assert.Equal(61.2, ComponentData.SystemData.Density * Units_Mod.Convert_To_lbm_ft3(ComponentData.SystemData.DensityUnits), 2)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
     End Sub
 
     ' Job 45: the extended options show the model's loss method, and the method chosen reaches the
@@ -487,11 +515,34 @@ Public Class FormsTests
         Assert.Equal(22.0!, JctObj(3).JPresKnown.Pressure, 3)
         Assert.Contains("<error>No Pipe with the given tag exists</error>", Service.AFTAPIGetValue(AFTAPI.ObjectType.Pipe, 99, AFTAPI.GetParameters.PipeLength))
         Assert.Contains("<error>The parameter does not exist for this object</error>", Service.AFTAPISetIntValue(AFTAPI.ObjectType.Junction, 3, AFTAPI.SetParameters.PumpSpeed, AFTAPI.SetType.SetEqualTo, 90))
+        ' The host keeps one service: each call answers with its own XML only.
+        Assert.Equal(Service.AFTAPIGetAllObjects, Service.AFTAPIGetAllObjects)
+        Assert.Equal(Service.AFTAPIGetCurrentModelAndScenario, Service.AFTAPIGetCurrentModelAndScenario)
 
         Dim Administrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
         If Not Administrator Then AnswerNextDialog("OK")
         Assert.Equal(Administrator, AFTAPI.HostOpen())
         AFTAPI.HostClose()
+    End Sub
+
+    ' Job 50: a run that the API starts ends without a click, so the caller can poll the status.
+    <Fact>
+    Public Sub ControlApiRunEndsByItself()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        ' Should the run window wait for a click, Cancel after 30 s fails the test instead of hanging it.
+        Using Guard As New Timer With {.Interval = 30000}
+            AddHandler Guard.Tick, Sub() FORMSolutionProgress.BTN_Cancel.PerformClick()
+            Guard.Start()
+            Try
+                Dim Service As New AFTAPI.AFTAPIService
+                Assert.Equal(AFTAPI.SolverStatus.NotRunningNoOutput, Service.AFTAPIModelRunStatus)
+                Assert.Equal(AFTAPI.ActionErrorEnum.NoErrors, Service.AFTAPIStartRun)
+                Assert.Equal(AFTAPI.SolverStatus.NotRunningOutputExists, Service.AFTAPIModelRunStatus)
+            Finally
+                ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+                FORMMDI.Close()
+            End Try
+        End Using
     End Sub
 
     ' Job 51: the help topics come from HelpLinks.xml beside the program; offline, a topic opens the
