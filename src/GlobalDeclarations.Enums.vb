@@ -167,7 +167,8 @@ Partial Public Module GlobalDeclarations
         ObjSelectWorkspaceSelected = 1
     End Enum
     Public Enum pfaAccessEnum
-        pfaAccessUse = 0
+        pfaAccessNone = 0
+        pfaAccessUse = 1
     End Enum
     Public Enum PrimaryWindowEnum
         WORKSPACE_WINDOW = 1

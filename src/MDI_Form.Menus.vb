@@ -57,7 +57,6 @@ Partial Class MDI_Form
         AddMenuItem(ts_Help, "Quick Start Guide (&SI Units)", Sub() MNU_HelpQuickStartGuide(unitsystemEnum.unitsystemSI))
         AddMenuItem(ts_Help, "Latest &Release on the Web", AddressOf MNU_HelpWebLatestRelease).BeginGroup = True
         AddMenuItem(ts_Help, "Subscriptions on the &Web", AddressOf MNU_HelpWebSubscriptions)
-        AddMenuItem(ts_Help, "&USB Key Diagnostics...", Sub() ShowUSBKeyDiag(aftHASPProdNumEnum.aftHASPProdNumFathom, AppKeyType)).BeginGroup = True
     End Sub
 
     ''' <summary>Adds a menu entry that runs Action; OnToolbar puts it on the common toolbar too.</summary>

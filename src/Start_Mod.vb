@@ -135,7 +135,7 @@ Module Start_Mod
             SSLEnabled = .UseSSL And SSLTotkenState = copyproStateEnum.copyproStateFound
             APSEnabled = .UseAPS And APSTotkenState = copyproStateEnum.copyproStateFound
             ANSEnabled = .UseANS And ANSTotkenState = copyproStateEnum.copyproStateFound
-            If .UsePFA Then FORMMDI.pfaAccess = pfaAccessEnum.pfaAccessUse
+            If .UsePFA And PFATotkenState = copyproStateEnum.copyproStateFound Then FORMMDI.pfaAccess = pfaAccessEnum.pfaAccessUse
 
             ParameterData.UnitSystem = .UnitType
             ParameterData.SIDefault = .MetricDefaults

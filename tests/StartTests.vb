@@ -36,6 +36,21 @@ Public Class StartTests
         Assert.Contains("No license available", ModuleLabel.Text)
     End Sub
 
+    ' Job 5: PFA is used only with its licence found on the key; with no key it is off from the
+    ' start, and a fast-track model that asks for it leaves it off.
+    <Fact>
+    Public Sub PFAStaysOffWithoutLicence()
+        SetupProgram()
+        Try
+            Assert.NotEqual(pfaAccessEnum.pfaAccessUse, FORMMDI.pfaAccess)
+            FindValidModuleProtection(ModuleEnum.ModulePFA, False)
+            OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {.UsePFA = True})
+            Assert.NotEqual(pfaAccessEnum.pfaAccessUse, FORMMDI.pfaAccess)
+        Finally
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' The version code on the key and in model files ("06090": application 6, version 9.0), and
     ' the version the model-file header carries, read back the way the file check reads it.
     <Fact>
