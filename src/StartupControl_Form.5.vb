@@ -343,9 +343,12 @@ Partial Friend Class StartupControl_Form
 	End Sub
 
 	Private Sub BTN_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Discard.Click
-		' Reverts to the snapshot taken at the last save, dropping unsaved edits.
+		' Reverts to the snapshot taken at the last save, dropping unsaved edits, and shows it again.
 		RestoreUnitConfig()
 		RestoreSomeParamData()
+		LoadModelPrefPanel()
+		' Setting the panel's options resets the units; the kept ones come back.
+		RestoreUnitConfig()
         ArrangeFormForConfigPanel(False)
 	End Sub
 

@@ -212,71 +212,77 @@ Partial Class StartupControl_Form
         LBL_ModulesHeader.Name = "LBL_ModulesHeader"
         LBL_ModulesHeader.SetBounds(10, 8, 368, 18)
         CHK_XTS.Name = "CHK_XTS"
-        CHK_XTS.SetBounds(14, 30, 20, 20)
+        CHK_XTS.SetBounds(14, 30, 176, 20)
         CHK_XTS.AutoSize = False
         LBL_XTS.Name = "LBL_XTS"
-        LBL_XTS.SetBounds(34, 32, 100, 18)
+        LBL_XTS.SetBounds(55, 32, 135, 18)
+        LBL_XTS.Visible = False
         CHK_GSC.Name = "CHK_GSC"
-        CHK_GSC.SetBounds(139, 30, 20, 20)
+        CHK_GSC.SetBounds(14, 52, 176, 20)
         CHK_GSC.AutoSize = False
         LBL_GSC.Name = "LBL_GSC"
-        LBL_GSC.SetBounds(159, 32, 100, 18)
+        LBL_GSC.SetBounds(55, 54, 135, 18)
+        LBL_GSC.Visible = False
         CHK_SSL.Name = "CHK_SSL"
-        CHK_SSL.SetBounds(264, 30, 20, 20)
+        CHK_SSL.SetBounds(14, 74, 176, 20)
         CHK_SSL.AutoSize = False
         LBL_SSL.Name = "LBL_SSL"
-        LBL_SSL.SetBounds(284, 32, 100, 18)
+        LBL_SSL.SetBounds(55, 76, 135, 18)
+        LBL_SSL.Visible = False
         CHK_APS.Name = "CHK_APS"
-        CHK_APS.SetBounds(14, 52, 20, 20)
+        CHK_APS.SetBounds(192, 30, 206, 20)
         CHK_APS.AutoSize = False
         LBL_APS.Name = "LBL_APS"
-        LBL_APS.SetBounds(34, 54, 100, 18)
+        LBL_APS.SetBounds(233, 32, 165, 18)
+        LBL_APS.Visible = False
         CHK_ANS.Name = "CHK_ANS"
-        CHK_ANS.SetBounds(139, 52, 20, 20)
+        CHK_ANS.SetBounds(192, 52, 206, 20)
         CHK_ANS.AutoSize = False
         LBL_ANS.Name = "LBL_ANS"
-        LBL_ANS.SetBounds(159, 54, 100, 18)
+        LBL_ANS.SetBounds(233, 54, 165, 18)
+        LBL_ANS.Visible = False
         CHK_PFA.Name = "CHK_PFA"
-        CHK_PFA.SetBounds(264, 52, 20, 20)
+        CHK_PFA.SetBounds(192, 74, 206, 20)
         CHK_PFA.AutoSize = False
         LBL_PFA.Name = "LBL_PFA"
-        LBL_PFA.SetBounds(284, 54, 100, 18)
+        LBL_PFA.SetBounds(233, 76, 165, 18)
+        LBL_PFA.Visible = False
         LBL_WorkingFluidHeader.Name = "LBL_WorkingFluidHeader"
-        LBL_WorkingFluidHeader.SetBounds(10, 80, 368, 18)
+        LBL_WorkingFluidHeader.SetBounds(10, 102, 368, 18)
         OPT_NoFluid.Name = "OPT_NoFluid"
-        OPT_NoFluid.SetBounds(14, 102, 170, 20)
+        OPT_NoFluid.SetBounds(14, 124, 170, 20)
         OPT_NoFluid.AutoSize = False
         OPT_Water.Name = "OPT_Water"
-        OPT_Water.SetBounds(190, 102, 180, 20)
+        OPT_Water.SetBounds(190, 124, 180, 20)
         OPT_Water.AutoSize = False
         OPT_RecentFluid.Name = "OPT_RecentFluid"
-        OPT_RecentFluid.SetBounds(14, 124, 170, 20)
+        OPT_RecentFluid.SetBounds(14, 146, 170, 20)
         OPT_RecentFluid.AutoSize = False
         CMB_RecentFluids.Name = "CMB_RecentFluids"
-        CMB_RecentFluids.SetBounds(32, 146, 326, 21)
+        CMB_RecentFluids.SetBounds(32, 168, 326, 21)
         CMB_RecentFluids.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         LBL_FluidPressure.Name = "LBL_FluidPressure"
-        LBL_FluidPressure.SetBounds(10, 176, 85, 18)
+        LBL_FluidPressure.SetBounds(10, 198, 85, 18)
         TXT_Pressure.Name = "TXT_Pressure"
-        TXT_Pressure.SetBounds(99, 174, 70, 20)
+        TXT_Pressure.SetBounds(99, 196, 70, 20)
         CMB_PressureUnits.Name = "CMB_PressureUnits"
-        CMB_PressureUnits.SetBounds(173, 174, 80, 21)
+        CMB_PressureUnits.SetBounds(173, 196, 80, 21)
         CMB_PressureUnits.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         LBL_FluidTemperature.Name = "LBL_FluidTemperature"
-        LBL_FluidTemperature.SetBounds(10, 200, 85, 18)
+        LBL_FluidTemperature.SetBounds(10, 222, 85, 18)
         TXT_Temperature.Name = "TXT_Temperature"
-        TXT_Temperature.SetBounds(99, 198, 70, 20)
+        TXT_Temperature.SetBounds(99, 220, 70, 20)
         CMB_TemperatureUnits.Name = "CMB_TemperatureUnits"
-        CMB_TemperatureUnits.SetBounds(173, 198, 80, 21)
+        CMB_TemperatureUnits.SetBounds(173, 220, 80, 21)
         CMB_TemperatureUnits.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         CHK_HeatTransfer.Name = "CHK_HeatTransfer"
-        CHK_HeatTransfer.SetBounds(14, 224, 300, 20)
+        CHK_HeatTransfer.SetBounds(14, 246, 300, 20)
         CHK_HeatTransfer.AutoSize = False
         LBL_ModelingPrefHeader.Name = "LBL_ModelingPrefHeader"
-        LBL_ModelingPrefHeader.SetBounds(10, 252, 368, 18)
+        LBL_ModelingPrefHeader.SetBounds(10, 274, 368, 18)
         LBL_ModelingPrefHeader.Text = "Modeling Preferences"
         LBL_ModelPrefSummary.Name = "LBL_ModelPrefSummary"
-        LBL_ModelPrefSummary.SetBounds(20, 274, 348, 90)
+        LBL_ModelPrefSummary.SetBounds(20, 294, 348, 74)
         BTN_Modify.Name = "BTN_Modify"
         BTN_Modify.SetBounds(20, 368, 120, 25)
         LBL_SettingsAppConfig.Name = "LBL_SettingsAppConfig"

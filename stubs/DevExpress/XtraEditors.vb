@@ -8,8 +8,8 @@ Imports DevExpress.Utils
 Namespace DevExpress.XtraEditors
 
     ''' <summary>
-    ''' A label whose text may hold &lt;b&gt; and &lt;href=ID&gt;...&lt;/href&gt; tags: the tags are
-    ''' taken out of the shown text, each href becomes a link, and a click on it raises
+    ''' A label whose text may hold &lt;b&gt;, &lt;br&gt; and &lt;href=ID&gt;...&lt;/href&gt; tags: the tags are
+    ''' taken out of the shown text, a br breaks the line, each href becomes a link, and a click on it raises
     ''' HyperlinkClick with its ID. Text gives back the text as it was set.
     ''' </summary>
     Public Class LabelControl
@@ -33,6 +33,7 @@ Namespace DevExpress.XtraEditors
                 For Each m As Match In Regex.Matches(rawText, "<(/?)(\w+)(?:=([^>]*))?>")
                     shown.Append(rawText, last, m.Index - last)
                     last = m.Index + m.Length
+                    If m.Groups(2).Value.ToLower = "br" Then shown.Append(vbCrLf)
                     If m.Groups(2).Value.ToLower = "href" Then
                         If m.Groups(1).Value = "" Then
                             linkStart = shown.Length
