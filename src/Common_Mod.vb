@@ -89,7 +89,8 @@ Public Module Common_Mod
         Dlg.AddExtension = True
         ' A pattern such as "*.dat" only chooses the filter; it is no file name.
         Dlg.FileName = If(FileName Is Nothing OrElse FileName.Contains("*"), "", FileName)
-        If Not String.IsNullOrEmpty(InitialDirectory) Then Dlg.InitialDirectory = InitialDirectory
+        ' With no folder given the dialog opens in the current folder.
+        Dlg.InitialDirectory = If(String.IsNullOrEmpty(InitialDirectory), Environment.CurrentDirectory, InitialDirectory)
     End Sub
 
     ''' <summary>The text of an error raised while a file dialog was open.</summary>

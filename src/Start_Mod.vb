@@ -69,7 +69,7 @@ Module Start_Mod
     ''' <summary>
     ''' The globals of an empty project: the preferences from the INI file, the output parameter
     ''' catalogue, the main window and its
-    ''' primary windows, and the auto-save counter.
+    ''' primary windows (the workspace drawn as its preferences say), and the auto-save counter.
     ''' </summary>
     Friend Sub SetupProgram()
 
@@ -88,6 +88,7 @@ Module Start_Mod
         FormChecklist = New Checklist_Form
         FormOverview = New Overview_Form
         FORMMDI = New MDI_Form
+        StartupControl_Form.UpdateViewSettings(WorkspacePref, FORMWorkspace.DiagramWS)
 
         InitializeProjectObjects()
         ProjectName = "Untitled"
@@ -137,8 +138,12 @@ Module Start_Mod
             ANSEnabled = .UseANS And ANSTotkenState = copyproStateEnum.copyproStateFound
             If .UsePFA And PFATotkenState = copyproStateEnum.copyproStateFound Then FORMMDI.pfaAccess = pfaAccessEnum.pfaAccessUse
 
-            ParameterData.UnitSystem = .UnitType
-            ParameterData.SIDefault = .MetricDefaults
+            ' The unit system is applied as the preferences panel applies it, so its units are offered at once.
+            If .UnitType <> ParameterData.UnitSystem Or .MetricDefaults <> ParameterData.SIDefault Then
+                ResetUnitSystem(.UnitType, .MetricDefaults)
+                FilterUnits(ParameterData.UnitFilter)
+                AddIndustryUnitTypes(ParameterData.UnitIndustries)
+            End If
             If .SetUnitDefault Then
                 ChangeOutputControl(False, False, False, 0, False)
                 Write_INI_OutputPref()
@@ -146,7 +151,7 @@ Module Start_Mod
 
             If .WorkingFluidOption > 0 Then
                 Dim WorkingFluid As New Fluid
-                If .WorkingFluidOption = 1 Then WorkingFluid.SetAsASMEWater() Else WorkingFluid.FluidName = .WorkingFluidName
+                If .WorkingFluidOption = 1 Or .WorkingFluidName = Fluid.ASMEWaterName Then WorkingFluid.SetAsASMEWater() Else WorkingFluid.FluidName = .WorkingFluidName
                 SystemData.ProjectFluid = {Nothing, WorkingFluid}
                 SystemData.NumberOfProjectFluids = 1
                 SystemData.DatabaseSource = .WorkingFluidDB
@@ -159,6 +164,7 @@ Module Start_Mod
         End With
 
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+        WorkspaceChangeFlag = True
         FORMMDI.SetActiveForm(FORMWorkspace)
 
     End Sub

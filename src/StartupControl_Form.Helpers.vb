@@ -37,7 +37,7 @@ Partial Friend Class StartupControl_Form
     End Sub
 
     ''' <summary>Draws Diagram with the pipe style, grid and font of the workspace preferences Pref.</summary>
-    Private Sub UpdateViewSettings(ByVal Pref As ComponentData.WorkspacePref_Cls, ByVal Diagram As AFTDiagram)
+    Friend Shared Sub UpdateViewSettings(ByVal Pref As ComponentData.WorkspacePref_Cls, ByVal Diagram As AFTDiagram)
         Diagram.AFTPipeDrawStyle = If(Pref.PipeDrawMode = PipeDrawModeEnum.Isometric, AFTDiagram.AFTPipeDrawStyleEnum.Isometric, AFTDiagram.AFTPipeDrawStyleEnum.line)
         Diagram.GridStyle = If(Pref.ShowGrid, GoViewGridStyle.Line, GoViewGridStyle.None)
         Diagram.Font = Pref.WkspFont

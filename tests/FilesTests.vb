@@ -381,4 +381,26 @@ Public Class FilesTests
         End Try
     End Sub
 
+    ' Job 4: the unit boxes start on the preferred units, so a fast-track model of water at 14.7 and
+    ' 70 holds psia and deg. F, and its water is taken at 70 deg. F: 62.30 lbm/ft3.
+    <Fact>
+    Public Sub FastTrackModelTakesThePreferredUnits()
+        SetupProgram()
+        Try
+            Using Start As New StartupControl_Form
+                Start.Show()
+                Start.OPT_Water.Checked = True
+                Start.TXT_Pressure.Text = "14.7"
+                Start.TXT_Temperature.Text = "70"
+                Start.BTN_BuildModel.PerformClick()
+                OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
+            End Using
+            Assert.Equal("psia", ComponentData.SystemData.PressureUnits)
+            Assert.Equal("deg. F", ComponentData.SystemData.TemperatureUnits)
+            Assert.Equal(62.3, ComponentData.SystemData.ProjectFluid(1).DensityPureFluid * 0.06242796548856326, 2)
+        Finally
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
