@@ -21,4 +21,19 @@ Public Class StartTests
         Assert.Equal(0, ProdSerialNum)
     End Sub
 
+    ' Job 5: PFA is used only with its licence found on the key; with no key it is off from the
+    ' start, and a fast-track model that asks for it leaves it off.
+    <Fact>
+    Public Sub PFAStaysOffWithoutLicence()
+        SetupProgram()
+        Try
+            Assert.NotEqual(pfaAccessEnum.pfaAccessUse, FORMMDI.pfaAccess)
+            FindValidModuleProtection(ModuleEnum.ModulePFA, False)
+            OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {.UsePFA = True})
+            Assert.NotEqual(pfaAccessEnum.pfaAccessUse, FORMMDI.pfaAccess)
+        Finally
+            FORMMDI.Close()
+        End Try
+    End Sub
+
 End Class
