@@ -699,6 +699,15 @@ Partial Module Dialog_Mod
         End Try
 
     End Function
+    ''' <summary>Releases the lock this session holds on its model file (LockBuildFile), as the model is closed.</summary>
+    Friend Sub UnlockBuildFile()
+        Dim LockFile As String = ProjectPathNameLocked(ProjectPathNamePrev)
+        If System.IO.File.Exists(LockFile) Then
+            System.IO.File.SetAttributes(LockFile, IO.FileAttributes.Normal)
+            Kill(LockFile)
+        End If
+        ProjectPathNamePrev = ""
+    End Sub
     ''' <summary>
     ''' Get a Save As Dialog with default parameters set
     ''' </summary>

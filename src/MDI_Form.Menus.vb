@@ -80,7 +80,9 @@ Partial Class MDI_Form
         ClearOutputWindows(False, False, False, False, False)
         InitializeProjectObjects()
         FORMWorkspace.DiagramWS.AFTClear()
+        UnlockBuildFile()
         ProjectName = "Untitled"
+        ProjectPathName = ""
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         SetWindowCaptions()
         ScenarioMgrControl1.initialize()

@@ -125,6 +125,7 @@ Public Class MDI_Form
             Exit Sub
         End If
         TIM_AutoSave.Enabled = False
+        UnlockBuildFile()
         If tb_DeveloperAPI.Checked Then AFTAPI.HostClose()
     End Sub
 
