@@ -18,6 +18,7 @@ Friend Class UndefinedObjects_UC
         For I As Integer = 1 To MaxJctIndex
             If JctObj(I) Is Nothing Then Continue For
             Dim JctPump As Pump = TryCast(JctObj(I).SpecificJunctionType, Pump)
+            If JctPump IsNot Nothing Then JctPump.GetPropertyDefinedString(-2, 0, False, "")
             If JctPump IsNot Nothing AndAlso Not JctPump.JctPropertiesOK(JctObj(I), False) Then
                 LST_UndefinedJcts.Items.Add(New AFTListItem(JctObj(I).NumberAndName(True, 1, False), I))
             End If

@@ -119,9 +119,29 @@ Public Class FilesTests
         End Try
     End Sub
 
-    ' The small model saved through Save As in a new folder; returns the file's path.
-    Private Shared Function SaveSmallModel() As String
-        BuildSmallModel()
+    ' Jobs 13/41: a model with a pump opens through the open dialog whole, its pump's data checked
+    ' for the list of undefined junctions, and unchanged: closing it asks nothing.
+    <Fact>
+    Public Sub AModelWithAPumpOpensUnchanged()
+        Dim Saved As String = SaveSmallModel(Sub() RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)}))
+        Try
+            FORMMDI.MNU_FileNew()
+            Using Answers As New DialogAnswerer With {.FileName = Saved}
+                OpenProjectDialog()
+                Assert.Empty(Answers.Texts)
+            End Using
+            Assert.Equal(JunctionCommon.JunctionType.Pump, CType(JctObj(3).JctType, JunctionCommon.JunctionType))
+            Assert.Equal(ModelSaveFlagEnum.modelIsSaved, ModelSavedFlag)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
+    ' The small model (or the one Build makes) saved through Save As in a new folder; returns the
+    ' file's path.
+    Private Shared Function SaveSmallModel(Optional ByVal Build As Action = Nothing) As String
+        If Build Is Nothing Then BuildSmallModel() Else Build()
         Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Folder)
         ProjectName = "Untitled"
