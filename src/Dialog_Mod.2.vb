@@ -111,6 +111,9 @@ Partial Module Dialog_Mod
                 ConvertFileOnReadIn(FileNum, AppNum, ConvFromVer, ErrorFlag)
                 NewFileClose(FileNum)
                 FORMMDI.ScenarioMgrControl1.LoadScenarioTreeView(True)
+                ' A declined conversion (1) leaves an empty untitled model, as a refused file does.
+                If ErrorFlag = 1 Then ErrorFlag = -1
+                If ErrorFlag = 0 Then SetupWorkspaceObjects()
             Else
                 ReadIn:
                 FileNumber = 0

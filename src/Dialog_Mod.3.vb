@@ -453,6 +453,8 @@ Partial Module Dialog_Mod
             End If
 
             OutputData.JustLoaded = -1
+            ' A file with no reference section (LoadReference's 1) is loaded all the same.
+            ErrorFlag = 0
 
             Exit Sub
         End If

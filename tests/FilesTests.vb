@@ -238,8 +238,9 @@ Public Class FilesTests
         End Try
     End Sub
 
-    ' Job 17: a file of another application is converted on opening once the user agrees; in
-    ' PulsePak mode a file not marked for it asks first, and No leaves the model empty.
+    ' Job 17: a file of another application is converted on opening once the user agrees; declined,
+    ' it leaves an empty untitled model, whose save asks for a new name and leaves that file as it
+    ' was. In PulsePak mode a file not marked for it asks first, and No leaves the model empty.
     <Fact>
     Public Sub OtherFilesAreConvertedOrRefusedOnOpening()
         Dim Saved As String = SaveSmallModel()
@@ -254,6 +255,14 @@ Public Class FilesTests
             End Using
             Assert.Contains(Texts, Function(Message) Message.StartsWith("You are trying to open an Arrow 13.0 file in Fathom."))
             Assert.Equal(2, MaxPipeIndex)
+
+            Assert.Contains(OpenModel(Saved), Function(Message) Message.StartsWith("You are trying to open"))
+            Assert.Equal(0, MaxPipeIndex)
+            Assert.Equal("Untitled", ProjectName)
+            Using Answers As New DialogAnswerer With {.FileName = Path.ChangeExtension(Saved, ".new.fth")}
+                FORMMDI.MNU_FileSave()
+            End Using
+            Assert.Equal(Text.Replace("AFT FATHOM VERSION", "AFT ARROW VERSION"), File.ReadAllText(Saved))
 
             File.WriteAllText(Saved, Text)
             PulsePakMode = True
