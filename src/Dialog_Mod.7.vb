@@ -424,10 +424,6 @@ VisualPreferenceError:
 
         FORMWorkspace.UndefinedObjectsForm1.LoadListBoxes()
 
-        ' Marking the newly loaded model as saved keeps the prompt above from appearing for a
-        ' model that has not been edited since it was opened.
-        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-
 
     End Sub
 
