@@ -198,7 +198,6 @@ Public Class Tank
         For i As Integer = 1 To N
             GetSingleData(DataString, IPos, SepType, mvarPipeDepth(i), ErrFlag)
         Next
-        UpdatePipeDepthData(False)
     End Sub
 
     Public Overrides Function CloneType() As JctTypeBase
