@@ -182,7 +182,7 @@ Partial Class MDI_Form
             ShowMessage("The selected junction is not a valve.", MessageBoxButtons.OK, MessageBoxIcon.Information, Me, -1, MessageBoxDefaultButton.Button1, Nothing)
             Exit Sub
         End If
-        ShowWindow(New Valve_Form)
+        ShowWindow(New Valve_Form With {.JctIndex = JctIndex})
     End Sub
 
     Friend Sub MNU_HelpOverview()

@@ -1083,4 +1083,45 @@ Partial Friend Class Valve_Form
 		Me.CMB_BackPressureUnits.BackColor = System.Drawing.SystemColors.Window
 		Me.CMB_BackPressureUnits.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
+
+	''' <summary>The index in JctObj of the valve the window shows.</summary>
+	Friend JctIndex As Integer
+
+	''' <summary>Shows the valve's number, name and loss; the loss option whose Tag is the valve's loss type is checked.</summary>
+	Private Sub Valve_Form_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+		With JctObj(JctIndex)
+			TXT_JctNumber.Text = ToSTR(.Number)
+			TXT_JctNumber.ReadOnly = True
+			CMB_Name.Text = .Name
+			TXT_Loss.Text = ToSTR(.JValve.LossValue)
+			For Each Opt As RadioButton In FRM_LossModel.Controls.OfType(Of RadioButton)()
+				Opt.Checked = CInt(Opt.Tag) = .JValve.LossType
+			Next
+		End With
+	End Sub
+
+	''' <summary>The loss box is labelled by the constant loss option chosen (Cv, Kv or K).</summary>
+	Private Sub OPT_Loss_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles OPT_Loss_CvConstant.CheckedChanged, OPT_Loss_KvConstant.CheckedChanged, OPT_Loss_KConstant.CheckedChanged
+		If CType(sender, RadioButton).Checked Then LBL_Loss.Text = CType(sender, RadioButton).Text & ":"
+	End Sub
+
+	''' <summary>Writes the name, loss option and loss value to the valve (the model is then changed) and closes; a loss that is not a number is refused.</summary>
+	Private Sub BTN_OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_OK.Click
+		If Not IsNumeric(TXT_Loss.Text) Then
+			CautionBox("""" & TXT_Loss.Text & """ is not a number.")
+			TXT_Loss.Focus()
+			Exit Sub
+		End If
+		With JctObj(JctIndex)
+			.Name = CMB_Name.Text
+			.JValve.LossValue = CSingle(TXT_Loss.Text)
+			For Each Opt As RadioButton In FRM_LossModel.Controls.OfType(Of RadioButton)()
+				If Opt.Checked Then .JValve.LossType = CInt(Opt.Tag)
+			Next
+			If .GoJunction IsNot Nothing Then .GoJunction.Text = .NumberAndName()
+		End With
+		ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedEraseOutputRequired
+		DialogResult = DialogResult.OK
+		Close()
+	End Sub
 End Class

@@ -235,6 +235,38 @@ Public Class FormsTests
         End Using
     End Sub
 
+    ' Job 42: the window shows the valve's loss (K 10), refuses a loss that is not a number and
+    ' writes K 20 on OK. By hand 50 ft = (f 2L/D + K) V^2/2g gives V = 6.040 ft/s, Q = 532.3
+    ' gal/min, and the run's valve drop is K rho V^2/2 of the run's velocity.
+    <Fact>
+    Public Sub ValveWindowWritesTheLossTheRunTakes()
+        Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
+        Valve.InitializeJctType(JunctionCommon.JunctionType.Valve)
+        Valve.JValve.LossType = LossTypeENUM.lossK : Valve.JValve.LossValue = 10
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), Valve, RunTests.Reservoir(3, 50)}, {RunTests.SteelPipe(1, 1, 2), RunTests.SteelPipe(2, 2, 3)})
+        Try
+            Using F As New Valve_Form With {.JctIndex = 2}
+                F.Show()
+                Assert.Equal("10", F.TXT_Loss.Text)
+                Assert.True(F.OPT_Loss_KConstant.Checked)
+                F.TXT_Loss.Text = "ten"
+                AnswerNextDialog("OK")
+                F.BTN_OK.PerformClick()
+                Assert.Equal(10.0!, JctObj(2).JValve.LossValue)
+                F.TXT_Loss.Text = "20"
+                F.BTN_OK.PerformClick()
+            End Using
+            Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
+            RunTests.RunAndViewOutput()
+            Dim Row As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
+            Assert.Equal(532.3, CDbl(Row("Vol. Flow Rate (gal/min)")), 1.0)
+            Assert.Equal(20 * 62.3 * CDbl(Row("Velocity (feet/sec)")) ^ 2 / 2 / 32.174 / 144, DP_Jct(2), 2)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' LaunchApp hands a link to the desktop's opener (xdg-open); here one that writes the link to a file.
     Private Shared ReadOnly OpenedLinks As String = LinkOpenerStandIn()
 
