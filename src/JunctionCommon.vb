@@ -107,6 +107,8 @@ Public Class JunctionCommon
     Public VRObject As AFTView_Junction
     Public IconIndex As Integer
     Public IconRotation As Single
+    ''' <summary>The colour the icon is drawn in; Color.Empty keeps the art's own colours.</summary>
+    Public IconColor As Color = Color.Empty
     Public CenterX As Single
     Public CenterY As Single
     Public LabelX As Single
@@ -993,7 +995,8 @@ Public Class JunctionCommon
 
     ''' <summary>
     ''' The junction as one line of the model file: number, type, name, elevations, state and
-    ''' label, the drawing position, then the type's own data (BuildJctTypeData).
+    ''' label, the drawing position and icon (index, rotation, colour), then the type's own data
+    ''' (BuildJctTypeData).
     ''' </summary>
     Public Function BuildData() As String
         Dim S As New System.Text.StringBuilder
@@ -1002,6 +1005,7 @@ Public Class JunctionCommon
         S.Append("," & SpecialCondition.ToString & "," & CDecimalWrite(ToSTR(DesignFactor)) & "," & If(IsReferencePressure, "1", "0"))
         S.Append("," & InitialPressureType.ToString & "," & CDecimalWrite(ToSTR(InitialPressure)) & "," & If(UnitsExist(InitialPressureUnits), InitialPressureUnits.Trim, "None"))
         S.Append("," & CDecimalWrite(ToSTR(CenterX)) & "," & CDecimalWrite(ToSTR(CenterY)) & "," & IconIndex.ToString)
+        S.Append("," & CDecimalWrite(ToSTR(IconRotation)) & "," & IconColor.ToArgb.ToString)
         If JctType = JunctionType.Pump AndAlso JPump IsNot Nothing Then
             S.Append(JPump.BuildJctTypeData(False))
         ElseIf TypeData IsNot Nothing Then
@@ -1030,6 +1034,8 @@ Public Class JunctionCommon
         GetSingleData(DataString, IPos, SepType, CenterX, ErrFlag)
         GetSingleData(DataString, IPos, SepType, CenterY, ErrFlag)
         GetIntegerData(DataString, IPos, SepType, IconIndex, ErrFlag)
+        GetSingleData(DataString, IPos, SepType, IconRotation, ErrFlag)
+        GetIntegerData(DataString, IPos, SepType, I, ErrFlag) : IconColor = If(I = 0, Color.Empty, Color.FromArgb(I))
         If JctType = JunctionType.Pump AndAlso JPump IsNot Nothing Then
             JPump.ParseJctTypeData(DataString, IPos, SepType, False, 99, ErrFlag)
         ElseIf TypeData IsNot Nothing Then

@@ -163,11 +163,14 @@ Partial Class MDI_Form
                 IconForm.IconJctType = .JctType
                 IconForm.IconIdx = CStr(.IconIndex)
                 IconForm.IconRotation = .IconRotation
+                IconForm.IconColor = .IconColor
                 IconForm.LoadIcons()
                 If IconForm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 .IconIndex = IconForm.IconIdx
                 .IconRotation = IconForm.IconRotation
+                .IconColor = IconForm.IconColor
                 .UpdateJctLabel(True)
+                .GoJunction.Icon = GetJunctionIcon(.JctType, Math.Max(.IconIndex, 1), CType(CInt(.IconRotation), RotateFlipType), .IconColor, False)
             End With
         End Using
         ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedDoNotEraseOutput

@@ -79,7 +79,7 @@ Public Module Workspace_Mod
         Next
         For J As Integer = 1 To MaxJctIndex
             Dim Jct As JunctionCommon = JctObj(J)
-            Dim Icon As Image = GetJunctionIcon(Jct.JctType, Math.Max(Jct.IconIndex, 1), CType(CInt(Jct.IconRotation), RotateFlipType), Color.Empty, False)
+            Dim Icon As Image = GetJunctionIcon(Jct.JctType, Math.Max(Jct.IconIndex, 1), CType(CInt(Jct.IconRotation), RotateFlipType), Jct.IconColor, False)
             Dim Size As SizeF = If(Icon Is Nothing, New SizeF(32, 32), Icon.Size)
             Jct.GoJunction = New AFTView_Junction With {.AFTJunction = Jct, .Icon = Icon, .Text = Jct.NumberAndName(),
                 .Bounds = New RectangleF(Jct.CenterX - Size.Width / 2, Jct.CenterY - Size.Height / 2, Size.Width, Size.Height)}
