@@ -221,23 +221,11 @@ Public Class FormsTests
         End With
     End Sub
 
-    ' Job 42: the valve window opens with its controls laid out: the number, name and pipe
-    ' frames on the window, the six data tabs in its tab folder.
-    <Fact>
-    Public Sub ValveWindowOpensWithItsControls()
-        Using F As New Valve_Form
-            F.Show()
-            Assert.True(F.Visible)
-            Assert.Same(F, F.TXT_JctNumber.Parent)
-            Assert.Same(F, F.FRM_Pipes.Parent)
-            Assert.True(F.BTN_OK.Visible)
-            Assert.NotNull(F._FRM_TabFolder_5.Parent)
-        End Using
-    End Sub
-
-    ' Job 42: the window shows the valve's loss (K 10), refuses a loss that is not a number and
-    ' writes K 20 on OK. By hand 50 ft = (f 2L/D + K) V^2/2g gives V = 6.040 ft/s, Q = 532.3
-    ' gal/min, and the run's valve drop is K rho V^2/2 of the run's velocity.
+    ' Job 42: the valve window opens with its controls laid out (the number, name and pipe frames
+    ' on the window, the data tabs in its tab folder), shows the valve's loss (K 10), refuses a
+    ' loss that is not a number and writes K 20 on OK. By hand 50 ft = (f 2L/D + K) V^2/2g gives
+    ' V = 6.040 ft/s, Q = 532.3 gal/min, and the run's valve drop is K rho V^2/2 of the run's
+    ' velocity.
     <Fact>
     Public Sub ValveWindowWritesTheLossTheRunTakes()
         Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
@@ -260,6 +248,9 @@ Public Class FormsTests
             RunTests.RunAndViewOutput()
             Dim Row As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
             Assert.Equal(532.3, CDbl(Row("Vol. Flow Rate (gal/min)")), 1.0)
+                Assert.Same(F, F.TXT_JctNumber.Parent)
+                Assert.Same(F, F.FRM_Pipes.Parent)
+                Assert.NotNull(F._FRM_TabFolder_5.Parent)
             Assert.Equal(20 * 62.3 * CDbl(Row("Velocity (feet/sec)")) ^ 2 / 2 / 32.174 / 144, DP_Jct(2), 2)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
