@@ -876,6 +876,7 @@ Public Class DetailedTeeCheck_Form
                 .JTeeWye.DiagramFlipped = NewArrangement.Value(5) = 1
             End With
         Next
+        If NewArrangements.Count > 0 Then ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedEraseOutputRequired
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

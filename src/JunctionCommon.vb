@@ -392,11 +392,20 @@ Public Class JunctionCommon
         Return 0
     End Function
 
-    ''' <summary>Rebuilds the pipe list from the pipes whose end labels name this junction.</summary>
+    ''' <summary>Pipe numbers in the order the model file gave the positions; ConnectPipes takes them once.</summary>
+    Private mvarPipeOrder As List(Of Integer)
+
+    ''' <summary>
+    ''' Rebuilds the pipe list from the pipes whose end labels name this junction. The pipes keep
+    ''' the order the model file gave or that they stood in (a tee's arrangement); a pipe new here
+    ''' follows by index.
+    ''' </summary>
     Public Sub ConnectPipes()
         ' The type data learn the junction's place in the model too.
         If JPump IsNot Nothing Then JPump.ParentJctIndex = JctIndex
         If TypeData IsNot Nothing Then TypeData.ParentJctIndex = JctIndex
+        Dim Order As List(Of Integer) = If(mvarPipeOrder, Enumerable.Range(1, NumberOfPipes).Select(Function(i) Math.Abs(PipeNumber(i))).ToList)
+        mvarPipeOrder = Nothing
         NumberOfPipes = 0
         Array.Clear(mvarPipeIndex, 0, mvarPipeIndex.Length)
         For P As Integer = 1 To MaxPipeIndex
@@ -406,6 +415,7 @@ Public Class JunctionCommon
                 PipeIndex(NumberOfPipes) = P
             End If
         Next
+        mvarPipeIndex.Skip(1).Take(NumberOfPipes).OrderBy(Function(P) If(Order.Contains(PipeObj(P).Number), Order.IndexOf(PipeObj(P).Number), Integer.MaxValue)).ToArray.CopyTo(mvarPipeIndex, 1)
     End Sub
 
     ''' <summary>The first pipe that flows into the junction (or, with IncludeOutlets, the first pipe at all).</summary>
@@ -995,8 +1005,8 @@ Public Class JunctionCommon
 
     ''' <summary>
     ''' The junction as one line of the model file: number, type, name, elevations, state and
-    ''' label, the drawing position and icon (index, rotation, colour), then the type's own data
-    ''' (BuildJctTypeData).
+    ''' label, the drawing position and icon (index, rotation, colour), the numbers of its pipes in
+    ''' their order, then the type's own data (BuildJctTypeData).
     ''' </summary>
     Public Function BuildData() As String
         Dim S As New System.Text.StringBuilder
@@ -1006,6 +1016,7 @@ Public Class JunctionCommon
         S.Append("," & InitialPressureType.ToString & "," & CDecimalWrite(ToSTR(InitialPressure)) & "," & If(UnitsExist(InitialPressureUnits), InitialPressureUnits.Trim, "None"))
         S.Append("," & CDecimalWrite(ToSTR(CenterX)) & "," & CDecimalWrite(ToSTR(CenterY)) & "," & IconIndex.ToString)
         S.Append("," & CDecimalWrite(ToSTR(IconRotation)) & "," & IconColor.ToArgb.ToString)
+        S.Append("," & NumberOfPipes.ToString & String.Concat(Enumerable.Range(1, NumberOfPipes).Select(Function(i) "," & Math.Abs(PipeNumber(i)).ToString)))
         If JctType = JunctionType.Pump AndAlso JPump IsNot Nothing Then
             S.Append(JPump.BuildJctTypeData(False))
         ElseIf TypeData IsNot Nothing Then
@@ -1036,6 +1047,11 @@ Public Class JunctionCommon
         GetIntegerData(DataString, IPos, SepType, IconIndex, ErrFlag)
         GetSingleData(DataString, IPos, SepType, IconRotation, ErrFlag)
         GetIntegerData(DataString, IPos, SepType, I, ErrFlag) : IconColor = If(I = 0, Color.Empty, Color.FromArgb(I))
+        GetIntegerData(DataString, IPos, SepType, I, ErrFlag)
+        mvarPipeOrder = New List(Of Integer)
+        For Position As Integer = 1 To I
+            GetIntegerData(DataString, IPos, SepType, Flag, ErrFlag) : mvarPipeOrder.Add(Flag)
+        Next
         If JctType = JunctionType.Pump AndAlso JPump IsNot Nothing Then
             JPump.ParseJctTypeData(DataString, IPos, SepType, False, 99, ErrFlag)
         ElseIf TypeData IsNot Nothing Then

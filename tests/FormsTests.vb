@@ -161,7 +161,8 @@ Public Class FormsTests
     End Sub
 
     ' Job 40: Arrange puts the tee's pipes in the order the workspace shows (run a-b, branch c)
-    ' and OK writes that order, with the turn and flip, to the junction.
+    ' and OK writes that order, with the turn and flip, to the junction and marks the model
+    ' changed; the order goes through the model file's junction line and a new connect.
     <Fact>
     Public Sub DetailedTeeCheckArrangesTheTee()
         SetupProgram()
@@ -173,6 +174,7 @@ Public Class FormsTests
             F.BTN_Tees_Arrange.PerformClick()
             Assert.Equal("1,3,2", F.GRD_Tees.TextMatrix(1, 3))
             F.BTN_OK.PerformClick()
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         End Using
         Assert.Equal({1, -3, -2}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
         Assert.Equal(0, JctObj(2).JTeeWye.Rotation)
@@ -180,6 +182,11 @@ Public Class FormsTests
 
         ' With the branch above, the tee is turned half round, so the run reads from the right.
         TeeModel(0)
+        Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
+        Dim Line As String = JctObj(2).BuildData(), IPos As Integer = 1, ErrFlag As Integer
+        JctObj(2) = New JunctionCommon
+        JctObj(2).ParseData(Line, IPos, 0, ErrFlag)
+        ComponentData.AutoConnectAll(True, False)
         Dim Arrangement(3) As Integer, Rotation As Integer, Flipped As Boolean, Count As Integer
         DetermineAutoArrangement(2, Arrangement, Rotation, Flipped, Count)
         Assert.Equal(3, Count)
