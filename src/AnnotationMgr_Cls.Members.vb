@@ -1,8 +1,8 @@
 ''' <summary>AnnotationMgr_Cls: the views, anchors, handles and ends it names, and the hit test of a line.</summary>
 Partial Friend Class AnnotationMgr_Cls
     Friend Enum e_ModelViews
-        WKSP = 0
-        VR = 1
+        WKSP = 1
+        VR = 2
     End Enum
     Friend Enum eAnnotationAnchor
         NoAnchore = 0

@@ -189,7 +189,11 @@ Friend Class AnnotationMgr_Cls
                     If PipeTagRegister.IsTagInCurrentScenario(.AnchorObjTag) Then IsVisible = True
                 End If
 
-                If IsVisible = True Then
+                If IsVisible = True And ActiveFormIndex = e_ModelViews.WKSP Then
+                    FORMWorkspace.DiagramWS.Document.Add(.GoAnnotation)
+                    FORMWorkspace.DiagramWS.Document.Add(.GoAnnotation.Line)
+                    mvarNumWkspAnnotObj = mvarNumWkspAnnotObj + 1
+                    .ImageIndex(ActiveFormIndex) = mvarNumWkspAnnotObj
                 End If
             End If
         End With
@@ -386,6 +390,7 @@ Friend Class AnnotationMgr_Cls
             If Found > 0 Then
                 A = CreateNew(New AFTView_Annotation())
                 mvarAnnotate(mvarNumAnnotations).ParseData(InputLine, OrigFileAppNum, OrigFileVer)
+                CreateVSDrawObj(e_ModelViews.WKSP, mvarNumAnnotations)
             End If
         Next I
 

@@ -164,8 +164,6 @@ Friend Class RENVEVIADiagramAnnotationLine
         For Each ints As Integer In [Enum].GetValues((New ContentAlignment).GetType)
 
             If getSnapRect(Lockpoint(CType(ints, ContentAlignment))).Contains(link_point) Then
-                SetPoint(1, Lockpoint(CType(ints, ContentAlignment)))
-
                 lockedalign = CType(ints, ContentAlignment)
                 Exit Sub
             End If

@@ -81,8 +81,9 @@ Public Class FormsTests
         Assert.Equal(1, ComponentData.DesignAlertMgr.DesignAlertSet(1).NumDesignAlertParams)
     End Sub
 
-    ' Job 38: annotations go through the model file's [ANNOTATIONS] section and come back; the
-    ' manager window hides the checked ones and takes them out of the current scenario.
+    ' Job 38: annotations go through the model file's [ANNOTATIONS] section and come back, drawn
+    ' on the workspace with their line as read; the manager window hides the checked ones and
+    ' takes them out of the current scenario and off the workspace.
     <Fact>
     Public Sub AnnotationsRoundTripAndManagerHidesAndRemovesFromScenario()
         SmallModel()
@@ -91,6 +92,7 @@ Public Class FormsTests
         ComponentData.ScenarioMgr = New Scenarios_Cls
         Dim A As Annotation = Mgr.CreateNew(New AFTView_Annotation)
         A.Text = "Pump room, east" : A.X1 = 10 : A.Y1 = 20 : A.ShowInAllScenarios = False : A.AddScenario(ComponentData.ScenarioMgr.CurrentPathName)
+        A.X2 = 130 : A.Y2 = 55 : A.ShowLine = True : A.LineX1 = 200 : A.LineY1 = 200 : A.LineX2 = 70 : A.LineY2 = 70
         Mgr.CreateNew(New AFTView_Annotation).Text = "Main valve"
         Dim FileName As String = Path.Combine(Path.GetTempPath, "annotations.txt")
         Using W As New StreamWriter(FileName)
@@ -104,6 +106,9 @@ Public Class FormsTests
         Assert.Equal(2, Mgr.NumAnnotations)
         Assert.Equal("Pump room, east", Mgr.Annotation(1).Text)
         Assert.Equal(10.0!, Mgr.Annotation(1).X1)
+        Assert.Equal(70.0!, Mgr.Annotation(1).LineY2)
+        Assert.True(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
+        Assert.True(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(2).GoAnnotation.Line))
         Assert.Equal(ComponentData.ScenarioMgr.CurrentPathName, Mgr.Annotation(1).ScenarioPathName(1))
         Assert.True(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, ComponentData.ScenarioMgr.CurrentPathName))
         Assert.False(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, "Other"))
@@ -118,6 +123,7 @@ Public Class FormsTests
             F.BTN_RemoveScenario.PerformClick()
         End Using
         Assert.Equal(0, Mgr.Annotation(1).NumScenariosShown)
+        Assert.False(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
     End Sub
 
     ' Job 39: the icon window shows the junction type's icons, turns the icon a quarter at a time,
@@ -168,25 +174,25 @@ Public Class FormsTests
         SetupProgram()
         TeeModel(200)
         Assert.Equal({1, -2, -3}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         Using F As New DetailedTeeCheck_Form
             F.Show()
             Assert.Equal("1,2,3", F.GRD_Tees.TextMatrix(1, 3))
             F.BTN_Tees_Arrange.PerformClick()
             Assert.Equal("1,3,2", F.GRD_Tees.TextMatrix(1, 3))
             F.BTN_OK.PerformClick()
-        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         End Using
+        Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
+        Dim Line As String = JctObj(2).BuildData(), IPos As Integer = 1, ErrFlag As Integer
+        JctObj(2) = New JunctionCommon
+        JctObj(2).ParseData(Line, IPos, 0, ErrFlag)
+        ComponentData.AutoConnectAll(True, False)
         Assert.Equal({1, -3, -2}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
         Assert.Equal(0, JctObj(2).JTeeWye.Rotation)
         Assert.False(JctObj(2).JTeeWye.DiagramFlipped)
 
         ' With the branch above, the tee is turned half round, so the run reads from the right.
         TeeModel(0)
-        Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
-        Dim Line As String = JctObj(2).BuildData(), IPos As Integer = 1, ErrFlag As Integer
-        JctObj(2) = New JunctionCommon
-        JctObj(2).ParseData(Line, IPos, 0, ErrFlag)
-        ComponentData.AutoConnectAll(True, False)
         Dim Arrangement(3) As Integer, Rotation As Integer, Flipped As Boolean, Count As Integer
         DetermineAutoArrangement(2, Arrangement, Rotation, Flipped, Count)
         Assert.Equal(3, Count)
@@ -242,6 +248,9 @@ Public Class FormsTests
         Try
             Using F As New Valve_Form With {.JctIndex = 2}
                 F.Show()
+                Assert.Same(F, F.TXT_JctNumber.Parent)
+                Assert.Same(F, F.FRM_Pipes.Parent)
+                Assert.NotNull(F._FRM_TabFolder_5.Parent)
                 Assert.Equal("10", F.TXT_Loss.Text)
                 Assert.True(F.OPT_Loss_KConstant.Checked)
                 F.TXT_Loss.Text = "ten"
@@ -255,9 +264,6 @@ Public Class FormsTests
             RunTests.RunAndViewOutput()
             Dim Row As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
             Assert.Equal(532.3, CDbl(Row("Vol. Flow Rate (gal/min)")), 1.0)
-                Assert.Same(F, F.TXT_JctNumber.Parent)
-                Assert.Same(F, F.FRM_Pipes.Parent)
-                Assert.NotNull(F._FRM_TabFolder_5.Parent)
             Assert.Equal(20 * 62.3 * CDbl(Row("Velocity (feet/sec)")) ^ 2 / 2 / 32.174 / 144, DP_Jct(2), 2)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
