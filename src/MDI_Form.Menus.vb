@@ -164,11 +164,14 @@ Partial Class MDI_Form
                 IconForm.IconJctType = .JctType
                 IconForm.IconIdx = CStr(.IconIndex)
                 IconForm.IconRotation = .IconRotation
+                IconForm.IconColor = .IconColor
                 IconForm.LoadIcons()
                 If IconForm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 .IconIndex = IconForm.IconIdx
                 .IconRotation = IconForm.IconRotation
+                .IconColor = IconForm.IconColor
                 .UpdateJctLabel(True)
+                .GoJunction.Icon = GetJunctionIcon(.JctType, Math.Max(.IconIndex, 1), CType(CInt(.IconRotation), RotateFlipType), .IconColor, False)
             End With
         End Using
         ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedDoNotEraseOutput
@@ -183,7 +186,7 @@ Partial Class MDI_Form
             ShowMessage("The selected junction is not a valve.", MessageBoxButtons.OK, MessageBoxIcon.Information, Me, -1, MessageBoxDefaultButton.Button1, Nothing)
             Exit Sub
         End If
-        ShowWindow(New Valve_Form)
+        ShowWindow(New Valve_Form With {.JctIndex = JctIndex})
     End Sub
 
     Friend Sub MNU_HelpOverview()

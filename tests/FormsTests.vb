@@ -81,8 +81,9 @@ Public Class FormsTests
         Assert.Equal(1, ComponentData.DesignAlertMgr.DesignAlertSet(1).NumDesignAlertParams)
     End Sub
 
-    ' Job 38: annotations go through the model file's [ANNOTATIONS] section and come back; the
-    ' manager window hides the checked ones and takes them out of the current scenario.
+    ' Job 38: annotations go through the model file's [ANNOTATIONS] section and come back, drawn
+    ' on the workspace with their line as read; the manager window hides the checked ones and
+    ' takes them out of the current scenario and off the workspace.
     <Fact>
     Public Sub AnnotationsRoundTripAndManagerHidesAndRemovesFromScenario()
         SmallModel()
@@ -91,6 +92,7 @@ Public Class FormsTests
         ComponentData.ScenarioMgr = New Scenarios_Cls
         Dim A As Annotation = Mgr.CreateNew(New AFTView_Annotation)
         A.Text = "Pump room, east" : A.X1 = 10 : A.Y1 = 20 : A.ShowInAllScenarios = False : A.AddScenario(ComponentData.ScenarioMgr.CurrentPathName)
+        A.X2 = 130 : A.Y2 = 55 : A.ShowLine = True : A.LineX1 = 200 : A.LineY1 = 200 : A.LineX2 = 70 : A.LineY2 = 70
         Mgr.CreateNew(New AFTView_Annotation).Text = "Main valve"
         Dim FileName As String = Path.Combine(Path.GetTempPath, "annotations.txt")
         Using W As New StreamWriter(FileName)
@@ -104,6 +106,9 @@ Public Class FormsTests
         Assert.Equal(2, Mgr.NumAnnotations)
         Assert.Equal("Pump room, east", Mgr.Annotation(1).Text)
         Assert.Equal(10.0!, Mgr.Annotation(1).X1)
+        Assert.Equal(70.0!, Mgr.Annotation(1).LineY2)
+        Assert.True(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
+        Assert.True(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(2).GoAnnotation.Line))
         Assert.Equal(ComponentData.ScenarioMgr.CurrentPathName, Mgr.Annotation(1).ScenarioPathName(1))
         Assert.True(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, ComponentData.ScenarioMgr.CurrentPathName))
         Assert.False(Mgr.Annotation(1)(AnnotationMgr_Cls.e_ModelViews.WKSP, "Other"))
@@ -118,6 +123,7 @@ Public Class FormsTests
             F.BTN_RemoveScenario.PerformClick()
         End Using
         Assert.Equal(0, Mgr.Annotation(1).NumScenariosShown)
+        Assert.False(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
     End Sub
 
     ' Job 39: the icon window shows the junction type's icons, turns the icon a quarter at a time,
@@ -161,12 +167,14 @@ Public Class FormsTests
     End Sub
 
     ' Job 40: Arrange puts the tee's pipes in the order the workspace shows (run a-b, branch c)
-    ' and OK writes that order, with the turn and flip, to the junction.
+    ' and OK writes that order, with the turn and flip, to the junction and marks the model
+    ' changed; the order goes through the model file's junction line and a new connect.
     <Fact>
     Public Sub DetailedTeeCheckArrangesTheTee()
         SetupProgram()
         TeeModel(200)
         Assert.Equal({1, -2, -3}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         Using F As New DetailedTeeCheck_Form
             F.Show()
             Assert.Equal("1,2,3", F.GRD_Tees.TextMatrix(1, 3))
@@ -174,6 +182,11 @@ Public Class FormsTests
             Assert.Equal("1,3,2", F.GRD_Tees.TextMatrix(1, 3))
             F.BTN_OK.PerformClick()
         End Using
+        Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
+        Dim Line As String = JctObj(2).BuildData(), IPos As Integer = 1, ErrFlag As Integer
+        JctObj(2) = New JunctionCommon
+        JctObj(2).ParseData(Line, IPos, 0, ErrFlag)
+        ComponentData.AutoConnectAll(True, False)
         Assert.Equal({1, -3, -2}, {JctObj(2).PipeNumber(1), JctObj(2).PipeNumber(2), JctObj(2).PipeNumber(3)})
         Assert.Equal(0, JctObj(2).JTeeWye.Rotation)
         Assert.False(JctObj(2).JTeeWye.DiagramFlipped)
@@ -221,18 +234,41 @@ Public Class FormsTests
         End With
     End Sub
 
-    ' Job 42: the valve window opens with its controls laid out: the number, name and pipe
-    ' frames on the window, the six data tabs in its tab folder.
+    ' Job 42: the valve window opens with its controls laid out (the number, name and pipe frames
+    ' on the window, the data tabs in its tab folder), shows the valve's loss (K 10), refuses a
+    ' loss that is not a number and writes K 20 on OK. By hand 50 ft = (f 2L/D + K) V^2/2g gives
+    ' V = 6.040 ft/s, Q = 532.3 gal/min, and the run's valve drop is K rho V^2/2 of the run's
+    ' velocity.
     <Fact>
-    Public Sub ValveWindowOpensWithItsControls()
-        Using F As New Valve_Form
-            F.Show()
-            Assert.True(F.Visible)
-            Assert.Same(F, F.TXT_JctNumber.Parent)
-            Assert.Same(F, F.FRM_Pipes.Parent)
-            Assert.True(F.BTN_OK.Visible)
-            Assert.NotNull(F._FRM_TabFolder_5.Parent)
-        End Using
+    Public Sub ValveWindowWritesTheLossTheRunTakes()
+        Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
+        Valve.InitializeJctType(JunctionCommon.JunctionType.Valve)
+        Valve.JValve.LossType = LossTypeENUM.lossK : Valve.JValve.LossValue = 10
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), Valve, RunTests.Reservoir(3, 50)}, {RunTests.SteelPipe(1, 1, 2), RunTests.SteelPipe(2, 2, 3)})
+        Try
+            Using F As New Valve_Form With {.JctIndex = 2}
+                F.Show()
+                Assert.Same(F, F.TXT_JctNumber.Parent)
+                Assert.Same(F, F.FRM_Pipes.Parent)
+                Assert.NotNull(F._FRM_TabFolder_5.Parent)
+                Assert.Equal("10", F.TXT_Loss.Text)
+                Assert.True(F.OPT_Loss_KConstant.Checked)
+                F.TXT_Loss.Text = "ten"
+                AnswerNextDialog("OK")
+                F.BTN_OK.PerformClick()
+                Assert.Equal(10.0!, JctObj(2).JValve.LossValue)
+                F.TXT_Loss.Text = "20"
+                F.BTN_OK.PerformClick()
+            End Using
+            Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
+            RunTests.RunAndViewOutput()
+            Dim Row As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
+            Assert.Equal(532.3, CDbl(Row("Vol. Flow Rate (gal/min)")), 1.0)
+            Assert.Equal(20 * 62.3 * CDbl(Row("Velocity (feet/sec)")) ^ 2 / 2 / 32.174 / 144, DP_Jct(2), 2)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
     End Sub
 
     ' LaunchApp hands a link to the desktop's opener (xdg-open); here one that writes the link to a file.
