@@ -606,7 +606,10 @@ Partial Friend Class GraphData_Form
         Me.lbl_Directions.Visible = False
         Me.lbl_Directions.Dock = DockStyle.Fill
         Me.tab_Specs.Dock = DockStyle.Fill
-        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.lbl_Directions, Me.lbl_Stacked, Me.pnlBottom})
+        ' The generate commands stand in the window's menu bar: the window hides btn_Apply when it loads.
+        Dim GenerateBar As New MenuStrip With {.Name = "mnu_GenerateBar"}
+        GenerateBar.Items.Add(New ToolStripMenuItem("&Generate") With {.DropDown = Me.mnu_Generate})
+        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.lbl_Directions, Me.lbl_Stacked, Me.pnlBottom, GenerateBar})
         Me.ClientSize = New Size(420, 640)
         Me.Text = "Select Graph Data"
         SetCaptions(Me.Controls)
