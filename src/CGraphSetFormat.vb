@@ -1,4 +1,4 @@
-Option Strict Off
+﻿Option Strict Off
 
 ''' <summary>
 ''' The format of a graph set: the titles and axis scaling of its graph and, in FormatChildList,
@@ -59,8 +59,7 @@ Public Class CGraphSetFormat
     End Sub
 
     ''' <summary>Takes the format of a graph (Graph_UC) and, as children, of the further graphs it shows.</summary>
-    Public Sub SetProperties(ByVal Graph As Object)
-        If TypeOf Graph Is String Then SetProperties(CStr(Graph)) : Exit Sub
+    Public Sub SetProperties(ByVal Graph As Graph_UC)
         TakeTitles(Graph)
         FormatChildList.Clear()
         Dim Graphs = Graph.GetGraphs
@@ -71,7 +70,7 @@ Public Class CGraphSetFormat
         Next
     End Sub
 
-    Private Sub TakeTitles(ByVal Graph As Object)
+    Private Sub TakeTitles(ByVal Graph As Graph_UC)
         HeaderText = CStr(Graph.GraphHeader.Text)
         XTitle = CStr(Graph.GraphAxisX.Title.Text)
         YTitle = CStr(Graph.GraphAxisY.Title.Text)
@@ -79,7 +78,7 @@ Public Class CGraphSetFormat
     End Sub
 
     ''' <summary>Gives a graph (Graph_UC) these titles; with Children, its further graphs get the child formats.</summary>
-    Public Sub ApplyProperties(ByVal Graph As Object, ByVal Children As Boolean)
+    Public Sub ApplyProperties(ByVal Graph As Graph_UC, ByVal Children As Boolean)
         If HeaderText <> "" Then Graph.GraphHeader.Text = HeaderText
         If XTitle <> "" Then Graph.GraphAxisX.Title.Text = XTitle
         If YTitle <> "" Then Graph.GraphAxisY.Title.Text = YTitle

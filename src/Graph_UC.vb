@@ -105,17 +105,20 @@ Public Class Graph_UC
         Generated = False
         GraphExists = False
         If Not KeepStacked Then
+            GraphFormatIndexes.Clear()
             pnlMultiGraph.Controls.Clear()
             pnlMultiGraph.Visible = False
             docGraphTiler.GraphsAndChildren.Clear()
         End If
     End Sub
 
-    ''' <summary>Clears one area of the graph: its series, its header or its legend texts.</summary>
+    ''' <summary>Resets one area of the graph: its series' line colours (their points stay), its header or its legend texts.</summary>
     Friend Sub GraphReset(ByVal Area As GraphAreaEnum)
         Select Case Area
             Case GraphAreaEnum.Graph
-                GRA_Data.Series.Clear()
+                For k As Integer = 0 To GRA_Data.Series.Count - 1
+                    FormatSeriesLine(k, GRA_Data.Series(k))
+                Next
             Case GraphAreaEnum.Header
                 GraphHeader.Text = ""
             Case GraphAreaEnum.Legend
