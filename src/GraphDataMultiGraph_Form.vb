@@ -169,9 +169,9 @@ Public Class GraphDataMultiGraph_Form
         ResizeTree()
     End Sub
 
-    ''' <summary>The chosen parameter goes to the selected graph, with the preferred units of its type.</summary>
+    ''' <summary>The chosen parameter goes to the selected graph (the first with none selected), with the preferred units of its type.</summary>
     Private Sub CMB_Parameter_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles CMB_Parameter.SelectionChangeCommitted
-        Dim Node As TreeListNode = TryCast(tvw_Params.SelectedNode, TreeListNode)
+        Dim Node As TreeListNode = If(TryCast(tvw_Params.SelectedNode, TreeListNode), If(tvw_Params.Nodes.Count > 0, tvw_Params.Nodes(0), Nothing))
         If Node Is Nothing OrElse CMB_Parameter.SelectedItem Is Nothing Then Exit Sub
         Dim Top As TreeListNode = If(Node.Parent Is Nothing, Node, CType(Node.Parent, TreeListNode))
         Dim Graph As GraphMultiParms = CType(Top.Tag, GraphMultiParms)

@@ -526,13 +526,13 @@ Partial Friend Class GraphData_Form
         Stack(Me.tl_TransientJunctionTimes, Me.lbl_TransientJunctionTimes)
         Stack(Me.tab_Profile, Me.pnl_Profile)
         Stack(Me.pnl_Profile, Me.tl_Profile)
-        Stack(Me.tl_Profile, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileParameters, Me.cmb_ProfileParametersY2, Me.cmb_ProfileYUnits, Me.cmb_ProfileY2Units, _
-              Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.lbl_ProfileParameter, Me.lbl_ProfilePathType, Me.pnl_ProfilePipeListCommands, Me.lbl_ProfileMaxMin, _
+        Stack(Me.tl_Profile, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.lbl_ProfileParameter, Me.lbl_ProfilePathType, Me.pnl_ProfilePipeListCommands, Me.lbl_ProfileMaxMin, _
               Me.lbl_ProfileDesignAlert, Me.cmb_ProfilePathType, Me.cmb_ProfileMaxMin, Me.lbl_ProfileSteadyState, Me.pnl_ProfilePipes, Me.pnl_ProfileParameterY2, _
               Me.pnl_ProfileParameterY1, Me.pnl_ProfileAnimate, Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits, Me.tvw_ProfileParameters, Me.pnl_ProfileScenario)
         Stack(Me.pnl_ProfilePipes, Me.GRD_ProfilePipes, Me.btn_ProfilePipesSelectList_Workspace, Me.btn_ProfilePipesSelectList_Special, Me.chklst_ProfilePipes, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_None, _
               Me.btn_ProfilePipesSelectList_All, Me.lbl_ProfilePipes, Me.pnl_ProfilePipesDDRight)
-        Stack(Me.pnl_ProfileParameterY2, Me.lbl_ProfileParameterY2)
+        Stack(Me.pnl_ProfileParameterY1, Me.cmb_ProfileParameters, Me.cmb_ProfileYUnits)
+        Stack(Me.pnl_ProfileParameterY2, Me.lbl_ProfileParameterY2, Me.cmb_ProfileParametersY2, Me.cmb_ProfileY2Units)
         Stack(Me.pnl_ProfileAnimate, Me.lbl_ProfileAnimate, Me.Opt_ProfileAnimateSolver, Me.Opt_ProfileAnimateOutput, Me.opt_ProfileAnimateNone)
         Stack(Me.pnl_ProfileScenario, Me.btn_ProfileScenario, Me.lbl_ProfileScenario, Me.pnl_ProfileScenarios)
         Stack(Me.tab_Gradeline, Me.pnl_Gradeline)
