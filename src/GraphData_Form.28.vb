@@ -89,6 +89,14 @@ Partial Friend Class GraphData_Form
             End Try
 
 
+            ' Series k - 1 takes the legend title k of SetDefaultLegend, and a profile series its visibility.
+            If DirtyLegend Then
+                For k As Integer = 1 To Math.Min(Graphics.NumSetTitles.GetUpperBound(0), .GRA_Data.Series.Count)
+                    .GRA_Data.Series(k - 1).LegendText = If(Graphics.NumSetTitles(k), "")
+                    If mFormUsageType = formusageEnum.formusageGraphProfile Then .GRA_Data.Series(k - 1).Visible = Graphics.NumSetTitlesVisible(k)
+                Next
+            End If
+
             ' The legend is shown after every label update, whatever the flags.
             .GRA_Data.Legend.Visibility = DevExpress.Utils.DefaultBoolean.True
 

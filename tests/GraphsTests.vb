@@ -58,6 +58,36 @@ Public Class GraphsTests
         End Using
     End Sub
 
+    ' Job 31 from the window, twice: the static pressure profile, then the hydraulic gradeline
+    ' chosen in the parameter box, one series along both pipes of the pump model. By hand (see
+    ' PumpTests): 50 ft less the velocity head of 0.86 ft into pipe 1, 28.62 ft lost in each
+    ' pipe, 107.24 ft added by the pump: 49.14, 20.52, 127.76 and 99.14 ft.
+    <Fact>
+    Public Sub ProfileOfTheChosenParameterGeneratedAgain()
+        Try
+            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun(), Closer As New Timer With {.Interval = 200}
+                AddHandler Closer.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(W) W.GetType.Name.Contains("MessageBox"))?.Close()
+                Closer.Start()
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                F.chklst_ProfilePipes.SetItemChecked(0, True) : F.chklst_ProfilePipes.SetItemChecked(1, True)
+                F.mnuGenerate.PerformClick()
+                Dim Box As ComboBox = F.tvw_ProfileParameters.CMB_Parameter
+                Box.SelectedIndex = Box.FindStringExact("Hydraulic Gradeline")
+                GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {EventArgs.Empty})
+                F.mnuGenerate.PerformClick()
+            End Using
+            Dim Shown = FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series).Where(Function(S) S.Visible).ToArray
+            Assert.Equal("Hydraulic Gradeline", Assert.Single(Shown).LegendText)
+            Dim Expected() As Double = {49.14, 20.52, 127.76, 99.14}
+            For k As Integer = 0 To 3
+                Assert.Equal(Expected(k), Shown(0).Points(k).Values(0), 0.05)
+            Next
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
     ' file (x in the first column) becomes one new series a column, and the graph saved as a
     ' bitmap is a bitmap.

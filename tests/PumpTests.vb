@@ -76,7 +76,7 @@ Public Class PumpTests
 
     ' The graph window after a run of the pump model above, as the menu opens it: the profile of
     ' the pipes selected on the workspace, or the pump against the system.
-    Private Shared Function GraphWindowAfterRun() As GraphData_Form
+    Friend Shared Function GraphWindowAfterRun() As GraphData_Form
         RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
         RunTests.RunAndViewOutput()
         PipeObj(1).Selected = True : PipeObj(2).Selected = True
@@ -137,7 +137,7 @@ Public Class PumpTests
                 F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
                 F.mnuGenerate.PerformClick()
             End Using
-            Assert.Equal("System", FORMGraph.GRA_Data.Series(0).LegendText)
+            Assert.Equal("System Curve", FORMGraph.GRA_Data.Series(0).LegendText)
             Dim System()() As Double = Points(0), Pump()() As Double = Points(1)
             Assert.Equal(500.0, System(4)(0), 3)
             Assert.Equal(84.32, System(4)(1), 0.05)
