@@ -347,6 +347,7 @@ Partial Friend Class GraphData_Form
         ErrorProvider1.SetIconPadding(ctrl, -32)
         ErrorProvider1.SetIconAlignment(ctrl, ErrorIconAlignment.TopRight)
         ErrorProvider1.SetError(ctrl, errmsg)
+        MsgBoxtoErrorMsg(errmsg)
     End Sub
 
     Public Sub ReLoad() '(Form_Load added to Init)

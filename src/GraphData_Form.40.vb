@@ -126,7 +126,7 @@ Partial Class GraphData_Form
                 lbl_Error.Text = ""
                 ' With more than two scenarios selected, no error text is shown and the
                 ' disabled-pipe check runs instead.
-                If ScenarioIDXsSelected.Count > 2 Then
+                If ScenarioIDXsSelected.ContainsKey(FormUsageType) AndAlso ScenarioIDXsSelected(FormUsageType).Count > 2 Then
                     lbl_Error.Text = ""
                 Else
                     lbl_Error.Text = FORMGraph.ErrorMessages.Item(0)

@@ -806,7 +806,8 @@ Partial Friend Class GraphData_Form
             Table.GrowStyle = TableLayoutPanelGrowStyle.AddRows
             Table.AutoSize = True
         ElseIf TypeOf Parent Is TabPage Then
-            DirectCast(Parent, TabPage).AutoScroll = True
+            ' The page's panel fills it and scrolls, so the error label the window docks on the page stands over its top.
+            DirectCast(Items(0), ScrollableControl).AutoScroll = True
         ElseIf TypeOf Parent Is Panel Then
             DirectCast(Parent, Panel).AutoSizeMode = AutoSizeMode.GrowAndShrink
             Parent.AutoSize = True
@@ -815,7 +816,7 @@ Partial Friend Class GraphData_Form
         For i As Integer = 0 To Items.Length - 1
             Dim Item As Control = Items(If(Table Is Nothing, Items.Length - 1 - i, i))
             If TypeOf Item Is Form Then DirectCast(Item, Form).TopLevel = False : Item.Visible = True
-            Item.Dock = DockStyle.Top
+            Item.Dock = If(TypeOf Parent Is TabPage, DockStyle.Fill, DockStyle.Top)
             Parent.Controls.Add(Item)
         Next
     End Sub

@@ -99,7 +99,6 @@ Public Class Graph_UC
         GraphAxisX.Title.Text = ""
         GraphAxisY.Title.Text = ""
         GraphAxisY2.Title.Text = ""
-        ErrorMessages.Clear()
         lblError.Text = ""
         MSPRecords.Clear()
         Generated = False

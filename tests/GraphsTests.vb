@@ -88,6 +88,21 @@ Public Class GraphsTests
         End Try
     End Sub
 
+    ' A profile asked for with no pipe ticked is not drawn, and the window's error label says why.
+    <Fact>
+    Public Sub ProfileWithNoPipeTickedSaysSo()
+        Try
+            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                F.mnuGenerate.PerformClick()
+                Assert.Equal("Pipe selection required", F.lbl_Error.Text)
+            End Using
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
     ' file (x in the first column) becomes one new series a column, and the graph saved as a
     ' bitmap is a bitmap.
