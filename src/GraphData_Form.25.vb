@@ -140,18 +140,11 @@ Partial Friend Class GraphData_Form
         'If there aren't any Pumps, hide the Tab with the Pump Characteristic Curve Interactions.
         '       The Pump Characteristic Curve Interactions is the first tab.  (Index = 0)
         If NumPumpsWithFlow = 0 Then
-            ' Tab pages are hidden by position: 0 is the pump curve tab. The same holds for 1, 8
+            ' Tab pages are hidden by position: 0 is the pump curve tab. The same holds for 8
             ' and 10 below, so reordering tabs changes which page is hidden.
             tab_Specs.TabPages(0).PageVisible = False
         End If
 
-        'The Pump(s) vs Slurry Flow Parameter Graphs do not exist in Fathom 10.
-        'However, the code is a bit convoluted, and since I couldn't quickly map
-        'out how to remove it, I'm just hiding it.  Perhaps not the long-term 
-        'solution, but it works until we can re-engineer this to work properly
-        'for Fathom 10.
-        '       The Pump(s) vs Slurry Flow Parameter is the second tab.   (Index = 1)
-        tab_Specs.TabPages(1).PageVisible = False
         ' Pupulate the single pumps list
         UpdatePumpListBox()
 

@@ -12,11 +12,11 @@ Partial Class GraphData_Form
         Mass = 1
     End Enum
     Public Enum JctType_Enum
-        Flow = 0
-        Pres = 1
-        Pump = 2
-        Sprays = 3
-        Tank = 4
+        Flow = JunctionCommon.JunctionType.AssignedFlow
+        Pres = JunctionCommon.JunctionType.AssignedPressure
+        Pump = JunctionCommon.JunctionType.Pump
+        Sprays = JunctionCommon.JunctionType.Spray
+        Tank = JunctionCommon.JunctionType.Tank
     End Enum
     Public Enum ParameterDataColIdxEnum
         massflow = 0
