@@ -1,7 +1,7 @@
 ''' <summary>
-''' The graph list of the main window: lst_Current holds the saved graphs, each node's Tag the
-''' graph definition string that GraphData_Form.GraphParamsLoad reads. While a graph is being
-''' generated the list is locked.
+''' The graph list of the main window: lst_Current holds the graph sets made (each node's Tag a
+''' Graph_Cls, whose properties GraphData_Form.GraphParamsLoad reads); a node clicked shows its
+''' graph again. While a graph is being generated the list is locked.
 ''' </summary>
 Friend Class GraphList_UC
     Inherits UserControl
@@ -25,6 +25,21 @@ Friend Class GraphList_UC
         ProcessDepth = Math.Max(0, ProcessDepth - 1)
         If ProcessDepth = 0 Then lst_Current.Enabled = True
         If Not Suppress Then Cursor.Current = Cursors.Default
+        If Generated AndAlso FORMGraph.Generated Then ListGraphSet()
+    End Sub
+
+    ''' <summary>Lists a copy of the graph set just made, named by its header; a set of that name is replaced.</summary>
+    Private Sub ListGraphSet()
+        Dim GraphSet As New Graph_Cls
+        GraphSet.SetProperties(FORMGraph.GraphGraphset.GetProperties())
+        GraphSet.Name = FORMGraph.GraphHeaderNoTime
+        Dim Node As TreeNode = If(FindTreeNodeByText(lst_Current, GraphSet.Name), lst_Current.Nodes.Add(GraphSet.Name))
+        Node.Tag = GraphSet
+    End Sub
+
+    ''' <summary>A graph set clicked in the list is made again and shown.</summary>
+    Private Sub lst_Current_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles lst_Current.NodeMouseClick
+        If GenerateGraph(e.Node) Then FORMMDI.SetActiveForm(FormGraphTabber)
     End Sub
 
     ''' <summary>Generates each listed graph and writes its data as "&lt;project&gt;_&lt;graph&gt;.csv" in Path.</summary>
@@ -49,6 +64,7 @@ Friend Class GraphList_UC
         If Graphset Is Nothing Then Return False
         Using GraphForm As New GraphData_Form
             GraphForm.Init()
+            GraphForm.ReInit()
             GraphForm.GraphParamsLoad(Graphset.GetProperties())
             Return CBool(GraphForm.Generate(True))
         End Using
