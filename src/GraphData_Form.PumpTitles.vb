@@ -5,7 +5,7 @@ Partial Friend Class GraphData_Form
     ''' Titles the series of a pump vs. system graph (Graphics.NumSetTitles(k) for series k - 1)
     ''' from the legend codes the drawing routines give them: "System" or "System:Corrected",
     ''' "n:PumpCorrection", "n" or "n:Uncorrected|Corrected:Full|Min|A:speed", "Composite:...",
-    ''' "n:Efficiency:...", "n:AOR", "n:POR" (n a junction number).
+    ''' "n:Efficiency:...", "n:AOR", "n:POR" (n a junction number; the title names the pump and its speed).
     ''' </summary>
     Private Sub SetPumpTitles(ByVal NumberOfPumps As Integer, ByVal CurveDescriptor As String, ByVal CurvesDiffer As Boolean)
         Dim Series As DevExpress.XtraCharts.SeriesCollection = FORMGraph.GRA_Data.Series
@@ -17,27 +17,29 @@ Partial Friend Class GraphData_Form
     Private Shared Function PumpSeriesTitle(ByVal Legend As String, ByVal CurveDescriptor As String) As String
         Dim F() As String = Legend.Split(":"c)
         Dim Title As String
+        Dim Number As Integer
+        Dim Pump As String = If(Integer.TryParse(F(0), Number) AndAlso JctIndexFromTag(Number) > 0, JctObj(JctIndexFromTag(Number)).NumberAndName(True, 2), CurveDescriptor & " " & F(0))
         Select Case F(0).ToUpperInvariant
             Case "SYSTEM"
                 Title = "System Curve"
             Case "COMPOSITE"
                 Title = "Composite " & CurveDescriptor & " Curve"
             Case Else
-                Title = CurveDescriptor & " " & F(0)
+                Title = Pump
         End Select
         If F.Length > 1 Then
             Select Case F(1)
                 Case "Corrected"
                     Title &= " (Corrected)"
                 Case "PumpCorrection"
-                    Title = "System Curve (" & CurveDescriptor & " " & F(0) & " Correction)"
+                    Title = "System Curve (" & Pump & " Correction)"
                 Case "Efficiency"
-                    Title = "Efficiency " & F(0)
+                    Title = "Efficiency " & Pump
                 Case "AOR", "POR"
                     Title &= " " & F(1)
             End Select
         End If
-        If F.Length > 3 AndAlso F(2).ToUpperInvariant <> "FULL" AndAlso F(3) <> "100%" AndAlso F(3).EndsWith("%") Then Title &= " at " & F(3)
+        If F.Length > 3 AndAlso F(3).EndsWith("%") Then Title &= " at " & F(3)
         Return LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Title, "", "", "", "", "", "")
     End Function
 
