@@ -70,7 +70,11 @@ Public Class Visual_Form
         SLD_TimeStep.Value = If(SLD_TimeStep.Value >= SLD_TimeStep.Maximum, 0, SLD_TimeStep.Value + 1)
     End Sub
 
-    ''' <summary>Puts the title, legend and result labels on the diagram, each junction label at its report position.</summary>
+    ''' <summary>
+    ''' Puts the title, legend and result labels on the diagram: a pipe's label at the middle of its
+    ''' line (moved by its report offset), a junction's centred at its workspace label's place, where
+    ''' the junction's own label is not drawn, as its report label shows its number and name as chosen.
+    ''' </summary>
     Friend Sub UpdateLabelLocations()
         With DiagramVR.Document
             If Not .Contains(LBL_Title) Then .Add(LBL_Title)
@@ -79,11 +83,19 @@ Public Class Visual_Form
                 If Not .Contains(Label) Then .Add(Label)
             Next
         End With
+        For I As Integer = 1 To MaxPipeIndex
+            With PipeObj(I)
+                If .VRIndex < 0 OrElse .VRIndex >= LBL_ObjText.Count OrElse .VRObject Is Nothing OrElse .VRObject.PointsCount < 2 Then Continue For
+                Dim A As PointF = .VRObject.GetPoint(0), B As PointF = .VRObject.GetPoint(.VRObject.PointsCount - 1)
+                LBL_ObjText(.VRIndex).Location = New PointF(Math.Max(0, (A.X + B.X) / 2 + If(.VRLabelX < -999990, 0, .VRLabelX)), Math.Max(0, (A.Y + B.Y) / 2 + If(.VRLabelY < -999990, 0, .VRLabelY)))
+            End With
+        Next
         For I As Integer = 1 To MaxJctIndex
-            Dim VRIndex As Integer = JctObj(I).VRIndex
-            If VRIndex >= 0 AndAlso VRIndex < LBL_ObjText.Count Then
-                LBL_ObjText(VRIndex).Location = New PointF(Math.Max(0, JctObj(I).AbsoluteLabelX_VR), Math.Max(0, JctObj(I).AbsoluteLabelY_VR))
-            End If
+            With JctObj(I)
+                If .VRIndex < 0 OrElse .VRIndex >= LBL_ObjText.Count Then Continue For
+                If .VRObject IsNot Nothing Then .VRObject.Text = ""
+                LBL_ObjText(.VRIndex).Location = New PointF(Math.Max(0, .LabelX - LBL_ObjText(.VRIndex).Width / 2), Math.Max(0, .LabelY))
+            End With
         Next
         DiagramVR.Invalidate()
     End Sub
