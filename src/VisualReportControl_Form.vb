@@ -76,7 +76,7 @@ Public Class VisualReportControl_Form
         Dim Params() As OutputParameter = GetOutputParamGroupFromGroupNumber(Group)
         If Params Is Nothing Then Exit Sub
         For Each Param As OutputParameter In Params
-            If Param Is Nothing OrElse Param.VRText = "" Then Continue For
+            If Param Is Nothing OrElse Param.VRText = "" OrElse Param.DisplayStatus < 0 Then Continue For
             List.Items.Add(New AFTListItem(Param.VRText, Param.ID), Shown.Contains(Param.ID))
         Next
     End Sub
