@@ -598,6 +598,7 @@ Partial Friend Class GraphData_Form
         Me.pnl_Apply.Size = New Size(200, 30)
         Me.Panel5.Dock = DockStyle.Fill
         Me.lbl_Error.Dock = DockStyle.Top
+        Me.lbl_Error.Visible = False
         Me.pnlBottom.Controls.AddRange(New Control() {Me.Panel5, Me.lbl_Error, Me.pnl_Apply})
         Me.pnl_Apply.BringToFront()
         Me.pnlBottom.Height = 42
