@@ -526,13 +526,13 @@ Partial Friend Class GraphData_Form
         Stack(Me.tl_TransientJunctionTimes, Me.lbl_TransientJunctionTimes)
         Stack(Me.tab_Profile, Me.pnl_Profile)
         Stack(Me.pnl_Profile, Me.tl_Profile)
-        Stack(Me.tl_Profile, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileParameters, Me.cmb_ProfileParametersY2, Me.cmb_ProfileYUnits, Me.cmb_ProfileY2Units, _
-              Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.lbl_ProfileParameter, Me.lbl_ProfilePathType, Me.pnl_ProfilePipeListCommands, Me.lbl_ProfileMaxMin, _
+        Stack(Me.tl_Profile, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.lbl_ProfileParameter, Me.lbl_ProfilePathType, Me.pnl_ProfilePipeListCommands, Me.lbl_ProfileMaxMin, _
               Me.lbl_ProfileDesignAlert, Me.cmb_ProfilePathType, Me.cmb_ProfileMaxMin, Me.lbl_ProfileSteadyState, Me.pnl_ProfilePipes, Me.pnl_ProfileParameterY2, _
               Me.pnl_ProfileParameterY1, Me.pnl_ProfileAnimate, Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits, Me.tvw_ProfileParameters, Me.pnl_ProfileScenario)
         Stack(Me.pnl_ProfilePipes, Me.GRD_ProfilePipes, Me.btn_ProfilePipesSelectList_Workspace, Me.btn_ProfilePipesSelectList_Special, Me.chklst_ProfilePipes, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_None, _
               Me.btn_ProfilePipesSelectList_All, Me.lbl_ProfilePipes, Me.pnl_ProfilePipesDDRight)
-        Stack(Me.pnl_ProfileParameterY2, Me.lbl_ProfileParameterY2)
+        Stack(Me.pnl_ProfileParameterY1, Me.cmb_ProfileParameters, Me.cmb_ProfileYUnits)
+        Stack(Me.pnl_ProfileParameterY2, Me.lbl_ProfileParameterY2, Me.cmb_ProfileParametersY2, Me.cmb_ProfileY2Units)
         Stack(Me.pnl_ProfileAnimate, Me.lbl_ProfileAnimate, Me.Opt_ProfileAnimateSolver, Me.Opt_ProfileAnimateOutput, Me.opt_ProfileAnimateNone)
         Stack(Me.pnl_ProfileScenario, Me.btn_ProfileScenario, Me.lbl_ProfileScenario, Me.pnl_ProfileScenarios)
         Stack(Me.tab_Gradeline, Me.pnl_Gradeline)
@@ -598,6 +598,7 @@ Partial Friend Class GraphData_Form
         Me.pnl_Apply.Size = New Size(200, 30)
         Me.Panel5.Dock = DockStyle.Fill
         Me.lbl_Error.Dock = DockStyle.Top
+        Me.lbl_Error.Visible = False
         Me.pnlBottom.Controls.AddRange(New Control() {Me.Panel5, Me.lbl_Error, Me.pnl_Apply})
         Me.pnl_Apply.BringToFront()
         Me.pnlBottom.Height = 42
@@ -606,7 +607,10 @@ Partial Friend Class GraphData_Form
         Me.lbl_Directions.Visible = False
         Me.lbl_Directions.Dock = DockStyle.Fill
         Me.tab_Specs.Dock = DockStyle.Fill
-        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.lbl_Directions, Me.lbl_Stacked, Me.pnlBottom})
+        ' The generate commands stand in the window's menu bar: the window hides btn_Apply when it loads.
+        Dim GenerateBar As New MenuStrip With {.Name = "mnu_GenerateBar"}
+        GenerateBar.Items.Add(New ToolStripMenuItem("&Generate") With {.DropDown = Me.mnu_Generate})
+        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.lbl_Directions, Me.lbl_Stacked, Me.pnlBottom, GenerateBar})
         Me.ClientSize = New Size(420, 640)
         Me.Text = "Select Graph Data"
         SetCaptions(Me.Controls)
@@ -803,7 +807,8 @@ Partial Friend Class GraphData_Form
             Table.GrowStyle = TableLayoutPanelGrowStyle.AddRows
             Table.AutoSize = True
         ElseIf TypeOf Parent Is TabPage Then
-            DirectCast(Parent, TabPage).AutoScroll = True
+            ' The page's panel fills it and scrolls, so the error label the window docks on the page stands over its top.
+            DirectCast(Items(0), ScrollableControl).AutoScroll = True
         ElseIf TypeOf Parent Is Panel Then
             DirectCast(Parent, Panel).AutoSizeMode = AutoSizeMode.GrowAndShrink
             Parent.AutoSize = True
@@ -812,7 +817,7 @@ Partial Friend Class GraphData_Form
         For i As Integer = 0 To Items.Length - 1
             Dim Item As Control = Items(If(Table Is Nothing, Items.Length - 1 - i, i))
             If TypeOf Item Is Form Then DirectCast(Item, Form).TopLevel = False : Item.Visible = True
-            Item.Dock = DockStyle.Top
+            Item.Dock = If(TypeOf Parent Is TabPage, DockStyle.Fill, DockStyle.Top)
             Parent.Controls.Add(Item)
         Next
     End Sub
