@@ -328,16 +328,18 @@ NextPrintInfoGen:
         Dim Filter As String
         Dim DefaultExtension As String
         Dim SelectedFileName As String
+        ' The model data window saves the model data; any other window in front saves the output.
+        Dim Window As Integer = If(FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.MODEL_DATA_WINDOW, PrimaryWindowEnum.MODEL_DATA_WINDOW, PrimaryWindowEnum.OUTPUT_WINDOW)
 
 
         ' Model data saves default to ".inp" and output saves to ".dat".
-        If FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.MODEL_DATA_WINDOW Then
+        If Window = PrimaryWindowEnum.MODEL_DATA_WINDOW Then
             defaultext = "inp"
         Else
             defaultext = "dat"
         End If
 
-        If FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.MODEL_DATA_WINDOW Then
+        If Window = PrimaryWindowEnum.MODEL_DATA_WINDOW Then
             SaveAsString = "Save Model Data As"
             ' The filter has the form "<app> Input (*.inp)|*.inp": one description and one
             ' pattern.
@@ -379,12 +381,12 @@ NextPrintInfoGen:
 
             ' Only output saves remember the chosen path. Later quick saves reuse it, while
             ' model-data saves never set it.
-            If (FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.OUTPUT_WINDOW) Then 'output window
+            If (Window = PrimaryWindowEnum.OUTPUT_WINDOW) Then 'output window
                 OutputFilePathName = FORMMDI.CMDialogSave.FileName
             End If
             SaveOutputFile(
                 FORMMDI.CMDialogSave.FileName,
-                FORMMDI.PrimaryWindowActive
+                Window
             )
             Cursor.Current = Cursors.Default
 

@@ -15,8 +15,8 @@ Partial Class MDI_Form
         AddMenuItem(ts_File, "&Save", AddressOf MNU_FileSave, True)
         AddMenuItem(ts_File, "Save &As...", Sub() SaveProjectAsDialog(False, True))
         AddMenuItem(ts_File, "Save Superfile...", AddressOf SaveSuperfile)
-        AddMenuItem(ts_File, "Save Output...", AddressOf SaveOutputFileDialog).BeginGroup = True
-        AddMenuItem(ts_File, "Save Output As...", AddressOf SaveOutputFileAsDialog)
+        AddMenuItem(ts_File, "Save Output...", Sub() MNU_FileSaveOutput(False)).BeginGroup = True
+        AddMenuItem(ts_File, "Save Output As...", Sub() MNU_FileSaveOutput(True))
         AddMenuItem(ts_File, "Save Output As PDF...", AddressOf MNU_FileSaveOutputPDF)
         AddMenuItem(ts_File, "Export Output (CSV)...", AddressOf MNU_FileExportOutput)
         AddMenuItem(ts_File, "Save Graph Data...", Sub() SaveGraphDataDialog(","))
@@ -115,22 +115,32 @@ Partial Class MDI_Form
         End Select
     End Sub
 
+    ''' <summary>Saves the output (the model data when its window is in front) as text, under the name used last unless SaveAs.</summary>
+    Friend Sub MNU_FileSaveOutput(ByVal SaveAs As Boolean)
+        If Not OutputToSave() Then Exit Sub
+        If SaveAs Then SaveOutputFileAsDialog() Else SaveOutputFileDialog()
+    End Sub
+
     Private Sub MNU_FileSaveOutputPDF()
-        Dim FileName As String = AskOutputFileName("PDF Files (*.pdf)|*.pdf", ".pdf")
+        Dim FileName As String = AskOutputFileName("Save Output As PDF", "PDF Files (*.pdf)|*.pdf", ".pdf")
         If FileName <> "" Then SaveOutputPDFFile(FileName)
     End Sub
 
     Private Sub MNU_FileExportOutput()
-        Dim FileName As String = AskOutputFileName("Comma Separated Files (*.csv)|*.csv", ".csv")
+        Dim FileName As String = AskOutputFileName("Export Output (CSV)", "Comma Separated Files (*.csv)|*.csv", ".csv")
         If FileName <> "" Then ExportOutput(FileName, ",", Chr(34))
     End Sub
 
-    ''' <summary>Asks for a file to write the output into; empty when there is no output or the user cancels.</summary>
-    Private Function AskOutputFileName(ByVal Filter As String, ByVal Extension As String) As String
-        If Not OutputData.IsThereOutput Then
-            ShowMessage("There is no output to save. Run the model first.", MessageBoxButtons.OK, MessageBoxIcon.Information, Me, -1, MessageBoxDefaultButton.Button1, Nothing)
-            Return ""
-        End If
+    ''' <summary>True when there is output; otherwise tells the user to run the model first.</summary>
+    Private Function OutputToSave() As Boolean
+        If Not OutputData.IsThereOutput Then ShowMessage("There is no output to save. Run the model first.", MessageBoxButtons.OK, MessageBoxIcon.Information, Me, -1, MessageBoxDefaultButton.Button1, Nothing)
+        Return OutputData.IsThereOutput
+    End Function
+
+    ''' <summary>Asks, under Title, for a file to write the output into; empty when there is no output or the user cancels.</summary>
+    Private Function AskOutputFileName(ByVal Title As String, ByVal Filter As String, ByVal Extension As String) As String
+        If Not OutputToSave() Then Return ""
+        CMDialogSave.Title = Title
         CMDialogSave.Filter = Filter
         CMDialogSave.FileName = IO.Path.GetFileNameWithoutExtension(ProjectName) & Extension
         If CMDialogSave.ShowDialog(Me) <> DialogResult.OK Then Return ""

@@ -67,6 +67,28 @@ Public Class ExportTests
         End Try
     End Sub
 
+    ' Job 26: with no output yet, File|Save Output tells the user to run the model first and
+    ' writes nothing, not even to the file the output was saved to last.
+    <Fact>
+    Public Sub SaveOutputWithNoOutputAsksForARun()
+        Dim FileName As String = TempFile(".dat")
+        OpenModel()
+        Try
+            OutputFilePathName = FileName
+            Dim Shown As String = ""
+            AnswerNextWindow(Sub(Window)
+                                 Shown = Window.GetType.Name
+                                 Window.Controls.OfType(Of Button).First.PerformClick()
+                             End Sub)
+            FORMMDI.MNU_FileSaveOutput(False)
+            Assert.Contains("MessageBox", Shown)
+            Assert.False(File.Exists(FileName))
+        Finally
+            OutputFilePathName = ""
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 27: the export writes the tables of the window in front as delimited text, texts quoted.
     <Fact>
     Public Sub ModelDataExportedAsDelimitedText()
