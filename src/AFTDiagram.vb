@@ -81,6 +81,14 @@ Partial Public Class AFTDiagram
         End Using
     End Sub
 
+    ''' <summary>The width of a page inside its margins at the page scaling, in the units the document's objects are laid out in.</summary>
+    Friend Function PrintableWidth() As Single
+        With AFTPageConfiguration
+            Dim Paper As Size = PaperSizeOf(.PaperKind)
+            Return (If(.Landscape, Paper.Height, Paper.Width) - (.marginLeft + .marginRight) * 100) / (.Scaling / 100)
+        End With
+    End Function
+
     ''' <summary>The size of a paper in hundredths of an inch (letter when the kind is not listed).</summary>
     Private Shared Function PaperSizeOf(ByVal Kind As PaperKind) As Size
         Select Case Kind

@@ -50,13 +50,13 @@ Partial Module Dialog_Mod
         Dim YHeader As Single = 10
         Pages.AFTCustomPagePrinting = True
         Pages.AFTCustomPrintSectionNewPage = Report.PrintSectionNewPage
+        Pages.AFTPageConfiguration = PrintPageConfigs(ExportAs).Clone()
         For Each Format As PrintFormatProps In {ModelData, Report}
             If Format Is Nothing Then Continue For
             SetContent(Format.General, Pages, YHeader, Report.Font)
             SetContent(Format.Pipe, Pages, YHeader, Report.Font)
             SetContent(Format.Junction, Pages, YHeader, Report.Font)
         Next
-        Pages.AFTPageConfiguration = PrintPageConfigs(ExportAs).Clone()
         Pages.Print()
     End Sub
 
@@ -88,7 +88,7 @@ Partial Module Dialog_Mod
                     Lines.Add(Item.ToString)
                 Next
             ElseIf TypeOf Content Is C1FlexGridClassic Then
-                Lines.AddRange(GridLines(DirectCast(Content, C1FlexGridClassic)))
+                Lines.AddRange(GridLines(DirectCast(Content, C1FlexGridClassic), CInt(Pages.PrintableWidth * 10 / TextRenderer.MeasureText(New String("0"c, 10), TextFont).Width)))
             ElseIf TypeOf Content Is DevExpress.XtraTreeList.TreeList Then
                 For Each Node As DevExpress.XtraTreeList.Nodes.TreeListNode In DirectCast(Content, DevExpress.XtraTreeList.TreeList).Nodes
                     Lines.Add(Node.GetDisplayText(0))
@@ -107,22 +107,38 @@ Partial Module Dialog_Mod
         Next
     End Sub
 
-    ''' <summary>The rows of a grid as text, each shown column as wide as its widest cell.</summary>
-    Private Function GridLines(ByVal Grid As C1FlexGridClassic) As List(Of String)
+    ''' <summary>
+    ''' The rows of a grid as text, each shown column as wide as its widest cell. The columns that do
+    ''' not fit in MaxChars characters go on in further column groups below, each led by the first
+    ''' column, as SaveOutputGrid writes them.
+    ''' </summary>
+    Private Function GridLines(ByVal Grid As C1FlexGridClassic, ByVal MaxChars As Integer) As List(Of String)
         Dim Widths(Grid.Cols - 1) As Integer
         For c As Integer = 0 To Grid.Cols - 1
             For r As Integer = 0 To Grid.Rows - 1
-                Widths(c) = Math.Max(Widths(c), CellText(Grid, r, c).Length)
+                Widths(c) = Math.Max(Widths(c), CellText(Grid, r, c).Length + 2)
             Next
+            If Widths(c) = 2 Then Widths(c) = 0
         Next
         Dim Lines As New List(Of String)
-        For r As Integer = 0 To Grid.Rows - 1
-            Dim Row As New System.Text.StringBuilder
-            For c As Integer = 0 To Grid.Cols - 1
-                If Widths(c) > 0 Then Row.Append(CellText(Grid, r, c).PadRight(Widths(c) + 2))
+        Dim First As Integer = 1
+        Do
+            Dim Last As Integer = First - 1
+            Dim Used As Integer = Widths(0)
+            Do While Last + 1 < Grid.Cols AndAlso (Last < First OrElse Used + Widths(Last + 1) <= MaxChars)
+                Last += 1
+                Used += Widths(Last)
+            Loop
+            If First > 1 Then Lines.Add("")
+            For r As Integer = 0 To Grid.Rows - 1
+                Dim Row As New System.Text.StringBuilder(CellText(Grid, r, 0).PadRight(Widths(0)))
+                For c As Integer = First To Last
+                    Row.Append(CellText(Grid, r, c).PadRight(Widths(c)))
+                Next
+                Lines.Add(Row.ToString.TrimEnd)
             Next
-            Lines.Add(Row.ToString.TrimEnd)
-        Next
+            First = Last + 1
+        Loop While First < Grid.Cols
         Return Lines
     End Function
 

@@ -44,6 +44,7 @@ Partial Module Dialog_Mod
 
         aftdiagram.AFTCustomPagePrinting = True
         aftdiagram.AFTCustomPrintSectionNewPage = LocalFormat.PrintSectionNewPage
+        aftdiagram.AFTPageConfiguration = PrintPageConfigs(ExportEnum.pdf).Clone()
 
         ' With extra printing, the input General, Pipe and Junction sections go before the output
         ' sections, all in the output font.
@@ -62,7 +63,6 @@ Partial Module Dialog_Mod
 
         aftdiagram.Document.Add(New Northwoods.Go.GoText)
         'Print the current page
-        aftdiagram.AFTPageConfiguration = PrintPageConfigs(ExportEnum.pdf).Clone()
         aftdiagram.AFTPageConfiguration.Filename = FileName
         aftdiagram.AFTPageConfiguration.ExportAs = ExportEnum.pdf
         aftdiagram.Print()
