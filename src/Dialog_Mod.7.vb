@@ -500,7 +500,7 @@ VisualPreferenceError:
     '========================================================================================
     '= PrintSetupDialog: Displays the print setup dialog
     '========================================================================================
-    Private Sub PrintSetupDialog()
+    Friend Sub PrintSetupDialog()
 
         '--- Begin --------------------------------------------------------------------------
         With FORMMDI.CMDialogPrint

@@ -8,9 +8,14 @@ Partial Module Dialog_Mod
     ''' Prints the window Print_Form.PrimaryWindow names with the settings of Print_Form, which is
     ''' shown first unless this is a batch run: the workspace or visual report diagram, the graph,
     ''' or the sections of the model data or output report. ExportAs picks the page configuration.
+    ''' With no printer installed the user is told so and nothing is printed.
     ''' </summary>
     Friend Sub PrintReport(Optional ByVal ExportAs As Printer_Mod.ExportEnum = Printer_Mod.ExportEnum.none)
         If Not BatchMode AndAlso Print_Form.ShowDialog(FORMMDI) <> DialogResult.OK Then Exit Sub
+        If ExportAs = Printer_Mod.ExportEnum.none AndAlso PrinterSettings.InstalledPrinters.Count = 0 Then
+            ShowMessage("No printer is installed, so nothing can be printed. Install a printer, or save the output as a PDF file.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
         Select Case Print_Form.PrimaryWindow
             Case 1
                 PrintDiagram(FORMWorkspace.DiagramWS, ExportAs)

@@ -23,6 +23,7 @@ Partial Class MDI_Form
         AddMenuItem(ts_File, "Save Graph Image...", AddressOf SaveGraphDialog)
         AddMenuItem(ts_File, "Open Graph Data...", AddressOf OpenGraphData)
         AddMenuItem(ts_File, "&Print...", AddressOf MNU_FilePrint, True).BeginGroup = True
+        AddMenuItem(ts_File, "Print Set&up...", AddressOf PrintSetupDialog)
         AddMenuItem(ts_File, "E&xit", AddressOf Close).BeginGroup = True
         ts_Edit.ItemLinks.Add(FORMMenus.tb_Edit_Copy)
         AddMenuItem(ts_View, "&Workspace", Sub() SetActiveForm(FORMWorkspace))
