@@ -11,6 +11,9 @@ Partial Module Output_Mod
     ''' name, as ExportControls names them) is in Names to FileName. Returns how many were written.
     ''' </summary>
     Friend Function ExportControlsToFile(ByVal FileName As String, ByVal Names As ICollection(Of String)) As Integer
+        ' The output window's sections are set up first, as ExportOutput does: a run exports before
+        ' the output window is arranged.
+        FORMOutput.SetupPrintFormatting()
         Dim Tables As New ExportControls
         Tables.AddPrintformat(FORMOutput.PrintFormat)
         Tables.ReIndexControls(0)

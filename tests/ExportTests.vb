@@ -212,6 +212,24 @@ Public Class ExportTests
         End With
     End Sub
 
+    ' Job 36: an Excel export of the model holds the output tables it names after a run.
+    <Fact>
+    Public Sub ExcelExportHoldsItsTablesAfterARun()
+        Dim FileName As String = TempFile(".csv")
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        Try
+            ExcelExportMgr.Exports.Add(New ExcelExportManager.ExcelExport With {.FileName = FileName, .Tables = New List(Of String) From {"Pipes"}})
+            RunTests.RunAndViewOutput()
+            Dim Lines() As String = File.ReadAllLines(FileName)
+            Assert.Equal("""Pipes""", Lines(0))
+            Assert.Matches("^1,""Line"",874\.\d,", Lines(2))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+            File.Delete(FileName)
+        End Try
+    End Sub
+
     ' Job 36: a new model has no Excel export, so the export after a run writes nothing.
     <Fact>
     Public Sub NewModelHasNoExcelExport()
