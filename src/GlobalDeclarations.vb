@@ -180,9 +180,10 @@ Partial Public Module GlobalDeclarations
         XYInterpolation
     End Enum
 
+    ''' <summary>How a pump curve is given: 1 curve constants, 2 XY data, as the pump's model data rows (Pump.FillJctTypeMDGrid) read them.</summary>
     Public Enum CurveFitTypeEnum
-        Polynomial
-        XYData
+        Polynomial = 1
+        XYData = 2
     End Enum
 
     Public Enum datadefstatusEnum

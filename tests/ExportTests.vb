@@ -48,7 +48,8 @@ Public Class ExportTests
     End Function
 
     ' Job 26: with the model data window in front, Save As writes each of its tables as text
-    ' under its heading, the pipe table as the pipe input table, every list item on its own line.
+    ' under its heading, the pipe table (length, diameter ...) as the pipe input table, every list
+    ' item on its own line.
     <Fact>
     Public Sub ModelDataSavedAsText()
         Dim FileName As String = TempFile(".inp")
@@ -59,7 +60,7 @@ Public Class ExportTests
             SaveOutputFileAsDialog()
             Dim Text As String = File.ReadAllText(FileName)
             Assert.Contains("*** Pipe Input Table ***", Text)
-            Assert.Matches("(?m)^\s+1\s+Main\s*$", Text)
+            Assert.Matches("(?m)^\s+1\s+Main\s+1000\s+feet\s+6\s*$", Text)
             Assert.Matches("(?m)^Pipes: 1, Junctions: 2\r?$", Text)
         Finally
             FORMMDI.Close()
@@ -99,8 +100,8 @@ Public Class ExportTests
             ExportOutput(FileName, ",", """")
             Dim Lines() As String = File.ReadAllLines(FileName)
             Assert.Contains("""Pipes: 1, Junctions: 2""", Lines)
-            Assert.Contains(",1,""Main""", Lines)
-            Assert.Contains(",2,""Outlet""", Lines)
+            Assert.Contains(",1,""Main"",1000,""feet"",6,""inches"",0,""feet""", Lines)
+            Assert.Contains(",2,""Outlet"",""Assigned Pressure"",0,""feet""", Lines)
         Finally
             FORMMDI.Close()
             File.Delete(FileName)
