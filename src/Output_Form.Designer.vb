@@ -99,6 +99,7 @@ Partial Class Output_Form
             List.IntegralHeight = False
         Next
         Me.LST_GeneralOutput.Name = "LST_GeneralOutput"
+        Me.LST_GeneralOutput.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
         Me.LST_EventMessagesByJct.Name = "LST_EventMessagesByJct"
         Me.LST_EventMessagesByTime.Name = "LST_EventMessagesByTime"
         Me.LST_PFA.Name = "LST_PFA"
