@@ -26,6 +26,7 @@ Partial Class MDI_Form
         AddMenuItem(ts_File, "Print Set&up...", AddressOf PrintSetupDialog)
         AddMenuItem(ts_File, "E&xit", AddressOf Close).BeginGroup = True
         ts_Edit.ItemLinks.Add(FORMMenus.tb_Edit_Copy)
+        AddMenuItem(ts_Edit, "Copy Graph &Data", Sub() If PrimaryWindowActive = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW AndAlso FORMGraph.GRA_Data.Series.Count > 0 Then CopyGraphData(FORMGraph.GRA_Data, Me))
         AddMenuItem(ts_View, "&Workspace", Sub() SetActiveForm(FORMWorkspace))
         AddMenuItem(ts_View, "&Model Data", Sub() SetActiveForm(FORMInput))
         AddMenuItem(ts_View, "&Output", Sub() SetActiveForm(FORMOutput), True)
