@@ -226,12 +226,51 @@ Public Module INI_Mod
         WriteSection("PARAMETER PREFERENCES", ObjectKeys(ComponentData.ParameterData))
     End Sub
 
-    ''' <summary>Writes the output preferences; "Pipe Data Order" holds the order of the pipe output columns.</summary>
+    ''' <summary>
+    ''' Writes the output preferences; "Pipe Data Order" and "Pipe Data Units" hold the parameter and
+    ''' the units of each pipe output column, as the model file writes them, and "Junction Data ..."
+    ''' those of the junction output columns.
+    ''' </summary>
     Public Sub Write_INI_OutputPref()
         Dim Keys As Dictionary(Of String, String) = ObjectKeys(ComponentData.OutputData)
-        Keys("Pipe Data Order") = ToText(ComponentData.OutputData.DisplayOrderPipe)
+        With ComponentData.OutputData
+            DisplayOrderKeys(Keys, "Pipe Data", .DisplayOrderPipe, .NumPipeParamsUsed)
+            DisplayOrderKeys(Keys, "Junction Data", .DisplayOrderJct, .NumJctParamsUsed)
+        End With
         WriteSection("OUTPUT PREFERENCES", Keys)
     End Sub
+
+    Private Sub DisplayOrderKeys(ByVal Keys As Dictionary(Of String, String), ByVal Table As String, ByVal Display() As OutputDisplayStruct, ByVal Count As Integer)
+        Dim Shown As IEnumerable(Of OutputDisplayStruct) = Display.Skip(1).Take(Count)
+        Keys(Table & " Order") = String.Join(",", Shown.Select(Function(D) D.ParamID))
+        Keys(Table & " Units") = String.Join(",", Shown.Select(Function(D) D.OutputDisplayUnits))
+    End Sub
+
+    ''' <summary>The pipe and junction output columns, and their units, that the INI file keeps; a table it does not keep keeps its columns.</summary>
+    Public Sub Read_INI_OutputOrder()
+        Dim Keys As Dictionary(Of String, String) = GetSection("OUTPUT PREFERENCES")
+        With ComponentData.OutputData
+            .NumPipeParamsUsed = ReadDisplayOrder(Keys, "Pipe Data", ComponentData.PipeOutputParams, .DisplayOrderPipe, .NumPipeParamsUsed)
+            .NumJctParamsUsed = ReadDisplayOrder(Keys, "Junction Data", ComponentData.JctOutputParams, .DisplayOrderJct, .NumJctParamsUsed)
+        End With
+    End Sub
+
+    Private Function ReadDisplayOrder(ByVal Keys As Dictionary(Of String, String), ByVal Table As String, ByVal Params() As OutputParameter, ByRef Display() As OutputDisplayStruct, ByVal Count As Integer) As Integer
+        Dim Order As String = Nothing
+        Dim Units As String = Nothing
+        If Not Keys.TryGetValue(Table & " Order", Order) OrElse Not Keys.TryGetValue(Table & " Units", Units) OrElse Order = "" Then Return Count
+        Dim IDs() As String = Order.Split(","c)
+        Dim Unit() As String = Units.Split(","c)
+        Dim ID As Integer
+        If IDs.Length <> Unit.Length OrElse Not IDs.All(Function(T) Integer.TryParse(T, ID) AndAlso ID > 0 AndAlso ID < Params.Length) Then Return Count
+        ReDim Display(IDs.Length)
+        For i As Integer = 1 To IDs.Length
+            Display(i).ParamID = CInt(IDs(i - 1))
+            Display(i).OutputDisplayUnits = Unit(i - 1)
+        Next
+        SetOutputParamDisplayStatus(Params, Params.Length - 1, Display, IDs.Length)
+        Return IDs.Length
+    End Function
 
     Public Sub Write_INI_Language()
         WriteSection("LANGUAGE", ObjectKeys(LanguageObj))

@@ -4,7 +4,8 @@ Partial Module Output_Mod
     ''' <summary>
     ''' Shows in each output table the parameters that the catalogue (SetUpOutputParamObjects)
     ''' ranks with an AppDefault, in that order, each in the preferred units of its unit type: the
-    ''' columns of a new model until the user or a model file chooses others.
+    ''' columns of a new model until the user or a model file chooses others. The pipe and junction
+    ''' columns the user chose last, which the INI file keeps, take their place.
     ''' </summary>
     Friend Sub LoadOutputDisplayDefaults()
         With OutputData
@@ -23,6 +24,7 @@ Partial Module Output_Mod
             .NumHexSumParamsUsed = DefaultDisplayOrder(HexSumOutputParams, .DisplayOrderHexSum)
             .NumHexTransSumParamsUsed = DefaultDisplayOrder(HexTransSumOutputParams, .DisplayOrderHexTrans)
         End With
+        Read_INI_OutputOrder()
     End Sub
 
     ''' <summary>Fills Display (from 1) with the ranked parameters of Params, marks them shown in Params and returns their number.</summary>

@@ -213,6 +213,30 @@ Public Class ExportTests
         End With
     End Sub
 
+    ' Job 35: the output columns and units chosen are kept in the INI file, so the next start shows
+    ' them again.
+    <Fact>
+    Public Sub ChosenOutputColumnsKeptForTheNextStart()
+        Dim Kept As String = If(File.Exists(INI_FileName), File.ReadAllText(INI_FileName), Nothing)
+        OpenModel()
+        Try
+            ComponentData.OutputData.DisplayOrderPipe = {Nothing,
+                New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_P_IN, .OutputDisplayUnits = "bar"},
+                New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_V_AVG, .OutputDisplayUnits = "meters/sec"}}
+            ComponentData.OutputData.NumPipeParamsUsed = 2
+            Write_INI_OutputPref()
+            FORMMDI.Close()
+            SetupProgram()
+            Assert.Equal(2, ComponentData.OutputData.NumPipeParamsUsed)
+            Assert.Equal(2, GetOutputParameterOrder(ComponentData.objtypesEnum.objtypePipe, PipeOutputParameters.OUT_PIPE_V_AVG))
+            Assert.Equal("meters/sec", GetOutputUnitsForType(ComponentData.objtypesEnum.objtypePipe, PipeOutputParameters.OUT_PIPE_V_AVG))
+            Assert.Equal("bar", GetOutputUnitsForType(ComponentData.objtypesEnum.objtypePipe, PipeOutputParameters.OUT_PIPE_P_IN))
+        Finally
+            If Kept Is Nothing Then File.Delete(INI_FileName) Else File.WriteAllText(INI_FileName, Kept)
+            FORMMDI.Dispose()
+        End Try
+    End Sub
+
     ' Job 36: an Excel export of the model holds the output tables it names after a run.
     <Fact>
     Public Sub ExcelExportHoldsItsTablesAfterARun()
