@@ -22,6 +22,7 @@ Partial Class MDI_Form
         AddMenuItem(ts_File, "Save Graph Data...", Sub() SaveGraphDataDialog(","))
         AddMenuItem(ts_File, "Save Graph Image...", AddressOf SaveGraphDialog)
         AddMenuItem(ts_File, "Open Graph Data...", AddressOf OpenGraphData)
+        AddMenuItem(ts_File, "Batch Run...", AddressOf MNU_FileBatchRun).BeginGroup = True
         AddMenuItem(ts_File, "&Print...", AddressOf MNU_FilePrint, True).BeginGroup = True
         AddMenuItem(ts_File, "Print Set&up...", AddressOf PrintSetupDialog)
         AddMenuItem(ts_File, "E&xit", AddressOf Close).BeginGroup = True
@@ -121,6 +122,12 @@ Partial Class MDI_Form
     Friend Sub MNU_FileSaveOutput(ByVal SaveAs As Boolean)
         If Not OutputToSave() Then Exit Sub
         If SaveAs Then SaveOutputFileAsDialog() Else SaveOutputFileDialog()
+    End Sub
+
+    ''' <summary>Opens the batch run window.</summary>
+    Friend Sub MNU_FileBatchRun()
+        FormBatchManager = New BatchManager_Form
+        ShowWindow(FormBatchManager)
     End Sub
 
     Private Sub MNU_FileSaveOutputPDF()

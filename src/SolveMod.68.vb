@@ -31,10 +31,10 @@ Partial Friend Module SolveMod
         Dim PDFActive As Boolean
         PDFActive = False
         ' PDFActive makes batch runs perform the display steps as well. It is True when saving
-        ' a PDF, or when exporting output while not converting files. Converting alone leaves
-        ' it False.
+        ' a PDF or the output report file, which are written from the output window, or when
+        ' exporting output while not converting files. Converting alone leaves it False.
         If BatchMode Then
-            If BatchFlagSavePDFFile Then
+            If BatchFlagSavePDFFile Or BatchFlagSaveOutputFile Then
                 PDFActive = True 'SAVE PDF FILE SO SET VARIABLE.
             Else
                 If BatchFlagConvertFiles Then 'FATHOMVIEWER NEEDS TO WORK THROUGH THIS NOW.

@@ -271,8 +271,9 @@ Partial Module SolveMod
     Public Enum OutputGrid_SummaryGridList_Enum
         TankTrans = 0
     End Enum
+    ''' <summary>The window a batch run saves its output report from: the output window, as SaveOutputFile numbers the primary windows.</summary>
     Public Enum OutputReportForm_TypeEnum
-        Dlg = 0
+        Dlg = PrimaryWindowEnum.OUTPUT_WINDOW
     End Enum
     Public Enum PipeParamIndices
         PIPE_FIRST_ELEMENT_ID = 1001

@@ -13,13 +13,8 @@ Partial Module SolveMod
     Friend BatchFiles() As String = {""}
     Friend BatchExportOnly As Boolean
     Friend BatchFileError As Boolean
-    Friend FormBatchManager As New BatchManagerChecks
-
-    ''' <summary>What a batch run writes: the output report file and its PDF copy.</summary>
-    Friend Class BatchManagerChecks
-        Friend CHK_File As New CheckBox
-        Friend CHK_PDFFile As New CheckBox
-    End Class
+    ''' <summary>The batch run window; its check boxes tell what each run writes (the output report file and its PDF copy).</summary>
+    Friend FormBatchManager As BatchManager_Form
 
     Friend NumAutoVaryValves As Integer
     Friend AutoVaryValveJctIndex() As Integer = {0}

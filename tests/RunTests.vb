@@ -196,38 +196,54 @@ Public Class RunTests
         End Try
     End Sub
 
-    ' Job 20: a batch run of a list of model files opens each, runs it and writes its output
-    ' report beside it (<model>_F1.dat), and the status messages tell how the run went.
+    ' Job 20: the batch run window runs the model files listed in it one after another: each is
+    ' opened and run, its output report written beside it (<model>_....dat), and the status
+    ' messages tell how each run went.
     <Fact>
-    Public Sub BatchRunOfAModelFileWritesItsOutput()
+    Public Sub BatchRunWindowRunsEachModelFile()
         BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
         Dim Folder As String = Path.GetDirectoryName(ProjectPathName)
-        Dim Report As String = Path.Combine(Folder, "RunTests_F1.dat")
+        Dim Models() As String = {Path.Combine(Folder, "RunTestsA.fth"), Path.Combine(Folder, "RunTestsB.fth")}
         Dim Status As New List(Of String)
+        Dim Started As Boolean
         Using Closer As New Timer With {.Interval = 100}
             AddHandler Closer.Tick, Sub()
                                         For Each F As Form In Application.OpenForms
                                             If TypeOf F Is General_Info_Form AndAlso F.Visible Then
                                                 Status.AddRange(CType(F, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(o) o.ToString))
                                                 F.Close() : Exit For
+                                            ElseIf TypeOf F Is BatchManager_Form AndAlso F.Visible AndAlso Not Started Then
+                                                Started = True
+                                                Dim Batch As BatchManager_Form = CType(F, BatchManager_Form)
+                                                Batch.LST_Files.Items.AddRange(Models)
+                                                Batch.CHK_File.Checked = True
+                                                Batch.BeginInvoke(Sub()
+                                                                      Batch.BTN_Run.PerformClick()
+                                                                      Batch.BTN_Close.PerformClick()
+                                                                  End Sub)
+                                                Exit For
                                             End If
                                         Next
                                     End Sub
             Try
-                File.Delete(Report)
-                SaveBuildFile(0, 0, True, False, False, Nothing)
-                ClearModelObjects() ' only the file holds the model now
+                For Each Model As String In Models
+                    For Each Report As String In Directory.GetFiles(Folder, Path.GetFileNameWithoutExtension(Model) & "_*.dat")
+                        File.Delete(Report)
+                    Next
+                    ProjectPathName = Model : ProjectName = Path.GetFileName(Model)
+                    SaveBuildFile(0, 0, True, False, False, Nothing)
+                Next
+                ClearModelObjects() ' only the files hold the models now
                 Closer.Start()
-                BatchRunTypeSelected = BatchRunTypeEnum.ProjectFileList
-                BatchFiles = {"", ProjectPathName} : NumberOfBatchFiles = 1
-                FormBatchManager.CHK_File.Checked = True
-                SilentBatchRun = True
-                RunBatch()
-                Assert.Contains("  - Run Completed Successfully", Status)
+                FORMMDI.MNU_FileBatchRun()
+                Assert.Equal(2, Status.Where(Function(Line) Line = "  - Run Completed Successfully").Count)
                 Assert.Equal("All batch runs completed without errors!", Status.Last)
-                Assert.True(File.Exists(Report))
+                For Each Model As String In Models
+                    Dim Report As String = File.ReadAllText(Directory.GetFiles(Folder, Path.GetFileNameWithoutExtension(Model) & "_*.dat").Single)
+                    Assert.Contains("*** Pipe Output Table ***", Report)
+                    Assert.Matches("(?m)^\s+1\s+Line\s+874\.\d", Report)
+                Next
             Finally
-                SilentBatchRun = False
                 ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
                 FORMMDI.Close()
             End Try
