@@ -48,7 +48,8 @@ Public Class ExportTests
     End Function
 
     ' Job 26: with the model data window in front, Save As writes each of its tables as text
-    ' under its heading, the pipe table as the pipe input table, every list item on its own line.
+    ' under its heading, the pipe table (length, diameter ...) as the pipe input table, every list
+    ' item on its own line.
     <Fact>
     Public Sub ModelDataSavedAsText()
         Dim FileName As String = TempFile(".inp")
@@ -59,11 +60,33 @@ Public Class ExportTests
             SaveOutputFileAsDialog()
             Dim Text As String = File.ReadAllText(FileName)
             Assert.Contains("*** Pipe Input Table ***", Text)
-            Assert.Matches("(?m)^\s+1\s+Main\s*$", Text)
+            Assert.Matches("(?m)^\s+1\s+Main\s+1000\s+feet\s+6\s*$", Text)
             Assert.Matches("(?m)^Pipes: 1, Junctions: 2\r?$", Text)
         Finally
             FORMMDI.Close()
             File.Delete(FileName)
+        End Try
+    End Sub
+
+    ' Job 26: with no output yet, File|Save Output tells the user to run the model first and
+    ' writes nothing, not even to the file the output was saved to last.
+    <Fact>
+    Public Sub SaveOutputWithNoOutputAsksForARun()
+        Dim FileName As String = TempFile(".dat")
+        OpenModel()
+        Try
+            OutputFilePathName = FileName
+            Dim Shown As String = ""
+            AnswerNextWindow(Sub(Window)
+                                 Shown = Window.GetType.Name
+                                 Window.Controls.OfType(Of Button).First.PerformClick()
+                             End Sub)
+            FORMMDI.MNU_FileSaveOutput(False)
+            Assert.Contains("MessageBox", Shown)
+            Assert.False(File.Exists(FileName))
+        Finally
+            OutputFilePathName = ""
+            FORMMDI.Close()
         End Try
     End Sub
 
@@ -77,8 +100,8 @@ Public Class ExportTests
             ExportOutput(FileName, ",", """")
             Dim Lines() As String = File.ReadAllLines(FileName)
             Assert.Contains("""Pipes: 1, Junctions: 2""", Lines)
-            Assert.Contains(",1,""Main""", Lines)
-            Assert.Contains(",2,""Outlet""", Lines)
+            Assert.Contains(",1,""Main"",1000,""feet"",6,""inches"",0,""feet""", Lines)
+            Assert.Contains(",2,""Outlet"",""Assigned Pressure"",0,""feet""", Lines)
         Finally
             FORMMDI.Close()
             File.Delete(FileName)
@@ -188,6 +211,30 @@ Public Class ExportTests
                 FORMMDI.Close()
             End Try
         End With
+    End Sub
+
+    ' Job 35: the output columns and units chosen are kept in the INI file, so the next start shows
+    ' them again.
+    <Fact>
+    Public Sub ChosenOutputColumnsKeptForTheNextStart()
+        Dim Kept As String = If(File.Exists(INI_FileName), File.ReadAllText(INI_FileName), Nothing)
+        OpenModel()
+        Try
+            ComponentData.OutputData.DisplayOrderPipe = {Nothing,
+                New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_P_IN, .OutputDisplayUnits = "bar"},
+                New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_V_AVG, .OutputDisplayUnits = "meters/sec"}}
+            ComponentData.OutputData.NumPipeParamsUsed = 2
+            Write_INI_OutputPref()
+            FORMMDI.Close()
+            SetupProgram()
+            Assert.Equal(2, ComponentData.OutputData.NumPipeParamsUsed)
+            Assert.Equal(2, GetOutputParameterOrder(ComponentData.objtypesEnum.objtypePipe, PipeOutputParameters.OUT_PIPE_V_AVG))
+            Assert.Equal("meters/sec", GetOutputUnitsForType(ComponentData.objtypesEnum.objtypePipe, PipeOutputParameters.OUT_PIPE_V_AVG))
+            Assert.Equal("bar", GetOutputUnitsForType(ComponentData.objtypesEnum.objtypePipe, PipeOutputParameters.OUT_PIPE_P_IN))
+        Finally
+            If Kept Is Nothing Then File.Delete(INI_FileName) Else File.WriteAllText(INI_FileName, Kept)
+            FORMMDI.Dispose()
+        End Try
     End Sub
 
     ' Job 36: an Excel export defined in the model file writes the tables it names after a run
