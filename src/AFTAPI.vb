@@ -184,7 +184,8 @@ Module AFTAPI
         Public Function AFTAPIStartRun() As ActionErrorEnum Implements IAFTAPI.AFTAPIStartRun
             Try
                 APIRun = True
-                FORMMDI.MNU_AnalysisRun()
+                ' The host answers on its own threads here: the run goes on the main window's thread.
+                FORMMDI.Invoke(New Action(AddressOf FORMMDI.MNU_AnalysisRun))
                 APIRun = False
                 Return ActionErrorEnum.NoErrors
             Catch ex As Exception
