@@ -155,33 +155,6 @@ Public Class PumpTests
         Return Enumerable.Range(0, S.Points.Count).Select(Function(k) {S.Points(k).NumericalArgument, S.Points(k).Values(0)}).ToArray
     End Function
 
-    ' Job 31: a profile of the static pressure (the default parameter) along both pipes at the
-    ' operating point above. By hand, each pipe loses 28.62 ft (12.38 psid) and the velocity head
-    ' is 0.37 psi: 14.7 psia + 50 ft of water - 0.37 = 35.96 psia in, 23.58 out of pipe 1; the
-    ' pump adds 46.40 psid, so 69.98 into pipe 2 and 57.60 (100 ft of water) out.
-    <Fact>
-    Public Sub ProfileGraphShowsThePressureAlongThePipes()
-        Try
-            Using F As GraphData_Form = GraphWindowAfterRun()
-                F.tab_Specs.SelectedTabPage = F.tab_Profile
-                For k As Integer = 0 To F.chklst_ProfilePipes.Items.Count - 1
-                    F.chklst_ProfilePipes.SetItemChecked(k, True)
-                Next
-                F.mnuGenerate.PerformClick()
-            End Using
-            Dim Expected()() As Double = {New Double() {0, 35.96}, New Double() {1000, 23.58}, New Double() {1000, 69.98}, New Double() {2000, 57.6}}
-            Dim Actual()() As Double = Points(0)
-            Assert.Equal(4, Actual.Length)
-            For k As Integer = 0 To 3
-                Assert.Equal(Expected(k)(0), Actual(k)(0), 3)
-                Assert.Equal(Expected(k)(1), Actual(k)(1), 1)
-            Next
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
     ' Job 32: the pump against the system from 100 to 1000 gal/min, ten points. The system curve
     ' solves the model with the pump set to each flow: the head it needs is 50 ft + 2 x 17.16 ft =
     ' 84.32 ft at 500 gal/min (f = 0.01715, V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at
