@@ -84,7 +84,17 @@ Partial Public Module GlobalDeclarations
     Public ProjectName As String = ""
     Public ProjectPathName As String = ""
     Public OutputFilePathName As String = ""
-    Public ModelSavedFlag As ModelSaveFlagEnum = ModelSaveFlagEnum.modelIsSaved
+    Private mModelSavedFlag As ModelSaveFlagEnum = ModelSaveFlagEnum.modelIsSaved
+    ''' <summary>Whether the model is saved; a change to the model also marks the workspace changed (WorkspaceChangeFlag), so the model data window is filled again.</summary>
+    Public Property ModelSavedFlag As ModelSaveFlagEnum
+        Get
+            Return mModelSavedFlag
+        End Get
+        Set(ByVal Value As ModelSaveFlagEnum)
+            If Value <> ModelSaveFlagEnum.modelIsSaved Then WorkspaceChangeFlag = True
+            mModelSavedFlag = Value
+        End Set
+    End Property
     Public ModelLoadError As ModelLoadErrorEnum = ModelLoadErrorEnum.NoErrors
 
     '//** Print font of the text reports
