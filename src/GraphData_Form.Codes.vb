@@ -1,10 +1,14 @@
 ''' <summary>The codes the graph calculations of the window pass to the model, the solver and the output.</summary>
 Partial Friend Class GraphData_Form
 
-    ''' <summary>Output parameter IDs the system curves read junction results with.</summary>
+    ''' <summary>
+    ''' Output parameter IDs the system curves read junction results with. The static head taken off
+    ''' the total head (EGL) is the junction's elevation (a tank's liquid level), so a system curve
+    ''' gives the pressure at the junction, as head or as pressure, against the flow.
+    ''' </summary>
     Friend Enum GetOutputVarIndexNum As Integer
-        jout_Pi_PStatic = JctOutputParameters.OUT_JCT_P_IN
-        jout_Po_PStatic = JctOutputParameters.OUT_JCT_P_OUT
+        jout_Pi_PStatic = JctOutputParameters.OUT_JCT_ELEV_IN
+        jout_Po_PStatic = JctOutputParameters.OUT_JCT_ELEV_OUT
         jout_Pi_HTotal = JctOutputParameters.OUT_JCT_EGL_IN
         jout_Po_HTotal = JctOutputParameters.OUT_JCT_EGL_OUT
         jout_Qm_AtJct = JctOutputParameters.OUT_JCT_MASS_FLOW

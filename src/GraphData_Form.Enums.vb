@@ -26,9 +26,10 @@ Partial Class GraphData_Form
         Differential = 0
         HGL_difference = 1
     End Enum
+    ''' <summary>The system curve's pressure type, as its box lists them: head, then pressure.</summary>
     Public Enum PresType_Enum
-        Pressure = 0
-        Head = 1
+        Head = 0
+        Pressure = 1
     End Enum
     Public Enum PumpControlEnum
         None = 0

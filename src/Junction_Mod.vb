@@ -110,15 +110,15 @@ Public Module Junction_Mod
     End Function
 
     ''' <summary>
-    ''' The pressure parameter of a pressure type (0 stagnation pressure, 1 static pressure, 2
-    ''' head); Form 2 names the rise (as on pump curves), Form 1 the drop. Abbreviated gives the short form.
+    ''' The pressure parameter of a pressure type as the graph window's pressure type boxes list them
+    ''' (0 head, 1 pressure: the stagnation pressure); Form 2 names the rise (as on pump curves), Form
+    ''' 1 the drop. Abbreviated gives the short form.
     ''' </summary>
     Public Function PressureParameterText(ByVal PressureType As Integer, Optional ByVal Form As Integer = 0, Optional ByVal Style As Integer = 0,
                                           Optional ByVal Abbreviated As Boolean = False) As String
         Dim Text As String
         Select Case PressureType
-            Case 1 : Text = If(Abbreviated, "P Static", "Static Pressure")
-            Case 2 : Text = "Head"
+            Case 0 : Text = "Head"
             Case Else : Text = If(Abbreviated, "P Stag.", "Stagnation Pressure")
         End Select
         Select Case Form

@@ -565,7 +565,7 @@ Public Module Units_Mod
         Return Result
     End Function
 
-    ''' <summary>Fills a unit list box (BindStart, AFTList, AFTListAdd, BindEnd) with the offered units of a type.</summary>
+    ''' <summary>Fills a unit list box (BindStart, AFTList, AFTListAdd, BindEnd) with the offered units of a type, the preferred unit of the type selected.</summary>
     Public Sub LoadUnitsInCombo(ByVal Combo As Object, ByVal UnitType As Integer)
         Combo.BindStart()
         Combo.AFTList.Clear()
@@ -573,6 +573,7 @@ Public Module Units_Mod
             Combo.AFTListAdd(Unit.Value, Unit.Key)
         Next
         Combo.BindEnd()
+        If UnitType >= 0 And UnitType <= UnitFamily.GetUpperBound(0) Then Combo.AFTListSetSelectedItem(UnitFamily(UnitType).GetCustomIndex(ComponentData.ParameterData.PreferredUnits(UnitType)), True)
     End Sub
 
     ''' <summary>Fills a unit list box with the absolute pressure units.</summary>
