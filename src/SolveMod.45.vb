@@ -116,7 +116,8 @@ Partial Module SolveMod
                             TempInletPress = .OutputPressureStag - DP_Jct(JctIndex)
                         End If
                     Else
-                        'Junction with valves as connecting pipes: the pressures at the pipe ends, across the valve's drop
+                        'Junction with valves as connecting pipes: the pressures at the pipe ends, across the valve's drop; the inlet is the pipe that flows in
+                        If .PipeIndexSigned(1) < 0 Then PipeIndexIn = .PipeIndex(2) : PipeIndexOut = .PipeIndex(1)
                         TempInletPress = Pipeobj(PipeIndexIn).OutputPressureStag(FindPipeEndpoint(PipeIndexIn, JctIndex))
                         TempOutletPress = Pipeobj(PipeIndexOut).OutputPressureStag(FindPipeEndpoint(PipeIndexOut, JctIndex))
                         InletIncludesDyanmicPressure = True
@@ -129,11 +130,12 @@ Partial Module SolveMod
                             TempInletPress = DP_Jct(JctIndex)
                             ' Only a DP_Jct above the CheckFlowPump flag is applied; below it the
                             ' other side falls back to P_Exit. DP_Jct is the drop from inlet to
-                            ' outlet, so a pump's rise makes it negative.
+                            ' outlet, so a pump's rise makes it negative; the junction's pressure
+                            ' is its suction pressure.
                             If TempInletPress > GetSpecialOutputFlags(CheckFlowPump) Then
                                 'Check for flow pump
-                                TempInletPress = .OutputPressureStag - (TempInletPress * Math.Sign(.PipeIndexSigned(1) * Pipeobj(PipeIndexIn).OutputFlowPipe))
-                                TempOutletPress = .OutputPressureStag
+                                TempOutletPress = .OutputPressureStag + (TempInletPress * Math.Sign(.PipeIndexSigned(1) * Pipeobj(PipeIndexIn).OutputFlowPipe))
+                                TempInletPress = .OutputPressureStag
                             Else
                                 TempInletPress = .OutputPressureStag
                                 TempOutletPress = P_Exit(JctIndex)

@@ -10,9 +10,9 @@ Partial Module SolveMod
     ' psid per foot of head per (lbm/ft3) per (ft/sec2): 1 / (144 * 32.174)
     Friend Const PsiPerFtHead As Double = 0.0002158399718807119
 
-    ''' <summary>Suction pipe of a pump junction and the end of that pipe at the pump.</summary>
+    ''' <summary>Suction pipe of a pump junction (the pipe that flows in) and the end of that pipe at the pump.</summary>
     Private Sub PumpSuctionPipe(ByVal JctIndex As Integer, ByRef PipeIndex As Integer, ByRef PipeEnd As Integer)
-        PipeIndex = JctObj(JctIndex).PipeIndex(1)
+        PipeIndex = JctObj(JctIndex).GetUpstreamPipeIndex(True)
         PipeEnd = If(PipeIndex > 0, FindPipeEndpoint(PipeIndex, JctIndex), 0)
     End Sub
 
