@@ -33,7 +33,7 @@ Partial Module Dialog_Mod
             ' A pump's own data follows in further columns: its model, configuration, design flow or
             ' head with units and speed as the pump fills a model data row, and its curve constants.
             Dim JctHeads As New List(Of String) From {"", "Jct", "Name", "Type", "Elevation", "Elevation Units"}
-            If JctObj.Skip(1).Take(MaxJctIndex).Any(Function(J) J IsNot Nothing AndAlso J.JctType = JunctionCommon.JunctionType.Pump) Then
+            If JctObj IsNot Nothing AndAlso JctObj.Skip(1).Take(MaxJctIndex).Any(Function(J) J IsNot Nothing AndAlso J.JctType = JunctionCommon.JunctionType.Pump) Then
                 JctHeads.AddRange({"Pump Model", "Configuration", "Design Flow/Head", "Design Flow/Head Units", "Speed (%)", "Curve Constants"})
             End If
             .GRD_JunctionData.Rows = 1
