@@ -44,8 +44,9 @@ Friend Class General_RadioButtons_Form
         LBL_GeneralOptions.SetBounds(Margin, Top, Width, TextRenderer.MeasureText(LBL_GeneralOptions.Text, LBL_GeneralOptions.Font, New Size(Width, 0), TextFormatFlags.WordBreak).Height)
         Top = LBL_GeneralOptions.Bottom + Margin
         For i As Integer = 0 To Options.Length - 1
+            ' Visible reads False until the window is shown, so the option count decides.
             Options(i).Visible = i < NumOptions
-            If Not Options(i).Visible Then Continue For
+            If i >= NumOptions Then Continue For
             Options(i).SetBounds(Margin + 8, Top, Width - 8, Math.Max(Options(i).Height, TextRenderer.MeasureText(Options(i).Text, Options(i).Font, New Size(Width - 28, 0), TextFormatFlags.WordBreak).Height + 4))
             Top = Options(i).Bottom + 4
         Next i
@@ -60,7 +61,7 @@ Friend Class General_RadioButtons_Form
         BTN_Help.Visible = ShowHelp AndAlso HelpID >= 0
         Dim Right As Integer = Margin + Width
         For Each Button As Button In New Button() {BTN_Help, BTN_Cancel, BTN_OK}
-            If Not Button.Visible Then Continue For
+            If (Button Is BTN_Cancel AndAlso Not ShowCancel) OrElse (Button Is BTN_Help AndAlso Not (ShowHelp AndAlso HelpID >= 0)) Then Continue For
             Button.Location = New Point(Right - Button.Width, Top)
             Right = Button.Left - 6
         Next Button
