@@ -89,7 +89,6 @@ Partial Class MDI_Form
         SetWindowCaptions()
         ScenarioMgrControl1.initialize()
         SetActiveForm(FORMWorkspace)
-        ModelReady = True
     End Sub
 
     ''' <summary>Opens the recent model FileName in place of this one (offering to save it first).</summary>
@@ -158,6 +157,7 @@ Partial Class MDI_Form
     End Function
 
     Friend Sub MNU_AnalysisRun()
+        If Not ModelReady Then ShowMessage("The model could not be run because it is not defined.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me) : Exit Sub
         StartSolver()
     End Sub
 

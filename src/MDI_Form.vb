@@ -16,8 +16,12 @@ Public Class MDI_Form
     Friend SlurryModulesAccess As slurrymodulesAccessEnum
     Friend APS_ANS_SizingMode As aps_ans_sizingmodeEnum
     Friend costcalcMode As costcalcmodeEnum
-    ''' <summary>True while a model (possibly empty) is loaded and can be edited and run.</summary>
-    Friend ModelReady As Boolean
+    ''' <summary>True when the model is defined (ComponentData.AreAllObjDefined), so that it can be run.</summary>
+    Friend ReadOnly Property ModelReady As Boolean
+        Get
+            Return ComponentData.AreAllObjDefined()
+        End Get
+    End Property
     Friend PrimaryWindowActive As PrimaryWindowEnum = PrimaryWindowEnum.WORKSPACE_WINDOW
     Friend ReadOnly DockLayer As New DockLayer_Cls
     Friend MDIBackColor As Color = SystemColors.AppWorkspace
@@ -44,7 +48,6 @@ Public Class MDI_Form
         Next
         ScenarioMgrControl1.initialize()
         SetActiveForm(FORMWorkspace)
-        ModelReady = True
     End Sub
 
     ''' <summary>Shows the message on the status line at once.</summary>
