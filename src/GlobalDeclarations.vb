@@ -396,13 +396,14 @@ Partial Public Module GlobalDeclarations
         pressuretypeNPSH
     End Enum
 
+    ''' <summary>Pump categories as the pump keeps them: 0 centrifugal, 1 positive displacement, 2 interstage bleed (takeoff), 4 pump as turbine.</summary>
     Public Enum pumpcategoryEnum
-        StandardTurbine
-        Turbine
-        BLEED
-        BoosterPump
-        GeneratorMode
-        pumptypePOVariableSpeed
+        StandardTurbine = 4
+        Turbine = 4
+        BLEED = 2
+        BoosterPump = 2
+        GeneratorMode = 4
+        pumptypePOVariableSpeed = 4
     End Enum
 
     Public Enum PumpCatEnum

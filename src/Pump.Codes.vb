@@ -145,12 +145,12 @@ Partial Friend Class Pump
     Public Enum PumpCategoryEnum
         Dynamic = 0
         PositiveDisplacement = 1
-        PumpAsTurbine = 2
+        PumpAsTurbine = 4
         HydraulicTurbine = 3
         DynamicPumpCurve = 4
         ImportedPerformanceCurve = 5
         LibraryPump = 6
-        TakeoffPump = 7
+        TakeoffPump = 2
     End Enum
 
     Public Enum pumpcatEnum
@@ -381,7 +381,7 @@ Partial Friend Class Pump
         Friend Enum PumpCategoryEnum
             StandardPump = 0
             PDPump = 1
-            PumpAsTurbine = 2
+            PumpAsTurbine = 4
         End Enum
         Friend Enum BALEndEnum
             dsEnd = 2
