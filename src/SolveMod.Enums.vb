@@ -308,7 +308,7 @@ Partial Module SolveMod
         psigpm = 0
     End Enum
     Public Enum PumpClsCategoryEnum
-        pumpcategoryPumpAsTurbine = 0
+        pumpcategoryPumpAsTurbine = 4
     End Enum
     Public Enum PumpGroupEnum
         ParallelLoad = 0
