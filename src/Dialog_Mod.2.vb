@@ -68,10 +68,10 @@ Partial Module Dialog_Mod
                 Else
                     NewFileClose(FileNum)
                     ProjectPathName = NewProjectFilename
-                    ' ProjectName is the text after the last backslash, e.g. "C:\Models\a.fth"
-                    ' gives "a.fth". With no backslash, LastIndexOf returns -1 and the whole
+                    ' ProjectName is the text after the last backslash or slash, e.g. "C:\Models\a.fth"
+                    ' gives "a.fth". With neither, LastIndexOfAny returns -1 and the whole
                     ' string is kept.
-                    ProjectName = NewProjectFilename.Substring(NewProjectFilename.LastIndexOf("\") + 1)
+                    ProjectName = NewProjectFilename.Substring(NewProjectFilename.LastIndexOfAny({"\"c, "/"c}) + 1)
                     ' The first handle is already closed, so a fresh file number is taken and the
                     ' replacement file is opened and locked.
                     FileNum = newFreeFile()

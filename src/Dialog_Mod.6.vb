@@ -421,7 +421,7 @@ Partial Module Dialog_Mod
 
         NewPathLength = Len(FORMMDI.CMDialogSave.FileName)
         ProjectPathName = FORMMDI.CMDialogSave.FileName
-        ProjectName = RightX(FORMMDI.CMDialogSave.FileName, InStrRev(FORMMDI.CMDialogSave.FileName, "\"))
+        ProjectName = RightX(FORMMDI.CMDialogSave.FileName, FORMMDI.CMDialogSave.FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
 
         'Temporarily set NumBackups to negative so first save will just be a single save (i.e. no backups)
         GeneralPref.NumBackups = -GeneralPref.NumBackups

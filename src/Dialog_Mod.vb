@@ -686,7 +686,7 @@ Partial Module Dialog_Mod
                 myFileWriter.WriteLine("     Date: " & Now.ToShortDateString)
                 myFileWriter.WriteLine("     Time: " & Now.ToShortTimeString)
                 myFileWriter.WriteLine("     Computer: " & My.Computer.Name)
-                myFileWriter.WriteLine("     User: " & My.User.Name) ' Usually populated based on Windows' Login
+                myFileWriter.WriteLine("     User: " & Environment.UserName) ' The login name the system gives
                 myFileWriter.Close()
                 System.IO.File.SetAttributes(currentprojectfilepath, IO.FileAttributes.Hidden)
 

@@ -85,7 +85,7 @@ Partial Public Module GlobalDeclarations
     Public ProjectPathName As String = ""
     Public OutputFilePathName As String = ""
     Private mModelSavedFlag As ModelSaveFlagEnum = ModelSaveFlagEnum.modelIsSaved
-    ''' <summary>Whether the model is saved; a change to the model also marks the workspace changed (WorkspaceChangeFlag), so the model data window is filled again.</summary>
+    ''' <summary>Whether the model is saved; a change to the model also marks the workspace changed (WorkspaceChangeFlag), so the model data window is filled again, and the main window's caption shows the state.</summary>
     Public Property ModelSavedFlag As ModelSaveFlagEnum
         Get
             Return mModelSavedFlag
@@ -93,6 +93,7 @@ Partial Public Module GlobalDeclarations
         Set(ByVal Value As ModelSaveFlagEnum)
             If Value <> ModelSaveFlagEnum.modelIsSaved Then WorkspaceChangeFlag = True
             mModelSavedFlag = Value
+            If FORMMDI IsNot Nothing Then SetWindowCaptions()
         End Set
     End Property
     Public ModelLoadError As ModelLoadErrorEnum = ModelLoadErrorEnum.NoErrors

@@ -86,9 +86,9 @@ Public Class FilesTests
             Dim PipeLines() As String = {PipeObj(1).BuildData, PipeObj(2).BuildData}
             Assert.True(ModelFileSaveSuccessful())
             Assert.Equal(Saved, LastFile(1))
-            Assert.Contains("Small.fth", FORMMDI.Text)
+            Assert.StartsWith(AFTAppName & " - Small.fth", FORMMDI.Text)
             Assert.EndsWith(".102116104", ProjectPathNameLocked(Saved))
-            Assert.Contains("User: ", File.ReadAllText(ProjectPathNameLocked(Saved)))
+            Assert.Contains("User: " & Environment.UserName, File.ReadAllText(ProjectPathNameLocked(Saved)))
             Assert.StartsWith("AFT FATHOM VERSION", File.ReadLines(Saved).First)
 
             FORMMDI.MNU_FileNew()
@@ -303,12 +303,15 @@ Public Class FilesTests
         End Try
     End Sub
 
-    ' Job 12: auto-save saves the model once the set number of minutes has passed, not before.
+    ' Job 12: auto-save saves the model once the set number of minutes has passed, not before; the
+    ' caption's change mark comes with the change and goes with the save.
     <Fact>
     Public Sub AutoSaveSavesAtTheInterval()
         Dim Saved As String = SaveSmallModel()
         Try
             File.Delete(Saved)
+            ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedDoNotEraseOutput
+            Assert.Contains(" *", FORMMDI.Text)
             AutoSaveObj.NumMinuesToAutoSave = 2
             AutoSaveObj.StartAutoSave()
             Assert.True(FORMMDI.TIM_AutoSave.Enabled)
@@ -316,8 +319,10 @@ Public Class FilesTests
             Assert.False(File.Exists(Saved))
             AutoSaveObj.Increment()
             Assert.True(ModelFileSaveSuccessful(Saved))
+            Assert.DoesNotContain(" *", FORMMDI.Text)
             Assert.False(AutoSaveObj.AutoSaveStarted)
         Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)
         End Try
