@@ -230,16 +230,16 @@ Partial Class StartupControl_Form
         LBL_SSL.SetBounds(55, 76, 135, 18)
         LBL_SSL.Visible = False
         CHK_APS.Name = "CHK_APS"
-        CHK_APS.SetBounds(192, 30, 206, 20)
+        CHK_APS.SetBounds(182, 26, 134, 32)
         CHK_APS.AutoSize = False
         LBL_APS.Name = "LBL_APS"
-        LBL_APS.SetBounds(233, 32, 165, 18)
+        LBL_APS.SetBounds(198, 42, 120, 16)
         LBL_APS.Visible = False
         CHK_ANS.Name = "CHK_ANS"
-        CHK_ANS.SetBounds(192, 52, 206, 20)
+        CHK_ANS.SetBounds(182, 60, 134, 32)
         CHK_ANS.AutoSize = False
         LBL_ANS.Name = "LBL_ANS"
-        LBL_ANS.SetBounds(233, 54, 165, 18)
+        LBL_ANS.SetBounds(198, 76, 120, 16)
         LBL_ANS.Visible = False
         CHK_PFA.Name = "CHK_PFA"
         CHK_PFA.SetBounds(192, 74, 206, 20)
@@ -259,7 +259,7 @@ Partial Class StartupControl_Form
         OPT_RecentFluid.SetBounds(14, 146, 170, 20)
         OPT_RecentFluid.AutoSize = False
         CMB_RecentFluids.Name = "CMB_RecentFluids"
-        CMB_RecentFluids.SetBounds(32, 168, 326, 21)
+        CMB_RecentFluids.SetBounds(32, 168, 280, 21)
         CMB_RecentFluids.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         LBL_FluidPressure.Name = "LBL_FluidPressure"
         LBL_FluidPressure.SetBounds(10, 198, 85, 18)
@@ -284,9 +284,9 @@ Partial Class StartupControl_Form
         LBL_ModelPrefSummary.Name = "LBL_ModelPrefSummary"
         LBL_ModelPrefSummary.SetBounds(20, 294, 348, 74)
         BTN_Modify.Name = "BTN_Modify"
-        BTN_Modify.SetBounds(20, 368, 120, 25)
+        BTN_Modify.SetBounds(20, 404, 110, 30)
         LBL_SettingsAppConfig.Name = "LBL_SettingsAppConfig"
-        LBL_SettingsAppConfig.SetBounds(146, 372, 232, 18)
+        LBL_SettingsAppConfig.SetBounds(20, 368, 290, 32)
         BTN_BuildModel.Name = "BTN_BuildModel"
         BTN_BuildModel.SetBounds(140, 404, 120, 30)
         BTN_BuildModel.Text = "Build Model"
@@ -360,7 +360,7 @@ Partial Class StartupControl_Form
         CHK_DontShowAgain.SetBounds(18, 516, 300, 20)
         CHK_DontShowAgain.AutoSize = False
         BTN_GoToWorkspace.Name = "BTN_GoToWorkspace"
-        BTN_GoToWorkspace.SetBounds(880, 508, 135, 30)
+        BTN_GoToWorkspace.SetBounds(855, 508, 160, 30)
         LBL_PulsePak.Name = "LBL_PulsePak"
         LBL_PulsePak.SetBounds(540, 494, 300, 18)
         pnlAlert.Name = "pnlAlert"
@@ -388,7 +388,7 @@ Partial Class StartupControl_Form
         NavBarControl1.Name = "NavBarControl1"
         NavBarControl1.SetBounds(6, 6, 668, 392)
         BTN_RememberPreferences.Name = "BTN_RememberPreferences"
-        BTN_RememberPreferences.SetBounds(420, 406, 124, 28)
+        BTN_RememberPreferences.SetBounds(328, 406, 216, 28)
         BTN_Discard.Name = "BTN_Discard"
         BTN_Discard.SetBounds(550, 406, 124, 28)
         NavBarGroupUnits.Name = "NavBarGroupUnits"
