@@ -73,7 +73,7 @@ Public Class DetailedTeeCheck_Form
             .TextMatrix(0, 2) = "Arrangement"
             .TextMatrix(0, 3) = "Pipe Order" & ControlChars.CrLf & "(a,b,c)"
             ' Tall enough for the two-line "Pipe Order" header.
-            .RowHeight(0) = 450
+            .RowHeight(0) = 34
 
             For I As Integer = 0 To (.Cols - 1)
                 .FixedAlignment(I) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter

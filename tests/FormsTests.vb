@@ -178,6 +178,8 @@ Public Class FormsTests
         Using F As New DetailedTeeCheck_Form
             F.Show()
             Assert.Equal("1,2,3", F.GRD_Tees.TextMatrix(1, 3))
+            ' The tee's row stands under the two-line header, within the grid.
+            Assert.InRange(F.GRD_Tees.RowPos(2), 1, F.GRD_Tees.Height)
             F.BTN_Tees_Arrange.PerformClick()
             Assert.Equal("1,3,2", F.GRD_Tees.TextMatrix(1, 3))
             F.BTN_OK.PerformClick()
