@@ -69,7 +69,8 @@ Friend Class AnalysisSetup_Form
 
     ''' <summary>
     ''' A text box named Name for the field FieldName of Owner, filled from it; each change goes
-    ''' into the field (a table as its model-file text) and shows the sections' status again.
+    ''' into the field (a table as its model-file text) and shows the sections' status again; text
+    ''' that is no value of the field is not stored, leaves its page Undefined and refuses OK.
     ''' </summary>
     Private Function AddField(ByVal Page As TableLayoutPanel, ByVal Name As String, ByVal Owner As Object, ByVal FieldName As String) As TextBox
         Dim Field As Reflection.FieldInfo = Owner.GetType.GetField(FieldName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
@@ -80,6 +81,7 @@ Friend Class AnalysisSetup_Form
         Page.Controls.Add(Box)
         AddHandler Box.TextChanged, Sub()
                                         Dim Typed As String = Box.Text
+                                        Box.Tag = Nothing
                                         Try
                                             If Field.FieldType Is GetType(RawDataSet) Then
                                                 DirectCast(Field.GetValue(Owner), RawDataSet).ParseDataSetData(Typed, 1, False)
@@ -88,12 +90,13 @@ Friend Class AnalysisSetup_Form
                                             ElseIf Field.FieldType Is GetType(Boolean) Then
                                                 Field.SetValue(Owner, CBoolean(Typed))
                                             ElseIf Field.FieldType.IsEnum Then
-                                                Field.SetValue(Owner, [Enum].Parse(Field.FieldType, If(Typed.Trim = "", "0", Typed), True))
+                                                Field.SetValue(Owner, [Enum].Parse(Field.FieldType, Typed, True))
                                             Else
-                                                Field.SetValue(Owner, Convert.ChangeType(CDouble(Typed), Field.FieldType))
+                                                Field.SetValue(Owner, Convert.ChangeType(Double.Parse(Typed), Field.FieldType))
                                             End If
                                         Catch ex As Exception
                                             ' Text that is no value of the field leaves the field as it was.
+                                            Box.Tag = AnalysisSetup.Status.Undefined
                                         End Try
                                         RefreshStatus()
                                     End Sub
@@ -102,7 +105,7 @@ Friend Class AnalysisSetup_Form
 
     Private Sub RefreshStatus()
         For Each Status As Label In StatusLabels
-            Status.Text = "Status: " & DirectCast(Status.Tag, DataSection).Status.ToString
+            Status.Text = "Status: " & If(Status.Parent.Controls.OfType(Of TextBox).Any(Function(B) B.Tag IsNot Nothing), AnalysisSetup.Status.Undefined, DirectCast(Status.Tag, DataSection).Status).ToString
         Next
     End Sub
 
@@ -112,6 +115,13 @@ Friend Class AnalysisSetup_Form
     End Sub
 
     Private Sub BTN_OK_Click(sender As Object, e As EventArgs) Handles BTN_OK.Click
+        ' A box whose text is no value of its field refuses OK, as the valve window refuses a loss that is not a number.
+        Dim NoValue As TextBox = StatusLabels.SelectMany(Function(S) S.Parent.Controls.OfType(Of TextBox)).FirstOrDefault(Function(B) B.Tag IsNot Nothing)
+        If NoValue IsNot Nothing Then
+            CautionBox(NoValue.Name & ": """ & NoValue.Text & """ is not a value.")
+            NoValue.Focus()
+            Exit Sub
+        End If
         ' The fluid's transfer takes the whole system data, so the sections that share it follow.
         Fluid.TransferDataToExternalObjects()
         Environment.TransferDataToExternalObjects()

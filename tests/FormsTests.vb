@@ -354,7 +354,8 @@ Public Class FormsTests
     End Sub
 
     ' Job 44 through Analysis Setup: the fluid page shows the model's temperature; Cancel leaves it,
-    ' OK takes 150 deg. F in, and the run then has water at 150 deg. F: 61.20 lbm/ft3 (IF97).
+    ' OK refuses an emptied field and takes 150 deg. F in, and the run then has water at 150 deg. F:
+    ' 61.20 lbm/ft3 (IF97).
     <Fact>
     Public Sub AnalysisSetupFluidPageChangesTheRun()
         RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
@@ -365,6 +366,13 @@ Public Class FormsTests
                     F.Show()
                     Dim Temperature As Control = F.Controls.Find("Temperature", True).Single
                     Assert.Equal("70", Temperature.Text)
+                    If Answer = "OK" Then
+                        ' An emptied field is not taken as 0: OK is refused and the model keeps 70 deg. F.
+                        Temperature.Text = ""
+                        AnswerNextDialog("OK")
+                        DirectCast(F.AcceptButton, Button).PerformClick()
+                        Assert.Equal(70.0!, ComponentData.SystemData.Temperature)
+                    End If
                     Temperature.Text = "150"
                     DirectCast(If(Answer = "OK", F.AcceptButton, F.CancelButton), Button).PerformClick()
                 End Using
