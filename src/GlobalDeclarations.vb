@@ -420,7 +420,6 @@ Partial Public Module GlobalDeclarations
         Centrifugal
         PositiveDisplacement
         CentrifugalInterstageBleed
-        None
     End Enum
 
     Public Enum PumpCtrlTypeEnum

@@ -147,7 +147,7 @@ Partial Friend Class Pump
         PositiveDisplacement = 1
         PumpAsTurbine = 4
         HydraulicTurbine = 3
-        DynamicPumpCurve = 4
+        DynamicPumpCurve = 7
         ImportedPerformanceCurve = 5
         LibraryPump = 6
         TakeoffPump = 2

@@ -168,8 +168,8 @@ Friend Class RENVEVIADiagramAnnotationLine
                 Exit Sub
             End If
         Next
-        ' No anchor is near enough; BottomCenter is chosen without moving the point here, and
-        ' ALign then moves it.
+        ' No anchor is near enough; BottomCenter is chosen. The point is moved in neither case:
+        ' ALign moves it.
         lockedalign = ContentAlignment.BottomCenter
     End Sub
 

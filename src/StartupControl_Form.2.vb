@@ -318,14 +318,12 @@ Partial Friend Class StartupControl_Form
     Private Sub FillTemperatureUnits()
 
         LoadUnitsInCombo(CMB_TemperatureUnits, 7)
-        CMB_TemperatureUnits.AFTListSetSelectedItem(UnitFamily(7).GetCustomIndex(ParameterData.PreferredUnits(7)), True)
 
     End Sub
 
     Private Sub FillPressureUnits()
 
         LoadUnitsInCombo(CMB_PressureUnits, 6)
-        CMB_PressureUnits.AFTListSetSelectedItem(UnitFamily(6).GetCustomIndex(ParameterData.PreferredUnits(6)), True)
 
     End Sub
 
