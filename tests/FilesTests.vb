@@ -2,7 +2,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Answers the modal windows (message boxes, dialogs) that a path opens while it is in use: each
-''' is closed with Answer, and its text is kept in Texts.
+''' is closed with Answer, or handed once to Answering where that is set, and its text is kept in
+''' Texts.
 ''' </summary>
 Friend NotInheritable Class DialogAnswerer
     Implements IDisposable
@@ -18,9 +19,13 @@ Friend NotInheritable Class DialogAnswerer
     ''' <summary>A file dialog gets this name typed in and is accepted.</summary>
     Friend FileName As String
 
+    ''' <summary>Answers a window itself, in that window's message loop, so that a window it opens is answered too.</summary>
+    Friend Answering As Action(Of Form)
+    Private ReadOnly Answered As New HashSet(Of Form)
+
     Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
         For Each Window As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not Window.Modal Then Continue For
+            If Not Window.Modal OrElse Answered.Contains(Window) Then Continue For
             Dim NameBox As ComboBox = FindControls(Window).OfType(Of ComboBox).FirstOrDefault(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown)
             If FileName IsNot Nothing AndAlso NameBox IsNot Nothing AndAlso Window.AcceptButton IsNot Nothing Then
                 NameBox.Text = FileName
@@ -29,7 +34,12 @@ Friend NotInheritable Class DialogAnswerer
             End If
             Dim Message As Reflection.FieldInfo = Window.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Texts.Add(If(Message Is Nothing, Window.Text, CStr(Message.GetValue(Window))))
-            Window.DialogResult = Answer
+            If Answering Is Nothing Then
+                Window.DialogResult = Answer
+            Else
+                Answered.Add(Window)
+                Window.BeginInvoke(Answering, Window)
+            End If
         Next
     End Sub
 

@@ -21,6 +21,24 @@ Public Class StartTests
         Assert.Equal(0, ProdSerialNum)
     End Sub
 
+    ' Jobs 10 and 11: with no key the start shows the key diagnostics and then says that the
+    ' program shuts down; here, beside the test runner, they find no interop file to try the key
+    ' with and no NetHasp.ini. The start then ends, logging out of the key sessions that a passed
+    ' check keeps: none.
+    <Fact>
+    Public Sub StartWithNoKeyShowsTheKeyDiagnosticsAndEnds()
+        Dim Report() As String = {}
+        Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                   If TypeOf Window Is General_Info_Form Then Report = CType(Window, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(Line) Line.ToString).ToArray
+                                                                   Window.DialogResult = DialogResult.OK
+                                                               End Sub}
+            Start_Mod.Main()
+            Assert.Equal({"USB Key Diagnostics", AFTAppName & " will now shut down."}, Answers.Texts)
+        End Using
+        Assert.Contains("Could not find the file: Interop.AKSHASP.dll", Report)
+        Assert.Contains("The NetHasp.ini file does not exist in the application folder.", Report)
+    End Sub
+
     ' Job 5: PFA is used only with its licence found on the key; with no key it is off from the
     ' start, and a fast-track model that asks for it leaves it off.
     <Fact>
