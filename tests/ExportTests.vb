@@ -22,27 +22,6 @@ Public Class ExportTests
         FormInputFillData()
     End Sub
 
-    ''' <summary>Answers the next modal window that opens, once it is shown.</summary>
-    Friend Shared Sub AnswerNextWindow(ByVal Answer As Action(Of Form))
-        Dim Ticker As New Timer With {.Interval = 100}
-        AddHandler Ticker.Tick, Sub()
-                                    Dim Window As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Modal AndAlso F.Visible)
-                                    If Window Is Nothing Then Exit Sub
-                                    Ticker.Dispose()
-                                    Answer(Window)
-                                End Sub
-        Ticker.Start()
-    End Sub
-
-    ''' <summary>Answers the next file dialog with FileName.</summary>
-    Friend Shared Sub AnswerFileDialog(ByVal FileName As String)
-        AnswerNextWindow(Sub(Dialog)
-                             Dim Items = Dialog.Controls.Cast(Of Control)
-                             Items.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                             Items.OfType(Of Button).First(Function(B) B.Text = "Save" OrElse B.Text = "Open").PerformClick()
-                         End Sub)
-    End Sub
-
     Private Shared Function TempFile(ByVal Extension As String) As String
         Return Path.Combine(Path.GetTempPath(), "ExportTests_" & Guid.NewGuid.ToString("N") & Extension)
     End Function
@@ -56,8 +35,9 @@ Public Class ExportTests
         OpenModel()
         Try
             FORMMDI.SetActiveForm(FORMInput)
-            AnswerFileDialog(FileName)
-            SaveOutputFileAsDialog()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                SaveOutputFileAsDialog()
+            End Using
             Dim Text As String = File.ReadAllText(FileName)
             Assert.Contains("*** Pipe Input Table ***", Text)
             Assert.Matches("(?m)^\s+1\s+Main\s+1000\s+feet\s+6\s*$", Text)
@@ -76,13 +56,10 @@ Public Class ExportTests
         OpenModel()
         Try
             OutputFilePathName = FileName
-            Dim Shown As String = ""
-            AnswerNextWindow(Sub(Window)
-                                 Shown = Window.GetType.Name
-                                 Window.Controls.OfType(Of Button).First.PerformClick()
-                             End Sub)
-            FORMMDI.MNU_FileSaveOutput(False)
-            Assert.Contains("MessageBox", Shown)
+            Using Answers As New DialogAnswerer
+                FORMMDI.MNU_FileSaveOutput(False)
+                Assert.Equal({"There is no output to save. Run the model first."}, Answers.Texts)
+            End Using
             Assert.False(File.Exists(FileName))
         Finally
             OutputFilePathName = ""
@@ -138,15 +115,17 @@ Public Class ExportTests
             PrintPageConfigsInitialize(True)
             FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Supply", .Location = New PointF(10, 10)})
             FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Outlet", .Location = New PointF(680, 10)})
-            AnswerNextWindow(Sub(PrintWindow)
-                                 AnswerNextWindow(Sub(Pages)
-                                                      CType(Pages, PrintPageColRow_Form).ComboBox1.SelectedIndex = 1
-                                                      CType(Pages, PrintPageColRow_Form).Button1.PerformClick()
-                                                  End Sub)
-                                 CType(PrintWindow, Print_Form).BTN_Pages.PerformClick()
-                                 CType(PrintWindow, Print_Form).BTN_Cancel.PerformClick()
-                             End Sub)
-            PrintWorkspaceDialog()
+            Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                       If TypeOf Window Is PrintPageColRow_Form Then
+                                                                           CType(Window, PrintPageColRow_Form).ComboBox1.SelectedIndex = 1
+                                                                           CType(Window, PrintPageColRow_Form).Button1.PerformClick()
+                                                                       Else
+                                                                           CType(Window, Print_Form).BTN_Pages.PerformClick()
+                                                                           CType(Window, Print_Form).BTN_Cancel.PerformClick()
+                                                                       End If
+                                                                   End Sub}
+                PrintWorkspaceDialog()
+            End Using
             Assert.Equal(200.0!, PrintPageConfigs(Printer_Mod.ExportEnum.none).Scaling)
 
             FORMWorkspace.DiagramWS.AFTPageConfiguration = PrintPageConfigs(Printer_Mod.ExportEnum.none).Clone()
@@ -192,13 +171,14 @@ Public Class ExportTests
                     New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_P_IN, .OutputDisplayUnits = "psia"},
                     New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_V_AVG, .OutputDisplayUnits = "feet/sec"}}
                 ComponentData.OutputData.NumPipeParamsUsed = 2
-                AnswerNextWindow(Sub(Window)
-                                     Dim Apply As ApplyUnits_Form = CType(Window, ApplyUnits_Form)
-                                     Apply.BTN_None.PerformClick()
-                                     Apply.LST_Units.SetItemChecked(UnitTypeEnum.utPressure, True)
-                                     Apply.BTN_OK.PerformClick()
-                                 End Sub)
-                Assert.True(ChangeOutputControl())
+                Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                           Dim Apply As ApplyUnits_Form = CType(Window, ApplyUnits_Form)
+                                                                           Apply.BTN_None.PerformClick()
+                                                                           Apply.LST_Units.SetItemChecked(UnitTypeEnum.utPressure, True)
+                                                                           Apply.BTN_OK.PerformClick()
+                                                                       End Sub}
+                    Assert.True(ChangeOutputControl())
+                End Using
                 Assert.Equal({"bar", "feet/sec"}, ComponentData.OutputData.DisplayOrderPipe.Skip(1).Select(Function(D) D.OutputDisplayUnits).ToArray)
 
                 ComponentData.OutputData.DisplayOrderPipe(2).OutputDisplayUnits = "psia"

@@ -361,31 +361,17 @@ Public Class FilesTests
     End Sub
 
     ' Job 8: a resource link of the start-up window opens its web page through the system's
-    ' opener (here a script that only records the address it is given).
+    ' opener (here one that only records the address it is given).
     <Fact>
     Public Sub StartupLinksOpenTheirPages()
         SetupProgram()
-        Dim Folder As String = Path.Combine(Path.GetTempPath(), "FilesTests" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(Folder)
-        Dim Opened As String = Path.Combine(Folder, "opened.txt")
-        Dim OldPath As String = Environment.GetEnvironmentVariable("PATH")
         Try
-            File.WriteAllText(Path.Combine(Folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & Opened & vbLf)
-            Diagnostics.Process.Start("chmod", "+x " & Path.Combine(Folder, "xdg-open")).WaitForExit()
-            Environment.SetEnvironmentVariable("PATH", Folder & ":" & OldPath)
             Using Start As New StartupControl_Form
                 Start.Show()
-                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Start.LLBL_OnlineTutorials, {New LinkLabelLinkClickedEventArgs(Start.LLBL_OnlineTutorials.Links(0))})
+                Assert.Equal("https://www.vendor.example/learning-center/video-tutorials", FormsTests.LinkOpenedBy(
+                    Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Start.LLBL_OnlineTutorials, {New LinkLabelLinkClickedEventArgs(Start.LLBL_OnlineTutorials.Links(0))})))
             End Using
-            Dim Waited As New Stopwatch
-            Waited.Start()
-            Do Until File.Exists(Opened) OrElse Waited.ElapsedMilliseconds > 5000
-                Threading.Thread.Sleep(50)
-            Loop
-            Assert.Equal("https://www.vendor.example/learning-center/video-tutorials", File.ReadAllText(Opened).Trim)
         Finally
-            Environment.SetEnvironmentVariable("PATH", OldPath)
-            Directory.Delete(Folder, True)
             FORMMDI.Dispose()
         End Try
     End Sub

@@ -3,33 +3,6 @@ Imports System.Drawing
 
 Public Class FormsTests
 
-    ' Answers the next dialog that opens over the program's windows: a message box by the button
-    ' with that text, a file dialog by typing the file name and pressing its Open/Save button.
-    Private Shared Sub AnswerNextDialog(ByVal Answer As String)
-        Dim T As New Timer With {.Interval = 50}
-        AddHandler T.Tick, Sub()
-                               For Each F As Form In Application.OpenForms
-                                   If F.GetType.Assembly IsNot GetType(Form).Assembly OrElse Not F.Modal Then Continue For
-                                   Dim Buttons = AllControls(F).OfType(Of Button)()
-                                   Dim Names = AllControls(F).OfType(Of ComboBox)().Where(Function(C) C.GetType Is GetType(ComboBox) AndAlso C.DropDownStyle = ComboBoxStyle.DropDown)
-                                   T.Stop()
-                                   If Names.Any Then
-                                       Names.First.Text = Answer
-                                       Buttons.First(Function(B) B.Text.Replace("&", "") = "Open" OrElse B.Text.Replace("&", "") = "Save").PerformClick()
-                                   Else
-                                       Buttons.First(Function(B) B.Text.Replace("&", "") = Answer).PerformClick()
-                                   End If
-                                   T.Dispose()
-                                   Exit Sub
-                               Next F
-                           End Sub
-        T.Start()
-    End Sub
-
-    Private Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
-        Return Parent.Controls.Cast(Of Control).SelectMany(Function(C) {C}.Concat(AllControls(C)))
-    End Function
-
     ' Two reservoirs joined by two pipes, through a valve.
     Private Shared Sub SmallModel()
         SetupProgram()
@@ -63,17 +36,20 @@ Public Class FormsTests
             F.BTN_UpdateAddDA.PerformClick()
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", ComponentData.DesignAlertMgr.DesignAlertSet(1).DASetName)
-            AnswerNextDialog(FileName)
-            F.mSave.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                F.mSave.PerformClick()
+            End Using
             Assert.Contains("[DESIGN ALERTS]", File.ReadAllText(FileName))
             Assert.Equal("2", String.Join(",", ComponentData.DesignAlertMgr.DesignAlertSet(1).ObjectTags))
             F.TVW_ExistingDAs.SelectedNode = F.TVW_ExistingDAs.Nodes(0)
             Assert.True(F.BTN_DeleteDesignAlert.Enabled)
-            AnswerNextDialog("Yes")
-            F.BTN_DeleteDesignAlert.PerformClick()
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                F.BTN_DeleteDesignAlert.PerformClick()
+            End Using
             Assert.Equal(0, ComponentData.DesignAlertMgr.NumDesignAlertSets)
-            AnswerNextDialog(FileName)
-            F.mLoad.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                F.mLoad.PerformClick()
+            End Using
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", F.TVW_ExistingDAs.Nodes(0).Text)
             F.BTN_OK.PerformClick()
@@ -119,8 +95,9 @@ Public Class FormsTests
             F.BTN_Hide.PerformClick()
             Assert.Equal(-1, Mgr.Annotation(2).Hidden)
             F.GRD_Annotations.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, 1, 0, 1, 0) = C1.Win.C1FlexGrid.Classic.CellCheckedSettings.flexChecked
-            AnswerNextDialog("Yes")
-            F.BTN_RemoveScenario.PerformClick()
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                F.BTN_RemoveScenario.PerformClick()
+            End Using
         End Using
         Assert.Equal(0, Mgr.Annotation(1).NumScenariosShown)
         Assert.False(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
@@ -254,8 +231,9 @@ Public Class FormsTests
                 Assert.Equal("10", F.TXT_Loss.Text)
                 Assert.True(F.OPT_Loss_KConstant.Checked)
                 F.TXT_Loss.Text = "ten"
-                AnswerNextDialog("OK")
-                F.BTN_OK.PerformClick()
+                Using Answers As New DialogAnswerer
+                    F.BTN_OK.PerformClick()
+                End Using
                 Assert.Equal(10.0!, JctObj(2).JValve.LossValue)
                 F.TXT_Loss.Text = "20"
                 F.BTN_OK.PerformClick()
@@ -285,7 +263,7 @@ Public Class FormsTests
     End Function
 
     ' The link the last call of Act opened.
-    Private Shared Function LinkOpenedBy(ByVal Act As Action) As String
+    Friend Shared Function LinkOpenedBy(ByVal Act As Action) As String
         File.Delete(OpenedLinks)
         Act()
         For i As Integer = 1 To 100
@@ -313,8 +291,9 @@ Public Class FormsTests
             Dim Downloaded As String = Path.Combine(Path.GetTempPath, "pump.iqx")
             File.WriteAllText(Downloaded, "<pump/>")
             F.OPT_IQDataSource_PreviouslyDownloaded.Checked = True
-            AnswerNextDialog(Downloaded)
-            F.btn_FileOpen.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = Downloaded}
+                F.btn_FileOpen.PerformClick()
+            End Using
             Assert.Equal(DialogResult.OK, F.DialogResult)
             Assert.Equal(Downloaded, F.FileInfos.Single.FullName)
         End Using
@@ -393,8 +372,9 @@ Public Class FormsTests
         Using F As New ExtendedOptions_Form(New AnalysisSetup.MiscData)
             F.Show()
             Assert.True(F.OPT_LossModel_Darby3K.Checked)
-            AnswerNextDialog("No")
-            F.OPT_LossModel_Traditional.Checked = True
+            Using Answers As New DialogAnswerer(DialogResult.No)
+                F.OPT_LossModel_Traditional.Checked = True
+            End Using
             Assert.True(F.OPT_LossModel_Darby3K.Checked)
         End Using
     End Sub
@@ -412,8 +392,9 @@ Public Class FormsTests
             Assert.True(UC.OPT_Fittings_None.Checked)
             UC.BTN_NonNewtonianAppDefault.PerformClick()
             UC.TransferATKFInfo()
-            AnswerNextDialog("Yes")
-            UC.BTN_SetAsDefault.PerformClick()
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                UC.BTN_SetAsDefault.PerformClick()
+            End Using
         End Using
         With ComponentData.SystemData
             Assert.Equal(ComponentData.kcorrectTypeEnum.kcorrectATKF, CType(.KCorrectForNonnewtonianMethod, ComponentData.kcorrectTypeEnum))
@@ -556,8 +537,9 @@ Public Class FormsTests
         Assert.Equal(Service.AFTAPIGetCurrentModelAndScenario, Service.AFTAPIGetCurrentModelAndScenario)
 
         Dim Administrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
-        If Not Administrator Then AnswerNextDialog("OK")
-        Assert.Equal(Administrator, AFTAPI.HostOpen())
+        Using Answers As New DialogAnswerer
+            Assert.Equal(Administrator, AFTAPI.HostOpen())
+        End Using
         AFTAPI.HostClose()
     End Sub
 
@@ -595,8 +577,9 @@ Public Class FormsTests
         Assert.StartsWith("https://docs.example/helpdocs/", Help(HelpSource.HelpEnum.Scenario_Manager).URL)
         Dim Log As String = BuildFilePath("HelpFileDebug.txt", 1, 0)
         Help.OfflineMode = True
-        AnswerNextDialog("OK")
-        Help(HelpSource.HelpEnum.Annotations).OpenHelpFile()
+        Using Answers As New DialogAnswerer
+            Help(HelpSource.HelpEnum.Annotations).OpenHelpFile()
+        End Using
         Assert.Contains("Launching acrobat to the named destination (Annotations) for the enum (Annotations) failed.", File.ReadAllText(Log))
     End Sub
 

@@ -61,19 +61,22 @@ Public Class GraphsTests
             FORMGraph.GraphSeriesAddPoint(Curve, 0, 10)
             FORMGraph.GraphSeriesAddPoint(Curve, 100, 40)
             FORMGraph.GRA_Data.Series.Add(Curve)
-            ExportTests.AnswerFileDialog(Csv)
-            SaveGraphDataDialog(",")
+            Using Answers As New DialogAnswerer With {.FileName = Csv}
+                SaveGraphDataDialog(",")
+            End Using
             Assert.Equal({"0,10", "100,40"}, File.ReadAllLines(Csv).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
 
             File.WriteAllText(Txt, "0" & vbTab & "1.5" & vbTab & "2" & vbCrLf & "10" & vbTab & "3" & vbTab & "4")
-            ExportTests.AnswerFileDialog(Txt)
-            OpenGraphData()
+            Using Answers As New DialogAnswerer With {.FileName = Txt}
+                OpenGraphData()
+            End Using
             Assert.Equal(3, FORMGraph.GRA_Data.Series.Count)
             Assert.Equal({1.5, 3.0}, FORMGraph.GRA_Data.Series(1).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
             Assert.Equal({2.0, 4.0}, FORMGraph.GRA_Data.Series(2).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
 
-            ExportTests.AnswerFileDialog(Bmp)
-            SaveGraphDialog()
+            Using Answers As New DialogAnswerer With {.FileName = Bmp}
+                SaveGraphDialog()
+            End Using
             Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Bmp), 0, 2))
         Finally
             FORMMDI.Close()

@@ -38,8 +38,9 @@ Public Class SizingTests
             Assert.True(Sizing.PNL_UndefinedItems.Visible)
             Assert.True(Sizing.GRP_Objective.Expanded)
 
-            ExportTests.AnswerFileDialog(FileName)
-            Sizing.BTN_Save.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                Sizing.BTN_Save.PerformClick()
+            End Using
             Dim Text As String = File.ReadAllText(FileName)
             Assert.Contains("Undefined Sizing Items for: ", Text)
             Assert.Matches("Sizing Objective:\r?\n(.*\r?\n)*No goal has been set for the sizing\.", Text)
