@@ -86,14 +86,22 @@ Public Class FilesTests
     End Sub
 
     ' Jobs 13/14/15: an untitled model saved through Save As (its name typed in the save dialog)
-    ' becomes the project and the first recent file, its lock is taken, and the model opened again
-    ' through the open dialog is the same model: its pipes, junctions, connections and data, and its
-    ' fluid and conditions.
+    ' becomes the project and the first recent file, its lock is taken; File New starts from empty
+    ' project objects (no heat transfer, no scenario but the base, an empty workspace, a message
+    ' manager for the run), and the model opened again through the open dialog is the same model:
+    ' its pipes (a name with a comma, length, diameter, bends), junctions (a valve's open percent
+    ' data), connections and data, and its fluid and conditions.
     <Fact>
     Public Sub SavedModelOpensAsTheSameModel()
-        Dim Saved As String = SaveSmallModel()
+        Dim Saved As String = SaveSmallModel(Sub()
+                                                 BuildSmallModel()
+                                                 PipeObj(1).SetVertex(1, 10, 20) : PipeObj(1).SetVertex(2, 110, 20)
+                                                 JctObj(2).JValve.OpenPctInfo.AddXYData(50, 20, 1, 0, False)
+                                                 JctObj(2).JValve.OpenPctInfo.AddXYData(100, 90, 1, 0, False)
+                                             End Sub)
         Try
             Dim PipeLines() As String = {PipeObj(1).BuildData, PipeObj(2).BuildData}
+            Dim JctLines() As String = {JctObj(1).BuildData, JctObj(2).BuildData, JctObj(3).BuildData}
             Assert.True(ModelFileSaveSuccessful())
             Assert.Equal(Saved, LastFile(1))
             Assert.Contains("Small.fth", FORMMDI.Text)
@@ -101,8 +109,17 @@ Public Class FilesTests
             Assert.Contains("User: ", File.ReadAllText(ProjectPathNameLocked(Saved)))
             Assert.StartsWith("AFT FATHOM VERSION", File.ReadLines(Saved).First)
 
+            ComponentData.SystemData.VariableProperties = 1
+            ComponentData.ScenarioMgr.AddScenario("Second", 1)
+            MessageManager = Nothing
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.MNU_FileNew()
             Assert.Equal(0, MaxPipeIndex)
+            Assert.Equal(0, ComponentData.SystemData.VariableProperties)
+            Assert.Equal(0, ComponentData.ScenarioMgr.GetScenarioIndex("Second"))
+            Assert.Empty(FORMWorkspace.DiagramWS.Document)
+            Assert.NotNull(MessageManager)
+            Assert.Equal("Untitled", ProjectName)
             Using Answers As New DialogAnswerer With {.FileName = Saved}
                 OpenProjectDialog()
                 Assert.Empty(Answers.Texts)
@@ -112,6 +129,12 @@ Public Class FilesTests
             Assert.Equal(2, MaxPipeIndex)
             Assert.Equal(3, MaxJctIndex)
             Assert.Equal(PipeLines, {PipeObj(1).BuildData, PipeObj(2).BuildData})
+            Assert.Equal(JctLines, {JctObj(1).BuildData, JctObj(2).BuildData, JctObj(3).BuildData})
+            Assert.Equal("Line, 1", PipeObj(1).Name)
+            Assert.Equal(100.0, PipeObj(1).LengthTotalFeet, 6)
+            Assert.Equal(5 / 12, PipeObj(1).IDFeet(diaChangeEnum.diaInput), 6)
+            Assert.Equal(110.0!, PipeObj(1).Xwksp(2))
+            Assert.Equal(75.0, JctObj(2).JValve.GetOpenPctFromCV(55), 6)
             For i As Integer = 1 To 3
                 Assert.Equal("J" & i.ToString, JctObj(i).Name)
                 Assert.Equal(10.0! * i, JctObj(i).Elevation)
@@ -146,6 +169,27 @@ Public Class FilesTests
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)
         End Try
+    End Sub
+
+    ' Job 14: the toolbox section of the model file lists the tools set aside only for junction types this
+    ' program has.
+    <Fact>
+    Public Sub ToolboxSectionSkipsJunctionTypesTheProgramLacks()
+        ReDim ToolboxData(29)
+        ToolboxData(1).Position = 1
+        ToolboxData(17).Position = 2
+        ToolboxData(8).Position = -1
+        ToolboxData(20).Position = -2 ' no junction type 20 in this program
+        Dim Text As String
+        Using S As New StreamWriter(New MemoryStream)
+            SaveToolboxPref(S)
+            S.Flush()
+            S.BaseStream.Position = 0
+            Text = New StreamReader(S.BaseStream).ReadToEnd
+        End Using
+        Assert.Contains("ToolsUsed=1,17", Text)
+        Assert.Contains("NumberOfToolsNotUsed=1", Text)
+        Assert.Contains("ToolsNotUsed=8", Text)
     End Sub
 
     ' The small model (or the one Build makes) saved through Save As in a new folder; returns the
@@ -378,7 +422,8 @@ Public Class FilesTests
 
     ' Jobs 4/5: asking for a module on the start-up window checks its licence, and with no key the
     ' box clears; Build Model hands the fluid, its pressure and temperature to the start, which
-    ' builds the new model with them and without the module.
+    ' builds the new model with them and without the module. The unit boxes start on the preferred
+    ' units, so the model holds psia and deg. F, and its water is taken at 50 deg. F: 62.41 lbm/ft3.
     <Fact>
     Public Sub StartupWindowBuildsAFastTrackModel()
         SetupProgram()
@@ -401,28 +446,9 @@ Public Class FilesTests
             Assert.Equal(Fluid.ASMEWaterName, ComponentData.SystemData.ProjectFluid(1).FluidName)
             Assert.Equal(2.0!, ComponentData.SystemData.Pressure)
             Assert.Equal(50.0!, ComponentData.SystemData.Temperature)
-        Finally
-            FORMMDI.Close()
-        End Try
-    End Sub
-
-    ' Job 4: the unit boxes start on the preferred units, so a fast-track model of water at 14.7 and
-    ' 70 holds psia and deg. F, and its water is taken at 70 deg. F: 62.30 lbm/ft3.
-    <Fact>
-    Public Sub FastTrackModelTakesThePreferredUnits()
-        SetupProgram()
-        Try
-            Using Start As New StartupControl_Form
-                Start.Show()
-                Start.OPT_Water.Checked = True
-                Start.TXT_Pressure.Text = "14.7"
-                Start.TXT_Temperature.Text = "70"
-                Start.BTN_BuildModel.PerformClick()
-                OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
-            End Using
             Assert.Equal("psia", ComponentData.SystemData.PressureUnits)
             Assert.Equal("deg. F", ComponentData.SystemData.TemperatureUnits)
-            Assert.Equal(62.3, ComponentData.SystemData.ProjectFluid(1).DensityPureFluid * 0.06242796548856326, 2)
+            Assert.Equal(62.41, ComponentData.SystemData.ProjectFluid(1).DensityPureFluid * 0.06242796548856326, 2)
         Finally
             FORMMDI.Close()
         End Try

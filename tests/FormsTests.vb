@@ -213,9 +213,8 @@ Public Class FormsTests
 
     ' Job 42: the valve window opens with its controls laid out (the number, name and pipe frames
     ' on the window, the data tabs in its tab folder), shows the valve's loss (K 10), refuses a
-    ' loss that is not a number and writes K 20 on OK. By hand 50 ft = (f 2L/D + K) V^2/2g gives
-    ' V = 6.040 ft/s, Q = 532.3 gal/min, and the run's valve drop is K rho V^2/2 of the run's
-    ' velocity.
+    ' loss that is not a number and writes K 20 on OK, the loss that a run takes
+    ' (RunTests.ValveTakesItsLossOfTheHead).
     <Fact>
     Public Sub ValveWindowWritesTheLossTheRunTakes()
         Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
@@ -239,10 +238,8 @@ Public Class FormsTests
                 F.BTN_OK.PerformClick()
             End Using
             Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
-            RunTests.RunAndViewOutput()
-            Dim Row As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
-            Assert.Equal(532.3, CDbl(Row("Vol. Flow Rate (gal/min)")), 1.0)
-            Assert.Equal(20 * 62.3 * CDbl(Row("Velocity (feet/sec)")) ^ 2 / 2 / 32.174 / 144, DP_Jct(2), 2)
+            Assert.Equal(LossTypeENUM.lossK, CType(JctObj(2).JValve.LossType, LossTypeENUM))
+            Assert.Equal(20.0!, JctObj(2).JValve.LossValue)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()

@@ -87,10 +87,16 @@ Public Class GraphsTests
     End Sub
     ' Job 34: the visual report labels each pipe with its number, name and chosen results, colours
     ' the label by the colour map (length 1000 feet is in the ">= 500" entry) and shows the legend.
+    ' The labels stand at their objects: with the supply at (10, 20) and the outlet at (300, 20)
+    ' drawn on the workspace, the pipe's label at the middle of its line, the outlet's centred at
+    ' its workspace label's place, 20 below its centre.
     <Fact>
     Public Sub VisualReportLabelsColourMapAndLegend()
         ExportTests.OpenModel()
         Try
+            JctObj(1).CenterX = 10 : JctObj(1).CenterY = 20 : JctObj(2).CenterX = 300 : JctObj(2).CenterY = 20
+            JctObj(1).UpdateJctLabel(True) : JctObj(2).UpdateJctLabel(True) : PipeObj(1).UpdateLabel(True)
+            SetupWorkspaceObjects()
             ResetVRSettings(VisualOutput)
             With VisualOutput
                 .CurrentVRImage = 0
@@ -107,28 +113,11 @@ Public Class GraphsTests
             Assert.Equal(Color.Blue.ToArgb, FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).TextColor.ToArgb)
             Assert.StartsWith("J2", FORMVisual.LBL_ObjText(JctObj(2).VRIndex).Text)
             Assert.True(FORMVisual.PIC_Legend.Visible)
-        Finally
-            ResetVRSettings(VisualOutput)
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
-    ' Job 34, where the labels stand: with the supply at (10, 20) and the outlet at (300, 20) drawn
-    ' on the workspace, the pipe's label at the middle of its line, the outlet's centred at its
-    ' workspace label's place, 20 below its centre.
-    <Fact>
-    Public Sub VisualReportLabelsStandAtTheirObjects()
-        ExportTests.OpenModel()
-        Try
-            JctObj(1).CenterX = 10 : JctObj(1).CenterY = 20 : JctObj(2).CenterX = 300 : JctObj(2).CenterY = 20
-            JctObj(1).UpdateJctLabel(True) : JctObj(2).UpdateJctLabel(True) : PipeObj(1).UpdateLabel(True)
-            SetupWorkspaceObjects()
-            DisplayVisualReport(True, -1, False)
             Assert.Equal(New PointF(155, 20), FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).Location)
             Dim Outlet As Visual_Form.ObjTextLabel = FORMVisual.LBL_ObjText(JctObj(2).VRIndex)
             Assert.Equal(New PointF(300 - Outlet.Width / 2, 40), Outlet.Location)
         Finally
+            ResetVRSettings(VisualOutput)
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
         End Try

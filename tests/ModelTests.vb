@@ -8,37 +8,6 @@ Public Class ModelTests
         Return P
     End Function
 
-    ' A pipe and a junction written as model-file lines and read back are the same objects.
-    <Fact>
-    Public Sub PipeAndJunctionRoundTripThroughModelText()
-        Dim P As Pipe_Cls = MakePipe(7, 1, 2, 6)
-        Dim Line As String = P.BuildData()
-        Dim Q As New Pipe_Cls, IPos As Integer = 1, Err As Integer
-        Q.ParseData(Line, IPos, 0, Err)
-        Assert.Equal(0, Err)
-        Assert.Equal("Line, main", Q.Name)
-        Assert.Equal(2, Q.DownstreamJctLabel)
-        Assert.Equal(100.0, Q.LengthTotalFeet, 6)
-        Assert.Equal(0.5, Q.IDFeet(diaChangeEnum.diaInput), 6)
-        Assert.Equal(110.0!, Q.Xwksp(2))
-        Assert.Equal(Line, Q.BuildData())
-
-        Dim J As New JunctionCommon With {.Number = 2, .Elevation = 12.5!, .ElevationUnits = "feet"}
-        J.InitializeJctType(JunctionCommon.JunctionType.Valve)
-        J.Name = "Isolation valve"
-        J.JValve.LossValue = 4.2!
-        J.JValve.OpenPctInfo.AddXYData(50, 20, 1, 0, False)
-        J.JValve.OpenPctInfo.AddXYData(100, 90, 1, 0, False)
-        Dim JLine As String = J.BuildData()
-        Dim K As New JunctionCommon, JPos As Integer = 1
-        K.ParseData(JLine, JPos, 0, Err)
-        Assert.Equal(JunctionCommon.JunctionType.Valve, CType(K.JctType, JunctionCommon.JunctionType))
-        Assert.Equal("Isolation valve", K.Name)
-        Assert.Equal(4.2!, K.JValve.LossValue)
-        Assert.Equal(75.0, K.JValve.GetOpenPctFromCV(55), 6)
-        Assert.Equal(JLine, K.BuildData())
-    End Sub
-
     ' ASME '97 water against published values at 20 and 80 deg. C, 1 atm.
     <Fact>
     Public Sub WaterPropertiesAtTwoTemperatures()

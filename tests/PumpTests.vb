@@ -65,36 +65,17 @@ Public Class PumpTests
         Return RunTests.GridRow(FORMOutput.GRDLST_Summary(1), 1).ToDictionary(Function(c) String.Join(" ", c.Key.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)), Function(c) c.Value)
     End Function
 
-    ' NPSH available: (23.93 - 0.363) psia above the vapor pressure of water at 70 deg. F is
-    ' 23.57 x 144 / 62.30 = 54.47 ft.
+    ' The three columns of that summary. NPSH available: (23.93 - 0.363) psia above the vapor
+    ' pressure of water at 70 deg. F is 23.57 x 144 / 62.30 = 54.47 ft. NPSH required: 2.5 psid of
+    ' water is 2.5 x 144 / 62.30 = 5.778 ft. Efficiency at 654.5 gal/min: 40 + 78.54 - 39.54 =
+    ' 79.00 %. The power it takes is the hydraulic power over it, 46.45 psid x 144 x 1.4582 ft3/s
+    ' = 9754 ft-lbf/s = 12.53 Btu/s, over 0.79: 15.87 Btu/s.
     <Fact>
-    Public Sub NPSHAvailableTakesOffTheVaporPressure()
-        Try
-            Assert.Equal(54.47, CDbl(PumpSummaryAfterRun()("NPSHA (feet)")), 0.05)
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
-    ' NPSH required: 2.5 psid of water is 2.5 x 144 / 62.30 = 5.778 ft.
-    <Fact>
-    Public Sub NPSHRequiredGivenAsPressureReadsAsHead()
-        Try
-            Assert.Equal(5.778, CDbl(PumpSummaryAfterRun()("NPSHR (feet)")), 0.005)
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
-    ' Efficiency at 654.5 gal/min: 40 + 78.54 - 39.54 = 79.00 %. The power it takes is the
-    ' hydraulic power over it, 46.45 psid x 144 x 1.4582 ft3/s = 9754 ft-lbf/s = 12.53 Btu/s,
-    ' over 0.79: 15.87 Btu/s.
-    <Fact>
-    Public Sub EfficiencyDataGiveEfficiencyAndPower()
+    Public Sub PumpSummaryGivesNPSHAndEfficiency()
         Try
             Dim Row As Dictionary(Of String, String) = PumpSummaryAfterRun()
+            Assert.Equal(54.47, CDbl(Row("NPSHA (feet)")), 0.05)
+            Assert.Equal(5.778, CDbl(Row("NPSHR (feet)")), 0.005)
             Assert.Equal(79.0, CDbl(Row("Overall Efficiency (Percent)")), 0.05)
             Assert.Equal(15.87, CDbl(Row("Overall Power (Btu/s)")), 0.02)
         Finally

@@ -107,20 +107,7 @@ Public Class RunTests
             For Each Expected In {(1, 855.3), (2, 161.4), (3, 694.0)}
                 Assert.Equal(Expected.Item2, CDbl(GridRow(FORMOutput.GRD_PipeOutput, Expected.Item1)("Vol. Flow Rate (gal/min)")), 1.0)
             Next
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
-    ' The junction table after that run names each junction in its Name column.
-    <Fact>
-    Public Sub JunctionTableNamesTheJunctions()
-        Dim Branch As New JunctionCommon With {.Number = 4, .Name = "Branch"}
-        Branch.InitializeJctType(JunctionCommon.JunctionType.Branch)
-        BuildModel({Reservoir(1, 100), Reservoir(2, 50), Reservoir(3, 20), Branch}, {SteelPipe(1, 1, 4), SteelPipe(2, 4, 2), SteelPipe(3, 4, 3)})
-        Try
-            RunAndViewOutput()
+            ' The junction table names each junction in its Name column.
             Dim Names As IEnumerable(Of String) = Enumerable.Range(1, 4).Select(Function(r) GridRow(FORMOutput.GRDLST_JunctionOutput(0), r)("Name"))
             Assert.Equal({"Reservoir 1", "Reservoir 2", "Reservoir 3", "Branch"}, Names)
         Finally

@@ -16,7 +16,7 @@ Public Class WorkspaceTests
     ' Open and the visual report: a model of two reservoirs and a pipe with one bend, saved and
     ' opened again through the program's own save and open, shows a node per junction centred at
     ' its stored location and a link per pipe from its upstream to its downstream junction through
-    ' its bend; File New clears them; after a run the visual report holds copies of both.
+    ' its bend; after a run the visual report holds copies of both.
     <Fact>
     Public Sub OpenedModelIsDrawnOnTheWorkspaceAndTheVisualReport()
         SetupProgram()
@@ -39,7 +39,6 @@ Public Class WorkspaceTests
                 FORMMDI.MNU_FileSave()
             End Using
             FORMMDI.MNU_FileNew()
-            Assert.Empty(FORMWorkspace.DiagramWS.Document)
 
             Using Answers As New DialogAnswerer(DialogResult.No)
                 ProjectPathName = Path.Combine(Folder, "Drawn.fth") : ProjectName = "Drawn.fth"
