@@ -85,57 +85,75 @@ Public Class ExportTests
         End Try
     End Sub
 
-    ' Job 28: the output is saved as a PDF of letter pages; each section starting on a new page
-    ' gives a page for each of the model data and output sections that have content.
+    ' Job 28: after a run the output is saved as a PDF of letter pages, each section on a new page:
+    ' general, warnings, design alerts, pipes and junctions. A page is a picture of its section, the
+    ' fourth of the pipe table: its heading, then four column groups of a header line and the pipe's
+    ' line, nine lines of text.
     <Fact>
     Public Sub OutputSavedAsPdfPages()
         Dim FileName As String = TempFile(".pdf")
-        OpenModel()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
         Try
-            FORMOutput.PrintFormat.PrintModelDataExtra = True
+            RunTests.RunAndViewOutput()
             FORMOutput.PrintFormat.PrintSectionNewPage = True
             SaveOutputPDFFile(FileName)
-            Dim Pdf As String = File.ReadAllText(FileName, System.Text.Encoding.ASCII)
+            Dim Pdf As String = File.ReadAllText(FileName, System.Text.Encoding.GetEncoding(28591))
             Assert.StartsWith("%PDF", Pdf)
-            Assert.True(System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count >= 3)
+            Assert.Equal(5, System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count)
             Assert.Matches("/MediaBox\s*\[0 0 612 792\]", Pdf)
+            Dim Pictures = System.Text.RegularExpressions.Regex.Matches(Pdf, "/DCTDecode.*?stream\r?\n(.*?)endstream", System.Text.RegularExpressions.RegexOptions.Singleline)
+            Assert.Equal(9, TextLines(Pictures(3).Groups(1).Value))
         Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
             File.Delete(FileName)
         End Try
     End Sub
 
-    ' Job 29: printing the workspace over two page columns (chosen in the print window's pages
-    ' dialog) doubles the print scale, so a diagram a page wide takes two pages across.
+    ' The lines of dark text on a page's picture (JPEG bytes as Latin-1 text).
+    Private Shared Function TextLines(ByVal Jpeg As String) As Integer
+        Using Picture As New Bitmap(New MemoryStream(System.Text.Encoding.GetEncoding(28591).GetBytes(Jpeg)))
+            Dim Inked As Boolean
+            For y As Integer = 0 To Picture.Height - 1
+                Dim Dark As Boolean = Enumerable.Range(0, Picture.Width \ 2).Any(Function(x) Picture.GetPixel(2 * x, y).GetBrightness < 0.5)
+                If Dark And Not Inked Then TextLines += 1
+                Inked = Dark
+            Next
+        End Using
+    End Function
+
+    ' Job 29: with the output window in front after a run, File|Print opens the print window for
+    ' the output, its diagram options off; two page columns chosen in its pages dialog double the
+    ' print scale, and Print, with no printer installed here, says so and prints nothing.
     <Fact>
-    Public Sub WorkspacePrintSpreadsOverTheChosenPages()
-        Dim FileName As String = TempFile(".pdf")
-        OpenModel()
+    Public Sub OutputPrintSpreadsOverTheChosenPages()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
         Try
+            RunTests.RunAndViewOutput()
+            Assert.Equal(PrimaryWindowEnum.OUTPUT_WINDOW, FORMMDI.PrimaryWindowActive)
             PrintPageConfigsInitialize(True)
-            FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Supply", .Location = New PointF(10, 10)})
-            FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Outlet", .Location = New PointF(680, 10)})
+            Dim DiagramOptions As Boolean = True
             Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
-                                                                       If TypeOf Window Is PrintPageColRow_Form Then
+                                                                       If TypeOf Window Is Print_Form Then
+                                                                           DiagramOptions = CType(Window, Print_Form).GRP_Diagram.Enabled
+                                                                           CType(Window, Print_Form).BTN_Pages.PerformClick()
+                                                                           CType(Window, Print_Form).BTN_Print.PerformClick()
+                                                                       ElseIf TypeOf Window Is PrintPageColRow_Form Then
                                                                            CType(Window, PrintPageColRow_Form).ComboBox1.SelectedIndex = 1
                                                                            CType(Window, PrintPageColRow_Form).Button1.PerformClick()
                                                                        Else
-                                                                           CType(Window, Print_Form).BTN_Pages.PerformClick()
-                                                                           CType(Window, Print_Form).BTN_Cancel.PerformClick()
+                                                                           Window.DialogResult = DialogResult.OK
                                                                        End If
                                                                    End Sub}
-                PrintWorkspaceDialog()
+                Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
+                FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "&Print...").PerformClick()
+                Assert.Equal({"Print", "Select Page Columns/Rows", "No printer is installed, so nothing can be printed. Install a printer, or save the output as a PDF file."}, Answers.Texts)
             End Using
+            Assert.False(DiagramOptions)
             Assert.Equal(200.0!, PrintPageConfigs(Printer_Mod.ExportEnum.none).Scaling)
-
-            FORMWorkspace.DiagramWS.AFTPageConfiguration = PrintPageConfigs(Printer_Mod.ExportEnum.none).Clone()
-            FORMWorkspace.DiagramWS.AFTPageConfiguration.ExportAs = Printer_Mod.ExportEnum.pdf
-            FORMWorkspace.DiagramWS.AFTPageConfiguration.Filename = FileName
-            FORMWorkspace.DiagramWS.Print()
-            Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(FileName, System.Text.Encoding.ASCII), "/Type\s*/Page\b").Count)
         Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
-            File.Delete(FileName)
         End Try
     End Sub
 

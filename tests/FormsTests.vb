@@ -504,7 +504,7 @@ Public Class FormsTests
         Loaded.saveMsgs(Again)
         Assert.Equal(Archive, Again)
         Assert.Equal(2, Archive.Count)
-        Assert.Equal(Messages.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution), Loaded.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution))
+        Assert.Equal(2, Loaded.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution))
     End Sub
 
     ' Job 50: the control API sets and reads a pipe's or junction's value by its number (equal, add,
@@ -529,9 +529,16 @@ Public Class FormsTests
         Assert.Equal(22.0!, JctObj(3).JPresKnown.Pressure, 3)
         Assert.Contains("<error>No Pipe with the given tag exists</error>", Service.AFTAPIGetValue(AFTAPI.ObjectType.Pipe, 99, AFTAPI.GetParameters.PipeLength))
         Assert.Contains("<error>The parameter does not exist for this object</error>", Service.AFTAPISetIntValue(AFTAPI.ObjectType.Junction, 3, AFTAPI.SetParameters.PumpSpeed, AFTAPI.SetType.SetEqualTo, 90))
-        ' The host keeps one service: each call answers with its own XML only.
-        Assert.Equal(Service.AFTAPIGetAllObjects, Service.AFTAPIGetAllObjects)
-        Assert.Equal(Service.AFTAPIGetCurrentModelAndScenario, Service.AFTAPIGetCurrentModelAndScenario)
+        ' The host keeps one service: each call answers with its own XML only, here the model's pipes
+        ' and junctions, then its scenario.
+        Dim Objects As String = Service.AFTAPIGetAllObjects
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(Objects, "<Result>").Count)
+        Assert.Matches("<pipe>\s*<name>Discharge</name>\s*<number>7</number>\s*<index>2</index>\s*</pipe>", Objects)
+        Assert.Matches("<junction>\s*<name>J2</name>\s*<number>2</number>\s*<type>jctValve</type>\s*<index>2</index>\s*</junction>", Objects)
+        Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(Objects, "<junction>").Count)
+        Dim Current As String = Service.AFTAPIGetCurrentModelAndScenario
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(Current, "<Result>").Count)
+        Assert.Contains("<currentScenario>Base Scenario</currentScenario>", Current)
 
         Dim Administrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
         Using Answers As New DialogAnswerer
