@@ -112,14 +112,16 @@ Public Class ExportTests
 
     ' The lines of dark text on a page's picture (JPEG bytes as Latin-1 text).
     Private Shared Function TextLines(ByVal Jpeg As String) As Integer
+        Dim Lines As Integer, Inked As Boolean
         Using Picture As New Bitmap(New MemoryStream(System.Text.Encoding.GetEncoding(28591).GetBytes(Jpeg)))
-            Dim Inked As Boolean
             For y As Integer = 0 To Picture.Height - 1
-                Dim Dark As Boolean = Enumerable.Range(0, Picture.Width \ 2).Any(Function(x) Picture.GetPixel(2 * x, y).GetBrightness < 0.5)
-                If Dark And Not Inked Then TextLines += 1
+                Dim Row As Integer = y
+                Dim Dark As Boolean = Enumerable.Range(0, Picture.Width \ 2).Any(Function(x) Picture.GetPixel(2 * x, Row).GetBrightness < 0.5)
+                If Dark And Not Inked Then Lines += 1
                 Inked = Dark
             Next
         End Using
+        Return Lines
     End Function
 
     ' Job 29: with the output window in front after a run, File|Print opens the print window for

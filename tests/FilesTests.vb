@@ -171,8 +171,8 @@ Public Class FilesTests
         End Try
     End Sub
 
-    ' Job 14: the toolbox section of the model file lists the tools set aside only for junction types this
-    ' program has.
+    ' Job 14: the toolbox section of the model file lists the tools set aside only for junction
+    ' types this program has.
     <Fact>
     Public Sub ToolboxSectionSkipsJunctionTypesTheProgramLacks()
         ReDim ToolboxData(29)
