@@ -22,27 +22,6 @@ Public Class ExportTests
         FormInputFillData()
     End Sub
 
-    ''' <summary>Answers the next modal window that opens, once it is shown.</summary>
-    Friend Shared Sub AnswerNextWindow(ByVal Answer As Action(Of Form))
-        Dim Ticker As New Timer With {.Interval = 100}
-        AddHandler Ticker.Tick, Sub()
-                                    Dim Window As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Modal AndAlso F.Visible)
-                                    If Window Is Nothing Then Exit Sub
-                                    Ticker.Dispose()
-                                    Answer(Window)
-                                End Sub
-        Ticker.Start()
-    End Sub
-
-    ''' <summary>Answers the next file dialog with FileName.</summary>
-    Friend Shared Sub AnswerFileDialog(ByVal FileName As String)
-        AnswerNextWindow(Sub(Dialog)
-                             Dim Items = Dialog.Controls.Cast(Of Control)
-                             Items.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                             Items.OfType(Of Button).First(Function(B) B.Text = "Save" OrElse B.Text = "Open").PerformClick()
-                         End Sub)
-    End Sub
-
     Private Shared Function TempFile(ByVal Extension As String) As String
         Return Path.Combine(Path.GetTempPath(), "ExportTests_" & Guid.NewGuid.ToString("N") & Extension)
     End Function
@@ -56,8 +35,9 @@ Public Class ExportTests
         OpenModel()
         Try
             FORMMDI.SetActiveForm(FORMInput)
-            AnswerFileDialog(FileName)
-            SaveOutputFileAsDialog()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                SaveOutputFileAsDialog()
+            End Using
             Dim Text As String = File.ReadAllText(FileName)
             Assert.Contains("*** Pipe Input Table ***", Text)
             Assert.Matches("(?m)^\s+1\s+Main\s+1000\s+feet\s+6\s*$", Text)
@@ -76,13 +56,10 @@ Public Class ExportTests
         OpenModel()
         Try
             OutputFilePathName = FileName
-            Dim Shown As String = ""
-            AnswerNextWindow(Sub(Window)
-                                 Shown = Window.GetType.Name
-                                 Window.Controls.OfType(Of Button).First.PerformClick()
-                             End Sub)
-            FORMMDI.MNU_FileSaveOutput(False)
-            Assert.Contains("MessageBox", Shown)
+            Using Answers As New DialogAnswerer
+                FORMMDI.MNU_FileSaveOutput(False)
+                Assert.Equal({"There is no output to save. Run the model first."}, Answers.Texts)
+            End Using
             Assert.False(File.Exists(FileName))
         Finally
             OutputFilePathName = ""
@@ -108,55 +85,77 @@ Public Class ExportTests
         End Try
     End Sub
 
-    ' Job 28: the output is saved as a PDF of letter pages; each section starting on a new page
-    ' gives a page for each of the model data and output sections that have content.
+    ' Job 28: after a run the output is saved as a PDF of letter pages, each section on a new page:
+    ' general, warnings, design alerts, pipes and junctions. A page is a picture of its section, the
+    ' fourth of the pipe table: its heading, then four column groups of a header line and the pipe's
+    ' line, nine lines of text.
     <Fact>
     Public Sub OutputSavedAsPdfPages()
         Dim FileName As String = TempFile(".pdf")
-        OpenModel()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
         Try
-            FORMOutput.PrintFormat.PrintModelDataExtra = True
+            RunTests.RunAndViewOutput()
             FORMOutput.PrintFormat.PrintSectionNewPage = True
             SaveOutputPDFFile(FileName)
-            Dim Pdf As String = File.ReadAllText(FileName, System.Text.Encoding.ASCII)
+            Dim Pdf As String = File.ReadAllText(FileName, System.Text.Encoding.GetEncoding(28591))
             Assert.StartsWith("%PDF", Pdf)
-            Assert.True(System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count >= 3)
+            Assert.Equal(5, System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count)
             Assert.Matches("/MediaBox\s*\[0 0 612 792\]", Pdf)
+            Dim Pictures = System.Text.RegularExpressions.Regex.Matches(Pdf, "/DCTDecode.*?stream\r?\n(.*?)endstream", System.Text.RegularExpressions.RegexOptions.Singleline)
+            Assert.Equal(9, TextLines(Pictures(3).Groups(1).Value))
         Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
             File.Delete(FileName)
         End Try
     End Sub
 
-    ' Job 29: printing the workspace over two page columns (chosen in the print window's pages
-    ' dialog) doubles the print scale, so a diagram a page wide takes two pages across.
-    <Fact>
-    Public Sub WorkspacePrintSpreadsOverTheChosenPages()
-        Dim FileName As String = TempFile(".pdf")
-        OpenModel()
-        Try
-            PrintPageConfigsInitialize(True)
-            FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Supply", .Location = New PointF(10, 10)})
-            FORMWorkspace.DiagramWS.Document.Add(New Northwoods.Go.GoText With {.Text = "Outlet", .Location = New PointF(680, 10)})
-            AnswerNextWindow(Sub(PrintWindow)
-                                 AnswerNextWindow(Sub(Pages)
-                                                      CType(Pages, PrintPageColRow_Form).ComboBox1.SelectedIndex = 1
-                                                      CType(Pages, PrintPageColRow_Form).Button1.PerformClick()
-                                                  End Sub)
-                                 CType(PrintWindow, Print_Form).BTN_Pages.PerformClick()
-                                 CType(PrintWindow, Print_Form).BTN_Cancel.PerformClick()
-                             End Sub)
-            PrintWorkspaceDialog()
-            Assert.Equal(200.0!, PrintPageConfigs(Printer_Mod.ExportEnum.none).Scaling)
+    ' The lines of dark text on a page's picture (JPEG bytes as Latin-1 text).
+    Private Shared Function TextLines(ByVal Jpeg As String) As Integer
+        Dim Lines As Integer, Inked As Boolean
+        Using Picture As New Bitmap(New MemoryStream(System.Text.Encoding.GetEncoding(28591).GetBytes(Jpeg)))
+            For y As Integer = 0 To Picture.Height - 1
+                Dim Row As Integer = y
+                Dim Dark As Boolean = Enumerable.Range(0, Picture.Width \ 2).Any(Function(x) Picture.GetPixel(2 * x, Row).GetBrightness < 0.5)
+                If Dark And Not Inked Then Lines += 1
+                Inked = Dark
+            Next
+        End Using
+        Return Lines
+    End Function
 
-            FORMWorkspace.DiagramWS.AFTPageConfiguration = PrintPageConfigs(Printer_Mod.ExportEnum.none).Clone()
-            FORMWorkspace.DiagramWS.AFTPageConfiguration.ExportAs = Printer_Mod.ExportEnum.pdf
-            FORMWorkspace.DiagramWS.AFTPageConfiguration.Filename = FileName
-            FORMWorkspace.DiagramWS.Print()
-            Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(FileName, System.Text.Encoding.ASCII), "/Type\s*/Page\b").Count)
+    ' Job 29: with the output window in front after a run, File|Print opens the print window for
+    ' the output, its diagram options off; two page columns chosen in its pages dialog double the
+    ' print scale, and Print, with no printer installed here, says so and prints nothing.
+    <Fact>
+    Public Sub OutputPrintSpreadsOverTheChosenPages()
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            Assert.Equal(PrimaryWindowEnum.OUTPUT_WINDOW, FORMMDI.PrimaryWindowActive)
+            PrintPageConfigsInitialize(True)
+            Dim DiagramOptions As Boolean = True
+            Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                       If TypeOf Window Is Print_Form Then
+                                                                           DiagramOptions = CType(Window, Print_Form).GRP_Diagram.Enabled
+                                                                           CType(Window, Print_Form).BTN_Pages.PerformClick()
+                                                                           CType(Window, Print_Form).BTN_Print.PerformClick()
+                                                                       ElseIf TypeOf Window Is PrintPageColRow_Form Then
+                                                                           CType(Window, PrintPageColRow_Form).ComboBox1.SelectedIndex = 1
+                                                                           CType(Window, PrintPageColRow_Form).Button1.PerformClick()
+                                                                       Else
+                                                                           Window.DialogResult = DialogResult.OK
+                                                                       End If
+                                                                   End Sub}
+                Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
+                FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "&Print...").PerformClick()
+                Assert.Equal({"Print", "Select Page Columns/Rows", "No printer is installed, so nothing can be printed. Install a printer, or save the output as a PDF file."}, Answers.Texts)
+            End Using
+            Assert.False(DiagramOptions)
+            Assert.Equal(200.0!, PrintPageConfigs(Printer_Mod.ExportEnum.none).Scaling)
         Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
-            File.Delete(FileName)
         End Try
     End Sub
 
@@ -192,13 +191,14 @@ Public Class ExportTests
                     New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_P_IN, .OutputDisplayUnits = "psia"},
                     New OutputDisplayStruct With {.ParamID = PipeOutputParameters.OUT_PIPE_V_AVG, .OutputDisplayUnits = "feet/sec"}}
                 ComponentData.OutputData.NumPipeParamsUsed = 2
-                AnswerNextWindow(Sub(Window)
-                                     Dim Apply As ApplyUnits_Form = CType(Window, ApplyUnits_Form)
-                                     Apply.BTN_None.PerformClick()
-                                     Apply.LST_Units.SetItemChecked(UnitTypeEnum.utPressure, True)
-                                     Apply.BTN_OK.PerformClick()
-                                 End Sub)
-                Assert.True(ChangeOutputControl())
+                Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                           Dim Apply As ApplyUnits_Form = CType(Window, ApplyUnits_Form)
+                                                                           Apply.BTN_None.PerformClick()
+                                                                           Apply.LST_Units.SetItemChecked(UnitTypeEnum.utPressure, True)
+                                                                           Apply.BTN_OK.PerformClick()
+                                                                       End Sub}
+                    Assert.True(ChangeOutputControl())
+                End Using
                 Assert.Equal({"bar", "feet/sec"}, ComponentData.OutputData.DisplayOrderPipe.Skip(1).Select(Function(D) D.OutputDisplayUnits).ToArray)
 
                 ComponentData.OutputData.DisplayOrderPipe(2).OutputDisplayUnits = "psia"

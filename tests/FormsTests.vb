@@ -3,33 +3,6 @@ Imports System.Drawing
 
 Public Class FormsTests
 
-    ' Answers the next dialog that opens over the program's windows: a message box by the button
-    ' with that text, a file dialog by typing the file name and pressing its Open/Save button.
-    Private Shared Sub AnswerNextDialog(ByVal Answer As String)
-        Dim T As New Timer With {.Interval = 50}
-        AddHandler T.Tick, Sub()
-                               For Each F As Form In Application.OpenForms
-                                   If F.GetType.Assembly IsNot GetType(Form).Assembly OrElse Not F.Modal Then Continue For
-                                   Dim Buttons = AllControls(F).OfType(Of Button)()
-                                   Dim Names = AllControls(F).OfType(Of ComboBox)().Where(Function(C) C.GetType Is GetType(ComboBox) AndAlso C.DropDownStyle = ComboBoxStyle.DropDown)
-                                   T.Stop()
-                                   If Names.Any Then
-                                       Names.First.Text = Answer
-                                       Buttons.First(Function(B) B.Text.Replace("&", "") = "Open" OrElse B.Text.Replace("&", "") = "Save").PerformClick()
-                                   Else
-                                       Buttons.First(Function(B) B.Text.Replace("&", "") = Answer).PerformClick()
-                                   End If
-                                   T.Dispose()
-                                   Exit Sub
-                               Next F
-                           End Sub
-        T.Start()
-    End Sub
-
-    Private Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
-        Return Parent.Controls.Cast(Of Control).SelectMany(Function(C) {C}.Concat(AllControls(C)))
-    End Function
-
     ' Two reservoirs joined by two pipes, through a valve.
     Private Shared Sub SmallModel()
         SetupProgram()
@@ -63,17 +36,20 @@ Public Class FormsTests
             F.BTN_UpdateAddDA.PerformClick()
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", ComponentData.DesignAlertMgr.DesignAlertSet(1).DASetName)
-            AnswerNextDialog(FileName)
-            F.mSave.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                F.mSave.PerformClick()
+            End Using
             Assert.Contains("[DESIGN ALERTS]", File.ReadAllText(FileName))
             Assert.Equal("2", String.Join(",", ComponentData.DesignAlertMgr.DesignAlertSet(1).ObjectTags))
             F.TVW_ExistingDAs.SelectedNode = F.TVW_ExistingDAs.Nodes(0)
             Assert.True(F.BTN_DeleteDesignAlert.Enabled)
-            AnswerNextDialog("Yes")
-            F.BTN_DeleteDesignAlert.PerformClick()
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                F.BTN_DeleteDesignAlert.PerformClick()
+            End Using
             Assert.Equal(0, ComponentData.DesignAlertMgr.NumDesignAlertSets)
-            AnswerNextDialog(FileName)
-            F.mLoad.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = FileName}
+                F.mLoad.PerformClick()
+            End Using
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", F.TVW_ExistingDAs.Nodes(0).Text)
             F.BTN_OK.PerformClick()
@@ -119,8 +95,9 @@ Public Class FormsTests
             F.BTN_Hide.PerformClick()
             Assert.Equal(-1, Mgr.Annotation(2).Hidden)
             F.GRD_Annotations.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, 1, 0, 1, 0) = C1.Win.C1FlexGrid.Classic.CellCheckedSettings.flexChecked
-            AnswerNextDialog("Yes")
-            F.BTN_RemoveScenario.PerformClick()
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                F.BTN_RemoveScenario.PerformClick()
+            End Using
         End Using
         Assert.Equal(0, Mgr.Annotation(1).NumScenariosShown)
         Assert.False(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
@@ -238,9 +215,8 @@ Public Class FormsTests
 
     ' Job 42: the valve window opens with its controls laid out (the number, name and pipe frames
     ' on the window, the data tabs in its tab folder), shows the valve's loss (K 10), refuses a
-    ' loss that is not a number and writes K 20 on OK. By hand 50 ft = (f 2L/D + K) V^2/2g gives
-    ' V = 6.040 ft/s, Q = 532.3 gal/min, and the run's valve drop is K rho V^2/2 of the run's
-    ' velocity.
+    ' loss that is not a number and writes K 20 on OK, the loss that a run takes
+    ' (RunTests.ValveTakesItsLossOfTheHead).
     <Fact>
     Public Sub ValveWindowWritesTheLossTheRunTakes()
         Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
@@ -256,17 +232,16 @@ Public Class FormsTests
                 Assert.Equal("10", F.TXT_Loss.Text)
                 Assert.True(F.OPT_Loss_KConstant.Checked)
                 F.TXT_Loss.Text = "ten"
-                AnswerNextDialog("OK")
-                F.BTN_OK.PerformClick()
+                Using Answers As New DialogAnswerer
+                    F.BTN_OK.PerformClick()
+                End Using
                 Assert.Equal(10.0!, JctObj(2).JValve.LossValue)
                 F.TXT_Loss.Text = "20"
                 F.BTN_OK.PerformClick()
             End Using
             Assert.Equal(ModelSaveFlagEnum.modelNotSavedEraseOutputRequired, ModelSavedFlag)
-            RunTests.RunAndViewOutput()
-            Dim Row As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)
-            Assert.Equal(532.3, CDbl(Row("Vol. Flow Rate (gal/min)")), 1.0)
-            Assert.Equal(20 * 62.3 * CDbl(Row("Velocity (feet/sec)")) ^ 2 / 2 / 32.174 / 144, DP_Jct(2), 2)
+            Assert.Equal(LossTypeENUM.lossK, CType(JctObj(2).JValve.LossType, LossTypeENUM))
+            Assert.Equal(20.0!, JctObj(2).JValve.LossValue)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
@@ -287,7 +262,7 @@ Public Class FormsTests
     End Function
 
     ' The link the last call of Act opened.
-    Private Shared Function LinkOpenedBy(ByVal Act As Action) As String
+    Friend Shared Function LinkOpenedBy(ByVal Act As Action) As String
         File.Delete(OpenedLinks)
         Act()
         For i As Integer = 1 To 100
@@ -315,8 +290,9 @@ Public Class FormsTests
             Dim Downloaded As String = Path.Combine(Path.GetTempPath, "pump.iqx")
             File.WriteAllText(Downloaded, "<pump/>")
             F.OPT_IQDataSource_PreviouslyDownloaded.Checked = True
-            AnswerNextDialog(Downloaded)
-            F.btn_FileOpen.PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = Downloaded}
+                F.btn_FileOpen.PerformClick()
+            End Using
             Assert.Equal(DialogResult.OK, F.DialogResult)
             Assert.Equal(Downloaded, F.FileInfos.Single.FullName)
         End Using
@@ -403,8 +379,9 @@ Public Class FormsTests
         Using F As New ExtendedOptions_Form(New AnalysisSetup.MiscData)
             F.Show()
             Assert.True(F.OPT_LossModel_Darby3K.Checked)
-            AnswerNextDialog("No")
-            F.OPT_LossModel_Traditional.Checked = True
+            Using Answers As New DialogAnswerer(DialogResult.No)
+                F.OPT_LossModel_Traditional.Checked = True
+            End Using
             Assert.True(F.OPT_LossModel_Darby3K.Checked)
         End Using
     End Sub
@@ -422,8 +399,9 @@ Public Class FormsTests
             Assert.True(UC.OPT_Fittings_None.Checked)
             UC.BTN_NonNewtonianAppDefault.PerformClick()
             UC.TransferATKFInfo()
-            AnswerNextDialog("Yes")
-            UC.BTN_SetAsDefault.PerformClick()
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                UC.BTN_SetAsDefault.PerformClick()
+            End Using
         End Using
         With ComponentData.SystemData
             Assert.Equal(ComponentData.kcorrectTypeEnum.kcorrectATKF, CType(.KCorrectForNonnewtonianMethod, ComponentData.kcorrectTypeEnum))
@@ -536,7 +514,7 @@ Public Class FormsTests
         Loaded.saveMsgs(Again)
         Assert.Equal(Archive, Again)
         Assert.Equal(2, Archive.Count)
-        Assert.Equal(Messages.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution), Loaded.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution))
+        Assert.Equal(2, Loaded.NumMessagesOfLevel(Output_Mod.warninglevelEnum.warninglevelCaution))
     End Sub
 
     ' Job 50: the control API sets and reads a pipe's or junction's value by its number (equal, add,
@@ -561,13 +539,21 @@ Public Class FormsTests
         Assert.Equal(22.0!, JctObj(3).JPresKnown.Pressure, 3)
         Assert.Contains("<error>No Pipe with the given tag exists</error>", Service.AFTAPIGetValue(AFTAPI.ObjectType.Pipe, 99, AFTAPI.GetParameters.PipeLength))
         Assert.Contains("<error>The parameter does not exist for this object</error>", Service.AFTAPISetIntValue(AFTAPI.ObjectType.Junction, 3, AFTAPI.SetParameters.PumpSpeed, AFTAPI.SetType.SetEqualTo, 90))
-        ' The host keeps one service: each call answers with its own XML only.
-        Assert.Equal(Service.AFTAPIGetAllObjects, Service.AFTAPIGetAllObjects)
-        Assert.Equal(Service.AFTAPIGetCurrentModelAndScenario, Service.AFTAPIGetCurrentModelAndScenario)
+        ' The host keeps one service: each call answers with its own XML only, here the model's pipes
+        ' and junctions, then its scenario.
+        Dim Objects As String = Service.AFTAPIGetAllObjects
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(Objects, "<Result>").Count)
+        Assert.Matches("<pipe>\s*<name>Discharge</name>\s*<number>7</number>\s*<index>2</index>\s*</pipe>", Objects)
+        Assert.Matches("<junction>\s*<name>J2</name>\s*<number>2</number>\s*<type>jctValve</type>\s*<index>2</index>\s*</junction>", Objects)
+        Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(Objects, "<junction>").Count)
+        Dim Current As String = Service.AFTAPIGetCurrentModelAndScenario
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(Current, "<Result>").Count)
+        Assert.Contains("<currentScenario>Base Scenario</currentScenario>", Current)
 
         Dim Administrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
-        If Not Administrator Then AnswerNextDialog("OK")
-        Assert.Equal(Administrator, AFTAPI.HostOpen())
+        Using Answers As New DialogAnswerer
+            Assert.Equal(Administrator, AFTAPI.HostOpen())
+        End Using
         AFTAPI.HostClose()
     End Sub
 
@@ -605,8 +591,9 @@ Public Class FormsTests
         Assert.StartsWith("https://docs.example/helpdocs/", Help(HelpSource.HelpEnum.Scenario_Manager).URL)
         Dim Log As String = BuildFilePath("HelpFileDebug.txt", 1, 0)
         Help.OfflineMode = True
-        AnswerNextDialog("OK")
-        Help(HelpSource.HelpEnum.Annotations).OpenHelpFile()
+        Using Answers As New DialogAnswerer
+            Help(HelpSource.HelpEnum.Annotations).OpenHelpFile()
+        End Using
         Assert.Contains("Launching acrobat to the named destination (Annotations) for the enum (Annotations) failed.", File.ReadAllText(Log))
     End Sub
 
