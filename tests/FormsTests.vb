@@ -345,8 +345,9 @@ Public Class FormsTests
                     If Answer = "OK" Then
                         ' An emptied field is not taken as 0: OK is refused and the model keeps 70 deg. F.
                         Temperature.Text = ""
-                        AnswerNextDialog("OK")
-                        DirectCast(F.AcceptButton, Button).PerformClick()
+                        Using Answers As New DialogAnswerer
+                            DirectCast(F.AcceptButton, Button).PerformClick()
+                        End Using
                         Assert.Equal(70.0!, ComponentData.SystemData.Temperature)
                     End If
                     Temperature.Text = "150"
