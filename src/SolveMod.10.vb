@@ -339,9 +339,9 @@ Partial Module SolveMod
 #Region "Sub used with FindToppingJcts"
 
     ''' <summary>
-    ''' Adds each multi-pipe, non-fixed-flow junction whose first leg leads to an isolated pressure
-    ''' junction to the topping arrays. NumToppingJcts is not reset here, so each call appends after
-    ''' earlier entries.
+    ''' Adds each multi-pipe, non-fixed-flow pressure junction (a reservoir or an assigned pressure,
+    ''' as ChkConfig reads them) whose first leg leads to an isolated region to the topping arrays.
+    ''' NumToppingJcts is not reset here, so each call appends after earlier entries.
     ''' </summary>
     Private Sub FindToppingJcts()
         'find jcts attached to a closed end pipe and determine if isolated or has other legs

@@ -6,12 +6,12 @@
 ''' component, 20 separator, 21 relief valve, 22 system curve, 23 spring, 24 volume balance,
 ''' 25 breaker valve, 26 pressure regulating valve, 27 three-way valve, 28 weir. The other names
 ''' are the same numbers under the names other callers use; kinds the program does not have
-''' (a pump model, an overspeed trip valve, a pressure-driven pump, an NCV, a BAHR) are negative and match no junction.
+''' (a pump model, an overspeed trip valve, a pressure-driven pump, an NCV, a BAHR, an SJ fitting) are
+''' negative and match no junction. The topping junctions of the solver (degenerate and
+''' non-degenerate) are its pressure junctions, a reservoir and an assigned pressure.
 ''' </summary>
 Public Enum jcttypeEnum
     Junction = 0
-    jcttypeDegenerate = 0
-    jcttypeNonDegenerate = 1
     jctBlank = 1
     jctTee = 1
     jctWye = 1
@@ -20,8 +20,8 @@ Public Enum jcttypeEnum
     CombinationJct = 1
     OmniJct = 1
     GASMIXING = 1
-    jctSJCount = 1
     Tank = 2
+    jcttypeNonDegenerate = 2
     TankJct = 2
     TankReservoir = 2
     TANKPLATE = 2
@@ -37,6 +37,7 @@ Public Enum jcttypeEnum
     GASSOURCESINK = 3
     IncBoundaryJctType = 3
     AssignedPressureJct = 4
+    jcttypeDegenerate = 4
     jcttypeReferencePressure = 4
     GASSUPPLY = 4
     jctExitToAir = 4
@@ -76,6 +77,7 @@ Public Enum jcttypeEnum
     jctPumpModel = -1
     jcttypePressureDrivenPump = -3
     jctGeneralBAHR = -5
+    jctSJCount = -6
     ReliefValveJct = 21
     jcttypeReliefValve = 21
     jcttypePressureReliefValve = 21

@@ -129,6 +129,29 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' A branch of two pipes is one pipe chain: reservoirs at 90 and 35 ft, 700 ft of 4 inch and
+    ' 450 ft of 5 inch steel. By hand (Colebrook, rho = 62.30 lbm/ft3, mu = 6.551E-4 lbm/ft-s)
+    ' the two losses add to the 55 ft at Q = 344.5 gal/min: 45.50 ft (V = 8.795 ft/s, f = 0.01802)
+    ' and 9.50 ft (V = 5.629 ft/s, f = 0.01786).
+    <Fact>
+    Public Sub BranchOfTwoPipesRunsAsOnePipeChain()
+        Dim Branch As New JunctionCommon With {.Number = 3, .Name = "Branch"}
+        Branch.InitializeJctType(JunctionCommon.JunctionType.Branch)
+        Dim P1 As Pipe_Cls = SteelPipe(1, 1, 3), P2 As Pipe_Cls = SteelPipe(2, 3, 2)
+        P1.IDInput = 4 : P1.SetLength(700, "feet") : P2.IDInput = 5 : P2.SetLength(450, "feet")
+        BuildModel({Reservoir(1, 90), Reservoir(2, 35), Branch}, {P1, P2})
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(344.5, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.2)
+            Assert.Equal(45.5, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("dH (feet)")), 0.05)
+            Assert.Equal(9.5, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 2)("dH (feet)")), 0.05)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' The junction table's pressures of the pump model (PumpTests): reservoir 1 gives 14.7 psia
     ' plus 50 ft of water (36.33 psia) to its pipe, which loses 12.38 psid; the pump takes 23.95
     ' psia and adds 46.40 psid, 70.35 psia. The static pressures are 0.37 psi (rho V^2/2 at
