@@ -321,7 +321,10 @@ Partial Friend Class ComponentData
         Return 0
     End Function
 
-    ''' <summary>True when every pipe has a length and a diameter and joins two junctions, and every junction has its pipes.</summary>
+    ''' <summary>
+    ''' True when every pipe has a length and a diameter and joins two junctions, and every junction
+    ''' has its pipes and its data (IsJctDefined, as the Undefined Objects window lists them).
+    ''' </summary>
     Public Shared Function AreAllObjDefined() As Boolean
         If MaxPipeIndex + MaxJctIndex = 0 Then Return False
         For P As Integer = 1 To MaxPipeIndex
@@ -336,9 +339,17 @@ Partial Friend Class ComponentData
             For P As Integer = 1 To MaxPipeIndex
                 If PipeObj(P).UpstreamJctLabel = JctObj(J).Number OrElse PipeObj(P).DownstreamJctLabel = JctObj(J).Number Then Count += 1
             Next
-            If Count = 0 Then Return False
+            If Count = 0 OrElse Not IsJctDefined(J) Then Return False
         Next
         Return True
+    End Function
+
+    ''' <summary>False for a pump whose data JctPropertiesOK finds incomplete (its curve, ...).</summary>
+    Friend Shared Function IsJctDefined(ByVal J As Integer) As Boolean
+        Dim JctPump As Pump = TryCast(JctObj(J).SpecificJunctionType, Pump)
+        If JctPump Is Nothing Then Return True
+        JctPump.GetPropertyDefinedString(-2, 0, False, "")
+        Return JctPump.JctPropertiesOK(JctObj(J), False)
     End Function
 
     ''' <summary>The legacy loss data of every junction of the current scenario goes: Darby 3-K constants.</summary>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The list beside the workspace of the junctions whose data is not complete yet (the pumps whose
-''' JctPropertiesOK fails). Double-clicking one selects it on the workspace.
+''' The list beside the workspace of the junctions whose data is not complete yet
+''' (ComponentData.IsJctDefined). Double-clicking one selects it on the workspace.
 ''' </summary>
 Friend Class UndefinedObjects_UC
     Inherits UserControl
@@ -17,11 +17,7 @@ Friend Class UndefinedObjects_UC
         LST_UndefinedJcts.Items.Clear()
         For I As Integer = 1 To MaxJctIndex
             If JctObj(I) Is Nothing Then Continue For
-            Dim JctPump As Pump = TryCast(JctObj(I).SpecificJunctionType, Pump)
-            If JctPump IsNot Nothing Then JctPump.GetPropertyDefinedString(-2, 0, False, "")
-            If JctPump IsNot Nothing AndAlso Not JctPump.JctPropertiesOK(JctObj(I), False) Then
-                LST_UndefinedJcts.Items.Add(New AFTListItem(JctObj(I).NumberAndName(True, 1, False), I))
-            End If
+            If Not ComponentData.IsJctDefined(I) Then LST_UndefinedJcts.Items.Add(New AFTListItem(JctObj(I).NumberAndName(True, 1, False), I))
         Next
         LST_UndefinedJcts.EndUpdate()
         Visible = LST_UndefinedJcts.Items.Count > 0

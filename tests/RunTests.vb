@@ -152,6 +152,23 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' A pump with no curve is listed in the Undefined Objects window, and the model is not ready
+    ' to run.
+    <Fact>
+    Public Sub PumpWithNoCurveLeavesTheModelUndefined()
+        Dim J As New JunctionCommon With {.Number = 3, .Name = "Pump"}
+        J.InitializeJctType(JunctionCommon.JunctionType.Pump)
+        BuildModel({Reservoir(1, 50), Reservoir(2, 100), J}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
+        Try
+            FORMWorkspace.UndefinedObjectsForm1.LoadListBoxes()
+            Assert.Equal(1, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Count)
+            Assert.False(FORMMDI.ModelReady)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' The junction table's pressures of the pump model (PumpTests): reservoir 1 gives 14.7 psia
     ' plus 50 ft of water (36.33 psia) to its pipe, which loses 12.38 psid; the pump takes 23.95
     ' psia and adds 46.40 psid, 70.35 psia. The static pressures are 0.37 psi (rho V^2/2 at
