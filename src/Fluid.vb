@@ -100,11 +100,12 @@ Friend Class Fluid
 
     ''' <summary>Makes this fluid ASME '97 Water: IF97 properties, reported in SI units.</summary>
     Public Sub SetAsASMEWater()
-        FluidName = ASMEWaterName
+        FluidName = ASMEWaterName : FluidNameAlias = ASMEWaterName
         FluidType = FluidDatabaseEnum.StmH2O
         TemperatureUnits = "deg. C" : DensityUnits = "kg/m3" : ViscosityUnits = "Pa-sec"
         VaporPressureUnits = "kPa" : SpecificHeatUnits = "kJ/kg-K" : ThermalConductivityUnits = "W/m-K"
-        MinTemp = 0.01 : MaxTemp = 350
+        ' No limits yet: the fluid report works them out from the steam tables at the system pressure.
+        MinTemp = 0 : MaxTemp = 0
     End Sub
 
     Public ReadOnly Property IsASMEWater As Boolean

@@ -86,14 +86,18 @@ Partial Public Module GlobalDeclarations
         fathomdemosourcestate = 2
         idesourcestate = 3
     End Enum
+    ''' <summary>
+    ''' ProjectFluid(i).FluidType, the library a fluid comes from, by the codes the fluid report
+    ''' (Output_Mod.FluidReport.vb), the start-up window (4 ASME water) and the solver read.
+    ''' </summary>
     Public Enum FluidDatabaseEnum
-        ChemPack_Gas = 0
-        ChemPak_Frozen = 1
-        HydraulicDB = 2
-        Incompressible = 3
-        Refprop_Frozen = 4
-        Refprop_Gas = 5
-        StmH2O = 6
+        HydraulicDB = 0
+        Incompressible = 1
+        ChemPack_Gas = 2
+        ChemPak_Frozen = 3
+        StmH2O = 4
+        Refprop_Frozen = 6
+        Refprop_Gas = 7
     End Enum
     Public Enum FluidTypeEnum
         CondensingMixture = 0

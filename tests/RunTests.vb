@@ -152,6 +152,22 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' The general output names the library of ASME '97 water and its limits at 14.7 psia, from
+    ' freezing to boiling (32 to 212 deg. F).
+    <Fact>
+    Public Sub GeneralOutputReportsASMEWater()
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+        Try
+            RunAndViewOutput()
+            Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
+            Assert.Contains("Fluid Library: ASME Steam/Water Tables" & vbLf & "Fluid: ASME '97 Water", Lines)
+            Assert.Contains("Max Fluid Temperature Data= 211.9", Lines)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' A pump with no curve is listed in the Undefined Objects window, and the model is not ready
     ' to run.
     <Fact>
