@@ -1,8 +1,9 @@
 ''' <summary>The variable-property levels and independent variable types of the system data.</summary>
 Public Class SystemData_Cls
+    ''' <summary>SystemData.VariableProperties: 0 the system's fluid and temperature in every pipe, 1 each pipe its own, 2 and 3 with heat transfer.</summary>
     Public Enum VariablePropertiesLevelEnum
-        ConstantProperty = 0
-        SteadyStateOnly = 1
+        SteadyStateOnly = 0
+        ConstantProperty = 1
         TemperatureVariableProperty = 2
         ThermodynamicVariableProperty = 3
     End Enum

@@ -40,6 +40,22 @@ Public Class PumpTests
         End Try
     End Sub
 
+    ' The temperature the pump search sends (junction output 14, IntelliquipSearch_Form) is the
+    ' model's 70 deg. F at the pump and at the reservoirs.
+    <Fact>
+    Public Sub JunctionTemperatureIsTheFluidTemperature()
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            Dim Temperatures(3) As Double
+            GetJctOutputVars(Temperatures, 14, "deg. F", 0, True, -1, False, 3, True)
+            Assert.All(Temperatures.Skip(1), Sub(T) Assert.Equal(70.0, T, 2))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' The pump summary after a run of that model with a pump whose data are given as pressure:
     ' dP = 65 - 4.33E-5 Q^2 psid, NPSH required 2.5 psid, efficiency 40 + 0.12 Q - 9.23E-5 Q^2
     ' percent (Q gal/min). It runs at 654.5 gal/min, 46.45 psid, with 23.93 psia at its suction.
