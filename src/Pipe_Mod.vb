@@ -46,22 +46,23 @@ Public Module Pipe_Mod
     End Function
 
     ''' <summary>
-    ''' Adds the pipes (all, or those selected on the workspace) to a list control as "number and
-    ''' name" items valued by pipe number; every pipe keeps transient output (TransientOutputType 0
-    ''' is output as the transient file says), so TransientOutputOnly leaves none out. The list is
+    ''' Adds every pipe to a list control as "number and name" items valued by pipe number, those
+    ''' selected on the workspace checked when CheckSelected; every pipe keeps transient output
+    ''' (TransientOutputType 0 is output as the transient file says), so TransientOutputOnly leaves
+    ''' none out. The list is
     ''' loaded afresh each time (the callers reload it on every change); AllStations, the
     ''' gradeline lists' choice of all stations, does not change its rows.
     ''' </summary>
-    Public Sub LoadPipesIntoList(ByVal List As Object, ByVal SelectedOnly As Boolean, ByVal TransientOutputOnly As Boolean,
+    Public Sub LoadPipesIntoList(ByVal List As Object, ByVal CheckSelected As Boolean, ByVal TransientOutputOnly As Boolean,
                                  ByVal AllStations As Boolean, ByVal LoadType As pipeListLoadType)
         List.AFTList.Clear()
         Dim Sorted() As Integer = Nothing
         CommonSort.SortedObjects(ComponentData.objtypesEnum.objtypePipe, CommonSort.sortsetEnum.sortsetAll, MaxPipeIndex, Sorted)
         For k As Integer = 1 To MaxPipeIndex
             With PipeObj(Sorted(k))
-                If SelectedOnly And Not .Selected Then Continue For
                 If LoadType = pipeListLoadType.Open And Not String.IsNullOrEmpty(.PipeClosedBy) Then Continue For
                 List.AFTListAdd(.NumberAndName(True, 1, False), .Number)
+                If CheckSelected And .Selected Then List.SetItemChecked(List.Items.Count - 1, True)
             End With
         Next k
     End Sub

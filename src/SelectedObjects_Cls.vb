@@ -38,7 +38,7 @@ Friend Class SelectedObjects_Cls
         Annotations.Remove(AnnotationNumber)
     End Sub
 
-    ''' <summary>Takes the selection of the workspace diagram as the user left it.</summary>
+    ''' <summary>Takes the selection of the workspace diagram as the user left it, and marks its pipes and junctions Selected.</summary>
     Public Sub SetFrom(ByVal Selection As GoSelection)
         Pipes.Clear()
         Jcts.Clear()
@@ -52,6 +52,8 @@ Friend Class SelectedObjects_Cls
                 Annotations.Add(ComponentData.AnnotationMgr.FindAnnotationNumber(CType(Item, AFTView_Annotation)))
             End If
         Next
+        For P As Integer = 1 To MaxPipeIndex : PipeObj(P).Selected = Pipes.Contains(P) : Next
+        For J As Integer = 1 To MaxJctIndex : JctObj(J).Selected = Jcts.Contains(J) : Next
     End Sub
 
 End Class

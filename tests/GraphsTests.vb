@@ -49,6 +49,31 @@ Public Class GraphsTests
         End Try
     End Sub
 
+    ' Job 31 with the mouse: the pipe clicked on the workspace comes ticked in the profile list,
+    ' and the profile runs along it alone, 0 to 1000 ft.
+    <Fact>
+    Public Sub PipeClickedOnTheWorkspaceIsProfiled()
+        Try
+            RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+            JctObj(1).CenterX = 100 : JctObj(3).CenterX = 300 : JctObj(2).CenterX = 500
+            RunTests.RunAndViewOutput()
+            SetupWorkspaceObjects()
+            For Each Press As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Press, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, 400, 0, 0)})
+            Next
+            Using F As New GraphData_Form
+                F.Init() : F.ReInit() : F.Show(FORMMDI)
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                Assert.Equal({False, True}, {F.chklst_ProfilePipes.GetItemChecked(0), F.chklst_ProfilePipes.GetItemChecked(1)})
+                F.mnuGenerate.PerformClick()
+            End Using
+            Assert.Equal({0.0, 1000.0}, FORMGraph.GRA_Data.Series(0).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.NumericalArgument).ToArray)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
     ' file (x in the first column) becomes one new series a column, and the graph saved as a
     ' bitmap is a bitmap.

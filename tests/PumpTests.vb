@@ -142,7 +142,6 @@ Public Class PumpTests
     Friend Shared Function GraphWindowAfterRun() As GraphData_Form
         RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
         RunTests.RunAndViewOutput()
-        PipeObj(1).Selected = True : PipeObj(2).Selected = True
         Dim F As New GraphData_Form
         F.Init()
         F.ReInit()
