@@ -76,10 +76,23 @@ Public Module CommonControls
         Return False
     End Function
 
-    ''' <summary>Checks (or selects) every item of a list for Index -1, none for Index 0.</summary>
-    Public Sub ListSelect(ByVal Index As Integer, ByVal List As Object, ByVal CheckedList As Boolean)
+    ''' <summary>
+    ''' Ticks the items of a checked list: Code -1 all, 0 none, 1 each the other way, 2 the pipes
+    ''' and 3 the junctions selected on the workspace (and no others), their items valued by object
+    ''' index when ByIndex, else by number.
+    ''' </summary>
+    Public Sub ListSelect(ByVal Code As Integer, ByVal List As Object, ByVal ByIndex As Boolean)
         For i As Integer = 0 To List.Items.Count - 1
-            If CheckedList Then List.SetItemChecked(i, Index = -1) Else List.SetSelected(i, Index = -1)
+            Select Case Code
+                Case -1, 0 : List.SetItemChecked(i, Code = -1)
+                Case 1 : List.SetItemChecked(i, Not List.GetItemChecked(i))
+                Case 2
+                    Dim P As Integer = If(ByIndex, List.Items.Item(i).Value, PipeIndexFromTag(List.Items.Item(i).Value))
+                    List.SetItemChecked(i, P > 0 AndAlso PipeObj(P).Selected)
+                Case 3
+                    Dim J As Integer = If(ByIndex, List.Items.Item(i).Value, JctIndexFromTag(List.Items.Item(i).Value))
+                    List.SetItemChecked(i, J > 0 AndAlso JctObj(J).Selected)
+            End Select
         Next i
     End Sub
 

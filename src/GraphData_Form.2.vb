@@ -290,17 +290,17 @@ Partial Friend Class GraphData_Form
         FirstTime = False ' use Number Not Index for obj
 
 #Region "SelectList"
-        ' Index picks the action: 0 unselect all, 1 select all, 2 invert, 3 supply or demand, 4
-        ' choose through the special selection dialog.
+        ' Index picks the action: 0 select all, 1 unselect all, 2 invert, 3 those selected on the
+        ' workspace, 4 choose through the special selection dialog.
         Select Case Index
 
-            Case 0 ' unselect all
+            Case 0 ' select all
                 ListSelect(-1, List1, FirstTime)
-            Case 1 ' select all
+            Case 1 ' unselect all
                 ListSelect(0, List1, FirstTime)
             Case 2 ' invert
                 ListSelect(1, List1, FirstTime)
-            Case 3 ' select all supply or demand
+            Case 3 ' select those selected on the workspace
                 ' Pipe lists pass code 2 and junction lists pass code 3 to ListSelect.
                 If IsJctListBox = False Then
                     ListSelect(2, List1, FirstTime)

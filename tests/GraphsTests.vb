@@ -74,6 +74,31 @@ Public Class GraphsTests
         End Try
     End Sub
 
+    ' The profile list's buttons tick its pipes: All both, None neither, Invert the other one,
+    ' Workspace the one selected on the workspace.
+    <Fact>
+    Public Sub ProfileListButtonsTickThePipes()
+        Try
+            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                Dim Ticks = Function() {F.chklst_ProfilePipes.GetItemChecked(0), F.chklst_ProfilePipes.GetItemChecked(1)}
+                F.btn_ProfilePipesSelectList_All.PerformClick()
+                Assert.Equal({True, True}, Ticks())
+                F.btn_ProfilePipesSelectList_None.PerformClick()
+                Assert.Equal({False, False}, Ticks())
+                F.chklst_ProfilePipes.SetItemChecked(0, True)
+                F.btn_ProfilePipesSelectList_Invert.PerformClick()
+                Assert.Equal({False, True}, Ticks())
+                PipeObj(1).Selected = True
+                F.btn_ProfilePipesSelectList_Workspace.PerformClick()
+                Assert.Equal({True, False}, Ticks())
+            End Using
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
     ' file (x in the first column) becomes one new series a column, and the graph saved as a
     ' bitmap is a bitmap.
