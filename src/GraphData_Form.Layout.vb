@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The controls of the Select Graph Data window: one tab page per graph type (in the order of
 ''' formusageEnum), each control of a graph type stacked in that tab's table or in the panel its
-''' name belongs to, the Apply and Close buttons below, and the handlers that carry no Handles clause.
+''' name belongs to (on the pump and system curve tabs each label beside its fields), the Apply and
+''' Close buttons below, and the handlers that carry no Handles clause.
 ''' Labels, buttons and menu items without a text show the words of their names.
 ''' </summary>
 Partial Friend Class GraphData_Form
@@ -482,24 +483,26 @@ Partial Friend Class GraphData_Form
         Me.tab_Specs.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.tab_PvS, Me.tab_SystemCurve, Me.tab_TransientPipe, Me.tab_TransientJct, Me.tab_Profile, Me.tab_Gradeline, Me.tab_Solutions, Me.tab_XTS, Me.tab_SlurrySystem, Me.tab_Forces, Me.tab_PFA})
         Stack(Me.tab_PvS, Me.pnl_PVS)
         Stack(Me.pnl_PVS, Me.tl_PvS)
-        Stack(Me.tl_PvS, Me.lbl_PvSValveStateChanges, Me.txt_PvSFlowEnd, Me.txt_PvSFlowStart, Me.chk_PvSShowCompositeEfficiencyCurve, Me.pnl_PvSPumpsDDLeft, Me.lbl_PvSShowCompositeEfficiencyCurve, _
-              Me.chk_PVSAOR, Me.chk_PVSPOR, Me.chk_PvSShowCompositePumpCurves, Me.btn_PvSCurveGenerationHelp, Me.chk_PvSShowIndividualPumpCurves, Me.lbl_PvSFlowStartUnits, _
-              Me.pnl_PvSFlowRange, Me.chk_PvSValveStateChanges, Me.btn_PvSSelectAllControlValves, Me.btn_PvSSelectNoneControlValves, Me.chklst_PvSMultiplePumps, Me.cmb_PvSDataPoints, _
-              Me.btn_PvSSelectAllPumps, Me.btn_PvSSelectNonePumps, Me.lst_PvSSinglePumps, Me.lbl_PvSDataPoints, Me.lbl_PvSShowIndividualPumpCurves, Me.lbl_PvSGenerationMethod, _
-              Me.lbl_PvSPumps, Me.pnl_PvSPumpsDDRight, Me.pnl_PVSPumpsListCommands, Me.cmb_PvSGenerationMethod, Me.pnl_PVSControlValves, Me.lbl_PVSNeglectPressure, _
-              Me.tl_PvSFlowRateUser, Me.lbl_PvSShowCompositePumpCurves, Me.tvw_PVSMultiPump, Me.tl_PVSTop, Me.pnl_PvSXUnits, Me.cmb_PVSFlowType, _
-              Me.pnl_PvSYUnits, Me.cmb_PvSPressureType, Me.lbl_PvSFlowType, Me.lbl_PvSPressureType, Me.cmb_PvSCurveType, Me.lbl_PVSCurveType, _
-              Me.lbl_PVSPORAOR, Me.pnl_PVSPORAORChecks)
-        Stack(Me.pnl_PvSFlowRange, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser, Me.lbl_PvSFlowRange)
-        Stack(Me.pnl_PVSControlValves, Me.chklst_PvSControlValves, Me.pnl_PVSControlValvesListCommands, Me.lbl_PvSControlValves, Me.pnl_PvSControlValvesDDLeft)
+        Rows(Me.tl_PvS, {Me.tl_PVSTop}, {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType}, {Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod}, _
+             {Me.lbl_PvSPumps, Me.lst_PvSSinglePumps}, {Me.pnl_PvSPumpsDDLeft}, {Me.chklst_PvSMultiplePumps}, {Me.tvw_PVSMultiPump}, {Me.pnl_PvSPumpsDDRight}, _
+             {Me.pnl_PVSPumpsListCommands}, {Me.lbl_PvSFlowType, Me.cmb_PVSFlowType, Me.pnl_PvSXUnits}, {Me.lbl_PvSPressureType, Me.cmb_PvSPressureType, Me.pnl_PvSYUnits}, _
+             {Me.lbl_PvSDataPoints, Me.cmb_PvSDataPoints}, {Me.pnl_PvSFlowRange}, {Me.tl_PvSFlowRateUser, Me.txt_PvSFlowStart, Me.txt_PvSFlowEnd, Me.lbl_PvSFlowStartUnits}, _
+             {Me.lbl_PvSValveStateChanges, Me.chk_PvSValveStateChanges}, {Me.lbl_PvSShowIndividualPumpCurves, Me.chk_PvSShowIndividualPumpCurves}, _
+             {Me.lbl_PvSShowCompositePumpCurves, Me.chk_PvSShowCompositePumpCurves}, {Me.lbl_PvSShowCompositeEfficiencyCurve, Me.chk_PvSShowCompositeEfficiencyCurve}, _
+             {Me.lbl_PVSPORAOR, Me.pnl_PVSPORAORChecks}, {Me.pnl_PVSControlValves}, {Me.lbl_PVSNeglectPressure}, {Me.btn_PvSCurveGenerationHelp})
+        Stack(Me.pnl_PVSPORAORChecks, Me.chk_PVSAOR, Me.chk_PVSPOR)
+        Stack(Me.pnl_PVSPumpsListCommands, Me.btn_PvSSelectAllPumps, Me.btn_PvSSelectNonePumps)
+        Stack(Me.pnl_PVSControlValvesListCommands, Me.btn_PvSSelectAllControlValves, Me.btn_PvSSelectNoneControlValves)
+        Stack(Me.pnl_PvSFlowRange, Me.lbl_PvSFlowRange, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser)
+        Stack(Me.pnl_PVSControlValves, Me.lbl_PvSControlValves, Me.chklst_PvSControlValves, Me.pnl_PVSControlValvesListCommands, Me.pnl_PvSControlValvesDDLeft)
         Stack(Me.tl_PvSFlowRateUser, Me.lbl_PvSFlowRateUser)
         Stack(Me.pnl_PvSXUnits, Me.cmb_PvSXUnits)
         Stack(Me.pnl_PvSYUnits, Me.cmb_PvSYUnits)
         Stack(Me.tab_SystemCurve, Me.pnl_SystemCurve)
         Stack(Me.pnl_SystemCurve, Me.tl_System)
-        Stack(Me.tl_System, Me.cmb_SystemXUnits, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.cmb_SystemYUnits, Me.chk_SystemValveStateChanges, Me.cmb_SystemDataPoints, _
-              Me.LBL_SystemFlowUnits, Me.lbl_SystemDataPoints, Me.lbl_SystemValveStateChanges, Me.lbl_SystemJunctions, Me.lbl_SystemPressureType, Me.lbl_SystemFlowType, _
-              Me.lbl_SystemSearchMethod, Me.pnl_SystemFlowRate, Me.cmb_SystemFlowType, Me.cmb_SystemPressureType, Me.cmb_SystemSearchMethod, Me.cmb_SystemJunctions)
+        Rows(Me.tl_System, {Me.lbl_SystemFlowType, Me.cmb_SystemFlowType, Me.cmb_SystemXUnits}, {Me.lbl_SystemPressureType, Me.cmb_SystemPressureType, Me.cmb_SystemYUnits}, _
+             {Me.pnl_SystemFlowRate, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.LBL_SystemFlowUnits}, {Me.lbl_SystemDataPoints, Me.cmb_SystemDataPoints}, _
+             {Me.lbl_SystemSearchMethod, Me.cmb_SystemSearchMethod}, {Me.lbl_SystemJunctions, Me.cmb_SystemJunctions}, {Me.lbl_SystemValveStateChanges, Me.chk_SystemValveStateChanges})
         Stack(Me.pnl_SystemFlowRate, Me.lbl_SystemFlowRate)
         Stack(Me.tab_TransientPipe, Me.pnl_TransientPipe)
         Stack(Me.pnl_TransientPipe, Me.tl_TransientPipe)
@@ -819,6 +822,29 @@ Partial Friend Class GraphData_Form
             If TypeOf Item Is Form Then DirectCast(Item, Form).TopLevel = False : Item.Visible = True
             Item.Dock = If(TypeOf Parent Is TabPage, DockStyle.Fill, DockStyle.Top)
             Parent.Controls.Add(Item)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Stacks a tab's table in rows of four columns: each row's label at the left with its fields
+    ''' beside it, the row's last control spanning what is left (a check box beside its label shows
+    ''' no words of its own).
+    ''' </summary>
+    Private Shared Sub Rows(ByVal Table As TableLayoutPanel, ByVal ParamArray Items()() As Control)
+        Stack(Table, Items.SelectMany(Function(Row) Row).ToArray)
+        Table.ColumnCount = 4
+        Table.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 130))
+        For c As Integer = 1 To 3
+            Table.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 33))
+        Next
+        For r As Integer = 0 To Items.Length - 1
+            For c As Integer = 0 To Items(r).Length - 1
+                Dim Item As Control = Items(r)(c)
+                Item.Dock = DockStyle.Fill
+                If TypeOf Item Is CheckBox AndAlso c > 0 Then Item.Text = " "
+                Table.SetCellPosition(Item, New TableLayoutPanelCellPosition(c, r))
+                If c = Items(r).Length - 1 Then Table.SetColumnSpan(Item, 4 - c)
+            Next
         Next
     End Sub
 

@@ -168,6 +168,8 @@ Public Class PumpTests
                 F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
                 F.opt_PvSFlowRangeUser.Checked = True
                 F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
+                ' The flow range boxes stand beside their label, on its line.
+                Assert.Equal(F.tl_PvSFlowRateUser.Top, F.txt_PvSFlowStart.Top)
                 JctObj(3).JPump.Speed = 0.9!
                 F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
                 F.mnuGenerate.PerformClick()
