@@ -19,7 +19,7 @@ Partial Class MDI_Form
         AddMenuItem(ts_File, "Save Output As...", Sub() MNU_FileSaveOutput(True))
         AddMenuItem(ts_File, "Save Output As PDF...", AddressOf MNU_FileSaveOutputPDF)
         AddMenuItem(ts_File, "Export Output (CSV)...", AddressOf MNU_FileExportOutput)
-        AddMenuItem(ts_File, "Save Graph Data...", Sub() SaveGraphDataDialog(","))
+        AddMenuItem(ts_File, "Save Graph Data...", Sub() SaveGraphDataDialog())
         AddMenuItem(ts_File, "Save Graph Image...", AddressOf SaveGraphDialog)
         AddMenuItem(ts_File, "Open Graph Data...", AddressOf OpenGraphData)
         AddMenuItem(ts_File, "Batch Run...", AddressOf MNU_FileBatchRun).BeginGroup = True

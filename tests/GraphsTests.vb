@@ -99,9 +99,9 @@ Public Class GraphsTests
         End Try
     End Sub
 
-    ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
-    ' file (x in the first column) becomes one new series a column, and the graph saved as a
-    ' bitmap is a bitmap.
+    ' Job 33: the graph's data is saved as comma separated text (tab separated from File|Save
+    ' Graph Data), data read from a tab separated file (x in the first column) becomes one new
+    ' series a column, and the graph saved as a bitmap is a bitmap.
     <Fact>
     Public Sub GraphDataSavedAndImportedAndGraphSavedAsImage()
         Dim Csv As String = Path.GetTempFileName() & ".csv", Txt As String = Path.GetTempFileName() & ".txt", Bmp As String = Path.GetTempFileName() & ".bmp"
@@ -114,6 +114,11 @@ Public Class GraphsTests
             ExportTests.AnswerFileDialog(Csv)
             SaveGraphDataDialog(",")
             Assert.Equal({"0,10", "100,40"}, File.ReadAllLines(Csv).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
+            ' The main window's File|Save Graph Data writes it tab separated.
+            ExportTests.AnswerFileDialog(Txt)
+            Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
+            FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "Save Graph Data...").PerformClick()
+            Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, File.ReadAllLines(Txt).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
 
             File.WriteAllText(Txt, "0" & vbTab & "1.5" & vbTab & "2" & vbCrLf & "10" & vbTab & "3" & vbTab & "4")
             ExportTests.AnswerFileDialog(Txt)
