@@ -49,9 +49,59 @@ Public Class GraphsTests
         End Try
     End Sub
 
-    ' Job 33: the graph's data is saved as comma separated text, data read from a tab separated
-    ' file (x in the first column) becomes one new series a column, and the graph saved as a
-    ' bitmap is a bitmap.
+    ' Job 31 with the mouse: the pipe clicked on the workspace comes ticked in the profile list,
+    ' and the profile runs along it alone, 0 to 1000 ft.
+    <Fact>
+    Public Sub PipeClickedOnTheWorkspaceIsProfiled()
+        Try
+            RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+            JctObj(1).CenterX = 100 : JctObj(3).CenterX = 300 : JctObj(2).CenterX = 500
+            RunTests.RunAndViewOutput()
+            SetupWorkspaceObjects()
+            For Each Press As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Press, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, 400, 0, 0)})
+            Next
+            Using F As New GraphData_Form
+                F.Init() : F.ReInit() : F.Show(FORMMDI)
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                Assert.Equal({False, True}, {F.chklst_ProfilePipes.GetItemChecked(0), F.chklst_ProfilePipes.GetItemChecked(1)})
+                F.mnuGenerate.PerformClick()
+            End Using
+            Assert.Equal({0.0, 1000.0}, FORMGraph.GRA_Data.Series(0).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.NumericalArgument).ToArray)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' The profile list's buttons tick its pipes: All both, None neither, Invert the other one,
+    ' Workspace the one selected on the workspace.
+    <Fact>
+    Public Sub ProfileListButtonsTickThePipes()
+        Try
+            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_Profile
+                Dim Ticks = Function() {F.chklst_ProfilePipes.GetItemChecked(0), F.chklst_ProfilePipes.GetItemChecked(1)}
+                F.btn_ProfilePipesSelectList_All.PerformClick()
+                Assert.Equal({True, True}, Ticks())
+                F.btn_ProfilePipesSelectList_None.PerformClick()
+                Assert.Equal({False, False}, Ticks())
+                F.chklst_ProfilePipes.SetItemChecked(0, True)
+                F.btn_ProfilePipesSelectList_Invert.PerformClick()
+                Assert.Equal({False, True}, Ticks())
+                PipeObj(1).Selected = True
+                F.btn_ProfilePipesSelectList_Workspace.PerformClick()
+                Assert.Equal({True, False}, Ticks())
+            End Using
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 33: the graph's data is saved as comma separated text (tab separated from File|Save
+    ' Graph Data), data read from a tab separated file (x in the first column) becomes one new
+    ' series a column, and the graph saved as a bitmap is a bitmap.
     <Fact>
     Public Sub GraphDataSavedAndImportedAndGraphSavedAsImage()
         Dim Csv As String = Path.GetTempFileName() & ".csv", Txt As String = Path.GetTempFileName() & ".txt", Bmp As String = Path.GetTempFileName() & ".bmp"
@@ -65,6 +115,11 @@ Public Class GraphsTests
                 SaveGraphDataDialog(",")
             End Using
             Assert.Equal({"0,10", "100,40"}, File.ReadAllLines(Csv).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
+            ' The main window's File|Save Graph Data writes it tab separated.
+            ExportTests.AnswerFileDialog(Txt)
+            Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
+            FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "Save Graph Data...").PerformClick()
+            Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, File.ReadAllLines(Txt).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
 
             File.WriteAllText(Txt, "0" & vbTab & "1.5" & vbTab & "2" & vbCrLf & "10" & vbTab & "3" & vbTab & "4")
             Using Answers As New DialogAnswerer With {.FileName = Txt}

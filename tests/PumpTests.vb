@@ -139,7 +139,6 @@ Public Class PumpTests
     Friend Shared Function GraphWindowAfterRun() As GraphData_Form
         RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
         RunTests.RunAndViewOutput()
-        PipeObj(1).Selected = True : PipeObj(2).Selected = True
         Dim F As New GraphData_Form
         F.Init()
         F.ReInit()
@@ -166,6 +165,8 @@ Public Class PumpTests
                 F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
                 F.opt_PvSFlowRangeUser.Checked = True
                 F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
+                ' The flow range boxes stand beside their label, on its line.
+                Assert.Equal(F.tl_PvSFlowRateUser.Top, F.txt_PvSFlowStart.Top)
                 JctObj(3).JPump.Speed = 0.9!
                 F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
                 F.mnuGenerate.PerformClick()
