@@ -116,9 +116,10 @@ Public Class GraphsTests
             End Using
             Assert.Equal({"0,10", "100,40"}, File.ReadAllLines(Csv).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
             ' The main window's File|Save Graph Data writes it tab separated.
-            ExportTests.AnswerFileDialog(Txt)
             Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
-            FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "Save Graph Data...").PerformClick()
+            Using Answers As New DialogAnswerer With {.FileName = Txt}
+                FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "Save Graph Data...").PerformClick()
+            End Using
             Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, File.ReadAllLines(Txt).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
 
             File.WriteAllText(Txt, "0" & vbTab & "1.5" & vbTab & "2" & vbCrLf & "10" & vbTab & "3" & vbTab & "4")
