@@ -539,6 +539,10 @@ Module Dialog_Mod
             Write_INI_Lastfiles()
             UpdateRecentFluidList()
             ArrangeWorkspaceToolbox()
+            'Show the results the current scenario's output file holds; showing them leaves the model as saved
+            Dim SavedFlag As ModelSaveFlagEnum = ModelSavedFlag
+            If SetupSolverForUnarchive() = "" Then DisplayArchiveData()
+            ModelSavedFlag = SavedFlag
         ElseIf FileLoaded = -1 Then
             'Open a blank build file.
             FORMMDI.MNU_FileNew()

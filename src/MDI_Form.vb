@@ -142,6 +142,9 @@ Public Class MDI_Form
                     Dim Cancelled As Boolean
                     SaveProjectDialog(Cancelled, True)
                     Return Not Cancelled
+                Case DialogResult.No
+                    ScenarioMgr.ActiveScenario.ScenarioDataSavedFlag = False
+                    ScenarioMgr.DeleteAllUnSavedOutFiles()
             End Select
         End If
         Return True

@@ -89,10 +89,16 @@ Friend Class Scenario
             Return IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(If(ProjectPathName, "."))), TransientOutputFileName)
         End Get
     End Property
+    ''' <summary>The scenario's output file beside the model: its output file name (a stub) with ".out", the archive one line each.</summary>
+    Public ReadOnly Property OutFilePath As String
+        Get
+            Return IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(If(ProjectPathName, "."))), ScenarioOutputFileName & ".out")
+        End Get
+    End Property
     Public ReadOnly Property DoesOutFileExist As Boolean
         Get
             If String.IsNullOrEmpty(ScenarioOutputFileName) Then Return False
-            Return IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(If(ProjectPathName, "."))), ScenarioOutputFileName))
+            Return IO.File.Exists(OutFilePath)
         End Get
     End Property
 

@@ -214,6 +214,8 @@ Friend Class Scenarios_Cls
                 ReadObjectLines(FileNum, "Junctions", .JctData)
                 Dim Line As String = NewLineInput(FileNum)
                 If Line.StartsWith(SystemDataKey) Then .SystemDataLine = Line.Substring(SystemDataKey.Length).Trim
+                .ScenarioDataSavedFlag = True
+                If .DoesOutFileExist Then .Archive.AddRange(IO.File.ReadAllLines(.OutFilePath))
             End With
         Next
         Return 0
@@ -235,6 +237,7 @@ Friend Class Scenarios_Cls
 
     ''' <summary>Writes the manager keys and every scenario's section (the caller has written the [SCENARIO MANAGER] heading).</summary>
     Public Sub SaveScenarioManager(ByVal S As IO.StreamWriter, ByVal ShowStatusMsgs As Boolean)
+        For Each Sc As Scenario In mvarScenarios : Sc.ScenarioDataSavedFlag = True : Next
         WriteScenarios(S, Enumerable.Range(1, NumScenarios).ToList, CurrentNumber, ShowStatusMsgs)
     End Sub
 
@@ -281,13 +284,13 @@ Friend Class Scenarios_Cls
         Return mvarBeingWritten.Contains(ScenarioNum)
     End Function
 
-    ''' <summary>Gives each scenario an output file name of its own (model name plus scenario number) where two share one.</summary>
+    ''' <summary>Gives each scenario an output file name (a stub: model name plus scenario number) of its own where it has none or two share one.</summary>
     Public Sub ClearDuplicateOutFiles()
         Dim Used As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         For i As Integer = 1 To NumScenarios
             With Scenario(i)
                 If String.IsNullOrEmpty(.ScenarioOutputFileName) OrElse Not Used.Add(.ScenarioOutputFileName) Then
-                    .ScenarioOutputFileName = IO.Path.GetFileNameWithoutExtension(If(ProjectPathName, "Untitled")) & "_" & i.ToString & ".out"
+                    .ScenarioOutputFileName = IO.Path.GetFileNameWithoutExtension(If(ProjectPathName, "Untitled")) & "_" & i.ToString
                     Used.Add(.ScenarioOutputFileName)
                 End If
             End With
@@ -299,7 +302,7 @@ Friend Class Scenarios_Cls
         For i As Integer = 1 To NumScenarios
             With Scenario(i)
                 If Not .ScenarioDataSavedFlag AndAlso .DoesOutFileExist Then
-                    IO.File.Delete(IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(If(ProjectPathName, "."))), .ScenarioOutputFileName))
+                    IO.File.Delete(.OutFilePath)
                 End If
             End With
         Next
@@ -357,7 +360,8 @@ Friend Class Scenarios_Cls
 
     ''' <summary>
     ''' Keeps the results now in the model as the current scenario's archive: the run records
-    ''' (ArchiveGeneralInfo 1, 2, 3 and 7) and each pipe's and junction's output.
+    ''' (ArchiveGeneralInfo 1, 2, 3 and 7) and each pipe's and junction's output; the archive is
+    ''' written to the scenario's output file, unsaved until the model is saved.
     ''' </summary>
     Public Sub ArchiveOutput(ByVal Append As Boolean)
         Dim A As List(Of String) = ActiveScenario.Archive
@@ -377,6 +381,9 @@ Friend Class Scenarios_Cls
                 A.Add(String.Join(",", {"J", J.ToString, R(.FlowJct), R(.OutputPressureStag), R(.OutputTemperatureStag), R(.OutputTemperatureStatic), R(.rho)}))
             End With
         Next
+        If String.IsNullOrEmpty(ActiveScenario.ScenarioOutputFileName) Then ClearDuplicateOutFiles()
+        IO.File.WriteAllLines(ActiveScenario.OutFilePath, A)
+        ActiveScenario.ScenarioDataSavedFlag = False
     End Sub
     Private Shared Function R(ByVal Value As Double) As String
         Return Value.ToString("R", Globalization.CultureInfo.InvariantCulture)
@@ -416,9 +423,11 @@ Friend Class Scenarios_Cls
         Return Double.Parse(Text, Globalization.CultureInfo.InvariantCulture)
     End Function
 
+    ''' <summary>Clears the current scenario's archive, and its messages with AlsoMessages, and deletes its output file.</summary>
     Public Sub ClearCurrentArchive(ByVal AlsoMessages As Boolean)
         If ActiveScenario Is Nothing Then Exit Sub
         ActiveScenario.Archive.Clear()
+        If ActiveScenario.DoesOutFileExist Then IO.File.Delete(ActiveScenario.OutFilePath)
         If AlsoMessages Then ActiveScenario.MsgArchive.Clear()
     End Sub
 

@@ -138,6 +138,35 @@ Public Class FilesTests
         End Try
     End Sub
 
+    ' Jobs 13/14/23: a run's results go to the scenario's output file beside the model. Declined
+    ' on File|New, the run leaves no file; saved with the model, they are shown again when the
+    ' model is opened, without a new run.
+    <Fact>
+    Public Sub ReopenedModelShowsItsSavedResults()
+        Dim Saved As String = SaveSmallModel(Sub() RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)}))
+        Dim OutFile As String = Path.ChangeExtension(Saved, Nothing) & "_1.out"
+        Try
+            RunTests.RunAndViewOutput()
+            Assert.True(File.Exists(OutFile))
+            Using Answers As New DialogAnswerer(DialogResult.No)
+                FORMMDI.MNU_FileNew()
+            End Using
+            Assert.False(File.Exists(OutFile))
+
+            OpenModel(Saved)
+            RunTests.RunAndViewOutput()
+            FORMMDI.MNU_FileSave()
+            FORMMDI.MNU_FileNew()
+            OpenModel(Saved)
+            Assert.True(ComponentData.OutputData.IsThereOutput)
+            Assert.Equal(874.4, CDbl(RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+            Assert.Equal(ModelSaveFlagEnum.modelIsSaved, ModelSavedFlag)
+        Finally
+            FORMMDI.Close()
+            Directory.Delete(Path.GetDirectoryName(Saved), True)
+        End Try
+    End Sub
+
     ' The small model (or the one Build makes) saved through Save As in a new folder; returns the
     ' file's path.
     Private Shared Function SaveSmallModel(Optional ByVal Build As Action = Nothing) As String
