@@ -62,10 +62,16 @@ Partial Module SolveMod
         ProjectPathName = ""
     End Sub
 
-    ''' <summary>Opens the model file ProjectName (a batch run's next file, with its path) in place of the current one.</summary>
+    ''' <summary>
+    ''' Opens the model file ProjectName (a batch run's next file, with its path) in place of the
+    ''' current one; a file that is not there leaves the model empty, so the batch lists it as failed.
+    ''' </summary>
     Friend Sub OldProject()
+        ClearModelObjects()
+        InitializeProjectObjects()
         If String.IsNullOrEmpty(ProjectName) OrElse Not IO.File.Exists(ProjectName) Then
             BatchFileError = True
+            AddStringToBatchErrorArray("  - The model file does not exist.")
             Exit Sub
         End If
         ProjectPathName = ProjectName

@@ -117,7 +117,7 @@ Public Module Workspace_Mod
     ''' columns) and transient settings,
     ''' scenarios, groups, design alerts, losses, annotations and bookmarks, the visual report
     ''' settings, the junction that
-    ''' carries every junction type's data, the tag registers, the run's messages, notes, pump
+    ''' carries every junction type's data, the tag registers, the run's messages, notes, Excel exports, pump
     ''' constraints, transient events, the workspace selection, the print pages and the model's
     ''' original version. The preferences
     ''' read from the INI file stay as they are.
@@ -141,6 +141,7 @@ Public Module Workspace_Mod
         PipeTagRegister = New TagRegister_Cls(ComponentData.objtypesEnum.objtypePipe)
         MessageManager = New MessageMgr
         OutputNotesMgr = New OutputNotesManager
+        ExcelExportMgr = New ExcelExportManager
         PumpConstraints = New DesignRequirementMgr
         SelectedObjs = New SelectedObjects_Cls
         TransientEventSimpleList.Clear()

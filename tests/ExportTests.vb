@@ -239,13 +239,15 @@ Public Class ExportTests
 
     ' Job 36: an Excel export defined in the model file writes the tables it names after a run
     ' started from the output window: here the pipe table, with the run's flow (874.4 gal/min, as
-    ' RunTests.SteadyRunMatchesDarcyWeisbach works it out).
+    ' RunTests.SteadyRunMatchesDarcyWeisbach works it out). A model opened next without exports
+    ' writes nothing to it.
     <Fact>
     Public Sub ExcelExportOfTheModelFileWritesItsTablesAfterARun()
         Dim FileName As String = TempFile(".csv")
         RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
         Try
             SaveBuildFile(0, 0, True, False, False, Nothing)
+            File.Copy(ProjectPathName, Path.ChangeExtension(FileName, ".fth"))
             File.WriteAllText(ProjectPathName, File.ReadAllText(ProjectPathName).Replace("[REFERENCE]",
                 "[EXCEL EXPORT DATA]" & vbCrLf & "NumberOfExcelExports =1" & vbCrLf & "ExcelExport 1 =" & FileName & "|O Pipes" & vbCrLf & vbCrLf & "[REFERENCE]"))
             ClearModelObjects()
@@ -254,11 +256,20 @@ Public Class ExportTests
             RunTests.RunAndViewOutput()
             Dim Row As String = File.ReadAllLines(FileName).Single(Function(Line) Line.StartsWith("1,"))
             Assert.StartsWith("1,""Line"",874.", Row)
+
+            File.Delete(FileName)
+            Using Answers As New DialogAnswerer(DialogResult.No) With {.FileName = Path.ChangeExtension(FileName, ".fth")}
+                OpenProjectDialog()
+            End Using
+            RunTests.RunAndViewOutput()
+            Assert.True(ComponentData.OutputData.IsThereOutput)
+            Assert.False(File.Exists(FileName))
         Finally
             ExcelExportMgr.Exports.Clear()
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
             File.Delete(FileName)
+            File.Delete(Path.ChangeExtension(FileName, ".fth"))
         End Try
     End Sub
 

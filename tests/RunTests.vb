@@ -235,12 +235,12 @@ Public Class RunTests
 
     ' Job 20: the batch run window runs the model files listed in it one after another: each is
     ' opened and run, its output report written beside it (<model>_....dat), and the status
-    ' messages tell how each run went.
+    ' messages tell how each run went; a listed file that no longer exists is listed as failed.
     <Fact>
     Public Sub BatchRunWindowRunsEachModelFile()
         BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
         Dim Folder As String = Path.GetDirectoryName(ProjectPathName)
-        Dim Models() As String = {Path.Combine(Folder, "RunTestsA.fth"), Path.Combine(Folder, "RunTestsB.fth")}
+        Dim Models() As String = {Path.Combine(Folder, "RunTestsA.fth"), Path.Combine(Folder, "RunTestsGone.fth"), Path.Combine(Folder, "RunTestsB.fth")}
         Dim Status As New List(Of String)
         Dim Started As Boolean
         Using Closer As New Timer With {.Interval = 100}
@@ -270,12 +270,14 @@ Public Class RunTests
                     ProjectPathName = Model : ProjectName = Path.GetFileName(Model)
                     SaveBuildFile(0, 0, True, False, False, Nothing)
                 Next
+                File.Delete(Models(1))
                 ClearModelObjects() ' only the files hold the models now
                 Closer.Start()
                 FORMMDI.MNU_FileBatchRun()
                 Assert.Equal(2, Status.Where(Function(Line) Line = "  - Run Completed Successfully").Count)
-                Assert.Equal("All batch runs completed without errors!", Status.Last)
-                For Each Model As String In Models
+                Assert.Equal("  - The model file does not exist.", Status(Status.IndexOf(Models(1)) + 1))
+                Assert.Equal("Errors encountered during batch runs...", Status.Last)
+                For Each Model As String In {Models(0), Models(2)}
                     Dim Report As String = File.ReadAllText(Directory.GetFiles(Folder, Path.GetFileNameWithoutExtension(Model) & "_*.dat").Single)
                     Assert.Contains("*** Pipe Output Table ***", Report)
                     Assert.Matches("(?m)^\s+1\s+Line\s+874\.\d", Report)
