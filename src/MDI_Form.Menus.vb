@@ -131,6 +131,7 @@ Partial Class MDI_Form
     End Sub
 
     Private Sub MNU_FileSaveOutputPDF()
+        If Not OutputToSave(False) Then Exit Sub
         Dim FileName As String = AskOutputFileName("Save Output As PDF", "PDF Files (*.pdf)|*.pdf", ".pdf")
         If FileName <> "" Then SaveOutputPDFFile(FileName)
     End Sub
@@ -140,8 +141,9 @@ Partial Class MDI_Form
         If FileName <> "" Then ExportOutput(FileName, ",", Chr(34))
     End Sub
 
-    ''' <summary>True when there is output; otherwise tells the user to run the model first.</summary>
-    Private Function OutputToSave() As Boolean
+    ''' <summary>True when there is output, or with ModelData when the model data is in front (it is saved in place of the output); otherwise tells the user to run the model first.</summary>
+    Private Function OutputToSave(Optional ByVal ModelData As Boolean = True) As Boolean
+        If ModelData AndAlso PrimaryWindowActive = PrimaryWindowEnum.MODEL_DATA_WINDOW Then Return True
         If Not OutputData.IsThereOutput Then ShowMessage("There is no output to save. Run the model first.", MessageBoxButtons.OK, MessageBoxIcon.Information, Me, -1, MessageBoxDefaultButton.Button1, Nothing)
         Return OutputData.IsThereOutput
     End Function

@@ -69,7 +69,8 @@ Public Class ExportTests
     End Sub
 
     ' Job 26: with no output yet, File|Save Output tells the user to run the model first and
-    ' writes nothing, not even to the file the output was saved to last.
+    ' writes nothing, not even to the file the output was saved to last; with the model data in
+    ' front, Save Output As saves it all the same.
     <Fact>
     Public Sub SaveOutputWithNoOutputAsksForARun()
         Dim FileName As String = TempFile(".dat")
@@ -84,9 +85,15 @@ Public Class ExportTests
             FORMMDI.MNU_FileSaveOutput(False)
             Assert.Contains("MessageBox", Shown)
             Assert.False(File.Exists(FileName))
+
+            FORMMDI.SetActiveForm(FORMInput)
+            AnswerFileDialog(Path.ChangeExtension(FileName, ".inp"))
+            FORMMDI.MNU_FileSaveOutput(True)
+            Assert.Contains("*** Pipe Input Table ***", File.ReadAllText(Path.ChangeExtension(FileName, ".inp")))
         Finally
             OutputFilePathName = ""
             FORMMDI.Close()
+            File.Delete(Path.ChangeExtension(FileName, ".inp"))
         End Try
     End Sub
 
