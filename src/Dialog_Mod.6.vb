@@ -422,6 +422,9 @@ Partial Module Dialog_Mod
         NewPathLength = Len(FORMMDI.CMDialogSave.FileName)
         ProjectPathName = FORMMDI.CMDialogSave.FileName
         ProjectName = RightX(FORMMDI.CMDialogSave.FileName, FORMMDI.CMDialogSave.FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
+        ' The model under its new name keeps its results in output files of its own.
+        For i As Integer = 1 To ScenarioMgr.NumScenarios : ScenarioMgr.Scenario(i).ScenarioOutputFileName = "" : Next
+        ScenarioMgr.ClearDuplicateOutFiles()
 
         'Temporarily set NumBackups to negative so first save will just be a single save (i.e. no backups)
         GeneralPref.NumBackups = -GeneralPref.NumBackups

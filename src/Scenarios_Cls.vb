@@ -235,9 +235,12 @@ Friend Class Scenarios_Cls
         Next
     End Sub
 
-    ''' <summary>Writes the manager keys and every scenario's section (the caller has written the [SCENARIO MANAGER] heading).</summary>
+    ''' <summary>Writes the manager keys and every scenario's section (the caller has written the [SCENARIO MANAGER] heading); an archive with no output file yet (a model saved under a new name) gets one.</summary>
     Public Sub SaveScenarioManager(ByVal S As IO.StreamWriter, ByVal ShowStatusMsgs As Boolean)
-        For Each Sc As Scenario In mvarScenarios : Sc.ScenarioDataSavedFlag = True : Next
+        For Each Sc As Scenario In mvarScenarios
+            Sc.ScenarioDataSavedFlag = True
+            If Sc.Archive.Count > 0 AndAlso Not Sc.DoesOutFileExist Then IO.File.WriteAllLines(Sc.OutFilePath, Sc.Archive)
+        Next
         WriteScenarios(S, Enumerable.Range(1, NumScenarios).ToList, CurrentNumber, ShowStatusMsgs)
     End Sub
 

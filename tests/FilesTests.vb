@@ -215,6 +215,11 @@ Public Class FilesTests
             Assert.True(ComponentData.OutputData.IsThereOutput)
             Assert.Equal(874.4, CDbl(RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
             Assert.Equal(ModelSaveFlagEnum.modelIsSaved, ModelSavedFlag)
+            ' Saved under a new name, the model keeps its results in an output file of its own.
+            Using Answers As New DialogAnswerer With {.FileName = Path.Combine(Path.GetDirectoryName(Saved), "Copy.fth")}
+                SaveProjectAsDialog(False)
+            End Using
+            Assert.Equal(File.ReadAllLines(OutFile), File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Saved), "Copy_1.out")))
         Finally
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)
