@@ -1,7 +1,7 @@
-''' <summary>Kinds of project fluid that callers test for besides the database kinds (FluidDatabaseEnum).</summary>
+''' <summary>Kinds of project fluid that callers test for besides the database kinds (FluidDatabaseEnum); one the program does not have is negative.</summary>
 Public Enum FluidTypes
     UserSpecified = 0
-    PseudoComponentGas = 9
+    PseudoComponentGas = -1
 End Enum
 
 ''' <summary>

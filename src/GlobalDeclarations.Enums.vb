@@ -99,25 +99,29 @@ Partial Public Module GlobalDeclarations
         Refprop_Frozen = 6
         Refprop_Gas = 7
     End Enum
+    ''' <summary>
+    ''' The same ProjectFluid(i).FluidType under the names the solver's property calls use, each at the
+    ''' code of its library (FluidDatabaseEnum); kinds the program does not have are negative.
+    ''' </summary>
     Public Enum FluidTypeEnum
-        CondensingMixture = 0
+        CondensingMixture = 3
         ConstantFluid = 1
         FluidChempakGas = 2
         FluidChempakMixture = 3
-        FluidDefault = 4
-        FluidLTPropane = 5
-        FluidRefPropMixture = 6
-        FluidRefPropPure = 7
-        FluidSteam = 8
-        NonCondensingMixture = 9
-        PerfectGas = 10
-        PseudoComponentFluid = 11
-        PureComponentFluid = 12
-        RefPropFluid = 13
-        RefpropMixtureFluid = 14
-        RefpropPureFluid = 15
-        StanmixMixture = 16
-        Steam = 17
+        FluidDefault = 1
+        FluidLTPropane = -1
+        FluidRefPropMixture = 7
+        FluidRefPropPure = 6
+        FluidSteam = 4
+        NonCondensingMixture = 2
+        PerfectGas = -2
+        PseudoComponentFluid = 3
+        PureComponentFluid = 2
+        RefPropFluid = 6
+        RefpropMixtureFluid = 7
+        RefpropPureFluid = 6
+        StanmixMixture = 7
+        Steam = 4
     End Enum
     Public Enum GridTagControlEnum
         ctrPipeHT = 0

@@ -387,15 +387,16 @@ Partial Module SolveMod
 #End Region
 
 #Region "Fluids and properties"
+    ''' <summary>ProjectFluid(i).FluidType by the codes of FluidDatabaseEnum; a kind the program does not have is negative.</summary>
     Friend Enum BasicFluidType
         eUndefined = 0
         eIncompressibleLiquid = 1
         eCompressibleGas = 2
         eSimpleCompressibleGas = 3
         eSteam = 4
-        eInCompressibleVariableDensityLiquid = 5
-        eImmiscibleLiquid = 6
-        eTwophaseSolidLiquid = 7
+        eInCompressibleVariableDensityLiquid = 6
+        eImmiscibleLiquid = 7
+        eTwophaseSolidLiquid = -1
     End Enum
 
     Friend Enum ViscosityModels

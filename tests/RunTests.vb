@@ -22,11 +22,11 @@ Public Class RunTests
     ' A new English-units model of ASME '97 water at 70 deg. F in the main window, with the given
     ' junctions and pipes joined as a model file joins them, saved under a name so that a run
     ' asks for none.
-    Friend Shared Sub BuildModel(ByVal Jcts() As JunctionCommon, ByVal Pipes() As Pipe_Cls)
+    Friend Shared Sub BuildModel(ByVal Jcts() As JunctionCommon, ByVal Pipes() As Pipe_Cls, Optional ByVal HeatTransfer As Boolean = False)
         SetupProgram()
         OpenMainWindow(StartupControl_Form.FormExitOptions.startupFastTrackModel, "", New StartupControl_Form.FastTrackFlags With {
             .UnitType = 1, .WorkingFluidOption = 1, .WorkingFluidName = "ASME '97 Water", .WorkingFluidDB = FluidDatabaseEnum.StmH2O,
-            .FluidTemperature = 70, .FluidTemperatureUnits = "deg. F", .FluidPressure = 14.7, .FluidPressureUnits = "psia"})
+            .FluidTemperature = 70, .FluidTemperatureUnits = "deg. F", .FluidPressure = 14.7, .FluidPressureUnits = "psia", .ModelHeatTransfer = HeatTransfer})
         JctObj = New JunctionCommon() {Nothing}.Concat(Jcts).ToArray
         PipeObj = New Pipe_Cls() {Nothing}.Concat(Pipes).ToArray
         MaxJctIndex = Jcts.Length : MaxPipeIndex = Pipes.Length
@@ -86,6 +86,28 @@ Public Class RunTests
             Dim F As Double = f_factor(1, PipeObj(1).OutputFlowPipe, -1.0#, False, -1.0F, True, -1.0F)
             Assert.Equal(0.01634, F, 4)
             Assert.Equal(21.63, F * 1000 / 0.5 * 62.3 * V ^ 2 / 2 / 32.174 / 144, 1)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' Job 18 with Model Heat Transfer (and constant density): ASME '97 water takes its viscosity from
+    ' the steam tables at the reservoirs' 70 deg. F, so the flow is the one above, 874.4 gal/min, and
+    ' the adiabatic pipe keeps the temperature (529.67 deg. R).
+    <Fact>
+    Public Sub HeatTransferRunOfWaterKeepsItsTemperature()
+        Dim Tanks() As JunctionCommon = {Reservoir(1, 100), Reservoir(2, 50)}
+        For Each T As JunctionCommon In Tanks
+            T.JTank.Temperature = 70 : T.JTank.TemperatureUnits = "deg. F"
+        Next
+        BuildModel(Tanks, {SteelPipe(1, 1, 2)}, True)
+        ComponentData.SystemData.ConstantDensity = True
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(874.4, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+            Assert.Equal(529.67, PipeObj(1).OutputTemperatureStag(2), 2)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
