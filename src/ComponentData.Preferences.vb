@@ -278,15 +278,10 @@ Partial Friend Class ComponentData
     ''' <summary>Unit and parameter preferences: the preferred units by unit type slot, flow and pressure types.</summary>
     Public Class ParameterData_Cls
         Public Const SlotHead As Integer = 0
-        Public Const SlotVelocity As Integer = 3
+        Public Const SlotVelocity As Integer = 12
         Public Const SlotVolumetricFlow As Integer = 4
         Public Const SlotMassFlow As Integer = 5
         Public Const SlotPressure As Integer = 6
-        Public Const SlotTemperature As Integer = 7
-        Public Const SlotPressureDrop As Integer = 11
-        Public Const SlotCost As Integer = 20
-        Public Const SlotTime As Integer = 24
-        Public Const SlotEnergy As Integer = 25
         Public FlowType As Integer
         Public PressureType As Integer
         Public PowerEffType As Integer
@@ -295,7 +290,7 @@ Partial Friend Class ComponentData
         Public UnitFilter As Integer
         Public DefaultMaterial As String = ""
         Public UnitIndustries As New List(Of Integer)
-        ''' <summary>Preferred units by unit type slot (0 head, 4 volumetric flow, 5 mass flow, 6 pressure, 7 temperature, 11 pressure drop, 20 cost, 24 time, 25 energy ...).</summary>
+        ''' <summary>Preferred units by unit type slot (0 head, 4 volumetric flow, 5 mass flow, 6 pressure, 7 temperature, 11 pressure drop, 20 cost, 24 time ...).</summary>
         Public PreferredUnits() As String = New String(43) {}
         Public LossType As Integer
         Public ElevationSpecified As Boolean
@@ -323,12 +318,9 @@ Partial Friend Class ComponentData
 
         ''' <summary>English engineering units for every slot that has a default.</summary>
         Public Sub LoadUnitDefaults()
-            PreferredUnits(SlotHead) = "feet" : PreferredUnits(1) = "feet" : PreferredUnits(2) = "inches"
-            PreferredUnits(SlotVelocity) = "feet/sec" : PreferredUnits(SlotVolumetricFlow) = "gal/min"
-            PreferredUnits(SlotMassFlow) = "lbm/sec" : PreferredUnits(SlotPressure) = "psia"
-            PreferredUnits(SlotTemperature) = "deg. F" : PreferredUnits(8) = "lbm/ft3" : PreferredUnits(9) = "centipoise"
-            PreferredUnits(SlotPressureDrop) = "psid" : PreferredUnits(SlotCost) = "US Dollars"
-            PreferredUnits(SlotTime) = "seconds" : PreferredUnits(SlotEnergy) = "kW-hr"
+            For i As Integer = 0 To Units_Mod.UnitFamily.GetUpperBound(0)
+                PreferredUnits(i) = Units_Mod.UnitFamily(i).EnglishDefault
+            Next i
         End Sub
     End Class
 

@@ -100,6 +100,23 @@ Public Class PumpTests
         End Try
     End Sub
 
+    ' Job 22: on a first start (no INI file, new preferences) each column takes the English
+    ' default of its own unit type: the power above in Btu/s, the pipes' elevations in feet.
+    <Fact>
+    Public Sub FirstStartShowsEachColumnInItsOwnUnits()
+        Dim Kept As String = If(File.Exists(INI_FileName), File.ReadAllText(INI_FileName), Nothing)
+        Try
+            File.Delete(INI_FileName)
+            ComponentData.LoadParamPrefDefaults()
+            Assert.Equal(15.87, CDbl(PumpSummaryAfterRun()("Overall Power (Btu/s)")), 0.02)
+            Assert.Contains("Elevation Inlet (feet)", RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1).Keys)
+        Finally
+            If Kept Is Nothing Then File.Delete(INI_FileName) Else File.WriteAllText(INI_FileName, Kept)
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 41, impeller sizes: configurations of 10, 12 and 8 inches at one speed, head
     ' 150, 180 and 120 ft less 0.0001 Q^2, runout 1100, 1300 and 1000 gal/min. A 10 inch
     ' impeller runs on the 10 inch curve itself, at the operating point above (653.9 gal/min).
