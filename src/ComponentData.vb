@@ -108,45 +108,9 @@ Partial Friend Class ComponentData
         unitstyleNone = 0
         unitstyleUS = 1
     End Enum
+    ''' <summary>The unit types ComponentData's callers name, by the numbers of Units_Mod's UnitTypeEnum (ParameterData.PreferredUnits' slots).</summary>
     Public Enum UnitTypeEnum
-        utLength = 0
-        Length = 0
-        utDistance = 0
-        utDiameter
-        utArea
-        utVelocity
-        utFlow
-        utMassFlow
-        utPressure
-        Pressure = utPressure
-        utPressureAbsolute
-        utPressureDrop
-        DP = utPressureDrop
-        utPressureGradient
-        utHead
-        utHeadGradient
-        utTemperature
-        utTemperatureDrop
-        utDensity
-        Density = utDensity
-        utViscosity
-        utSpecificHeat
-        utConductivity
-        utHeatFlowRate
-        utHeatFlux
-        utHeatFlowCoefficient
-        utPower
-        utEnergy
-        utPumpEnergyConsumption
-        utEfficiency
-        utCost
-        utTime
-        unitsTIME = utTime
-        utAngle
-        utResistance
-        utSVolume
-        utFlowAcc
-        utMassFlowAcc
+        DP = CodeBase.UnitTypeEnum.utPressureDrop
     End Enum
     ''' <summary>Junction type numbers by the names of the loss-model code (see jcttypeEnum).</summary>
     Public Enum cJunctionType
