@@ -247,7 +247,7 @@ Namespace C1.Win.C1FlexGrid
             Return New Rectangle(ColPos(col), RowPos(row), ColWidth(col), RowHeight(row))
         End Function
 
-        ''' <summary>Widens the columns to their longest text, checked cells with room for the box.</summary>
+        ''' <summary>Widens the columns to their longest text, checked cells with room for the box; a fixed row grows to the lines of its text.</summary>
         Public Shadows Sub AutoSize(col1 As Integer, Optional col2 As Integer = -1)
             If col2 < col1 Then col2 = col1
             For c As Integer = col1 To Math.Min(col2, mColumns.Count - 1)
@@ -256,6 +256,8 @@ Namespace C1.Win.C1FlexGrid
                     Dim cell As CellInfo = r.Cells(c)
                     If cell Is Nothing Then Continue For
                     Dim f As Font = If(cell.Style IsNot Nothing AndAlso cell.Style.Font IsNot Nothing, cell.Style.Font, Font)
+                    Dim Tall As Integer = f.Height * cell.Text.Split(ChrW(10)).Length + 8
+                    If mRows.IndexOf(r) < mFixedRows AndAlso Tall > RowHeight(mRows.IndexOf(r)) Then r.Height = Tall
                     Dim tw As Integer = TextRenderer.MeasureText(cell.Text, f).Width + 8
                     If cell.Checked <> 0 Then tw += 18
                     w = Math.Max(w, tw)
