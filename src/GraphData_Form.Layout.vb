@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The controls of the Select Graph Data window: one tab page per graph type (in the order of
 ''' formusageEnum), each control of a graph type stacked in that tab's table or in the panel its
-''' name belongs to (on the pump and system curve tabs each label beside its fields), the Apply and
-''' Close buttons below, and the handlers that carry no Handles clause.
+''' name belongs to (on the pump, system curve, profile and solutions tabs each label beside its
+''' fields), the Apply and Close buttons below, and the handlers that carry no Handles clause.
 ''' Labels, buttons and menu items without a text show the words of their names.
 ''' </summary>
 Partial Friend Class GraphData_Form
@@ -473,6 +473,8 @@ Partial Friend Class GraphData_Form
         Me.cmb_ProfilePathType.Items.AddRange({"Pipes", "Groups"})
         Me.cmb_GradelinePathType.Items.AddRange({"Pipes", "Groups"})
         Me.cmb_ProfileMaxMin.Items.AddRange({"None", "Maximum and Minimum"})
+        Me.cmb_SolutionsComponentsFilter.Items.AddRange({"Pipes", "Junctions"})
+        Me.cmb_SolutionsParameter.Items.AddRange({"Solutions Data", "Steady Results"})
         Me.btn_Apply.SplitMenuStrip = Me.mnu_Generate
         Me.btn_ProfileScenario.SplitMenuStrip = Me.mnuMultiScenario
         Me.btn_TransientPipeScenarios.SplitMenuStrip = Me.mnuMultiScenario
@@ -529,11 +531,11 @@ Partial Friend Class GraphData_Form
         Stack(Me.tl_TransientJunctionTimes, Me.lbl_TransientJunctionTimes)
         Stack(Me.tab_Profile, Me.pnl_Profile)
         Stack(Me.pnl_Profile, Me.tl_Profile)
-        Stack(Me.tl_Profile, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.lbl_ProfileParameter, Me.lbl_ProfilePathType, Me.pnl_ProfilePipeListCommands, Me.lbl_ProfileMaxMin, _
-              Me.lbl_ProfileDesignAlert, Me.cmb_ProfilePathType, Me.cmb_ProfileMaxMin, Me.lbl_ProfileSteadyState, Me.pnl_ProfilePipes, Me.pnl_ProfileParameterY2, _
-              Me.pnl_ProfileParameterY1, Me.pnl_ProfileAnimate, Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits, Me.tvw_ProfileParameters, Me.pnl_ProfileScenario)
-        Stack(Me.pnl_ProfilePipes, Me.GRD_ProfilePipes, Me.btn_ProfilePipesSelectList_Workspace, Me.btn_ProfilePipesSelectList_Special, Me.chklst_ProfilePipes, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_None, _
-              Me.btn_ProfilePipesSelectList_All, Me.lbl_ProfilePipes, Me.pnl_ProfilePipesDDRight)
+        Rows(Me.tl_Profile, {Me.lbl_ProfileXUnits, Me.cmb_ProfileXUnits}, {Me.lbl_ProfilePathType, Me.cmb_ProfilePathType}, {Me.lbl_ProfilePipes, Me.pnl_ProfilePipes}, {Me.lbl_ProfileMaxMin, Me.cmb_ProfileMaxMin}, _
+             {Me.lbl_ProfileDesignAlert, Me.chk_ProfileDesignAlerts}, {Me.lbl_ProfileSteadyState, Me.chk_ProfileSteadyState}, {Me.lbl_ProfileParameter}, {Me.pnl_ProfileParameterY1}, {Me.pnl_ProfileParameterY2}, _
+             {Me.tvw_ProfileParameters}, {Me.pnl_ProfileAnimate}, {Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits}, {Me.pnl_ProfileScenario})
+        Stack(Me.pnl_ProfilePipes, Me.GRD_ProfilePipes, Me.chklst_ProfilePipes, Me.pnl_ProfilePipeListCommands)
+        Stack(Me.pnl_ProfilePipeListCommands, Me.btn_ProfilePipesSelectList_All, Me.btn_ProfilePipesSelectList_None, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_Workspace, Me.btn_ProfilePipesSelectList_Special)
         Stack(Me.pnl_ProfileParameterY1, Me.cmb_ProfileParameters, Me.cmb_ProfileYUnits)
         Stack(Me.pnl_ProfileParameterY2, Me.lbl_ProfileParameterY2, Me.cmb_ProfileParametersY2, Me.cmb_ProfileY2Units)
         Stack(Me.pnl_ProfileAnimate, Me.lbl_ProfileAnimate, Me.Opt_ProfileAnimateSolver, Me.Opt_ProfileAnimateOutput, Me.opt_ProfileAnimateNone)
@@ -550,11 +552,11 @@ Partial Friend Class GraphData_Form
         Stack(Me.pnl_GradelineMaxMin, Me.lbl_GradelineMaxMin)
         Stack(Me.tab_Solutions, Me.pnl_Solutions)
         Stack(Me.pnl_Solutions, Me.tl_Solutions)
-        Stack(Me.tl_Solutions, Me.cmb_SolutionsYUnits, Me.chklst_SolutionsComponents, Me.btn_SolutionsComponentsSelectListSelected_Special, Me.btn_SolutionsComponentsSelectListSelected_All, Me.btn_SolutionsComponentsSelectListSelected_None, Me.btn_SolutionsComponentsSelectListSelected_Invert, _
-              Me.btn_SolutionsComponentsSelectListSelected_Workspace, Me.cmb_SolutionsXUnits, Me.lbl_SolutionsXUnits, Me.lbl_SolutionsYUnits, Me.lbl_SolutionsComponents, Me.pnl_SolutionsComponentsDDRight, _
-              Me.grd_SolutionsComponents, Me.pnl_SolutionsComponentsCommands, Me.cmb_SolutionsComponentsFilter, Me.pnl_SolutionsPipes, Me.pnl_SolutionsParameter)
-        Stack(Me.pnl_SolutionsPipes, Me.lbl_SolutionsPipesOrJunctions)
-        Stack(Me.pnl_SolutionsParameter, Me.chklst_SolutionsParameters, Me.pnl_SolutionsParametersSelectedDDRight, Me.lbl_SolutionsParameterFilter, Me.lbl_SolutionsParameters, Me.cmb_SolutionsParameter)
+        Rows(Me.tl_Solutions, {Me.lbl_SolutionsPipesOrJunctions, Me.cmb_SolutionsComponentsFilter}, {Me.lbl_SolutionsComponents, Me.pnl_SolutionsPipes}, _
+             {Me.lbl_SolutionsParameterFilter, Me.cmb_SolutionsParameter}, {Me.lbl_SolutionsParameters, Me.chklst_SolutionsParameters}, {Me.lbl_SolutionsYUnits, Me.cmb_SolutionsYUnits}, {Me.lbl_SolutionsXUnits, Me.cmb_SolutionsXUnits})
+        Stack(Me.pnl_SolutionsPipes, Me.chklst_SolutionsComponents, Me.pnl_SolutionsComponentsCommands)
+        Stack(Me.pnl_SolutionsComponentsCommands, Me.btn_SolutionsComponentsSelectListSelected_All, Me.btn_SolutionsComponentsSelectListSelected_None, Me.btn_SolutionsComponentsSelectListSelected_Invert, _
+              Me.btn_SolutionsComponentsSelectListSelected_Workspace, Me.btn_SolutionsComponentsSelectListSelected_Special)
         Stack(Me.tab_XTS, Me.pnl_XTS)
         Stack(Me.pnl_XTS, Me.tl_XTS)
         Stack(Me.tl_XTS, Me.lbl_XTSObjects, Me.cmb_XTSYUnits, Me.cmb_XTSXUnits, Me.chklst_XTSObjects, Me.chk_XTSDesignAlerts, Me.cmb_XTSTypes, _
@@ -736,6 +738,7 @@ Partial Friend Class GraphData_Form
         AddHandler Me.GRD_GradelinePipes.AfterEdit, AddressOf Me.GRD_GradelinePipes_AfterEdit
         AddHandler Me.GRD_GradelinePipes.BeforeEdit, AddressOf Me.GRD_GradelinePipes_BeforeEdit
         AddHandler Me.GRD_GradelinePipes.MouseWheel, AddressOf Me.GRD_GradelinePipes_MouseWheel
+        AddHandler Me.cmb_SolutionsComponentsFilter.SelectedIndexChanged, AddressOf Me.cmb_SolutionsComponentsFilter_SelectedIndexChanged
         AddHandler Me.cmb_SolutionsParameter.SelectedIndexChanged, AddressOf Me.cmb_SolutionsParameter_SelectedIndexChanged
         AddHandler Me.cmb_SolutionsXUnits.SelectedIndexChanged, AddressOf Me.CMB_XUnits_Solutions_SelectedIndexChanged
         AddHandler Me.cmb_SolutionsYUnits.SelectedIndexChanged, AddressOf Me.CMB_YUnits_Solutions_SelectedIndexChanged

@@ -31,4 +31,15 @@ Partial Friend Class GraphData_Form
         Next
     End Sub
 
+    ''' <summary>Lists the pipes (filter 0) or the junctions of the Solutions tab, and the parameters of that kind.</summary>
+    Private Sub cmb_SolutionsComponentsFilter_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If cmb_SolutionsComponentsFilter.SelectedIndex = OutputComponentType.compTypePipe Then
+            LoadPipesIntoList(chklst_SolutionsComponents, False, False, False, pipeListLoadType.All)
+        Else
+            LoadJctsIntoList(chklst_SolutionsComponents, 0, False, 0, False, False, True, True)
+        End If
+        Load_ListBoxes()
+        ValidateMe()
+    End Sub
+
 End Class

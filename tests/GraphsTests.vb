@@ -99,6 +99,28 @@ Public Class GraphsTests
         End Try
     End Sub
 
+    ' Job 31, selected solutions: the Solutions tab lists the pipes and their parameters, and the
+    ' flow through both pipes of the pump model (653.9 gal/min, see PumpTests) is drawn by pipe.
+    <Fact>
+    Public Sub SelectedSolutionsGraphOfThePipes()
+        Try
+            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun()
+                F.tab_Specs.SelectedTabPage = F.tab_Solutions
+                F.btn_SolutionsComponentsSelectListSelected_All.PerformClick()
+                Dim Flow As Integer = F.chklst_SolutionsParameters.FindStringExact("Volumetric Flow Rate")
+                F.chklst_SolutionsParameters.SetItemChecked(Flow, True)
+                F.chklst_SolutionsParameters.SelectedIndex = Flow
+                F.mnuGenerate.PerformClick()
+            End Using
+            Dim Points = FORMGraph.GRA_Data.Series(0).Points
+            Assert.Equal(2, Points.Count)
+            Assert.All(Points.Cast(Of DevExpress.XtraCharts.SeriesPoint), Sub(P) Assert.Equal(653.9, P.Values(0), 0.5))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 33: the graph's data is saved as comma separated text (tab separated from File|Save
     ' Graph Data), data read from a tab separated file (x in the first column) becomes one new
     ' series a column, and the graph saved as a bitmap is a bitmap.
