@@ -252,12 +252,12 @@ Namespace C1.Win.C1FlexGrid
             If col2 < col1 Then col2 = col1
             For c As Integer = col1 To Math.Min(col2, mColumns.Count - 1)
                 Dim w As Integer = 20
-                For Each r As Row In mRows
-                    Dim cell As CellInfo = r.Cells(c)
+                For ri As Integer = 0 To mRows.Count - 1
+                    Dim cell As CellInfo = mRows(ri).Cells(c)
                     If cell Is Nothing Then Continue For
                     Dim f As Font = If(cell.Style IsNot Nothing AndAlso cell.Style.Font IsNot Nothing, cell.Style.Font, Font)
                     Dim Tall As Integer = f.Height * cell.Text.Split(ChrW(10)).Length + 8
-                    If mRows.IndexOf(r) < mFixedRows AndAlso Tall > RowHeight(mRows.IndexOf(r)) Then r.Height = Tall
+                    If ri < mFixedRows AndAlso Tall > RowHeight(ri) Then mRows(ri).Height = Tall
                     Dim tw As Integer = TextRenderer.MeasureText(cell.Text, f).Width + 8
                     If cell.Checked <> 0 Then tw += 18
                     w = Math.Max(w, tw)
