@@ -94,6 +94,7 @@ Partial Module SolveMod
                 For row As Integer = 1 To MaxPipeIndex
                     Dim p As Integer = RowToPipe(row)
                     Grid.AddGridItem(p, p, PipeObj(p).Number, scenIndex, s, PipeObj(p).Number.ToString, 0)
+                    If scenIndex = ComponentData.ScenarioMgr.CurrentNumber Then PipeObj(p).OutputGridRow = Grid.NumItems
                 Next
             Else
                 Dim kind As Integer = -1
@@ -111,6 +112,7 @@ Partial Module SolveMod
                         Continue For
                     End If
                     Grid.AddGridItem(j, j, JctObj(j).Number, scenIndex, s, JctObj(j).Number.ToString, t)
+                    If Grid.GridType = objtypesEnum.objtypeJct And scenIndex = ComponentData.ScenarioMgr.CurrentNumber Then JctObj(j).OutputGridRow = Grid.NumItems
                 Next
             End If
         Next

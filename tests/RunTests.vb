@@ -263,6 +263,43 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' Jobs 21 and 37: design alerts on the valve model above (6.43 ft/s; the valve's inlet at
+    ' 48.26 psia, the reservoirs' at 14.70): a velocity limit of 5 ft/s on pipe 1 and a static
+    ' inlet pressure limit of 40 psia on every junction colour pipe 1's velocity and the valve's
+    ' inlet pressure, and no other cell of those columns.
+    <Fact>
+    Public Sub DesignAlertsColourTheCellsTheyFlag()
+        Dim Valve As New JunctionCommon With {.Number = 2, .Name = "Valve"}
+        Valve.InitializeJctType(JunctionCommon.JunctionType.Valve)
+        Valve.JValve.LossType = LossTypeENUM.lossK : Valve.JValve.LossValue = 10
+        BuildModel({Reservoir(1, 100), Valve, Reservoir(3, 50)}, {SteelPipe(1, 1, 2), SteelPipe(2, 2, 3)})
+        Dim Alerts As DesignAlertMgr_Cls = ComponentData.DesignAlertMgr
+        With Alerts.DesignAlertSet(Alerts.CreateNewDASet("Fast", ComponentData.objtypesEnum.objtypePipe, 0))
+            .AddDAParameter(7, MaxMinEnum.MaxFlag, 5, "feet/sec") : .AddObjectIndex(1)
+        End With
+        With Alerts.DesignAlertSet(Alerts.CreateNewDASet("High", ComponentData.objtypesEnum.objtypeJct, 0))
+            .AddDAParameter(1, MaxMinEnum.MaxFlag, 40, "psia") : .AddObjectIndex(1) : .AddObjectIndex(2) : .AddObjectIndex(3)
+        End With
+        Alerts.ReMapAllObjectsAndSets()
+        Try
+            RunAndViewOutput()
+            Assert.Equal({1}, AlertRows(FORMOutput.GRD_PipeOutput, "Velocity (feet/sec)"))
+            Assert.Equal({2}, AlertRows(FORMOutput.GRDLST_JunctionOutput(0), "P Static In (psia)"))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
+    ' The rows of Grid whose cell under the heading Column shows the design alert colour.
+    Private Shared Function AlertRows(ByVal Grid As AFTGrid, ByVal Column As String) As Integer()
+        Grid.Col = Enumerable.Range(0, Grid.Cols).First(Function(c) Grid.TextMatrix(0, c) = Column)
+        Return Enumerable.Range(1, Grid.Rows - 1).Where(Function(r)
+                                                            Grid.Row = r
+                                                            Return Grid.CellBackColor = ComponentData.OutputData.DesignAlertBackColor
+                                                        End Function).ToArray
+    End Function
+
     ' Job 19: cancelling on the run window throws the run's results away and leaves the model as input.
     <Fact>
     Public Sub CancelledRunLeavesNoOutput()
