@@ -19,9 +19,9 @@ Public Module Common_Mod
 
     ''' <summary>The text shown for a special output value.</summary>
     Public Function GetSpecialOutputText(ByVal FlagValue As Double) As String
-        Dim FlagIndex As Integer = CInt(Math.Round((FlagValue / SpecialFlagBase - 1.0#) / SpecialFlagStep))
-        If FlagIndex < 0 Or FlagIndex > SpecialFlagText.GetUpperBound(0) Then Return GetSpecialOutputTextNA()
-        Return SpecialFlagText(FlagIndex)
+        Dim FlagIndex As Double = Math.Round((FlagValue / SpecialFlagBase - 1.0#) / SpecialFlagStep)
+        If Not (FlagIndex >= 0 And FlagIndex <= SpecialFlagText.GetUpperBound(0)) Then Return GetSpecialOutputTextNA()
+        Return SpecialFlagText(CInt(FlagIndex))
     End Function
 
     Public Function GetSpecialOutputTextNA() As String

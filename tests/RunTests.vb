@@ -314,6 +314,24 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' A fluid with no property data (the model's water taken as a standard library fluid, which
+    ' that library does not hold) gives no converged run; its output shows N/A for the flow and the
+    ' critical warning.
+    <Fact>
+    Public Sub RunThatDoesNotConvergeShowsItsWarnings()
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+        ComponentData.SystemData.ProjectFluid(1).FluidType = FluidDatabaseEnum.Incompressible
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.FLOWRATE_CONVERGENCE_ERROR, SolverError)
+            Assert.Equal("N/A", GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)"))
+            Assert.Contains("*** CRITICAL WARNING*** Flow rate did not converge.", String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object)))
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' Job 22: the output parameter catalogue. A new model shows the catalogue's default columns in
     ' their order (Name, then volumetric flow rate, velocity ...), each in its preferred units, and
     ' the list of shown pipe parameters leaves the text-only Name out.
