@@ -189,12 +189,12 @@ End Module
 Public Module FileIOSharedMod
 
     Public Enum DataTypeEnum
-        GeneralInfo_DT
+        GeneralInfo_DT = 1
         SpecialValve_DT
         AutoSized_DT
         TransientMessageList_DT
         TransientExtrap_DT
-        RunCompleteFlag
+        RunCompleteFlag = 7
     End Enum
 
 End Module

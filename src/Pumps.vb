@@ -220,6 +220,7 @@ Partial Friend Class Pump
     ' aren't displayed for the same value error
     Public JctHasPipeValues As Boolean
     Public JctHasRestrictedArea As Boolean
+    Public BaseAreaType As Integer
     Public JctHasConstraints As Boolean
     Public JctHasEvents As Boolean
     Public JctHasCostData As Boolean

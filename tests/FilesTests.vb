@@ -194,10 +194,11 @@ Public Class FilesTests
 
     ' Jobs 13/14/23: a run's results go to the scenario's output file beside the model. Declined
     ' on File|New, the run leaves no file; saved with the model, they are shown again when the
-    ' model is opened, without a new run.
+    ' model (the pump model of PumpTests) is opened, without a new run: flows, the pump summary
+    ' and the General section's run records.
     <Fact>
     Public Sub ReopenedModelShowsItsSavedResults()
-        Dim Saved As String = SaveSmallModel(Sub() RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)}))
+        Dim Saved As String = SaveSmallModel(Sub() RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)}))
         Dim OutFile As String = Path.ChangeExtension(Saved, Nothing) & "_1.out"
         Try
             RunTests.RunAndViewOutput()
@@ -209,11 +210,17 @@ Public Class FilesTests
 
             OpenModel(Saved)
             RunTests.RunAndViewOutput()
+            Dim RunOn As String = StartDateAndTime, Flows As Integer = TotalFlowIterations
             FORMMDI.MNU_FileSave()
             FORMMDI.MNU_FileNew()
+            ' As on a fresh start, the solver holds no run's records.
+            StartDateAndTime = "" : TotalFlowIterations = 0
             OpenModel(Saved)
             Assert.True(ComponentData.OutputData.IsThereOutput)
-            Assert.Equal(874.4, CDbl(RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+            Assert.Equal(653.9, CDbl(RunTests.GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
+            Assert.Equal("107.2", RunTests.GridRow(FORMOutput.GRDLST_Summary(1), 1).First(Function(C) C.Key.StartsWith("dH")).Value)
+            Assert.Equal({"Analysis run on: " & RunOn, "Application version: " & GetAppVersionString(0)}, FORMOutput.LST_GeneralOutput.Items.Cast(Of String).Skip(1).Take(2))
+            Assert.Contains("Total Number Of Flow Iterations= " & Flows, FORMOutput.LST_GeneralOutput.Items.Cast(Of String))
             Assert.Equal(ModelSaveFlagEnum.modelIsSaved, ModelSavedFlag)
             ' Saved under a new name, the model keeps its results in an output file of its own.
             Using Answers As New DialogAnswerer With {.FileName = Path.Combine(Path.GetDirectoryName(Saved), "Copy.fth")}
