@@ -506,7 +506,7 @@ Partial Public Module GlobalDeclarations
         sepTypeTab = 3
         septypeColon = 4
         sepCharComma = SepTypeComma
-        sepCharSpace = SPACE_SEP
+        sepCharSpace = 5
     End Enum
 
     Public Enum slurryderateimpellerlinkEnum

@@ -205,8 +205,8 @@ Public Module ModelFileRead_Mod
     ''' <summary>
     ''' The next field of DataString from IPos (from 1); IPos moves past its delimiter. ErrFlag is
     ''' 0 for a field with data, -1 for an empty field and 1 when the string has no more fields.
-    ''' A field ends at a comma or the separator; the space separator skips leading spaces and
-    ''' ends a field at a comma only (an archived date or version holds spaces).
+    ''' A field ends at a comma or the separator; SPACE_SEP ends it at a comma only (an archived
+    ''' date or version holds spaces), sepCharSpace at a space too.
     ''' </summary>
     Private Function NextField(ByVal DataString As String, ByRef IPos As Integer, ByVal SepType As Integer, ByRef ErrFlag As Integer) As String
         If DataString Is Nothing OrElse IPos < 1 OrElse IPos > DataString.Length Then
@@ -221,7 +221,7 @@ Public Module ModelFileRead_Mod
             Loop
         End If
         Dim Stop_ As Integer = Start
-        Do While Stop_ < DataString.Length AndAlso DataString(Stop_) <> ","c AndAlso (Sep = " "c OrElse DataString(Stop_) <> Sep)
+        Do While Stop_ < DataString.Length AndAlso DataString(Stop_) <> ","c AndAlso (SepType = GlobalDeclarations.sepTypeEnum.SPACE_SEP OrElse DataString(Stop_) <> Sep)
             Stop_ += 1
         Loop
         IPos = Stop_ + 2

@@ -3272,7 +3272,7 @@ Module USBKey_Mod
             Else
                 'Reading the string, seperating the two strings at the ","
                 DmmyInt = 1
-                ' Keep only the text before the first comma, then without its spaces. For
+                ' Keep only the text before the first comma, then before the first space. For
                 ' example, "host1, host2" yields "host1". ErrCnt is reused as a scratch output
                 ' here.
                 GetStringData(StrBuilder.ToString, DmmyInt, sepTypeEnum.sepCharComma, ServerIP, ErrCnt, True)
