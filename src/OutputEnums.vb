@@ -33,7 +33,8 @@ Public Enum OutputVariablesEnum As Integer
     ''' <summary>No pipe result of this program; matches no parameter.</summary>
     PIPE_TRANSIENTFROUDENUMBER = 0
     JUNC_PRESSURE = JctOutputParameters.OUT_JCT_P_IN
-    JUNC_STATICTEMPERATURE = JctOutputParameters.OUT_JCT_T_IN
+    ''' <summary>The General output's static temperature lines take it as their unit slot (ParameterData.PreferredUnits).</summary>
+    JUNC_STATICTEMPERATURE = UnitTypeEnum.utTemperature
     JUNC_DENSITY = JctOutputParameters.OUT_JCT_RHO_REST
     JUNC_VELOCITY = JctOutputParameters.OUT_JCT_V_REST
     JUNC_SOUNDSPEED = JctOutputParameters.OUT_JCT_SONIC

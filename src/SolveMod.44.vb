@@ -340,7 +340,7 @@ Partial Module SolveMod
 			For JctIdx = 1 To MaxJctIndex
 				Select Case JctObj(JctIdx).JctType
 					Case CompType.Tank
-						JctTemp = ConvertTemperature(JctObj(JctIdx).JTank.Temperature, JctObj(JctIdx).JTank.TemperatureUnits, "")
+						JctTemp = JctObj(JctIdx).JTank.TemperatureSolver
 						If MaxTemp < JctTemp Then MaxTemp = JctTemp
 						If MinTemp > JctTemp Then MinTemp = JctTemp
 						' j is a local Integer and starts at 0; it counts the boundary

@@ -65,7 +65,7 @@ Partial Module SolveMod
 							.UpdatePipeDepthData(False)
 							If .UpdateDensityWithTemperature Then Call UpdateTankDensities(0, True) 'update tank density if user defined temperature changes with time
 							If IsHeatTransferModeled() And SetPressureTemperature Then
-								JctObj(index).OutputTemperatureStag = ConvertTemperature(.Temperature, .TemperatureUnits, "")
+								JctObj(index).OutputTemperatureStag = .TemperatureSolver
 								JctObj(index).OutputTemperatureStag = TemperatureLimit(JctObj(index).OutputTemperatureStag)
 								JctObj(index).OutputTemperatureStatic = JctObj(index).OutputTemperatureStag
 							End If

@@ -51,7 +51,7 @@ Partial Module SolveMod
         ElseIf IsPipeOutputParameterUsed(69) = True Then
             EnergyUnits = GetOutputUnitsForType(objtypesEnum.objtypePipe, 69)
         Else
-            EnergyUnits = ParameterData.PreferredUnits(25)
+            EnergyUnits = ParameterData.PreferredUnits(UnitTypeEnum.utHeatFlowRate)
         End If
 
         'Get boundary flow

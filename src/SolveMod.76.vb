@@ -581,9 +581,9 @@ Partial Module SolveMod
         Dim Energy As Single
         Dim UnitStr As String
 
-        UnitStr = ParameterData.PreferredUnits(25)
+        UnitStr = ParameterData.PreferredUnits(UnitTypeEnum.utHeatFlowRate)
         ' TotalInFlowEnergy(1) gives the inflow and TotalInFlowEnergy(-1) the outflow. Both are in
-        ' Btu/s and are converted to preferred unit set 25.
+        ' Btu/s and are converted to the preferred heat rate units.
         Energy = Convert_From_Btu_p_s(UnitStr) * TotalInFlowEnergy(1)
         With FORMOutput.LST_GeneralOutput.Items
             ' The value is passed as its own min and max, so it is formatted on its own scale.
@@ -618,7 +618,7 @@ Partial Module SolveMod
         Else
             AbsEnergyTolerance = AbsTemperatureEnthalpyTolerance
         End If
-        UnitStr = ParameterData.PreferredUnits(25)
+        UnitStr = ParameterData.PreferredUnits(UnitTypeEnum.utHeatFlowRate)
 
         'Now compute the flow energy into all the junctions.
         'Any junction with significant out of balance energy is flagged in the messages.

@@ -92,22 +92,22 @@ Public Class RunTests
         End Try
     End Sub
 
-    ' Job 18 with Model Heat Transfer (and constant density): ASME '97 water takes its viscosity from
-    ' the steam tables at the reservoirs' 70 deg. F, so the flow is the one above, 874.4 gal/min, and
-    ' the adiabatic pipe keeps the temperature (529.67 deg. R).
+    ' Job 18 with Model Heat Transfer (and constant density): reservoirs with no temperature of their
+    ' own take the system's 70 deg. F, ASME '97 water takes its viscosity from the steam tables there,
+    ' so the flow is the one above, 874.4 gal/min, and the adiabatic pipe keeps the temperature
+    ' (529.67 deg. R). The energy inflow is 121.4 lbm/s of 37.96 Btu/lbm, 4607 Btu/s.
     <Fact>
     Public Sub HeatTransferRunOfWaterKeepsItsTemperature()
-        Dim Tanks() As JunctionCommon = {Reservoir(1, 100), Reservoir(2, 50)}
-        For Each T As JunctionCommon In Tanks
-            T.JTank.Temperature = 70 : T.JTank.TemperatureUnits = "deg. F"
-        Next
-        BuildModel(Tanks, {SteelPipe(1, 1, 2)}, True)
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)}, True)
         ComponentData.SystemData.ConstantDensity = True
         Try
             RunAndViewOutput()
             Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
             Assert.Equal(874.4, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
             Assert.Equal(529.67, PipeObj(1).OutputTemperatureStag(2), 2)
+            Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
+            Assert.Contains("Total Energy Inflow= 4607 Btu/s", Lines)
+            Assert.Contains("Maximum Static Temperature is 70.00 deg. F at Junction 1", Lines)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
