@@ -299,17 +299,14 @@ Partial Friend Class ComponentData
             End With
         Next
         For J As Integer = 1 To MaxJctIndex
-            Dim Count As Integer = 0
-            For P As Integer = 1 To MaxPipeIndex
-                If PipeObj(P).UpstreamJctLabel = JctObj(J).Number OrElse PipeObj(P).DownstreamJctLabel = JctObj(J).Number Then Count += 1
-            Next
-            If Count = 0 OrElse Not IsJctDefined(J) Then Return False
+            If Not IsJctDefined(J) Then Return False
         Next
         Return True
     End Function
 
-    ''' <summary>False for a pump whose data JctPropertiesOK finds incomplete (its curve, ...).</summary>
+    ''' <summary>False for a junction joined to no pipe, and for a pump whose data JctPropertiesOK finds incomplete (its curve, ...).</summary>
     Friend Shared Function IsJctDefined(ByVal J As Integer) As Boolean
+        If Not PipeObj.Skip(1).Take(MaxPipeIndex).Any(Function(P) P.UpstreamJctLabel = JctObj(J).Number OrElse P.DownstreamJctLabel = JctObj(J).Number) Then Return False
         Dim JctPump As Pump = TryCast(JctObj(J).SpecificJunctionType, Pump)
         If JctPump Is Nothing Then Return True
         JctPump.GetPropertyDefinedString(-2, 0, False, "")

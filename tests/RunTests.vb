@@ -177,16 +177,16 @@ Public Class RunTests
         End Try
     End Sub
 
-    ' A pump with no curve is listed in the Undefined Objects window, and the model is not ready
-    ' to run.
+    ' A pump with no curve and a reservoir joined to no pipe are listed in the Undefined Objects
+    ' window, and the model is not ready to run.
     <Fact>
     Public Sub PumpWithNoCurveLeavesTheModelUndefined()
         Dim J As New JunctionCommon With {.Number = 3, .Name = "Pump"}
         J.InitializeJctType(JunctionCommon.JunctionType.Pump)
-        BuildModel({Reservoir(1, 50), Reservoir(2, 100), J}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
+        BuildModel({Reservoir(1, 50), Reservoir(2, 100), J, Reservoir(4, 20)}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
         Try
             FORMWorkspace.UndefinedObjectsForm1.LoadListBoxes()
-            Assert.Equal(1, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Count)
+            Assert.Equal({"J3", "J4"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
             Assert.False(FORMMDI.ModelReady)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
