@@ -92,22 +92,22 @@ Public Class RunTests
         End Try
     End Sub
 
-    ' Job 18 with Model Heat Transfer (and constant density): ASME '97 water takes its viscosity from
-    ' the steam tables at the reservoirs' 70 deg. F, so the flow is the one above, 874.4 gal/min, and
-    ' the adiabatic pipe keeps the temperature (529.67 deg. R).
+    ' Job 18 with Model Heat Transfer (and constant density): reservoirs with no temperature of their
+    ' own take the system's 70 deg. F, ASME '97 water takes its viscosity from the steam tables there,
+    ' so the flow is the one above, 874.4 gal/min, and the adiabatic pipe keeps the temperature
+    ' (529.67 deg. R). The energy inflow is 121.4 lbm/s of 37.96 Btu/lbm, 4607 Btu/s.
     <Fact>
     Public Sub HeatTransferRunOfWaterKeepsItsTemperature()
-        Dim Tanks() As JunctionCommon = {Reservoir(1, 100), Reservoir(2, 50)}
-        For Each T As JunctionCommon In Tanks
-            T.JTank.Temperature = 70 : T.JTank.TemperatureUnits = "deg. F"
-        Next
-        BuildModel(Tanks, {SteelPipe(1, 1, 2)}, True)
+        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)}, True)
         ComponentData.SystemData.ConstantDensity = True
         Try
             RunAndViewOutput()
             Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
             Assert.Equal(874.4, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
             Assert.Equal(529.67, PipeObj(1).OutputTemperatureStag(2), 2)
+            Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
+            Assert.Contains("Total Energy Inflow= 4607 Btu/s", Lines)
+            Assert.Contains("Maximum Static Temperature is 70.00 deg. F at Junction 1", Lines)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
@@ -177,16 +177,16 @@ Public Class RunTests
         End Try
     End Sub
 
-    ' A pump with no curve is listed in the Undefined Objects window, and the model is not ready
-    ' to run.
+    ' A pump with no curve and a reservoir joined to no pipe are listed in the Undefined Objects
+    ' window, and the model is not ready to run.
     <Fact>
     Public Sub PumpWithNoCurveLeavesTheModelUndefined()
         Dim J As New JunctionCommon With {.Number = 3, .Name = "Pump"}
         J.InitializeJctType(JunctionCommon.JunctionType.Pump)
-        BuildModel({Reservoir(1, 50), Reservoir(2, 100), J}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
+        BuildModel({Reservoir(1, 50), Reservoir(2, 100), J, Reservoir(4, 20)}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
         Try
             FORMWorkspace.UndefinedObjectsForm1.LoadListBoxes()
-            Assert.Equal(1, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Count)
+            Assert.Equal({"J3", "J4"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
             Assert.False(FORMMDI.ModelReady)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
