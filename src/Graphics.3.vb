@@ -338,7 +338,7 @@ Partial Module Graphics
         FORMVisual.LBL_Title.Left = VisualOutput.VRTitleX
         FORMVisual.LBL_Title.Top = VisualOutput.VRTitleY
         FORMVisual.PIC_Legend.Left = VisualOutput.VRLegendX
-        FORMVisual.PIC_Legend.Top = VisualOutput.VRLegendY
+        FORMVisual.PIC_Legend.Top = If(VisualOutput.VRLegendY = -1, FORMVisual.LBL_Title.Bottom, VisualOutput.VRLegendY)
         ' Pipe animation runs only for a waterhammer transient with animation turned on.
         If VisualOutput.AnimateOn = True And FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH Then
             FORMVisual.EnablePipeAnimation()

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The visual report control: which pipe and junction results the labels of the visual report
-''' show (for the report image VisualOutput.CurrentVRImage); Show draws the report with them.
+''' show, and the colour map of its pipes (for the report image VisualOutput.CurrentVRImage); Show
+''' draws the report with them.
 ''' </summary>
 Public Class VisualReportControl_Form
 
@@ -33,8 +34,21 @@ Public Class VisualReportControl_Form
         DesReqsValves
     End Enum
 
+    ''' <summary>The rows of the colour map: operator, value and colour; a row with no number in it is left out.</summary>
+    Friend ReadOnly MapOperators(4) As ComboBox, MapValues(4) As TextBox, MapColors(4) As Button
+
     Public Sub New()
         InitializeComponent()
+        Dim Colors As List(Of Color) = GetNumberOfUniqueColors(MapColors.Length)
+        For Row As Integer = 0 To MapColors.Length - 1
+            MapOperators(Row) = New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(536, 92 + 30 * Row), .Size = New Size(50, 21)}
+            MapOperators(Row).Items.AddRange({"<", "<=", "=", ">=", ">"})
+            MapOperators(Row).SelectedIndex = RelationalOperators.StrictlyLessThan
+            MapValues(Row) = New TextBox With {.Location = New Point(592, 92 + 30 * Row), .Size = New Size(110, 21)}
+            MapColors(Row) = New Button With {.Location = New Point(708, 91 + 30 * Row), .Size = New Size(78, 23), .BackColor = Colors(Row)}
+            AddHandler MapColors(Row).Click, AddressOf BTN_MapColor_Click
+            Controls.AddRange({MapOperators(Row), MapValues(Row), MapColors(Row)})
+        Next
     End Sub
 
     ''' <summary>The output parameters of a group.</summary>
@@ -64,6 +78,35 @@ Public Class VisualReportControl_Form
     Private Sub VisualReportControl_Form_Load(sender As Object, e As EventArgs) Handles Me.Load
         FillParameters(LST_PipeParameters, OutputParamGroupEnum.paramGroupPipe)
         FillParameters(LST_JctParameters, OutputParamGroupEnum.paramGroupJct)
+        Dim Image As Integer = VisualOutput.CurrentVRImage
+        For Each Param As OutputParameter In PipeOutputParams
+            If Param IsNot Nothing AndAlso Param.VRText <> "" AndAlso Param.DisplayStatus >= 0 Then CMB_ColorMapParam.AFTListAdd(Param.Description, Param.ID)
+        Next
+        With VisualOutput
+            CMB_ColorMapParam.AFTListSetSelectedItem(.VRColorMapParam(Image), True)
+            If CMB_ColorMapParam.SelectedIndex < 0 AndAlso CMB_ColorMapParam.Items.Count > 0 Then CMB_ColorMapParam.SelectedIndex = 0
+            CMB_ColorMapUnits.AFTListSetSelectedItembyCustomName(.VRColorMapUnits(Image), True)
+            CHK_ColorMap.Checked = GetBit(1, .VRColorMapOptions) = 1
+            CHK_ColorMapLegend.Checked = GetBit(3, .VRColorMapOptions) = 1
+            For Row As Integer = 0 To Math.Min(.VRColorMaps(Image), MapValues.Length) - 1
+                MapOperators(Row).SelectedIndex = .VRColorMapOper(Image, Row + 1)
+                MapValues(Row).Text = ToSTR(.VRColorMapValue(Image, Row + 1))
+                MapColors(Row).BackColor = ColorTranslator.FromOle(.VRColorMapColor(Image, Row + 1))
+            Next
+        End With
+    End Sub
+
+    ''' <summary>The units of the colour map's parameter, its preferred unit selected.</summary>
+    Private Sub CMB_ColorMapParam_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CMB_ColorMapParam.SelectedIndexChanged
+        LoadUnitsInCombo(CMB_ColorMapUnits, PipeOutputParams(CMB_ColorMapParam.AFTListSelectedValue).UnitType)
+    End Sub
+
+    Private Sub BTN_MapColor_Click(sender As Object, e As EventArgs)
+        With FORMMDI.CMDialogColor
+            .Color = CType(sender, Button).BackColor
+            .FullOpen = True
+            If .ShowDialog() = DialogResult.OK Then CType(sender, Button).BackColor = .Color
+        End With
     End Sub
 
     Private Sub FillParameters(ByVal List As CheckedListBox, ByVal Group As OutputParamGroupEnum)
@@ -87,6 +130,22 @@ Public Class VisualReportControl_Form
         With VisualOutput
             .NumPipeParams(Image) = KeepChecked(LST_PipeParameters, .PipeParameters, .PipeUnits, Image, objtypesEnum.objtypePipe)
             .NumJctParams(Image) = KeepChecked(LST_JctParameters, .JctParameters, .JctUnits, Image, objtypesEnum.objtypeJct)
+            Dim Rows As List(Of Integer) = Enumerable.Range(0, MapValues.Length).Where(Function(Row) IsNumeric(MapValues(Row).Text)).ToList
+            .VRColorMaps(Image) = Rows.Count
+            .VRColorMapParam(Image) = CMB_ColorMapParam.AFTListSelectedValue
+            .VRColorMapUnits(Image) = CMB_ColorMapUnits.Text
+            If Rows.Count > .VRColorMapValue.GetUpperBound(1) Then
+                ReDim Preserve .VRColorMapValue(2, Rows.Count)
+                ReDim Preserve .VRColorMapOper(2, Rows.Count)
+                ReDim Preserve .VRColorMapColor(2, Rows.Count)
+            End If
+            For k As Integer = 1 To Rows.Count
+                .VRColorMapOper(Image, k) = MapOperators(Rows(k - 1)).SelectedIndex
+                .VRColorMapValue(Image, k) = CSingle(MapValues(Rows(k - 1)).Text)
+                .VRColorMapColor(Image, k) = ColorTranslator.ToOle(MapColors(Rows(k - 1)).BackColor)
+            Next
+            PutBit(If(CHK_ColorMap.Checked, 1, 0), 1, .VRColorMapOptions)
+            PutBit(If(CHK_ColorMapLegend.Checked, 1, 0), 3, .VRColorMapOptions)
         End With
         If OutputData.IsThereOutput Then
             DisplayVisualReport(True, -1, False)

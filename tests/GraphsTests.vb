@@ -163,36 +163,38 @@ Public Class GraphsTests
             Next
         End Try
     End Sub
-    ' Job 34: the visual report labels each pipe with its number, name and chosen results, colours
-    ' the label by the colour map (length 1000 feet is in the ">= 500" entry) and shows the legend.
-    ' The labels stand at their objects: with the supply at (10, 20) and the outlet at (300, 20)
-    ' drawn on the workspace, the pipe's label at the middle of its line, the outlet's centred at
-    ' its workspace label's place, 20 below its centre.
+    ' Job 34 from the Visual Report Control window: each pipe labelled with its number, name and the
+    ' ticked L=, and drawn in the colour of the first row of the velocity map that holds, the map in
+    ' the legend. The branch of RunTests (9.71, 1.83 and 7.88 feet/sec) against "< 5" red, "< 9"
+    ' yellow and ">= 9" blue. The labels stand at their objects: with the first reservoir at (10, 20)
+    ' and the branch at (300, 20) drawn on the workspace, the pipe's label at the middle of its
+    ' line, the branch's centred at its workspace label's place, 20 below its centre.
     <Fact>
     Public Sub VisualReportLabelsColourMapAndLegend()
-        ExportTests.OpenModel()
+        Dim Branch As New JunctionCommon With {.Number = 4, .Name = "Branch"}
+        Branch.InitializeJctType(JunctionCommon.JunctionType.Branch)
+        RunTests.BuildModel({RunTests.Reservoir(1, 100), RunTests.Reservoir(2, 50), RunTests.Reservoir(3, 20), Branch}, {RunTests.SteelPipe(1, 1, 4), RunTests.SteelPipe(2, 4, 2), RunTests.SteelPipe(3, 4, 3)})
         Try
-            JctObj(1).CenterX = 10 : JctObj(1).CenterY = 20 : JctObj(2).CenterX = 300 : JctObj(2).CenterY = 20
-            JctObj(1).UpdateJctLabel(True) : JctObj(2).UpdateJctLabel(True) : PipeObj(1).UpdateLabel(True)
+            JctObj(1).CenterX = 10 : JctObj(1).CenterY = 20 : JctObj(4).CenterX = 300 : JctObj(4).CenterY = 20
+            JctObj(1).UpdateJctLabel(True) : JctObj(4).UpdateJctLabel(True) : PipeObj(1).UpdateLabel(True)
+            RunTests.RunAndViewOutput()
             SetupWorkspaceObjects()
-            ResetVRSettings(VisualOutput)
-            With VisualOutput
-                .CurrentVRImage = 0
-                .NumPipeParams(0) = 1 : .PipeParameters(0, 1) = PipeOutputParameters.OUT_PIPE_L : .PipeUnits(0, 1) = "feet"
-                ReDim .VRColorMapValue(2, 2) : ReDim .VRColorMapOper(2, 2) : ReDim .VRColorMapColor(2, 2)
-                .VRColorMaps(0) = 2 : .VRColorMapParam(0) = PipeOutputParameters.OUT_PIPE_L : .VRColorMapUnits(0) = "feet"
-                .VRColorMapValue(0, 1) = 500 : .VRColorMapOper(0, 1) = RelationalOperators.StrictlyLessThan : .VRColorMapColor(0, 1) = ColorTranslator.ToOle(Color.Red)
-                .VRColorMapValue(0, 2) = 500 : .VRColorMapOper(0, 2) = RelationalOperators.GreaterThanOrEqual : .VRColorMapColor(0, 2) = ColorTranslator.ToOle(Color.Blue)
-                .VRColorMapOptions = 2 + 4 + 8
-            End With
-            DisplayVisualReport(True, -1, False)
-            Assert.Equal(3, FORMVisual.LBL_ObjText.Count)
-            Assert.Equal({"P1", "Main", "L= 1000 feet"}, FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).Text.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
-            Assert.Equal(Color.Blue.ToArgb, FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).TextColor.ToArgb)
-            Assert.StartsWith("J2", FORMVisual.LBL_ObjText(JctObj(2).VRIndex).Text)
+            Using F As New VisualReportControl_Form
+                F.Show(FORMMDI)
+                F.LST_PipeParameters.SetItemChecked(F.LST_PipeParameters.FindStringExact("L="), True)
+                F.CMB_ColorMapParam.AFTListSetSelectedItem(PipeOutputParameters.OUT_PIPE_V_AVG, True)
+                Assert.Equal("feet/sec", F.CMB_ColorMapUnits.Text)
+                For Each Row In {(0, RelationalOperators.StrictlyLessThan, "5", Color.Red), (1, RelationalOperators.StrictlyLessThan, "9", Color.Yellow), (2, RelationalOperators.GreaterThanOrEqual, "9", Color.Blue)}
+                    F.MapOperators(Row.Item1).SelectedIndex = Row.Item2 : F.MapValues(Row.Item1).Text = Row.Item3 : F.MapColors(Row.Item1).BackColor = Row.Item4
+                Next
+                F.BTN_Show.PerformClick()
+            End Using
+            Assert.Equal({Color.Blue, Color.Red, Color.Yellow}.Select(Function(C) C.ToArgb), PipeObj.Skip(1).Select(Function(P) P.VRObject.ColorMapColor.ToArgb))
+            Assert.Equal({"P1", "Line", "L= 1000 feet"}, FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).Text.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
+            Assert.StartsWith("J4", FORMVisual.LBL_ObjText(JctObj(4).VRIndex).Text)
             Assert.True(FORMVisual.PIC_Legend.Visible)
             Assert.Equal(New PointF(155, 20), FORMVisual.LBL_ObjText(PipeObj(1).VRIndex).Location)
-            Dim Outlet As Visual_Form.ObjTextLabel = FORMVisual.LBL_ObjText(JctObj(2).VRIndex)
+            Dim Outlet As Visual_Form.ObjTextLabel = FORMVisual.LBL_ObjText(JctObj(4).VRIndex)
             Assert.Equal(New PointF(300 - Outlet.Width / 2, 40), Outlet.Location)
         Finally
             ResetVRSettings(VisualOutput)
