@@ -813,8 +813,9 @@ Partial Friend Class GraphData_Form
             Table.GrowStyle = TableLayoutPanelGrowStyle.AddRows
             Table.AutoSize = True
         ElseIf TypeOf Parent Is TabPage Then
-            ' The page's panel fills it and scrolls, so the error label the window docks on the page stands over its top.
+            ' The page's panel scrolls and fills what the error label, docked on the page's top by the window, leaves: docking lays it out last.
             DirectCast(Items(0), ScrollableControl).AutoScroll = True
+            AddHandler Parent.Layout, Sub() Items(0).BringToFront()
         ElseIf TypeOf Parent Is Panel Then
             DirectCast(Parent, Panel).AutoSizeMode = AutoSizeMode.GrowAndShrink
             Parent.AutoSize = True

@@ -34,15 +34,26 @@ Public Class GraphsTests
         End Try
     End Sub
 
-    ' A profile asked for with no pipe ticked is not drawn, and the window's error label says why.
+    ' A profile asked for with no pipe ticked is not drawn, and the error label of the window the
+    ' Window menu opens says why, the tab's rows below it.
     <Fact>
     Public Sub ProfileWithNoPipeTickedSaysSo()
         Try
-            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun()
-                F.tab_Specs.SelectedTabPage = F.tab_Profile
-                F.mnuGenerate.PerformClick()
-                Assert.Equal("Pipe selection required", F.lbl_Error.Text)
+            RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+            RunTests.RunAndViewOutput()
+            Dim Message As String = Nothing, ErrorBottom As Integer = -1, RowsTop As Integer
+            Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                       Dim F As GraphData_Form = CType(Window, GraphData_Form)
+                                                                       F.tab_Specs.SelectedTabPage = F.tab_Profile
+                                                                       F.mnuGenerate.PerformClick()
+                                                                       Message = F.lbl_Error.Text : ErrorBottom = F.lbl_Error.Bottom : RowsTop = F.pnl_Profile.Top
+                                                                       F.Close()
+                                                                   End Sub}
+                Dim WindowMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&Window")
+                WindowMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text.Replace("&", "") = "Select Graph Data...").PerformClick()
             End Using
+            Assert.Equal("Pipe selection required", Message)
+            Assert.Equal(ErrorBottom, RowsTop)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
