@@ -231,9 +231,10 @@ Public Class FormsTests
                 Assert.NotNull(F._FRM_TabFolder_5.Parent)
                 Assert.Equal("10", F.TXT_Loss.Text)
                 Assert.True(F.OPT_Loss_KConstant.Checked)
-                F.TXT_Loss.Text = "ten"
+                F.TXT_Loss.Text = "abc"
                 Using Answers As New DialogAnswerer
                     F.BTN_OK.PerformClick()
+                    Assert.Equal({"""abc"" is not a number."}, Answers.Texts)
                 End Using
                 Assert.Equal(10.0!, JctObj(2).JValve.LossValue)
                 F.TXT_Loss.Text = "20"
@@ -272,30 +273,46 @@ Public Class FormsTests
         Return ""
     End Function
 
-    ' Job 43: the pump search sends the operating point, in the units picked, to the pump search
-    ' site; or it picks downloaded files for the caller.
+    ' Job 43: after a run of the pump model (PumpTests: 653.9 gal/min at 107.24 ft, water at 70
+    ' deg. F), Tools|Pump Suggestions... searches from the pump's operating point: the pump search
+    ' site gets it in the units picked (107.24 ft = 32.69 m) with the fluid's temperature; or the
+    ' search picks downloaded files for the caller.
     <Fact>
     Public Sub IntelliquipSearchSendsTheOperatingPoint()
-        SetupProgram()
-        Using Suggest As New PumpSuggestForm With {.OperatingFlowCFS = 1, .OperatingHeadFeet = 100, .OperatingDensity = 62.4}, F As New IntelliquipSearch_Form With {.LocalParentFormPumpSuggest = Suggest}
-            F.Show()
-            Change_ComboBox_ListIndex(F.CMB_VolumetricFlow, "gal/min", False, False, False)
-            Change_ComboBox_ListIndex(F.CMB_Head, "meters", False, False, False)
-            Dim Link As String = LinkOpenedBy(Sub() F.BTN_Search.PerformClick())
-            Assert.StartsWith("https://pumpsearch.example/iq.aspx?", Link)
-            Assert.Contains("&flowRated=448.8&unitsFlow=15", Link)
-            Assert.Contains("&headRated=30.48&unitsHead=3", Link)
-            Assert.Contains("&hz=60", Link)
-
-            Dim Downloaded As String = Path.Combine(Path.GetTempPath, "pump.iqx")
-            File.WriteAllText(Downloaded, "<pump/>")
-            F.OPT_IQDataSource_PreviouslyDownloaded.Checked = True
-            Using Answers As New DialogAnswerer With {.FileName = Downloaded}
-                F.btn_FileOpen.PerformClick()
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
+        Dim Downloaded As String = Path.Combine(Path.GetTempPath, "pump.iqx")
+        File.WriteAllText(Downloaded, "<pump/>")
+        Dim Link As String = Nothing, Picked As FileInfo() = Nothing
+        Try
+            RunTests.RunAndViewOutput()
+            Using Answers As New DialogAnswerer With {.FileName = Downloaded, .Answering = Sub(Window)
+                                                                                                If TypeOf Window Is PumpSuggestForm Then
+                                                                                                    CType(Window, PumpSuggestForm).BTN_Search.PerformClick()
+                                                                                                    Window.Close()
+                                                                                                ElseIf TypeOf Window Is IntelliquipSearch_Form Then
+                                                                                                    Dim F As IntelliquipSearch_Form = CType(Window, IntelliquipSearch_Form)
+                                                                                                    Change_ComboBox_ListIndex(F.CMB_VolumetricFlow, "gal/min", False, False, False)
+                                                                                                    Change_ComboBox_ListIndex(F.CMB_Head, "meters", False, False, False)
+                                                                                                    Link = LinkOpenedBy(Sub() F.BTN_Search.PerformClick())
+                                                                                                    F.OPT_IQDataSource_PreviouslyDownloaded.Checked = True
+                                                                                                    F.btn_FileOpen.PerformClick()
+                                                                                                    If F.DialogResult = DialogResult.OK Then Picked = F.FileInfos
+                                                                                                End If
+                                                                                            End Sub}
+                Dim ToolsMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&Tools")
+                ToolsMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "&Pump Suggestions...").PerformClick()
             End Using
-            Assert.Equal(DialogResult.OK, F.DialogResult)
-            Assert.Equal(Downloaded, F.FileInfos.Single.FullName)
-        End Using
+            Assert.StartsWith("https://pumpsearch.example/iq.aspx?", Link)
+            Assert.Contains("&flowRated=653.9&unitsFlow=15", Link)
+            Assert.Contains("&headRated=32.69&unitsHead=3", Link)
+            Assert.Contains("&tempMax=70.00", Link)
+            Assert.Contains("&hz=60", Link)
+            Assert.Equal(Downloaded, Picked.Single.FullName)
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+            File.Delete(Downloaded)
+        End Try
     End Sub
 
     ' Job 44: an Analysis Setup section works on its own copy: a change shows as a difference and in
@@ -347,6 +364,7 @@ Public Class FormsTests
                         Temperature.Text = ""
                         Using Answers As New DialogAnswerer
                             DirectCast(F.AcceptButton, Button).PerformClick()
+                            Assert.Equal({"Temperature: """" is not a value."}, Answers.Texts)
                         End Using
                         Assert.Equal(70.0!, ComponentData.SystemData.Temperature)
                     End If

@@ -11,9 +11,7 @@ Public Class GraphsTests
     <Fact>
     Public Sub ProfileOfTheChosenParameterGeneratedAgain()
         Try
-            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun(), Closer As New Timer With {.Interval = 200}
-                AddHandler Closer.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(W) W.GetType.Name.Contains("MessageBox"))?.Close()
-                Closer.Start()
+            Using F As GraphData_Form = PumpTests.GraphWindowAfterRun(), Answers As New DialogAnswerer
                 F.tab_Specs.SelectedTabPage = F.tab_Profile
                 F.chklst_ProfilePipes.SetItemChecked(0, True) : F.chklst_ProfilePipes.SetItemChecked(1, True)
                 F.mnuGenerate.PerformClick()

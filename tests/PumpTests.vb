@@ -23,6 +23,11 @@ Public Class PumpTests
     ' (rho = 62.30 lbm/ft3, mu = 6.551E-4 lbm/ft-s, Colebrook) the curve meets the system
     ' 50 ft + 2 f (L/D) V^2/2g at Q = 653.9 gal/min: V = 7.420 ft/s, f = 0.01673, 28.62 ft lost
     ' in each pipe, a pump head of 107.24 ft = 46.40 psid.
+    ' The junction table's pressures agree with the pipes: reservoir 1 gives 14.7 psia plus 50 ft
+    ' of water (36.33 psia) to its pipe, which loses 12.38 psid; the pump takes 23.95 psia and adds
+    ' 46.40 psid, 70.35 psia. The static pressures are 0.37 psi (rho V^2/2 at 7.420 ft/s) lower:
+    ' 23.58 in, 69.98 out. The junction temperature (output 14, which the pump search sends) is
+    ' the model's 70 deg. F at the pump and at the reservoirs.
     <Fact>
     Public Sub PumpRunsWhereItsCurveMeetsTheSystemCurve()
         RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
@@ -34,19 +39,13 @@ Public Class PumpTests
             Assert.Equal(653.9, CDbl(Suction("Vol. Flow Rate (gal/min)")), 0.5)
             Assert.Equal(28.62, CDbl(Suction("dH (feet)")), 0.05)
             Assert.Equal(46.4, CDbl(Discharge("P Stag. In (psia)")) - CDbl(Suction("P Stag. Out (psia)")), 0.05)
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
 
-    ' The temperature the pump search sends (junction output 14, IntelliquipSearch_Form) is the
-    ' model's 70 deg. F at the pump and at the reservoirs.
-    <Fact>
-    Public Sub JunctionTemperatureIsTheFluidTemperature()
-        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2)})
-        Try
-            RunTests.RunAndViewOutput()
+            Assert.Equal(36.33, CDbl(RunTests.GridRow(FORMOutput.GRDLST_JunctionOutput(0), 1)("P Stag. Out (psia)")), 0.01)
+            Dim Pump As Dictionary(Of String, String) = RunTests.GridRow(FORMOutput.GRDLST_JunctionOutput(0), 3)
+            Assert.Equal(23.58, CDbl(Pump("P Static In (psia)")), 0.05)
+            Assert.Equal(23.95, CDbl(Pump("P Stag. In (psia)")), 0.05)
+            Assert.Equal(69.98, CDbl(Pump("P Static Out (psia)")), 0.05)
+            Assert.Equal(70.35, CDbl(Pump("P Stag. Out (psia)")), 0.05)
             Dim Temperatures(3) As Double
             GetJctOutputVars(Temperatures, 14, "deg. F", 0, True, -1, False, 3, True)
             Assert.All(Temperatures.Skip(1), Sub(T) Assert.Equal(70.0, T, 2))

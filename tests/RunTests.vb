@@ -80,6 +80,11 @@ Public Class RunTests
             Assert.Equal(50.0, CDbl(Row("dH (feet)")), 2)
             ' Inlet stagnation pressure: 14.7 psia plus 100 ft of water.
             Assert.Equal(57.96, CDbl(Row("P Stag. In (psia)")), 2)
+            ' The general output names the library of ASME '97 water and its limits at 14.7 psia, from
+            ' freezing to boiling (32 to 212 deg. F).
+            Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
+            Assert.Contains("Fluid Library: ASME Steam/Water Tables" & vbLf & "Fluid: ASME '97 Water", Lines)
+            Assert.Contains("Max Fluid Temperature Data= 211.9", Lines)
 
             ' The flow the solver found meets Darcy-Weisbach with the pipe's own friction factor.
             Dim V As Double = 874.4 / 448.831 / (Math.PI / 4 * 0.5 ^ 2)
@@ -161,22 +166,6 @@ Public Class RunTests
         End Try
     End Sub
 
-    ' The general output names the library of ASME '97 water and its limits at 14.7 psia, from
-    ' freezing to boiling (32 to 212 deg. F).
-    <Fact>
-    Public Sub GeneralOutputReportsASMEWater()
-        BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
-        Try
-            RunAndViewOutput()
-            Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
-            Assert.Contains("Fluid Library: ASME Steam/Water Tables" & vbLf & "Fluid: ASME '97 Water", Lines)
-            Assert.Contains("Max Fluid Temperature Data= 211.9", Lines)
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
     ' A pump with no curve is listed in the Undefined Objects window, and the model is not ready
     ' to run.
     <Fact>
@@ -188,27 +177,6 @@ Public Class RunTests
             FORMWorkspace.UndefinedObjectsForm1.LoadListBoxes()
             Assert.Equal(1, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Count)
             Assert.False(FORMMDI.ModelReady)
-        Finally
-            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
-            FORMMDI.Close()
-        End Try
-    End Sub
-
-    ' The junction table's pressures of the pump model (PumpTests): reservoir 1 gives 14.7 psia
-    ' plus 50 ft of water (36.33 psia) to its pipe, which loses 12.38 psid; the pump takes 23.95
-    ' psia and adds 46.40 psid, 70.35 psia. The static pressures are 0.37 psi (rho V^2/2 at
-    ' 7.420 ft/s) lower: 23.58 in, 69.98 out.
-    <Fact>
-    Public Sub JunctionTablePressuresAgreeWithThePipes()
-        BuildModel({Reservoir(1, 50), Reservoir(2, 100), PumpTests.CurvePump(3, 150, -0.0001!)}, {SteelPipe(1, 1, 3), SteelPipe(2, 3, 2)})
-        Try
-            RunAndViewOutput()
-            Assert.Equal(36.33, CDbl(GridRow(FORMOutput.GRDLST_JunctionOutput(0), 1)("P Stag. Out (psia)")), 0.01)
-            Dim Pump As Dictionary(Of String, String) = GridRow(FORMOutput.GRDLST_JunctionOutput(0), 3)
-            Assert.Equal(23.58, CDbl(Pump("P Static In (psia)")), 0.05)
-            Assert.Equal(23.95, CDbl(Pump("P Stag. In (psia)")), 0.05)
-            Assert.Equal(69.98, CDbl(Pump("P Static Out (psia)")), 0.05)
-            Assert.Equal(70.35, CDbl(Pump("P Stag. Out (psia)")), 0.05)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
@@ -307,26 +275,18 @@ Public Class RunTests
         Dim Folder As String = Path.GetDirectoryName(ProjectPathName)
         Dim Models() As String = {Path.Combine(Folder, "RunTestsA.fth"), Path.Combine(Folder, "RunTestsGone.fth"), Path.Combine(Folder, "RunTestsB.fth")}
         Dim Status As New List(Of String)
-        Dim Started As Boolean
-        Using Closer As New Timer With {.Interval = 100}
-            AddHandler Closer.Tick, Sub()
-                                        For Each F As Form In Application.OpenForms
-                                            If TypeOf F Is General_Info_Form AndAlso F.Visible Then
-                                                Status.AddRange(CType(F, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(o) o.ToString))
-                                                F.Close() : Exit For
-                                            ElseIf TypeOf F Is BatchManager_Form AndAlso F.Visible AndAlso Not Started Then
-                                                Started = True
-                                                Dim Batch As BatchManager_Form = CType(F, BatchManager_Form)
-                                                Batch.LST_Files.Items.AddRange(Models)
-                                                Batch.CHK_File.Checked = True
-                                                Batch.BeginInvoke(Sub()
-                                                                      Batch.BTN_Run.PerformClick()
-                                                                      Batch.BTN_Close.PerformClick()
-                                                                  End Sub)
-                                                Exit For
-                                            End If
-                                        Next
-                                    End Sub
+        Using Answers As New DialogAnswerer With {.Answering = Sub(F)
+                                                                   If TypeOf F Is General_Info_Form Then
+                                                                       Status.AddRange(CType(F, General_Info_Form).LST_Info.Items.Cast(Of Object).Select(Function(o) o.ToString))
+                                                                       F.Close()
+                                                                   ElseIf TypeOf F Is BatchManager_Form Then
+                                                                       Dim Batch As BatchManager_Form = CType(F, BatchManager_Form)
+                                                                       Batch.LST_Files.Items.AddRange(Models)
+                                                                       Batch.CHK_File.Checked = True
+                                                                       Batch.BTN_Run.PerformClick()
+                                                                       Batch.BTN_Close.PerformClick()
+                                                                   End If
+                                                               End Sub}
             Try
                 For Each Model As String In Models
                     For Each Report As String In Directory.GetFiles(Folder, Path.GetFileNameWithoutExtension(Model) & "_*.dat")
@@ -337,7 +297,6 @@ Public Class RunTests
                 Next
                 File.Delete(Models(1))
                 ClearModelObjects() ' only the files hold the models now
-                Closer.Start()
                 FORMMDI.MNU_FileBatchRun()
                 Assert.Equal(2, Status.Where(Function(Line) Line = "  - Run Completed Successfully").Count)
                 Assert.Equal("  - The model file does not exist.", Status(Status.IndexOf(Models(1)) + 1))
@@ -385,20 +344,12 @@ Public Class RunTests
         Dim Line As Pipe_Cls = SteelPipe(1, 1, 2)
         Line.OptimizeFlag = optlevelEnum.optlevelDiscrete
         BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {Line})
-        Dim Shown As Boolean
-        Using Closer As New Timer With {.Interval = 100}
-            AddHandler Closer.Tick, Sub()
-                                        For Each F As Form In Application.OpenForms
-                                            If TypeOf F Is General_Info_Form Then Shown = True : F.Close() : Exit For
-                                        Next
-                                    End Sub
+        Using Answers As New DialogAnswerer
             Try
-                Closer.Start()
                 Assert.False(AnsEnabled)
                 Assert.False(IsAutomatedSizingUsedAny())
                 ShowOptimizationAssistant()
-                Application.DoEvents()
-                Assert.False(Shown)
+                Assert.Empty(Answers.Texts)
             Finally
                 ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
                 FORMMDI.Close()

@@ -59,13 +59,7 @@ Public Class WorkspaceTests
             Assert.Equal({New PointF(300, 100), New PointF(300, 250), New PointF(100, 250)},
                          Enumerable.Range(0, Links(0).PointsCount).Select(Function(i) Links(0).GetPoint(i)).ToArray)
 
-            Using Clicker As New Timer With {.Interval = 100}
-                AddHandler Clicker.Tick, Sub()
-                                             If FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then FORMSolutionProgress.BTN_ViewOutput.PerformClick()
-                                         End Sub
-                Clicker.Start()
-                FORMMDI.MNU_AnalysisRun()
-            End Using
+            RunTests.RunAndViewOutput()
             Assert.True(ComponentData.OutputData.IsThereOutput)
             Dim Report As GoDocument = FORMVisual.DiagramVR.Document
             Assert.Equal(2, Report.OfType(Of AFTView_Junction).Count)
