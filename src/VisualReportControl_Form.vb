@@ -79,8 +79,8 @@ Public Class VisualReportControl_Form
         FillParameters(LST_PipeParameters, OutputParamGroupEnum.paramGroupPipe)
         FillParameters(LST_JctParameters, OutputParamGroupEnum.paramGroupJct)
         Dim Image As Integer = VisualOutput.CurrentVRImage
-        For Each Param As OutputParameter In PipeOutputParams
-            If Param IsNot Nothing AndAlso Param.VRText <> "" AndAlso Param.DisplayStatus >= 0 Then CMB_ColorMapParam.AFTListAdd(Param.Description, Param.ID)
+        For Each Item As AFTListItem In LST_PipeParameters.Items
+            CMB_ColorMapParam.AFTListAdd(PipeOutputParams(Item.Value).Description, Item.Value)
         Next
         With VisualOutput
             CMB_ColorMapParam.AFTListSetSelectedItem(.VRColorMapParam(Image), True)
