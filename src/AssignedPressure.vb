@@ -16,10 +16,10 @@ Public Class AssignedPressure
     Public TemperatureUnits As String = ""
     Public TemperatureSolver As Double
 
-    ''' <summary>The solver's pressure (psia, as input) and temperature (deg. R; the system temperature when none is given) at the start of a run.</summary>
+    ''' <summary>The solver's pressure (psia, from its units; as psia where it has none) and temperature (deg. R; the system temperature when none is given) at the start of a run.</summary>
     Public Sub SetupInitialSolverData()
-        PressureSolver = Pressure
-        PressureSteady = Pressure
+        PressureSolver = If(UnitsExist(PressureUnits), Units_Mod.ConvertPressure(Pressure, PressureUnits, "", -1), Pressure)
+        PressureSteady = PressureSolver
         If UnitsExist(TemperatureUnits) Then
             TemperatureSolver = Units_Mod.ConvertTemperature(Temperature, TemperatureUnits, "")
         Else

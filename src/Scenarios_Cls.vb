@@ -139,6 +139,7 @@ Friend Class Scenarios_Cls
         Dim S As Scenario = Scenario(Index)
         Dim ErrFlag As Integer
         ReDim PipeObj(S.PipeData.Count)
+        PipeObj(0) = New Pipe_Cls ' slot 0 is a blank pipe, as the solver leaves it
         ReDim JctObj(S.JctData.Count)
         For i As Integer = 1 To S.PipeData.Count
             PipeObj(i) = New Pipe_Cls

@@ -22,9 +22,9 @@ Partial Module SolveMod
         Dim OutletIncludesDyanmicPressure As Boolean = False
 
         With JctObj(JctIndex)
-            'Set pipe indexes
+            'Set pipe indexes (a junction of one pipe reads that pipe on both sides)
             PipeIndexIn = .PipeIndex(1)
-            PipeIndexOut = .PipeIndex(2)
+            PipeIndexOut = .PipeIndex(If(.NumberOfPipes = 1, 1, 2))
             Select Case .JctType
                 Case ClsJunction.JctTypeJunction
                     If (.NumberOfPipes = 2 And .FlowJct = 0) Then

@@ -150,14 +150,14 @@ Public Class Tank
     End Function
 
     ''' <summary>
-    ''' The solver's values at the start of a run: the surface pressure (psia, as input) and the
-    ''' liquid levels in feet, kept as the steady values, and the temperature in deg. R (the
-    ''' system temperature when the tank has none).
+    ''' The solver's values at the start of a run: the surface pressure in psia (from its units,
+    ''' as psia where it has none) and the liquid levels in feet, kept as the steady values, and
+    ''' the temperature in deg. R (the system temperature when the tank has none).
     ''' </summary>
     Public Sub SetupInitialSolverData()
-        SurfacePressureSolver = SurfacePressure
-        SurfacePressureSteady = SurfacePressure
-        SurfacePressureSolverPreviousTime = SurfacePressure
+        SurfacePressureSolver = If(UnitsExist(PressureUnits), Units_Mod.ConvertPressure(SurfacePressure, PressureUnits, "", -1), SurfacePressure)
+        SurfacePressureSteady = SurfacePressureSolver
+        SurfacePressureSolverPreviousTime = SurfacePressureSolver
         UpdatePipeDepthData(False)
         LiquidElevationSteady = LiquidElevationFt(0)
         If UnitsExist(TemperatureUnits) Then

@@ -106,6 +106,7 @@ Public Module Workspace_Mod
         MaxPipeIndex = 0
         MaxJctIndex = 0
         ReDim PipeObj(0)
+        PipeObj(0) = New Pipe_Cls
         ReDim JctObj(0)
         ReDim JctPump(0)
         ReDim JctHeatExch(0)

@@ -166,6 +166,47 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' Job 18 with boundaries of one pipe. An assigned pressure of 60 psig (74.70 psia) drives water
+    ' through 900 ft of 4 inch steel into a reservoir at 30 ft with 0 psig (14.70 psia) on top: by
+    ' hand Q = 475.0 gal/min (V = 12.13 ft/s, f = 0.01761), and the assigned pressure's row shows
+    ' 74.70 psia stagnation and 73.71 static (less rho V^2/2) on both sides. An assigned flow of
+    ' 300 gal/min taken through 700 ft of it from a reservoir at 80 ft (49.31 psia) leaves 34.21
+    ' psia stagnation (V = 7.659 ft/s, f = 0.01823) in its row.
+    <Fact>
+    Public Sub OnePipeBoundariesShowTheirRows()
+        Dim Press As New JunctionCommon With {.Number = 1, .Name = "Supply"}
+        Press.InitializeJctType(JunctionCommon.JunctionType.AssignedPressure)
+        Press.JPresKnown.Pressure = 60 : Press.JPresKnown.PressureUnits = "psig"
+        Dim Tank As JunctionCommon = Reservoir(2, 30)
+        Tank.JTank.SurfacePressure = 0 : Tank.JTank.PressureUnits = "psig"
+        Dim Flow As New JunctionCommon With {.Number = 2, .Name = "Demand"}
+        Flow.InitializeJctType(JunctionCommon.JunctionType.AssignedFlow)
+        Flow.JFlowKnown.Flow = 300 : Flow.JFlowKnown.FlowUnits = "gal/min" : Flow.JFlowKnown.Position = 1 : Flow.JFlowKnown.SlurryFlowMultiplier = 1
+        For Each Model In {(Up:=Press, Down:=Tank, Length:=900, Q:=475.0, Row:=1, Stag:=74.7, Stat:=73.71),
+                           (Up:=Reservoir(1, 80), Down:=Flow, Length:=700, Q:=300.0, Row:=2, Stag:=34.21, Stat:=33.81)}
+            Dim P As Pipe_Cls = SteelPipe(1, 1, 2)
+            P.IDInput = 4 : P.SetLength(Model.Length, "feet")
+            BuildModel({Model.Up, Model.Down}, {P})
+            Try
+                ' Saved and opened again, as a model comes to its run.
+                FORMMDI.MNU_FileSave()
+                Using Answers As New DialogAnswerer(DialogResult.No)
+                    OpenNamedBuildFile()
+                End Using
+                RunAndViewOutput()
+                Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+                Assert.Equal(Model.Q, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.3)
+                Dim Row As Dictionary(Of String, String) = GridRow(FORMOutput.GRDLST_JunctionOutput(0), Model.Row)
+                Assert.Equal(Model.Stag, CDbl(Row("P Stag. In (psia)")), 0.02)
+                Assert.Equal(Model.Stat, CDbl(Row("P Static In (psia)")), 0.02)
+                Assert.Equal({Row("P Stag. In (psia)"), Row("P Static In (psia)")}, {Row("P Stag. Out (psia)"), Row("P Static Out (psia)")})
+            Finally
+                ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+                FORMMDI.Close()
+            End Try
+        Next
+    End Sub
+
     ' A pump with no curve and a reservoir joined to no pipe are listed in the Undefined Objects
     ' window, and the model is not ready to run.
     <Fact>
