@@ -12,7 +12,7 @@ Public Class AssignedFlow
     Public Flow As Single
     Public FlowSolver As Double
     Public Position As Integer
-    Public SlurryFlowMultiplier As Single
+    Public SlurryFlowMultiplier As Single = 1
     Public SteadyFlow As Double
     Public Temperature As Single
     Public TemperatureSolver As Double

@@ -181,7 +181,7 @@ Public Class RunTests
         Tank.JTank.SurfacePressure = 0 : Tank.JTank.PressureUnits = "psig"
         Dim Flow As New JunctionCommon With {.Number = 2, .Name = "Demand"}
         Flow.InitializeJctType(JunctionCommon.JunctionType.AssignedFlow)
-        Flow.JFlowKnown.Flow = 300 : Flow.JFlowKnown.FlowUnits = "gal/min" : Flow.JFlowKnown.Position = 1 : Flow.JFlowKnown.SlurryFlowMultiplier = 1
+        Flow.JFlowKnown.Flow = 300 : Flow.JFlowKnown.FlowUnits = "gal/min" : Flow.JFlowKnown.Position = 1
         For Each Model In {(Up:=Press, Down:=Tank, Length:=900, Q:=475.0, Row:=1, Stag:=74.7, Stat:=73.71),
                            (Up:=Reservoir(1, 80), Down:=Flow, Length:=700, Q:=300.0, Row:=2, Stag:=34.21, Stat:=33.81)}
             Dim P As Pipe_Cls = SteelPipe(1, 1, 2)
