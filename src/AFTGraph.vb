@@ -43,14 +43,14 @@ Public Class AFTGraph
     End Sub
 
     ''' <summary>
-    ''' The chart's data as tab-separated text: for each series shown a line with its name, then one line
+    ''' The chart's data as tab-separated text: for each series shown a line with its legend, then one line
     ''' for each point with its x value and y values.
     ''' </summary>
     Public Function GetDataString(Optional ByVal ParentForm As Form = Nothing) As String
         Dim Text As New System.Text.StringBuilder
         For Each Line As Series In Series
             If Not Line.Visible Then Continue For
-            Text.AppendLine(Line.Name)
+            Text.AppendLine(Line.LegendText)
             For Each Point As SeriesPoint In Line.Points
                 Text.Append(Point.NumericalArgument)
                 For Each Value As Double In Point.Values

@@ -101,6 +101,8 @@ Public Class Graph_UC
         GraphAxisY2.Title.Text = ""
         lblError.Text = ""
         MSPRecords.Clear()
+        PipeAxisXIndex.Clear()
+        GraphAxisX.CustomLabels.Clear()
         Generated = False
         GraphExists = False
         If Not KeepStacked Then
@@ -181,8 +183,11 @@ Public Class Graph_UC
         GRA_Data.Invalidate()
     End Sub
 
-    ''' <summary>Shows the graph, or the first of its error messages in place of it; returns that message.</summary>
+    ''' <summary>Shows the graph, each x position labelled with the component placed there where PipeAxisXIndex holds them, or the first of its error messages in place of it; returns that message.</summary>
     Friend Function ShowData() As String
+        For Position As Integer = 0 To PipeAxisXIndex.Count - 1
+            GraphAxisX.CustomLabels.Add(New CustomAxisLabel(CStr(PipeAxisXIndex(Position)), Position))
+        Next
         Dim Message As String = If(ErrorMessages.Count > 0, ErrorMessages(0), "")
         lblError.Text = Message
         GRA_Data.Visible = Message = "" OrElse GRA_Data.Series.Count > 0

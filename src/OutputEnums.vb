@@ -57,8 +57,8 @@ Public Enum HeatExchSumDataOutputEnum As Integer
 End Enum
 
 Public Enum JctOutputFieldsListEnum As Integer
-    JctMassFlowOut = JctOutputParameters.OUT_JCT_MASS_FLOW
-    JctFlowOut = JctOutputParameters.OUT_JCT_VOL_FLOW
+    JctMassFlowOut = JctOutputParameters.OUT_JCT_M_THRU
+    JctFlowOut = JctOutputParameters.OUT_JCT_Q_THRU
 End Enum
 
 ''' <summary>The special condition and status result of a junction (GetSpecCondAndStatus).</summary>

@@ -179,7 +179,7 @@ Public Class ExportTests
             CopyGraph(FORMGraph.GRA_Data)
             Assert.True(Clipboard.ContainsImage())
             CopyGraphData(FORMGraph.GRA_Data)
-            Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, Clipboard.GetText().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Skip(1).ToArray)
+            Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, Clipboard.GetText().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) L.Contains(vbTab)).ToArray)
         Finally
             FORMMDI.Close()
         End Try

@@ -109,21 +109,24 @@ Public Class GraphsTests
     End Sub
 
     ' Job 31, selected solutions: the Solutions tab lists the pipes and their parameters, and the
-    ' flow through both pipes of the pump model (653.9 gal/min, see PumpTests) is drawn by pipe.
+    ' flow through the pipe ticked of the pump model (653.9 gal/min, see PumpTests) is drawn at
+    ' the first place of the x axis, labelled with the pipe's number.
     <Fact>
     Public Sub SelectedSolutionsGraphOfThePipes()
         Try
             Using F As GraphData_Form = PumpTests.GraphWindowAfterRun()
                 F.tab_Specs.SelectedTabPage = F.tab_Solutions
                 F.btn_SolutionsComponentsSelectListSelected_All.PerformClick()
+                F.chklst_SolutionsComponents.SetItemChecked(0, False)
                 Dim Flow As Integer = F.chklst_SolutionsParameters.FindStringExact("Volumetric Flow Rate")
                 F.chklst_SolutionsParameters.SetItemChecked(Flow, True)
                 F.chklst_SolutionsParameters.SelectedIndex = Flow
                 F.mnuGenerate.PerformClick()
             End Using
-            Dim Points = FORMGraph.GRA_Data.Series(0).Points
-            Assert.Equal(2, Points.Count)
-            Assert.All(Points.Cast(Of DevExpress.XtraCharts.SeriesPoint), Sub(P) Assert.Equal(653.9, P.Values(0), 0.5))
+            Dim Point As DevExpress.XtraCharts.SeriesPoint = Assert.Single(FORMGraph.GRA_Data.Series(0).Points)
+            Assert.Equal({0.0, 653.9}, {Point.NumericalArgument, Math.Round(Point.Values(0), 1)})
+            Dim Label As DevExpress.XtraCharts.CustomAxisLabel = Assert.Single(FORMGraph.GraphAxisX.CustomLabels)
+            Assert.Equal({"2", "0"}, {Label.Name, Label.AxisValue.ToString})
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()

@@ -167,11 +167,14 @@ Public Class PumpTests
         Return Enumerable.Range(0, S.Points.Count).Select(Function(k) {S.Points(k).NumericalArgument, S.Points(k).Values(0)}).ToArray
     End Function
 
-    ' Job 32: the pump against the system from 100 to 1000 gal/min, ten points. The system curve
-    ' solves the model with the pump set to each flow: the head it needs is 50 ft + 2 x 17.16 ft =
-    ' 84.32 ft at 500 gal/min (f = 0.01715, V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at
-    ' 900; the pump, set to run at 90% of its speed, gives 0.9^2 x 150 - 0.0001 Q^2 = 96.5 ft at
-    ' 500 gal/min.
+    ' Job 32: the pump against the system. The window's own flow range, seven points, runs to 1.2
+    ' times the pump's flow in the run, 784.7 gal/min, where the pump gives 150 - 0.0001 Q^2 =
+    ' 88.42 ft; the system curve meets it at the run's 653.9 gal/min and 107.24 ft. Then from 100
+    ' to 1000 gal/min, ten points. The system curve solves the model with the pump set to each
+    ' flow: the head it needs is 50 ft + 2 x 17.16 ft = 84.32 ft at 500 gal/min (f = 0.01715,
+    ' V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at 900; the pump, set to run at 90% of its
+    ' speed, gives 0.9^2 x 150 - 0.0001 Q^2 = 96.5 ft at 500 gal/min. Edit|Copy Graph Data heads
+    ' the points of each curve with its legend.
     <Fact>
     Public Sub PumpAgainstSystemCurveByRepeatedSolves()
         Try
@@ -179,6 +182,12 @@ Public Class PumpTests
                 F.tab_Specs.SelectedTabPage = F.tab_PvS
                 F.cmb_PvSXUnits.AFTListSetSelectedItem("gal/min", True)
                 F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
+                F.cmb_PvSDataPoints.Text = "7"
+                F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
+                F.mnuGenerate.PerformClick()
+                Dim PumpEnd() As Double = Points(1).Last, Meeting() As Double = Points(0)(4)
+                Assert.Equal(784.7, PumpEnd(0), 0.5) : Assert.Equal(88.42, PumpEnd(1), 0.05)
+                Assert.Equal(653.9, Meeting(0), 0.5) : Assert.Equal(107.24, Meeting(1), 0.05)
                 F.opt_PvSFlowRangeUser.Checked = True
                 F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
                 ' The flow range boxes stand beside their label, on its line.
@@ -193,6 +202,11 @@ Public Class PumpTests
             Assert.Equal(84.32, System(4)(1), 0.05)
             Assert.Equal(155.73, System(8)(1), 0.05)
             Assert.Equal(96.5, Pump(4)(1), 2)
+            Dim Menus = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem)()
+            For Each Entry In {("&Window", "&Graph Results"), ("&Edit", "Copy Graph &Data")}
+                Menus.First(Function(Item) Item.Text = Entry.Item1).DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = Entry.Item2).PerformClick()
+            Next
+            Assert.Equal({"System Curve", "Pump (J3) at 90%", "Pump (J3) at 100%"}, Clipboard.GetText().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) Not L.Contains(vbTab)))
             ' The model is put back as it was: the pump runs on its curve again.
             Assert.Equal(0, JctObj(3).JPump.PumpType)
             Assert.Equal(1, JctObj(3).JPump.NumConfigs)

@@ -32,9 +32,21 @@ Namespace DevExpress.XtraCharts
         Public Property Visibility As DefaultBoolean = DefaultBoolean.Default
     End Class
 
+    ''' <summary>A label of the axis's own at one axis value.</summary>
+    Public Class CustomAxisLabel
+        Inherits ChartElementNamed
+        Public Property AxisValue As Object
+        Public Sub New(name As String, axisValue As Object)
+            Me.Name = name
+            Me.AxisValue = axisValue
+        End Sub
+    End Class
+
+    ''' <summary>An axis; its custom labels, where it has any, stand in place of the value labels.</summary>
     Public Class Axis2D
         Inherits ChartElementNamed
         Public ReadOnly Property Title As New AxisTitle
+        Public ReadOnly Property CustomLabels As New List(Of CustomAxisLabel)
         Public Sub New(name As String)
             Me.Name = name
         End Sub
@@ -227,8 +239,15 @@ Namespace DevExpress.XtraCharts
             Dim minY = pts.Min(Function(p) p.Values(0)), maxY = pts.Max(Function(p) p.Values(0))
             If maxX = minX Then maxX = minX + 1
             If maxY = minY Then maxY = minY + 1
-            TextRenderer.DrawText(g, minX.ToString("G4"), Font, New Point(plot.Left, plot.Bottom + 2), ForeColor)
-            TextRenderer.DrawText(g, maxX.ToString("G4"), Font, New Rectangle(plot.Left, plot.Bottom + 2, plot.Width, Font.Height), ForeColor, TextFormatFlags.Right)
+            If diag IsNot Nothing AndAlso diag.AxisX.CustomLabels.Count > 0 Then
+                For Each l As CustomAxisLabel In diag.AxisX.CustomLabels
+                    Dim x = CInt(plot.Left + (CDbl(l.AxisValue) - minX) / (maxX - minX) * plot.Width)
+                    TextRenderer.DrawText(g, l.Name, Font, New Rectangle(x - 40, plot.Bottom + 2, 80, Font.Height), ForeColor, TextFormatFlags.HorizontalCenter)
+                Next
+            Else
+                TextRenderer.DrawText(g, minX.ToString("G4"), Font, New Point(plot.Left, plot.Bottom + 2), ForeColor)
+                TextRenderer.DrawText(g, maxX.ToString("G4"), Font, New Rectangle(plot.Left, plot.Bottom + 2, plot.Width, Font.Height), ForeColor, TextFormatFlags.Right)
+            End If
             TextRenderer.DrawText(g, maxY.ToString("G4"), Font, New Rectangle(area.Left, plot.Top, plot.Left - area.Left - 2, Font.Height), ForeColor, TextFormatFlags.Right)
             TextRenderer.DrawText(g, minY.ToString("G4"), Font, New Rectangle(area.Left, plot.Bottom - Font.Height, plot.Left - area.Left - 2, Font.Height), ForeColor, TextFormatFlags.Right)
             For i As Integer = 0 To shown.Count - 1
