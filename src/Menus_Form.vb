@@ -34,7 +34,7 @@ Public Class Menus_Form
         Using GraphForm As New GraphData_Form
             GraphForm.Init()
             GraphForm.ReInit()
-            GraphForm.ShowDialog(FORMMDI)
+            If GraphForm.ShowDialog(FORMMDI) = DialogResult.OK Then FORMMDI.SetActiveForm(FormGraphTabber)
         End Using
     End Sub
 
