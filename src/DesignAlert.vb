@@ -4,11 +4,22 @@ Public Class DesignAlert
     Public MinMax As Integer = MaxMinEnum.MaxFlag
     Public Value As Double
     Public Units As String = ""
+    ''' <summary>The set's DASetObjType, whose parameter catalogue names Parameter.</summary>
+    Public ObjType As Integer
 
-    ''' <summary>"Max 10 feet/sec of &lt;parameter name&gt;".</summary>
+    ''' <summary>"Max 10 feet/sec (&lt;parameter name&gt;)", the name as the Design Alert Manager offers it.</summary>
     Public ReadOnly Property GetDisplayString As String
         Get
-            Return If(MinMax = MaxMinEnum.MinFlag, "Min ", "Max ") & ToSTR(Value) & " " & Units & " (parameter " & Parameter.ToString & ")"
+            Dim Param As OutputParameter = Nothing
+            Select Case ObjType
+                Case objtypesEnum.objtypePipe : Param = PipeOutputParams(Parameter)
+                Case objtypesEnum.objtypeJct : Param = JctOutputParams(Parameter)
+                Case objtypesEnum.objtypePumpSummary : Param = PumpSumOutputParams(Parameter)
+                Case objtypesEnum.objtypeValveSummary : Param = ValveSumOutputParams(Parameter)
+                Case objtypesEnum.objtypeHexSummary : Param = HexSumOutputParams(Parameter)
+                Case objtypesEnum.objtypeTankSummary : Param = TankSumOutputParams(Parameter)
+            End Select
+            Return If(MinMax = MaxMinEnum.MinFlag, "Min ", "Max ") & ToSTR(Value) & " " & Units & " (" & DesignAlertMgr_Form.StripMaxMinWords(StripAvg(Param.OutputCtrlName)) & ")"
         End Get
     End Property
 End Class

@@ -31,7 +31,7 @@ Public Class DesignAlertGroup
     Public Function AddDAParameter(ByVal Parameter As Integer, ByVal MinMax As Integer, ByVal Value As Double, ByVal Units As String) As Integer
         Dim Existing As Integer = Params.FindIndex(Function(p) p.Parameter = Parameter AndAlso p.MinMax = MinMax)
         If Existing >= 0 Then Return -(Existing + 1)
-        Params.Add(New DesignAlert With {.Parameter = Parameter, .MinMax = MinMax, .Value = Value, .Units = Units})
+        Params.Add(New DesignAlert With {.Parameter = Parameter, .MinMax = MinMax, .Value = Value, .Units = Units, .ObjType = DASetObjType})
         Return Params.Count
     End Function
     Public Sub RemoveDAParameter(ByVal Index As Integer)
@@ -70,7 +70,7 @@ Public Class DesignAlertGroup
     ''' </summary>
     Public Sub CopyMeFrom(ByVal Source As DesignAlertGroup, ByVal DataOnly As Boolean, ByVal CopyID As Boolean)
         If Not DataOnly Then DASetName = Source.DASetName : DASetObjType = Source.DASetObjType : ActionType = Source.ActionType
-        Params = Source.Params.Select(Function(p) New DesignAlert With {.Parameter = p.Parameter, .MinMax = p.MinMax, .Value = p.Value, .Units = p.Units}).ToList
+        Params = Source.Params.Select(Function(p) New DesignAlert With {.Parameter = p.Parameter, .MinMax = p.MinMax, .Value = p.Value, .Units = p.Units, .ObjType = p.ObjType}).ToList
         ObjectTags = New List(Of Integer)(Source.ObjectTags)
         If CopyID Then SetID = Source.SetID
     End Sub
@@ -98,7 +98,7 @@ Public Class DesignAlertGroup
         Params.Clear()
         For Each P As String In F(4).Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
             Dim Q() As String = P.Split(":"c)
-            If Q.Length >= 4 Then Params.Add(New DesignAlert With {.Parameter = CInt(Val(Q(0))), .MinMax = CInt(Val(Q(1))), .Value = Val(Q(2)), .Units = Q(3)})
+            If Q.Length >= 4 Then Params.Add(New DesignAlert With {.Parameter = CInt(Val(Q(0))), .MinMax = CInt(Val(Q(1))), .Value = Val(Q(2)), .Units = Q(3), .ObjType = DASetObjType})
         Next
         ObjectTags = F(5).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) CInt(Val(x))).ToList
     End Sub

@@ -106,7 +106,7 @@ Partial Class DesignAlertMgr_Form
     ''' The output name without its "Maximum"/"Minimum" ("Max"/"Min") words, as an alert is set on
     ''' either.
     ''' </summary>
-    Private Function StripMaxMinWords(ByVal Text As String) As String
+    Friend Shared Function StripMaxMinWords(ByVal Text As String) As String
         Dim Words As New List(Of String)
         For Each Word As String In Text.Split(" "c)
             Select Case Word.Trim("."c).ToLower

@@ -43,7 +43,8 @@ Partial Module Output_Mod
             Style = BorderStyle.FixedSingle
         End If
         Dim Prop As System.Reflection.PropertyInfo = Ctl.GetType.GetProperty("BorderStyle", GetType(BorderStyle))
-        If Prop IsNot Nothing AndAlso Prop.CanWrite Then Prop.SetValue(Ctl, Style, Nothing)
+        ' Set only where it changes: under Mono a list given its border again goes back to its first height.
+        If Prop IsNot Nothing AndAlso Prop.CanWrite AndAlso Not Style.Equals(Prop.GetValue(Ctl, Nothing)) Then Prop.SetValue(Ctl, Style, Nothing)
         For Each Child As Control In Ctl.Controls
             SetControlBorders(Child, DispMode)
         Next

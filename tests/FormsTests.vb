@@ -19,7 +19,8 @@ Public Class FormsTests
         ComponentData.DesignAlertMgr = New DesignAlertMgr_Cls
     End Sub
 
-    ' Job 37: a design alert made in the manager is saved to a .dat file, deleted, and loaded back.
+    ' Job 37: a design alert made in the manager is saved to a .dat file, deleted, and loaded back,
+    ' its limit named by the parameter the manager offers.
     <Fact>
     Public Sub DesignAlertCreatedSavedDeletedAndLoaded()
         SmallModel()
@@ -30,6 +31,7 @@ Public Class FormsTests
             F.BTN_CreateDesignAlert.PerformClick()
             F.TXT_DAName.Text = "Fast flow"
             F.CMB_AvailableDA.SelectedIndex = 0
+            Dim Offered As String = F.CMB_AvailableDA.Text
             F.TXT_DAValue.Text = "10"
             F.BTN_AddDA.PerformClick()
             F.LST_ShowPipesJcts.SetItemChecked(1, True)
@@ -52,6 +54,7 @@ Public Class FormsTests
             End Using
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", F.TVW_ExistingDAs.Nodes(0).Text)
+            Assert.Equal("Max 10 lbm/sec (" & Offered & ")", F.TVW_ExistingDAs.Nodes(0).Nodes(0).Text)
             F.BTN_OK.PerformClick()
         End Using
         Assert.Equal(1, ComponentData.DesignAlertMgr.DesignAlertSet(1).NumDesignAlertParams)

@@ -85,6 +85,8 @@ Public Class RunTests
             Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
             Assert.Contains("Fluid Library: ASME Steam/Water Tables" & vbLf & "Fluid: ASME '97 Water", Lines)
             Assert.Contains("Max Fluid Temperature Data= 211.9", Lines)
+            ' Its list fills its page once the output is laid out.
+            Assert.Equal(FORMOutput.LST_GeneralOutput.Parent.Size, FORMOutput.LST_GeneralOutput.Size)
 
             ' The flow the solver found meets Darcy-Weisbach with the pipe's own friction factor.
             Dim V As Double = 874.4 / 448.831 / (Math.PI / 4 * 0.5 ^ 2)
