@@ -423,7 +423,7 @@ Partial Module Dialog_Mod
         ProjectPathName = FORMMDI.CMDialogSave.FileName
         ProjectName = RightX(FORMMDI.CMDialogSave.FileName, FORMMDI.CMDialogSave.FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
         ' The model under its new name keeps its results in output files of its own.
-        For i As Integer = 1 To ScenarioMgr.NumScenarios : ScenarioMgr.Scenario(i).ScenarioOutputFileName = "" : Next
+        For i As Integer = 1 To ScenarioMgr.NumScenarios : ScenarioMgr.Scenario(i).ScenarioOutputFileName = "" : ScenarioMgr.Scenario(i).TransientOutputFileName = "" : Next
         ScenarioMgr.ClearDuplicateOutFiles()
 
         'Temporarily set NumBackups to negative so first save will just be a single save (i.e. no backups)

@@ -364,9 +364,9 @@ VisualPreferenceError:
     End Sub
 
     '========================================================================================
-    '= OpenProjectDialog: Displays the open project dialog
+    '= OpenProjectDialog: Displays the open project dialog (none for a FileName given, such as a recent model)
     '========================================================================================
-    Friend Sub OpenProjectDialog()
+    Friend Sub OpenProjectDialog(Optional ByVal FileName As String = "")
 
         '--- Declarations -------------------------------------------------------------------
         Dim SavedPathName As String
@@ -400,7 +400,12 @@ VisualPreferenceError:
         End If
 
         '--- Check for File Open dialog errors, return if error or cancel
-        If BrowseToFile("Open Model", ProjectPathName, ProjectName) <> DialogResult.OK Then Exit Sub
+        If FileName <> "" Then
+            ProjectPathName = FileName
+            ProjectName = FileName.Substring(FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
+        ElseIf BrowseToFile("Open Model", ProjectPathName, ProjectName) <> DialogResult.OK Then
+            Exit Sub
+        End If
 
         '--- Clear PFD
         Call ClearModelObjects()

@@ -76,7 +76,7 @@ Partial Module Dialog_Mod
             If String.IsNullOrEmpty(LastFile(i)) Then Continue For
             Dim FileName As String = LastFile(i)
             Dim Item As New AFTBarButtonItem With {.Caption = "&" & ToSTR(i) & " " & TrimFileName(FileName, 60)}
-            AddHandler Item.ItemClick, Sub() FORMMDI.MNU_FileOpenRecent(FileName)
+            AddHandler Item.ItemClick, Sub() OpenProjectDialog(FileName)
             RecentFileLinks.Add(FORMMDI.ts_File.ItemLinks.Add(Item))
         Next i
         If RecentFileLinks.Count > 0 Then RecentFileLinks(0).BeginGroup = True

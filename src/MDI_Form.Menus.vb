@@ -91,17 +91,6 @@ Partial Class MDI_Form
         SetActiveForm(FORMWorkspace)
     End Sub
 
-    ''' <summary>Opens the recent model FileName in place of this one (offering to save it first).</summary>
-    Friend Sub MNU_FileOpenRecent(ByVal FileName As String)
-        If Not CheckSaveChanges() Then Exit Sub
-        ClearModelObjects()
-        ClearOutputWindows(False, False, False, False, False)
-        InitializeProjectObjects()
-        ProjectPathName = FileName
-        ProjectName = FileName.Substring(FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
-        OpenNamedBuildFile()
-    End Sub
-
     Friend Sub MNU_FileSave()
         Dim Cancelled As Boolean
         SaveProjectDialog(Cancelled, True)

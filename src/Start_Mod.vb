@@ -111,11 +111,7 @@ Module Start_Mod
         FORMMDI.Show()
         Select Case ExitType
             Case StartupControl_Form.FormExitOptions.startupOpenModel
-                If FileName <> "" Then
-                    ProjectPathName = FileName
-                    ProjectName = FileName.Substring(FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
-                    OpenNamedBuildFile()
-                End If
+                If FileName <> "" Then OpenProjectDialog(FileName)
             Case StartupControl_Form.FormExitOptions.startupFastTrackModel
                 BuildFastTrackModel(Options)
         End Select

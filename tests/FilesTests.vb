@@ -227,7 +227,13 @@ Public Class FilesTests
                 SaveProjectAsDialog(False)
             End Using
             Assert.Equal(File.ReadAllLines(OutFile), File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Saved), "Copy_1.out")))
+            ' Its run writes an output file of its own, which the General section names.
+            RunTests.RunAndViewOutput()
+            Dim CopyRunFile As String = Path.Combine(Path.GetDirectoryName(Saved), "Copy_F1.OUT")
+            Assert.True(File.Exists(CopyRunFile))
+            Assert.Contains("Output File: " & CopyRunFile, FORMOutput.LST_GeneralOutput.Items.Cast(Of String))
         Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)
         End Try
@@ -248,19 +254,24 @@ Public Class FilesTests
 
     ' Jobs 1/2: the start-up window lists the recent models that still exist and the recent
     ' fluids; a recent model's link closes it to open that model, which the start then opens.
+    ' Opened so, or from the File menu's recent entry, a model leaves the workspace as File|Open
+    ' does: its reservoir joined to no pipe is listed as undefined.
     <Fact>
     Public Sub StartupWindowOpensARecentModel()
-        Dim Saved As String = SaveSmallModel()
+        Dim Saved As String = SaveSmallModel(Sub() RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), RunTests.Reservoir(3, 20)}, {RunTests.SteelPipe(1, 1, 2)}))
+        Dim Other As String = SaveSmallModel(Sub() RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), RunTests.Reservoir(3, 20)}, {RunTests.SteelPipe(1, 1, 3)}))
         Try
             LastFile(1) = Path.Combine(Path.GetDirectoryName(Saved), "Gone.fth")
             LastFile(2) = Saved
-            For i As Integer = 3 To NumLastFiles : LastFile(i) = "" : Next
+            LastFile(3) = Other
+            For i As Integer = 4 To NumLastFiles : LastFile(i) = "" : Next
             INIFileNotFound = False
             FORMMDI.MNU_FileNew()
             Using Start As New StartupControl_Form
                 Start.Show()
                 Assert.Equal(TrimFileName(Saved, 60), Start.LLBL_File1.Text)
-                Assert.False(Start.LLBL_File2.Visible)
+                Assert.Equal(TrimFileName(Other, 60), Start.LLBL_File2.Text)
+                Assert.False(Start.LLBL_File3.Visible)
                 Assert.Equal(Fluid.ASMEWaterName, RecentFluidList(1).Name)
                 Assert.Equal(NumRecentFluids, Start.CMB_RecentFluids.Items.Count)
                 Assert.Contains(GetAppVersionString(1), Start.LBL_VerAndDate.Text)
@@ -269,11 +280,18 @@ Public Class FilesTests
                 Assert.Equal(StartupControl_Form.FormExitOptions.startupOpenModel, Start.FormExitType)
                 OpenMainWindow(Start.FormExitType, Start.FileToOpen, Start.FastTrackOptions)
             End Using
-            Assert.Equal(2, MaxPipeIndex)
+            Assert.Equal(1, MaxPipeIndex)
             Assert.Equal(Saved, ProjectPathName)
+            Assert.Equal({"J3"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
+            FORMMDI.MNU_FileNew()
+            Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
+            FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text.EndsWith(" " & TrimFileName(Other, 60))).PerformClick()
+            Assert.Equal(Other, ProjectPathName)
+            Assert.Equal({"J2"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
         Finally
             FORMMDI.Close()
             Directory.Delete(Path.GetDirectoryName(Saved), True)
+            Directory.Delete(Path.GetDirectoryName(Other), True)
         End Try
     End Sub
 
