@@ -10,16 +10,7 @@ Public Class DesignAlert
     ''' <summary>"Max 10 feet/sec (&lt;parameter name&gt;)", the name as the Design Alert Manager offers it.</summary>
     Public ReadOnly Property GetDisplayString As String
         Get
-            Dim Param As OutputParameter = Nothing
-            Select Case ObjType
-                Case objtypesEnum.objtypePipe : Param = PipeOutputParams(Parameter)
-                Case objtypesEnum.objtypeJct : Param = JctOutputParams(Parameter)
-                Case objtypesEnum.objtypePumpSummary : Param = PumpSumOutputParams(Parameter)
-                Case objtypesEnum.objtypeValveSummary : Param = ValveSumOutputParams(Parameter)
-                Case objtypesEnum.objtypeHexSummary : Param = HexSumOutputParams(Parameter)
-                Case objtypesEnum.objtypeTankSummary : Param = TankSumOutputParams(Parameter)
-            End Select
-            Return If(MinMax = MaxMinEnum.MinFlag, "Min ", "Max ") & ToSTR(Value) & " " & Units & " (" & DesignAlertMgr_Form.StripMaxMinWords(StripAvg(Param.OutputCtrlName)) & ")"
+            Return If(MinMax = MaxMinEnum.MinFlag, "Min ", "Max ") & ToSTR(Value) & " " & Units & " (" & DesignAlertMgr_Form.StripMaxMinWords(StripAvg(OutputParamOfType(CType(ObjType, objtypesEnum), Parameter).OutputCtrlName)) & ")"
         End Get
     End Property
 End Class

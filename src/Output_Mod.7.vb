@@ -108,6 +108,21 @@ Partial Module Output_Mod
         Combo.BindEnd()
 
         Dim Param As New OutputParameter
+        Param = OutputParamOfType(ObjType, Index)
+
+        With Param
+            ' A UnitType of -1 means the parameter has no units, so no units are loaded.
+            If .UnitType = -1 Then Exit Sub
+            LoadUnitsInCombo(Combo, .UnitType)
+            ' The current selection is only changed when Units names an existing unit.
+            If UnitsExist(Units) Then Change_ComboBox_ListIndex(Combo, Units)
+        End With
+
+    End Sub
+
+    ''' <summary>The output parameter Index of ObjType's parameter catalogue.</summary>
+    Friend Function OutputParamOfType(ByVal ObjType As objtypesEnum, ByVal Index As Integer) As OutputParameter
+        Dim Param As New OutputParameter
         ' Object types not listed here leave Param as a new, empty OutputParameter.
         Select Case ObjType
             Case objtypesEnum.objtypePipe : Param = PipeOutputParams(Index)
@@ -124,16 +139,8 @@ Partial Module Output_Mod
             Case objtypesEnum.objtypeTankTransient : Param = TankTransSumOutputParams(Index)
             Case objtypesEnum.objtypeForceSet : Param = ForceSumOutputParams(Index)
         End Select
-
-        With Param
-            ' A UnitType of -1 means the parameter has no units, so no units are loaded.
-            If .UnitType = -1 Then Exit Sub
-            LoadUnitsInCombo(Combo, .UnitType)
-            ' The current selection is only changed when Units names an existing unit.
-            If UnitsExist(Units) Then Change_ComboBox_ListIndex(Combo, Units)
-        End With
-
-    End Sub
+        Return Param
+    End Function
 
     ''' <summary>
     ''' Compacts the AppDefault ordering of the 1-based parameter array so the used values run from

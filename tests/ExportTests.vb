@@ -155,8 +155,7 @@ Public Class ExportTests
                                                                            Window.DialogResult = DialogResult.OK
                                                                        End If
                                                                    End Sub}
-                Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
-                FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "&Print...").PerformClick()
+                ClickMenu("File", "Print...")
                 Assert.Equal({"Print", "Select Page Columns/Rows", "No printer is installed, so nothing can be printed. Install a printer, or save the output as a PDF file."}, Answers.Texts)
             End Using
             Assert.False(DiagramOptions)

@@ -57,6 +57,15 @@ Friend NotInheritable Class DialogAnswerer
     End Sub
 End Class
 
+''' <summary>The main window's menus, as a user opens them.</summary>
+Friend Module MainMenu
+    ''' <summary>Clicks Entry of the main window's Menu (both read without their "&amp;").</summary>
+    Friend Sub ClickMenu(ByVal Menu As String, ByVal Entry As String)
+        Dim Top = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text.Replace("&", "") = Menu)
+        Top.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text.Replace("&", "") = Entry).PerformClick()
+    End Sub
+End Module
+
 Public Class FilesTests
 
     ' A small model in a new fast-track project: a tank, a valve and an assigned pressure joined by
@@ -284,8 +293,7 @@ Public Class FilesTests
             Assert.Equal(Saved, ProjectPathName)
             Assert.Equal({"J3"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
             FORMMDI.MNU_FileNew()
-            Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
-            FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text.EndsWith(" " & TrimFileName(Other, 60))).PerformClick()
+            ClickMenu("File", "3 " & TrimFileName(Other, 60))
             Assert.Equal(Other, ProjectPathName)
             Assert.Equal({"J2"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
         Finally

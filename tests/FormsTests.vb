@@ -302,8 +302,7 @@ Public Class FormsTests
                                                                                                     If F.DialogResult = DialogResult.OK Then Picked = F.FileInfos
                                                                                                 End If
                                                                                             End Sub}
-                Dim ToolsMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&Tools")
-                ToolsMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "&Pump Suggestions...").PerformClick()
+                ClickMenu("Tools", "Pump Suggestions...")
             End Using
             Assert.StartsWith("https://pumpsearch.example/iq.aspx?", Link)
             Assert.Contains("&flowRated=653.9&unitsFlow=15", Link)

@@ -47,8 +47,7 @@ Public Class GraphsTests
                                                                        Message = F.lbl_Error.Text : ErrorBottom = F.lbl_Error.Bottom : RowsTop = F.pnl_Profile.Top
                                                                        F.Close()
                                                                    End Sub}
-                Dim WindowMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&Window")
-                WindowMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text.Replace("&", "") = "Select Graph Data...").PerformClick()
+                ClickMenu("Window", "Select Graph Data...")
             End Using
             Assert.Equal("Pipe selection required", Message)
             Assert.Equal(ErrorBottom, RowsTop)
@@ -150,9 +149,8 @@ Public Class GraphsTests
             End Using
             Assert.Equal({"0,10", "100,40"}, File.ReadAllLines(Csv).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
             ' The main window's File|Save Graph Data writes it tab separated.
-            Dim FileMenu = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&File")
             Using Answers As New DialogAnswerer With {.FileName = Txt}
-                FileMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "Save Graph Data...").PerformClick()
+                ClickMenu("File", "Save Graph Data...")
             End Using
             Assert.Equal({"0" & vbTab & "10", "100" & vbTab & "40"}, File.ReadAllLines(Txt).Where(Function(L) L.Trim(","c, vbTab(0)) <> "").ToArray)
 

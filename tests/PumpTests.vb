@@ -202,10 +202,8 @@ Public Class PumpTests
             Assert.Equal(84.32, System(4)(1), 0.05)
             Assert.Equal(155.73, System(8)(1), 0.05)
             Assert.Equal(96.5, Pump(4)(1), 2)
-            Dim Menus = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip).Items.OfType(Of ToolStripDropDownItem)()
-            For Each Entry In {("&Window", "&Graph Results"), ("&Edit", "Copy Graph &Data")}
-                Menus.First(Function(Item) Item.Text = Entry.Item1).DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = Entry.Item2).PerformClick()
-            Next
+            ClickMenu("Window", "Graph Results")
+            ClickMenu("Edit", "Copy Graph Data")
             Assert.Equal({"System Curve", "Pump (J3) at 90%", "Pump (J3) at 100%"}, Clipboard.GetText().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) Not L.Contains(vbTab)))
             ' The model is put back as it was: the pump runs on its curve again.
             Assert.Equal(0, JctObj(3).JPump.PumpType)

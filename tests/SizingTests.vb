@@ -11,9 +11,7 @@ Public Class SizingTests
         Dim FileName As String = Path.Combine(Path.GetTempPath(), "SizingTests_" & Guid.NewGuid.ToString("N") & ".txt")
         ExportTests.OpenModel()
         Try
-            Dim Menus As ToolStrip = CType(FORMMDI.ts_Main.GetBarControl, ToolStrip)
-            Dim WindowMenu = Menus.Items.OfType(Of ToolStripDropDownItem).First(Function(Item) Item.Text = "&Window")
-            WindowMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(Item) Item.Text = "&Sizing Panel").PerformClick()
+            ClickMenu("Window", "Sizing Panel")
             Dim Sizing As SizingConfigPanel_Form = FORMSizingPanel
             Assert.Equal(PrimaryWindowEnum.SIZING_WINDOW, FORMMDI.PrimaryWindowActive)
             Assert.IsType(Of SizingObjective_UC)(Sizing.SplitContainerControl1.Panel1.Controls(0))
