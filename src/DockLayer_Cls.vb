@@ -41,8 +41,8 @@ Friend Class DockLayer_Cls
         If Doc.Control Is Nothing OrElse Doc.Properties.AllowActivate = DevExpress.Utils.DefaultBoolean.False Then Return False
         Dim Child As Form = CType(Doc.Control, Form)
         Child.Show()
-        Child.WindowState = FormWindowState.Maximized
         Child.Activate()
+        Child.WindowState = FormWindowState.Maximized
         Group.SelectedDocument = Doc
         Return True
     End Function

@@ -219,6 +219,14 @@ Public Class FilesTests
 
             OpenModel(Saved)
             RunTests.RunAndViewOutput()
+            ' Shown again, as after Window|Workspace and Window|Output, the Output window fills the
+            ' main window as on the first run, its junction table from the first column.
+            Dim Area As MdiClient = FORMMDI.Controls.OfType(Of MdiClient).First
+            Assert.Equal(Area.ClientSize, FORMOutput.ClientSize)
+            Assert.Equal(0, FORMOutput.GRDLST_JunctionOutput(0).HorizontalScrollingOffset)
+            ClickMenu("Window", "Workspace")
+            ClickMenu("Window", "Output")
+            Assert.Equal(Area.ClientSize, FORMOutput.ClientSize)
             Dim RunOn As String = StartDateAndTime, Flows As Integer = TotalFlowIterations
             FORMMDI.MNU_FileSave()
             FORMMDI.MNU_FileNew()

@@ -528,6 +528,19 @@ Namespace C1.Win.C1FlexGrid
                     FirstDisplayedScrollingColumnIndex = value
                 Catch ex As InvalidOperationException
                 End Try
+                ' Mono's view only keeps that index. A current cell at the top left, taken away again,
+                ' scrolls it back to the first column there; the cursor is then put back.
+                If value = mFixedCols AndAlso IsHandleCreated AndAlso MyBase.RowCount > 0 Then
+                    mSyncing = True
+                    Try
+                        CurrentCell = MyBase.Rows(0).Cells(0)
+                        CurrentCell = Nothing
+                    Catch ex As InvalidOperationException
+                    Finally
+                        mSyncing = False
+                    End Try
+                    ShowCursor()
+                End If
             End Set
         End Property
 #End Region
