@@ -10,7 +10,7 @@ Public Module Common_Mod
     '//** above GetSpecialOutputFlags(0), and flag n lies further below as n grows.
     Private Const SpecialFlagBase As Single = -1.0E+30!
     Private Const SpecialFlagStep As Single = 0.001!
-    Private ReadOnly SpecialFlagText() As String = {"N/A", "N/A", "No Solution", "N/A", "Missing", "Closed", "Closed/Open", "Merge", "Failed", "Not Defined"}
+    Private ReadOnly SpecialFlagText() As String = {"N/A", "N/A", "N/A", "N/A", "Missing", "Closed", "Closed/Open", "Merge", "Failed", "Not Defined"}
 
     ''' <summary>The value that stands for special output FlagIndex (0 is the highest flag).</summary>
     Public Function GetSpecialOutputFlags(Optional ByVal FlagIndex As Integer = 0, Optional ByVal Missing As Boolean = True) As Single

@@ -2,7 +2,7 @@
 Public Class DesignAlert
     Public Parameter As Integer
     Public MinMax As Integer = MaxMinEnum.MaxFlag
-    Public Value As Double
+    Public Value As Single
     Public Units As String = ""
     ''' <summary>The set's DASetObjType, whose parameter catalogue names Parameter.</summary>
     Public ObjType As Integer

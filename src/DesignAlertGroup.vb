@@ -28,7 +28,7 @@ Public Class DesignAlertGroup
     End Function
 
     ''' <summary>Adds a limit and returns its index; a limit already there (same parameter and min/max) gives minus its index.</summary>
-    Public Function AddDAParameter(ByVal Parameter As Integer, ByVal MinMax As Integer, ByVal Value As Double, ByVal Units As String) As Integer
+    Public Function AddDAParameter(ByVal Parameter As Integer, ByVal MinMax As Integer, ByVal Value As Single, ByVal Units As String) As Integer
         Dim Existing As Integer = Params.FindIndex(Function(p) p.Parameter = Parameter AndAlso p.MinMax = MinMax)
         If Existing >= 0 Then Return -(Existing + 1)
         Params.Add(New DesignAlert With {.Parameter = Parameter, .MinMax = MinMax, .Value = Value, .Units = Units, .ObjType = DASetObjType})

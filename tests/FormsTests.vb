@@ -20,7 +20,7 @@ Public Class FormsTests
     End Sub
 
     ' Job 37: a design alert made in the manager is saved to a .dat file, deleted, and loaded back,
-    ' its limit named by the parameter the manager offers.
+    ' its limit named by the parameter the manager offers and read as typed.
     <Fact>
     Public Sub DesignAlertCreatedSavedDeletedAndLoaded()
         SmallModel()
@@ -32,7 +32,7 @@ Public Class FormsTests
             F.TXT_DAName.Text = "Fast flow"
             F.CMB_AvailableDA.SelectedIndex = 0
             Dim Offered As String = F.CMB_AvailableDA.Text
-            F.TXT_DAValue.Text = "10"
+            F.TXT_DAValue.Text = "9.2"
             F.BTN_AddDA.PerformClick()
             F.LST_ShowPipesJcts.SetItemChecked(1, True)
             F.BTN_UpdateAddDA.PerformClick()
@@ -54,7 +54,7 @@ Public Class FormsTests
             End Using
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", F.TVW_ExistingDAs.Nodes(0).Text)
-            Assert.Equal("Max 10 lbm/sec (" & Offered & ")", F.TVW_ExistingDAs.Nodes(0).Nodes(0).Text)
+            Assert.Equal("Max 9.2 lbm/sec (" & Offered & ")", F.TVW_ExistingDAs.Nodes(0).Nodes(0).Text)
             F.BTN_OK.PerformClick()
         End Using
         Assert.Equal(1, ComponentData.DesignAlertMgr.DesignAlertSet(1).NumDesignAlertParams)

@@ -145,6 +145,28 @@ Public Class RunTests
         End Try
     End Sub
 
+    ' Job 18 with tees: reservoirs at 100, 80, 50 and 20 ft joined through two tees converge, the
+    ' flows balancing at each tee, and a tee's loss factor, not one number (special flag 2), reads
+    ' N/A in the junction table as the other values that do not apply.
+    <Fact>
+    Public Sub TeesJoinFourReservoirs()
+        Dim Tees() As JunctionCommon = {New JunctionCommon With {.Number = 5, .Name = "Tee A"}, New JunctionCommon With {.Number = 6, .Name = "Tee B"}}
+        For Each T In Tees : T.InitializeJctType(JunctionCommon.JunctionType.TeeWye) : Next
+        BuildModel({Reservoir(1, 100), Reservoir(2, 80), Reservoir(3, 50), Reservoir(4, 20), Tees(0), Tees(1)},
+                   {SteelPipe(1, 1, 5), SteelPipe(2, 5, 6), SteelPipe(3, 6, 4), SteelPipe(4, 5, 2), SteelPipe(5, 6, 3)})
+        Try
+            RunAndViewOutput()
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Dim Q() As Double = Enumerable.Range(0, 6).Select(Function(r) If(r = 0, 0, CDbl(GridRow(FORMOutput.GRD_PipeOutput, r)("Vol. Flow Rate (gal/min)")))).ToArray
+            Assert.Equal(Q(2), Q(1) - Q(4), 0.2)
+            Assert.Equal(Q(3), Q(2) - Q(5), 0.2)
+            Assert.Equal({"N/A", "N/A"}, {GridRow(FORMOutput.GRDLST_JunctionOutput(0), 5)("Loss Factor (K)"), GridRow(FORMOutput.GRDLST_JunctionOutput(0), 6)("Loss Factor (K)")})
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
+    End Sub
+
     ' A branch of two pipes is one pipe chain: reservoirs at 90 and 35 ft, 700 ft of 4 inch and
     ' 450 ft of 5 inch steel. By hand (Colebrook, rho = 62.30 lbm/ft3, mu = 6.551E-4 lbm/ft-s)
     ' the two losses add to the 55 ft at Q = 344.5 gal/min: 45.50 ft (V = 8.795 ft/s, f = 0.01802)
