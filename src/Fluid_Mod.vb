@@ -1,10 +1,10 @@
 ''' <summary>
 ''' Project fluids and the properties of water and steam. The saturation line is that of
-''' IAPWS-IF97 (region 4). Liquid water below it: density by the DIPPR 105 form, viscosity by
-''' Vogel's equation, conductivity by Ramires' fit, constant specific heat. Steam above it: ideal
-''' gas with the specific heat polynomial of water vapour, enthalpy of vaporisation by Watson's
-''' rule. Enthalpy is zero for liquid at the triple point. Units are the solver's: psia, deg. R,
-''' lbm/ft3, lbm/ft-sec, Btu/lbm-R, Btu/hr-ft-R, Btu/lbm.
+''' IAPWS-IF97 (region 4). Liquid water below it: density, specific heat, viscosity and
+''' conductivity as Fluid gives them for ASME '97 Water, enthalpy from a constant specific heat.
+''' Steam above it: ideal gas with the specific heat polynomial of water vapour, enthalpy of
+''' vaporisation by Watson's rule. Enthalpy is zero for liquid at the triple point. Units are the
+''' solver's: psia, deg. R, lbm/ft3, lbm/ft-sec, Btu/lbm-R, Btu/hr-ft-R, Btu/lbm.
 ''' </summary>
 Public Module Fluid_Mod
 
@@ -72,15 +72,15 @@ Public Module Fluid_Mod
         Dim Liquid As Boolean = T < SaturationTemperature(P)
         Select Case Prop
             Case stmcalcPropEnum.stmcalcDensity
-                If Liquid Then Return 18.01528 * 5.459 / 0.30542 ^ (1.0# + (1.0# - Math.Min(T, TCritical) / 647.13) ^ 0.081)
+                If Liquid Then Return 1.0# / Fluid.WaterSpecificVolume(T, P)
                 Return P * 1000000.0# / (461.526 * T)
             Case stmcalcPropEnum.stmcalcViscosity
-                If Liquid Then Return Math.Exp(-3.7188 + 578.919 / (T - 137.546)) / 1000.0#
+                If Liquid Then Return Fluid.WaterViscosity(T, 1.0# / Fluid.WaterSpecificVolume(T, P))
                 Return 0.000012 * (T / 373.15) ^ 1.1
             Case stmcalcPropEnum.stmcalcCp
-                Return If(Liquid, CpLiquid, CpVapour(T))
+                Return If(Liquid, Fluid.WaterSpecificHeat(T, P), CpVapour(T))
             Case stmcalcPropEnum.stmcalcThermalConductivity
-                If Liquid Then Return 0.6065 * (-1.48445 + 4.12292 * T / 298.15 - 1.63866 * (T / 298.15) ^ 2)
+                If Liquid Then Return Fluid.WaterThermalConductivity(T)
                 Return 0.0248 * (T / 373.15) ^ 1.2
             Case stmcalcPropEnum.stmcalcEnthalpy
                 Return SteamEnthalpy(P, T)

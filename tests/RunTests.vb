@@ -101,8 +101,10 @@ Public Class RunTests
 
     ' Job 18 with Model Heat Transfer (and constant density): reservoirs with no temperature of their
     ' own take the system's 70 deg. F, ASME '97 water takes its viscosity from the steam tables there,
-    ' so the flow is the one above, 874.4 gal/min, and the adiabatic pipe keeps the temperature
-    ' (529.67 deg. R). The energy inflow is 121.4 lbm/s of 37.96 Btu/lbm, 4607 Btu/s.
+    ' the 6.551E-4 lbm/ft-s of the run above (IAPWS 2008), so the flow is the one above, 874.4 gal/min,
+    ' and the adiabatic pipe keeps the temperature (529.67 deg. R). The energy inflow is 121.4 lbm/s
+    ' of 37.96 Btu/lbm, 4608 Btu/s. With variable density the pipe's density is that run's too, the
+    ' 62.30 lbm/ft3 of IF97.
     <Fact>
     Public Sub HeatTransferRunOfWaterKeepsItsTemperature()
         BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)}, True)
@@ -113,8 +115,13 @@ Public Class RunTests
             Assert.Equal(874.4, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 0.5)
             Assert.Equal(529.67, PipeObj(1).OutputTemperatureStag(2), 2)
             Dim Lines As String = String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object))
-            Assert.Contains("Total Energy Inflow= 4607 Btu/s", Lines)
+            Assert.Contains("Total Energy Inflow= 4608 Btu/s", Lines)
             Assert.Contains("Maximum Static Temperature is 70.00 deg. F at Junction 1", Lines)
+            Assert.Equal(0.0006551, PipeObj(1).mu, 7)
+            ComponentData.SystemData.ConstantDensity = False
+            ComponentData.GeneralPref.ConfirmClearOutput = False
+            RunAndViewOutput()
+            Assert.Equal(62.3, PipeObj(1).rho, 2)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
