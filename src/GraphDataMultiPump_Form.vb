@@ -13,6 +13,8 @@ Public Class GraphDataMultiPump_Form
     End Enum
 
     Friend WithEvents TREE_Pumps As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
+    ''' <summary>Raised when a pump is selected in the tree while only one is shown.</summary>
+    Friend Event Changed()
     Private ReadOnly CompositeNode As New TreeNode("Composite") With {.Tag = New GraphMultiPump With {.Tag = -1, .index = -1}}
     Private SelectMultipleValue As Boolean
 
@@ -50,14 +52,13 @@ Public Class GraphDataMultiPump_Form
         TREE_Pumps.EndUpdate()
     End Sub
 
-    ''' <summary>Checks (or selects) the pumps of a saved graph set and takes their settings.</summary>
+    ''' <summary>Checks the pumps of a saved graph set and takes their settings; the pump selected is the Pumps list's.</summary>
     Friend Sub loadPumps(ByVal Pumps As GraphMultiPumps)
         For Each Node As TreeNode In PumpNodes()
             Dim Saved As GraphMultiPump = Pumps.Find(Function(P) P.Tag = CType(Node.Tag, GraphMultiPump).Tag)
             Node.Checked = Saved IsNot Nothing
             If Saved Is Nothing Then Continue For
             Node.Tag = Saved
-            If Not SelectMultiple Then TREE_Pumps.SelectedNode = Node
         Next
     End Sub
 
@@ -82,12 +83,15 @@ Public Class GraphDataMultiPump_Form
         End Get
     End Property
 
-    ''' <summary>The number of the selected pump, or 0 when none is selected.</summary>
-    Friend ReadOnly Property SelectedPumpTag As Integer
+    ''' <summary>The number of the selected pump, or 0 when none is selected; set, selects that pump.</summary>
+    Friend Property SelectedPumpTag As Integer
         Get
             If TREE_Pumps.SelectedNode Is Nothing OrElse TREE_Pumps.SelectedNode Is CompositeNode Then Return 0
             Return CType(TREE_Pumps.SelectedNode.Tag, GraphMultiPump).Tag
         End Get
+        Set(ByVal Value As Integer)
+            TREE_Pumps.SelectedNode = PumpNodes().FirstOrDefault(Function(Node) CType(Node.Tag, GraphMultiPump).Tag = Value)
+        End Set
     End Property
 
     Friend Sub SetCompositeText(ByVal FlowText As String)
@@ -100,6 +104,10 @@ Public Class GraphDataMultiPump_Form
             Return GetPumps(If(SelectMultiple, GetPumpsEnum.Checked, GetPumpsEnum.Selected), True).Count > 0
         End Get
     End Property
+
+    Private Sub TREE_Pumps_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TREE_Pumps.AfterSelect
+        If Not SelectMultiple Then RaiseEvent Changed()
+    End Sub
 
     Friend Sub ResizeTree()
         Height = Math.Max(60, (TREE_Pumps.Nodes.Count + 1) * TREE_Pumps.ItemHeight)

@@ -791,6 +791,9 @@ Partial Friend Class GraphData_Form
 
     Private Sub LST_SinglePumps_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles lst_PvSSinglePumps.SelectedIndexChanged
 
+        ' The pump tree below shows the pump of the list selected: the graph is drawn from it.
+        tvw_PVSMultiPump.SelectedPumpTag = lst_PvSSinglePumps.AFTListSelectedValue
+
         Select Case GetOptionGD(pnl_PvSFlowRange)
             Case 0
                 ClearOptions(pnl_PvSFlowRange)

@@ -67,8 +67,10 @@ Partial Friend Class GraphData_Form
         Else
             tvw_PVSMultiPump.SelectMultiple = False
         End If
-        ' The tree gets the same filtered list as both list boxes, so all three stay in step.
+        ' The tree gets the same filtered list as both list boxes, and the list's pump selected, so
+        ' all three stay in step.
         tvw_PVSMultiPump.AddPumps(TempList)
+        tvw_PVSMultiPump.SelectedPumpTag = lst_PvSSinglePumps.AFTListSelectedValue
 
         tvw_PVSMultiPump.ResizeTree()
 

@@ -660,6 +660,7 @@ Partial Friend Class GraphData_Form
         AddHandler Me.txt_PvSFlowStart.TextChanged, AddressOf Me.txt_PvSFlowStart_TextChanged
         AddHandler Me.txt_PvSFlowEnd.TextChanged, AddressOf Me.txt_PvSFlowEnd_TextChanged
         AddHandler Me.chklst_PvSMultiplePumps.SelectedIndexChanged, AddressOf Me.chklst_PvSMultiplePumps_SelectedIndexChanged
+        AddHandler Me.tvw_PVSMultiPump.Changed, AddressOf Me.tvw_PVSMultiPump_Changed
         AddHandler Me.btn_PvSCurveGenerationHelp.Click, AddressOf Me.BTN_PumpSystemCurveGenerationHelp_Click
         AddHandler Me.cmb_SystemFlowType.SelectedIndexChanged, AddressOf Me.OPT_FlowTypeSystem_Mass_CheckedChanged
         AddHandler Me.cmb_SystemPressureType.SelectedIndexChanged, AddressOf Me.OPT_PressureTypeSystem_Head_CheckedChanged

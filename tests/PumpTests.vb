@@ -167,7 +167,8 @@ Public Class PumpTests
         Return Enumerable.Range(0, S.Points.Count).Select(Function(k) {S.Points(k).NumericalArgument, S.Points(k).Values(0)}).ToArray
     End Function
 
-    ' Job 32: the pump against the system. The window's own flow range, seven points, runs to 1.2
+    ' Job 32: the pump against the system, generated on the tab as it opens: the Pumps list's pump,
+    ' with nothing chosen in the pump tree. The window's own flow range, seven points, runs to 1.2
     ' times the pump's flow in the run, 784.7 gal/min, where the pump gives 150 - 0.0001 Q^2 =
     ' 88.42 ft; the system curve meets it at the run's 653.9 gal/min and 107.24 ft. Then from 100
     ' to 1000 gal/min, ten points. The system curve solves the model with the pump set to each
@@ -183,7 +184,6 @@ Public Class PumpTests
                 F.cmb_PvSXUnits.AFTListSetSelectedItem("gal/min", True)
                 F.cmb_PvSYUnits.AFTListSetSelectedItem("feet", True)
                 F.cmb_PvSDataPoints.Text = "7"
-                F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
                 F.mnuGenerate.PerformClick()
                 Dim PumpEnd() As Double = Points(1).Last, Meeting() As Double = Points(0)(4)
                 Assert.Equal(784.7, PumpEnd(0), 0.5) : Assert.Equal(88.42, PumpEnd(1), 0.05)
@@ -193,7 +193,6 @@ Public Class PumpTests
                 ' The flow range boxes stand beside their label, on its line.
                 Assert.Equal(F.tl_PvSFlowRateUser.Top, F.txt_PvSFlowStart.Top)
                 JctObj(3).JPump.Speed = 0.9!
-                F.tvw_PVSMultiPump.TREE_Pumps.SelectedNode = F.tvw_PVSMultiPump.TREE_Pumps.Nodes(0)
                 F.mnuGenerate.PerformClick()
             End Using
             Assert.Equal("System Curve", FORMGraph.GRA_Data.Series(0).LegendText)
