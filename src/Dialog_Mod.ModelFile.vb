@@ -66,16 +66,16 @@ Partial Module Dialog_Mod
 
     Private ReadOnly RecentFileLinks As New List(Of DevExpress.XtraBars.BarItemLink)
 
-    ''' <summary>The recent models at the end of the File menu; choosing one opens it.</summary>
+    ''' <summary>The recent models that still exist, at the end of the File menu; choosing one opens it.</summary>
     Friend Sub Update_LastFileOnMenus()
         For Each Link As DevExpress.XtraBars.BarItemLink In RecentFileLinks
             FORMMDI.ts_File.ItemLinks.Remove(Link)
         Next
         RecentFileLinks.Clear()
         For i As Integer = 1 To NumLastFiles
-            If String.IsNullOrEmpty(LastFile(i)) Then Continue For
+            If Not FileExists(LastFile(i)) Then Continue For
             Dim FileName As String = LastFile(i)
-            Dim Item As New AFTBarButtonItem With {.Caption = "&" & ToSTR(i) & " " & TrimFileName(FileName, 60)}
+            Dim Item As New AFTBarButtonItem With {.Caption = "&" & ToSTR(RecentFileLinks.Count + 1) & " " & TrimFileName(FileName, 60)}
             AddHandler Item.ItemClick, Sub() OpenProjectDialog(FileName)
             RecentFileLinks.Add(FORMMDI.ts_File.ItemLinks.Add(Item))
         Next i

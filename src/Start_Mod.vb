@@ -102,13 +102,15 @@ Module Start_Mod
     End Sub
 
     ''' <summary>
-    ''' Shows the main window with what the start-up window chose: an empty workspace, the model
-    ''' file FileName, or a new model built from the fast-track options.
+    ''' Shows the main window, its File menu listing the recent models, with what the start-up window
+    ''' chose: an empty workspace, the model file FileName, or a new model built from the fast-track
+    ''' options.
     ''' </summary>
     Friend Sub OpenMainWindow(ByVal ExitType As StartupControl_Form.FormExitOptions, ByVal FileName As String,
                               ByVal Options As StartupControl_Form.FastTrackFlags)
 
         FORMMDI.Show()
+        Update_LastFileOnMenus()
         Select Case ExitType
             Case StartupControl_Form.FormExitOptions.startupOpenModel
                 If FileName <> "" Then OpenProjectDialog(FileName)

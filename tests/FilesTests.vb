@@ -261,8 +261,9 @@ Public Class FilesTests
         Return ProjectPathName
     End Function
 
-    ' Jobs 1/2: the start-up window lists the recent models that still exist and the recent
-    ' fluids; a recent model's link closes it to open that model, which the start then opens.
+    ' Jobs 1/2: the start-up window, and the File menu from the start, list the recent models that
+    ' still exist; the start-up window lists the recent fluids; a recent model's link closes it to
+    ' open that model, which the start then opens.
     ' Opened so, or from the File menu's recent entry, a model leaves the workspace as File|Open
     ' does: its reservoir joined to no pipe is listed as undefined.
     <Fact>
@@ -274,8 +275,10 @@ Public Class FilesTests
             LastFile(2) = Saved
             LastFile(3) = Other
             For i As Integer = 4 To NumLastFiles : LastFile(i) = "" : Next
-            INIFileNotFound = False
-            FORMMDI.MNU_FileNew()
+            Write_INI_Lastfiles()
+            SetupProgram()
+            OpenMainWindow(StartupControl_Form.FormExitOptions.startupWorkspace, "", Nothing)
+            Assert.Equal({"1 " & TrimFileName(Saved, 60), "2 " & TrimFileName(Other, 60)}, FORMMDI.ts_File.ItemLinks.Select(Function(L) L.Item.Caption.Replace("&", "")).Where(Function(C) C.Contains(".fth")))
             Using Start As New StartupControl_Form
                 Start.Show()
                 Assert.Equal(TrimFileName(Saved, 60), Start.LLBL_File1.Text)
@@ -293,7 +296,7 @@ Public Class FilesTests
             Assert.Equal(Saved, ProjectPathName)
             Assert.Equal({"J3"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
             FORMMDI.MNU_FileNew()
-            ClickMenu("File", "3 " & TrimFileName(Other, 60))
+            ClickMenu("File", "2 " & TrimFileName(Other, 60))
             Assert.Equal(Other, ProjectPathName)
             Assert.Equal({"J2"}, FORMWorkspace.UndefinedObjectsForm1.LST_UndefinedJcts.Items.Cast(Of Object).Select(Function(I) I.ToString))
         Finally
