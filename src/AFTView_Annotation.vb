@@ -19,7 +19,7 @@
         Set(ByVal value As Integer)
             ' A new pen is built from the current colour; only the dash style is set on it. CType
             ' maps 0 Solid, 1 Dash, 2 Dot, 3 DashDot, 4 DashDotDot.
-            Dim newpen As New System.Drawing.Pen(Line.PenColor)
+            Dim newpen As New System.Drawing.Pen(Line.PenColor, Line.PenWidth)
             newpen.DashStyle = CType(value, Drawing2D.DashStyle)
             Line.Pen = newpen
         End Set
@@ -120,6 +120,10 @@
         End Get
         Set(value As String)
             mImagePath = value
+            If Img IsNot Nothing Then
+                Img.Dispose()
+                Img = Nothing
+            End If
             ' A blank or whitespace path clears the image. Otherwise the full path is tried first,
             ' then the same file name in the project folder. If both fail, Img is Nothing.
             If mImagePath.Trim <> "" Then
@@ -140,6 +144,13 @@
         End Set
     End Property
     Public Property Img As Image
+
+    Public Overrides Function Copy() As Northwoods.Go.GoObject
+        Dim c As AFTView_Annotation = DirectCast(MyBase.Copy(), AFTView_Annotation)
+        ' The copy gets its own image, as setting ImagePath releases the old one.
+        If Img IsNot Nothing Then c.Img = CType(Img.Clone(), Image)
+        Return c
+    End Function
     ''' <summary>
     ''' Each instance takes the workspace diagram font when it is created.
     ''' </summary>
@@ -315,14 +326,15 @@
                 mpadding = New Padding((CInt(mBorderWidth) \ 2) + 4)
 
             End If
-            Dim borderpen As Pen = New System.Drawing.Pen(New SolidBrush(mBorderColor), mBorderWidth)
+            Dim borderpen As Pen = New System.Drawing.Pen(mBorderColor, mBorderWidth)
+            Dim backbrush As New SolidBrush(mBackgroundColor)
             borderpen.DashStyle = mBorderStyle
             Select Case mBorderShape
                 Case 0
                     rectangle2 = rectangle1
                     ' Fill first, then the picture, then the border, so the border is drawn over
                     ' the picture edges.
-                    g.FillRectangle(New SolidBrush(mBackgroundColor), rectangle1)
+                    g.FillRectangle(backbrush, rectangle1)
                     DrawBitmap(g, rectangle2)
                     g.DrawRectangle(borderpen, rectangle1.X, rectangle1.Y, rectangle1.Width, rectangle1.Height)
                 Case 1
@@ -330,7 +342,7 @@
                     ' For ellipses, pictures and text go in the rectangle inscribed in the
                     ' ellipse, not in the full bounds.
                     rectangle2 = GetEllipseRectangle(Bounds.X, Bounds.Y, Bounds.Width, Bounds.Height, CInt(mBorderWidth))
-                    g.FillEllipse(New SolidBrush(mBackgroundColor), rectangle1)
+                    g.FillEllipse(backbrush, rectangle1)
                     DrawBitmap(g, rectangle2)
                     g.DrawEllipse(borderpen, rectangle1)
                 Case 2
@@ -339,10 +351,12 @@
                     rectangle2 = New RectangleF(Bounds.X + (mBorderCornerRadius / 4), Bounds.Y + (mBorderCornerRadius / 4), Bounds.Width - (mBorderCornerRadius / 2), Bounds.Height - (mBorderCornerRadius / 2))
                     ' These helpers take a diameter, hence radius * 2. RectangleF values become
                     ' Integers when passed in, so fractions are rounded.
-                    FillRoundedRectangle(g, New SolidBrush(mBackgroundColor), rectangle1.X, rectangle1.Y, rectangle1.Width, rectangle1.Height, mBorderCornerRadius * 2)
+                    FillRoundedRectangle(g, backbrush, rectangle1.X, rectangle1.Y, rectangle1.Width, rectangle1.Height, mBorderCornerRadius * 2)
                     DrawBitmap(g, rectangle2)
                     DrawRoundedRectangle(g, borderpen, rectangle1.X, rectangle1.Y, rectangle1.Width, rectangle1.Height, mBorderCornerRadius * 2)
             End Select
+            borderpen.Dispose()
+            backbrush.Dispose()
         Else
             ' With no border, padding always goes back to 4.
             If Padding.All <> 4 Then
@@ -374,16 +388,18 @@
                     Case ContentAlignment.BottomRight, ContentAlignment.MiddleRight, ContentAlignment.TopRight
                         sf.Alignment = StringAlignment.Far
                 End Select
+                Dim textbrush As New SolidBrush(TextColor)
                 If mBorderShape = 1 Then
                     ' The ellipse text area is inset a second time from the already inscribed
                     ' rectangle, so it is smaller than the picture area. Padding is not applied
                     ' here.
-                    g.DrawString(Me.Text, mfont, New SolidBrush(TextColor), GetEllipseRectangle(rectangle2.X, rectangle2.Y, rectangle2.Width, rectangle2.Height, CInt(mBorderWidth)), sf)
+                    g.DrawString(Me.Text, mfont, textbrush, GetEllipseRectangle(rectangle2.X, rectangle2.Y, rectangle2.Width, rectangle2.Height, CInt(mBorderWidth)), sf)
                 Else
                     ' The text area is the inner area less padding on all four sides. Values are
                     ' converted to whole pixels.
-                    g.DrawString(Me.Text, mfont, New SolidBrush(TextColor), New Rectangle(rectangle2.Left + mpadding.Left, rectangle2.Top + mpadding.Top, rectangle2.Width - mpadding.Right - mpadding.Left, rectangle2.Height - mpadding.Top - mpadding.Bottom), sf)
+                    g.DrawString(Me.Text, mfont, textbrush, New Rectangle(rectangle2.Left + mpadding.Left, rectangle2.Top + mpadding.Top, rectangle2.Width - mpadding.Right - mpadding.Left, rectangle2.Height - mpadding.Top - mpadding.Bottom), sf)
                 End If
+                textbrush.Dispose()
 
 
             End If
@@ -417,7 +433,7 @@
                     ' Without stretching, the image is drawn at its natural size from the node's
                     ' own Left/Top and clipped to the shape's inner area. ResetClip afterwards
                     ' removes any clip that was set before the call.
-                    If AFTAnnotation.ImageStretch = False Then
+                    If AFTAnnotation Is Nothing OrElse AFTAnnotation.ImageStretch = False Then
                         g.SetClip(imgrect)
                         g.DrawImage(Img, Left, Top, Img.Width, Img.Height)
                         g.ResetClip()
