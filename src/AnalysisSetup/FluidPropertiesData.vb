@@ -58,11 +58,11 @@ Friend Class FluidPropertiesData
                     ' change.
                     For i = 1 To LocalFluidData.NumberOfProjectFluids
                         If LocalFluidData.ProjectFluid(i).FluidName <> .LocalFluidData.ProjectFluid(i).FluidName Then Return False
-                        If LocalFluidData.Temperature <> .LocalFluidData.Temperature Or LocalFluidData.TemperatureUnits <> .LocalFluidData.TemperatureUnits Then Return False
-                        If LocalFluidData.Density <> .LocalFluidData.Density Or LocalFluidData.DensityUnits <> .LocalFluidData.DensityUnits Then Return False
-                        If LocalFluidData.Viscosity <> .LocalFluidData.Viscosity Or LocalFluidData.ViscosityUnits <> .LocalFluidData.ViscosityUnits Then Return False
-                        If LocalFluidData.VaporPressure <> .LocalFluidData.VaporPressure Or LocalFluidData.VaporPressureUnits <> .LocalFluidData.VaporPressureUnits Then Return False
                     Next
+                    If LocalFluidData.Temperature <> .LocalFluidData.Temperature Or LocalFluidData.TemperatureUnits <> .LocalFluidData.TemperatureUnits Then Return False
+                    If LocalFluidData.Density <> .LocalFluidData.Density Or LocalFluidData.DensityUnits <> .LocalFluidData.DensityUnits Then Return False
+                    If LocalFluidData.Viscosity <> .LocalFluidData.Viscosity Or LocalFluidData.ViscosityUnits <> .LocalFluidData.ViscosityUnits Then Return False
+                    If LocalFluidData.VaporPressure <> .LocalFluidData.VaporPressure Or LocalFluidData.VaporPressureUnits <> .LocalFluidData.VaporPressureUnits Then Return False
                     If LocalFluidData.GammaSource <> .LocalFluidData.GammaSource Then Return False
                     ' GammaUser is compared only for a user-supplied gamma. Both sides already
                     ' share the same gamma source here.
@@ -108,15 +108,14 @@ Friend Class FluidPropertiesData
                     'Don't use .Equals to check viscosity corrr and scale size vals.
                     If Not LocalFluidData.ViscosityData.IsEquivalentTo(.LocalFluidData.ViscosityData) Then Return False
                     ' Only the first project fluid's scale-up data is compared. If either copy has
-                    ' no project fluid, this section is reported as different, including when both
-                    ' copies have none.
+                    ' no project fluid, the copies match here only if both have none.
                     If LocalFluidData.NumberOfProjectFluids > 0 And .LocalFluidData.NumberOfProjectFluids > 0 Then
                         If Not LocalFluidData.ProjectFluid(1).NSLScaleData.Equals(.LocalFluidData.ProjectFluid(1).NSLScaleData) Then Return False
                         If LocalFluidData.ProjectFluid(1).NSLScaleSize <> .LocalFluidData.ProjectFluid(1).NSLScaleSize Then Return False
                         If LocalFluidData.ProjectFluid(1).NSLScaleMaterialType <> .LocalFluidData.ProjectFluid(1).NSLScaleMaterialType Then Return False
                         If LocalFluidData.ProjectFluid(1).NSLScaleMaterial <> .LocalFluidData.ProjectFluid(1).NSLScaleMaterial Then Return False
                         If LocalFluidData.ProjectFluid(1).NSLScaleIDUnits <> .LocalFluidData.ProjectFluid(1).NSLScaleIDUnits Then Return False
-                    Else : Return False
+                    Else : If LocalFluidData.NumberOfProjectFluids <> .LocalFluidData.NumberOfProjectFluids Then Return False
                     End If
                 End If
 
