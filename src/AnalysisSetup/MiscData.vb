@@ -299,6 +299,7 @@ Friend Class MiscData
                 Return If(AltLossFactorMethod = alternateLossMethodEnum.alternateLossMethodNone, AnalysisSetup.Status.OptionalDefault, AnalysisSetup.Status.OptionalUserDefined)
 
             Case Section.TransientSolverAdvancedParameters
+                Return AnalysisSetup.Status.OptionalDefault
 
             Case Section.ArtificialTransientDetection
                 Return AnalysisSetup.Status.OptionalDefault
