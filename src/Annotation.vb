@@ -693,6 +693,11 @@ Friend Class Annotation
             Dim PixelY2 As Integer
             If AnchorType = AnchorTypeEnum.AnchorJunction Then
                 AnchorIndex = JctIndexFromTag(AnchorObjTag)
+                If AnchorIndex > 0 Then
+                    PixelY2 = Y2 + JctObj(AnchorIndex).CenterY
+                Else
+                    PixelY2 = Y2
+                End If
             ElseIf AnchorType = AnchorTypeEnum.AnchorPipe Then
                 AnchorIndex = PipeIndexFromTag(AnchorObjTag)
                 If AnchorIndex > 0 Then
@@ -720,7 +725,7 @@ Friend Class Annotation
             If AnchorType = AnchorTypeEnum.AnchorJunction Then
                 AnchorIndex = JctIndexFromTag(AnchorObjTag)
                 If AnchorIndex > 0 Then
-                    TrueLineY2 = LineY2 + JctObj(AnchorIndex).CenterX
+                    TrueLineY2 = LineY2 + JctObj(AnchorIndex).CenterY
                 Else
                     TrueLineY2 = LineY2
                 End If
@@ -750,6 +755,11 @@ Friend Class Annotation
             Dim PixelX2 As Integer
             If AnchorType = AnchorTypeEnum.AnchorJunction Then
                 AnchorIndex = JctIndexFromTag(AnchorObjTag)
+                If AnchorIndex > 0 Then
+                    PixelX2 = X2 + JctObj(AnchorIndex).CenterX
+                Else
+                    PixelX2 = X2
+                End If
             ElseIf AnchorType = AnchorTypeEnum.AnchorPipe Then
                 AnchorIndex = PipeIndexFromTag(AnchorObjTag)
                 If AnchorIndex > 0 Then
@@ -807,6 +817,11 @@ Friend Class Annotation
             Dim PixelY1 As Integer
             If AnchorType = AnchorTypeEnum.AnchorJunction Then
                 AnchorIndex = JctIndexFromTag(AnchorObjTag)
+                If AnchorIndex > 0 Then
+                    PixelY1 = Y1 + JctObj(AnchorIndex).CenterY
+                Else
+                    PixelY1 = Y1
+                End If
             ElseIf AnchorType = AnchorTypeEnum.AnchorPipe Then
                 AnchorIndex = PipeIndexFromTag(AnchorObjTag)
                 If AnchorIndex > 0 Then
@@ -833,6 +848,11 @@ Friend Class Annotation
             Dim AnchorIndex As Integer
             If AnchorType = AnchorTypeEnum.AnchorJunction Then
                 AnchorIndex = JctIndexFromTag(AnchorObjTag)
+                If AnchorIndex > 0 Then
+                    TrueLineY1 = LineY1 + JctObj(AnchorIndex).CenterY
+                Else
+                    TrueLineY1 = LineY1
+                End If
             ElseIf AnchorType = AnchorTypeEnum.AnchorPipe Then
                 AnchorIndex = PipeIndexFromTag(AnchorObjTag)
                 If AnchorIndex > 0 Then
@@ -985,6 +1005,10 @@ Friend Class Annotation
             If AnchorType = AnchorTypeEnum.AnchorJunction Then
                 If AnchorIndex > 0 Then
                     With JctObj(AnchorIndex)
+                        TrueX1 = X1 + .CenterX
+                        TrueX2 = X2 + .CenterX
+                        TrueY1 = Y1 + .CenterY
+                        TrueY2 = Y2 + .CenterY
                     End With
                 Else
                     TrueX1 = X1
@@ -1020,7 +1044,6 @@ Friend Class Annotation
                     SmallestCoord = -TrueX2
                 End If
                 X1 += SmallestCoord
-                X2 += SmallestCoord
             End If ' If TrueX1
             If TrueY1 < 0 Or TrueY2 < 0 Then
                 If TrueY1 < TrueY2 Then
@@ -1029,7 +1052,6 @@ Friend Class Annotation
                     SmallestCoord = -TrueY2
                 End If
                 Y1 += SmallestCoord
-                Y2 += SmallestCoord
                 CheckLocationProblems = True
             End If ' If TrueY1
 
@@ -1076,6 +1098,8 @@ Friend Class Annotation
                 Else
                     SmallestCoord = -TrueX2
                 End If
+                LineX1 = LineX1 + SmallestCoord
+                LineX2 = LineX2 + SmallestCoord
             End If ' If TrueX1 or TrueX2
 
             ' Both line ends are shifted by the same amount, so the lowest end lands on 0. For
@@ -1683,11 +1707,10 @@ Friend Class Annotation
         ReDim mvarSaveScenarioName(NumScenariosShown)
         For i = 1 To NumScenariosShown
             mvarSaveScenarioName(i) = mvarScenarioName(i)
-            ' Contains matches anywhere in the name, not only at its start.
-            If mvarScenarioName(i).Contains(NewBaseScenarioName) Then
+            ' Only names that start with the base name are changed.
+            If mvarScenarioName(i).StartsWith(NewBaseScenarioName) Then
                 ' Removes ParentString plus one more character, the separator. For example, with
-                ' ParentString "Base", "Base\Child" becomes "Child". A name shorter than this
-                ' makes Remove throw, and no error handler is active here.
+                ' ParentString "Base", "Base\Child" becomes "Child".
                 mvarScenarioName(i) = mvarScenarioName(i).Remove(0, ParentString.Length + 1)
             End If
         Next i
