@@ -78,7 +78,7 @@ Friend Class AnnotationMgr_Cls
                 Return 0
             Else
                 ' interate through the current Annotation numbers.
-                For I = 1 To mvarAnnotate.Length - 1
+                For I = 1 To mvarNumAnnotations
                     If annot Is mvarAnnotate(I).GoAnnotation Then
                         Return I
                     End If
@@ -716,6 +716,7 @@ Friend Class AnnotationMgr_Cls
 
             If .ImageIndex(e_ModelViews.VR) > 0 Then
                 If mvarNumVRAnnotObj > 1 Then
+                    TotalCount = 0
                     If TotalCount = 0 Then
                         For TotalCount = 1 To mvarNumAnnotations
                             If mvarAnnotate(TotalCount).ImageIndex(2) = mvarNumVRAnnotObj Then Exit For
