@@ -30,11 +30,10 @@ Partial Friend Class AnnotationMgr_Form
             For k = StartAnnot To EndAnnot
                 With .Annotation(k)
 
-                    ' Only true flags are written here; cells for false flags are left as they
-                    ' are.
-                    If .ShowText Then GRD_Annotations.TextMatrix(k, 1) = "X"
-                    If .ShowTextBox Then GRD_Annotations.TextMatrix(k, 2) = "X"
-                    If .ShowLine Then GRD_Annotations.TextMatrix(k, 3) = "X"
+                    ' True flags write "X"; cells for false flags are cleared.
+                    GRD_Annotations.TextMatrix(k, 1) = If(.ShowText, "X", "")
+                    GRD_Annotations.TextMatrix(k, 2) = If(.ShowTextBox, "X", "")
+                    GRD_Annotations.TextMatrix(k, 3) = If(.ShowLine, "X", "")
 
                     ' The combined Workspace-and-ShowOnVR test must come before the plain
                     ' Workspace test, or "Both" would never be written.
@@ -99,7 +98,7 @@ Partial Friend Class AnnotationMgr_Form
 
             .Cell(CellPropertySettings.flexcpAlignment, 0, 0, 0, .Cols - 1) = AlignmentSettings.flexAlignCenterBottom
             .TextMatrix(0, 0) = "Select"
-            If .Rows > 0 Then
+            If .Rows > 1 Then
                 .Cell(CellPropertySettings.flexcpPictureAlignment, 1, 0, .Rows - 1, 0) = PictureAlignmentSettings.flexPicAlignCenterCenter
                 ' Every row starts unchecked; LoadGrid then checks the rows whose annotation is
                 ' Selected.
@@ -109,12 +108,12 @@ Partial Friend Class AnnotationMgr_Form
             .TextMatrix(0, 1) = "Show" & vbCrLf & "Text"
             .TextMatrix(0, 2) = "Show" & vbCrLf & "Outline"
             .TextMatrix(0, 3) = "Show" & vbCrLf & "Line"
-            If .Rows > 0 Then .Cell(CellPropertySettings.flexcpAlignment, 1, 1, .Rows - 1, 3) = AlignmentSettings.flexAlignCenterBottom
+            If .Rows > 1 Then .Cell(CellPropertySettings.flexcpAlignment, 1, 1, .Rows - 1, 3) = AlignmentSettings.flexAlignCenterBottom
             .TextMatrix(0, 4) = "Shown" & vbCrLf & "On Form"
             .TextMatrix(0, 5) = "Anchor" & vbCrLf & "Type"
             .TextMatrix(0, 6) = "Shown In" & vbCrLf & "Scenario"
             .TextMatrix(0, 7) = "Partial" & vbCrLf & "Text"
-            If .Rows > 0 Then .Cell(CellPropertySettings.flexcpAlignment, 1, 4, .Rows - 1, 7) = AlignmentSettings.flexAlignLeftBottom
+            If .Rows > 1 Then .Cell(CellPropertySettings.flexcpAlignment, 1, 4, .Rows - 1, 7) = AlignmentSettings.flexAlignLeftBottom
         End With
     End Sub
 
