@@ -19,6 +19,10 @@ Public Class DetailedTeeCheck_Form
     ''' each JctIndex can be added once per form instance.
     ''' </summary>
     Private OldPipeOrders As New SortedList(Of Integer, String)
+    ''' <summary>
+    ''' Warning icons and their tool tips added by the arrange button, released on the next run.
+    ''' </summary>
+    Private WarningParts As New List(Of IDisposable)
 
     ''' <summary>
     ''' Arrangements made by Arrange and not reset, by junction index: the three pipe numbers from
@@ -185,6 +189,10 @@ Public Class DetailedTeeCheck_Form
             ' Removes warning icons from earlier runs. toolTipCount then counts only the icons
             ' added in this pass, so Controls(toolTipCount) is the icon just added, as long as the
             ' grid has no other child controls.
+            For Each part As IDisposable In WarningParts
+                part.Dispose()
+            Next
+            WarningParts.Clear()
             .Controls.Clear()
             For i As Integer = 1 To .Rows - 1
 
@@ -236,6 +244,8 @@ Public Class DetailedTeeCheck_Form
                             'Add the warning messages for the Tee structures that were not successfully rearranged
                             Dim pic As New PictureBox
                             Dim tip As New ToolTip
+                            WarningParts.Add(pic)
+                            WarningParts.Add(tip)
 
                             pic.Width = 16
                             pic.Height = 16
@@ -461,20 +471,20 @@ Public Class DetailedTeeCheck_Form
         Select Case (TeeType)
 
             Case 0 'Sharp
-                ig.DrawImage(ResizeImage(My.Resources.Tee_Sharp_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
+                DrawAndRelease(ig, ResizeImage(My.Resources.Tee_Sharp_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
 
             Case 1 'Round
-                ig.DrawImage(ResizeImage(My.Resources.Tee_Round_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
+                DrawAndRelease(ig, ResizeImage(My.Resources.Tee_Round_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
 
             Case 2 'Area change
                 If FlipTee Then
-                    ig.DrawImage(ResizeImage(My.Resources.Tee_AreaChange_Flip_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
+                    DrawAndRelease(ig, ResizeImage(My.Resources.Tee_AreaChange_Flip_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
                 Else
-                    ig.DrawImage(ResizeImage(My.Resources.Tee_AreaChange_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
+                    DrawAndRelease(ig, ResizeImage(My.Resources.Tee_AreaChange_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
                 End If
 
             Case 3 'Wye
-                ig.DrawImage(ResizeImage(My.Resources.Tee_Wye_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
+                DrawAndRelease(ig, ResizeImage(My.Resources.Tee_Wye_Base, New Size(192, 192), Drawing2D.InterpolationMode.HighQualityBicubic, True), New Point(0, 0))
 
         End Select
 
@@ -745,15 +755,15 @@ Public Class DetailedTeeCheck_Form
 
         'Draw the objects
         'A
-        ig.DrawImage(ResizeImage(My.Resources.Tee_A, New Size(15, 21), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocA)
+        DrawAndRelease(ig, ResizeImage(My.Resources.Tee_A, New Size(15, 21), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocA)
 
         'B
-        ig.DrawImage(ResizeImage(My.Resources.Tee_B, New Size(17, 30), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocB)
+        DrawAndRelease(ig, ResizeImage(My.Resources.Tee_B, New Size(17, 30), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocB)
         'C
-        ig.DrawImage(ResizeImage(My.Resources.Tee_C, New Size(15, 21), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocC)
+        DrawAndRelease(ig, ResizeImage(My.Resources.Tee_C, New Size(15, 21), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocC)
 
         'Alpha symbol
-        ig.DrawImage(ResizeImage(My.Resources.Tee_Alpha, New Size(21, 21), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocAlpha)
+        DrawAndRelease(ig, ResizeImage(My.Resources.Tee_Alpha, New Size(21, 21), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocAlpha)
 
         'Angle rotate
         If AngleRotate Then
@@ -765,11 +775,17 @@ Public Class DetailedTeeCheck_Form
         End If
 
         'Draw angle
-        ig.DrawImage(ResizeImage(My.Resources.Tee_Angle, New Size(46, 46), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocAngle)
+        DrawAndRelease(ig, ResizeImage(My.Resources.Tee_Angle, New Size(46, 46), Drawing2D.InterpolationMode.HighQualityBicubic, True), LocAngle)
 
+        ig.Dispose()
         Return bm
 
     End Function
+
+    Private Sub DrawAndRelease(ByVal ig As System.Drawing.Graphics, ByVal img As Image, ByVal loc As Point)
+        ig.DrawImage(img, loc)
+        img.Dispose()
+    End Sub
 
     Private Sub GRD_Tees_MouseUp(sender As Object, e As MouseEventArgs) Handles GRD_Tees.MouseUp
 
@@ -842,7 +858,9 @@ Public Class DetailedTeeCheck_Form
         ' fields.
         SetLabelLocations(arrange)
 
+        Dim oldDiagram As Image = PIC_Diagram.Image
         PIC_Diagram.Image = GetArrangementDiagram(jctIndex, JctObj(jctIndex).JTeeWye.TYType)
+        If oldDiagram IsNot Nothing Then oldDiagram.Dispose()
 
     End Sub
 
