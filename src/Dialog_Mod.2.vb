@@ -886,7 +886,7 @@ StartupSetup:
                 StringToSearch = "Reference Data"
                 ' Reference data is read before the file is closed.
                 LoadReference(FileNum, ErrorFlag)
-                If (ReturnVal = -1) Then GoTo ProjData_Error
+                If (ErrorFlag = -1) Then GoTo ProjData_Error
                 NewFileClose(FileNum)
                 ' The Mercury/Titan group and material conversion runs only while the base
                 ' scenario is current. The forced ScenarioNum = 1 above normally provides that.
