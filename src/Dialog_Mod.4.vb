@@ -49,6 +49,7 @@ Partial Module Dialog_Mod
         filenum = FreeFile()
         ' Output mode creates the file or truncates an existing one.
         FileOpen(filenum, FileName, OpenMode.Output)
+        If Not CBool(EXE_Mode And SolveMod.ErrorTrap) Then On Error GoTo CloseOnError
 
         'setup to print input data
         flagprintstartoutput = False
@@ -318,6 +319,13 @@ NextPrintInfoGen:
         ' The file is closed after both passes. With errors suppressed, this line still runs after
         ' a failed write.
         FileClose(filenum)
+        Exit Sub
+
+CloseOnError:
+        Dim SaveError As Exception = Err.GetException()
+        On Error GoTo 0
+        FileClose(filenum)
+        Throw SaveError
 
     End Sub
 
