@@ -103,14 +103,6 @@ Partial Module Dialog_Mod
         StreamWriter.WriteLine()
 
         StreamWriter.Write("marginLeft=0,")
-        StreamWriter.Write(PrintPageConfigs(1).marginLeft & ",")
-        StreamWriter.Write(PrintPageConfigs(2).marginLeft & ",")
-        StreamWriter.Write(PrintPageConfigs(3).marginLeft & ",")
-        StreamWriter.Write(PrintPageConfigs(4).marginLeft & ",")
-        StreamWriter.Write(PrintPageConfigs(5).marginLeft)
-        StreamWriter.WriteLine()
-
-        StreamWriter.Write("marginLeft=0,")
         StreamWriter.Write(CDecimalWrite(PrintPageConfigs(1).marginLeft) & ",")
         StreamWriter.Write(CDecimalWrite(PrintPageConfigs(2).marginLeft) & ",")
         StreamWriter.Write(CDecimalWrite(PrintPageConfigs(3).marginLeft) & ",")
