@@ -87,8 +87,8 @@ Partial Module Dialog_Mod
         '--- Begin --------------------------------------------------------------------------
 
         If EXE_Mode Then
-            ' Errors are trapped only in EXE_Mode; otherwise they reach the caller. The trap jumps
-            ' to UnitPreferenceExit without a message, so every line after the failing one is left
+            ' Errors are trapped only in EXE_Mode; otherwise they reach the caller. The trap shows
+            ' a message and jumps to UnitPreferenceExit, so every line after the failing one is left
             ' unwritten.
             On Error GoTo UnitPreferenceError
         End If
@@ -131,6 +131,7 @@ UnitPreferenceExit:
 UnitPreferenceError:
 
         '--- Unit Preference Error
+        Call ShowMessage("Could not write unit preferences file.  Using defaults.", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Resume UnitPreferenceExit
 
     End Sub
@@ -566,13 +567,15 @@ VisualPreferenceError:
 
             '--- Print the workspace
             PrintWorkspaceForm.PrimaryWindow = 1
-            ' Any exception from printing is caught and dropped with no message, and the cursor
-            ' reset below is then skipped.
+            ' Any exception from printing is caught and reported, and the cursor is reset in the
+            ' handler.
             Call SetBasicPrinterProperties(1)
             Call PrintReport()
             Cursor.Current = Cursors.Default
 
         Catch ex As Exception
+            Cursor.Current = Cursors.Default
+            Call ShowMessage(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
