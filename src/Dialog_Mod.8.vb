@@ -451,7 +451,7 @@ Module Dialog_Mod
         If result = Windows.Forms.DialogResult.OK Then
             Dim text As String = My.Computer.FileSystem.ReadAllText(FORMMDI.CMDialogOpen.FileName)
 
-            Dim lines = text.Split(vbNewLine)
+            Dim lines = text.Split(New String() {vbCrLf, vbLf, vbCr}, StringSplitOptions.None)
 
             For Each Line In lines
                 Dim pts = Line.Split(vbTab)
