@@ -291,6 +291,7 @@ Friend Class ExtendedOptions_Form
                               End If
                            Case 3 'EXIT
                               If ComponentData.AddLossMgr.AddLossItem(.LossIndex(I)).ID = 300001 Then
+                                 ItemExistsFlag = True
                                  PipeLoss_Instance(7) = PipeLoss_Instance(7) + .Quantity(I)                        'counter for consolidated exits
                                  OutString = OutString & " --> " & Junction_Mod.EquivLengthLossTypeText_Valves(2)
                               Else
@@ -393,7 +394,7 @@ Friend Class ExtendedOptions_Form
          Next
 
 
-         If PipeCounter > 0 Then
+         If PipeCounter > 0 Or JunctionsToFix.Count > 0 Then
             'EXTENDED OPTIONS - LOSSES CONVERSION
             Dim ExtendedLossForm As New General_Info_Form
             ExtendedLossForm.Text = "Convert from Traditional K Factors"
