@@ -126,7 +126,7 @@ Friend Class FittingLossItem
             ' Raw data is checked only when this item holds some. The point count is compared
             ' before the point contents.
             If AddLossRawData IsNot Nothing Then
-                If AddLossRawData.NumDataPoints <> CheckObj.AddLossRawData.NumDataPoints Then
+                If CheckObj.AddLossRawData Is Nothing OrElse AddLossRawData.NumDataPoints <> CheckObj.AddLossRawData.NumDataPoints Then
                     rtnValue = 1
                 ElseIf AddLossRawData.NumDataPoints > 0 Then
                     If AddLossRawData.HasDataChanged(CheckObj.AddLossRawData) Then rtnValue = 1
