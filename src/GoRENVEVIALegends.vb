@@ -14,6 +14,9 @@ Class GoRENVEVIALegend
     Friend Property MapColorSize As Integer = 16
 
     Friend Sub ClearText()
+        For Each s As GoRENVEVIALegendTextSection In TextSections
+            s.textfont.Dispose()
+        Next
         TextSections.Clear()
         ' Base height that AddText adds each new row to.
         Height = 10
@@ -35,6 +38,7 @@ Class GoRENVEVIALegend
         ' Measured against the current Width less padding, so rows added before the width grows
         ' may come out taller than drawn.
         Dim ff As SizeF = gr.MeasureString(text, nfont, New SizeF(Width - pad.Left - pad.Right, 2000))
+        gr.Dispose()
 
         If mapcolor.IsEmpty Then ' text has no mapcolor so we are only interested in the height of the text.
             Height = Height + ff.Height + pad.Top + pad.Bottom
@@ -54,8 +58,8 @@ Class GoRENVEVIALegend
         Dim w As Single = 200  'We set the minimum width of the legend to be 200 and so if any legend text sections are more than 200 wide then we need to adjust the legend width according
 
         If TextSections.Count = 0 Then
-            ' A legend with no rows is hidden.
-            Visible = False
+            ' A legend with no rows draws nothing.
+            Return
         Else
             Visible = True
 
@@ -85,7 +89,9 @@ Class GoRENVEVIALegend
                     m = TextRenderer.MeasureText(gtxt.text, gtxt.textfont, New Size(2000, 100), TextFormatFlags.SingleLine)
 
                     If m.Width + gtxt.Pad.Left + gtxt.Pad.Right > w Then w = m.Width + gtxt.Pad.Left + gtxt.Pad.Right
-                    g.DrawString(gtxt.text, gtxt.textfont, New SolidBrush(gtxt.textColor), New Rectangle(CInt(x + gtxt.Pad.Left), CInt(y + gtxt.Pad.Top), CInt(Width - gtxt.Pad.Right - gtxt.Pad.Left), CInt(Bottom - y - gtxt.Pad.Top - gtxt.Pad.Bottom)), sf)
+                    Using br As New SolidBrush(gtxt.textColor)
+                        g.DrawString(gtxt.text, gtxt.textfont, br, New Rectangle(CInt(x + gtxt.Pad.Left), CInt(y + gtxt.Pad.Top), CInt(Width - gtxt.Pad.Right - gtxt.Pad.Left), CInt(Bottom - y - gtxt.Pad.Top - gtxt.Pad.Bottom)), sf)
+                    End Using
                     y = y + m.Height + gtxt.Pad.Top + gtxt.Pad.Bottom
                 Else
                     m = TextRenderer.MeasureText(gtxt.text, gtxt.textfont, New Size(2000, 100), TextFormatFlags.SingleLine)
@@ -93,25 +99,34 @@ Class GoRENVEVIALegend
 
                     ' Swatch is centred on the first text line; MapColorSize \ 2 is integer
                     ' division, so an odd size sits half a pixel high.
-                    g.FillRectangle(New SolidBrush(gtxt.mapColor), CSng(x + gtxt.Pad.Left), CSng(y + m.Height / 2 - MapColorSize \ 2), CSng(MapColorSize), CSng(MapColorSize))
+                    Using br As New SolidBrush(gtxt.mapColor)
+                        g.FillRectangle(br, CSng(x + gtxt.Pad.Left), CSng(y + m.Height / 2 - MapColorSize \ 2), CSng(MapColorSize), CSng(MapColorSize))
+                    End Using
                     ' Text starts after the swatch plus a 4 pixel gap, so it is narrower by the
                     ' same amount.
-                    g.DrawString(gtxt.text, gtxt.textfont, New SolidBrush(gtxt.textColor), New Rectangle(CInt(x + gtxt.Pad.Left + MapColorSize + 4), CInt(y + gtxt.Pad.Top), CInt(Width - gtxt.Pad.Right - gtxt.Pad.Left - MapColorSize - 4), CInt(Bottom - y - gtxt.Pad.Top - gtxt.Pad.Bottom)), sf)
+                    Using br As New SolidBrush(gtxt.textColor)
+                        g.DrawString(gtxt.text, gtxt.textfont, br, New Rectangle(CInt(x + gtxt.Pad.Left + MapColorSize + 4), CInt(y + gtxt.Pad.Top), CInt(Width - gtxt.Pad.Right - gtxt.Pad.Left - MapColorSize - 4), CInt(Bottom - y - gtxt.Pad.Top - gtxt.Pad.Bottom)), sf)
+                    End Using
 
 
-                    If m.Height > MapColorSize + 4 + gtxt.Pad.Top + gtxt.Pad.Bottom Then
+                    If m.Height > MapColorSize + 4 Then
                         y = y + m.Height + gtxt.Pad.Top + gtxt.Pad.Bottom
                     Else
                         y = y + MapColorSize + 4 + gtxt.Pad.Top + gtxt.Pad.Bottom
                     End If
                 End If
+                sf.Dispose()
             Next
             ' Height follows the drawn rows plus a 4 pixel bottom margin, replacing the value
             ' built up by AddText.
             Height = y - Top + 4
             Width = CSng(w + w * 0.1)
         End If
-        If BorderShow Then g.DrawRectangle(New Pen(BorderColor, 1), Left, Top, Width - 1, Height - 1)
+        If BorderShow Then
+            Using p As New Pen(BorderColor, 1)
+                g.DrawRectangle(p, Left, Top, Width - 1, Height - 1)
+            End Using
+        End If
 
     End Sub
 
