@@ -159,10 +159,10 @@ Partial Friend Class GraphData_Form
                 If tvw_PVSMultiPump.ValidateMe = False Then
                     ErrorFound = True
                 End If
-                ' Valid range is 2 to 9999: "9999" passes, while "10000" and "1" fail. CInt rounds
-                ' to even, so "2.5" becomes 2 and passes.
+                ' Valid range is 2 to 9999: "9999" passes, while "10000" and "1" fail. Math.Round
+                ' rounds to even, so "2.5" becomes 2 and passes.
                 If IsNumeric(cmb_PvSDataPoints.Text) Then        'TFS3597
-                    If CInt(cmb_PvSDataPoints.Text) < 10000 And CInt(cmb_PvSDataPoints.Text) >= 2 Then
+                    If Math.Round(CDbl(cmb_PvSDataPoints.Text)) < 10000 And Math.Round(CDbl(cmb_PvSDataPoints.Text)) >= 2 Then
                     Else
                         ErrorProvider1SetError(cmb_PvSDataPoints, "Invalid Value")
                         ErrorFound = True
@@ -186,13 +186,12 @@ Partial Friend Class GraphData_Form
                     ErrorProvider1SetError(txt_SystemFlowEnd, "Numeric Value required")
                     ErrorFound = True
                 End If
-                ' The order test runs only when both fields are numeric. Val reads just a leading
-                ' number and always uses '.' as the decimal point, whereas IsNumeric follows the
-                ' current culture.
+                ' The order test runs only when both fields are numeric. CDbl follows the current
+                ' culture, as IsNumeric does.
                 If ErrorFound Then
                 Else
                     ' Equal values are rejected: start 5 with end 5 fails.
-                    If Val(txt_SystemFlowEnd.Text) <= Val(txt_SystemFlowStart.Text) Then
+                    If CDbl(txt_SystemFlowEnd.Text) <= CDbl(txt_SystemFlowStart.Text) Then
                         ErrorProvider1SetError(txt_SystemFlowEnd, "Value must be greater than Start Flow")
                         ErrorFound = True
                     End If
@@ -217,7 +216,7 @@ Partial Friend Class GraphData_Form
                     End If
                 End If
                 If IsNumeric(cmb_SlurryDataPoints.Text) Then        'TFS3597
-                    If CInt(cmb_SlurryDataPoints.Text) < 10000 And CInt(cmb_SlurryDataPoints.Text) >= 2 Then
+                    If Math.Round(CDbl(cmb_SlurryDataPoints.Text)) < 10000 And Math.Round(CDbl(cmb_SlurryDataPoints.Text)) >= 2 Then
                     Else
                         ErrorProvider1SetError(cmb_SlurryDataPoints, "Invalid Value")
                         ErrorFound = True
