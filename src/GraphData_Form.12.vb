@@ -645,6 +645,7 @@ Partial Friend Class GraphData_Form
 
             If UnitsType = -1 Then
                 ComboUnits.BindStart()
+                ComboUnits.BindEnd()
                 Exit Sub
             End If
 
@@ -652,7 +653,7 @@ Partial Friend Class GraphData_Form
 
 
             LoadJctTransientComboBox(ComboUnits, ParameterIndex2, DefaultUnits)
-            Changed = Change_ComboBox_ListIndex(Combo, CurrentUnits, False, False, False)
+            Changed = Change_ComboBox_ListIndex(ComboUnits, CurrentUnits, False, False, False)
 
             DirtySet = True
         End With
