@@ -71,7 +71,7 @@ Partial Friend Class GraphData_Form
                             End If
                         End If
                     Else
-                        If .PipeTagCommon = GRD_ProfilePipes.TextMatrix(eventArgs.Row, eventArgs.Col) Then
+                        If .PipeTagCommon <> GRD_ProfilePipes.TextMatrix(eventArgs.Row, eventArgs.Col) Then
                             If .PipeTagFirst = .PipeTagCommon Then
                                 FORMGraph.GraphGrTransObj.ProfileFlowPaths(eventArgs.Row).PipeTagCommon = FORMGraph.GraphGrTransObj.ProfileFlowPaths(eventArgs.Row).PipeTagLast
                             Else
@@ -172,7 +172,7 @@ Partial Friend Class GraphData_Form
                                 End If
                             End If
                         Else
-                            If .PipeTagCommon = GRD_GradelinePipes.TextMatrix(eventArgs.Row, eventArgs.Col) Then
+                            If .PipeTagCommon <> GRD_GradelinePipes.TextMatrix(eventArgs.Row, eventArgs.Col) Then
                                 If .PipeTagFirst = .PipeTagCommon Then
                                     .PipeTagCommon = .PipeTagLast
                                 Else
@@ -457,33 +457,37 @@ Partial Friend Class GraphData_Form
         If Not FORMGraph.GraphGrTransObj.TransOutInfoPipes.ContainsKey(idx) Then
             ' If OpenFile throws, nothing is added for idx, and the next call tries again.
             TransOutFile.OpenFile(False, idx, False)
-            ' The tag tables are copied into new dictionaries, so the cache keeps them after the
-            ' file is closed or reopened for another idx.
-            FORMGraph.GraphGrTransObj.TransOutInfoPipes.Add(idx, New Dictionary(Of Integer, Integer)(TransOutFile.PipeTagTable))
-            ' The guard checks only TransOutInfoPipes. The junction and transient-info
-            ' dictionaries must be kept in step with it, or these Add calls throw on a duplicate
-            ' key.
-            FORMGraph.GraphGrTransObj.TransOutInfoJcts.Add(idx, New Dictionary(Of Integer, Integer)(TransOutFile.JctTagTable))
-            Dim TransInfo As New GraphTransient.TransientInfo
-            TransInfo.Frequency = TransOutFile.GetFrequencyForData()
-            TransInfo.NumberOfTimeSteps = TransOutFile.GetNumberOfTimeSteps()
-            TransInfo.StartTimeSeconds = TransOutFile.GetStartTimeSecondsForData()
-            TransInfo.StopTimeSeconds = TransOutFile.GetStopTimeSecondsForData()
-            TransInfo.TimeStepSeconds = TransOutFile.GetTimeStepSecondsForData()
-            TransInfo.XTSFlag = CType(TransOutFile.XTSFlag, analysisTypeEnum)
-            FORMGraph.GraphGrTransObj.TransOutInfoTransientInfo.Add(idx, TransInfo)
-            TransOutFile.CloseFile(False)
+            Try
+                ' The tag tables are copied into new dictionaries, so the cache keeps them after the
+                ' file is closed or reopened for another idx.
+                FORMGraph.GraphGrTransObj.TransOutInfoPipes.Add(idx, New Dictionary(Of Integer, Integer)(TransOutFile.PipeTagTable))
+                ' The guard checks only TransOutInfoPipes. The junction and transient-info
+                ' dictionaries must be kept in step with it, or these Add calls throw on a duplicate
+                ' key.
+                FORMGraph.GraphGrTransObj.TransOutInfoJcts.Add(idx, New Dictionary(Of Integer, Integer)(TransOutFile.JctTagTable))
+                Dim TransInfo As New GraphTransient.TransientInfo
+                TransInfo.Frequency = TransOutFile.GetFrequencyForData()
+                TransInfo.NumberOfTimeSteps = TransOutFile.GetNumberOfTimeSteps()
+                TransInfo.StartTimeSeconds = TransOutFile.GetStartTimeSecondsForData()
+                TransInfo.StopTimeSeconds = TransOutFile.GetStopTimeSecondsForData()
+                TransInfo.TimeStepSeconds = TransOutFile.GetTimeStepSecondsForData()
+                TransInfo.XTSFlag = CType(TransOutFile.XTSFlag, analysisTypeEnum)
+                FORMGraph.GraphGrTransObj.TransOutInfoTransientInfo.Add(idx, TransInfo)
+            Finally
+                TransOutFile.CloseFile(False)
+            End Try
         End If
     End Sub
 
     ''' <summary>
-    ''' Removes only the pipe, compute-section and junction entries for idx. A missing key is
+    ''' Removes the pipe, compute-section, junction and transient-info entries for idx. A missing key is
     ''' ignored.
     ''' </summary>
     Public Sub TranOutInfoClear(idx As Integer)
         If FORMGraph.GraphGrTransObj.TransOutInfoPipes.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoPipes.Remove(idx)
         If FORMGraph.GraphGrTransObj.PipeNumComputeSec.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.PipeNumComputeSec.Remove(idx)
         If FORMGraph.GraphGrTransObj.TransOutInfoJcts.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoJcts.Remove(idx)
+        If FORMGraph.GraphGrTransObj.TransOutInfoTransientInfo.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoTransientInfo.Remove(idx)
     End Sub
 
     ''' <summary>
