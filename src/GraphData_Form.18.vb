@@ -271,14 +271,15 @@ Partial Friend Class GraphData_Form
                     End If
 
                     ' JunctionPipeIndex is always 0, so the first pump-station entry is used. If
-                    ' the lookup throws, PipeDP keeps the previous point's value, or 0 on the
-                    ' first point.
+                    ' the lookup throws, PipeDP is 0 for that point and ErrorFlag is set.
                     If EnableMisaVoFeatures And ShowCorrectedCurves Then
                         Try
                             With PumpStationInfo(JunctionPipeIndex).PumpStationPipingdP
                                 PipeDP = .GetInterpolatedValue(P1 * graphFlowAdjust, 1, True, False, 0)
                             End With
                         Catch ex As Exception
+                            PipeDP = 0
+                            ErrorFlag = True
                         End Try
 
                         ' Without this block, correctedP1 stays 0, and the corrected series is
@@ -303,7 +304,7 @@ Partial Friend Class GraphData_Form
 
                     ' Points past runout repeat the last in-range point, so both curves stop at
                     ' runout instead of extending. showFlow2 holds the corrected series' Y value.
-                    If P1 <= runoutHead Or runoutHead <= 0.0 Then
+                    If P1 <= runoutHead Or Not runoutHead > 0.0 Then
                         AirHead = PumpHead
                         AirFlow = P1
                         showFlow = P1
