@@ -379,9 +379,10 @@ Partial Friend Class GraphData_Form
 
                 'Graph point
                 With FORMGraph
-                    ' Only the first NumberSystemCurves points go on these two series, so points
-                    ' added through LLoop feed only the pump station data.
-                    If i <= NumberSystemCurves Then
+                    ' Only points up to the end flow go on these two series, so the point past it
+                    ' that a zero start adds and points added through LLoop feed only the pump
+                    ' station data. Half a step allows for rounding.
+                    If s <= JunctionControlPointsRange + FlowControlCurve / 2 Then
                         If ShowOriginalCurves Then FORMGraph.GraphSeriesAddPoint(SystemOriginal, s, dp, True)
                         If ShowCorrectedCurves Then FORMGraph.GraphSeriesAddPoint(SystemCorrected, s, dEGLCalc, True)
                     End If
