@@ -354,12 +354,11 @@ Partial Friend Class GraphData_Form
                                     End If
                                 End If
                             Next i
-                            ' Clears the current row after the update. The selected or checked
-                            ' state set above stays.
-                            List1.SelectedIndex = -1
+                            ' The selected state set above stays.
                             List1.Visible = True
                         End If
                     End With
+                    JctForm.Dispose()
                 Else
                     PipeForm = New SelectSpecial_Form(False)
                     With PipeForm
@@ -403,6 +402,7 @@ Partial Friend Class GraphData_Form
                             List1.Visible = True
                         End If
                     End With
+                    PipeForm.Dispose()
                 End If
 
         End Select
