@@ -34,6 +34,7 @@ Partial Friend Class GraphData_Form
     Dim aConvert() As Single
     Dim dConvert() As Single
     Dim PsiPerFoot() As Single
+    Dim PumpRho() As Single
     Dim HeadConvert() As Single
     Dim PumpSpeedData() As Single
     Dim CorrectedCurve() As Single
@@ -68,6 +69,7 @@ Partial Friend Class GraphData_Form
     ReDim dConvert(0 To NumberOfPumps)
     ReDim PumpStationIndexArray(0 To NumberOfPumps)
     ReDim PsiPerFoot(0 To NumberOfPumps)
+    ReDim PumpRho(0 To NumberOfPumps)
     ReDim HeadConvert(0 To NumberOfPumps)
     ReDim PumpSpeedData(0 To NumberOfPumps)
     ReDim FlowFrac(0 To NumberOfPumps)
@@ -159,6 +161,7 @@ Partial Friend Class GraphData_Form
           PipeNum = System.Math.Abs(JctObj(PumpStationIndexArray(CurveNumber)).PipeIndex(1))
           WholeCurveRho = GetRhoAtJct(PumpStationIndexArray(CurveNumber), PipeNum)
         End If
+        PumpRho(CurveNumber) = WholeCurveRho
         ' 0.0069444 is 1/144 square feet per square inch, so this gives psi per foot of liquid.
         ' For example, 62.4 lbm/ft3 with GRAVITY at 1 gives about 0.433 psi/ft.
         PsiPerFoot(CurveNumber) = WholeCurveRho * ComponentData.SystemData.GRAVITY * 0.0069444438888889
@@ -242,10 +245,11 @@ Partial Friend Class GraphData_Form
 
       Dim index As Integer
       Dim JctPump As Pump
-      ' WholeCurveRho holds the value from the last pass of the density loop, so with variable
-      ' properties every pump's flow conversion uses the last pump's density.
+      ' WholeCurveRho is set to each pump's own density, so with variable properties every
+      ' pump's flow conversion uses the density at that pump.
       For index = 1 To NumberOfPumps
         JctPump = JctObj(PumpStationIndexArray(index)).JPump
+        WholeCurveRho = PumpRho(index)
         '***********************Convert incoming (X-values) "flow" to lbm/s************************
         Select Case JctPump.FlowType
           Case 0
