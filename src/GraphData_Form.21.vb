@@ -218,10 +218,9 @@ Partial Class GraphData_Form
 
             ' The proportional split applies only to parallel pumps; series always uses
             ' 1/NumPumps. Example: pipe flows 30 and 10 give a total of 40 and splits of 0.75
-            ' and 0.25, while the equal split with two pumps gives 0.5 each. A SysTotalFlow of
-            ' zero makes this Double division NaN or infinity, and that value is carried into
-            ' the fixed flows.
-            If GenerationFlowSplitMethodEnhanced And CompositePumpCurveConnection = 1 Then
+            ' and 0.25, while the equal split with two pumps gives 0.5 each. When SysTotalFlow
+            ' is zero, the equal split is used instead.
+            If GenerationFlowSplitMethodEnhanced And CompositePumpCurveConnection = 1 And SysTotalFlow <> 0 Then
                 idx_PipeInJctIndex = Math.Abs(JctObj(idxPump(LoopMultiPumpIndex)).PipeIndex(1))
                 PumpFlowSplit(LoopMultiPumpIndex) = CSng((PipeObj(idx_PipeInJctIndex).OutputFlowPipe) / SysTotalFlow)
             Else
@@ -794,10 +793,10 @@ Partial Class GraphData_Form
                                         FORMGraph.GraphSeriesAddPoint(seriesPumpForSystemCurveBC(LoopMultiPumpIndex - 1), pumpStation.FlowPoint(LoopVertIndex),
                                                                       pumpStation.PipingdH(LoopVertIndex) * _SystemCurveYUnits(LoopMultiPumpIndex), True)
 
-                                        ' When flowLoopOrig lands exactly on the end-of-curve
-                                        ' flow, the pump is marked done and no interpolated
-                                        ' point is added.
-                                        If flowLoopOrig = FlowRateEndOfCurve(LoopMultiPumpIndex) Then PumpRunning(LoopMultiPumpIndex) = True
+                                        ' When the station flow reaches the end-of-curve flow
+                                        ' within 0.01, the pump is marked done and no
+                                        ' interpolated point is added.
+                                        If pumpStation.FlowPoint(LoopVertIndex) >= FlowRateEndOfCurve(LoopMultiPumpIndex) - 0.01 Then PumpRunning(LoopMultiPumpIndex) = True
                                     Else
                                         If Not PumpRunning(LoopMultiPumpIndex) Then
 
@@ -865,7 +864,7 @@ Partial Class GraphData_Form
                                                                         pumpStation.PipingdH(LoopVertIndex) * GravityAtPump(1), 1, 0, False)
 
                             If FlowRateEndOfCurve(1) > 0 Then
-                                If pumpStation.FlowPoint(LoopVertIndex) <= IntervalFlow * MaxIterFlow * NumPumps + 0.01 And
+                                If pumpStation.FlowPoint(LoopVertIndex) <= IntervalFlow * MaxIterFlow + 0.01 And
                                    pumpStation.FlowPoint(LoopVertIndex) <=
                                    FlowRateEndOfCurve(1) Then
                                     FORMGraph.GraphSeriesAddPoint(seriesPumpForSystemCurveBC(0), pumpStation.FlowPoint(LoopVertIndex), pumpStation.PipingdH(LoopVertIndex) * _SystemCurveYUnits(1), True)
