@@ -40,6 +40,7 @@ Partial Friend Class GraphData_Form
 
         Dim SysPumpEq As Boolean
         Dim Density As Single
+        Dim PumpDensity(PumpCount) As Single
         Dim CalculateCatalogWithEquipment As Boolean
 
         ' These arrays are 1-based by pump, and index 0 is unused. PumpCalcList is 0-based, so it
@@ -113,6 +114,7 @@ Partial Friend Class GraphData_Form
             End If
             'Store the specific head per square inch (based on gravity) in local array for use
             kp(i) = Density * SystemData.Gravity * 0.0069444438888889
+            PumpDensity(i) = Density
         Next i
 
         'Calculate a variety of settings and limiter values
@@ -128,8 +130,8 @@ Partial Friend Class GraphData_Form
         Ctr2 = cmb_PvSPressureType.SelectedIndex
 
         ' Number of intervals, one less than the point count. Example: 21 points over 0 to 100
-        ' gives 20 intervals of 5. With one point this is 0, and the Single division below gives
-        ' infinity or NaN instead of throwing.
+        ' gives 20 intervals of 5. With one point this is 0, and the division below then uses
+        ' one interval.
         SeriesNumber = CInteger(CType(cmb_PvSDataPoints, ComboBox).Text, False) - 1
         j = SeriesNumber
 
@@ -147,7 +149,7 @@ Partial Friend Class GraphData_Form
         End Select
 
         'Calculate the flow interval (distance between each point). Stupid when using PIV sweeps (graph blank)
-        FlowIncrement = (Flow2 - Flow1) / SeriesNumber
+        FlowIncrement = (Flow2 - Flow1) / Max(SeriesNumber, 1)
 
         ' Zero flow is skipped by starting one increment in. FlowIncrement is already fixed, so
         ' the last sweep point lands one increment past Flow2, and the Flow2 checks below drop it.
@@ -159,6 +161,7 @@ Partial Friend Class GraphData_Form
 'Convert whatever flow and pressure units the pump is operating on into CFS and ft. respectively
         'Convert From Given Units to Ft/CFS/Rho Atjct
         For Ctr = 1 To PumpCount
+            Density = PumpDensity(Ctr)
             With JctObj(JctIndex(Ctr)).JPump
                 'Check to see if the global arrays contains FLOW VALUES
                 'FLOW REFERENCE
@@ -171,7 +174,7 @@ Partial Friend Class GraphData_Form
                                 Flow(Ctr) = Convert_From_CFS(.FlowUnits) * Convert_To_CFS(cmb_PvSXUnits.AFTListSelectedNameText())
                             Case 1 'lb/s
                                 ' Crossing between volume and mass flow needs the density. Density
-                                ' holds the value left by the last pass of the density loop.
+                                ' holds this pump's value from the density loop.
                                 Flow(Ctr) = Convert_From_CFS(.FlowUnits) * (Convert_To_lbm_s(cmb_PvSXUnits.AFTListSelectedNameText, -1) / Density)
                         End Select
                     'end of case 0
@@ -433,7 +436,8 @@ Partial Friend Class GraphData_Form
 
                         ' Series Ctr - 1 holds the curve for Ctr pumps. Series 1 is always filled,
                         ' the others only when the composite box is checked. SeriesCtr advances
-                        ' even for skipped series, so the index still matches Ctr.
+                        ' even for skipped series, so the index still matches Ctr. The curve for all
+                        ' PumpCount pumps is the composite curve, which is drawn on its own.
                         For Ctr = 1 To PumpCount - 1
                             If Ctr = 1 Or chk_PvSShowCompositePumpCurves.CheckState = CheckState.Checked Then
                                 Select Case CBIndex
@@ -488,7 +492,7 @@ Partial Friend Class GraphData_Form
 
                         For Ctr = 1 To PumpCount
                             If xFlow <= Flow2 * PumpCount Then
-                                If pFlow(Ctr) <= pKp(Ctr) Then
+                                If pFlow(Ctr) <= pKp(Ctr) Or pKp(Ctr) <= 0 Then
                                     xFlow1 = pFlow(Ctr)
                                     yFlow1 = ResultsDP(Ctr)
                                     PreviousFlowPump(Ctr) = pFlow(Ctr)
