@@ -228,13 +228,14 @@ Partial Friend Class GraphData_Form
                     For Each PipeSection As AFTListItem In lst_TransientPipeSections.Items
                         Dim PipeNum As Integer = CInt(PipeSection.Name.Replace("P", "").Substring(0, PipeSection.Name.IndexOf(Chr(9))))
                         Dim NumSections As Integer = PipeObj(PipeIndexFromTag(PipeNum)).NSections
+                        NumSections = FORMGraph.GraphGrTransObj.PipeNumComputeSec(ScenarioIDX)(FORMGraph.GraphGrTransObj.TransOutInfoPipes(ScenarioIDX)(PipeNum))
                         Dim Station As String
                         If CommonStrings.ToUpperAFT(PipeSection.Name).Contains("INLET") Then
                             Station = ", Sta. 0 (Inlet)"
                         ElseIf CommonStrings.ToUpperAFT(PipeSection.Name).Contains("OUTLET") Then
                             Station = ", Sta. " & NumSections.ToString() & " (Outlet)"
                         Else
-                            Station = ", Sta. " & PipeSection.Name.Substring(PipeSection.Name.IndexOf(Chr(9)) + 2)
+                            Station = ", Sta. " & PipeSection.Name.Substring(PipeSection.Name.IndexOf(Chr(9)) + 1)
                         End If
                         Graphics.NumSetTitles(TitleIndex) = ComponentData.PipeTransOutputParams(cmb_TransientPipeParametersY2.AFTListSelectedValue()).HeaderNoUnits & " - P" & PipeNum & " " & Station
                         'If more than one scenario exists for a single plant, insert the scenario name in the series lable
