@@ -248,7 +248,7 @@ Partial Friend Class GraphData_Form
                 NumPlots = NumPointsOptions
 				FORMGraph.GraphGrTransObj.NumStaticPlots = NumPointsOptions
 				If (cmb_ProfileMaxMin.SelectedIndex > 0) Then
-					If (cmb_ProfileMaxMin.SelectedIndex = 0) Then
+					If (cmb_ProfileMaxMin.SelectedIndex = 1) Then
 						'plot both MAX and MIN paths
 						'set # of plots for GraphProfile object
 						NumPlots = NumPlots + 2
@@ -354,7 +354,7 @@ Partial Friend Class GraphData_Form
                                     End If
                                 End If
                             Else
-                                If .PipeTagCommon = CInt(GRD_ProfilePipes.TextMatrix(Group.Item1, 3)) Then
+                                If .PipeTagCommon <> CInt(GRD_ProfilePipes.TextMatrix(Group.Item1, 3)) Then
                                     If .PipeTagFirst = .PipeTagCommon Then
                                         .PipeTagCommon = .PipeTagLast
                                     Else
@@ -370,7 +370,7 @@ Partial Friend Class GraphData_Form
                 NumPlots = NumberOfSelectedItemsInGrid(GRD_ProfilePipes, 0)
                 FORMGraph.GraphGrTransObj.NumStaticPlots = 0
                 If (cmb_ProfileMaxMin.SelectedIndex > 0) Then
-                    If (cmb_ProfileMaxMin.SelectedIndex = 0) Then
+                    If (cmb_ProfileMaxMin.SelectedIndex = 1) Then
                         'plot both MAX and MIN paths
                         'set # of plots for GraphProfile object
                         NumPlots = 2 * NumPlots
@@ -489,14 +489,14 @@ Partial Friend Class GraphData_Form
 				GoTo ErrorExit
 			End If
 
-			' NumPoints still holds the count from the last scenario of the first pass. skipdata
+			' NumProfilePoints holds the largest count over all scenarios from the first pass. skipdata
 			' is not reset between scenarios, so later scenarios are tested against the current
 			' factor. Example: 4 plots × 3000 points with a limit of 5000 gives Int(2.4) + 1 = 3.
-			If ((NumPlots * NumPoints) / skipdata) > GraphMaxTotalPoints Then
+			If ((NumPlots * FORMGraph.GraphGrTransObj.NumProfilePoints) / skipdata) > GraphMaxTotalPoints Then
                 'Find max skip value: (NumPlots * NumPoints)  / Skip = GraphMaxTotalPoints
                 'therefore, Skip = (NumPlots * NumPoints)/GraphMaxTotalPoints
                 'add 1 so that the first point is always used.
-                skipdata = Int((NumPlots * NumPoints) / GraphMaxTotalPoints) + 1
+                skipdata = Int((NumPlots * FORMGraph.GraphGrTransObj.NumProfilePoints) / GraphMaxTotalPoints) + 1
             End If
             SkippedData = False
             ' This guarantees at least every point is stepped through once and never a zero or
@@ -537,6 +537,7 @@ Partial Friend Class GraphData_Form
 				' The file for the first scenario has been opened at this point, and nothing has
 				' been plotted yet.
 				If CalcNumPlotsOnly = True Then
+					TransOutFile.CloseFile(False)
 					Exit Sub
 				End If
 			End With
