@@ -483,8 +483,8 @@ Partial Friend Class GraphData_Form
                     For PipeID = 0 To .Items.Count - 1
                         Try
                             ' Index 3 maps each tag through PipeIndexFromTag, the same as the
-                            ' animation handler, but the restore below still looks up by array
-                            ' index.
+                            ' animation handler, and the restore below looks up by pipe
+                            ' number.
                             PipeUsed(PipeIndexFromTag(chklst_ProfilePipes.Items(PipeID).Value)) = .GetItemChecked(PipeID)
                         Catch ex As Exception
                         End Try
@@ -523,7 +523,7 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For PipeID = 1 To MaxPipeIndex
                         If PipeUsed(PipeID) = True Then
-                            RowID = chklst_ProfilePipes.AFTListGetIndex(PipeID)
+                            RowID = chklst_ProfilePipes.AFTListGetIndex(PipeObj(PipeID).Number)
                             If Not (RowID < 0) Then .SetItemChecked(RowID, True)
                         End If
                     Next
