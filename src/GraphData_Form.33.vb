@@ -131,7 +131,7 @@ Partial Class GraphData_Form
             chk_GradelineDesignAlerts.CheckState = CheckState.Unchecked
             ' The grid is rebuilt only when the workspace groups have changed. Otherwise its
             ' existing checks are kept.
-            If WkspGroups.Changed Then SetupGradelineGrid(False)
+            If WkspGroups.Changed Then SetupGradelineGrid(OPT_GradelineAnimateOutput.Checked)
             DirtySet = True
         End If
         If cmb_GradelinePathType.SelectedIndex = 0 Then
@@ -199,7 +199,7 @@ Partial Class GraphData_Form
                 End If
             End If
 
-            If cmb_ProfilePathType.SelectedIndex = 0 Then
+            If cmb_GradelinePathType.SelectedIndex = 0 Then
                 '*********************************************************************************************
                 'Output - All Stations & List Box
                 '   If the all stations flag was not previously set, re-load the ListBox grid using all stations
