@@ -38,7 +38,7 @@ Partial Friend Class GraphData_Form
                         ' A Value outside the array bounds throws, and the empty Catch leaves that
                         ' item unremembered.
                         Try
-                            If TempProfilePipeSelected.Length > chklst_ProfilePipes.Items(I).Value Then
+                            If TempProfilePipeSelected.Length > chklst_GradelinePipes.Items(I).Value Then
 
                                 TempProfilePipeSelected(chklst_GradelinePipes.Items(I).Value) = .GetItemChecked(I)
 
