@@ -532,7 +532,7 @@ Partial Class GraphData_Form
         cmb_TransientJunctionsY2Units.AFTListSetSelectedItembyCustomName(param.Y2UnitsDisplay, True)
 
         chk_TransientJunctionsDesignAlerts.Checked = param.Y1DesignAlerts Or param.Y2DesignAlerts 'turn it on if either on
-        CHK_TransientPipeDesignAlerts.Tag = (New Boolean() {param.Y1DesignAlerts, param.Y2DesignAlerts})
+        chk_TransientJunctionsDesignAlerts.Tag = (New Boolean() {param.Y1DesignAlerts, param.Y2DesignAlerts})
     End Sub
 
     Public Sub SetComboBoxesTransientPipe(ByVal param As GraphMultiParms)
