@@ -166,7 +166,10 @@ Partial Class GraphData_Form
                             End If
 
                         Else
-                            Me.chklst_PvSMultiplePumps.SetItemChecked(Me.chklst_PvSMultiplePumps.AFTListGetIndex(CInt(Val(l))), True)
+                            Dim PumpListIdx = Me.chklst_PvSMultiplePumps.AFTListGetIndex(CInt(Val(l)))
+                            If PumpListIdx > -1 Then
+                                Me.chklst_PvSMultiplePumps.SetItemChecked(PumpListIdx, True)
+                            End If
 
                         End If
 
@@ -906,7 +909,10 @@ Partial Class GraphData_Form
                         chklst_XTSObjects.SetItemChecked(n, False)
                     Next
                     For Each l As String In DataGraphSet.List1
-                        chklst_XTSObjects.SetItemChecked(chklst_XTSObjects.AFTListGetIndex(CInt(l)), True)
+                        Try
+                            chklst_XTSObjects.SetItemChecked(chklst_XTSObjects.AFTListGetIndex(CInt(l)), True)
+                        Catch ex As Exception
+                        End Try
                     Next
                     If DataGraphSet.FlowRateAuto Then
                         Me.opt_XTSTimeRange_AllTimes.Checked = True
@@ -1095,12 +1101,13 @@ Partial Class GraphData_Form
 
             End Select
         Catch ex As Exception
+            GraphParamsLoadError &= "There was an error loading the parameters for this graph. Please check your parameters and re-generate."
         Finally
             ' This Finally block runs on every exit: the early Exit Sub for an empty or "-1"
-            ' string, a normal finish, and any exception swallowed by the empty Catch above. So
+            ' string, a normal finish, and any exception caught by the Catch above. So
             ' Converted is always cleared, LoadingParams always ends False, and validation,
-            ' resizing and repainting always happen. A swallowed exception does not add anything
-            ' to GraphParamsLoadError; the form is simply left part-restored.
+            ' resizing and repainting always happen. A caught exception adds a message
+            ' to GraphParamsLoadError; the form is left part-restored.
             DataGraphSet.Converted = False
             LoadingParams = False
             ValidateMe()
