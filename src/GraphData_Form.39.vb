@@ -215,7 +215,7 @@ Partial Friend Class GraphData_Form
             FORMGraph.AnimationMode = AnimationModeEnum.AnimationModeStop
 
             Dim SetFormat As New CGraphSetFormat
-            Dim ChildFormat As CGraphSetFormat
+            Dim ChildFormat As New CGraphSetFormat
             Dim PrevSetName As String = ""
 
             ' Formatting is captured here, before ShowGraph replaces the graphs, because the old
@@ -276,7 +276,7 @@ Partial Friend Class GraphData_Form
                                 If DirectCast(PrevGraphList(N).GraphAxisX.Title, ChartElement).Tag.ToString <> DirectCast(PrevGraphList(N).GraphAxisX.Title, Title).Text Then SetFormat.FormatChildList(N - 1).KeepX = DirectCast(PrevGraphList(N).GraphAxisX.Title, Title).Text
                                 If DirectCast(PrevGraphList(N).GraphAxisY.Title, ChartElement).Tag.ToString <> DirectCast(PrevGraphList(N).GraphAxisY.Title, Title).Text Then SetFormat.FormatChildList(N - 1).KeepY = DirectCast(PrevGraphList(N).GraphAxisY.Title, Title).Text
                                 If DirectCast(PrevGraphList(N).GraphAxisY2.Title, ChartElement).Tag Is Nothing Then
-                                ElseIf DirectCast(PrevGraphList(N).GraphAxisY2.Title, ChartElement).Tag.ToString <> DirectCast(FORMGraph.GraphAxisY2.Title, Title).Text Then
+                                ElseIf DirectCast(PrevGraphList(N).GraphAxisY2.Title, ChartElement).Tag.ToString <> DirectCast(PrevGraphList(N).GraphAxisY2.Title, Title).Text Then
                                     SetFormat.FormatChildList(N - 1).KeepY2 = DirectCast(PrevGraphList(N).GraphAxisY2.Title, Title).Text
                                 Else
 
@@ -485,7 +485,7 @@ Partial Friend Class GraphData_Form
         ' A modal dialog paints plainly. Otherwise each direct child panel shows the graph state:
         ' empty name for new, ChangedFormat for edited, else unchanged.
         If Me.Modal Then
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), e.Graphics.ClipBounds)
+            e.Graphics.FillRectangle(SystemBrushes.Control, e.Graphics.ClipBounds)
             For Each pnl As Control In form.Controls
                 If TypeOf (pnl) Is Panel Then
                     If pnl.BackColor.Equals(SystemColors.Control) = False Then pnl.BackColor = SystemColors.Control
