@@ -393,6 +393,7 @@ Loop1:
             TotalHead = TotalHead * Convert_From_psid(cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "SEC"
             WriteLog()
+            TotalHead = (TotalHead) / Grav / TotalLength * PipeObj(PipeTagIndex(1)).SLROutput_Sm / SlurrySs / SlurryCvd * Convert_From_DecimalSEC(cmb_SlurryYUnits.AFTListSelectedNameText)
           Case "Tau"
             TotalHead = TotalHead / Grav / TotalLength * SlurryID * SlurryRho * 0.0069444438888889 / 4 * ConvertPressure(1, "", Me.cmb_SlurryYUnits.AFTListSelectedNameText, -1)
         End Select
@@ -630,7 +631,7 @@ Loop2:
     Graph.FormGraphCancel.DisplayStatus(ErrMsg, True)
 
     'The loop below sets the flow back to the original value
-    If PumpFlow > 0 And SavedFlowKnown > 0 Then
+    If PumpFlow > 0 Then
       JctObj(PumpFlow).JFlowKnown.Flow = SavedFlowKnown
     End If
 
@@ -687,7 +688,7 @@ Loop4:
       SetupSlurryInfo()
     End If
 
-    If PumpFlow > 0 And SavedFlowKnown > 0 Then
+    If PumpFlow > 0 Then
       JctObj(PumpFlow).JFlowKnown.Flow = SavedFlowKnown
     End If
 
