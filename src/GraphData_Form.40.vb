@@ -62,7 +62,7 @@ Partial Class GraphData_Form
                 pnl_Apply.Left = Me.ClientRectangle.Width / 2 - pnl_Apply.Width / 2
 
                 If pnl Is Nothing Then
-                    WWidth = pnlBottom.Top
+                    WWidth = Me.Width + 6
                     WHeight = Me.Height - 42 + 2
                     pnlBottom.Height = 42
                     ' A disabled form reserves extra room under the tab for lbl_Stacked.
@@ -366,7 +366,7 @@ Partial Class GraphData_Form
                 If Modal Then Close()
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         Finally
             FORMMDI.GraphList.GraphProcessEnd(False, False)
         End Try
