@@ -326,8 +326,8 @@ Partial Friend Class GraphData_Form
                     If chk_PvSShowIndividualPumpCurves.Visible Then
                         'Do nothing
                     Else
-                        chk_PvSShowIndividualPumpCurves.Visible = False
-                        lbl_PvSShowIndividualPumpCurves.Visible = False
+                        chk_PvSShowIndividualPumpCurves.Visible = True
+                        lbl_PvSShowIndividualPumpCurves.Visible = True
                     End If
                 Else
                     If chk_PvSShowIndividualPumpCurves.Visible Then
