@@ -96,7 +96,7 @@ Partial Friend Class GraphData_Form
             ' its left.
             ScenForm.StartPosition = FormStartPosition.Manual
             ScenForm.Top = Me.PointToScreen(New Point(0, 0)).Y
-            ScenForm.Left = Me.PointToScreen(Me.Location).X - ScenForm.Width
+            ScenForm.Left = Me.PointToScreen(New Point(0, 0)).X - ScenForm.Width
         End If
 
         ' Only OK replaces the stored list. Any other result keeps the previous selection, and the
