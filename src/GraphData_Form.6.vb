@@ -139,8 +139,8 @@ Partial Friend Class GraphData_Form
 			' is 1/60, an entry of 5 becomes 300 seconds.
 			V1 = CommonNumbers.CSingle(txt_XTSTimeRangeStart.Text, False, False) / V4
 			V2 = CommonNumbers.CSingle(txt_XTSTimeRangeStop.Text, False, False) / V4
-			' Requested times are clamped to the range stored in the file. The order of V1 and V2
-			' is not checked.
+			If V1 > V2 Then tempvalue = V1 : V1 = V2 : V2 = tempvalue
+			' Requested times are put in order, then clamped to the range stored in the file.
 			If V1 < StartTime Then V1 = StartTime
 			If V2 > StopTime Then V2 = StopTime
 		End If
