@@ -198,7 +198,7 @@ Partial Friend Class GraphData_Form
                 With List1
 
                     'Use the last selected items as a prototype
-                    ItemIndex = .CheckedItems(.CheckedItems.Count - 1).Value
+                    ItemIndex = .SelectedItem.Value
                     DesiredUnitType = ComponentData.PipeOutputParams(Graphics.PipeProfileParameters(ItemIndex).InletPipeOutputType).UnitType
 
                     'Look for other items with different unit types
@@ -425,13 +425,13 @@ Partial Friend Class GraphData_Form
                         'now pump curves
                         If IsNumeric(seriesnameparts(0)) Then
                             ' The order of these tests matters because a legend can match several
-                            ' of them. "CORRECTED" is also found inside "UNCORRECTED", so an
-                            ' earlier branch takes any name that a later one would also match.
+                            ' of them. "CORRECTED" is also found inside "UNCORRECTED", so the
+                            ' corrected test leaves out names that contain "UNCORRECTED".
                             If oneseries.LegendText.Contains("AOR") Then
                                 SortedCurveDictionary.Add("Q" & ParenParts & oneseries.LegendText, oneseries)
                             ElseIf oneseries.LegendText.Contains("POR") Then
                                 SortedCurveDictionary.Add("P" & ParenParts & oneseries.LegendText, oneseries)
-                            ElseIf ParenParts.ToUpper.Contains("CORRECTED") Then
+                            ElseIf ParenParts.ToUpper.Contains("CORRECTED") And Not ParenParts.ToUpper.Contains("UNCORRECTED") Then
                                 SortedCurveDictionary.Add("CA" & ParenParts & "X" & oneseries.LegendText, oneseries)
                             ElseIf oneseries.LegendText.ToUpper.Contains("MIN") Then
                                 SortedCurveDictionary.Add("CB" & ParenParts & oneseries.LegendText, oneseries)
@@ -544,7 +544,7 @@ Partial Friend Class GraphData_Form
     ''' </summary>
     Public Sub processAORPOR(MultiPump As Boolean)
 
-        ' Any exception ends this routine without a message. Series already added stay on the
+        ' Any exception ends this routine with a message. Series already added stay on the
         ' chart, and AORPORSeries keeps its earlier value if FinalizeSeries threw.
         Try
 
@@ -585,6 +585,7 @@ Partial Friend Class GraphData_Form
             Next
 
         Catch ex As Exception
+            MsgBoxtoErrorMsg(ex.Message, MsgBoxStyle.Information, RENVEVIAAppName)
         End Try
 
     End Sub

@@ -175,7 +175,8 @@ Public Class PumpTests
     ' flow: the head it needs is 50 ft + 2 x 17.16 ft = 84.32 ft at 500 gal/min (f = 0.01715,
     ' V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at 900; the pump, set to run at 90% of its
     ' speed, gives 0.9^2 x 150 - 0.0001 Q^2 = 96.5 ft at 500 gal/min. Edit|Copy Graph Data heads
-    ' the points of each curve with its legend.
+    ' the points of each curve with its legend; the full-speed curve comes before the one at the
+    ' pump's own speed.
     <Fact>
     Public Sub PumpAgainstSystemCurveByRepeatedSolves()
         Try
@@ -196,14 +197,14 @@ Public Class PumpTests
                 F.mnuGenerate.PerformClick()
             End Using
             Assert.Equal("System Curve", FORMGraph.GRA_Data.Series(0).LegendText)
-            Dim System()() As Double = Points(0), Pump()() As Double = Points(1)
+            Dim System()() As Double = Points(0), Pump()() As Double = Points(2)
             Assert.Equal(500.0, System(4)(0), 3)
             Assert.Equal(84.32, System(4)(1), 0.05)
             Assert.Equal(155.73, System(8)(1), 0.05)
             Assert.Equal(96.5, Pump(4)(1), 2)
             ClickMenu("Window", "Graph Results")
             ClickMenu("Edit", "Copy Graph Data")
-            Assert.Equal({"System Curve", "Pump (J3) at 90%", "Pump (J3) at 100%"}, Clipboard.GetText().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) Not L.Contains(vbTab)))
+            Assert.Equal({"System Curve", "Pump (J3) at 100%", "Pump (J3) at 90%"}, Clipboard.GetText().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) Not L.Contains(vbTab)))
             ' The model is put back as it was: the pump runs on its curve again.
             Assert.Equal(0, JctObj(3).JPump.PumpType)
             Assert.Equal(1, JctObj(3).JPump.NumConfigs)
