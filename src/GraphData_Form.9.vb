@@ -294,8 +294,8 @@ Partial Friend Class GraphData_Form
                         JctPathTagsOrdered(1) = JctsToBeAdded(0)
                         PipePathTagsOrdered(SelectedPipeTags.Count) = PipesAdded(1)
                         JctPathTagsOrdered(SelectedPipeTags.Count + 1) = JctsToBeAdded(1)
-                        PipeFlowDirections(1) = 1
-                        JctTagAtDownEnd = GlobalDeclarations.PipeObj(pipeNumberTraceAtUpstream).DownstreamJctLabel
+                        PipeFlowDirections(1) = -1
+                        JctTagAtDownEnd = GlobalDeclarations.PipeObj(pipeNumberTraceAtUpstream).UpstreamJctLabel
                     End If
                 ElseIf GlobalDeclarations.PipeObj(pipeNumberTraceAtUpstream).UpstreamJctLabel = JctsToBeAdded(0) And effectiveLengthTraceAtUpstream > 0 Then
                     PipePathTagsOrdered(1) = PipesAdded(0)
