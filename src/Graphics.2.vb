@@ -430,7 +430,7 @@ Partial Module Graphics
             For j As Integer = 0 To img.Height - 1
                 ' Only the pixels whose Color.Name equals this exact string are skipped. Every
                 ' other pixel gets the new alpha and keeps its RGB.
-                If img.GetPixel(i, j).Name = "ffffff" Then Continue For
+                If img.GetPixel(i, j).Name = "ffffffff" Then Continue For
                 img.SetPixel(i, j, Color.FromArgb(alpha, img.GetPixel(i, j)))
             Next
         Next
