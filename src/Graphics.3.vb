@@ -640,6 +640,9 @@ Partial Module Graphics
             If tempX < 0 Then tempX = 0
             If tempY < 0 Then tempY = 0
 
+            jct.AbsoluteLabelX_VR = tempX
+            jct.AbsoluteLabelY_VR = tempY
+
         End If
         jct = Nothing
 
