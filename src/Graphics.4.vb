@@ -101,7 +101,7 @@ Partial Module Graphics
                     IndexRange(j) = Pipe
                     j += 1
                 Next Pipe
-                If PipeOutputParams(Var).TextOnlyOutput Then
+                If PipeOutputParams(Math.Abs(Var)).TextOnlyOutput Then
 
                     ' Sized 0..MaxPipeIndex so pipe numbers index it directly; slot 0 is unused.
                     Dim OutputText(MaxPipeIndex) As String
@@ -135,17 +135,17 @@ Partial Module Graphics
                                 GetPipeOutputVars(values, Var, OutputUnits, k, True, True, -1, False, 5)
                             End If
 
-                            If ListOfOutputParams(Var).UsesUnits Then
-                                OutputUnits = GetCustomDisplayUnit(ListOfOutputParams(Var).UnitType, OutputUnits)
+                            If ListOfOutputParams(Math.Abs(Var)).UsesUnits Then
+                                OutputUnits = GetCustomDisplayUnit(ListOfOutputParams(Math.Abs(Var)).UnitType, OutputUnits)
                             End If
 
                             ' Same threshold rule as the output branch: values at or below
                             ' GetSpecialOutputFlags(0, True) print as N/A.
-                            If ListOfOutputParams(Var).UsesUnits And values(k) > GetSpecialOutputFlags(0, True) And VisualOutput.ShowUnits Then
+                            If ListOfOutputParams(Math.Abs(Var)).UsesUnits And values(k) > GetSpecialOutputFlags(0, True) And VisualOutput.ShowUnits Then
                                 VarDictionary(Var)(k) &= " " & FormattedNumber(values(k), values(k), values(k), VisualOutput.Digits)
-                            ElseIf ListOfOutputParams(Var).UsesUnits And values(k) > GetSpecialOutputFlags(0, True) Then
+                            ElseIf ListOfOutputParams(Math.Abs(Var)).UsesUnits And values(k) > GetSpecialOutputFlags(0, True) Then
                                 VarDictionary(Var)(k) &= " " & FormattedNumber(values(k), values(k), values(k), VisualOutput.Digits) & " " & OutputUnits
-                            ElseIf Not ListOfOutputParams(Var).UsesUnits And values(k) > GetSpecialOutputFlags(0, True) Then
+                            ElseIf Not ListOfOutputParams(Math.Abs(Var)).UsesUnits And values(k) > GetSpecialOutputFlags(0, True) Then
                                 VarDictionary(Var)(k) &= " " & FormattedNumber(values(k), values(k), values(k), VisualOutput.Digits)
                             Else
                                 VarDictionary(Var)(k) &= " " & ToLowerAFT(GetSpecialOutputTextNA())
