@@ -378,6 +378,7 @@ Partial Module Graphics
                 Me.AnimateJunctionSize = .AnimateJunctionSize
                 Me.VRBackColor = .VRBackColor
                 Me.AnimateUseInvertedScale = .AnimateUseInvertedScale
+                Me.ShowLegend = .ShowLegend
 
             End With
         End Sub
