@@ -786,6 +786,7 @@ Partial Module Graphics
                 End If
 
             End With
+            FORMRadioButton.Dispose()
 
         End If
 
@@ -937,6 +938,7 @@ Partial Module Graphics
                 graphicsHandle.DrawImage(SecondImage, New Point(FirstImage.Width + 1 + AdditionalBuffer, 0))
         End Select
 
+        graphicsHandle.Dispose()
         Return imgConcatenated
     End Function
 
