@@ -501,6 +501,7 @@ Partial Module Graphics
             ReDim RealY1(maxPoints)
             ReDim RealY2(maxPoints)
             datapointcount = Series.Points.Count
+            NumPoints(0) = datapointcount
             For j As Integer = 1 To datapointcount
                 X(1, j) = Series.Points(j - 1).NumericalArgument
                 'Y[String]
@@ -523,9 +524,9 @@ Partial Module Graphics
             Dim i As Integer
             For i = 2 To NumTraces
 
-                ' datapointcount still holds the point count of the last trace read above, so only
-                ' that many x values are compared for every pair of traces.
-                For j As Integer = 1 To datapointcount
+                ' All maxPoints x values are compared for every pair of traces; positions past the
+                ' end of a shorter trace hold 0.
+                For j As Integer = 1 To maxPoints
                     PrevX(j) = X(i - 1, j)
                     NewX(j) = X(i, j)
                     'Not checking for equality yet because if they are not equal the array is not contiguous which complicates things
@@ -576,9 +577,13 @@ Partial Module Graphics
             line.Append(Separator & ColNames.Item(i))
         Next
 
+        ' Separators in the rows built by earlier graphs, used to pad any data rows added below.
+        Dim PriorSeparators As Integer = 0
+        If AfterFirstGraph AndAlso datalines.Count > 0 Then PriorSeparators = datalines.Item(0).ToString.Split(New String() {Separator}, StringSplitOptions.None).Length - 1
+
         If IncludeHeaders Then
             ' Later graphs extend the rows already built by the first graph. Header rows 0 and 1
-            ' must already exist, and there must be at least maxPoints data rows, or Item fails.
+            ' must already exist; missing data rows are added below, padded to the earlier width.
             ' Three separators leave a gap between the graphs' columns.
             If AfterFirstGraph Then
                 datalines.Item(0).Append(Separator & Separator & Separator & lineNames.ToString)
@@ -607,6 +612,7 @@ Partial Module Graphics
         ' x, the row reads "x, y1, y2". A trace that has its own x column adds two separators, its
         ' x and its y, leaving one empty cell before that x.
         For j As Integer = 1 To maxPoints
+            If AfterFirstGraph AndAlso LegendIndex >= datalines.Count Then datalines.Add(New StringBuilder().Insert(0, Separator, PriorSeparators))
             Dim newline As New StringBuilder
             For i As Integer = 1 To NumTraces
                 Dim ydata As String
