@@ -77,7 +77,7 @@ Partial Module Graphics
                         Label2YLoc = Label2YLoc - 1.41 * Sin(YX_Angle) * Lbl2YWidth
                     End If
 
-                ElseIf .Xwksp(1) < .PointEnd.X And .Ywksp(1) < .PointEnd.Y Then 'fourth quadrant pipe up to left
+                ElseIf .Xwksp(1) > .PointEnd.X And .Ywksp(1) < .PointEnd.Y Then 'fourth quadrant pipe up to left
 
                     If YX_Angle > 15 * 3.1415927 / 180 Then
                         Label1Xloc = Label2XLoc - LabelWidth
@@ -235,13 +235,13 @@ Partial Module Graphics
                 ' Map results for this comp, param type
                 If OutputParamArray(JunctionIndex).TextOnlyOutput Then
 
-                    ' TextArray is filled in junction order, so its i-th string belongs to
-                    ' JunctionNumberArray(i).
+                    ' TextArray is filled by junction index, so the string for
+                    ' JunctionNumberArray(i) is read at that index.
                     Dim TextArray As String() = New String(MaxJctIndex) {}
 
                     Call GetJctInputVars(TextArray, JunctionIndex, 0, -1)
                     For i As Integer = 1 To ParamCount
-                        AllSelectedJunctionDictionary(JunctionIndex)(JunctionNumberArray(i)) = AllSelectedJunctionDictionary(JunctionIndex)(JunctionNumberArray(i)) & TextArray(i)
+                        AllSelectedJunctionDictionary(JunctionIndex)(JunctionNumberArray(i)) = AllSelectedJunctionDictionary(JunctionIndex)(JunctionNumberArray(i)) & TextArray(JunctionNumberArray(i))
                     Next
 
                 Else
