@@ -161,6 +161,7 @@ Module HelpSource
 
                     Else
                         WriteToHelpLog($"The XML Item ({XMLItem.Enum}) refers to a non-existent enum")
+                        Continue For
                     End If
 
                     ' The first entry for a key is kept. Later ones are logged and dropped.
@@ -346,7 +347,7 @@ Module HelpSource
     ''' the topic then gets only the project default URL.
     ''' </summary>
     Friend Enum HelpEnum
-        Home 'keep this at zero so the default will be home, If the enum lookup fails from XML string then default will be Home)
+        Home 'keep this at zero so the default will be home
 
         Additional_Minor_Losses
         Annotations
