@@ -349,9 +349,8 @@ Partial Friend Class MessageMgr
       Dim splitarray() As String = line.Split(New Char() {CChar("|")}) 'split up the elements of the line and parse
 
       dataversion = Integer.Parse(splitarray(0)) 'this will be needed for file backward upgradeability compatibility
-      ' An unknown type name does not throw. TryParse sets msgType to the zero value of the enum,
-      ' which replaces the -1 set above.
-      System.Enum.TryParse(Of messageTypeEnum)(splitarray(1), msgType)
+      ' A line whose type name is unknown, such as one saved by another version, is skipped.
+      If Not System.Enum.TryParse(Of messageTypeEnum)(splitarray(1), msgType) Then Continue For
       nparams = Integer.Parse(splitarray(2))
       ' Fields 0 to 2 are version, type and parameter count, so parameters sit at 3 to nparams +
       ' 2, the object ID at nparams + 3 and the transient flag after it. For example, with nparams
