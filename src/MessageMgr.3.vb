@@ -379,6 +379,7 @@ Partial Friend Class MessageMgr
             Dim jctList As New List(Of MsgMgrMessage)
             Dim pipeList As New List(Of MsgMgrMessage)
             Dim othList As New List(Of MsgMgrMessage)
+            Dim restoreList As New List(Of KeyValuePair(Of MsgMgrMessage, Integer))
             For Each type As messageTypeEnum In messages.Item(level).Keys
                 If moList.Contains(type) Then
                     Dim combinedMsg As New MsgMgrMessage
@@ -387,8 +388,10 @@ Partial Friend Class MessageMgr
                         If first2 Then
                             ' The first stored message object itself becomes the combined message,
                             ' so the later messages' fragments are appended to that stored
-                            ' instance. The New MsgMgrMessage above is discarded.
+                            ' instance until its original fragment count is restored after
+                            ' writing. The New MsgMgrMessage above is discarded.
                             combinedMsg = msg
+                            restoreList.Add(New KeyValuePair(Of MsgMgrMessage, Integer)(msg, msg.msgFragments.Count))
                             first2 = False
                         Else
                             ' Starting at multiObjFgmntSkip drops the leading fragments of each
@@ -454,6 +457,11 @@ Partial Friend Class MessageMgr
                 End If
                 sw.WriteLine(msg.dbgDisplay)
                 first = True
+            Next
+            For Each entry As KeyValuePair(Of MsgMgrMessage, Integer) In restoreList
+                While entry.Key.msgFragments.Count > entry.Value
+                    entry.Key.msgFragments.RemoveAt(entry.Key.msgFragments.Count - 1)
+                End While
             Next
             ' Set only when at least one message was written, so empty levels add no blank lines.
             If first Then
