@@ -18,7 +18,11 @@ Partial Friend Class MessageMgr
     End Property
 
     Friend Function NumMessagesOfLevel(warningLevel As Output_Mod.warninglevelEnum) As Integer
-        Return messages(warningLevel).Count
+        Dim total As Integer = 0
+        For Each lst As List(Of MsgMgrMessage) In messages(warningLevel).Values
+            total = total + lst.Count
+        Next
+        Return total
     End Function
 
     Public Property NumDesignAlerts As Integer
