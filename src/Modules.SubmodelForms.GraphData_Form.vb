@@ -345,6 +345,8 @@ Partial Friend Class GraphData_Form
         End If
     End Sub
 
+    Private tl_PvSBaseHeight As Integer = -1
+
     Private Sub cmb_PvSCurveType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'load all of the pump/tanks of that type into the listbox
         Call UpdatePumpListBox()
@@ -501,7 +503,8 @@ Partial Friend Class GraphData_Form
         End If
 
         'this changes formats so that the little line is not there when the form DISABLES the NO LIST ON SCREEN
-        tl_PvS.Height = tl_PvS.Height - 1
+        If tl_PvSBaseHeight < 0 Then tl_PvSBaseHeight = tl_PvS.Height
+        tl_PvS.Height = tl_PvSBaseHeight - 1
         If (cmb_PvSCurveType.SelectedIndex = 0 Or cmb_PvSCurveType.SelectedIndex = 3) Then
             pnl_PVSPumpsListCommands.Visible = False
         Else
@@ -575,12 +578,12 @@ Partial Friend Class GraphData_Form
                         count = 0
                         With chklst_PvSMultiplePumps
                             For i = 0 To .Items.Count - 1
-                                ' count runs one ahead of i, so checked item i reads PumpData(i +
-                                ' 1). The curve ends of checked pumps add up. Example: 500 and 300
+                                ' Each checked item's pump tag is mapped back to its PumpData
+                                ' index. The curve ends of checked pumps add up. Example: 500 and 300
                                 ' give an end flow of 800.
                                 count = count + 1
                                 If .GetItemChecked(i) = True Then
-                                    FlowEnd = FlowEnd + (PumpData(count).FlowEndOfCurve)
+                                    FlowEnd = FlowEnd + (PumpData(GetPumpDataIndexFromJctTag(CInt(.Items(i).Value))).FlowEndOfCurve)
                                 End If
                             Next
                         End With
@@ -595,7 +598,7 @@ Partial Friend Class GraphData_Form
                                 count = count + 1
                                 If .GetItemChecked(i) = True Then
                                     ' Only the first checked item counts toward the end flow.
-                                    FlowEnd = FlowEnd + (PumpData(count).FlowEndOfCurve)
+                                    FlowEnd = FlowEnd + (PumpData(GetPumpDataIndexFromJctTag(CInt(.Items(i).Value))).FlowEndOfCurve)
                                     'must be only one flow selected, so cant repeat this for each pump
                                     Exit For
                                 End If
