@@ -288,10 +288,9 @@ Partial Module Output_Mod
 
                             End If
                         Case steam97
-                            ' An empty steam fluid name ends the whole routine here, not just this
-                            ' fluid. Later fluids and the density, viscosity, viscosity model,
-                            ' correction and alternate loss lines are all left out of the report.
-                            If EmptyString(.FluidName) Then Exit Sub
+                            ' An empty steam fluid name skips only this fluid's library lines.
+                            ' Its solids, later fluids and the system-wide lines still print.
+                            If EmptyString(.FluidName) Then Exit Select
                             Call List1.Items.Add(LanguageObj.GetLangString(langgroupSYSTEM_PROPERTIES, "Fluid Library") & ": ASME Steam/Water Tables")
 
                             ' Case-insensitive under Option Compare Text, as in the other library
