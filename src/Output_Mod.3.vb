@@ -78,7 +78,7 @@ Partial Module Output_Mod
         GetTabIndex = 0
         With LocalTab
             TabCount = .TabPages.Count
-            For TabNum = 1 To TabCount
+            For TabNum = 0 To TabCount - 1
                 If Not String.IsNullOrEmpty(TabKey) Then
                     ' Matching text takes precedence, and the tag is checked only when TabKey is
                     ' empty. A miss returns 0.
@@ -263,10 +263,12 @@ Partial Module Output_Mod
             With MyGrid
                 'If the selection covers all data rows or columns, include the headers
                 RowStart = .Row : RowEnd = .RowSel
+                If RowStart > RowEnd Then RowStart = .RowSel : RowEnd = .Row
                 ' A selection spanning every data row (1 to Rows-1) is widened to row 0 so the
                 ' header row is copied too. The next lines do the same for columns.
                 If RowStart = 1 And RowEnd = .Rows - 1 Then RowStart = 0
                 ColStart = .Col : ColEnd = .ColSel
+                If ColStart > ColEnd Then ColStart = .ColSel : ColEnd = .Col
                 If ColStart = 1 And ColEnd = .Cols - 1 Then ColStart = 0
 
                 For RowNum = RowStart To RowEnd
@@ -595,7 +597,8 @@ Partial Module Output_Mod
                 ' The sign of UpJct and DownJct holds the in/out side of the junction, so only the
                 ' magnitude changes. An entry of -4 renamed to tag 9 becomes -9.
                 JctDeltas(i).UpJct = NewTagValue * Math.Sign(JctDeltas(i).UpJct)
-            ElseIf System.Math.Abs(JctDeltas(i).DownJct) = OldTagValue Then
+            End If
+            If System.Math.Abs(JctDeltas(i).DownJct) = OldTagValue Then
                 JctDeltas(i).DownJct = NewTagValue * Math.Sign(JctDeltas(i).DownJct)
             End If
         Next i
