@@ -627,7 +627,7 @@ ExitFor:
 
             ' A UnitType of -1 means the parameter has no units. The routine then returns without
             ' loading any units into the combo.
-            If .UnitType = -1 Then Exit Sub
+            If .UnitType = -1 Then Combo.BindEnd() : Exit Sub
             LoadUnitsInCombo(Combo, .UnitType)
 
             Combo.BindEnd()
@@ -669,7 +669,7 @@ ExitFor:
         With ComponentData.PipeTransOutputParams(Index)
             ' Same rule as the steady-state loader: a unitless transient parameter leaves the
             ' combo without units.
-            If .UnitType = -1 Then Exit Sub
+            If .UnitType = -1 Then Combo.BindEnd() : Exit Sub
             LoadUnitsInCombo(Combo, .UnitType)
             Combo.BindEnd()
             If UnitsExist(Units) Then
@@ -689,7 +689,7 @@ ExitFor:
         If EXE_Mode Then On Error Resume Next
         Combo.BindStart()
         With ComponentData.JctOutputParams(Index)
-            If .UnitType = -1 Then Exit Sub
+            If .UnitType = -1 Then Combo.BindEnd() : Exit Sub
             LoadUnitsInCombo(Combo, .UnitType)
             ' Here the stored units are selected before BindEnd, whereas the pipe loaders select
             ' them after it.
