@@ -3170,7 +3170,7 @@ Partial Module Output_Mod
                         .SetHeaderText("LMTD")
                         .VRText = "LMTD="
                         .Description = "Log Mean Temperature Difference between two sides of heat exchanger"
-                        .UnitType = UnitTypeEnum.utTemperature
+                        .UnitType = UnitTypeEnum.utTemperatureDrop
                         .ArchiveTransient = archivelevelEnum.archivelevelHeatTransfer
                         If Not (ComplexityLevel < 100) Then .DisplayStatus = CompDisplayType.cDisplayHidden
                     Case OpHexSumTypeModel
@@ -4177,7 +4177,7 @@ Partial Module Output_Mod
                     Case OpSlurryVFRateSlurry
                         .OutputCtrlName = "Volumetric Flow Rate Slurry"
                         .SetHeaderText("Vol Flow Slurry")
-                        .VRText = "m' Slry="
+                        .VRText = "Q Slry="
                         .Description = "Volumetric flow rate of slurry mixture"
                         .UnitType = UnitTypeEnum.utFlow
                         .AppDefault = 10
