@@ -672,6 +672,7 @@ Partial Module Output_Mod
             ' exception by the return value alone.
             ChangeOutputControl = False
         End If
+        ApplyUnitsForm.Dispose()
     End Function
 
 
