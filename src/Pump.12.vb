@@ -411,7 +411,7 @@ Partial Friend Class Pump
                     If TypeFlag = GraphTypeEnum.GraphType And (MinPumpSpeed > 0) Then
                         j = j + 1
                         dataType(j) = 182
-                        If (Speed > 0) Then
+                        If (MinPumpSpeed > 0) Then
                             ' MinPumpSpeed is a fraction: 0.3 shows as 30%.
                             Strng(j) = "Minimum Speed= " & ToSTR(100 * MinPumpSpeed) & "%"
                         Else
