@@ -257,8 +257,8 @@ Partial Friend Class Pump
             End If
         End If
     
-        ' The pressure, depth and temperature checks all write to this single entry, so its status
-        ' is set by whichever of them runs last. The return value is still False if any one of
+        ' The pressure, depth and temperature checks all write to this single entry, so once any
+        ' of them marks it undefined it stays undefined. The return value is still False if any one of
         ' them failed.
         If SubmergedPump <> 0 Then
             mvarNumPropDefs += 1
@@ -273,7 +273,7 @@ Partial Friend Class Pump
                 If Not (UnitsExist(SubmergedPumpDepthUnits)) Then
                     JctPropertiesOK = False
                     mvarPropDefStatus(mvarNumPropDefs) = GlobalDeclarations.datadefstatusEnum.datadefstatusUndefined
-                Else
+                ElseIf mvarPropDefStatus(mvarNumPropDefs) <> GlobalDeclarations.datadefstatusEnum.datadefstatusUndefined Then
                     mvarPropDefStatus(mvarNumPropDefs) = GlobalDeclarations.datadefstatusEnum.datadefstatusDefined
                 End If
             End If
@@ -281,7 +281,7 @@ Partial Friend Class Pump
                 If Not (UnitsExist(SubmergedPumpTemperatureUnits)) Then
                     JctPropertiesOK = False
                     mvarPropDefStatus(mvarNumPropDefs) = GlobalDeclarations.datadefstatusEnum.datadefstatusUndefined
-                Else
+                ElseIf mvarPropDefStatus(mvarNumPropDefs) <> GlobalDeclarations.datadefstatusEnum.datadefstatusUndefined Then
                     mvarPropDefStatus(mvarNumPropDefs) = GlobalDeclarations.datadefstatusEnum.datadefstatusDefined
                 End If
             End If
@@ -398,7 +398,7 @@ Partial Friend Class Pump
                             ' If the current configuration has impeller diameter units, it
                             ' supplies the size and no entry is added. Otherwise the pump's own
                             ' size is required.
-                            If Not (UnitsExist(mvarPumpConfig(Me.CurrentConfig).ImpellerDiaUnits)) Then
+                            If Me.CurrentConfig = 0 OrElse Not (UnitsExist(mvarPumpConfig(Me.CurrentConfig).ImpellerDiaUnits)) Then
                                 mvarNumPropDefs += 1
                                 mvarPropDefString(mvarNumPropDefs) = "Slurry De-Rating Impeller Size (Need to Use Pump Curve Multiple Configuration Option and Add Impeller Size)"
                                 If Not (UnitsExist(SlurryDerateImpellerSizeUnits)) Or SlurryDerateImpellerSize = 0 Then
