@@ -163,8 +163,8 @@ Partial Friend Class Pump
                 DataString = DataString.Substring(0, ScenarioStartPos) & ToSTR(NumPumps)
                 'Since SPos = datasourceEnum.datasourceScenario, We need to go back and collect remaining scenario Pump data
                 IPos = ScenarioIPos
-                ' This runs no times when NumPumps is zero or negative.
-                For i = 1 To NumPumps
+                ' This runs no times when NumPumps is zero.
+                For i = 1 To Math.Abs(NumPumps)
                     'Write Scenario Pump Data into the Data String now.
                     SPump.ParseData(ScenarioString, IPos, SepType, ScenarioDataVer, ScenarioHasDataFlag)
                     DataString &= SPump.BuildData(CurrentBuildVer)
