@@ -365,10 +365,10 @@ Partial Class Pump
 
                 Select Case PressureType
                     Case HeadBased
-                        ' For head-based curves, the fitted value is divided by Density *
-                        ' 0.0069444438888889. With the default Density 0.07, the divisor is about
+                        ' For head-based curves, the fitted value is multiplied by Density *
+                        ' 0.0069444438888889. With the default Density 0.07, the multiplier is about
                         ' 0.000486.
-                        PressureRise = PressureRise / (Density * 0.0069444438888889)
+                        PressureRise = PressureRise * (Density * 0.0069444438888889)
                     Case PressureBased
                 End Select
             End With
@@ -420,11 +420,11 @@ Partial Class Pump
                 ControlValInFeet = ControlValue * Units_Mod.Convert_To_Feet(ControlUnits) - JctObj(ParentJctIndex).JctElevation(DISCHARGE_NODE)
                 ControlValInPressure = SolveMod.GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(ParentJctIndex).JctElevation(DISCHARGE_NODE), 0)
 
-                ' A Gravity of 0 uses the product without the gravity factor. Otherwise it is
+                ' A Gravity of 0 uses standard gravity, 32.17404. Otherwise it is
                 ' scaled by Gravity * 32.17404. With Density 62.375 and Gravity 1, 10 above the
                 ' node adds about 4.33 to the ambient pressure.
                 If SystemData.Gravity = 0.0# Then
-                    mvarPumpControlPressure = ControlValInFeet * Density * 0.0002158399718807119 + ControlValInPressure
+                    mvarPumpControlPressure = ControlValInFeet * Density * 32.17404 * 0.0002158399718807119 + ControlValInPressure
                 Else
                     mvarPumpControlPressure = ControlValInFeet * Density * SystemData.Gravity * 32.17404 * 0.0002158399718807119 + ControlValInPressure
                 End If
@@ -435,7 +435,7 @@ Partial Class Pump
                 ControlValInPressure = SolveMod.GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(ParentJctIndex).JctElevation(SUCTION_END), 0)
 
                 If SystemData.Gravity = 0.0# Then
-                    mvarPumpControlPressure = ControlValInFeet * Density * 0.0002158399718807119 + ControlValInPressure
+                    mvarPumpControlPressure = ControlValInFeet * Density * 32.17404 * 0.0002158399718807119 + ControlValInPressure
                 Else
                     mvarPumpControlPressure = ControlValInFeet * Density * SystemData.Gravity * 32.17404 * 0.0002158399718807119 + ControlValInPressure
                 End If
