@@ -293,8 +293,8 @@ NextFlowPost:
     End Sub
 
     ''' <summary>
-    ''' Turbine flow is divided by the speed factor, energy multiplied by its square and power by
-    ''' its cube. Example: factor 2 halves flow, multiplies head by 4 and power by 8.
+    ''' Turbine flow is multiplied by the speed factor, energy by its square and power by
+    ''' its cube. Example: factor 2 doubles flow, multiplies head by 4 and power by 8.
     ''' </summary>
     Private Sub AdjustRawDataForPATData(ByVal SourceRawData As RawDataSet, ByRef AdjustedRawData As RawDataSet, ByVal AdjustPower As Boolean, ByVal NewTurbineSpeed As Single)
 
@@ -321,7 +321,7 @@ NextFlowPost:
                     XVal = XVal * getDensity(0) / GetCurveRefDensity()
                 End If
 
-                XVal = XVal / NewTurbineSpeed
+                XVal = XVal * NewTurbineSpeed
                 ' A special energy value skips only the energy point; the power point is still
                 ' written at the scaled flow.
                 If .YValueSolverUnits(J, CalcPoint) <= GetSpecialOutputFlags(0, False) Then ' Energy is special number
