@@ -192,7 +192,11 @@ Partial Friend Class Pump
                 ' The fraction is scaled the same way, so 0.9 shows as "90%".
                 RowAdded = AddCheckBoxGridRow(GEGrid, "Impeller Ratio", ToSTR(ImpellerRatio * 100) & "%", 0, 141, "", False, "")
             ElseIf ImpellerData < 0 Then
-                RowAdded = AddCheckBoxGridRow(GEGrid, "Impeller Size", ToSTR(ImpellerSize) & " " & GetCustomDisplayUnit(UnitFamilyEnum.DiameterUnitFamily, PumpConfig(CurrentConfig).ImpellerDiaUnits), 0, 141, "", False, "")
+                If CurrentConfig >= 0 Then
+                    RowAdded = AddCheckBoxGridRow(GEGrid, "Impeller Size", ToSTR(ImpellerSize) & " " & GetCustomDisplayUnit(UnitFamilyEnum.DiameterUnitFamily, PumpConfig(CurrentConfig).ImpellerDiaUnits), 0, 141, "", False, "")
+                Else
+                    RowAdded = AddCheckBoxGridRow(GEGrid, "Impeller Size", ToSTR(ImpellerSize) & " " & UnassignedText, 0, 141, "", False, "")
+                End If
             End If
 
         ElseIf PumpCategory = PumpCategoryEnum.HydraulicTurbine Then
