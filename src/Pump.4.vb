@@ -238,7 +238,7 @@ Partial Friend Class Pump
                                     SBPump.Append(" outlet")
                                 End If
                                 SBPump.Append(vbNewLine).Append(vbTab).Append("Event Second Location: Pipe ").Append(ToSTR(mvarEventSecondObject(VariableEvent)))
-                                If mvarEventSecondLocation(0) = 0 Then
+                                If mvarEventSecondLocation(0) = 1 Then
                                     SBPump.Append(" inlet")
                                 Else
                                     SBPump.Append(" outlet")
