@@ -454,7 +454,7 @@ Partial Friend Class Pump
             Case ChangeParamsEnum.prmJctPumpImpellerRatioPct
                 'single value >= 0.0 and <= 1.0
                 If ImpellerVariationType = Enums.ImpellVarMethodEnum.ImpellerRatio Then
-                    Current = ImpellerData
+                    Current = ImpellerData * 100.0F
                     ChangeSingleValue(ChangeCode, NewSingleParam, Current, ChangeJctSpecificParams)
                     If ChangeJctSpecificParams = ChangeObjErrorEnum.chngerrNone Then
                         If Current > 0 Then
@@ -531,6 +531,8 @@ Partial Friend Class Pump
                     Else
                         ChangeJctSpecificParams = ChangeObjErrorEnum.chngerrParamValueInvalid
                     End If
+                Else
+                    ChangeJctSpecificParams = ChangeObjErrorEnum.chngerrParamConflict
                 End If
 
             Case ChangeParamsEnum.prmJctPumpSubmergedSuctionPress
