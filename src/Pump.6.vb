@@ -152,7 +152,7 @@ Partial Friend Class Pump
                     Else
                         ' Reaching the last entry without a match sets the end markers; a match
                         ' found earlier leaves the loop before this.
-                        If i = mvarNumPropDefs Then
+                        If i = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If
@@ -344,7 +344,7 @@ Partial Friend Class Pump
                         If PressureType = 0 Then TotalHeadRise = TotalHeadRise * Convert_To_Feet(PressureUnits)
                         ' For example, 100 ft head, 10 lbm/s and 80 percent efficiency give 100 *
                         ' 10 / 80 = 12.5.
-                        CalcPower = TotalHeadRise * WaterHorsepower / fEff
+                        If fEff > 0.0# Then CalcPower = TotalHeadRise * WaterHorsepower / fEff
 
                     Case 1 'use power curve data
 
