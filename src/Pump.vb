@@ -39,7 +39,7 @@ Friend Partial Class Pump
                 ' Used as given, without unit conversion.
                 impellerSize = ImpellerSizeSolver
         End Select
-        If maxSize > 0 Then
+        If maxSize > 0 AndAlso maxSize > minSize Then
             ' Example: sizes 0.5 to 1.0 ft with current 0.8 ft give (0.8 - 0.5) / 0.5 = 0.6.
             Dim ratio As Single = (impellerSize - minSize) / (maxSize - minSize)
             ' A scaled or fixed size can fall outside the configured range, so the ratio is
