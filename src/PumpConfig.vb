@@ -359,6 +359,7 @@ Friend Class PumpConfig
                 Me.CurveFitType = ePumpCurveFitType.Polynomial
             End If
             GetIntegerData(DataString, IPos, SepType, Me.NumCurveFitConsts, ErrFlag)
+            ReDim Me.mvarCurveFitConstant(Abs(Me.NumCurveFitConsts))
             For Index = 0 To Abs(Me.NumCurveFitConsts) - 1
                 GetSingleData(DataString, IPos, SepType, Me.mvarCurveFitConstant(Index), ErrFlag)
             Next
@@ -368,6 +369,7 @@ Friend Class PumpConfig
                 Me.NPSHCurveFitType = Me.CurveFitType
             End If
             GetIntegerData(DataString, IPos, SepType, Me.NumNPSHCurveFitConsts, ErrFlag)
+            ReDim Me.mvarNPSHCurveFitConstant(Abs(Me.NumNPSHCurveFitConsts))
             For Index = 0 To Abs(Me.NumNPSHCurveFitConsts) - 1
                 GetSingleData(DataString, IPos, SepType, Me.mvarNPSHCurveFitConstant(Index), ErrFlag)
             Next
@@ -378,6 +380,7 @@ Friend Class PumpConfig
                 Me.EffCurveFitType = Me.CurveFitType
             End If
             GetIntegerData(DataString, IPos, SepType, Me.NumEffCurveFitConsts, ErrFlag)
+            ReDim Me.mvarEffCurveFitConstant(Abs(Me.NumEffCurveFitConsts))
             For Index = 0 To Abs(Me.NumEffCurveFitConsts) - 1
                 GetSingleData(DataString, IPos, SepType, Me.mvarEffCurveFitConstant(Index), ErrFlag)
             Next
