@@ -423,7 +423,7 @@ Partial Friend Class Pump
 
         Select Case PumpTypeIn
             Case PumpTypeEnum.PumpTypeCurve
-                Return "None"
+                Return -1
             Case PumpTypeEnum.PumpTypeVolFlow
                 Return 4
             Case PumpTypeEnum.PumpTypeMassFlow
