@@ -266,6 +266,7 @@ Partial Class SizingConfigPanel_Form
                             PNL_SizingButtonPanel.Buttons.Item(6).Properties.Checked = True
                         End If
                     End If
+                    PendingChanges = False
                 Else
                     ' Buttons 5 and 8 are not listed, so a hidden change while one of them is
                     ' checked leaves nothing pending.
