@@ -134,7 +134,7 @@ Partial Friend Class SizingConfigPanel_Form
         End If
 
         LBL_DescriptionTextHTML.Height = 0
-        LBL_DescriptionTextHTML.Text = descriptionText.ToString & AdditionalText
+        LBL_DescriptionTextHTML.Text = descriptionText.ToString
 
         ' Wrapping must be enabled through TextOptions, and UseTextOptions must be True for that
         ' setting to take effect.
@@ -268,9 +268,13 @@ Partial Friend Class SizingConfigPanel_Form
                 G.DrawImage(UndefinedImage, New Point(0, 25))
             End If
 
+            G.Dispose()
+
             ' Button index i is taken to be the same step as IsDefined(i) and PanelLockStatus(i).
             ' Reordering the buttons would put marks on the wrong icons.
+            Dim oldIcon As Image = PNL_SizingButtonPanel.Buttons(i).Properties.Image
             PNL_SizingButtonPanel.Buttons(i).Properties.Image = SizingIcon
+            If oldIcon IsNot Nothing AndAlso Array.IndexOf(SizingIcons, oldIcon) < 0 Then oldIcon.Dispose()
         Next
 
         ' This keeps a reference to the caller's array, not a copy. Lists the caller changes
@@ -402,7 +406,11 @@ Partial Friend Class SizingConfigPanel_Form
         End If
 
         G.DrawImage(panelIcon, New Point(18, 0))
+        G.Dispose()
+
+        Dim oldImage As Image = group.SmallImage
         group.SmallImage = panelStatusIcon
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs)
