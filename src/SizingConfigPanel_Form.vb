@@ -478,7 +478,12 @@ Partial Friend Class SizingConfigPanel_Form
 
         ' The previous view is removed before the new one is added, so Panel1 holds only the
         ' current view at index 0. FinalizeDesignRequirements relies on this.
+        Dim oldViews(SplitContainerControl1.Panel1.Controls.Count - 1) As Control
+        SplitContainerControl1.Panel1.Controls.CopyTo(oldViews, 0)
         SplitContainerControl1.Panel1.Controls.Clear()
+        For Each oldView As Control In oldViews
+            oldView.Dispose()
+        Next
         SplitContainerControl1.Panel1.ShowCaption = False
         Select Case CType(e.Button, IBaseButton).Properties.Tag
             Case sizingpanelButtonsEnum.sizingpanelObjective
