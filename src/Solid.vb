@@ -253,26 +253,26 @@ Handler:
                     If (Index >= 0) And (Index < Me.mvarNumDensityCurveFitConstants) Then
                         Me.mvarDensityConstant(Index) = Value
                     Else
-                        Me.mvarDensityConstant(Index) = 0
+                        Exit Property
                     End If
                 Case EnumPropertyType.SP_HEAT
                     If (Index >= 0) And (Index < Me.mvarNumSpecificHeatCurveFitConstants) Then
                         Me.mvarSpecificHeatConstant(Index) = Value
                     Else
-                        Me.mvarSpecificHeatConstant(Index) = 0
+                        Exit Property
                     End If
 
                 Case EnumPropertyType.THERM_COND
                     If (Index >= 0) And (Index < Me.mvarNumThermalConductivityCurveFitConstants) Then
                         Me.mvarThermalConductivityConstant(Index) = Value
                     Else
-                        Me.mvarThermalConductivityConstant(Index) = 0
+                        Exit Property
                     End If
                 Case EnumPropertyType.BULK_MOD
                     If (Index >= 0) And (Index < Me.mvarNumBulkModulusCurveFitConstants) Then
                         Me.mvarBulkModulusConstant(Index) = Value
                     Else
-                        Me.mvarBulkModulusConstant(Index) = 0
+                        Exit Property
                     End If
             End Select
 
@@ -352,8 +352,8 @@ Handler:
     End Property
 
     ''' <summary>
-    ''' Derived from d50 and the current d50/d85 units. It is refreshed only through the d50, d85
-    ''' and d50d85Units setters.
+    ''' Derived from d50 and the current d50/d85 units. It is refreshed through the d50, d85
+    ''' and d50d85Units setters and when a record is parsed.
     ''' </summary>
     Friend ReadOnly Property d50Meters() As Single
         Get
@@ -1346,13 +1346,14 @@ Handler:
             GetSingleData(DataString, IPos, SepType, Value, ErrorNumber)
             ' Goes through the d50 property, so an active OverrideD50 converts the stored value
             ' from OverrideD50Units into the d50/d85 units read just above. The units must
-            ' therefore be read before d50 and d85. The meter values are recomputed only when the
-            ' incoming value differs from the current one.
+            ' therefore be read before d50 and d85. The meter values are recomputed once both
+            ' values have been read.
             d50 = Value
 
 
             GetSingleData(DataString, IPos, SepType, Value, ErrorNumber)
             d85 = Value
+            Call SetD50D85Units()
 
 
             GetSingleData(DataString, IPos, SepType, VoVs, ErrorNumber)
@@ -1515,6 +1516,10 @@ Handler:
 
         BulkModulusCurveFitType = EnumCurveFitTypes.CONSTANT_VALUE
         BulkModulusUnits = "None"
+        NumDensityCurveFitConstants = 0
+        NumSpecificHeatCurveFitConstants = 0
+        NumThermalConductivityCurveFitConstants = 0
+        NumBulkModulusCurveFitConstants = 0
         ' Set before d50 and d85, whose setters read the units.
         mvarD50D85Units = "None"
 
