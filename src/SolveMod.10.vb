@@ -30,6 +30,7 @@ Partial Module SolveMod
 
         Dim PipeNumber(MaxPipeIndex) As Integer
         Dim PipeName(MaxPipeIndex) As String
+        Dim RowPipeIndex(MaxPipeIndex) As Integer
         Dim NumColsUsed As Integer
         Dim RowIndex As Integer
         Dim TempStr As String
@@ -90,6 +91,7 @@ Partial Module SolveMod
                 'output is shown for this pipe
                 NumRows = NumRows + 1
                 PipeNumber(NumRows) = PipeObj(PipeIndex).Number
+                RowPipeIndex(NumRows) = PipeIndex
                 PipeName(NumRows) = Format(PipeNumber(NumRows), "###0")
                 If PipeObj(PipeIndex).SpecialConditionSolver = ClosedJct Then
                     ' The closed-junction symbol is prefixed to the pipe number. "###0" gives no
@@ -255,7 +257,7 @@ Partial Module SolveMod
                         'set Exists Status for new row to "Exists"
                         Call .InitCellDataStructForRow(RowIndex)
                         'set PipeIndex stored in grid for new row
-                        .RowData(RowIndex) = PipeIndexFromRow(RowIndex)
+                        .RowData(RowIndex) = RowPipeIndex(RowIndex)
                     Next RowIndex
 
                     For ColumnIndex = 1 To NumColsUsed
