@@ -43,7 +43,7 @@ Partial Module SolveMod
 			Dim GSCVarNum As Integer
 			Dim TransObjType As TransObjTypeEnum
 			
-			If (TimeStep >= 0) Then
+			If (TimeStep >= 0 Or FORMMDI.AnalysisType <> analysisTypeEnum.analysisTypeSteady) Then
 				'display transient data
 				SVIndexIsValid = True
 				' Scenario output arrays are used from index 1.
@@ -98,6 +98,7 @@ Partial Module SolveMod
 					'no variables applied
 					.Height = 15 'just show heading when populating the output form
 					.Enabled = False
+					.Redraw = RedrawSettings.flexRDDirect
 					Exit Sub
 				End If
 
