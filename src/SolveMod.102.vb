@@ -37,9 +37,9 @@ Partial Module SolveMod
     Dim TransientScen As Boolean
     Dim TransFileIndex As Integer
 
-    ' A TimeStep of 0 or more marks a transient display. This loop finds which transient output
-    ' file belongs to the current scenario.
-    If TimeStep >= 0 Then
+    ' A TimeStep of 0 or more, or a non-steady analysis, marks a transient display. This loop finds
+    ' which transient output file belongs to the current scenario.
+    If TimeStep >= 0 Or FORMMDI.AnalysisType <> analysisTypeEnum.analysisTypeSteady Then
       TransientScen = True
       For Index As Integer = 1 To MSOutputNumScenarios
         If MSOutputScenarioIndex(Index) = ScenarioMgr.CurrentNumber Then
@@ -80,6 +80,7 @@ Partial Module SolveMod
       If NumRows = 1 Then
         .Height = 15
         .Enabled = False
+        If Not SetupOutput Then .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
         Exit Sub
       Else
         For Index As Integer = 0 To GSCManager.NumAppliedGoals(False)
