@@ -470,6 +470,7 @@ CheckNextPipe:
                 BatchFileError = True
             End If
         End If
+        GeneralInfoForm.Dispose()
 
     End Function
 
