@@ -36,6 +36,7 @@ Partial Module SolveMod
         indx = FreeFile()
 
         FileOpen(indx, FNameOutput, OpenMode.Input, OpenAccess.Default, OpenShare.Shared)
+        Try
 
         ' results.dat is read strictly line by line: 4 lines per leg, then 10 per pipe, then 3 per
         ' junction, each in index order from 1. The counts must match those used when the file was
@@ -90,7 +91,9 @@ Partial Module SolveMod
             End With
         Next j
 
-        FileClose(indx)
+        Finally
+            FileClose(indx)
+        End Try
     End Sub
 
     Private Sub DbgPrintOutput()
