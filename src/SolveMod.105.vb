@@ -167,7 +167,7 @@ Partial Module SolveMod
                                 If PipeNum = 0 Then
                                     NumDuplicateRefPressures += 1
                                     ReDim Preserve DuplicateRefPressureIndexes(NumDuplicateRefPressures)
-                                    DuplicateRefPressureIndexes(NumDuplicateRefPressures) = PipeIndex
+                                    DuplicateRefPressureIndexes(NumDuplicateRefPressures) = TempPipeIndex
                                 End If
                             End If
                             ' The reference moves to the current pipe, at the end touching the
@@ -237,7 +237,7 @@ Partial Module SolveMod
             s(3) = ""
 
             For Index = 1 To NumDuplicateRefPressures
-                If PipeObj(DuplicateRefPressureIndexes(Index)).ReferencePressureLocation = RefPressureLocationEnum.DownStream Then
+                If PipeObj(DuplicateRefPressureIndexes(Index)).ReferencePressureLocation <> RefPressureLocationEnum.DownStream Then
                     s(Index + NumAddMsgs) = PipeObj(DuplicateRefPressureIndexes(Index)).NumberAndName(True, 1, True) & " - Pressure specified = " & PipeObj(DuplicateRefPressureIndexes(Index)).ReferencePressure & " " & PipeObj(DuplicateRefPressureIndexes(Index)).ReferencePressureUnits & " (upstream)"
                 Else
                     s(Index + NumAddMsgs) = PipeObj(DuplicateRefPressureIndexes(Index)).NumberAndName(True, 1, True) & " - Pressure specified = " & PipeObj(DuplicateRefPressureIndexes(Index)).ReferencePressure & " " & PipeObj(DuplicateRefPressureIndexes(Index)).ReferencePressureUnits & " (downstream)"
@@ -353,7 +353,7 @@ Partial Module SolveMod
                             JctObj(JctIndex).OutputPressureStag = PipeObj(PipeIndex).OutputPressureStag(SeqUpDown) + DP_JctHydro(JctIndex)
                             CurrentPressure = JctObj(JctIndex).OutputPressureStag
                         Else
-                            JctObj(JctIndex).OutputPressureStag = PipeObj(PipeIndex).OutputPressureStag(CounterUpDown) - (HToP(PipeIndex, G, True, False) * (JctObj(JctIndex).PipeElevationFeet(PipeObj(PipeIndex).Number) - JctObj(JctIndex).JctElevation(1)))
+                            JctObj(JctIndex).OutputPressureStag = PipeObj(PipeIndex).OutputPressureStag(SeqUpDown) + (HToP(PipeIndex, G, True, False) * (JctObj(JctIndex).PipeElevationFeet(PipeObj(PipeIndex).Number) - JctObj(JctIndex).JctElevation(1)))
                             CurrentPressure = JctObj(JctIndex).OutputPressureStag
                         End If
                         JctObj(JctIndex).SolutionStatus = SolutionStatusEnum.JctSolved
