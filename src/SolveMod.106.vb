@@ -249,6 +249,10 @@ Partial Module SolveMod
             FindCommonEndpointJct(GroupIndex, JctIndex, 1, SourceJctIndexInlet)
             InletJctList.Add(SourceJctIndexInlet)
         Next
+        If InletJctList.Count = 0 Then
+            ErrorFlag = 1
+            Exit Sub  'return if no pump junction in group
+        End If
         SourceJctIndexInlet = InletJctList(0)
         For I = 1 To InletJctList.Count - 1
             ' Every pump must share one inlet junction, or ErrorFlag 3 is returned.
