@@ -135,12 +135,14 @@ Partial Module SolveMod
                                     MaxAcc = 0.0#
                                     MinAcc = 0.0#
                                     ' Scan every entry first so each pipe row is formatted against
-                                    ' the same max/min range. Error entries are included because
-                                    ' this loop does not check PipeTag.
+                                    ' the same max/min range. Error entries are skipped because
+                                    ' their PDAccHead is not a head.
                                     For I = 1 To .PDAccHeadPipeList.Count
-                                        AccHead = .PDAccHeadPipeList.Item(I).PDAccHead * Units_Mod.Convert_From_Feet(UnitsStr)
-                                        If AccHead > MaxAcc Then MaxAcc = AccHead
-                                        If AccHead < MinAcc Then MinAcc = AccHead
+                                        If .PDAccHeadPipeList.Item(I).PipeTag > 0 Then
+                                            AccHead = .PDAccHeadPipeList.Item(I).PDAccHead * Units_Mod.Convert_From_Feet(UnitsStr)
+                                            If AccHead > MaxAcc Then MaxAcc = AccHead
+                                            If AccHead < MinAcc Then MinAcc = AccHead
+                                        End If
                                     Next
 
                                     For I = 1 To .PDAccHeadPipeList.Count
