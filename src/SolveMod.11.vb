@@ -149,7 +149,7 @@ Partial Module SolveMod
                             ScratchUnits = "feet2"
                             'obtain the flow area first
                             Iden(1) = i
-                            GetValveSumOutputVars(1, Iden, Vtemp, 10, Units, 1, True, -1, False)
+                            GetValveSumOutputVars(1, Iden, Vtemp, 10, ScratchUnits, 1, True, -1, False)
                             TempArray(i) = Vtemp(1)
                             Scratch = CSng(TempArray(i))
                             ' The static pressure is computed only when the returned flow area is
@@ -257,6 +257,8 @@ Partial Module SolveMod
                             'see whether it is pos or neg
                             If TempArray(i) = 0.0# Then
                                 'leave tempArray(i) alone
+                            ElseIf Vtemp(1) <= GetSpecialOutputFlags(0, True) Then
+                                TempArray(i) = Vtemp(1)
                             ElseIf Vtemp(1) > TempArray(i) Then
                                 ' This gives the fractional margin, positive when NPSHA exceeds
                                 ' NPSHR. For example, NPSHA 30 and NPSHR 20 give 0.5, while NPSHA
