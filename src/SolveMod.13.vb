@@ -220,7 +220,7 @@ Partial Module SolveMod
                     Else
                         ' Stored head is already a head, so file values get only the length factor
                         ' and no PToH.
-                        If ConvertUnits Then SFlow = Convert_From_Feet(Units)
+                        If ConvertUnits Then SFlow = Convert_From_Feet(Units) Else SFlow = CSng(1)
                         If Value > GetSpecialOutputFlags(0, True) Then TempArray(i) = SFlow * Value Else TempArray(i) = Value
                     End If
                 Next i
