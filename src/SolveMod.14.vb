@@ -457,12 +457,13 @@ NextVS4:            Next
                                     ' get ambient pressure based on jct elevation. 
                                     If JctNumber = 1 Then
                                         ' This call overwrites JctIndex; the next row fetches it
-                                        ' again before use. The value read here goes into Ambient
-                                        ' and is then passed to ConvertPressure.
+                                        ' again before use. The elevation read here goes into Ambient
+                                        ' and is then turned into the ambient pressure at that elevation.
                                         GetJctIndexOrValueFromOutFile(Index, RowIndex, ComponentDataEnumType.JctElev, TimeStep, UseOutFile, JctIndex, Ambient)
                                     Else
                                         GetJctIndexOrValueFromOutFile(Index, RowIndex, ComponentDataEnumType.JctElev2, TimeStep, UseOutFile, JctIndex, Ambient)
                                     End If
+                                    Ambient = GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, Ambient, 0)
                                 Else
                                     Ambient = 0
                                 End If
