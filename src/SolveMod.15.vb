@@ -420,7 +420,9 @@ Partial Module SolveMod
                         ElseIf JctIndex > 0 Then
                             ' This test reads TempArray's existing content, so a row that already
                             ' holds a flag keeps it.
-                            If TempArray(OutputRow) > GetSpecialOutputFlags(OUTPUT.lowestFlag, True) Then
+                            If PrevStepVolumeFromOutputFileByIndex Is Nothing Then
+                                TempArray(OutputRow) = GetSpecialOutputFlags(OUTPUT.noData, False)
+                            ElseIf TempArray(OutputRow) > GetSpecialOutputFlags(OUTPUT.lowestFlag, True) Then
                                 TempArray(OutputRow) = ConvValue * PrevStepVolumeFromOutputFileByIndex(JctIndex) 'Add the previous time step volume to the tank volume at this time step
                             End If
                         Else
@@ -454,7 +456,9 @@ Partial Module SolveMod
                         If TimeStep = 0 Then
                             TempArray(OutputRow) = 0.0#
                         ElseIf JctIndex > 0 Then
-                            If TempArray(OutputRow) > GetSpecialOutputFlags(OUTPUT.lowestFlag, True) Then
+                            If PrevStepMassFromOutputFileByIndex Is Nothing Then
+                                TempArray(OutputRow) = GetSpecialOutputFlags(OUTPUT.noData, False)
+                            ElseIf TempArray(OutputRow) > GetSpecialOutputFlags(OUTPUT.lowestFlag, True) Then
                                 TempArray(OutputRow) = ConvValue * PrevStepMassFromOutputFileByIndex(JctIndex)
                             End If
                         Else
