@@ -513,7 +513,11 @@ Partial Module SolveMod
 
                                 ' The junction type text is looked up through the language table
                                 ' so it appears in the user's language.
-                                ColText(Ct) = LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_TYPE, ComponentData.JunctionTypeText(JctObj(JctIndex).JctType))
+                                If ObjIsCurrentScenario Then
+                                    ColText(Ct) = LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_TYPE, ComponentData.JunctionTypeText(JctObj(JctIndex).JctType))
+                                Else
+                                    ColText(Ct) = Common_Mod.GetSpecialOutputTextNA()
+                                End If
 
                             Case 2
                                 ' NAME SELECTED 
