@@ -342,6 +342,10 @@ Partial Module SolveMod
 
                             End Select
                         Catch ex As Exception
+                            ' A simple event whose data cannot be read counts as false without
+                            ' being tested, like a missing one.
+                            SubEventResult.Add(False)
+                            Continue For
                         End Try
 
                     End With
