@@ -34,9 +34,9 @@ Partial Module SolveMod
         If PKnown <= 0 Then PKnown = 14.7
         DeltaH = 25
         If ComponentData.SystemData.InterpolationAccuracy = 2 Then
-            MaxError = 0.0001 'For high accuracy runs
+            MaxError = 0.00001 'For high accuracy runs
         Else
-            MaxError = 0.00001 'For medium accuracy runs
+            MaxError = 0.0001 'For medium accuracy runs
         End If
         ' Three points give a quadratic fit.
         NumberOfPoints = 3 'the curve order is one less than the number of points
