@@ -80,6 +80,7 @@ Partial Module SolveMod
         ' shown.
         For PipeRow = 1 To MaxPipeIndex
             i = PipeIndexFromRow(PipeRow)
+            HeadAlertAlreadyAdded = False
             'This has to be added to an array because the parameter passed to GetPipeOutputVars and GetSlurryOutputVars cannot be 'set' at index returned by PipeIndexFromRow because the passed in values must remain untouched
             If PipeObj(i).NumDesignAlerts > 0 Then
                 ' PipeVal is resized so that index i exists, because the output getters write the
@@ -112,9 +113,9 @@ Partial Module SolveMod
                         Select Case alertitem.Parameter
                             Case 10
                                 ' HeadAlertAlreadyAdded is set once a message goes out for ParamId
-                                ' 8 or 9 and is never cleared in this routine. From then on, the
-                                ' third output of parameter 10 sends no message for any later pipe
-                                ' or alert in this call. SkipHeadAlert only blocks the message;
+                                ' 8 or 9 and is cleared when the next pipe starts. From then on, the
+                                ' third output of parameter 10 sends no message for any later alert
+                                ' on the same pipe. SkipHeadAlert only blocks the message;
                                 ' cell coloring below still happens.
                                 If HeadAlertAlreadyAdded And l = 3 Then
                                     'This only represents the H70 parameter now, and for flow it is the Q70
