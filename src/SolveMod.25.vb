@@ -48,7 +48,7 @@ Partial Module SolveMod
         Dim EventLocation As Integer
 
         Dim AlertCount As Integer
-        Dim JctArray(MaxJctIndex) As Integer
+        Dim JctArray(2 * MaxJctIndex) As Integer
         Dim JstSelect(MaxJctIndex) As Integer
         Dim TimeVarD(1) As Double
         Dim GetValValue() As Double
@@ -429,9 +429,8 @@ Partial Module SolveMod
                 With tp
                     .Name = "NFPA_Report"
                     .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupPUMP_INFO, "NFPA Report", "", "", "", "", "", "")
-                    ' The spreadsheet is capped at the new page's size before it is docked to fill
-                    ' the page.
-                    NFPASpreadSheetControl.MaximumSize = .Size
+                    ' The spreadsheet has no maximum size, so docking lets it fill the page.
+                    NFPASpreadSheetControl.MaximumSize = System.Drawing.Size.Empty
                     .Controls.Add(NFPASpreadSheetControl)
                     .BackColor = System.Drawing.SystemColors.Control
                 End With
