@@ -237,7 +237,7 @@ Partial Module SolveMod
                                                                 ParamLIst.Add(StripAvg(ToSTR(.Value)))
                                                             End If
                                                             ParamLIst.Add(JctObj(Jloop).NumberAndName(False, 1, True) + AlertString)
-                                                            MaxMessageID = MessageMgr.messageTypeEnum.DAHeatExMinSteady
+                                                            MaxMessageID = MessageMgr.messageTypeEnum.DAHeatExMaxSteady
                                                         End If
                                                     Else
 
@@ -249,7 +249,7 @@ Partial Module SolveMod
                                                                 ParamLIst.Add(StripAvg(ToSTR(.Value)))
                                                             End If
                                                             ParamLIst.Add(JctObj(Jloop).NumberAndName(False, 1, True) + AlertString)
-                                                            MaxMessageID = MessageMgr.messageTypeEnum.DAHeatExMin
+                                                            MaxMessageID = MessageMgr.messageTypeEnum.DAHeatExMax
                                                         End If
                                                     End If
                                                     '2.1 if alarm value, get time of data
