@@ -449,7 +449,7 @@ Partial Module SolveMod
                     ElseIf JctObj(EndJct).JctType = JctTypeEnum.CombinationJct _
                                     And (PipeObj(PipeIndex).OutputFlowPipe < 0) Then
 
-                        DT_Out(PipeIndex) = JctObj(StartJct).OutputTemperatureStag - PipeObj(PipeIndex).OutputTemperatureStag(2)
+                        DT_Out(PipeIndex) = JctObj(EndJct).OutputTemperatureStag - PipeObj(PipeIndex).OutputTemperatureStag(2)
                     End If
                 End If 'end special condition
             End If  'end nonzero flow
