@@ -245,12 +245,12 @@ CycleEquation:
                             T2 = T1 + (HeatRate / mdot1 / CP)
                         Case HT.HEATRATECURVEFIT
                             MaxIndex = SolutionObj.NumThermalHexSections
-                            If SolutionObj.HeatRateFlowType = FlowTypeEnum.MASSFLOWTYPE Then
+                            If SolutionObj.HeatRateFlowType = FlowTypeEnum.VOLFLOWTYPE Then
                                 rho = PipeObj(JC).rho
                                 QAverage = mdot1 / rho
 
                                 FlowRate = QAverage
-                            ElseIf SolutionObj.HeatRateFlowType = FlowTypeEnum.VOLFLOWTYPE Then
+                            ElseIf SolutionObj.HeatRateFlowType = FlowTypeEnum.MASSFLOWTYPE Then
                                 FlowRate = mdot1
                             End If
                             If SolutionObj.HeatRateCurveFitType = 1 Then
@@ -470,7 +470,7 @@ skipExchanger:
                         flowtotal = flowtotal + .FlowJct 'Flows into GAS SINK are set negative, but Junc.FLOW should remain positive.
                         TO_T = Temperature_InFlowPipe(jctindex)
                         enthalpyValue = CP_Fathom(CSng(TO_T), .OutputPressureStag, JctObj(jctindex).FluidIndex)
-                        enthalpytotal = enthalpytotal + (Abs(PipeObj(PipeIndex).OutputFlowPipe) * Enthalpy(enthalpyValue, TO_T, .OutputPressureStag, JctObj(jctindex).FluidIndex))
+                        enthalpytotal = enthalpytotal + (Abs(.FlowJct) * Enthalpy(enthalpyValue, TO_T, .OutputPressureStag, JctObj(jctindex).FluidIndex))
                     End If
 
                     If flowtotal <> 0.0# Then
