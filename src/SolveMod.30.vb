@@ -491,6 +491,7 @@ ErrHandler:
         End With
         ' The dialog is shown modally, so the caller waits until it is closed.
         InfoForm.ShowDialog()
+        InfoForm.Dispose()
 	End Sub
 	
     ''' <summary>
