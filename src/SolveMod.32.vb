@@ -39,6 +39,7 @@ Partial Module SolveMod
         For y1 = 1 To NumToppingJcts       'topping junction analysis
             JctIndex = ToppingJctIndex(y1)    'call the junction that is going to be set as a topping junction
             PipeIndex = JctObj(JctIndex).PipeIndex(1)
+            RevisedPressure = 0
 
             If JctObj(JctIndex).SystemCurveIsFixedFlow Then
 
