@@ -347,6 +347,7 @@ Partial Module SolveMod
         End If
         If IsAutomatedSizingUsedAny() Then
             If PipeConstraints.NumConstraintSets > 0 Then
+                RemoveTabFromTabStrip(FORMOutput.TAB_PipeOutput, "Pipe_Constraints")
                 With FORMOutput.TAB_PipeOutput
                     Dim TabPagePipeCons As New AFTTabPage
                     With TabPagePipeCons
@@ -382,6 +383,7 @@ Partial Module SolveMod
 
         ' This tab is always added first and is removed below if DisplayPipeDBSources leaves it
         ' without data.
+        RemoveTabFromTabStrip(FORMOutput.TAB_PipeOutput, "Database_Sources")
         With FORMOutput.TAB_PipeOutput
             Dim TabPagePipeDBSource As New AFTTabPage
             With TabPagePipeDBSource
