@@ -362,14 +362,14 @@ Partial Module SolveMod
             End With
             '
             If PipeObj(ipipe).Geometry = Pipe_Cls.GeometryTypeEnum.Geometry_Pipe_Coiled And mdot > PipeObj(ipipe).TransLaminar_MassFlow Then
-                dino = dino * (mdot * PipeObj(ipipe).ReynoldsConstant * PipeObj(ipipe).Coil_D_Ratio ^ 2) ^ 0.05
+                dino = dino * (mdot / PipeObj(ipipe).ReynoldsConstant * PipeObj(ipipe).Coil_D_Ratio ^ 2) ^ 0.05
             End If
             ' For settling slurry, the carrier friction factor and its Re are stored for output.
             ' Calls with ForceNewtonian leave the stored values unchanged.
             If IsSettlingSlurryMode = True And ForceNewtonian = False Then
                 With PipeObj(ipipe)
                     .SLROutput_fw = dino * PipeObj(ipipe).DesignFactor(diaChangeEnum.diaSolver)
-                    .SLROutput_Rew = mdot * PipeObj(ipipe).ReynoldsConstant
+                    .SLROutput_Rew = mdot / PipeObj(ipipe).ReynoldsConstant
                 End With
 
             End If
