@@ -866,10 +866,12 @@ Partial Module SolveMod
                         TempArray(b) = 0
                     ElseIf JctIndex > 0 Then
                         If JctObj(JctIndex).OutputMassFlowAcc > GetSpecialOutputFlags(0) Then
-                            ' A live value at or below the flag is not written at all, so that row
-                            ' keeps its previous contents. The same holds for cases 56 to 58.
+                            ' A live value at or below the flag is written unconverted, so the row
+                            ' shows the flag. The same holds for cases 56 to 58.
                             TempArray(b) = JctObj(JctIndex).OutputMassFlowAcc
                             TempArray(b) = ConvFactor * TempArray(b)
+                        Else
+                            TempArray(b) = JctObj(JctIndex).OutputMassFlowAcc
                         End If
                     Else
                         If idm > GetSpecialOutputFlags(0) Then
@@ -893,6 +895,8 @@ Partial Module SolveMod
                         If JctObj(JctIndex).OutputVolFlowAcc > GetSpecialOutputFlags(0) Then
                             TempArray(b) = JctObj(JctIndex).OutputVolFlowAcc
                             TempArray(b) = ConvFactor * TempArray(b)
+                        Else
+                            TempArray(b) = JctObj(JctIndex).OutputVolFlowAcc
                         End If
                     Else
                         If idm > GetSpecialOutputFlags(0) Then
@@ -916,6 +920,8 @@ Partial Module SolveMod
                         If JctObj(JctIndex).OutputMassFlowThruAcc > GetSpecialOutputFlags(0) Then
                             TempArray(b) = JctObj(JctIndex).OutputMassFlowThruAcc
                             TempArray(b) = ConvFactor * TempArray(b)
+                        Else
+                            TempArray(b) = JctObj(JctIndex).OutputMassFlowThruAcc
                         End If
                     Else
                         If idm > GetSpecialOutputFlags(0) Then
@@ -939,6 +945,8 @@ Partial Module SolveMod
                         If JctObj(JctIndex).OutputVolFlowThruAcc > GetSpecialOutputFlags(0) Then
                             TempArray(b) = JctObj(JctIndex).OutputVolFlowThruAcc
                             TempArray(b) = ConvFactor * TempArray(b)
+                        Else
+                            TempArray(b) = JctObj(JctIndex).OutputVolFlowThruAcc
                         End If
                     Else
                         If idm > GetSpecialOutputFlags(0) Then
