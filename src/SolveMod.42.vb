@@ -878,7 +878,7 @@ Partial Module SolveMod
                             TempArray(ptthru) = GetSpecialOutputFlags(3, False)
                         End If
                     Else
-                        If p > GetSpecialOutputFlags(0, True) Then
+                        If ConvertUnits AndAlso p > GetSpecialOutputFlags(0, True) Then
                             If Not IsPressAbsolute(Units) Then
                                 ' From the file, the gauge ambient is always the start-of-pipe
                                 ' value (output type 157), whichever end the stored vapor pressure
@@ -1069,7 +1069,7 @@ Partial Module SolveMod
                                 End With
                         End Select
                     Else
-                        If p > GetSpecialOutputFlags(0, True) Then
+                        If ConvertUnits AndAlso p > GetSpecialOutputFlags(0, True) Then
                             TempArray(ptthru) = ConvertTemperature(p, "", Units)
                         Else
                             TempArray(ptthru) = p
@@ -1189,6 +1189,7 @@ Partial Module SolveMod
                     If pt_dx > 0 Then
                         If IsHeatTransferModeled() Then
                             With PipeObj(pt_dx)
+                                TempVal = GetLogMeanTemperature(.OutputPipeTemperature(1), .OutputPipeTemperature(2), .AmbientTemperatureDegR)
                                 If TempVal <> .AmbientTemperatureDegR Then
                                     TempArray(ptthru) = cvact * .OverallHeatTransferCoefficientSolver
                                 Else
@@ -1397,7 +1398,7 @@ Partial Module SolveMod
                             TempArray(ptthru) = GetSpecialOutputFlags(3, False)
                         End If
                     Else
-                        If p > GetSpecialOutputFlags(0, True) Then
+                        If ConvertUnits AndAlso p > GetSpecialOutputFlags(0, True) Then
                             TempArray(ptthru) = ConvertTemperature(p, "", Units)
                         Else
                             TempArray(ptthru) = p
@@ -2007,7 +2008,7 @@ Partial Module SolveMod
                         If ConvertUnits Then
                             cvact = Convert_From_USDollars(ComponentData.ParameterData.PreferredUnits(20))
                         End If
-                        ParamOrder = GetOutputParameterOrder(ComponentData.objtypesEnum.objtypePipe, 121)
+                        ParamOrder = GetOutputParameterOrder(ComponentData.objtypesEnum.objtypePipe, 171)
                         ComponentData.OutputData.DisplayOrderPipe(ParamOrder).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(20)
                     Else
                         If ConvertUnits Then
