@@ -431,7 +431,7 @@ Partial Module SolveMod
                             If Abs(temp) > hsum Then hsum = temp
                         ElseIf p.InitialFlowType = InitialFlowTypeEnum.velocity Then
                             temp = p.rho * Convert_to_FPS(p.InitialFlowUnits) * p.InitialFlow * p.Area(diaChangeEnum.diaSolverReduced)
-                            If temp > hsum Then hsum = temp
+                            If Abs(temp) > hsum Then hsum = temp
                         End If
                     ElseIf SlurryMode() = slurrymodeEnum.slurrymodeSettling Then
                         ' Settling slurry legs without entered flow use the estimated velocity
