@@ -366,10 +366,11 @@ Optional ByRef StaticProps As Boolean = False) As Single
                 InOutJctTemp = TempInletTemp
             End If
         ElseIf Direction = "Outlet" Then
-            ' The Outlet branch flags jslAtPSV but not jslAtPRV_RV, the reverse of the Inlet
-            ' branch.
+            ' The Outlet branch flags jslAtPRV_RV like the Inlet branch, and also jslAtPSV,
+            ' which the Inlet branch does not.
             If (JctObj(JctIndex).SolutionStatus = clsJunction.jslOutOfBalance) Or _
        (JctObj(JctIndex).SolutionStatus = clsJunction.jslUnknown) Or _
+       (JctObj(JctIndex).SolutionStatus = clsJunction.jslAtPRV_RV) Or _
        (JctObj(JctIndex).SolutionStatus = clsJunction.jslAtPSV) Then
                 InOutJctTemp = GetSpecialOutputFlags(OutletJctFlag)
             Else
