@@ -615,7 +615,7 @@ Done:
                         PipeFlow = PipeSolverFlow(PipeIndex)
                         RHO = PipeSolverRho(PipeIndex)
                     End If
-                    If Abs(PipeFlow) > MaxFlowIntoJct Then
+                    If Abs(PipeFlow) / If(FlowType = 0, RHO, 1.0#) > MaxFlowIntoJct Then
                         ' FlowType 0 returns volumetric flow (mass over density), and other values
                         ' return mass flow. The result is rounded to Single precision.
                         If FlowType = 0 Then
