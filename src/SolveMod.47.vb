@@ -258,7 +258,7 @@ Partial Module SolveMod
       If FilePrint Then PrintLine(OutFile, " ")
       For Leg = 1 To NumSolverLegObjs
         If FilePrint Then Print(OutFile, "Leg=" & Leg & ", Junctions: ")
-        If FilePrint Then PrintLine(OutFile, JctObj(SolverLegObj(Leg).FirstJctIndex).Number & JctObj(SolverLegObj(Leg).LastJctIndex).Number)
+        If FilePrint Then PrintLine(OutFile, JctObj(SolverLegObj(Leg).FirstJctIndex).Number & ", " & JctObj(SolverLegObj(Leg).LastJctIndex).Number)
       Next Leg
       If FilePrint Then PrintLine(OutFile, " ")
 
@@ -490,6 +490,9 @@ Partial Module SolveMod
     XferSolutionVars(iLeg, True, True, False, 0)
 
     GetPumpDischargePressure = PipeObj(ipipe).OutputPressureStag(EndPointEnum.EndPointTwo)
+    If ReturnStaticPressure = True Then
+      GetPumpDischargePressure = GetPumpDischargePressure - DynPressureInPipe_Fathom(PipeObj(ipipe).OutputFlowPipe, ipipe)
+    End If
   End Function
 
   Friend Function GetPureFluidIR(ByRef FluidIndex As Integer) As Long
