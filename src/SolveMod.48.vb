@@ -143,6 +143,9 @@ Partial Module SolveMod
                             .JetPumpSupplyPressure = HToP(JctObj(i).PipeIndex(1), G, True, False) * .SupplyPressure * Convert_To_Feet(.SupplyPressureUnits)      ' use input value   ?? is this is in feet (called head in Fathom 3 anyway
                         End If
                         If .SupplyFlowType = 0 Then
+                            If JctObj(i).FlowJct <> PipeObj(JctObj(i).PipeIndex(1)).rho * .SupplyFlow * Convert_To_CFS(.SupplyFlowUnits) Then
+                                StopLooking = True
+                            End If
                             JctObj(i).FlowJct = PipeObj(JctObj(i).PipeIndex(1)).rho * .SupplyFlow * Convert_To_CFS(.SupplyFlowUnits)
                         End If
 
