@@ -211,8 +211,8 @@ Partial Module SolveMod
 setconverged:
             meantheta = theta
             ' On failure, an angle within 0.01 of ThetaMax counts as closed. Any other failed
-            ' angle exits, so the function returns 0 and the stored Cv, Kv and angle keep their
-            ' earlier values.
+            ' angle sets SolverError and exits, so the function returns 0 and the stored Cv, Kv
+            ' and angle keep their earlier values.
             If it > 10000 Then
                 If Math.Abs(meantheta - ThetaMax) < 0.01 Then
                     JctObj(JctIndex).JCheckValve.SwingCheckValveClosedOnTorque = True
@@ -220,6 +220,7 @@ setconverged:
                     ' A closed valve is given a small Cv of 0.01 rather than zero.
                     CheckCv = 0.01
                 Else
+                    SolverError = SolverErrorEnum.CHKVLV_SWINGCHK_ITERATION_ERROR
                     GoTo ExitPoint
                 End If
             ElseIf Math.Abs(meantheta - ThetaMax) < 0.001 Then
@@ -230,7 +231,7 @@ setconverged:
                 JctObj(JctIndex).JCheckValve.SteadyTheta = ThetaMin
                 CheckCv = LossValue
             Else
-                JctObj(JctIndex).JCheckValve.GetCvThetaLineConstants(JctIndex, thetaNew, mIndep, bIndep)
+                JctObj(JctIndex).JCheckValve.GetCvThetaLineConstants(JctIndex, meantheta, mIndep, bIndep)
                 JctObj(JctIndex).JCheckValve.SteadyTheta = meantheta
                 CheckCv = bIndep * meantheta + mIndep
             End If
@@ -381,7 +382,7 @@ ExitPoint:
             ' f is the net force: weight component plus spring force minus flow force. Its root is
             ' the steady position.
             f = DiskWeightLbf * Sin(ValveOrientationAngle * radtodeg) + SpringConstant * (ZeroForceLengthFt - xpos) - KLocal * mdot * Abs(mdot) / (bIndep * xpos + mIndep) ^ 2
-            deriv = 2 * (KLocal * bIndep * mdot ^ 2) / (mIndep + bIndep * xpos) ^ 3 - SpringConstant 'The derivative with respect to mdot neglected because the error in mdot tends to be less than 1%
+            deriv = 2 * (KLocal * bIndep * mdot * Abs(mdot)) / (mIndep + bIndep * xpos) ^ 3 - SpringConstant 'The derivative with respect to mdot neglected because the error in mdot tends to be less than 1%
             If (Abs(f) < tol) Then
                 GoTo setconverged
             End If
@@ -408,7 +409,7 @@ ExitPoint:
                 f = DiskWeightLbf * Sin(ValveOrientationAngle * radtodeg) + SpringConstant * (ZeroForceLengthFt - xposNew) _
                     - KLocal * mdot * Abs(mdot) / (bIndep * xposNew + mIndep) ^ 2
                 'as discussed above, the derivative with respect to mdot is neglected because mdot tends to be inaccurate anyway
-                deriv = KLocal * bIndep * mdot ^ 2 / (mIndep + bIndep * xposNew) ^ 3 - SpringConstant
+                deriv = 2 * KLocal * bIndep * mdot * Abs(mdot) / (mIndep + bIndep * xposNew) ^ 3 - SpringConstant
                 xpos = xposNew 'xpos is needed in GetCvLengthLineConstants function
                 ' relax may be cut tenfold up to six times, down to 0.000001, before the loop
                 ' gives up with it above 10000.
@@ -451,7 +452,7 @@ setconverged:
                 JctObj(JctIndex).JCheckValve.SteadyXPos = 0
                 CheckCv = LossValue
             Else
-                JctObj(JctIndex).JCheckValve.GetCvLengthLineConstants(JctIndex, xposNew, mIndep, bIndep)
+                JctObj(JctIndex).JCheckValve.GetCvLengthLineConstants(JctIndex, meansecXpos, mIndep, bIndep)
                 JctObj(JctIndex).JCheckValve.SteadyXPos = meansecXpos
                 CheckCv = bIndep * meansecXpos + mIndep
             End If
@@ -687,12 +688,12 @@ ExitPoint:
                     Else
                         ' The cubic comes from flow = Cv * Sqrt(dP / SpGr) with Cv = a * dP + c,
                         ' where a is aStraightLine and c = PrDwnForInterp - a *
-                        ' PrDropLossValueSolverUnits. Squaring gives (a * dP + c)^2 * dP =
+                        ' VelSqByRhoLast2. Squaring gives (a * dP + c)^2 * dP =
                         ' FlowVar^2 * SpGr. Dividing by a^2 gives dP^3 + (2c/a) dP^2 + (c/a)^2 dP
                         ' - FlowVar^2 * SpGr / a^2 = 0, and these are its coefficients.
                         Coeff(0) = -(FlowVar ^ 2) * SpGr / (aStraightLine ^ 2)
-                        Coeff(1) = ((PrDwnForInterp - aStraightLine * PrDropLossValueSolverUnits) ^ 2) / (aStraightLine ^ 2)
-                        Coeff(2) = 2 * (PrDwnForInterp - aStraightLine * PrDropLossValueSolverUnits) / (aStraightLine)
+                        Coeff(1) = ((PrDwnForInterp - aStraightLine * VelSqByRhoLast2) ^ 2) / (aStraightLine ^ 2)
+                        Coeff(2) = 2 * (PrDwnForInterp - aStraightLine * VelSqByRhoLast2) / (aStraightLine)
                         Coeff(3) = 1
 
                         PolynomialRoot_Mod.CUBIC(Coeff(3), Coeff(2), Coeff(1), Coeff(0), xroot1, xroot2, xroot3, NumRootsFound)
@@ -704,7 +705,7 @@ ExitPoint:
 
                         ' The root is the pressure drop. Cv is read from the segment line there
                         ' and capped at the derated max Cv.
-                        CvCalc = aStraightLine * (RealRoot - PrDropLossValueSolverUnits) + PrDwnForInterp
+                        CvCalc = aStraightLine * (RealRoot - VelSqByRhoLast2) + PrDwnForInterp
                         If CvCalc > .MaxCv / (JctObj(JctIndex).DesignFactor ^ 0.5) Then
                             CvCalc = .MaxCv / (JctObj(JctIndex).DesignFactor ^ 0.5)
                         End If
