@@ -69,6 +69,8 @@ Partial Module SolveMod
 
         End If
 
+        InconsistentTransientForm.Dispose()
+
     End Sub
 
 
@@ -147,7 +149,7 @@ Partial Module SolveMod
 
                     NomRatio = Abs(RefDia * Leg - .JctIndexAtEndPoint(1) - .JctIndexAtEndPoint(2))
 
-                    If Ratio <= 0.0# Then
+                    If NomRatio <= 0.0# Then
                         NomRatio = 53.67
                     ElseIf NomRatio > 100 Then
                         Do
@@ -399,13 +401,13 @@ Partial Module SolveMod
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeBoth, 0)
         DetermineLegsNew(True, False)
 
-        If NumSolverLegObjs = 0 Then Exit Sub
-
         If OutputData.IsThereOutput = CBoolEnum.cTrue Then
             For JS = 1 To MaxJctIndex
                 JctObj(JS).PutJctState(Stat(JS))
             Next JS
         End If
+
+        If NumSolverLegObjs = 0 Then Exit Sub
 
         ' The current selection is cleared and then rebuilt from whole legs and their flow paths.
         FORMWorkspace.DiagramWS.Selection.Clear()
