@@ -187,7 +187,7 @@ Partial Friend Module SolveMod
             If IsHeatTransferModeled() = True Then
                 Select Case SolutionData.TemperatureEnthalpyType
                     Case 0
-                        .Text = "" & "Temperature: " & Format(SolutionData.AbsTemperatureEnthalpy, "0.0#####E+00") & " " & SolutionData.TemperatureEnthalpyUnits & " Absolute Change"
+                        .Text = "" & "Temperature: " & Format(SolutionData.AbsTemperatureEnthalpy, "0.0#####E+00") & " " & GetCustomDisplayUnit(7, SolutionData.TemperatureEnthalpyUnits) & " Absolute Change"
                         .Text &= vbCrLf & Dash & "Not used (Relative Change)"
                     Case 1
                         .Text = "" & "Temperature: " & Format(SolutionData.RelTemperatureEnthalpy, "0.0#####E+00") & " Relative Change"
