@@ -187,6 +187,7 @@ Partial Module SolveMod
 							If IsHeatTransferModeled() And Is_Exit_Type(index) And SetPressureTemperature Then
 								JctObj(index).OutputTemperatureStag = ConvertTemperature(.BackTemperature, .BackTemperatureUnits, "")
 								JctObj(index).OutputTemperatureStag = TemperatureLimit(JctObj(index).OutputTemperatureStag)
+								JctObj(index).OutputTemperatureStatic = JctObj(index).OutputTemperatureStag
 							End If
 						End With
 
@@ -346,9 +347,9 @@ Partial Module SolveMod
 							If IsHeatTransferModeled() And JctObj(index).SpecialConditionSolver = TransferHeat_Enum.cTransferHeat Then
 								Select Case .ThermalEffType
 									Case ThermalEffTypeEnum.ConstantHeatSupplied
-
-									Case ThermalEffTypeEnum.ConstantPercentMechanicalEnergyDeliveredToWater
 										.HeatRateFixed = .ThermalPercentage * Convert_To_Btu_p_s(.ThermalPercentageUnits)
+									Case ThermalEffTypeEnum.ConstantPercentMechanicalEnergyDeliveredToWater
+
 								End Select
 							End If
 						End With
