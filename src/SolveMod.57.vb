@@ -184,7 +184,7 @@ Partial Module SolveMod
                   'Set inlet pressure to the downstream return from the assumed outlet
                   'pressure using the equation of state
                   PipeObj(CurrentPipeIndex).OutputPressureStag(NextPipeEnd) = PipeObj(CurrentPipeIndex).OutputPressureStag(CurrentPipeEnd) + HToP(CurrentPipeIndex, G, True, True) * (PipeObj(CurrentPipeIndex).PipeElevationFeet(CurrentPipeEnd) - PipeObj(CurrentPipeIndex).PipeElevationFeet(NextPipeEnd))
-                  If CurrentPipeEnd = 2 Then
+                  If NextPipeEnd = 2 Then
                       'Catch an overwrite at the tank.
                       'Care must be taken here, else the Tank'
                       'pressure at the end of the pipe will
@@ -479,7 +479,11 @@ Partial Module SolveMod
                           'We are solving from the end so if NextJctIndex has pipe #2 connected then that means
                           'The CurrentPipeIndex will be getting solved from end "2" and NextJctIndex will be
                           'solved from end 1.
-                          JctObj(NextJctIndex).SolutionStatus = 10
+                          If JctObj(NextJctIndex).PipeIndex(2) = CurrentPipeIndex Then
+                              JctObj(NextJctIndex).SolutionStatus = 10
+                          Else
+                              JctObj(NextJctIndex).SolutionStatus = 9
+                          End If
                       Else
                           JctObj(NextJctIndex).SolutionStatus = 0
                       End If
