@@ -660,7 +660,7 @@ Partial Module SolveMod
           SolverLoopObj(LoopInd).LoopType = Loop_Cls.looptypeEnum.looptypeCalcPressure
         End If
 
-      ElseIf NumNoPressure = 2 Then
+      ElseIf NumNoPressure >= 2 Then
         SolverLoopObj(LoopInd).LoopType = Loop_Cls.looptypeEnum.looptypeNotIsolated
 
       End If
