@@ -502,7 +502,7 @@ Partial Module SolveMod
 
         ' FlowIterations holds only the last Do pass's count because it is reset at the start of
         ' each pass. Passes made before a re-solve are not included here.
-        If FlowIterations >= maxIter Then
+        If FlowIterations > maxIter Then
             If RunSolverFlag = runsolverEnum.runsolverGraph Or (FORMMDI.gscAccess = gscAccessEnum.gscAccessUse And TotalOptimizationCalls > 0) Or CurrentOptimizationStatus >= 1 Then
                 ErrorFlag = True ' Cancelled, set error attribute
             Else
