@@ -100,7 +100,7 @@ Partial Module SolveMod
                         ' This ratio is not clamped and feeds only the pipe 2 coefficient. It does
                         ' not depend on FlowPipeTee(3), so computing it before the clamp changes
                         ' nothing.
-                        FlowRatioCommonToRightBr = Abs(FlowPipeTee(2) / FlowPipeTee(1) * DensityRatioSideToRightBr)
+                        FlowRatioCommonToRightBr = Abs(FlowPipeTee(2) / FlowPipeTee(1) * PipeObj(FinalBranchIndex).rho / PipeObj(Secndindex).rho)
 
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then
                             FlowRatioFinalToRightBr = FlowRatioLimit
