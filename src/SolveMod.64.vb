@@ -771,7 +771,7 @@ Partial Module SolveMod
                                 End If
                                 If hExternallocal > 0 Then
                                     'U is referenced to the inner (reference) surface area
-                                    R_(.HTResistanceOrder(6)) = IDI / DR / hExternallocal / .HTResistance(.HTResistanceOrder(1)).HTAreaRatio
+                                    R_(.HTResistanceOrder(6)) = IDI / DR / hExternallocal / .HTResistance(.HTResistanceOrder(6)).HTAreaRatio
                                     SumR = SumR + R_(.HTResistanceOrder(6)) 'store intermediate answers for repeat usage
                                 End If
                             End If
