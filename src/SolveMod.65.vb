@@ -135,7 +135,7 @@ Partial Module SolveMod
                     TempJctNum = CommonNumbers.CInteger(TempStr, False)
                     If TempJctNum > 0 Then
                         i = JctIndexFromTag(TempJctNum)
-                        JctObj(i).TransientDataExtrapolated = True
+                        If i > 0 Then JctObj(i).TransientDataExtrapolated = True
                     End If
                 Loop
 
