@@ -126,6 +126,7 @@ Partial Module SolveMod
                                             If CommonNumbers.Sign(JctObj(UpstrJ).PipeNumber(pipect) * PipeFlow(JctObj(UpstrJ).PipeIndex(pipect)), True) > 0 Then
                                                 UpstreamPipeCount += 1
                                                 TempPipeIndex = JctObj(UpstrJ).PipeIndex(pipect)
+                                                UpstreamPositive = (JctObj(UpstrJ).PipeNumber(pipect) > 0)
                                             End If
                                         End If
 
