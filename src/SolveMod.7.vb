@@ -109,9 +109,9 @@ Partial Module SolveMod
                             'use relative time response curve
                             Interp = SteadyValue * CVTemp
                         ElseIf Junc.PctDependentValues = 2 And AlwaysUseAbsolute = False Then
-                            ' Unlike the time-based branch, UseYCol is passed to the open-percent
-                            ' curve without remapping here.
-                            Interp = Junc.JValve.OpenPctInfo.GetInterpolatedValue(CVTemp * 100, UseYCol, True, False, 0)
+                            ' As in the time-based branch, column 3 of the open-percent curve is
+                            ' read when UseYCol is 2.
+                            Interp = Junc.JValve.OpenPctInfo.GetInterpolatedValue(CVTemp * 100, If(UseYCol = 2, 3, UseYCol), True, False, 0)
                         Else
                             Interp = CVTemp
                             'Convert from pressure and flow types
