@@ -204,7 +204,7 @@ Partial Module SolveMod
         For CheckPipeIndex = 1 To NumPipes
             CheckLeg = GetNthPipeIndex(JctIndex, CheckPipeIndex, False)
             If CheckLeg > 0 Then
-                CheckLeg = PipeObj(CheckLeg).PipeInWhichLeg
+                CheckLeg = System.Math.Abs(PipeObj(CheckLeg).PipeInWhichLeg)
                 'if already got this leg (from another pipe) don't check it again
                 'Make sure this isn't the leg the pipe is attached to
                 If CheckLeg <> LegIndex And OtherLegs(CheckLeg) = False Then
