@@ -226,7 +226,7 @@ Partial Module SolveMod
                                     ErrMsg.Add(AddParen(PumpTimeTextA & " " & GetCustomDisplayUnit(24, OutputData.TimeFormat), False))
                                     Stacked = True
                                 End If
-                                MessageManager.addMessage(MessageMgr.messageTypeEnum.JctInletStaticPressureLowerVapor, ErrMsg, JctObj(KJC).Number, True)
+                                MessageManager.addMessage(MessageMgr.messageTypeEnum.JctInletStaticPressureLowerVapor, ErrMsg, JctObj(KJC).Number, Stacked)
                             End If
                         End If 'if PumpVaporPress
 
@@ -502,12 +502,12 @@ Partial Module SolveMod
                                             ' There is no early exit here. PumpTimeTextA ends as
                                             ' the last exceeding step, and PumpNomSpeed as the
                                             ' speed at the last sampled step, which the message
-                                            ' below uses. Unlike the steady check, the whole mass
-                                            ' flow is compared, not a per-pump share.
+                                            ' below uses. As in the steady check, the mass flow
+                                            ' is divided evenly across NumPumps.
                                             For ITime = 0 To TransientControl.TotalTimeSteps Step TransientControl.Frequency
                                                 PumpNomSpeed = PumpRPMArray(1, ITime)
                                                 RunoutFlow = GetRunoutFlow(KJC, PumpNomSpeed)
-                                                If PipeMassFlowArray(1, ITime) > RunoutFlow Then
+                                                If PipeMassFlowArray(1, ITime) / Max(JctObj(KJC).JPump.NumPumps, 1) > RunoutFlow Then
                                                     RunoutFlowCheck = False
                                                     PumpTimeTextA = FORMOutput.CurrentTimeText(ITime)
                                                 End If
