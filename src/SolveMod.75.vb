@@ -238,7 +238,7 @@ CheckConvection:
                         Message.Add(CommonStrings.ToSTR(UpstreamConvectionFilmTempInputUnit) & " " & PipeObj(P).AmbientTemperatureUnits)
                         Message.Add(CommonStrings.ToSTR(AmbientFluidMinTempInputUnits) & " " & PipeObj(P).AmbientTemperatureUnits)
                         MessageManager.addMessage(CodeBase.MessageMgr.messageTypeEnum.PipeInletAmbFluidFilmTempLow, Message, PipeObj(P).Number, False)
-                    ElseIf UpstreamConvectionFilmTempDegR > AmbientFluidMaxTdegR Then
+                    ElseIf UpstreamConvectionFilmTempDegR > AmbientFluidMaxTdegR And AmbientFluidMaxTdegR > 0 Then
                         Message = New List(Of String)
                         Message.Add(PipeObj(P).NumberAndName(False, 1, True))
                         Message.Add(CommonStrings.ToSTR(UpstreamConvectionFilmTempInputUnit) & " " & PipeObj(P).AmbientTemperatureUnits)
@@ -251,7 +251,7 @@ CheckConvection:
                         Message.Add(CommonStrings.ToSTR(ConvectionFilmTempInputUnit) & " " & PipeObj(P).AmbientTemperatureUnits)
                         Message.Add(CommonStrings.ToSTR(AmbientFluidMinTempInputUnits) & " " & PipeObj(P).AmbientTemperatureUnits)
                         MessageManager.addMessage(CodeBase.MessageMgr.messageTypeEnum.PipeOutletAmbFluidFilmTempLow, Message, PipeObj(P).Number, False)
-                    ElseIf ConvectionFilmTempDegR > AmbientFluidMaxTdegR Then
+                    ElseIf ConvectionFilmTempDegR > AmbientFluidMaxTdegR And AmbientFluidMaxTdegR > 0 Then
                         Message = New List(Of String)
                         Message.Add(PipeObj(P).NumberAndName(False, 1, True))
                         Message.Add(CommonStrings.ToSTR(ConvectionFilmTempInputUnit) & " " & PipeObj(P).AmbientTemperatureUnits)
