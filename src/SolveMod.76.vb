@@ -134,7 +134,7 @@ Partial Module SolveMod
                 With PipeObj(Abs(FirstPipesWithOutputOrdered(PipeRow)))
                     ' Status is refreshed for each time step before the values are formatted,
                     ' because the "No Solution" choice below reads it.
-                    .SolutionStatus = GetSpecCondAndStatus(objtypesEnum.objtypeSlurryOutput, PipeRow, 144, TimeStepNumberer)
+                    .SolutionStatus = GetSpecCondAndStatus(objtypesEnum.objtypeSlurryOutput, ArrayRow(PipeRow), 144, TimeStepNumberer)
                 End With
             Next
 
@@ -470,10 +470,10 @@ Partial Module SolveMod
                     Closedisset = -1
                     For K = 1 To JctObj(Jct).NumLegsAtJct
                         Leg = JctObj(Jct).LegsAtJct(K)
-                        ' Closedisset stays -1 only when the current leg is closed or no other leg
-                        ' is listed at the junction. In that case the junction takes the default
-                        ' status.
-                        If Not (LegNum = Leg) And Not (SolverLegObj(LegNum).LegType = SolverLegObject.legtypeEnum.legtypeClosed) Then
+                        ' Closedisset stays -1 only when every other leg at the junction is closed
+                        ' or no other leg is listed there. In that case the junction takes the
+                        ' default status.
+                        If Not (LegNum = Leg) And Not (SolverLegObj(Leg).LegType = SolverLegObject.legtypeEnum.legtypeClosed) Then
                             Closedisset = 0
                             Exit For
                         End If
