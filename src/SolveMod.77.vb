@@ -30,6 +30,9 @@ Partial Module SolveMod
             ' not reported again.
             IsTooLow = False
             IsTooHigh = False
+            FlowRate = 0
+            MinFlowRate = 0
+            MaxFlowRate = 0
             With GlobalDeclarations.JctObj(i)
 
                 ' Closed junctions carry no meaningful flow and are skipped before any data
