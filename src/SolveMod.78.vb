@@ -117,9 +117,9 @@ Partial Module SolveMod
         End If
 
         If IsAutomatedSizingUsedAny() Then
-            ' And binds before Or here, so with BatchExport set DispGenOptInfo runs whatever the
-            ' optimization level is, and it can run after the call above it.
-            If OptimizationData.OptimizeLevel >= 2 And BatchMode = False Or BatchExport = True Then DispGenOptInfo(FORMOutput.LST_GeneralOutput)
+            ' DispGenOptInfo runs here only at optimization level 2 or above, and only when the
+            ' call above it has not already listed the information.
+            If OptimizationData.OptimizeLevel >= 2 And (BatchMode = False Or BatchExport = True) And FORMMDI.gscAccess <> gscAccessEnum.gscAccessUse Then DispGenOptInfo(FORMOutput.LST_GeneralOutput)
             If OptimizationData.OptimizeLevel >= 4 Then DispGenOptWarnings(FORMOutput.LST_GeneralOutput)
         End If
         If BatchMode = False Or BatchExport Then DispGenCostInfo(FORMOutput.LST_GeneralOutput)
