@@ -533,7 +533,8 @@ Partial Module SolveMod
                                 TempArray(i) = GetSpecialOutputFlags(3, False)
                             Else
 
-                                TempArray(i) = ConvFrom * PipeObj(PipeIndex).SLROutput_jm * PipeObj(PipeIndex).LengthTotalFeet
+                                TempArray(i) = ConvFrom * PipeObj(PipeIndex).SLROutput_jm * (PipeObj(PipeIndex).LengthTotalFeet _
+                                + PipeObj(PipeIndex).PipeTotalEquivLengthFeet)
                             End If
                         End If
                     Else
