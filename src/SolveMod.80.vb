@@ -191,6 +191,7 @@ Partial Module SolveMod
                 ' RowData holds the scenario object index, which the grouping below compares.
                 AFTFlxgrid1.RowData(j) = MSHexSumOutput.CurrentScenarioObjIndex(j)
             Next j
+            PrevScenColor = 0
             For ic = 1 To NumScens
                 If PrevOutputScen Then
                     ScenColor = MSOutputScenarioColor(MSHexSumOutput.MSOutScenIndex(ic))
