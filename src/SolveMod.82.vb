@@ -294,7 +294,7 @@ Partial Module SolveMod
                     End If
                 End If
                 If Not NearRealNumbers(MinPPipeDP, MinSegmentDP, 0.99999) Then
-                    If MinSegmentDP < MinPPipeDP Then
+                    If (MinSegmentDP < MinPPipeDP) And (MinSegmentDP > Common_Mod.GetSpecialOutputFlags(0, True)) Then
                         MinPPipeDP = MinSegmentDP
                         MinPPipeTag = GlobalDeclarations.PipeObj(PipeIndex).Number
                         MinPPipeLocation = 3
