@@ -297,6 +297,7 @@ Partial Module SolveMod
                     'turn off the summary tab
                     RemoveTabFromTabStrip(GlobalDeclarations.FORMOutput.TAB_GeneralOutput, "Pump_Summary")
                     'dont do anymore setup--there is no grid to do the setup on
+                    .ResumeLayout()
                     Exit Sub
                 End If
 
@@ -388,6 +389,7 @@ Partial Module SolveMod
                 .LeftCol = 1
 
                 .Visible = True
+                .ResumeLayout()
             End With
         End If
         ' Transient pump tabs are only built on setup after a transient run with no solver error.
