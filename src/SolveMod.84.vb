@@ -235,13 +235,13 @@ Partial Module SolveMod
                         'Just a continue...
 
                 End Select
-                ' The three guards return 0 instead of NaN or a division error: a zero difference
-                ' divides by zero in the ratio, equal differences give Log(1) = 0, and opposite
-                ' signs give the log of a negative ratio.
+                ' The three guards avoid NaN or a division error: a zero difference divides by
+                ' zero in the ratio and opposite signs give the log of a negative ratio, so both
+                ' return 0; equal differences give Log(1) = 0, so the common difference is returned.
                 If Temp5 = 0 Or Temp6 = 0 Then 'Avoid divisiopn by zero error
                     GetLMTDHex = 0.0!
                 ElseIf Temp5 = Temp6 Then 'Avoid divisiopn by zero error
-                    GetLMTDHex = 0.0!
+                    GetLMTDHex = Math.Abs(Temp5)
                 ElseIf Math.Sign(Temp5) <> Math.Sign(Temp6) Then 'Avoid log of negative number erroroperations at given temperature state
                     GetLMTDHex = 0.0!
                 Else
