@@ -226,8 +226,8 @@ Partial Friend Module SolveMod
                             If .Geometry <> 4 Then
                                 OutStr = OutStr & Sep & Format(.IDFeet(diaChangeEnum.diaSolver) * ConvFactor, "####0.0000")
                             Else
-                                OutStr = OutStr & Sep & Format(.DuctWidthFeet(diaChangeEnum.diaSolver) * ConvFactor, "####0.0000")
-                                OutStr = OutStr & Sep & Format(.DuctHeightFeet(diaChangeEnum.diaSolver) * ConvFactor, "####0.0000")
+                                If .RectWidthOptimized Then OutStr = OutStr & Sep & Format(.DuctWidthFeet(diaChangeEnum.diaSolver) * ConvFactor, "####0.0000")
+                                If .RectHeightOptimized Then OutStr = OutStr & Sep & Format(.DuctHeightFeet(diaChangeEnum.diaSolver) * ConvFactor, "####0.0000")
                             End If
                         End If
                     End If
@@ -573,9 +573,9 @@ Partial Friend Module SolveMod
                                                 .OverrideControlSolver = ConvertPressure(.ControlValue, .ControlUnits, "", -1)
                                         End Select
                                         Select Case .OverrideFunction
-                                            Case cvoverrideFunctionEnum.cvoverrideFunctionHighOutletPressure
+                                            Case cvoverrideFunctionEnum.cvoverrideFunctionInletPressure
                                                 PipeIndex = JctObj(jct).PipeIndex(2)
-                                            Case cvoverrideFunctionEnum.cvoverrideFunctionLowInletPressure
+                                            Case cvoverrideFunctionEnum.cvoverrideFunctionOutletPressure
                                                 PipeIndex = JctObj(jct).PipeIndex(1)
                                         End Select
                                         .OverrideControlSolver += DynPressureInPipe_Fathom(PipeObj(PipeIndex).OutputFlowPipe, PipeIndex)
