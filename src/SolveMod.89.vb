@@ -370,7 +370,7 @@ Partial Module SolveMod
 
                     ' The external coefficient is averaged over the number of sections.
                     .Output_hcExtAvg = CSng(.Output_hcExtAvg / (.PipeWallHT.NumSections))
-                    .OverallHeatTransferCoefficientSolver = .OverallHeatTransferCoefficientSolver / (iterations - 1) / 3600
+                    .OverallHeatTransferCoefficientSolver = .OverallHeatTransferCoefficientSolver / (.PipeWallHT.NumSections) / 3600
 
                 Case HT.HeatFlux, HT.FixedHeatRate
 
