@@ -258,8 +258,10 @@ Partial Module SolveMod
         Dim IsReversed As Boolean
         Dim I As Integer
         Dim PumpStageInThisLeg As Boolean
+        Dim ThisLegIndex As Integer
         '
         NumSolverLegObjs += 1
+        ThisLegIndex = NumSolverLegObjs
         If NumSolverLegObjs = 1 Then
             ReDim SolverLegObj(NumSolverLegObjs)
         Else
@@ -371,9 +373,9 @@ Partial Module SolveMod
             'The variable lastpipeisreversed is used to greatly improve performance. It indicates there are possibly reversed pipes
             'in a leg with a pump.  This only checks pumps that are below onstage
             If Not PumpStageInThisLeg Then
-                ' This With block refers to the most recently added leg. Recursive calls above add
+                ' This With block refers to the leg built by this call. Recursive calls above add
                 ' further legs and raise NumSolverLegObjs.
-                With SolverLegObj(NumSolverLegObjs)
+                With SolverLegObj(ThisLegIndex)
                     If .NumPipes > 0 Then
                         ' When both end pipes run against the leg direction, the whole leg is
                         ' reversed so its pipes run forward.
@@ -430,8 +432,8 @@ Partial Module SolveMod
             End If
         End With
         If PumpStageInThisLeg Then 'if a pump is in the leg then reverse it so that all pipes flow into the relief or pump suction
-            ' ReverseLeg is applied to the most recently added leg, the same one examined above.
-            SolverLegObj(NumSolverLegObjs).ReverseLeg()
+            ' ReverseLeg is applied to the leg built by this call, the same one examined above.
+            SolverLegObj(ThisLegIndex).ReverseLeg()
         End If
     End Sub
     
