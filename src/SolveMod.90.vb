@@ -398,11 +398,10 @@ Partial Module SolveMod
                                         End If
                                         If .ValveType = ValveTypeEnum.SPRAY Then
                                             If JctObj(j).JctEqnNumber > 0 Then
-                                                ' This path never recomputes RSpray, so every SetAll
-                                                ' call multiplies the stored value by DesignFactor
-                                                ' again: 0.3 with a factor of 2 becomes 0.6, then
-                                                ' 1.2 on the next call.
-                                                .RSpray = JctObj(j).DesignFactor * .RSpray
+                                                ' This path never recomputes RSpray, so the factor is
+                                                ' applied to the unscaled value kept from the last
+                                                ' call: 0.3 with a factor of 2 stays 0.6.
+                                                .RSpray = ScaledSprayR(j, .RSpray, JctObj(j).DesignFactor)
                                             End If
                                             If .RSpray = 0 Then
                                                 .RSpray = 1 ' so something not zero
@@ -495,8 +494,8 @@ Partial Module SolveMod
                                         ' 32.17404 / 0.0069444438888889, about 57.82, so RSpray is
                                         ' about 0.0173. Halving K quadruples RSpray.
                                         .RSpray = 1 / (2 * K ^ 2 * AvgRhoAtJct(j) * 32.17404 / 0.0069444438888889)
-                                        ' Unlike the curve-fit paths, RSpray was just recomputed,
-                                        ' so the DesignFactor is applied once per call here.
+                                        ' RSpray was just recomputed, so the DesignFactor is
+                                        ' applied once per call here.
                                         If JctObj(j).JctEqnNumber > 0 Then
                                             .RSpray = JctObj(j).DesignFactor * .RSpray 'kluge to allow equations to change the spray radius
                                         End If
@@ -520,10 +519,9 @@ Partial Module SolveMod
                                         End If
                                     End If
                                     ' Same as the relief spray path: RSpray is only rescaled here,
-                                    ' so repeated SetAll calls multiply it by DesignFactor each
-                                    ' time.
+                                    ' from the unscaled value kept from the last call.
                                     If JctObj(j).JctEqnNumber > 0 Then
-                                        .RSpray = JctObj(j).DesignFactor * .RSpray
+                                        .RSpray = ScaledSprayR(j, .RSpray, JctObj(j).DesignFactor)
                                     End If
                                     ' A zero RSpray is replaced by 1 so it never stays zero.
                                     If .RSpray = 0 Then
@@ -627,6 +625,17 @@ Partial Module SolveMod
 
         Next j
     End Sub
+
+    Private SprayRBase As New System.Collections.Generic.Dictionary(Of Integer, Single())
+
+    ' Applies Factor to the unscaled spray resistance of junction j; a value equal to the one
+    ' returned last time for j is taken back to its unscaled value first.
+    Private Function ScaledSprayR(ByVal j As Integer, ByVal R As Single, ByVal Factor As Single) As Single
+        Dim Saved As Single() = Nothing
+        If SprayRBase.TryGetValue(j, Saved) AndAlso Saved(1) = R Then R = Saved(0)
+        SprayRBase(j) = New Single() {R, Factor * R}
+        Return Factor * R
+    End Function
 
 
 End Module
