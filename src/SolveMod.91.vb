@@ -443,6 +443,7 @@ Partial Module SolveMod
                                     End If
                                 Case 2
                                     .PumpFlowSolver = GetControlParameterValue(jct, TimeNow, .SteadyFlowOnePump, 1) * .NumberParallelPumps
+                                    .PumpFlowSolver = .PumpFlowSolver * .SlurryFlowMultiplier
                                     If Not NearRealNumbers(JctObj(jct).FlowJct, .PumpFlowSolver) Then
                                         JctObj(jct).FlowJct = .PumpFlowSolver
                                         FlowJctsChanged = True
