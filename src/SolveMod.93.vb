@@ -170,9 +170,9 @@ Partial Module SolveMod
                 ' The message below is posted only when a check sets this flag to False.
                 JctIsOutsideValidRange = True
 
-                ' One bypassed or zero-delta control valve ends the whole scan, so later rows are
-                ' not checked.
-                If (JctObj(nJunction).ModelStatus = JunctionCommon.ModelStatusTypeEnum.ModelByPass) Or (JctObj(nJunction).ModelStatus = JunctionCommon.ModelStatusTypeEnum.ModelZeroDelta) Then Exit Sub
+                ' A bypassed or zero-delta control valve is skipped, and the scan goes on to later
+                ' rows.
+                If (JctObj(nJunction).ModelStatus = JunctionCommon.ModelStatusTypeEnum.ModelByPass) Or (JctObj(nJunction).ModelStatus = JunctionCommon.ModelStatusTypeEnum.ModelZeroDelta) Then Continue For
 
                 With JctObj(nJunction)
                     Select Case FORMMDI.AnalysisType
