@@ -98,7 +98,7 @@ Partial Module SolveMod
 				With JctObj(Abs(JctRow(JctCount)))
 					' The status has to be set for this time step before the values are read,
 					' because the numeric branch below uses it to show "No Solution".
-					.SolutionStatus = GetSpecCondAndStatus(ComponentData.objtypesEnum.objtypeHexSummary, JctCount, 60, t)
+					.SolutionStatus = GetSpecCondAndStatus(ComponentData.objtypesEnum.objtypeHexSummary, JctRowFromTag(JctCount), 60, t)
 				End With
 			Next
 
