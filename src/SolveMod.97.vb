@@ -280,7 +280,7 @@ Partial Module SolveMod
                 .TopRow = 1
                 .LeftCol = 1
 
-                .Visible = False
+                .Visible = True
             End If
 
         End With
