@@ -718,7 +718,7 @@ Partial Module SolveMod
             ElseIf JctObj(JctIndex).JControlValve.LossType >= 0 Or JctObj(JctIndex).JControlValve.LossType = -2 Then
                 K = GetCtrlVlvKValue(JctIndex, False)
                 If K < (JctObj(JctIndex).JControlValve.FullyOpenK(JctIndex, VelFullOpen) * KFactor) And (JctObj(JctIndex).JControlValve.ValveState = 0) Then
-                    ValveFailedFlag = 2
+                    ValveFailedFlag = 1
                     ControlValveStateChange = True
                     SolverFailureState = CVFailedCause.CVFailedInletAddPressureNeeded
                     PressureDeficit = LookForTotal
