@@ -19,7 +19,7 @@ Partial Module SolveMod
 
         Dim BackFlowPipeIndexLast As Integer 'Index of the pipe with the backflow (negative flow)
         Dim PipeIndexFirstFound As Integer 'Initially, index of first found pipe
-        Dim LastVerticalElevation As Integer
+        Dim LastVerticalElevation As Double
         Dim ii As Integer
         'Temp variable used for solutions
         Dim TempN As Single
@@ -45,15 +45,14 @@ Partial Module SolveMod
                         BackFlowPipeIndexLast = JctObj(JctIndex).PipeIndex(1) 'first pipe; lowest level will be updated below
                         PipeIndexFirstFound = BackFlowPipeIndexLast
                         'Loop below searches all pipes and finds the lowest one
-                        LastVerticalElevation = CInt(.PipeElevFt(1, -1, False))
+                        LastVerticalElevation = CDbl(.PipeElevFt(1, -1, False))
                         ' The strict "<" keeps the earlier pipe on ties. The comparison is against
-                        ' an elevation rounded to whole feet, so a pipe less than half a foot
-                        ' lower may not win.
+                        ' the lowest elevation found so far.
                         For ii = 2 To JctObj(JctIndex).NumberOfPipes
                             If .PipeElevFt(ii, -1, False) < LastVerticalElevation Then
                                 BackFlowPipeIndexLast = JctObj(JctIndex).PipeIndex(ii)
                                 PipeIndexFirstFound = JctObj(JctIndex).PipeIndex(ii)
-                                LastVerticalElevation = CInt(.PipeElevFt(ii, -1, False))
+                                LastVerticalElevation = CDbl(.PipeElevFt(ii, -1, False))
                             End If
                         Next ii
                         BackFlowPipeIndexLast = PipeIndexFirstFound
