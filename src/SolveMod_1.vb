@@ -319,7 +319,7 @@ Partial Module SolveMod
                     ' At the 0.001 floor nothing is lowered and ScreenMessage stays Nothing. With
                     ' automated sizing in use, a GA-type optimization is marked as failed here.
                     If IsAutomatedSizingUsedAny() Then
-                        If Optimization_Mod.OptimizationData.Method = 5 Or Optimization_Mod.IsGAContinuousTypeMethod() And CurrentOptimizationStatus = 2 Then
+                        If (Optimization_Mod.OptimizationData.Method = 5 Or Optimization_Mod.IsGAContinuousTypeMethod()) And CurrentOptimizationStatus = 2 Then
                             'If the GA or GA-CON fails, terminate the optimization
                             'If the GA or GA-CON is not running but SearchForSolution is being run by itself (no optimization), do not set GAFailed to True
                             GAFailed = True
