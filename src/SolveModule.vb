@@ -201,7 +201,7 @@ Partial Module SolveMod
                     Else
                         SetGridColAlignment(FORMOutput.GRD_PipeOptOutput, C1.Win.C1FlexGrid.TextAlignEnum.LeftBottom, ParamIndex, 1, C1.Win.C1FlexGrid.TextAlignEnum.CenterTop)
                     End If
-                    With ComponentData.PipeOutputParams(PipeDispOrder(ParamIndex))
+                    With ComponentData.PipeOptOutputParams(PipeDispOrder(ParamIndex))
                         If .UnitType >= 0 Then
                             UnitIndex = Units_Mod.GetUnitIndex(.UnitType, ColUnits(ParamIndex))
                         Else
