@@ -232,8 +232,8 @@ Partial Friend Class StartupControl_Form
 
 			' A selected value of -1 means the user-specified material and pairs with the "(User
 			' Specified)" text.
-			If LST_DefaultMaterial.AFTListSelectedValue = -1 And ParameterData.DefaultMaterial = "(User Specified)" Then
-				OutputControlOK = -1
+			If LST_DefaultMaterial.AFTListSelectedValue = -1 Then
+				If ParameterData.DefaultMaterial <> "(User Specified)" Then OutputControlOK = -1
 			ElseIf LST_DefaultMaterial.AFTListSelectedNameText <> ParameterData.DefaultMaterial Then
 				OutputControlOK = -1
 			End If
@@ -445,6 +445,7 @@ Partial Friend Class StartupControl_Form
             Dim Indent As Integer = (TVW_SampleUnits.Indent * e.Node.Level) + 22
             e.Graphics.DrawString(e.Node.Text, TVW_SampleUnits.Font, Brushes.Black, Indent, e.Node.Bounds.Top + 1)
         End If
+        ItemTitleBoldedFont.Dispose()
     End Sub
 
 End Class
