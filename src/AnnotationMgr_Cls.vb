@@ -432,9 +432,9 @@ Friend Class AnnotationMgr_Cls
                     SaveAnnotation.Add(mvarAnnotate(i))
                 ElseIf IncludeChildren Then
                     For x As Integer = 1 To mvarAnnotate(i).NumScenariosShown
-                        ' This is a substring test, so any shown scenario whose path contains the
-                        ' starting path counts, including its descendants.
-                        If mvarAnnotate(i).ScenarioPathName(x).Contains(ScenarioFullPath) Then
+                        ' Any shown scenario whose path starts with the starting path counts,
+                        ' including its descendants.
+                        If mvarAnnotate(i).ScenarioPathName(x).StartsWith(ScenarioFullPath) Then
                             Count += 1
                             SaveAnnotation.Add(mvarAnnotate(i))
                             Exit For
