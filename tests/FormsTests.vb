@@ -616,6 +616,13 @@ Public Class FormsTests
             Help(HelpSource.HelpEnum.Annotations).OpenHelpFile()
         End Using
         Assert.Contains("Launching acrobat to the named destination (Annotations) for the enum (Annotations) failed.", File.ReadAllText(Log))
+        ' A topic this version does not have, listed before Home, leaves Home its own entry.
+        Dim Retired As String = Path.Combine(Path.GetTempPath, "HelpLinksRetired.xml")
+        File.WriteAllText(Retired, File.ReadAllText(Help.XMLHelpPath).Replace("  <Item>" & vbLf & "    <Enum>Home</Enum>", "  <Item><Enum>Retired_Topic</Enum></Item>" & vbLf & "  <Item>" & vbLf & "    <Enum>Home</Enum>"))
+        Help.Clear()
+        Help.XMLHelpPath = Retired
+        Help.SetUpRENVEVIAHelpObject()
+        Assert.EndsWith("Home.htm", Help(HelpSource.HelpEnum.Home).URL)
     End Sub
 
 End Class
