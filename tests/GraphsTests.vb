@@ -161,6 +161,12 @@ Public Class GraphsTests
             Assert.Equal(3, FORMGraph.GRA_Data.Series.Count)
             Assert.Equal({1.5, 3.0}, FORMGraph.GRA_Data.Series(1).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
             Assert.Equal({2.0, 4.0}, FORMGraph.GRA_Data.Series(2).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
+            ' A file with bare line-feed line endings reads the same way.
+            File.WriteAllText(Txt, "0" & vbTab & "5" & vbLf & "10" & vbTab & "6" & vbLf)
+            Using Answers As New DialogAnswerer With {.FileName = Txt}
+                OpenGraphData()
+            End Using
+            Assert.Equal({5.0, 6.0}, FORMGraph.GRA_Data.Series(3).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)).ToArray)
 
             Using Answers As New DialogAnswerer With {.FileName = Bmp}
                 SaveGraphDialog()
