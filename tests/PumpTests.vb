@@ -230,6 +230,10 @@ Public Class PumpTests
             Assert.Equal(3, Lines.Length)
             Assert.StartsWith("Pipe" & vbTab & "Name" & vbTab & "Vol. Flow Rate (gal/min)", Lines(0))
             Assert.StartsWith("1" & vbTab & "Line" & vbTab & "653.9", Lines(1))
+            ' The same cells selected by dragging up and to the left copy the same lines.
+            FORMOutput.GRD_PipeOutput.Select(FORMOutput.GRD_PipeOutput.Rows - 1, FORMOutput.GRD_PipeOutput.Cols - 1, 1, 1)
+            OutputEditCopy()
+            Assert.Equal(Lines, Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
