@@ -191,10 +191,10 @@ Partial Friend Class GraphData_Form
       'PErform the algorithm that determines how the injected volume flow into the multiple pumps
       'This is particularly important when the pumps have different pump curves
       For CurveNumber = 1 To NumberOfPumps
-        If UseEnhancedFlowSplit And FlowRelationship = 1 Then
+        If UseEnhancedFlowSplit And FlowRelationship = 1 And TotalFlowUpStream <> 0 Then
           PipeNum = System.Math.Abs(JctObj(PumpStationIndexArray(CurveNumber)).PipeIndex(1))
           ' Enhanced parallel split follows the operating flows. For example, pipe flows of 30
-          ' and 10 give fractions 0.75 and 0.25. A zero total flow makes these fractions NaN.
+          ' and 10 give fractions 0.75 and 0.25. A zero total flow takes the equal split.
           FlowFrac(CurveNumber) = PipeObj(PipeNum).OutputFlowPipe / TotalFlowUpStream
         Else
           FlowFrac(CurveNumber) = 1.0# / NumberOfPumps
