@@ -171,12 +171,12 @@ Public Class PumpTests
     ' with nothing chosen in the pump tree. The window's own flow range, seven points, runs to 1.2
     ' times the pump's flow in the run, 784.7 gal/min, where the pump gives 150 - 0.0001 Q^2 =
     ' 88.42 ft; the system curve meets it at the run's 653.9 gal/min and 107.24 ft. Then from 100
-    ' to 1000 gal/min, ten points. The system curve solves the model with the pump set to each
-    ' flow: the head it needs is 50 ft + 2 x 17.16 ft = 84.32 ft at 500 gal/min (f = 0.01715,
-    ' V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at 900; the pump, set to run at 90% of its
-    ' speed, gives 0.9^2 x 150 - 0.0001 Q^2 = 96.5 ft at 500 gal/min. Edit|Copy Graph Data heads
-    ' the points of each curve with its legend; the full-speed curve comes before the one at the
-    ' pump's own speed.
+    ' to 1000 gal/min, ten points. Both curves end at the end flow. The system curve solves the
+    ' model with the pump set to each flow: the head it needs is 50 ft + 2 x 17.16 ft = 84.32 ft
+    ' at 500 gal/min (f = 0.01715, V = 5.674 ft/s) and 50 + 2 x 52.87 = 155.73 ft at 900; the
+    ' pump, set to run at 90% of its speed, gives 0.9^2 x 150 - 0.0001 Q^2 = 96.5 ft at 500
+    ' gal/min. Edit|Copy Graph Data heads the points of each curve with its legend; the
+    ' full-speed curve comes before the one at the pump's own speed.
     <Fact>
     Public Sub PumpAgainstSystemCurveByRepeatedSolves()
         Try
@@ -189,6 +189,7 @@ Public Class PumpTests
                 Dim PumpEnd() As Double = Points(1).Last, Meeting() As Double = Points(0)(4)
                 Assert.Equal(784.7, PumpEnd(0), 0.5) : Assert.Equal(88.42, PumpEnd(1), 0.05)
                 Assert.Equal(653.9, Meeting(0), 0.5) : Assert.Equal(107.24, Meeting(1), 0.05)
+                Assert.Equal(PumpEnd(0), Points(0).Last()(0), 0.5)
                 F.opt_PvSFlowRangeUser.Checked = True
                 F.txt_PvSFlowStart.Text = "100" : F.txt_PvSFlowEnd.Text = "1000" : F.cmb_PvSDataPoints.Text = "10"
                 ' The flow range boxes stand beside their label, on its line.
@@ -201,6 +202,7 @@ Public Class PumpTests
             Assert.Equal(500.0, System(4)(0), 3)
             Assert.Equal(84.32, System(4)(1), 0.05)
             Assert.Equal(155.73, System(8)(1), 0.05)
+            Assert.Equal(1000.0, System.Last()(0), 3)
             Assert.Equal(96.5, Pump(4)(1), 2)
             ClickMenu("Window", "Graph Results")
             ClickMenu("Edit", "Copy Graph Data")
