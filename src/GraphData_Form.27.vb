@@ -324,7 +324,7 @@ Partial Friend Class GraphData_Form
                     NumOfObjs = NumOfObjs + 1
                 Next
                 'Add MAX/MIN Design Alert series to data series
-                Dim AlertsVisible() As Boolean = CType(CHK_TransientPipeDesignAlerts.Tag, Boolean())
+                Dim AlertsVisible() As Boolean = CType(chk_TransientJunctionsDesignAlerts.Tag, Boolean())
                 ' Max and Min alerts are checked separately. Each one present takes the next slot,
                 ' and its series is hidden or shown by the Y1 flag.
                 If MaxDesignAlertExistsY1 Then
