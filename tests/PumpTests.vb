@@ -214,6 +214,24 @@ Public Class PumpTests
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
         End Try
+        ' Several pumps on the window's own flow range: it runs to 1.2 times the ticked pumps' flow.
+        ' J4 (200 - 0.0001 Q^2) beside J3 gives 805 gal/min; J3, made a bleed pump, is not listed.
+        RunTests.BuildModel({RunTests.Reservoir(1, 50), RunTests.Reservoir(2, 100), CurvePump(3, 150, -0.0001!), CurvePump(4, 200, -0.0001!)}, {RunTests.SteelPipe(1, 1, 3), RunTests.SteelPipe(2, 3, 2), RunTests.SteelPipe(3, 1, 4), RunTests.SteelPipe(4, 4, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            JctObj(3).JPump.PumpCategory = pumpcategoryEnum.BLEED
+            Using F As New GraphData_Form
+                F.Init() : F.ReInit() : F.Show(FORMMDI)
+                F.tab_Specs.SelectedTabPage = F.tab_PvS
+                F.cmb_PvSCurveType.SelectedIndex = 1
+                F.chklst_PvSMultiplePumps.SetItemChecked(0, True)
+                F.opt_PvSFlowRangeUser.Checked = True : F.opt_PvSFlowRangeAutomatic.Checked = True
+                Assert.Equal("966", F.txt_PvSFlowEnd.Text)
+            End Using
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
     End Sub
 
     ' Job 30: with the pipe table in front and all its cells selected, Copy puts the table on the
