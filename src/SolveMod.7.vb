@@ -138,7 +138,7 @@ Partial Module SolveMod
                             'use relative time response curve
                             Interp = SteadyValue * CVTemp
                         ElseIf Junc.PctDependentValues = 2 And AlwaysUseAbsolute = False Then
-                            Interp = Junc.JValve.OpenPctInfo.GetInterpolatedValue(CVTemp * 100, UseYCol, True, False, 0)
+                            Interp = Junc.JValve.OpenPctInfo.GetInterpolatedValue(CVTemp * 100, If(UseYCol = 2, 3, UseYCol), True, False, 0)
                         Else
                             Interp = CVTemp
                             'Convert from flow and pressure types
