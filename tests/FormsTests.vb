@@ -495,6 +495,8 @@ Public Class FormsTests
         Assert.Equal("kg/m3", SandCopy.DensityUnits)
         Assert.Equal(2650.0!, SandCopy.DensityConstant(0))
         Assert.Equal(Sand.BuildSolidsString(), SandCopy.BuildSolidsString())
+        ' A solid just added, with no constants yet, reads a density of 0.
+        Assert.Equal(0!, New Solid().GetDensityValue(70))
     End Sub
 
     ' Job 49: raw data sets and their references go through the model file's sections and come
