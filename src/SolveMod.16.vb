@@ -703,7 +703,7 @@ Partial Module SolveMod
                     Else
                         If Value > GetSpecialOutputFlags(0, True) Then
                             OutValue = Value
-                            TempArray(j) = ConvertTemperature(OutValue, "deg. R", Units)
+                            If ConvertUnits Then TempArray(j) = ConvertTemperature(OutValue, "deg. R", Units) Else TempArray(j) = OutValue
                         Else
                             TempArray(j) = Value
                         End If
