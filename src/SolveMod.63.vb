@@ -227,7 +227,7 @@ Partial Module SolveMod
                         'Bug6926
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(2) * DensityRatioRightToSideBr)
                         ' Not clamped, and used only for the pipe 1 coefficient.
-                        FlowRatioCommonToRightBr = Abs(FlowPipeTee(1) / FlowPipeTee(2) * DensityRatioRightToSideBr)
+                        FlowRatioCommonToRightBr = Abs(FlowPipeTee(1) / FlowPipeTee(2) * PipeObj(Secndindex).rho / PipeObj(PipeIndexCombBranch).rho)
 
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then
                             FlowRatioFinalToRightBr = FlowRatioLimit
