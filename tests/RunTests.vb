@@ -93,6 +93,18 @@ Public Class RunTests
             Dim F As Double = f_factor(1, PipeObj(1).OutputFlowPipe, -1.0#, False, -1.0F, True, -1.0F)
             Assert.Equal(0.01634, F, 4)
             Assert.Equal(21.63, F * 1000 / 0.5 * 62.3 * V ^ 2 / 2 / 32.174 / 144, 1)
+
+            ' Allowed just the flow iterations it needs, the run converges on the last of them.
+            Dim Needed As Integer = TotalFlowIterations
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+            BuildModel({Reservoir(1, 100), Reservoir(2, 50)}, {SteelPipe(1, 1, 2)})
+            ComponentData.SolutionData.MaxIterations = Needed
+            Using New DialogAnswerer With {.Answering = Sub(W As Form) If W IsNot FORMSolutionProgress Then W.DialogResult = DialogResult.OK}
+                RunAndViewOutput()
+            End Using
+            Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
+            Assert.Equal(Needed, TotalFlowIterations)
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
