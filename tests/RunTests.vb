@@ -93,6 +93,12 @@ Public Class RunTests
             Dim F As Double = f_factor(1, PipeObj(1).OutputFlowPipe, -1.0#, False, -1.0F, True, -1.0F)
             Assert.Equal(0.01634, F, 4)
             Assert.Equal(21.63, F * 1000 / 0.5 * 62.3 * V ^ 2 / 2 / 32.174 / 144, 1)
+            ' A pipe of two length segments whose solution aborted has only flag values: no minimum
+            ' static pressure is reported for it.
+            PipeObj(1).NumLengthSegments = 2 : PipeObj(1).SolutionStatus = SolverStatusEnum.statusAbort3
+            FORMOutput.LST_GeneralOutput.Items.Clear()
+            GetType(SolveMod).GetMethod("DispGenPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
+            Assert.DoesNotContain("Minimum Static Pressure", String.Join(vbLf, FORMOutput.LST_GeneralOutput.Items.Cast(Of Object)))
 
             ' Allowed just the flow iterations it needs, the run converges on the last of them.
             Dim Needed As Integer = TotalFlowIterations
