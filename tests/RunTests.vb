@@ -315,6 +315,16 @@ Public Class RunTests
             Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
             Assert.Equal(566.8, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 1.0)
             Assert.Equal(2.78, DP_Jct(2), 2)
+            ' A balanced counter-flow exchanger, 500 to 550 deg. R against 600 to 550, has equal end
+            ' differences of 50 deg. R, which are its log mean temperature difference.
+            If J.JHeatExch IsNot Nothing Then
+                PipeObj(1).OutputTemperatureStag(2) = 500 : PipeObj(2).OutputTemperatureStag(1) = 550
+                With J.JHeatExch
+                    .HexType = HeatExchanger.HeatExchangerType.BasedOnCounterFlow
+                    .SecondInletTempSolver = 600 : .HeatRateSolver = 1000 : .HexCSecond = 20
+                End With
+                Assert.Equal(50.0!, GetType(SolveMod).GetMethod("GetLMTDHex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {2}))
+            End If
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
