@@ -150,7 +150,7 @@ Partial Friend Class ComponentData
         rvtPRESSURE_REGULATING = 1
     End Enum
 
-    ''' <summary>Limits and script settings read by the solver (SolveMod.104 imports these).</summary>
+    ''' <summary>Limits and script settings read by the solver (SolveMod.DebugOutput imports these).</summary>
     Public Class UserLimits
     End Class
     Public Class ScriptData

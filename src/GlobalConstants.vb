@@ -10,7 +10,7 @@ Public Module GlobalConstants
     Public Const CHEMPAKTYPE As Integer = 2
     Public Const FIXEDMIXTURE As Integer = 3
 
-    '//** ViscosityData.wa: 0 Newtonian; 4 and 8 the two Hedstrom forms (SolveMod.42); 5 settling slurry
+    '//** ViscosityData.wa: 0 Newtonian; 4 and 8 the two Hedstrom forms (SolveMod.PipeOutputVars); 5 settling slurry
     Public Const MIXTURE_VISCOSITY As Integer = 1
     Public Const BINGHAM_PLASTIC As Integer = 4
     Public Const HERSCHEL_BULKLEY As Integer = 8

@@ -379,7 +379,7 @@ Partial Public Module GlobalDeclarations
 
 
 
-    ' PD_FlowrateType 1 and 2 are entered as percent speed (Pump.19).
+    ' PD_FlowrateType 1 and 2 are entered as percent speed (Pump.TakeoffAndImpeller).
     Public Enum PD_FlowrateTypeEnum
         PDFlowrate
         PDSpeed
@@ -445,7 +445,7 @@ Partial Public Module GlobalDeclarations
         FixedCompressionRatio
     End Enum
 
-    ' PumpType 0 is a pump curve, 1 a fixed volumetric flow and 2 a fixed mass flow (GraphData_Form.17).
+    ' PumpType 0 is a pump curve, 1 a fixed volumetric flow and 2 a fixed mass flow (GraphData_Form.SinglePumpEfficiency).
     Public Enum PumpTypeEnum
         Curve
         FlowRate
@@ -536,7 +536,7 @@ Partial Public Module GlobalDeclarations
         Head
     End Enum
 
-    ' AbsoluteTime 0 is absolute time; 1 and above are tied to events (Pump.12, Pump.14).
+    ' AbsoluteTime 0 is absolute time; 1 and above are tied to events (Pump.PopUp, Pump.PropertiesOK).
     Public Enum TimeTypeEnum
         ATAbsolute
         ATEventTime1Only
@@ -576,7 +576,7 @@ Partial Public Module GlobalDeclarations
         valveSourceDarby3K = 2
     End Enum
 
-    ' A pump's TransientSpecialCondition: 1 ignores the transient data (Pump.4).
+    ' A pump's TransientSpecialCondition: 1 ignores the transient data (Pump.SolverTransfer).
     Public Enum TransientSpecialCondition
         SpecialConditionNA = -1
         SpecialConditionNone
@@ -597,7 +597,7 @@ Partial Public Module GlobalDeclarations
         Single_line
     End Enum
 
-    ' A control valve's ValveState 1 holds it closed (SolveMod.30).
+    ' A control valve's ValveState 1 holds it closed (SolveMod.SolverLegObjects).
     Public Enum wqControlStatus
         STATUS_OPEN
         STATUS_CLOSED

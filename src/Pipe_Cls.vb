@@ -471,7 +471,7 @@ Public Class Pipe_Cls
     Public DesignFactorLosses As Single = 1.0!
     Public DesignFactorHeatTransfer As Single = 1.0!
     Public ViscosityData As New ViscosityModelData
-    ' Solver working values set up once per run (SolveMod.18).
+    ' Solver working values set up once per run (SolveMod.PumpSumTextOnlyVars).
     Public RelativeRoughness As Double
     Public ReynoldsConstant As Double
     Public TransLaminar_MassFlow As Double

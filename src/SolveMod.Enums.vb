@@ -395,7 +395,7 @@ Partial Module SolveMod
         SolutionComplete = 2
     End Enum
     Public Enum SolutionStatusEnum
-        ' 0 is solved, and the leg walk marks junctions up to 10 (SolveMod.57); a failure lies above.
+        ' 0 is solved, and the leg walk marks junctions up to 10 (SolveMod.LegPressures); a failure lies above.
         JctSolutionFailure = 11
         JctSolved = 1
         JctSolvedNothingSet = 2
@@ -407,7 +407,7 @@ Partial Module SolveMod
     Public Enum SolveOKEnum
         SolOK = 0
     End Enum
-    ''' <summary>A pipe's SolutionStatus with part of its solution missing: all of it, the inlet end or the outlet end (SolveMod.10, .42).</summary>
+    ''' <summary>A pipe's SolutionStatus with part of its solution missing: all of it, the inlet end or the outlet end (SolveMod.PipeHTOutput, .PipeOutputVars).</summary>
     Public Enum SolverStatusEnum
         statusAbort3 = 8
         statusCutSegment = 10

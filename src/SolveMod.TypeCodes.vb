@@ -511,7 +511,7 @@ Partial Module SolveMod
     End Enum
 #End Region
 
-#Region "Loss correlation modes (SolveMod.59)"
+#Region "Loss correlation modes (SolveMod.SolutionControl)"
     Friend Const Eq1Mode As Integer = 1
     Friend Const Eq2Mode As Integer = 2
     Friend Const Eq4Mode As Integer = 4
