@@ -47,7 +47,7 @@ Partial Module Output_Mod
         StartedInModelDataFile = False
         FirstTime = False
         Dim ModelDataAdded As Boolean = False
-        Dim OutputPrinted As Boolean = False ' TFS Bug 6973 - Sizing Summary Ordering lost in Output File
+        Dim OutputPrinted As Boolean = False ' Keeps the sizing summary's order in the output file
 
         ' PrimaryWindowActive picks the starting window: 2 is the input window and 3 the output
         ' window. Any other value keeps the output form's PrintFormat, which was read when
@@ -159,7 +159,7 @@ Repeat:
                             ' Print file reference
                             PrintLine(FNum, ComponentData.OutputData.OutputReference)
                             PrintLine(FNum, "")
-                            OutputPrinted = True 'TFS Bug 6973 - Sizing Summary Ordering lost
+                            OutputPrinted = True
                         End If
                     End If
                 End If
@@ -322,7 +322,7 @@ ExitFor:
         ' The file handle from FreeFile is released only here, and only when the export reaches
         ' this point.
         FileClose(FNum)
-        ' TFS Bug 6973 - Sizing Summary Ordering lost in Output File --------------------------------
+        ' The sizing summary's order in the output file --------------------------------
         '      The Sizing Summary section will export to the Output File after Model Data File by default when
         '      an Automated Design is Used. To reduce conflicts with other code this KB will add a new section to
         '      the end of the exported file with the Sizing Summary styled as per the default placement.

@@ -13,7 +13,7 @@ Partial Module SolveMod
     ''' </summary>
     Friend Sub DispAppliedStandards(ByRef LocalListBox As ListBox)
         '----------------------------------------------------------------
-        ' BUG 4394 - Try to give some information about what standards have been applied to the solve. Try to make it
+        ' Try to give some information about what standards have been applied to the solve. Try to make it
         ' generic enough not to require constant updating for new standards, but specific where there are options in 
         ' features.
         ' Seems like this should be done as a layer on top of the other output documents, rather than deeply integrated

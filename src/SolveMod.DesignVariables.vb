@@ -11,7 +11,6 @@ Partial Module SolveMod
         Dim ResetSpecialChange, TankFound, MapKnownFlowsTransient As Boolean
         Dim LegIndex As Integer
         Dim PresCtrlJctChanged, SprayMayHaveReturnFlow As Boolean
-        'added for Bug #6283
         Dim JctHasFixedVar(MaxJctIndex) As Boolean
         ResetSpecialChange = False
         TankFound = False
@@ -413,7 +412,7 @@ Partial Module SolveMod
                                 If CdASpray > 0 And JctObj(JctNo).SpecialConditionSolver = 1 Then    'watch for transition from passive path to spray path
                                     JctObj(JctNo).SpecialConditionSolver = 0
                                     ResetSpecialChange = True
-                                    SprayMayHaveReturnFlow = True  'this condition was used prior to 4/13/13, when this code was changed for Bug #5152 and 5153
+                                    SprayMayHaveReturnFlow = True  'this condition was used prior to 4/13/13
                                     'set boolean to reset rspray in spray output junction; this is needed when sign on Rspray has been changed, forcing branch to be redone, in output code
                                     'bug fix #4825; if the neg candidate is not reset, the resulting sign isn't updated in aa_k after switching to spray candidate
                                     JctHasFixedVar(JctNo) = True
@@ -423,7 +422,7 @@ Partial Module SolveMod
                                     'this causes special condition variable to be reset; spray jct causes a rtn err if Rspray <= 0 and the condition is not also set to zero
                                     JctObj(JctNo).SpecialConditionSolver = 1
                                     ResetSpecialChange = True
-                                    SprayMayHaveReturnFlow = True  'this condition was used prior to 4/13/13, when this code was changed for Bug #5152 and 5153
+                                    SprayMayHaveReturnFlow = True  'this condition was used prior to 4/13/13
                                     'set boolean to reset rspray in spray output junction; this is needed when sign on Rspray has been changed, forcing branch to be redone, in output code
                                     'bug fix #4825; if the neg candidate is not reset, the resulting sign isn't updated in aa_k after switching to spray candidate
                                     JctHasFixedVar(JctNo) = True

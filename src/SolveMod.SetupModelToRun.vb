@@ -98,7 +98,7 @@ Partial Module SolveMod
             ' And does not short-circuit. IsSubmergedPump and Is_Exit_Type run for every junction
             ' that reaches these tests, whatever its type.
             ElseIf .JctType = 17 And IsSubmergedPump(JctIndex) Then
-                '04292010 issue 418, submerged pumps are boundaries
+                ' submerged pumps are boundaries
                 IsJctAPressTypeBoundary = True
             ElseIf (.JctType = 8 Or .JctType = 12) And Is_Exit_Type(JctIndex) Then
                 IsJctAPressTypeBoundary = True
@@ -107,7 +107,7 @@ Partial Module SolveMod
             ElseIf .JctType = 21 And Is_Exit_Type(JctIndex) And .GetJctState <> jctstatusEnum.jctstatusClosed And .SpecialCondition <> 5 Then
                 IsJctAPressTypeBoundary = True
             ElseIf .JctType = 16 Then
-                '01102011 issue 606, sprays are boundary pressure but not if closed
+                ' sprays are boundary pressure but not if closed
                 If SprayJctIsOpen(JctIndex) Then IsJctAPressTypeBoundary = True
             ElseIf .JctType = 28 Then
                 'weirs

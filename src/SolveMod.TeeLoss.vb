@@ -43,7 +43,7 @@ Partial Module SolveMod
 
         'The following variable is used to prevent the flows in the main tee
         'from becoming so small that we lose too many significant digits in the
-        'calculation.  This was Bug 852.
+        'calculation.
         Dim FlowRatioLimit As Single
         ' Only a user value from 0 to 0.1 is taken, and anything else, including negatives, falls
         ' back to 0.001. Because the limit never exceeds 0.1, the later cap at 1 can never undo
@@ -95,7 +95,6 @@ Partial Module SolveMod
                         ' velocity. Example: Q3/Q1 = 0.5 with rho1 = 2 and rho3 = 1 gives a volume
                         ' ratio of 1.0.
                         DensityRatioSideToRightBr = PipeObj(FinalBranchIndex).rho / PipeObj(Thirdindex).rho
-                        'Bug6926
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(1) * DensityRatioSideToRightBr)
                         ' This ratio is not clamped and feeds only the pipe 2 coefficient. It does
                         ' not depend on FlowPipeTee(3), so computing it before the clamp changes
@@ -156,7 +155,7 @@ Partial Module SolveMod
                         TeeAreaChangeLoss = 0
                     Else
                         Dim SidePipe As Integer = Secndindex
-                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho                    'Bug6926
+                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(2) * DensityRatioSideToRightBr)
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then
                             FlowRatioFinalToRightBr = FlowRatioLimit
@@ -224,7 +223,6 @@ Partial Module SolveMod
                         Dim VelInFinalBranch As Single = FlowPipeTee(2) / (PipeObj(FinalBranchIndex).Area(diaChangeEnum.diaSolverReduced) * PipeObj(FinalBranchIndex).rho)
                         ' Same volume-flow correction as the other patterns, here rho2/rho3.
                         Dim DensityRatioRightToSideBr As Single = PipeObj(Secndindex).rho / PipeObj(Thirdindex).rho
-                        'Bug6926
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(2) * DensityRatioRightToSideBr)
                         ' Not clamped, and used only for the pipe 1 coefficient.
                         FlowRatioCommonToRightBr = Abs(FlowPipeTee(1) / FlowPipeTee(2) * PipeObj(Secndindex).rho / PipeObj(PipeIndexCombBranch).rho)
@@ -267,7 +265,7 @@ Partial Module SolveMod
                         TeeAreaChangeLoss = 0
                     Else
                         Dim SidePipe As Integer = PipeIndexCombBranch
-                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho                    'Bug6926
+                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(1) * DensityRatioSideToRightBr)
                         ' The cap runs before the lower clamp here, unlike in the other patterns.
                         ' The result is the same because FlowRatioLimit is at most 0.1.
@@ -363,7 +361,7 @@ Partial Module SolveMod
 
         'The following variable is used to prevent the flows in the main tee
         'from becoming so small that we lose too many significant digits in the
-        'calculation.  This was Bug 852.
+        'calculation.
         Dim FlowRatioLimit As Single
         If UserMinFlowSplit >= 0 And UserMinFlowSplit <= 0.1 Then
             FlowRatioLimit = UserMinFlowSplit
@@ -398,7 +396,6 @@ Partial Module SolveMod
                         Dim FinalBranchIndex As Integer = PipeIndexCombBranch
                         Dim VelInFinalBranch As Single = FlowPipeTee(1) / (PipeObj(FinalBranchIndex).Area(diaChangeEnum.diaSolverReduced) * PipeObj(FinalBranchIndex).rho)
                         DensityRatioSideToRightBr = PipeObj(FinalBranchIndex).rho / PipeObj(Thirdindex).rho
-                        'Bug6926
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(1) * DensityRatioSideToRightBr)
 
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then
@@ -432,7 +429,7 @@ Partial Module SolveMod
                     Else
 
                         Dim SidePipe As Integer = Secndindex
-                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho                    'Bug6926
+                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(2) * DensityRatioSideToRightBr)
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then
                             FlowRatioFinalToRightBr = FlowRatioLimit
@@ -502,7 +499,6 @@ Partial Module SolveMod
                         Dim FinalBranchIndex As Integer = Secndindex
                         Dim VelInFinalBranch As Single = FlowPipeTee(2) / (PipeObj(FinalBranchIndex).Area(diaChangeEnum.diaSolverReduced) * PipeObj(FinalBranchIndex).rho)
                         Dim DensityRatioRightToSideBr As Single = PipeObj(Secndindex).rho / PipeObj(Thirdindex).rho
-                        'Bug6926
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(2) * DensityRatioRightToSideBr)
 
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then
@@ -534,7 +530,7 @@ Partial Module SolveMod
                         TeeStraightLoss = 0
                     Else
                         Dim SidePipe As Integer = PipeIndexCombBranch
-                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho                    'Bug6926
+                        DensityRatioSideToRightBr = PipeObj(SidePipe).rho / PipeObj(Thirdindex).rho
                         FlowRatioFinalToRightBr = Abs(FlowPipeTee(3) / FlowPipeTee(1) * DensityRatioSideToRightBr)
 
                         If FlowRatioFinalToRightBr < FlowRatioLimit Then

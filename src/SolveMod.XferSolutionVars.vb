@@ -359,7 +359,7 @@ Partial Module SolveMod
                             Else
                                 WorkingPipeIndex = JctObj(OurJct).PipeIndex(1)
                             End If
-                            DP = PipeObj(WorkingPipeIndex).OutputPressureStag(1) - JP.PumpControlPressure(DynPressureInPipe_Fathom(PipeObj(InPipe).OutputFlowPipe, InPipe)) 'bug 3198
+                            DP = PipeObj(WorkingPipeIndex).OutputPressureStag(1) - JP.PumpControlPressure(DynPressureInPipe_Fathom(PipeObj(InPipe).OutputFlowPipe, InPipe))
                         ElseIf (JctObj(OurJct).JctType = JunctionCommon.JctTypeEnum.jctPump) And (Not JctIsFlowPump(OurJct)) Then
                             If JctObj(OurJct).JPump.PumpCategory = Pump.PumpCategoryEnum.PumpAsTurbine Then
                                 DP = PumpAsTurbineDP(OurJct, PipeObj(WorkingPipe).OutputFlowPipe, -1, False)
