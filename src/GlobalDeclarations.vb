@@ -227,9 +227,10 @@ Partial Public Module GlobalDeclarations
         MassFlow
         Volumetric
         Gravimetric
-        VOLFLOWTYPE
-        MASSFLOWTYPE
-        TYPE_VOLFLOW
+        ' A heat exchanger's HeatRateFlowType: volume flow (cfs) or mass flow (lbm/s), as EnergyRateFlowUnits_Enum
+        VOLFLOWTYPE = 0
+        MASSFLOWTYPE = 1
+        TYPE_VOLFLOW = 7
         TYPE_MASSFLOW
         TYPE_VELOCITY
         ' SolutionData.FlowType, how flow convergence is judged: absolute change, relative change, either, both
