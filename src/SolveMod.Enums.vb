@@ -325,8 +325,9 @@ Partial Module SolveMod
     Public Enum ReferencePressureEnum
         GaugePressures = 0
     End Enum
+    ''' <summary>The pipe end of a pipe's reference pressure: 1 its inlet, 2 its outlet (as FindPipeEndpoint).</summary>
     Public Enum RefPressureLocationEnum
-        DownStream = 0
+        DownStream = 2
     End Enum
     Public Enum RelaxationTypeEnum
         AUTORELAX = 0
