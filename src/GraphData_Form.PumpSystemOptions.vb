@@ -552,7 +552,7 @@ Partial Friend Class GraphData_Form
 
         If opt_PvSFlowRangeAutomatic.Checked = True Then
             txt_PvSFlowStart.Text = "0"
-            Dim i, count As Integer
+            Dim i As Integer
             Dim FlowEnd As Single
             With txt_PvSFlowEnd
                 Select Case cmb_PvSCurveType.SelectedIndex
@@ -575,13 +575,11 @@ Partial Friend Class GraphData_Form
 
                     Case 1  'multiple pumps are activated
                         FlowEnd = 0.0#
-                        count = 0
                         With chklst_PvSMultiplePumps
                             For i = 0 To .Items.Count - 1
                                 ' Each checked item's pump tag is mapped back to its PumpData
                                 ' index. The curve ends of checked pumps add up. Example: 500 and 300
                                 ' give an end flow of 800.
-                                count = count + 1
                                 If .GetItemChecked(i) = True Then
                                     FlowEnd = FlowEnd + (PumpData(GetPumpDataIndexFromJctTag(CInt(.Items(i).Value))).FlowEndOfCurve)
                                 End If
@@ -592,10 +590,8 @@ Partial Friend Class GraphData_Form
                         'this is the smart single control valve active option.  essentially assume the user wants the 
                         'ordinate to agree with the operating condition of the open branch.
                         FlowEnd = 0.0#
-                        count = 0
                         With chklst_PvSMultiplePumps
                             For i = 0 To .Items.Count - 1
-                                count = count + 1
                                 If .GetItemChecked(i) = True Then
                                     ' Only the first checked item counts toward the end flow.
                                     FlowEnd = FlowEnd + (PumpData(GetPumpDataIndexFromJctTag(CInt(.Items(i).Value))).FlowEndOfCurve)
