@@ -716,12 +716,10 @@ Friend Class AnnotationMgr_Cls
 
             If .ImageIndex(e_ModelViews.VR) > 0 Then
                 If mvarNumVRAnnotObj > 1 Then
-                    TotalCount = 0
-                    If TotalCount = 0 Then
-                        For TotalCount = 1 To mvarNumAnnotations
-                            If mvarAnnotate(TotalCount).ImageIndex(2) = mvarNumVRAnnotObj Then Exit For
-                        Next
-                    End If
+                    ' The search starts afresh, whatever the workspace search above found.
+                    For TotalCount = 1 To mvarNumAnnotations
+                        If mvarAnnotate(TotalCount).ImageIndex(2) = mvarNumVRAnnotObj Then Exit For
+                    Next
 
                     If TotalCount > 0 And TotalCount <= mvarNumAnnotations Then
                         If TotalCount <> AnnotationNumber Then
