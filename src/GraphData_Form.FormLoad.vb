@@ -366,7 +366,7 @@ Partial Class GraphData_Form
                 If Modal Then Close()
             End If
         Catch ex As Exception
-            MessageBox.Show(ex.Message)
+            ShowMessage(ex, Me, "")
         Finally
             FORMMDI.GraphList.GraphProcessEnd(False, False)
         End Try
