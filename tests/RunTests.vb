@@ -40,6 +40,8 @@ Public Class RunTests
         Using Clicker As New Timer With {.Interval = 100}
             AddHandler Clicker.Tick, Sub()
                                          If FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then
+                                             ' One click, as a user gives: the window closes only once the click's handler has returned.
+                                             Clicker.Stop()
                                              If Cancel Then FORMSolutionProgress.BTN_Cancel.PerformClick() Else FORMSolutionProgress.BTN_ViewOutput.PerformClick()
                                          End If
                                      End Sub
