@@ -34,12 +34,15 @@ Public Class RunTests
         ProjectName = "RunTests.fth" : ProjectPathName = Path.Combine(Path.GetTempPath(), ProjectName)
     End Sub
 
-    ' The main window's Run Model; once the run window offers the output, its Output button (or
-    ' with Cancel its Cancel button).
+    ' The main window's Run Model; OK where it first asks to clear the model's results, then, once
+    ' the run window offers the output, its Output button (or with Cancel its Cancel button).
     Friend Shared Sub RunAndViewOutput(Optional ByVal Cancel As Boolean = False)
         Using Clicker As New Timer With {.Interval = 100}
             AddHandler Clicker.Tick, Sub()
-                                         If FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then
+                                         Dim Prompt As General_RadioButtons_Form = Application.OpenForms.OfType(Of General_RadioButtons_Form).FirstOrDefault(Function(F) F.Modal AndAlso F.DialogResult = DialogResult.None)
+                                         If Prompt IsNot Nothing Then
+                                             Prompt.BTN_OK.PerformClick()
+                                         ElseIf FORMSolutionProgress IsNot Nothing AndAlso FORMSolutionProgress.Visible AndAlso FORMSolutionProgress.BTN_ViewOutput.Enabled Then
                                              ' One click, as a user gives: the window closes only once the click's handler has returned.
                                              Clicker.Stop()
                                              If Cancel Then FORMSolutionProgress.BTN_Cancel.PerformClick() Else FORMSolutionProgress.BTN_ViewOutput.PerformClick()
