@@ -408,7 +408,7 @@ Partial Module SolveMod
                 ' velocity itself.
                 VALUE = MIN_DR(VelocityMetric, VMax)
 
-                Turbulent_f = CType(TScale * c * (VALUE ^ y) * (m_text_temp ^ z) * (DIAMETER ^ DC), Single)
+                Turbulent_f = CType(TScale * c * (VALUE ^ y) * (m_text_temp ^ a) * (DIAMETER ^ z), Single)
 
                 ' Multiplying by 2 * g * D / v^2, with g = 32.17404 ft/s^2, turns the correlation
                 ' result into a Darcy factor in feet units.

@@ -48,4 +48,23 @@ Public Class ModelTests
         Assert.Equal(8.0!, PipeObj(1).IDInput)
         Assert.Equal(Child, Mgr.CurrentNumber)
     End Sub
+
+    ' Pulp stock below its critical velocity (Duffy, pulp type 0): head loss per 100 of length
+    ' K C^alpha V^beta D^gamma = 5.3 x 3^1.85 x 1^0.36 x 1.524^-1.34 = 23.00 at 3 % consistency
+    ' and 1 m/s in a 6 inch pipe (D taken as 3.048 x its 0.5 ft), as a Darcy factor
+    ' 23.00 x 2 x 32.174 x 0.5 / 3.2808^2 / 100 = 0.6875.
+    <Fact>
+    Public Sub PulpStockFrictionTakesConsistencyAndPipeSize()
+        Dim Kept As ViscosityModelData = ComponentData.SystemData.ViscosityData
+        Try
+            PipeObj = {Nothing, MakePipe(1, 1, 2, 6)}
+            PipeObj(1).rho = 62.3 : PipeObj(1).ViscosityData.ViscosityModelIndex = ViscosityModels.Vriend
+            ComponentData.SystemData.VariableProperties = 0
+            ComponentData.SystemData.ViscosityData = New ViscosityModelData
+            ComponentData.SystemData.ViscosityData.SetValue(1, 3) : ComponentData.SystemData.ViscosityData.SetValue(2, 1)
+            Assert.Equal(0.6875, f_factor(1, 3.28084 * PipeObj(1).Area * 62.3), 3)
+        Finally
+            ComponentData.SystemData.ViscosityData = Kept
+        End Try
+    End Sub
 End Class
