@@ -1077,7 +1077,7 @@ Handler:
             'override bulk modulus is present and when set is used regardless of bulk modulus input
             GetBulkModulusValue = Me.OverrideBulkModulusValue
             If OverrideBulkModulusUnits <> BulkModulusUnits Then
-                GetBulkModulusValue = GetBulkModulusValue * Convert_To_lbm_ft3(OverrideBulkModulusUnits) * Convert_From_lbm_ft3(BulkModulusUnits)
+                GetBulkModulusValue = GetBulkModulusValue * Convert_To_psid(OverrideBulkModulusUnits) * Convert_From_psid(BulkModulusUnits)
             End If
         Else
 

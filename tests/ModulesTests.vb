@@ -45,6 +45,9 @@ Public Class ModulesTests
         Assert.Equal(60.0#, Units_Mod.GetConversionFactor(UnitTypeEnum.utTime, "minutes", "seconds"), 9)
         Assert.True(CommonStrings.UnitsExist("kPa (g)"))
         Assert.False(CommonStrings.UnitsExist("furlongs"))
+        ' A solid's bulk modulus given over in MPa reads in the solid's own kPa.
+        Dim Sand As New Solid With {.BulkModulusUnits = "kPa", .OverrideBulkModulusFlag = 1, .OverrideBulkModulusValue = 200, .OverrideBulkModulusUnits = "MPa"}
+        Assert.Equal(200000.0, Sand.GetBulkModulusValue(70), 1)
     End Sub
 
     <Fact>
