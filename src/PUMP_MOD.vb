@@ -196,7 +196,7 @@ Partial Friend Class Pump
             ' GetPumpDP.
             If PumpType = PumpCurveModels.ConstantHP Or PumpType = PumpCurveModels.ConstantKWHP Then
                 ' BHPpsi = H/P,ft * mdot/parallels , so for element need to adjust for # of series
-                BHPpsi = PressureRiseSolver / NumberSeriesPumps * GetHtoP() * mdotpump
+                BHPpsi = PressureRiseSolver / NumberSeriesPumps / GetHtoP() * mdotpump
                 BHPsolved = BHPpsi * 0.00128506746
                 ' With nominal efficiency zero or negative the result stays hydraulic power rather
                 ' than shaft power, and no division by zero occurs.

@@ -93,6 +93,12 @@ Public Class PumpTests
             Assert.Equal(5.778, CDbl(Row("NPSHR (feet)")), 0.005)
             Assert.Equal(79.0, CDbl(Row("Overall Efficiency (Percent)")), 0.05)
             Assert.Equal(15.87, CDbl(Row("Overall Power (Btu/s)")), 0.02)
+            ' A constant-power pump giving that rise at that flow, 0.79 efficient, takes the same:
+            ' 46.45 psid is 107.36 ft of water, at 654.5 gal/min = 90.85 lbm/s.
+            With JctObj(3).JPump
+                .PumpType = PumpCurveModels.ConstantHP : .PressureRiseSolver = 46.45 : .NominalEfficiencyDecimal = 0.79!
+                Assert.Equal(15.87, .GetPumpPower(CSng(654.5 / 448.831 * 62.3)), 0.02)
+            End With
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
