@@ -334,6 +334,9 @@ Partial Module SolveMod
                     If JctIndex > 0 Then
                         If JctObj(JctIndex).JTank.TankType = 0 Then
                             TempArray(OutputRow) = GetSpecialOutputFlags(OUTPUT.noData, False) 'Does not have a liquid density (constant density gas tank)
+                        Else
+                            ' Memory holds no inert gas mass, so no stale value is left in the row.
+                            TempArray(OutputRow) = GetSpecialOutputFlags(OUTPUT.noData, False)
                         End If
                     Else
                         If ValueFromOutFile > GetSpecialOutputFlags(OUTPUT.lowestFlag, True) Then
