@@ -640,10 +640,10 @@ Partial Module SolveMod
                 Next
             Case OutputType.outputTypeInAccEnergy
                 If ConvertUnits Then
-                    Factor = Convert_From_Btu_p_s(Units)
+                    Factor = Convert_From_kW_hr(Units) * Convert_To_kW_hr("Btu")
                 End If
-                ' Same rules as the accumulated volume case, with Factor taken from
-                ' Convert_From_Btu_p_s.
+                ' Same rules as the accumulated volume case, with Factor turning the Btu total
+                ' into the energy unit.
                 For j = startindex To endindex
                     GetHexSumJctIndexOrValueFromOutFile(Index, j, RowHexIndex, OutType, TimeStep, LocalUseOutput, JctIndex, Value)
                     If FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeSteady Then
