@@ -126,7 +126,7 @@ Partial Module SolveMod
                                 If ParamID <> 0 And bTriggerFound = False Then
                                     Units = .Units
                                     Select Case FORMMDI.AnalysisType
-                                        Case analysisTypeEnum.analysisTypeSteady
+                                        Case analysisTypeEnum.analysisTypeSteady, analysisTypeEnum.analysisTypeTransientWH
                                             If ParamID >= 0 Then
                                                 Dim HexSumJctNum(1) As Integer
                                                 HexSumJctNum(1) = Jloop
@@ -134,8 +134,9 @@ Partial Module SolveMod
                                             End If
                                             '2. get value
                                             OutputValue = OutputData(1)
-                                            ' Steady runs have one value, so the max and min used
-                                            ' for the message are that same value.
+                                            ' Steady and waterhammer runs take the current value,
+                                            ' so the max and min used for the message are that
+                                            ' same value.
                                             MaxValue = OutputValue
                                             MinValue = OutputValue
 
