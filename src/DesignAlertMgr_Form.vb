@@ -1235,13 +1235,12 @@ Friend Class DesignAlertMgr_Form
 
 	Private Sub BTN_SelectPipes_All_Click(sender As Object, e As System.EventArgs) Handles BTN_SelectPipes_All.Click
 
-		LoadFlag = True
-
 		Dim checkflag As Boolean
 		Dim checkbox As AFTCheckedListBox = LST_ShowPipesJcts
 		Dim pointer As Integer
 
 		If checkbox.Items.Count = 0 Then Exit Sub
+		LoadFlag = True
 
 		' The list is hidden during the bulk change to avoid a repaint per row. LoadFlag stops
 		' per-row handlers, and UpdateControlsOnSelection below applies everything in one full
@@ -1266,12 +1265,12 @@ Friend Class DesignAlertMgr_Form
 
 	Private Sub BTN_SelectPipes_Invert_Click(sender As Object, e As System.EventArgs) Handles BTN_SelectPipes_Invert.Click
 
-		LoadFlag = True
 		Dim checkbox As AFTCheckedListBox = LST_ShowPipesJcts
 		Dim pointer As Integer
 
 
 		If checkbox.Items.Count = 0 Then Exit Sub
+		LoadFlag = True
 
 		checkbox.Visible = False
 		For pointer = 0 To checkbox.AFTList.Count - 1
@@ -1287,12 +1286,12 @@ Friend Class DesignAlertMgr_Form
 	End Sub
 
 	Private Sub BTN_SelectPipes_None_Click(sender As Object, e As System.EventArgs) Handles BTN_SelectPipes_None.Click
-		LoadFlag = True
 		Dim checkbox As AFTCheckedListBox = LST_ShowPipesJcts
 		Dim pointer As Integer
 		Dim checkflag As Boolean
 
 		If checkbox.Items.Count = 0 Then Exit Sub
+		LoadFlag = True
 
 		checkbox.Visible = False
 
@@ -1310,12 +1309,12 @@ Friend Class DesignAlertMgr_Form
 
 	Private Sub BTN_SelectPipes_Workspace_Click(sender As System.Object, e As System.EventArgs) Handles BTN_SelectPipes_Workspace.Click
 
-		LoadFlag = True
 		Dim checkbox As AFTCheckedListBox = LST_ShowPipesJcts
 		Dim pointer As Integer
 
 		Dim checkflag As Boolean
 		If checkbox.Items.Count = 0 Then Exit Sub
+		LoadFlag = True
 
 		checkbox.Visible = False
 
@@ -1352,7 +1351,6 @@ Friend Class DesignAlertMgr_Form
 
 		If LST_ShowPipesJcts.Items.Count = 0 Then Exit Sub
 
-		LoadFlag = True
 		Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 		Dim ObjTag As Integer
 		Dim ObjIndex As Integer
@@ -1393,15 +1391,18 @@ Friend Class DesignAlertMgr_Form
             .ShowDialog() 'Based on the modal property, will halt the code here until the form is closed
             '/* retrieve the updated information from the form and load it in this form
             If FormWasCancelled(CType(inputForm, Form)) Then Exit Sub
+            LoadFlag = True
 
             ' A cancelled dialog returns before this point, leaving the list unchanged.
             LST_ShowPipesJcts.Visible = False
 
             ' Rows are matched through their Value tag with AFTListGetIndex rather than by
-            ' position, since the dialog's list and this one can hold items in a different order.
+            ' position, since the dialog's list and this one can hold items in a different order. A
+            ' row that this list does not show (the Selected view) is skipped.
             For LoopIndex = 0 To checkbox.AFTList.Count - 1
                 ObjTag = checkbox.AFTList(LoopIndex).Value
                 ObjIndex = LST_ShowPipesJcts.AFTListGetIndex(ObjTag)
+                If ObjIndex < 0 Then Continue For
                 If checkbox.GetItemChecked(LoopIndex) Then
                     LST_ShowPipesJcts.SetItemChecked(ObjIndex, True)
                 Else

@@ -29,12 +29,29 @@ Public Class FormsTests
         Using F As New DesignAlertMgr_Form
             F.Show()
             F.BTN_CreateDesignAlert.PerformClick()
+            ' All on an empty list (the model has no heat exchangers) leaves the type free to change.
+            F.CMB_DAObjectType.AFTListSetSelectedItem(ComponentData.objtypesEnum.objtypeHexSummary, True)
+            F.BTN_SelectPipes_All.PerformClick()
+            F.CMB_DAObjectType.AFTListSetSelectedItem(ComponentData.objtypesEnum.objtypePipe, True)
+            Assert.Equal(2, F.LST_ShowPipesJcts.Items.Count)
             F.TXT_DAName.Text = "Fast flow"
             F.CMB_AvailableDA.SelectedIndex = 0
             Dim Offered As String = F.CMB_AvailableDA.Text
             F.TXT_DAValue.Text = "9.2"
             F.BTN_AddDA.PerformClick()
             F.LST_ShowPipesJcts.SetItemChecked(1, True)
+            ' Special selection in the Selected view, with a pipe that the view hides ticked too, and
+            ' a cancelled one: the checked row stays and Update/Add still reads it.
+            F.OPT_DisplayPipes_Selected.Checked = True
+            Using Answers As New DialogAnswerer With {.Answering = Sub(Window)
+                                                                      CType(Window, SelectSpecial_Form).BTN_All.PerformClick()
+                                                                      CType(Window, SelectSpecial_Form).BTN_OK.PerformClick()
+                                                                  End Sub}
+                F.BTN_SelectSpecialPipes.PerformClick()
+            End Using
+            Using Answers As New DialogAnswerer(DialogResult.Cancel)
+                F.BTN_SelectSpecialPipes.PerformClick()
+            End Using
             F.BTN_UpdateAddDA.PerformClick()
             Assert.Equal(1, ComponentData.DesignAlertMgr.NumDesignAlertSets)
             Assert.Equal("Fast flow", ComponentData.DesignAlertMgr.DesignAlertSet(1).DASetName)
