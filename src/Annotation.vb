@@ -1395,7 +1395,7 @@ Friend Class Annotation
 
         TempString.Append("," & CDecimalWrite(ToSTR(ArrowAngle)))
 
-        TempString.Append("," & ImagePath)
+        TempString.Append("," & RemoveFluidComma(ImagePath, Convert.ToChar(21), False))
 
         TempString.Append("," & CDecimalWrite(ToSTR(ZOrder)))
         ' CInt(True) is -1, so these flags are written as -1 or 0.
@@ -1622,7 +1622,8 @@ Friend Class Annotation
 
         Call GetSingleData(DataString, CharIndex, SubDelimType, ArrowAngle, error_Renamed)
 
-        Call GetStringData(DataString, CharIndex, SubDelimType, ImagePath, error_Renamed, False)               'Imagepath
+        Call GetStringData(DataString, CharIndex, SubDelimType, Text1, error_Renamed, False)               'Imagepath
+        ImagePath = AddFluidComma(Text1, False)
 
         Call GetIntegerData(DataString, CharIndex, SubDelimType, ZOrder, error_Renamed)
         Call GetBooleanData(DataString, CharIndex, SubDelimType, ImageStretch, error_Renamed)

@@ -89,7 +89,7 @@ Public Class FormsTests
         Dim A As Annotation = Mgr.CreateNew(New AFTView_Annotation)
         A.Text = "Pump room, east" : A.X1 = 10 : A.Y1 = 20 : A.ShowInAllScenarios = False : A.AddScenario(ComponentData.ScenarioMgr.CurrentPathName)
         A.X2 = 130 : A.Y2 = 55 : A.ShowLine = True : A.LineX1 = 200 : A.LineY1 = 200 : A.LineX2 = 70 : A.LineY2 = 70
-        A.LineThickness = 3 : A.LineStyle = 1
+        A.LineThickness = 3 : A.LineStyle = 1 : A.ImagePath = Path.Combine(Path.GetTempPath, "site, east", "plan.png")
         Mgr.CreateNew(New AFTView_Annotation).Text = "Main valve"
         Dim FileName As String = Path.Combine(Path.GetTempPath, "annotations.txt")
         Using W As New StreamWriter(FileName)
@@ -105,6 +105,7 @@ Public Class FormsTests
         Assert.Equal(10.0!, Mgr.Annotation(1).X1)
         Assert.Equal(70.0!, Mgr.Annotation(1).LineY2)
         Assert.Equal({1, 3}, {Mgr.Annotation(1).LineStyle, Mgr.Annotation(1).LineThickness})
+        Assert.Equal(Path.Combine(Path.GetTempPath, "site, east", "plan.png"), Mgr.Annotation(1).ImagePath)
         Assert.True(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(1).GoAnnotation))
         Assert.True(FORMWorkspace.DiagramWS.Document.Contains(Mgr.Annotation(2).GoAnnotation.Line))
         Assert.Equal(ComponentData.ScenarioMgr.CurrentPathName, Mgr.Annotation(1).ScenarioPathName(1))
