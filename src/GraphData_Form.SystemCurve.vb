@@ -248,9 +248,11 @@ Partial Friend Class GraphData_Form
         ' Calculate starting pressure at junction.
         ' We will try this new pressure just slightly above
         ' the current pressure. This will roughly place us on
-        ' the pressure vs. flow curve.
+        ' the pressure vs. flow curve. A pressure of zero
+        ' steps by 0.05 of its units, so the flow moves.
         '---------------------------------------------------
         dP_TotalSystem = 0.05 * Math.Abs(CurrentPressure)
+        If dP_TotalSystem = 0 Then dP_TotalSystem = 0.05
 
         Select Case JctObj(JctIndex).JctType
             Case JctType_Enum.Tank, JctType_Enum.Pres, _

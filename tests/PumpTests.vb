@@ -238,6 +238,26 @@ Public Class PumpTests
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
         End Try
+        ' The system curve of a reservoir open to the air, at 0 psig: raising its pressure moves
+        ' the flow, so five points are drawn from 100 to 500 gal/min.
+        Dim Open As JunctionCommon = RunTests.Reservoir(1, 100)
+        Open.JTank.SurfacePressure = 0 : Open.JTank.PressureUnits = "psig"
+        RunTests.BuildModel({Open, RunTests.Reservoir(2, 50)}, {RunTests.SteelPipe(1, 1, 2)})
+        Try
+            RunTests.RunAndViewOutput()
+            Using F As New GraphData_Form, Answers As New DialogAnswerer
+                F.Init() : F.ReInit() : F.Show(FORMMDI)
+                F.tab_Specs.SelectedTabPage = F.tab_SystemCurve
+                F.cmb_SystemJunctions.SelectedIndex = 0
+                F.txt_SystemFlowStart.Text = "100" : F.txt_SystemFlowEnd.Text = "500" : F.cmb_SystemDataPoints.Text = "5"
+                F.mnuGenerate.PerformClick()
+            End Using
+            Assert.Empty(FORMGraph.ErrorMessages)
+            Assert.Equal({5, 100, 500}, {Points(0).Length, CInt(Points(0).First()(0)), CInt(Points(0).Last()(0))})
+        Finally
+            ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+            FORMMDI.Close()
+        End Try
     End Sub
 
     ' Job 30: with the pipe table in front and all its cells selected, Copy puts the table on the
