@@ -919,8 +919,8 @@ Partial Class GraphData_Form
                     Else
                         Me.opt_XTSTimeRange_UserSpecified.Checked = True
                     End If
-                    Me.txt_PvSFlowStart.Text = DataGraphSet.FlowRateStart
-                    Me.txt_PvSFlowEnd.Text = DataGraphSet.FlowRateEnd
+                    Me.txt_XTSTimeRangeStart.Text = DataGraphSet.FlowRateStart
+                    Me.txt_XTSTimeRangeStop.Text = DataGraphSet.FlowRateEnd
                     cmb_XTSParameterFilter.SelectedIndex = DataGraphSet.ParameterFilter
                     ' The filter handler runs before the Y parameter is chosen from the filtered
                     ' list.
