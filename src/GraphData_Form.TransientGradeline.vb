@@ -452,7 +452,7 @@ Partial Class GraphData_Form
                 End If
             End If
 
-            If chk_GradelineMax.Checked Then
+            If chk_GradelineMax.Checked And Not chk_GradelineMin.Checked Then
                 If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLMax)
                 End If
@@ -461,7 +461,7 @@ Partial Class GraphData_Form
                 End If
             End If
 
-            If chk_GradelineMin.Checked Then
+            If chk_GradelineMin.Checked And Not chk_GradelineMax.Checked Then
                 If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLParam) Then
                     GlobalDeclarations.FORMGraph.GraphGrTransObj.GradelinePlots.Add(GlobalDeclarations.paramValGradelineEnum.EGLMin)
                 End If
@@ -492,12 +492,11 @@ Partial Class GraphData_Form
                 ErrorFlag = True
                 Msg = "You need to select a Parameter (Max/Min, Animation, Steady-State) to show a graph."
                 MsgBoxtoErrorMsg(Msg, MsgBoxStyle.Exclamation, RENVEVIAAppName)
-                If CalcNumPlotsOnly = False Then GoTo CloseOutputFile
-                Exit Sub
+                GoTo CloseOutputFile
             End If
 
             ' Count-only callers need NumGradelinePlots only.
-            If CalcNumPlotsOnly = True Then Exit Sub
+            If CalcNumPlotsOnly = True Then GoTo CloseOutputFile
 
             .GraphGrTransObj.PlotGradeline(GlobalDeclarations.TransOutFile.GetNearestTimeStepInFile(ComponentData.TransientControl.StartTimeSeconds), True, Nothing)
             SetDefaultLegend(ErrorFlag)
