@@ -399,6 +399,9 @@ Partial Module Graphics
         Dim TitleY2 As New List(Of String)
         Dim SecondAxisExists As Boolean = False
         Dim datapointcount As Integer
+        ' Stacked graphs come with IncludeHeaders set. Each of them writes both header rows, so
+        ' the data rows of all the graphs start on the same row.
+        Dim Stacked As Boolean = IncludeHeaders
 
         If EXE_Mode Then On Error Resume Next
 
@@ -587,10 +590,10 @@ Partial Module Graphics
             ' Three separators leave a gap between the graphs' columns.
             If AfterFirstGraph Then
                 datalines.Item(0).Append(Separator & Separator & Separator & lineNames.ToString)
-                If ColNames.Count > 1 Then datalines.Item(1).Append(Separator & Separator & Separator & line.ToString)
+                If ColNames.Count > 1 Or Stacked Then datalines.Item(1).Append(Separator & Separator & Separator & line.ToString)
             Else
                 datalines.Add(lineNames)
-                If ColNames.Count > 1 Then datalines.Add(line)
+                If ColNames.Count > 1 Or Stacked Then datalines.Add(line)
             End If
         End If
 
@@ -599,7 +602,7 @@ Partial Module Graphics
         ' a title line only, and row 2 when there is also a legend-name line.
         Dim LegendIndex As Integer = 0
         If IncludeHeaders Then
-            If ColNames.Count > 1 Then
+            If ColNames.Count > 1 Or Stacked Then
                 LegendIndex = 2
             Else
                 LegendIndex = 1
