@@ -94,9 +94,9 @@ Public Class ExportTests
     End Sub
 
     ' Job 28: after a run the output is saved as a PDF of letter pages, each section on a new page:
-    ' general, warnings, design alerts, pipes and junctions. A page is a picture of its section, the
-    ' fourth of the pipe table: its heading, then four column groups of a header line and the pipe's
-    ' line, nine lines of text.
+    ' general, warnings, design alerts, reservoir summary, pipes and junctions. A page is a picture
+    ' of its section, the fifth of the pipe table: its heading, then four column groups of a header
+    ' line and the pipe's line, nine lines of text.
     <Fact>
     Public Sub OutputSavedAsPdfPages()
         Dim FileName As String = TempFile(".pdf")
@@ -107,10 +107,10 @@ Public Class ExportTests
             SaveOutputPDFFile(FileName)
             Dim Pdf As String = File.ReadAllText(FileName, System.Text.Encoding.GetEncoding(28591))
             Assert.StartsWith("%PDF", Pdf)
-            Assert.Equal(5, System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count)
+            Assert.Equal(6, System.Text.RegularExpressions.Regex.Matches(Pdf, "/Type\s*/Page\b").Count)
             Assert.Matches("/MediaBox\s*\[0 0 612 792\]", Pdf)
             Dim Pictures = System.Text.RegularExpressions.Regex.Matches(Pdf, "/DCTDecode.*?stream\r?\n(.*?)endstream", System.Text.RegularExpressions.RegexOptions.Singleline)
-            Assert.Equal(9, TextLines(Pictures(3).Groups(1).Value))
+            Assert.Equal(9, TextLines(Pictures(4).Groups(1).Value))
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()

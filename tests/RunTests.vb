@@ -92,6 +92,8 @@ Public Class RunTests
             Assert.Contains("Max Fluid Temperature Data= 211.9", Lines)
             ' Its list fills its page once the output is laid out.
             Assert.Equal(FORMOutput.LST_GeneralOutput.Parent.Size, FORMOutput.LST_GeneralOutput.Size)
+            ' The reservoirs have their Reservoir Summary tab.
+            Assert.Contains("Reservoir_Summary", FORMOutput.TAB_GeneralOutput.TabPages.Cast(Of TabPage).Select(Function(T) T.Name))
 
             ' The flow the solver found meets Darcy-Weisbach with the pipe's own friction factor.
             Dim V As Double = 874.4 / 448.831 / (Math.PI / 4 * 0.5 ^ 2)
