@@ -54,7 +54,7 @@ Partial Module SolveMod
     Friend Const slnIgnore As diaChangeEnum = diaChangeEnum.diaSolver
     ' Scale-table flag that marks a table set to be used.
     Friend Const statSet As Integer = 1
-    Friend Const IMBMDOT As Integer = 13
+    Friend Const IMBMDOT As Integer = 10
     ' ParameterData.PreferredUnits indexes of the volumetric and mass flow units
     Friend Const PrefUnitFlowPsiGPM As Integer = 4
     Friend Const PrefUnitFlowKGS As Integer = 5

@@ -456,19 +456,20 @@ Partial Module SolveMod
     Friend Const vbDwnstrm As Integer = 2
     Friend Const US As Integer = 1
 
-    ' Tank summary output types (GetTankSumOutputVars)
-    Friend Const OUTLEV As Integer = 1
-    Friend Const ELEV As Integer = 2
-    Friend Const PRESCOL As Integer = 3
-    Friend Const TEMPERATURE As Integer = 4
-    Friend Const TGAS As Integer = 5
-    Friend Const LIQVOL As Integer = 6
-    Friend Const TOTALMASS As Integer = 7
-    Friend Const TOTALINERTGAS As Integer = 8
+    ' Tank summary output types (GetTankSumOutputVars): the IDs of TankSumOutputParams (OpTankSum*),
+    ' the types with no parameter of their own on its hidden slots
+    Friend Const OUTLEV As Integer = 3
+    Friend Const ELEV As Integer = 4
+    Friend Const PRESCOL As Integer = 5
+    Friend Const TEMPERATURE As Integer = 13
+    Friend Const TGAS As Integer = 6
+    Friend Const LIQVOL As Integer = 7
+    Friend Const TOTALMASS As Integer = 8
+    Friend Const TOTALINERTGAS As Integer = 14
     Friend Const IMBALANCEFLOW As Integer = 9
-    Friend Const TANKTOTALVOLUME As Integer = 10
-    Friend Const BulkTotalMassIndex As Integer = 11
-    Friend Const TANKVOL As Integer = 12
+    Friend Const TANKTOTALVOLUME As Integer = 11
+    Friend Const BulkTotalMassIndex As Integer = 12
+    Friend Const TANKVOL As Integer = 15
 
     ' Flow types: volumetric (0) or mass (1), as ParameterData.FlowType
     Friend Const GPMHW As Integer = 0

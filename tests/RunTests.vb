@@ -92,8 +92,13 @@ Public Class RunTests
             Assert.Contains("Max Fluid Temperature Data= 211.9", Lines)
             ' Its list fills its page once the output is laid out.
             Assert.Equal(FORMOutput.LST_GeneralOutput.Parent.Size, FORMOutput.LST_GeneralOutput.Size)
-            ' The reservoirs have their Reservoir Summary tab.
+            ' The Reservoir Summary tab shows each reservoir's own level and surface pressure, and
+            ' the mass flow leaving the upper one.
             Assert.Contains("Reservoir_Summary", FORMOutput.TAB_GeneralOutput.TabPages.Cast(Of TabPage).Select(Function(T) T.Name))
+            Dim Tank As Dictionary(Of String, String) = GridRow(FORMOutput.GRDLST_Summary(7), 1)
+            Assert.Equal({"100.0", "14.70"}, {Tank("Liq. Elevation (feet)"), Tank("Surface Pressure (psia)")})
+            Assert.Equal(-121.4, CDbl(Tank("Net Mass Flow (lbm/sec)")), 1)
+            Assert.Equal("50.0", GridRow(FORMOutput.GRDLST_Summary(7), 2)("Liq. Elevation (feet)"))
 
             ' The flow the solver found meets Darcy-Weisbach with the pipe's own friction factor.
             Dim V As Double = 874.4 / 448.831 / (Math.PI / 4 * 0.5 ^ 2)
