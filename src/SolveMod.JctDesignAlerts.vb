@@ -193,13 +193,13 @@ Partial Module SolveMod
                                     AlertYUnits = .Units
 
                                     Select Case FORMMDI.AnalysisType
-                                        Case analysisTypeEnum.analysisTypeSteady
+                                        Case analysisTypeEnum.analysisTypeSteady, analysisTypeEnum.analysisTypeTransientWH
 
                                             If JctParamID >= 0 Then Call GetJctOutputVars(NetResults, _
                                                                                           JctParamID, AlertYUnits, JctNum)
-                                            ' A steady result holds one value, so the minimum and
-                                            ' maximum used by the message test below are that same
-                                            ' value.
+                                            ' A steady or waterhammer run takes the current value,
+                                            ' so the minimum and maximum used by the message test
+                                            ' below are that same value.
                                             CurrentValue = NetResults(JctNum)
                                             CurrentMax = CurrentValue
                                             CurrentMin = CurrentValue

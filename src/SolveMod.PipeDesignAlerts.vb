@@ -149,13 +149,13 @@ Partial Module SolveMod
                             'If paramID is zero, then this parameter does not apply - change 1/30/09
                             UnitAbbrev = alertitem.Units
                             Select Case FORMMDI.AnalysisType()
-                                Case analysisTypeEnum.analysisTypeSteady
+                                Case analysisTypeEnum.analysisTypeSteady, analysisTypeEnum.analysisTypeTransientWH
                                     If ParamId >= 0 Then
                                         GetPipeOutputVars(PipeVal, ParamId, UnitAbbrev, i, False, True, -1, False, 3)
-                                        ' A steady run has one value, so the current value, the
-                                        ' minimum and the maximum are all the same. Example: a
-                                        ' value of 120 against a max limit of 100 both adds a
-                                        ' message and colors the cell.
+                                        ' A steady or waterhammer run takes the current value, so
+                                        ' the current value, the minimum and the maximum are all
+                                        ' the same. Example: a value of 120 against a max limit of
+                                        ' 100 both adds a message and colors the cell.
                                         SaveMin = PipeVal(i)
                                         SaveMax = SaveMin
                                         SaveMinP = SaveMin

@@ -166,7 +166,7 @@ Partial Module SolveMod
                                         Units = .Units
 
                                         Select Case FORMMDI.AnalysisType
-                                            Case analysisTypeEnum.analysisTypeSteady
+                                            Case analysisTypeEnum.analysisTypeSteady, analysisTypeEnum.analysisTypeTransientWH
                                                 'Pump sum params which are pump only steady output params
                                                 If ParamID >= 0 Then 'exclude hydraulic cost
                                                     Dim PumpJctArray(1) As Integer
@@ -174,9 +174,10 @@ Partial Module SolveMod
                                                     Call GetPumpSumOutputVars(1, PumpJctArray, CalcOutputArray, ParamID, Units, 1, ViscCorrectionsExist, True, TimeStep, False)
                                                 End If
 
-                                                ' A steady run has one value per pump. Sum, min and
-                                                ' max are all the same value, so the message test
-                                                ' and the grid highlight test agree.
+                                                ' A steady or waterhammer run takes the current value
+                                                ' of each pump. Sum, min and max are all the same
+                                                ' value, so the message test and the grid highlight
+                                                ' test agree.
                                                 SumOutput = CalcOutputArray(1)
                                                 MaxOutput = SumOutput
                                                 MinOutput = SumOutput

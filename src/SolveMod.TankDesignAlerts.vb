@@ -127,13 +127,13 @@ Partial Module SolveMod
                                 If ParamID <> 0 And Not SkipParam Then 'if paramID index exists
                                     MinUnits = .Units 'Preset min units=DA alert parameter units
                                     Select Case FORMMDI.AnalysisType
-                                        Case analysisTypeEnum.analysisTypeSteady
+                                        Case analysisTypeEnum.analysisTypeSteady, analysisTypeEnum.analysisTypeTransientWH
                                             If ParamID >= 0 Then 'this the main parameter index
                                                 Call GetTankSumOutputVars(1, New Integer() {0, JctArrayIndex}, Value, ParamID, MinUnits, 1, True, TimeStep, False)
                                             End If  'end param is an Output with a Parameter array
-                                            ' A steady run has a single value, so min and max are
-                                            ' equal and the message test below agrees with
-                                            ' DAOutside.
+                                            ' A steady or waterhammer run takes the current value,
+                                            ' so min and max are equal and the message test below
+                                            ' agrees with DAOutside.
                                             ParamValue = Value(1)
                                             MaxOutValue = ParamValue
                                             MinOutValue = ParamValue

@@ -182,15 +182,15 @@ Partial Module SolveMod
                                 If CalcOutParamCtrlID <> 0 And Not SkipDesignAlert Then
                                     CalcOutputUnits = .Units
                                     Select Case FORMMDI.AnalysisType
-                                        Case analysisTypeEnum.analysisTypeSteady
+                                        Case analysisTypeEnum.analysisTypeSteady, analysisTypeEnum.analysisTypeTransientWH
                                             If CalcOutParamCtrlID >= 0 Then
                                                 Dim ValveList(1) As Integer
                                                 ValveList(1) = JctArray(i)
                                                 GetValveSumOutputVars(1, ValveList, GetValValue, CalcOutParamCtrlID, CalcOutputUnits, 1, True, TimeStep, False)
                                             End If
-                                            ' In steady state the minimum, maximum and current
-                                            ' value are the same number, so one value drives both
-                                            ' the message and the cell colour.
+                                            ' In steady state and waterhammer runs the minimum,
+                                            ' maximum and current value are the same number, so one
+                                            ' value drives both the message and the cell colour.
                                             dVarMin = GetValValue(1)
                                             dVarMax = dVarMin
                                             dVarTran = dVarMin
