@@ -123,7 +123,7 @@ Partial Friend Class StartupControl_Form
                 ' Pressure is required only while its box is enabled; recent fluids of DB type 1
                 ' disable and clear it in FillRecientFluidPandTInputs.
                 If TXT_Pressure.Enabled = True Then
-                    If TXT_Pressure.Text = vbNullString Then
+                    If IsNumeric(TXT_Pressure.Text) = False Then
                         Msg = "Please enter a fluid pressure to use."
                         ShowMessage(Msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button1)
                         TXT_Pressure.Focus()
@@ -133,12 +133,12 @@ Partial Friend Class StartupControl_Form
                     End If
                 End If
 
-                ' CSingle converts by the current culture; text that does not parse throws
-                ' InvalidCastException.
+                ' CSingle reads the text by the current culture, as IsNumeric checked it; the empty
+                ' text of a disabled box gives 0.
                 .FluidPressure = CSingle(TXT_Pressure.Text)
                 .FluidPressureUnits = CMB_PressureUnits.AFTListSelectedNameText
 
-                If TXT_Temperature.Text = vbNullString Then
+                If IsNumeric(TXT_Temperature.Text) = False Then
                     Msg = "Please enter a fluid temperature to use."
                     ShowMessage(Msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button1)
                     TXT_Temperature.Focus()
@@ -146,7 +146,7 @@ Partial Friend Class StartupControl_Form
                     Exit Sub
                 End If
 
-                ' Parsed the same way as pressure; non-numeric text throws.
+                ' Parsed the same way as pressure.
                 .FluidTemperature = CSingle(TXT_Temperature.Text)
                 .FluidTemperatureUnits = CMB_TemperatureUnits.AFTListSelectedNameText
 

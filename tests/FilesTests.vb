@@ -504,9 +504,10 @@ Public Class FilesTests
     End Sub
 
     ' Jobs 4/5: asking for a module on the start-up window checks its licence, and with no key the
-    ' box clears; Build Model hands the fluid, its pressure and temperature to the start, which
-    ' builds the new model with them and without the module. The unit boxes start on the preferred
-    ' units, so the model holds psia and deg. F, and its water is taken at 50 deg. F: 62.41 lbm/ft3.
+    ' box clears; Build Model asks again for a temperature that is no number, then hands the fluid,
+    ' its pressure and temperature to the start, which builds the new model with them and without
+    ' the module. The unit boxes start on the preferred units, so the model holds psia and deg. F,
+    ' and its water is taken at 50 deg. F: 62.41 lbm/ft3.
     <Fact>
     Public Sub StartupWindowBuildsAFastTrackModel()
         SetupProgram()
@@ -519,6 +520,12 @@ Public Class FilesTests
                 Assert.Contains("No license available", Start.LBL_XTS.Text)
                 Start.OPT_Water.Checked = True
                 Start.TXT_Pressure.Text = "2"
+                Start.TXT_Temperature.Text = "fifty"
+                Using Answers As New DialogAnswerer
+                    Start.BTN_BuildModel.PerformClick()
+                    Assert.Equal({"Please enter a fluid temperature to use."}, Answers.Texts)
+                End Using
+                Assert.NotEqual(DialogResult.OK, Start.DialogResult)
                 Start.TXT_Temperature.Text = "50"
                 Start.BTN_BuildModel.PerformClick()
                 Assert.Equal(DialogResult.OK, Start.DialogResult)
