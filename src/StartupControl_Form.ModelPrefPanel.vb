@@ -74,6 +74,12 @@ Partial Friend Class StartupControl_Form
 			CHK_UnitsSlurry.Checked = False
 		End If
 
+		If ComponentData.ParameterData.UnitIndustries.Contains(5) = True Then
+			CHK_UnitCompressedAir.Checked = True
+		Else
+			CHK_UnitCompressedAir.Checked = False
+		End If
+
 		' The sample-unit toggle always starts unchecked.
 		BTN_ShowSampleUnit.Checked = False
 

@@ -460,8 +460,9 @@ Public Class FilesTests
         End Try
     End Sub
 
-    ' Jobs 6/7: the preferences panel of the start-up window applies and remembers its settings in
-    ' the INI file; a custom unit-name list read from a CSV file renames its units.
+    ' Jobs 6/7: the preferences panel of the start-up window shows the unit industries in use,
+    ' applies and remembers its settings in the INI file; a custom unit-name list read from a CSV
+    ' file renames its units.
     <Fact>
     Public Sub StartupPreferencesAreRemembered()
         SetupProgram()
@@ -470,7 +471,12 @@ Public Class FilesTests
             File.WriteAllText(Names, "4,gal/min,gpm" & vbCrLf)
             Using Start As New StartupControl_Form, Answers As New DialogAnswerer With {.FileName = Names}
                 Start.Show()
+                ' Industries as a model file sets them: the panel shows the compressed-air one.
+                ComponentData.ParameterData.UnitFilter = Units_Mod.unitcommonlevelEnum.unitcommonlevelCommon
+                ComponentData.ParameterData.UnitIndustries.Add(5)
                 Start.BTN_Modify.PerformClick()
+                Assert.True(Start.CHK_UnitCompressedAir.Checked)
+                Start.OPT_UnitsAll.Checked = True
                 Start.CHK_ShowGrid.Checked = Not ComponentData.WorkspacePref.ShowGrid
                 Dim ShowGrid As Boolean = Start.CHK_ShowGrid.Checked
                 Start.BTN_LoadUnitCSV.PerformClick()
