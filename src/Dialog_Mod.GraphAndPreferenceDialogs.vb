@@ -405,13 +405,13 @@ Partial Module Dialog_Mod
 
         If ErrorFlag <> -1 Then
             ' Every scenario is checked against MaxAllowedPipes. The first one over the limit
-            ' clears the model and leaves at once.
+            ' clears the model and goes to the error message below.
             For I As Integer = 1 To ComponentData.ScenarioMgr.NumScenarios
                 If ComponentData.ScenarioMgr.Scenario(I).NumScenarioPipesTotal > MaxAllowedPipes Then
                     FileSection = "The file contains one or more scenarios which exceeds the maximum number of pipes allowed (Max = " & ToSTR(MaxAllowedPipes) & ")."
                     Workspace_Mod.ClearModelObjects()
                     ErrorFlag = -1
-                    Exit Sub
+                    GoTo ReadError
                 End If
             Next
 
@@ -459,7 +459,7 @@ Partial Module Dialog_Mod
             Exit Sub
         End If
 
-        'Error encountered reading file
+ReadError: 'Error encountered reading file
         System.Windows.Forms.Cursor.Current = Cursors.Default
         Dim DispMsg As New StringBuilder
 

@@ -372,7 +372,8 @@ Public Class FilesTests
 
     ' Job 17: a file of another application is converted on opening once the user agrees; declined,
     ' it leaves an empty untitled model, whose save asks for a new name and leaves that file as it
-    ' was. In PulsePak mode a file not marked for it asks first, and No leaves the model empty.
+    ' was; one with more pipes than allowed is refused with a message. In PulsePak mode a file not
+    ' marked for it asks first, and No leaves the model empty.
     <Fact>
     Public Sub OtherFilesAreConvertedOrRefusedOnOpening()
         Dim Saved As String = SaveSmallModel()
@@ -387,6 +388,14 @@ Public Class FilesTests
             End Using
             Assert.Contains(Texts, Function(Message) Message.StartsWith("You are trying to open an Arrow 13.0 file in Fathom."))
             Assert.Equal(2, MaxPipeIndex)
+            MaxAllowedPipes = 1
+            Using Answers As New DialogAnswerer(DialogResult.Yes)
+                ProjectPathName = Saved
+                OpenNamedBuildFile()
+                MaxAllowedPipes = Integer.MaxValue
+                Assert.Contains(Answers.Texts, Function(Message) Message.Contains("maximum number of pipes allowed (Max = 1)"))
+            End Using
+            Assert.Equal(0, MaxPipeIndex)
 
             Assert.Contains(OpenModel(Saved), Function(Message) Message.StartsWith("You are trying to open"))
             Assert.Equal(0, MaxPipeIndex)
