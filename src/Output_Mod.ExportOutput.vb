@@ -445,12 +445,12 @@ ExitFor:
             ' section are filled.
             For i = 1 To MaxRows
                 ' With InOutType 1 and no filter, a row matches only if both the ID and, for
-                ' parameters that use units, the display units agree. DisplayOrderGroup must
-                ' therefore be supplied whenever the parameter uses units.
+                ' parameters that use units, the display units agree; in the general case, with no
+                ' DisplayOrderGroup, the ID alone decides.
                 If InOutType = 1 And FilterType = 0 Then
                     'Then we have sorted by the Numeric Display order if user allowed.
                     If ParamIDArray(InOutType, i) = ParamID Then
-                        If ParamGroup(ParamID).UsesUnits Then
+                        If ParamGroup(ParamID).UsesUnits AndAlso DisplayOrderGroup IsNot Nothing Then
                             If UnitsArray(InOutType, i) = DisplayOrderGroup(DisplayOrderParamIndex).OutputDisplayUnits Then
                                 'Don't filter by units if the parameter doesn't use units (like branch results)
                                 GetVRParameterCheckEnum = C1.Win.C1FlexGrid.CheckEnum.TSChecked
@@ -471,7 +471,7 @@ ExitFor:
                     If ResultIndex > 0 Then
                         ' The ID and display-order index are looked up by magnitude here, while
                         ' the row match above compares the signed ParamID.
-                        If ParamGroup(Math.Abs(ParamID)).UsesUnits Then
+                        If ParamGroup(Math.Abs(ParamID)).UsesUnits AndAlso DisplayOrderGroup IsNot Nothing Then
                             If UnitsArray(InOutType, i) = DisplayOrderGroup(Math.Abs(DisplayOrderParamIndex)).OutputDisplayUnits Then
                                 'Don't filter by units if the parameter doesn't use units (like branch results)
                                 GetVRParameterCheckEnum = C1.Win.C1FlexGrid.CheckEnum.TSChecked
