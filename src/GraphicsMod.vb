@@ -15,6 +15,7 @@ Partial Module Graphics
 
             If .VRLabelX < -999990 Then
 
+                LabelWidth = FORMVisual.LBL_ObjText.Item(.VRIndex).Width
                 LabelWidth = LabelWidth * ScaleRatio
 
                 ' Horizontal and vertical first segments are handled before Atan, so the quotient
