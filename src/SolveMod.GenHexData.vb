@@ -61,7 +61,7 @@ Partial Module SolveMod
 
         ' With no heat exchanger summary items, nothing is done, including the transient tab
         ' handling at the end.
-        If ComponentData.NumberOfComponentTypes(ComponentData.objtypesEnum.objtypeHexSummary) = 0 Then
+        If ComponentData.NumberOfComponentTypes(GlobalConstants.HEAT_EXCHANGER_TYPE) = 0 Then
             Exit Sub
         End If
 

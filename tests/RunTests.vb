@@ -327,9 +327,13 @@ Public Class RunTests
             Assert.Equal(SolverErrorEnum.NO_ERRORS, SolverError)
             Assert.Equal(566.8, CDbl(GridRow(FORMOutput.GRD_PipeOutput, 1)("Vol. Flow Rate (gal/min)")), 1.0)
             Assert.Equal(2.78, DP_Jct(2), 2)
-            ' A balanced counter-flow exchanger, 500 to 550 deg. R against 600 to 550, has equal end
-            ' differences of 50 deg. R, which are its log mean temperature difference.
             If J.JHeatExch IsNot Nothing Then
+                ' Its Heat Exchanger Summary tab shows the exchanger's own flow and loss.
+                Assert.Contains("Heat_Exchanger_Summary", FORMOutput.TAB_GeneralOutput.TabPages.Cast(Of TabPage).Select(Function(T) T.Name))
+                Dim Hex As Dictionary(Of String, String) = GridRow(FORMOutput.GRDLST_Summary(5), 1)
+                Assert.Equal({"2", "566.9", "2.782"}, {Hex("Jct"), Hex("Vol. Flow (gal/min)"), Hex("dP Stag. (psid)")})
+                ' A balanced counter-flow exchanger, 500 to 550 deg. R against 600 to 550, has equal end
+                ' differences of 50 deg. R, which are its log mean temperature difference.
                 PipeObj(1).OutputTemperatureStag(2) = 500 : PipeObj(2).OutputTemperatureStag(1) = 550
                 With J.JHeatExch
                     .HexType = HeatExchanger.HeatExchangerType.BasedOnCounterFlow
