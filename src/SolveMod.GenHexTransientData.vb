@@ -14,7 +14,7 @@ Partial Module SolveMod
 		Dim row, RowNum As Integer
 		Dim StatusLabel As String = Nothing
 
-		NumHexSummaryComponents = ComponentData.NumberOfComponentTypes(ComponentData.objtypesEnum.objtypeHexSummary)
+		NumHexSummaryComponents = ComponentData.NumberOfComponentTypes(GlobalConstants.HEAT_EXCHANGER_TYPE)
 		If NumHexSummaryComponents = 0 Then
 			Return
 		End If
@@ -43,7 +43,7 @@ Partial Module SolveMod
 		For bdv123 = 1 To MaxJctIndex
 			bdv = JctIndexFromRow(bdv123)
 			uahex = JctObj(bdv)
-			If uahex.ShowInOutput And uahex.JctType = ComponentData.objtypesEnum.objtypeHexSummary Then
+			If uahex.ShowInOutput And uahex.JctType = GlobalConstants.HEAT_EXCHANGER_TYPE Then
 				index = index + 1
 				JctRow(index) = bdv
 				JctNum(index) = JctObj(bdv).Number
