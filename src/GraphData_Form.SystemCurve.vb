@@ -10,7 +10,7 @@ Partial Friend Class GraphData_Form
     ''' <summary>
     ''' Finds the boundary pressures at the start and end flows by bracketing and secant iteration,
     ''' then steps between them to plot head against flow. Sets ErrorFlag on a validation failure, a
-    ''' cancel, a solver error or a flow that will not respond to pressure.
+    ''' cancel, a solver error, a flow that will not respond to pressure or a search that gives up.
     ''' </summary>
     Private Sub DrawSystemCurve(ByRef ErrorFlag As Boolean)
         Dim dP_FlowCase As Single
@@ -553,7 +553,7 @@ Partial Friend Class GraphData_Form
 
                     End While
 
-                    ' Past this point the routine goes to cleanup without setting ErrorFlag.
+                    ' A search that gives up sets ErrorFlag, so the caller stops with the message.
                     If NumTries > MaxIterations Then
                         '---------------------------------------------
                         ' Note: if the numtries loop has crossed the threshold,
@@ -567,6 +567,7 @@ Partial Friend Class GraphData_Form
                             Case 2
                                 TempStr = "Could not bound high flow case for system curve."
                         End Select
+                        ErrorFlag = True
                         MsgBoxtoErrorMsg(TempStr, MsgBoxStyle.Exclamation, RENVEVIAAppName)
                         GoTo Cleanup_and_Exit
                     End If
@@ -697,6 +698,7 @@ Partial Friend Class GraphData_Form
                         Else
                             TempStr = "Could not converge on high flow case for system curve."
                         End If
+                        ErrorFlag = True
                         MsgBoxtoErrorMsg(TempStr, MsgBoxStyle.Exclamation, RENVEVIAAppName)
                         GoTo Cleanup_and_Exit
 

@@ -254,6 +254,17 @@ Public Class PumpTests
             End Using
             Assert.Empty(FORMGraph.ErrorMessages)
             Assert.Equal({5, 100, 500}, {Points(0).Length, CInt(Points(0).First()(0)), CInt(Points(0).Last()(0))})
+            ' Stepped 0.05 psi at a time (Incremental), 5000 gal/min needs some 690 psi more, past
+            ' the search's 10000 tries: it gives up with its message, and no error dialog follows.
+            Using F As New GraphData_Form, Answers As New DialogAnswerer
+                F.Init() : F.ReInit() : F.Show(FORMMDI)
+                F.tab_Specs.SelectedTabPage = F.tab_Profile : F.tab_Specs.SelectedTabPage = F.tab_SystemCurve
+                F.cmb_SystemJunctions.SelectedIndex = 0 : F.cmb_SystemSearchMethod.SelectedIndex = 1
+                F.txt_SystemFlowStart.Text = "100" : F.txt_SystemFlowEnd.Text = "5000" : F.cmb_SystemDataPoints.Text = "5"
+                F.mnuGenerate.PerformClick()
+                Assert.Empty(Answers.Texts)
+            End Using
+            Assert.Equal("Could not bound high flow case for system curve.", FORMGraph.ErrorMessages(0))
         Finally
             ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
             FORMMDI.Close()
