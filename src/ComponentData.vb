@@ -39,7 +39,7 @@ Partial Friend Class ComponentData
         objtypePRValve = 27
         objtypePSValve = 28
         objtypeValve = 29
-        objtypeTank = 2
+        objtypeTank = 30
         objtypeFitting = 31
         objtypeCapacityRegulator = 32
         objtypeSolarThermal = 33

@@ -65,7 +65,7 @@ Partial Module SolveMod
         '   a tank summary
         'Tanks are always included in a solution so this check is not really
         '       applicable.
-        If ComponentData.NumberOfComponentTypes(ComponentData.objtypesEnum.objtypeTank) = 0 Then
+        If ComponentData.NumberOfComponentTypes(JctTypeEnum.jcttypeTank) = 0 Then
             ' Leaving here also skips the transient-tab handling below.
             Exit Sub
         End If
