@@ -405,12 +405,10 @@ Partial Module Dialog_Mod
 
         If ErrorFlag <> -1 Then
             ' Every scenario is checked against MaxAllowedPipes. The first one over the limit
-            ' clears the model and goes to the error message below.
+            ' goes to the error message below, which clears the model and sets ErrorFlag.
             For I As Integer = 1 To ComponentData.ScenarioMgr.NumScenarios
                 If ComponentData.ScenarioMgr.Scenario(I).NumScenarioPipesTotal > MaxAllowedPipes Then
                     FileSection = "The file contains one or more scenarios which exceeds the maximum number of pipes allowed (Max = " & ToSTR(MaxAllowedPipes) & ")."
-                    Workspace_Mod.ClearModelObjects()
-                    ErrorFlag = -1
                     GoTo ReadError
                 End If
             Next
